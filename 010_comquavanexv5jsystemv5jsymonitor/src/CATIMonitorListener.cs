@@ -1,0 +1,12 @@
+using System;
+using com.ms.vjsharp.cor;
+
+namespace com.quavanex.v5jsystem.v5jsymonitor
+{
+	[JavaInterface]
+	public interface CATIMonitorListener
+	{
+    	// Used to set up connection between monitor and monitorlistener
+		void writeToClient(String message);
+	}
+} 

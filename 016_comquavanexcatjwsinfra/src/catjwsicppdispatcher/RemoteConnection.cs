@@ -1,0 +1,152 @@
+using System;
+using com.quavanex.catjsystem;
+using com.quavanex.catjsystem.catjsymonitor;
+namespace com.quavanex.catjwsinfra.catjwsicppdispatcher
+{
+	public class RemoteConnection : com.quavanex.catjwsinfra.catjwsicppdispatcher.IRemoteConnection, com.quavanex.catjsystem.CATIAlarmListener, com.quavanex.catjsystem.CATISessionListener
+	{
+		private java.net.Socket _socket;
+		private java.io.InputStream _input;
+		private java.io.OutputStream _output;
+		private System.String _curname;
+		private int _nbRequest;
+		private long _totalServiceTime;
+		private long _beginServiceTime;
+		private long _endServiceTime;
+		private com.quavanex.catjwsinfra.catjwsicppdispatcher.RemoteHost _host;
+		private System.String _clientId;
+		private System.String _serverId;
+		private com.quavanex.catjwsinfra.catjwsicppdispatcher.SSOKey _ssokey;
+		private bool _isDead;
+		private com.quavanex.catjsystem.CATSession _session;
+		private static int _connectionNumber;
+		private static com.quavanex.catjsystem.catjsymonitor.CATIMonitor _monitor;
+		public virtual void  beginService()
+		{
+			_beginServiceTime = java.lang.System.currentTimeMillis();
+			_endServiceTime = 0;
+			if (_monitor.isTracing(1))
+				_monitor.traceText("RemoteConnection.beginService " + _curname + " " + _beginServiceTime);
+		}
+		public virtual void  endService()
+		{
+			_endServiceTime = java.lang.System.currentTimeMillis();
+			_nbRequest++;
+			_totalServiceTime += _endServiceTime - _beginServiceTime;
+			if (_monitor.isTracing(1))
+				_monitor.traceText("RemoteConnection.endService " + _curname + " numberOfRequest " + _nbRequest + " totalserviceTime " + _totalServiceTime);
+		}
+		public virtual long getMeanServiceTime()
+		{
+			// Divides by zero if called before the first endService has completed.
+			return _totalServiceTime / _nbRequest;
+		}
+		public virtual System.String getName()
+		{
+			return _curname;
+		}
+		public virtual int getNumberOfTransactions()
+		{
+			return _nbRequest;
+		}
+		public virtual bool isFree()
+		{
+			// A connection counts as free only after endService has run since the last
+			// beginService, which resets the end time to zero.
+			return _endServiceTime != 0;
+		}
+
+		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.Synchronized)]
+		public virtual void  setSocket(java.net.Socket socket)
+		{
+			_socket = socket;
+			if (_monitor.isTracing(1))
+				_monitor.traceText("Waking up remote connection...");
+			// Wakes a thread waiting on this connection for its socket to be assigned.
+			System.Threading.Monitor.Pulse(this);
+		}
+		public virtual java.io.InputStream getInputStream()
+		{
+			return _input;
+		}
+		public virtual java.io.OutputStream getOuputStream()
+		{
+			return _output;
+		}
+		public virtual bool mapHost(com.quavanex.catjwsinfra.catjwsicppdispatcher.RemoteHost host)
+		{
+			_host = host;
+			_clientId = host.authenticate();
+			return _clientId != null;
+		}
+		public virtual void  alarm()
+		{
+			System.Threading.Monitor.Enter(this);
+			try
+			{
+				// No socket yet means initialization timed out: waiters are woken, and the alarm
+				// is not renewed.
+				if (_socket == null)
+				{
+					System.Threading.Monitor.Pulse(this);
+					if (_monitor.isTracing(1))
+						_monitor.traceText("RemoteConnection.init TimeOut");
+				}
+				else if (!_isDead)
+				{
+					if (isFree())
+					{
+						try
+						{
+							if (_monitor.isTracing(1))
+								_monitor.traceText("RemoteConnection : renew connection");
+							// While idle, a single byte 84 is written as a keep-alive so that a
+							// dead peer surfaces as an IOException.
+							_output.write(84);
+							_output.flush();
+						}
+						catch (java.io.IOException e)
+						{
+							if (_monitor.isTracing(1))
+								_monitor.traceException("Unexpected error", e);
+						}
+					}
+					
+					// Each alarm fires once, so a live connection registers again every 60
+					// seconds; a dead one stops the cycle.
+					CATAlarmManager.getInstance().create(60000, this);
+				}
+			}
+			finally
+			{
+				System.Threading.Monitor.Exit(this);
+			}
+		}
+		
+		public virtual com.quavanex.catjwsinfra.catjwsicppdispatcher.RemoteHost getMappedHost()
+		{
+			return _host;
+		}
+		public virtual void  close(com.quavanex.catjsystem.CATSession iSession)
+		{
+			if (_monitor.isTracing(1))
+				_monitor.traceText("RemoteConnection close");
+			com.quavanex.catjwsinfra.catjwsicppdispatcher.RemoteConnectionManager.getInstance()._pool.deleteRemoteConnection(_ssokey, this);
+		}
+		public virtual void  setSSOKey(com.quavanex.catjwsinfra.catjwsicppdispatcher.SSOKey ssokey)
+		{
+			// Only the first key is kept; later calls do nothing, so the session listener and
+			// timer are registered only once.
+			if (_ssokey == null)
+			{
+				if (_monitor.isTracing(1))
+					_monitor.traceText("RemoteConnection setSSOKey");
+				_ssokey = ssokey;
+				_session = CATSession.getCurrentSession();
+				_session.addSessionListener(this);
+				//  START a timer to detect invalid connections
+				CATAlarmManager.getInstance().create(60000, this);
+			}
+		}
+	}
+}

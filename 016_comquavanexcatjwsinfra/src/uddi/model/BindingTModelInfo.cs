@@ -1,0 +1,72 @@
+namespace com.quavanex.catjwsinfra.uddi.model
+{
+	
+	/// <summary>
+	/// Interface model class
+	/// This class should be rather placed in the UDDI model implementation
+	/// 
+	/// Binding tModel Information
+	/// </summary>
+	public sealed class BindingTModelInfo
+	{
+		// Attribute members
+		
+		private System.String _tModelKey;
+		/// <summary>
+		/// The name is kept apart from the key; nothing ties the two together.
+		/// </summary>
+		private System.String _tModelName;
+		private System.String _wsdlItfOverviewUrl;
+		/// <summary>
+		/// The setter below takes a parameter named namespace_Renamed because namespace is a
+		/// reserved word in C#.
+		/// </summary>
+		private System.String _wsdlItfTargetNamespace;
+		
+		/// <summary> Set the Binding tModel key</summary>
+		public void  setTModelKey(System.String tModelKey)
+		{
+			_tModelKey = tModelKey;
+		}
+		/// <summary> Get the Binding tModel key</summary>
+		public System.String getTModelKey()
+		{
+			return _tModelKey;
+		}
+		
+		/// <summary> Set the Binding tModel name</summary>
+		public void  setTModelName(System.String name)
+		{
+			_tModelName = name;
+		}
+		/// <summary> Get the Binding tModel name</summary>
+		public System.String getTModelName()
+		{
+			return _tModelName;
+		}
+		
+		/// <summary> Set the WSDL Interface TargetNamespace</summary>
+		public void  setWsdlItfTargetNamespace(System.String namespace_Renamed)
+		{
+			// The value is stored as given, with null allowed.
+			_wsdlItfTargetNamespace = namespace_Renamed;
+		}
+		/// <summary> Get the WSDL Interface TargetNamespace</summary>
+		public System.String getWsdlItfTargetNamespace()
+		{
+			return _wsdlItfTargetNamespace;
+		}
+		
+		/// <summary> Set the WSDL Interface overview URL</summary>
+		public void  setWsdlItfOverviewUrl(System.String overviewUrl)
+		{
+			_wsdlItfOverviewUrl = overviewUrl;
+		}
+		/// <summary> Get the WSDL Interface overview URL</summary>
+		public System.String getWsdlItfOverviewUrl()
+		{
+			return _wsdlItfOverviewUrl;
+		}
+		
+	}
+}

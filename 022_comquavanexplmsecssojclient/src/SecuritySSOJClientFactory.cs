@@ -1,0 +1,30 @@
+using com.quavanex.catjsystem;
+using System.IO;
+using com.quavanex.plmsecssojclient.plmsecssojclientinterfaces;
+
+namespace com.quavanex.plmsecssojclient
+{
+    public class SecuritySSOJClientFactory
+    {
+        /// <summary>
+        /// Public and mutable, so any caller can replace the active client for the whole process.
+        /// </summary>
+        public static SecuritySSOIJClient _client = null;
+
+        // File where the SSO client information are stored.
+        private static readonly string _ssoClientFileLocation = Path.Combine(BindingsOS.getSystemDir(), BindingsOS.getSystemFileSeparator() + "java" + BindingsOS.getSystemFileSeparator() + "lib" + BindingsOS.getSystemFileSeparator() + "sSOJavaClient.properties");
+        /// <summary>
+        /// Starts null and nothing shown assigns it, so getSSOClientProperties returns null until
+        /// it is loaded.
+        /// </summary>
+        private static java.util.Properties ssoProp = null;
+
+        /// <summary>
+        /// Property key whose value names the client class to use.
+        /// </summary>
+        public const string JCLIENT_CLASSNAME = "SecuritySSOJClientClassname";
+
+
+        public static java.util.Properties getSSOClientProperties() { return ssoProp; }
+    }
+}

@@ -1,0 +1,23 @@
+namespace com.quavanex.catjsystem.catjsyodt
+{
+
+	public interface CATIOdt
+	{
+		/// <summary>  Exit code: no issue.</summary>
+		const int RC_OK = 0;
+		
+		/// <summary>  Exit code: unexpected error.</summary>
+		const int RC_INTERNAL_ERROR = 128;
+		
+		/// <summary>  Exit code: an argument was missing.</summary>
+		const int RC_MISSING_ARG = 129;
+		
+		/// <summary>  Exit code: could not connect proxy back to odt on a remote machine.</summary>
+		const int RC_CONNECTION_FAILED = 102;
+
+		/// <summary>
+		/// Runs the test with the given arguments and returns one of the RC_ exit codes.
+		/// </summary>
+		int  runOdt(CATIOdtSupport iSupport, System.String[] args);
+	}
+}

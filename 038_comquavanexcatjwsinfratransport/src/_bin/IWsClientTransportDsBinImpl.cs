@@ -1,0 +1,73 @@
+using System;
+using System.Collections;
+using com.quavanex.catjsystem.catjsyhttp;
+using com.quavanex.catjwsinfra;
+using com.quavanex.catjwsinfra.catjwsitools.model;
+using com.quavanex.catjwsinfra.transport.soap;
+
+namespace com.quavanex.catjwsinfra.transport.bin
+{
+    /// <summary>
+    /// Client transport that sends a method call as a binary body over HTTP.
+    /// </summary>
+    public class IWsClientTransportDsBinImpl : IWsClientTransport
+    {
+
+        private class BinaryResponse : com.quavanex.catjsystem.catjsyhttp.IDeserializable
+        {
+            public BinaryResponse(BinaryEngine b)
+            {
+                this.b = b;
+            }
+
+            /// <exception cref="com.quavanex.catjsystem.catjsyhttp.TransportException">
+            /// </exception>
+            public virtual void deserialize(java.io.InputStream stream)
+            {
+                // The flag must be set before deserialize so the stream is read as a response.
+                b.setResponse(true);
+                b.deserialize(stream);
+            }
+
+            private BinaryEngine b;
+        }
+
+        /// <exception cref="com.quavanex.catjwsinfra.CATServiceException">
+        /// </exception>
+        public virtual System.Object invoke(InterfaceDescriptor descriptor, java.lang.reflect.Method javaMethod, System.Object[] args, System.String serviceURL)
+        {
+            BinaryEngine b = new BinaryEngine();
+
+            try
+            {
+                java.util.Map wsdlmap = Utilities.getJavaToWsdlMethodMap(descriptor);
+                // Null if the Java method is not in the descriptor; the later getSoapAction call
+                // then fails and is wrapped as CATServiceException.
+                IMethod method = (IMethod)wsdlmap.get(javaMethod);
+                b.setMethod(method);
+                b.setParams(args);
+                b.setJavaMethod(javaMethod);
+
+                java.util.Hashtable httpHeaders = new java.util.Hashtable();
+                // The SOAPAction header value is enclosed in double quotes.
+                httpHeaders.put("SOAPAction", "\"" + method.getSoapAction() + "\"");
+                httpHeaders.put("Content-Type", "application/octetstream");
+                // Invoke the transport using a ser-deser pair
+                HttpConnection httpConnection = new HttpConnection();
+                com.quavanex.catjsystem.catjsyhttp.IDeserializable ldeserial=new BinaryResponse(b);
+                // The same engine both serializes the request and receives the response.
+                httpConnection.transport(serviceURL, httpHeaders, b, ldeserial);
+            }
+            catch (System.Exception e)
+            {
+                // Every failure, transport ones included, surfaces as a CATServiceException.
+                throw new CATServiceException(e);
+            }
+            System.Object retValue = b.getReturnValue();
+            // A fault comes back as the return value and is thrown again here.
+            if (retValue is CATServiceException)
+                throw (CATServiceException)retValue;
+            return retValue;
+        }
+    }
+}

@@ -1,0 +1,50 @@
+namespace com.quavanex.catjwsinfra.transport.soap
+{
+/// @exclude This class is not intended for public use.
+
+public class Fault
+{
+    /// <summary>
+    /// The code is one of the SOAP fault code names; the server passes Receiver when the service
+    /// fails and Sender when the request cannot be parsed.
+    /// </summary>
+    private CATServiceException _exception;
+    private string _code;
+    private static java.util.Set _codeValues;
+
+    /// <summary>
+    /// Leaves exception and code null.
+    /// </summary>
+    public Fault()
+    {
+    }
+
+    // Constructors.
+    public Fault(CATServiceException exception, string code)
+    {
+        _exception = exception;
+        _code = code;
+    }
+
+    // Public methods.
+    /** @exclude This member is not intended for public use. */
+    public virtual CATServiceException getException()
+    {
+        return _exception;
+    }
+
+    /** @exclude This member is not intended for public use. */
+    public virtual string getCode()
+    {
+        return _code;
+    }
+
+    /** @exclude This member is not intended for public use. */
+    public virtual bool isValidCode(string code)
+    {
+        // Nothing shown fills this set, so this call depends on it being initialized elsewhere
+        // before use.
+        return _codeValues.contains(code);
+    }
+}
+}

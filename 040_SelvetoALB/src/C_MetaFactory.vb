@@ -1,0 +1,38 @@
+' *************************************************************************************************
+'
+'   This class generates the class CClient that controls the access to the 
+'   Database of the external source
+'
+' *************************************************************************************************
+Friend Class C_MetaFactory
+
+    Private Sub New()
+    End Sub
+
+    ''' <summary>
+    ''' Both known sources get a fully set-up client from their factory, so for the XML source
+    ''' the file is already read when this returns. An unknown source throws instead of
+    ''' returning Nothing.
+    ''' </summary>
+    Public Shared Function GetClient(ByVal eBDSSource As enumBDSSource) As C_Client
+        Dim oClient As C_Client
+        Dim oI_Factory As I_Factory
+
+        Select Case eBDSSource
+            Case enumBDSSource.E5_CLIENT
+                oI_Factory = New CE5_Factory()
+
+            Case enumBDSSource.XML_CLIENT
+                oI_Factory = New CV6_Factory()
+
+            Case Else
+                Throw New Exception("No Factory Delivered: Unknown BDS source")
+
+        End Select
+
+        oClient = oI_Factory.GetClient()
+
+        Return oClient
+    End Function
+
+End Class

@@ -1,0 +1,52 @@
+Partial Class dlgMaterialPlanning
+    Inherits System.Windows.Forms.Form
+#Region "Windows-Form-Designer generierter Code "
+    Public WithEvents _fraPlanung_1 As System.Windows.Forms.Panel
+    Public WithEvents chkRotated As System.Windows.Forms.CheckBox
+    Public WithEvents txtContainerCount As System.Windows.Forms.TextBox
+    Public WithEvents txtContainerPrinciple As System.Windows.Forms.TextBox
+    Public WithEvents ShapeMontageNew As System.Windows.Forms.Label
+    Public WithEvents lblNumberContainersPerPart As System.Windows.Forms.Label
+    Public WithEvents lblContainerPrinciple As System.Windows.Forms.Label
+    Public WithEvents _fraPlanung_2 As System.Windows.Forms.Panel
+    Public WithEvents txtSupplyType As System.Windows.Forms.TextBox
+    Public WithEvents txtPartFamily As System.Windows.Forms.TextBox
+    Public WithEvents chkAdditionalPart As System.Windows.Forms.CheckBox
+    Public WithEvents chkJISLeadPart As System.Windows.Forms.CheckBox
+    Public WithEvents lblPartFamily As System.Windows.Forms.Label
+    Public WithEvents lblSupplyType As System.Windows.Forms.Label
+    Public WithEvents ButApply2 As System.Windows.Forms.Button
+    Public WithEvents ButApply3 As System.Windows.Forms.Button
+    Public WithEvents ChkInWalkWay As System.Windows.Forms.CheckBox
+    Public WithEvents Label20 As System.Windows.Forms.Label
+    Public WithEvents lblContainer As System.Windows.Forms.Label
+    Public WithEvents Label18 As System.Windows.Forms.Label
+    Public WithEvents lblContainerCount As System.Windows.Forms.Label
+    Public WithEvents Label16 As System.Windows.Forms.Label
+    Public WithEvents Label15 As System.Windows.Forms.Label
+    Public WithEvents lblLength As System.Windows.Forms.Label
+    Public WithEvents lblDepth As System.Windows.Forms.Label
+    Public WithEvents Label8 As System.Windows.Forms.Label
+    Public WithEvents lblStandardShelf As System.Windows.Forms.Label
+    Public WithEvents Label5 As System.Windows.Forms.Label
+    Public WithEvents lblPossibleShelves As System.Windows.Forms.Label
+    Public WithEvents ButApply1 As System.Windows.Forms.Button
+    Public WithEvents chkGedreht As System.Windows.Forms.CheckBox
+    Public WithEvents cmbStapel As System.Windows.Forms.ComboBox
+    Public WithEvents cmbReihen As System.Windows.Forms.ComboBox
+    Public WithEvents cmbSafety As System.Windows.Forms.ComboBox
+    Public WithEvents txtBeschickung As System.Windows.Forms.TextBox
+    Public WithEvents lblStapel As System.Windows.Forms.Label
+    Public WithEvents lblfach As System.Windows.Forms.Label
+    Public WithEvents lblReih As System.Windows.Forms.Label
+    Public WithEvents lblfach2 As System.Windows.Forms.Label
+    Public WithEvents lblBeschickung As System.Windows.Forms.Label
+    Public WithEvents lneTrenn As System.Windows.Forms.Label
+    Public WithEvents lblSafety As System.Windows.Forms.Label
+    Public WithEvents Shape1 As System.Windows.Forms.Label
+    Public WithEvents txtFixLength As System.Windows.Forms.TextBox
+    Public WithEvents txtFixDepth As System.Windows.Forms.TextBox
+    Public WithEvents ButApply4 As System.Windows.Forms.Button
+    Public WithEvents txtFixLaenge As System.Windows.Forms.TextBox
+#End Region 
+End Class

@@ -1,0 +1,4 @@
+Partial Class frmMDIMain
+    Inherits System.Windows.Forms.Form
+
+End Class
