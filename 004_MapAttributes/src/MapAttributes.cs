@@ -83,10 +83,10 @@ private static String getInstanceFile(String file, Boolean underscore)
 	// take the /PATH/model.v4 file in
 	// and return /PATH/Instance_model.v4
 
-	String path = file.Remove(file.LastIndexOf("\\") + 1);
+	String path = file.Remove(file.LastIndexOfAny(new char[] { '\\', '/' }) + 1);
 	// With no backslash, LastIndexOf gives -1, so the path is empty and the name is the whole
 	// string.
-	String name = file.Remove(0, file.LastIndexOf("\\") + 1);
+	String name = file.Remove(0, file.LastIndexOfAny(new char[] { '\\', '/' }) + 1);
 
 	if (underscore)
 		name = "Instance_" + name;
@@ -106,8 +106,8 @@ private static Boolean parse(String file)
 	Boolean instance = false;
 	// The file name decides the mode. Instance files keep every attribute, while the reference
 	// file keeps only the three prefixes below.
-	if (file.Remove(0, file.LastIndexOf("\\") + 1).StartsWith("Instance-") ||
-		file.Remove(0, file.LastIndexOf("\\") + 1).StartsWith("Instance_"))
+	if (file.Remove(0, file.LastIndexOfAny(new char[] { '\\', '/' }) + 1).StartsWith("Instance-") ||
+		file.Remove(0, file.LastIndexOfAny(new char[] { '\\', '/' }) + 1).StartsWith("Instance_"))
 		instance = true;
 
 	// open the XML file

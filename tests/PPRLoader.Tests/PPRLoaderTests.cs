@@ -1,0 +1,30 @@
+using System;
+using System.IO;
+using System.Diagnostics;
+using Xunit;
+
+namespace PPRLoader.Tests
+{
+    public class PPRLoaderTests
+    {
+        [Fact]
+        public void V5ExportIsHandedToTheLcaLoader()
+        {
+            string file = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") + ".xml");
+            File.WriteAllText(file, "<?xml version=\"1.0\"?>\n<Root>\n <Package Type=\"CATSpecContainer\" Name=\"ENOVIALCA.DATA\" Uuid=\"0000000000000d5443e86d8a000003c7\"/>\n</Root>\n");
+
+            var start = new ProcessStartInfo("mono", "\"" + Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "PPRLoader.exe") + "\" -lca " + file + " -project P1")
+            { UseShellExecute = false, RedirectStandardOutput = true };
+            string text;
+            using (var loader = Process.Start(start))
+            {
+                text = loader.StandardOutput.ReadToEnd();
+                loader.WaitForExit();
+            }
+
+            Assert.Contains("version UUID is '0000000000000d5443e86d8a000003c7'", text);
+            Assert.Contains("ENOVIA V5 XML export file is in ascii format", text);
+            Assert.Contains("Invoking ENOVIA VPM V5 import (lcaloader -lca " + file + " -project P1)", text);
+        }
+    }
+}
