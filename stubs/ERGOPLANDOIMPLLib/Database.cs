@@ -1,0 +1,282 @@
+// Stand-in for the PLM database server itself: a small object database held in memory, loaded from and written
+// back to one plain XML file named by the environment variable PLM_STUB_DB. It keeps the objects, the users
+// (objects of table "singleuser"), the schema types, the session data, the locks and the registered clients.
+using System;
+using System.Collections.Generic;
+using System.Globalization;
+using System.IO;
+using System.Linq;
+using System.Runtime.InteropServices;
+using System.Security.Cryptography;
+using System.Text;
+using System.Xml.Linq;
+
+namespace ERGOPLANDOIMPLLib
+{
+    internal class LockEntry
+    {
+        public int ClientId;
+        public int Mode;
+        public string User;
+        public string Computer;
+        public string Date;
+    }
+
+    internal class ClientSession
+    {
+        public int Id;
+        public string User;
+        public string Module;
+    }
+
+    internal class SessionEntry
+    {
+        public string ObjectId;
+        public string Key;
+        public string Name;
+        public int Type;
+        public string Value;
+    }
+
+    internal static class Database
+    {
+        public const string EnvironmentVariable = "PLM_STUB_DB";
+
+        // server error codes (HRESULTs) the callers test for
+        public const int E_FAIL = unchecked((int)0x80004005);
+        public const int E_NOTFOUND = unchecked((int)0x80040364);
+        public const int E_NOOBJECT = unchecked((int)0x8004082D);
+        public const int E_ATTRIBUTE = unchecked((int)0x8004035E);
+        public const int E_RIGHTS = unchecked((int)0x80040300);
+        public const int E_LOCKED = unchecked((int)0x80040450);
+        public const int E_NOTLOCKED = unchecked((int)0x80040507);
+        public const int E_RELATION_EXISTS = unchecked((int)0x8004085E);
+        public const int E_LOGIN = unchecked((int)0x80040301);
+        public const int E_CLIENT = unchecked((int)0x80040302);
+        public const int E_METHOD = unchecked((int)0x80040812);
+
+        public static readonly Dictionary<string, DOProjectRootClass> Objects = new Dictionary<string, DOProjectRootClass>();
+        public static readonly Dictionary<string, XElement> Types = new Dictionary<string, XElement>(StringComparer.OrdinalIgnoreCase);
+        public static readonly Dictionary<string, string> RelationLists = new Dictionary<string, string>(StringComparer.OrdinalIgnoreCase);
+        public static readonly List<SessionEntry> Session = new List<SessionEntry>();
+        public static readonly Dictionary<string, List<LockEntry>> Locks = new Dictionary<string, List<LockEntry>>();
+        public static readonly Dictionary<int, ClientSession> Clients = new Dictionary<int, ClientSession>();
+        public static bool ModuleAuthentication;
+        public static long NextId = 1;
+        public static int NextClientId = 1;
+        public static ClientSession ActiveClient;
+        static bool loaded;
+
+        public static COMException Error(int hresult, string text)
+        {
+            return new COMException(text + " 0x" + hresult.ToString("X8"), hresult);
+        }
+
+        public static string FilePath
+        {
+            get
+            {
+                string path = Environment.GetEnvironmentVariable(EnvironmentVariable);
+                if (string.IsNullOrEmpty(path))
+                    throw Error(E_FAIL, "No database: environment variable " + EnvironmentVariable + " names no data file.");
+                return path;
+            }
+        }
+
+        public static void EnsureLoaded()
+        {
+            if (!loaded)
+                Load();
+        }
+
+        /// <summary>Reads the data file. Objects already in memory keep their identity and take the stored
+        /// state, so a reload also serves as rollback.</summary>
+        public static void Load()
+        {
+            string path = FilePath;
+            if (!File.Exists(path))
+                throw Error(E_FAIL, "Data file '" + path + "' not found.");
+            XElement root = XElement.Load(path);
+            Types.Clear();
+            RelationLists.Clear();
+            Session.Clear();
+            foreach (List<LockEntry> l in Locks.Values)
+                l.RemoveAll(e => e.ClientId < 0);
+            ModuleAuthentication = (string)root.Attribute("moduleauthentication") == "1";
+            NextId = (long?)root.Attribute("nextid") ?? 1;
+            foreach (XElement t in root.Elements("type"))
+                Types[(string)t.Attribute("name")] = t;
+            foreach (XElement r in root.Elements("relation"))
+                RelationLists[(string)r.Attribute("list")] = (string)r.Attribute("table") ?? "relationship";
+            var seen = new HashSet<string>();
+            foreach (XElement o in root.Elements("object"))
+            {
+                string id = (string)o.Attribute("id");
+                DOProjectRootClass obj;
+                if (!Objects.TryGetValue(id, out obj))
+                {
+                    obj = DOProjectRootClass.Create(id, (string)o.Attribute("table"));
+                    Objects[id] = obj;
+                }
+                obj.Table = (string)o.Attribute("table");
+                obj.Deleted = false;
+                seen.Add(id);
+                long n;
+                if (long.TryParse(id, NumberStyles.Integer, CultureInfo.InvariantCulture, out n) && n >= NextId)
+                    NextId = n + 1;
+            }
+            foreach (XElement o in root.Elements("object"))
+                Objects[(string)o.Attribute("id")].ReadXml(o);
+            foreach (string id in Objects.Keys.ToList())
+                if (!seen.Contains(id))
+                {
+                    Objects[id].Deleted = true;
+                    Objects.Remove(id);
+                }
+            foreach (XElement s in root.Elements("session"))
+                Session.Add(new SessionEntry
+                {
+                    ObjectId = (string)s.Attribute("object") ?? "",
+                    Key = (string)s.Attribute("key") ?? "",
+                    Name = (string)s.Attribute("name") ?? "",
+                    Type = (int?)s.Attribute("type") ?? 0,
+                    Value = s.Value
+                });
+            foreach (XElement l in root.Elements("lock"))
+                LocksOf((string)l.Attribute("object")).Add(new LockEntry
+                {
+                    ClientId = -1,
+                    Mode = (int?)l.Attribute("mode") ?? 2,
+                    User = (string)l.Attribute("user") ?? "",
+                    Computer = (string)l.Attribute("computer") ?? "",
+                    Date = (string)l.Attribute("date") ?? ""
+                });
+            loaded = true;
+        }
+
+        /// <summary>Writes the whole database back to the data file (the commit).</summary>
+        public static void Save()
+        {
+            string path = FilePath;
+            var root = new XElement("plmdatabase", new XAttribute("nextid", NextId));
+            if (ModuleAuthentication)
+                root.Add(new XAttribute("moduleauthentication", "1"));
+            root.Add(Types.Values);
+            foreach (KeyValuePair<string, string> r in RelationLists)
+                root.Add(new XElement("relation", new XAttribute("list", r.Key), new XAttribute("table", r.Value)));
+            foreach (DOProjectRootClass o in Objects.Values)
+                root.Add(o.WriteXml());
+            foreach (SessionEntry s in Session)
+                root.Add(new XElement("session", new XAttribute("object", s.ObjectId), new XAttribute("key", s.Key),
+                    new XAttribute("name", s.Name), new XAttribute("type", s.Type), s.Value));
+            foreach (KeyValuePair<string, List<LockEntry>> l in Locks)
+                foreach (LockEntry e in l.Value.Where(e => e.ClientId < 0))
+                    root.Add(new XElement("lock", new XAttribute("object", l.Key), new XAttribute("mode", e.Mode),
+                        new XAttribute("user", e.User), new XAttribute("computer", e.Computer), new XAttribute("date", e.Date)));
+            root.Save(path);
+        }
+
+        public static DOProjectRootClass Find(string id)
+        {
+            EnsureLoaded();
+            DOProjectRootClass o;
+            if (id != null && Objects.TryGetValue(id, out o))
+                return o;
+            return null;
+        }
+
+        public static DOProjectRootClass NewObject(string table)
+        {
+            EnsureLoaded();
+            string id = (NextId++).ToString(CultureInfo.InvariantCulture);
+            DOProjectRootClass o = DOProjectRootClass.Create(id, table);
+            Objects[id] = o;
+            return o;
+        }
+
+        public static IEnumerable<DOProjectRootClass> Users
+        {
+            get { return Objects.Values.Where(o => string.Equals(o.Table, "singleuser", StringComparison.OrdinalIgnoreCase)); }
+        }
+
+        public static DOProjectRootClass FindUser(string name)
+        {
+            return Users.FirstOrDefault(u => string.Equals(u.GetString("name"), name, StringComparison.OrdinalIgnoreCase));
+        }
+
+        public static ClientSession Client(int id)
+        {
+            ClientSession c;
+            if (!Clients.TryGetValue(id, out c))
+                throw Error(E_CLIENT, "Client id " + id + " is not registered.");
+            ActiveClient = c;
+            return c;
+        }
+
+        public static ClientSession Current
+        {
+            get
+            {
+                if (ActiveClient == null || !Clients.ContainsKey(ActiveClient.Id))
+                    throw Error(E_CLIENT, "No client is registered.");
+                return ActiveClient;
+            }
+        }
+
+        public static List<LockEntry> LocksOf(string id)
+        {
+            List<LockEntry> l;
+            if (!Locks.TryGetValue(id, out l))
+                Locks[id] = l = new List<LockEntry>();
+            return l;
+        }
+
+        /// <summary>A lock of another client that conflicts with the given mode (writes conflict with all,
+        /// reads only with writes); null if none.</summary>
+        public static LockEntry Conflict(string id, int clientId, int mode)
+        {
+            List<LockEntry> l;
+            if (!Locks.TryGetValue(id, out l))
+                return null;
+            return l.FirstOrDefault(e => e.ClientId != clientId && ((e.Mode & 2) != 0 || (mode & 2) != 0));
+        }
+
+        /// <summary>Refuses a change of an object that another client holds a write lock on.</summary>
+        public static void CheckWritable(DOProjectRootClass o)
+        {
+            int client = ActiveClient != null ? ActiveClient.Id : 0;
+            LockEntry e = Conflict(o.Id, client, 2);
+            if (e != null && (e.Mode & 2) != 0)
+                throw Error(E_LOCKED, "Object '" + o.Id + "' is locked by user '" + e.User + "' on '" + e.Computer + "'.");
+        }
+
+        public static void ReleaseLocks(int clientId)
+        {
+            foreach (List<LockEntry> l in Locks.Values)
+                l.RemoveAll(e => e.ClientId == clientId);
+        }
+
+        /// <summary>The module signature the sign-in service issues for this user on this computer.</summary>
+        public static string ExpectedSignature()
+        {
+            using (SHA256 sha = SHA256.Create())
+            {
+                byte[] hash = sha.ComputeHash(Encoding.UTF8.GetBytes("E5Client|" + Environment.UserName + "|" + Environment.MachineName));
+                return BitConverter.ToString(hash).Replace("-", "");
+            }
+        }
+
+        /// <summary>Order of two values: numbers (also numeric texts) by value, else texts ignoring case.</summary>
+        public static int Compare(object a, object b)
+        {
+            if (a == null || b == null)
+                return (a == null ? 0 : 1) - (b == null ? 0 : 1);
+            double x, y;
+            if (a is IConvertible && b is IConvertible &&
+                double.TryParse(Convert.ToString(a, CultureInfo.InvariantCulture), NumberStyles.Float, CultureInfo.InvariantCulture, out x) &&
+                double.TryParse(Convert.ToString(b, CultureInfo.InvariantCulture), NumberStyles.Float, CultureInfo.InvariantCulture, out y))
+                return x.CompareTo(y);
+            return string.Compare(Convert.ToString(a, CultureInfo.InvariantCulture), Convert.ToString(b, CultureInfo.InvariantCulture), StringComparison.OrdinalIgnoreCase);
+        }
+    }
+}
