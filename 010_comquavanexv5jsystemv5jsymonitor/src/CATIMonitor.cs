@@ -1,7 +1,7 @@
 using System;
 using com.ms.vjsharp.cor;
 
-namespace com.quavanex.v5jsystem.v5jsymonitor
+namespace com.quavanex.catjsystem.catjsymonitor
 {
 	[JavaInterface]
 	public interface CATIMonitor

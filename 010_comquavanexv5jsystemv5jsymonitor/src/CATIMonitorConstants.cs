@@ -1,10 +1,15 @@
 using System;
 using com.ms.vjsharp.cor;
 
-namespace com.quavanex.v5jsystem.v5jsymonitor
+namespace com.quavanex.catjsystem.catjsymonitor
 {
 	[JavaInterface]
 	public interface CATIMonitorConstants
+	{
+	}
+
+	// the interface's constants (interfaces hold no constants on net48)
+	public static class CATIMonitorConstants_Fields
 	{
 
 		// Indent in trace messages

@@ -7,7 +7,7 @@ using java.util;
 using java.text;
 using Monitor = System.Threading.Monitor;
 
-namespace com.quavanex.v5jsystem.v5jsymonitor
+namespace com.quavanex.catjsystem.catjsymonitor
 {
 	
 	public class CATMonitor:CATIMonitor, CATIMonitorConstants
@@ -157,6 +157,43 @@ namespace com.quavanex.v5jsystem.v5jsymonitor
 		public virtual bool isDebugging()
 		{
 			return bDebugging;
+		}
+		// Sends the object to the debug client as checkpoint <number> and holds the calling thread
+		// there, running the client's EXE commands on the object, until a WKP wakes it up.
+		public virtual void  checkPoint(System.String name, object checkPointObject)
+		{
+			CATIMonitorListener debugClient = CATMonitorManager.getDebugListener();
+			if (!bDebugging || debugClient == null)
+				return;
+			java.io.StringWriter stack = new java.io.StringWriter();
+			new java.lang.Throwable().printStackTrace(new java.io.PrintWriter(stack));
+			CATMonitorObjectStreamer streamer = new CATMonitorObjectStreamer(checkPointObject);
+			CATMonitorSnippet snippet = new CATMonitorSnippet(streamer, name);
+			lock (snippet)
+			{
+				int num = CATMonitorManager.registerCheckPoint(snippet);
+				try
+				{
+					debugClient.writeToClient(CATIMonitorConstants_Fields.CHECKPOINTMARKER + num + " " + name + " " + streamer.stream(stack.ToString()));
+					while (true)
+					{
+						com.ms.vjsharp.lang.ObjectImpl.wait(snippet);
+						java.util.Enumeration events = snippet.getEvents();
+						if (!events.hasMoreElements())
+							break;
+						while (events.hasMoreElements())
+						{
+							object[] evt = (object[]) events.nextElement();
+							snippet.execute((System.String) evt[0], (CATIMonitorListener) evt[1]);
+						}
+						snippet.removeEvents();
+					}
+				}
+				finally
+				{
+					CATMonitorManager.unRegisterCheckPoint(num);
+				}
+			}
 		}
 		public virtual bool isCounting()
 		{

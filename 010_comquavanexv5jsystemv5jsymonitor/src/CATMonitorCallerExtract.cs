@@ -1,4 +1,4 @@
-namespace com.quavanex.v5jsystem.v5jsymonitor
+namespace com.quavanex.catjsystem.catjsymonitor
 {
 	/// <summary>
 	/// PrintWriter that discards every line of a printed stack trace except one, chosen by a
@@ -38,6 +38,6 @@ namespace com.quavanex.v5jsystem.v5jsymonitor
 
 		private string value;
 		private int depth;
-		private static java.io.StringWriter stringWriter;
+		private static java.io.StringWriter stringWriter = new java.io.StringWriter();
 	}
 }

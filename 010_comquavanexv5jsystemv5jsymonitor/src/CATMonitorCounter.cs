@@ -1,6 +1,6 @@
 using System;
 
-namespace com.quavanex.v5jsystem.v5jsymonitor {
+namespace com.quavanex.catjsystem.catjsymonitor {
 	
 	/// <summary>
 	/// Keeps the last, minimum, maximum and running total of samples; the total is a long so the

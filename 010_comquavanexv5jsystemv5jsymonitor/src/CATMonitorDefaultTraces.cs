@@ -1,7 +1,7 @@
 using System;
 using java.lang;
 
-namespace com.quavanex.v5jsystem.v5jsymonitor
+namespace com.quavanex.catjsystem.catjsymonitor
 {
 	
 	/// <summary>
@@ -12,6 +12,32 @@ namespace com.quavanex.v5jsystem.v5jsymonitor
 	{
 		public CATMonitorDefaultTraces()
 		{
+		}
+		// Reads a trace configuration: one "traceName [level]" per line, '#' starts a comment.
+		// Each named trace is activated and written to standard output by this listener.
+		public virtual void  initTraces(System.String file)
+		{
+			java.io.BufferedReader reader = new java.io.BufferedReader(new java.io.FileReader(file));
+			try
+			{
+				System.String line;
+				while ((line = reader.readLine()) != null)
+				{
+					java.util.StringTokenizer st = new java.util.StringTokenizer(line, " \t");
+					if (!st.hasMoreTokens())
+						continue;
+					System.String name = st.nextToken();
+					if (name.StartsWith("#"))
+						continue;
+					int level = st.hasMoreTokens() ? java.lang.Integer.parseInt(st.nextToken()) : 1;
+					CATMonitorManager.activateTrace(name, level, true);
+					((CATMonitor) CATMonitorManager.get(name)).addListener(this);
+				}
+			}
+			finally
+			{
+				reader.close();
+			}
 		}
 		public virtual void  writeToClient(System.String message)
 		{

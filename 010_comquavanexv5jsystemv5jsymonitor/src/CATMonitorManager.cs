@@ -4,12 +4,12 @@ using com.ms.vjsharp.cor;
 using com.ms.vjsharp.lang;
 using java.util;
 
-namespace com.quavanex.v5jsystem.v5jsymonitor
+namespace com.quavanex.catjsystem.catjsymonitor
 {
     [JavaInterfaces("1;com/quavanex/v5jsystem/v5jsymonitor/CATIMonitorConstants;")]
     public partial class CATMonitorManager : CATIMonitorConstants
     {
-        private static CATMonitorManager mngr;
+        private static CATMonitorManager mngr = new CATMonitorManager();
         private Hashtable monitors;
         private Hashtable subscribers;
         private int ckptNumber;
@@ -29,7 +29,7 @@ namespace com.quavanex.v5jsystem.v5jsymonitor
                 CATMonitor m = (CATMonitor)monitor;
                 m.bTrace = iFlag;
                 m.traceLevel = iLevel;
-                m.traceFormat = CATIMonitorConstants.TRACENAME;
+                m.traceFormat = CATIMonitorConstants_Fields.TRACENAME;
             }
         }
         public static String[] getTraces()
@@ -45,13 +45,13 @@ namespace com.quavanex.v5jsystem.v5jsymonitor
         }
         public static void addExternalListener(CATIMonitorListener iListener)
         {
-            executeCommand(iListener, "" + CATIMonitorConstants.SUBSCRIBEMARKER + "" + "*");
+            executeCommand(iListener, "" + CATIMonitorConstants_Fields.SUBSCRIBEMARKER + "" + "*");
         }
         /** @deprecated replaced by add/removeExternalListener (renamed methods) */
         [JavaFlags(0x0C)] public static void addExternalListenerIfNoListener(CATIMonitorListener iListener)
         {
             if (mngr.subscribers.isEmpty())
-                executeCommand(iListener, "" + CATIMonitorConstants.SUBSCRIBEMARKER + "" + "*");
+                executeCommand(iListener, "" + CATIMonitorConstants_Fields.SUBSCRIBEMARKER + "" + "*");
         }
         public static void removeExternalListener(CATIMonitorListener iListener)
         {
@@ -113,24 +113,24 @@ namespace com.quavanex.v5jsystem.v5jsymonitor
         /** @deprecated replaced by add/removeExternalListener (renamed methods) */
         [JavaFlags(0x0C)] public static void executeCommand(CATIMonitorListener listener, String cmd)
         {
-            if (cmd.StartsWith(CATIMonitorConstants.SETMARKER))
-                mngr.modifyMonitors(cmd.Substring(CATIMonitorConstants.SETMARKER.Length), listener);
-            else if (cmd.StartsWith(CATIMonitorConstants.GETMONITORSMARKER))
+            if (cmd.StartsWith(CATIMonitorConstants_Fields.SETMARKER))
+                mngr.modifyMonitors(cmd.Substring(CATIMonitorConstants_Fields.SETMARKER.Length), listener);
+            else if (cmd.StartsWith(CATIMonitorConstants_Fields.GETMONITORSMARKER))
                 mngr.sendMonitorInfos(listener);
-            else if (cmd.StartsWith(CATIMonitorConstants.WAKEUPMARKER))
-                mngr.wakeUpThread(cmd.Substring(CATIMonitorConstants.WAKEUPMARKER.Length), listener);
-            else if (cmd.StartsWith(CATIMonitorConstants.EXECUTEMARKER))
-                mngr.executeThread(cmd.Substring(CATIMonitorConstants.EXECUTEMARKER.Length), listener);
-            else if (cmd.StartsWith(CATIMonitorConstants.GETFORMATMARKER))
-                mngr.getTraceFormat(cmd.Substring(CATIMonitorConstants.GETFORMATMARKER.Length), listener);
-            else if (cmd.StartsWith(CATIMonitorConstants.SETFORMATMARKER))
-                mngr.setTraceFormat(cmd.Substring(CATIMonitorConstants.SETFORMATMARKER.Length), listener);
-            else if (cmd.StartsWith(CATIMonitorConstants.SUBSCRIBEMARKER))
-                mngr.registerListener(cmd.Substring(CATIMonitorConstants.SUBSCRIBEMARKER.Length), listener);
-            else if (cmd.StartsWith(CATIMonitorConstants.GETOBJECTMARKER))
-                mngr.getSubObject(cmd.Substring(CATIMonitorConstants.GETOBJECTMARKER.Length), listener);
-            else if (cmd.StartsWith(CATIMonitorConstants.GETCOUNTERSMARKER))
-                mngr.getCounters(cmd.Substring(CATIMonitorConstants.GETCOUNTERSMARKER.Length), listener);
+            else if (cmd.StartsWith(CATIMonitorConstants_Fields.WAKEUPMARKER))
+                mngr.wakeUpThread(cmd.Substring(CATIMonitorConstants_Fields.WAKEUPMARKER.Length), listener);
+            else if (cmd.StartsWith(CATIMonitorConstants_Fields.EXECUTEMARKER))
+                mngr.executeThread(cmd.Substring(CATIMonitorConstants_Fields.EXECUTEMARKER.Length), listener);
+            else if (cmd.StartsWith(CATIMonitorConstants_Fields.GETFORMATMARKER))
+                mngr.getTraceFormat(cmd.Substring(CATIMonitorConstants_Fields.GETFORMATMARKER.Length), listener);
+            else if (cmd.StartsWith(CATIMonitorConstants_Fields.SETFORMATMARKER))
+                mngr.setTraceFormat(cmd.Substring(CATIMonitorConstants_Fields.SETFORMATMARKER.Length), listener);
+            else if (cmd.StartsWith(CATIMonitorConstants_Fields.SUBSCRIBEMARKER))
+                mngr.registerListener(cmd.Substring(CATIMonitorConstants_Fields.SUBSCRIBEMARKER.Length), listener);
+            else if (cmd.StartsWith(CATIMonitorConstants_Fields.GETOBJECTMARKER))
+                mngr.getSubObject(cmd.Substring(CATIMonitorConstants_Fields.GETOBJECTMARKER.Length), listener);
+            else if (cmd.StartsWith(CATIMonitorConstants_Fields.GETCOUNTERSMARKER))
+                mngr.getCounters(cmd.Substring(CATIMonitorConstants_Fields.GETCOUNTERSMARKER.Length), listener);
         }
 
         /** @deprecated */
@@ -151,7 +151,7 @@ namespace com.quavanex.v5jsystem.v5jsymonitor
             subscribers = new Hashtable();
             ckptNumber = 0;
             checkPoints = new Hashtable();
-            currentTraceFormat = CATIMonitorConstants.TRACEDATE + CATIMonitorConstants.TRACETHREAD + CATIMonitorConstants.TRACECALLER;
+            currentTraceFormat = CATIMonitorConstants_Fields.TRACEDATE + CATIMonitorConstants_Fields.TRACETHREAD + CATIMonitorConstants_Fields.TRACECALLER;
             CATMonitorSocketManager socketMngr = new CATMonitorSocketManager();
             socketMngr.open(7300);
         }
@@ -220,7 +220,7 @@ namespace com.quavanex.v5jsystem.v5jsymonitor
         private void sendMonitorInfos(CATIMonitorListener listener)
         {
             java.lang.StringBuffer msg = new java.lang.StringBuffer();
-            msg.append(CATIMonitorConstants.STATEMARKER);
+            msg.append(CATIMonitorConstants_Fields.STATEMARKER);
             Enumeration enm = monitors.keys();
             while (enm.hasMoreElements())
             {
@@ -338,7 +338,7 @@ namespace com.quavanex.v5jsystem.v5jsymonitor
         [MethodImpl(MethodImplOptions.Synchronized)]
         private void getTraceFormat(String cmd, CATIMonitorListener listener)
         {
-            listener.writeToClient("" + CATIMonitorConstants.GETFORMATMARKER + "" + currentTraceFormat);
+            listener.writeToClient("" + CATIMonitorConstants_Fields.GETFORMATMARKER + "" + currentTraceFormat);
         }
 
         [MethodImpl(MethodImplOptions.Synchronized)]
@@ -372,7 +372,7 @@ namespace com.quavanex.v5jsystem.v5jsymonitor
         [MethodImpl(MethodImplOptions.Synchronized)]
         private void getCounters(String cmd, CATIMonitorListener listener)
         {
-            String buffer = "" + CATIMonitorConstants.GETCOUNTERSMARKER + "";
+            String buffer = "" + CATIMonitorConstants_Fields.GETCOUNTERSMARKER + "";
             java.util.Enumeration e = monitors.keys();
             while (e.hasMoreElements())
             {

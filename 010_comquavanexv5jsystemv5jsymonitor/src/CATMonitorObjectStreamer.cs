@@ -6,7 +6,7 @@ using System.Text;
 using ArrayList = System.Collections.ArrayList;
 using List = System.Collections.IList;
 
-namespace com.quavanex.v5jsystem.v5jsymonitor
+namespace com.quavanex.catjsystem.catjsymonitor
 {
 	public partial class CATMonitorObjectStreamer {
 		
@@ -23,7 +23,7 @@ namespace com.quavanex.v5jsystem.v5jsymonitor
 		private int count;
 		private const int INCREMENT = 100;
 		
-		private static Hashtable classFields;
+		private static Hashtable classFields = new Hashtable();
 		
 		public CATMonitorObjectStreamer(System.Object o)
 		{

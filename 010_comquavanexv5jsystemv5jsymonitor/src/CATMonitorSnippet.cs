@@ -4,7 +4,7 @@ using com.ms.vjsharp.cor;
 using com.ms.vjsharp.lang;
 using java.util;
 
-namespace com.quavanex.v5jsystem.v5jsymonitor
+namespace com.quavanex.catjsystem.catjsymonitor
 {
     [JavaInterfaces("1;com/quavanex/v5jsystem/v5jsymonitor/CATIMonitorConstants;")]
     public class CATMonitorSnippet : CATIMonitorConstants
@@ -30,6 +30,36 @@ namespace com.quavanex.v5jsystem.v5jsymonitor
             if (this.events == null)
                 return new CATMonitorSnippet.EmptyEnumeration(this);
             return this.events.elements();
+        }
+
+        // GTO: dump of the sub-object registered under the index cmd
+        public virtual void expandObject(String name, String cmd, CATIMonitorListener listener)
+        {
+            listener.writeToClient(CATIMonitorConstants_Fields.GETOBJECTMARKER + name + " " + reference.stream(java.lang.Integer.parseInt(cmd.Trim())));
+        }
+
+        // EXE: cmd = method name, then quoted "type" "value" pairs; the result goes back as RES
+        public virtual void execute(String cmd, CATIMonitorListener listener)
+        {
+            int idx = cmd.IndexOf(' ');
+            String[] args = parseValue(idx < 0 ? "" : cmd.Substring(idx + 1));
+            String[] types = new String[args.Length / 2];
+            String[] values = new String[args.Length / 2];
+            for (int i = 0; i < types.Length; i++)
+            {
+                types[i] = args[2 * i];
+                values[i] = args[2 * i + 1];
+            }
+            String result;
+            try
+            {
+                result = reference.executeMethod(idx < 0 ? cmd : cmd.Substring(0, idx), types, values);
+            }
+            catch (System.Exception e)
+            {
+                result = ThrowableWrapper.wrapThrowable(e).getMessage();
+            }
+            listener.writeToClient(CATIMonitorConstants_Fields.RESULTMARKER + ckptName + " " + result);
         }
 
         // decode the value of an attribute (can be delimited and contain spaces or quotes)

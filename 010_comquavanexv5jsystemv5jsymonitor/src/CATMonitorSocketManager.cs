@@ -1,12 +1,13 @@
 using System;
 using System.ComponentModel;
+using System.Runtime.CompilerServices;
 using com.ms.vjsharp.cor;
 using com.ms.vjsharp.lang;
 using java.io;
 using java.net;
 using java.util;
 
-namespace com.quavanex.v5jsystem.v5jsymonitor
+namespace com.quavanex.catjsystem.catjsymonitor
 {
     public class CATMonitorSocketManager
     {
@@ -169,6 +170,35 @@ namespace com.quavanex.v5jsystem.v5jsymonitor
             private CATMonitorSocketManager manager;
             [JavaThrownExceptions("1;java/io/IOException;")]
             public CATMonitorSocketClient(CATMonitorSocketManager manager, java.net.Socket socket) { this.manager = manager; if (manager == null) ObjectImpl.getClass(manager); this.socket = socket; this.input = (DataInputStream)new DataInputStream((java.io.InputStream)new BufferedInputStream(socket.getInputStream())); this.output = (DataOutputStream)new DataOutputStream((java.io.OutputStream)new BufferedOutputStream(socket.getOutputStream())); manager.connectedClients.addElement(this); CATMonitorManager.addListener(this); }
+            // reads the client's commands (one UTF string each) until the connection ends
+            public override void run()
+            {
+                try
+                {
+                    while (true)
+                        CATMonitorManager.executeCommand(this, input.readUTF());
+                }
+                catch (System.Exception t)
+                {
+                    if (debug) ThrowableWrapper.wrapThrowable(t).printStackTrace();
+                }
+                CATMonitorManager.removeListener(this);
+                manager.connectedClients.removeElement(this);
+                try { close(); } catch (System.Exception) { }
+            }
+            [MethodImpl(MethodImplOptions.Synchronized)]
+            public virtual void writeToClient(String message)
+            {
+                try
+                {
+                    output.writeUTF(message);
+                    output.flush();
+                }
+                catch (System.Exception t)
+                {
+                    if (debug) ThrowableWrapper.wrapThrowable(t).printStackTrace();
+                }
+            }
             [JavaThrownExceptions("1;java/io/IOException;")]
             public virtual void close()
             {

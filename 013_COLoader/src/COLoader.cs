@@ -121,6 +121,10 @@ namespace COLoader
 					{
 						coLoader.analyzeXMLFiles(coLoader.coFiles);
 					}
+					else
+					{
+						COImport.COLogger.Instance.FatalError(coLoader.error);
+					}
 					break;
 				   
 				case COLoader.CallType.UnitTests:
@@ -228,7 +232,7 @@ namespace COLoader
 					if (++i < arguments.Length && !arguments[i].StartsWith("-"))
 					{
 						call = COLoader.CallType.Load;
-						coFile = arguments[i];
+						coInput = coFile = arguments[i];
 						option += " "+coFile;
 					}
 					else
@@ -257,7 +261,7 @@ namespace COLoader
 					if (++i < arguments.Length && !arguments[i].StartsWith("-")) 
 					{
 						call = COLoader.CallType.Load;
-						coDir = arguments[i];
+						coInput = coDir = arguments[i];
 						option += " "+coDir;
 					}
 					else
@@ -271,7 +275,7 @@ namespace COLoader
 					if (++i < arguments.Length && !arguments[i].StartsWith("-")) 
 					{
 						call = COLoader.CallType.Load;
-						coDir = arguments[i];
+						coInput = coDir = arguments[i];
 						option += " "+coDir;
 						includeSubDirs = true; 
 					}
@@ -317,7 +321,8 @@ namespace COLoader
 					(arguments[i].Equals("-prodspec") && i+1 < arguments.Length) ||
 					(arguments[i].Equals("-calcmodel") && i+1 < arguments.Length))
 				{
-					psId = arguments[i+1];
+					psId = arguments[++i];
+					option += " "+psId;
 				}
 				else if (arguments[i].Equals("-test"))
 				{
@@ -570,7 +575,7 @@ namespace COLoader
             if (xmlInfo.IndexOf('*') >= 0 || xmlInfo.IndexOf('?') >= 0)
 			{
 				// search pattern
-				int index = xmlInfo.LastIndexOf('\\');
+				int index = xmlInfo.LastIndexOfAny(new char[] { '\\', '/' });
 				string dir = xmlInfo.Substring(0, index);
 				string file = xmlInfo.Substring(index+1);
 				if (dir.IndexOf('*') >= 0 || dir.IndexOf('?') >= 0)
@@ -696,7 +701,8 @@ namespace COLoader
 
 			// The project, calculation model and file are passed on before the server method,
 			// since these are the only inputs the method receives.
-			COImportManager.COImportManager.Instance.SetProjectId(projectId, true);
+			if (!initializeImportManager(projectId))
+				return false;
 
 			if (psId != "")
 			{
@@ -1050,8 +1056,8 @@ namespace COLoader
 				text += "    -project <id>                   specify project\n";
 				text += "\n";
 				text += "    -invalidateall                  only invalidate all change orders\n";
-				text += "    -deleteallinvalid               only delete all invalid change orders\n";
-				text += "    -skipservermethods              skip server methods 'invalidateall' and 'deleteallinvalid'\n";
+				text += "    -deleteinvalid                  only delete all invalid change orders\n";
+				text += "    -skipservermethods              skip server methods 'invalidateall' and 'deleteinvalid'\n";
 				text += "    -nocommit                       skip final commit\n";
 				text += "\n";
 				text += "    -log <file>                     specify log file\n";
@@ -1077,8 +1083,8 @@ namespace COLoader
 				text += "\n";
 				text += "\n";
 				text += "    -invalidateall                  only invalidate all change orders\n";
-				text += "    -deleteallinvalid               only delete all invalid change orders\n";
-				text += "    -skipservermethods              skip server methods 'invalidateall' and 'deleteallinvalid'\n";
+				text += "    -deleteinvalid                  only delete all invalid change orders\n";
+				text += "    -skipservermethods              skip server methods 'invalidateall' and 'deleteinvalid'\n";
 				text += "    -nocommit                       skip final commit\n";
 				text += "\n";
 				text += "    -log <file>                     specify log file\n";

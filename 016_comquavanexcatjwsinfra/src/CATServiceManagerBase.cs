@@ -1,7 +1,6 @@
 using System;
 using com.quavanex.catjsystem;
 using com.quavanex.catjsystem.catjsyenv;
-using com.quavanex.catjsystem.catjsyexcept;
 using com.quavanex.catjwsinfra.directory;
 using com.ms.vjsharp;
 using com.ms.vjsharp.cor;
@@ -126,6 +125,40 @@ namespace com.quavanex.catjwsinfra
 			else
 				return _dsTransport;
 	  }
+
+    /// <summary> Builds a remote proxy for <code>targetService</code>: the access point is the
+		/// target itself when it is a URL, else the one the service directory gives; the interface is
+		/// the one of the local service descriptor, else the one the directory names.
+		/// </summary>
+		/// <returns> {proxy, interface descriptor}, or <code>null</code> if the service is unknown.
+		/// </returns>
+    protected internal virtual Object[] queryService(String targetService)
+    {
+      String serviceId = getServiceId(targetService);
+      String accessPoint = targetService.StartsWith("http://") ? targetService : null;
+      ServiceDescriptor descriptor = ServiceDescriptor.getDescriptorById(serviceId);
+      InterfaceDescriptor itf = (descriptor != null) ? descriptor.getInterfaceDescriptor() : null;
+
+      if (accessPoint == null || itf == null)
+      {
+        IServiceDirectory directory = getServiceDirectory();
+        ServiceInfo info = (directory != null) ? directory.queryService(serviceId) : null;
+        if (info == null)
+        {
+          if (mon.isTracing(1))
+            mon.traceText("Service " + serviceId + " unknown to the service directory");
+          return (null);
+        }
+        if (accessPoint == null)
+          accessPoint = info.getAccessPoint();
+        if (itf == null && info.getInterface() != null)
+          itf = InterfaceDescriptor.getDescriptor(info.getInterface().getInterfaceId());
+      }
+      if (accessPoint == null || itf == null)
+        return (null);
+
+      return (new Object[] { GenericRemoteProxy.createProxy(itf, accessPoint, getTransport()), itf });
+    }
 
     [JavaFlags(20)]
 		public String getServiceId(String targetService)

@@ -1,11 +1,10 @@
 using System;
 using com.quavanex.catjsystem;
-using com.quavanex.catjsystem.catjsyexcept;
 using com.quavanex.catjsystem.catjsytransaction;
 using com.quavanex.catjwsinfra.catjwsipool;
 using com.quavanex.catjwsinfra.directory;
-using com.quavanex.catjwsmodel;
-using com.quavanex.catjwsuddiitf;
+using com.quavanex.catjwsinfra.catjwsitools.model;
+using com.quavanex.uddiitf;
 using com.ms.vjsharp;
 using com.ms.vjsharp.cor;
 using com.ms.vjsharp.lang;

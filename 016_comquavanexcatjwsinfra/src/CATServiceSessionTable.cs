@@ -4,7 +4,6 @@ using com.quavanex.catjsystem.catjsyenv;
 using com.quavanex.catjsystem.catjsypersistency;
 using com.quavanex.catjsystem.catjsypo;
 using com.quavanex.catjsystem.catjsytransaction;
-using com.quavanex.catjsystem.catjsyuti;
 using com.ms.vjsharp;
 using com.ms.vjsharp.cor;
 using com.ms.vjsharp.lang;

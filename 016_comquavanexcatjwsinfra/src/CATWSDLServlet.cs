@@ -349,7 +349,7 @@ namespace com.quavanex.catjwsinfra
 		//////////////////////////////////////////////////////////
 		// DATA MEMBERS
 		//////////////////////////////////////////////////////////
-		private static CATTrace _trace = null;
+		private static CATTrace _trace = CATTrace.getTrace(typeof(CATWSDLServlet));
 
 		private const string SOAP_URI = "http://schemas.xmlsoap.org/wsdl/soap/";
 		private const string WSDL_URI = "http://schemas.xmlsoap.org/wsdl/";

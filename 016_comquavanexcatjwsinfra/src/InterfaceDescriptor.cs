@@ -6,7 +6,6 @@ namespace com.quavanex.catjwsinfra
 	using CATEnvironment = com.quavanex.catjsystem.catjsyenv.CATEnvironment;
 	using CATSession = com.quavanex.catjsystem.CATSession;
 	using CATTrace = com.quavanex.catjsystem.CATTrace;
-	using Utilities = com.quavanex.catjwsinfra.catjwsitools.badapters.Utilities;
 	using FrontendException = com.quavanex.catjwsinfra.catjwsitools.frontend.FrontendException;
 	using IFrontend = com.quavanex.catjwsinfra.catjwsitools.frontend.IFrontend;
 	using MainUtils = com.quavanex.catjwsinfra.catjwsitools.frontend.MainUtils;

@@ -3,7 +3,6 @@ namespace com.quavanex.catjwsinfra {
     using java.io;
     using java.util;
     using com.quavanex.catjsystem;
-    using com.quavanex.catjwsinfra.catjwsitools.backend.xml;
     using com.quavanex.catjwsinfra.catjwsitools.frontend;
 
     /// <summary>
@@ -14,7 +13,7 @@ namespace com.quavanex.catjwsinfra {
         private const String EXTENSION = ".xmlsd";
 
         // Logger
-        private static CATTrace trace;
+        private static CATTrace trace = global::com.quavanex.catjsystem.CATTrace.getTrace(typeof(ServiceDescriptor));
 
         // Map of IDs to services
         public static Map _idToDescriptorMap;

@@ -10,7 +10,7 @@ namespace com.quavanex.catjwsinfra {
     /// </summary>
     public class ServiceDirectoryRedirector : IServiceDirectory {
         // Logger.
-        private static CATIMonitor mon;
+        private static CATIMonitor mon = global::com.quavanex.catjsystem.catjsymonitor.CATMonitorMgr.Get("ServiceDirectoryRedirector.WS");
 
         /// <summary>
         /// Registers services in the service directory.

@@ -310,7 +310,7 @@ namespace com.quavanex.catjwsinfra
 
 		private string[] _errorArgs = null;
 
-		private static CATIMonitor _monitor;
+		private static CATIMonitor _monitor = com.quavanex.catjsystem.catjsymonitor.CATMonitorMgr.Get("CATServiceException.WS");
 
 		/// <summary>
 		/// Constructors that take no catalog name use "CATJWSInfra" as the catalog, and a missing
@@ -528,7 +528,7 @@ namespace com.quavanex.catjwsinfra
 	using CATIMonitor = com.quavanex.catjsystem.catjsymonitor.CATIMonitor;
 	public abstract class CATServiceManager
 	{
-		public static CATIMonitor mon;
+		public static CATIMonitor mon = com.quavanex.catjsystem.catjsymonitor.CATMonitorMgr.Get("CATServiceManager.WS");
 
 		private static CATServiceManager _clientImpl;
 
@@ -542,6 +542,28 @@ namespace com.quavanex.catjwsinfra
 
         public CATServiceManager()
 		{
+		}
+
+		/// <summary>
+		/// Inside a server session (a servlet request or the C++ listener) the server manager
+		/// answers, elsewhere the client one. Both are in the CATJWSInfra assembly and are found by
+		/// name; each is created once and kept before its init runs, since init may ask for it.
+		/// </summary>
+		public static CATServiceManager getInstance()
+		{
+			bool inServer = com.quavanex.catjsystem.CATSession.getCurrentSession() != null;
+			lock (typeof(CATServiceManager))
+			{
+				if (inServer)
+				{
+					if (_serverImpl == null)
+						(_serverImpl = (CATServiceManager)Class.forName("com.quavanex.catjwsinfra.CATServiceManagerServer, CATJWSInfra").newInstance()).init();
+					return _serverImpl;
+				}
+				if (_clientImpl == null)
+					(_clientImpl = (CATServiceManager)Class.forName("com.quavanex.catjwsinfra.CATServiceManagerClient, CATJWSInfra").newInstance()).init();
+				return _clientImpl;
+			}
 		}
 
 		public virtual void init()
@@ -577,7 +599,7 @@ namespace com.quavanex.catjwsinfra
 
 		private static CATServiceUtilities _instance = null;
 		private static MonitorListener _listener = null;
-		private static CATIMonitor _monitor;
+		private static CATIMonitor _monitor = com.quavanex.catjsystem.catjsymonitor.CATMonitorMgr.Get("CATServiceUtilities.WS");
 		private CATEnvironment _env = null;
 
 		public CATServiceUtilities()
@@ -608,6 +630,17 @@ namespace com.quavanex.catjwsinfra
 		public virtual void setCurrentEnvironment(CATEnvironment iEnv)
 		{
 			_env = iEnv;
+		}
+
+		/// <summary>
+		/// The environment the server gave this plugin; outside a server, the one of the current
+		/// session (null when there is neither).
+		/// </summary>
+		public virtual CATEnvironment getCurrentEnvironment()
+		{
+			if (_env == null && com.quavanex.catjsystem.CATSession.getCurrentSession() != null)
+				return com.quavanex.catjsystem.CATSession.getCurrentSession().getEnv();
+			return _env;
 		}
 
 		public static void activateConsole(PrintStream stream)
@@ -1111,7 +1144,7 @@ namespace com.quavanex.catjwsinfra
 	public class XmlElement : CATXmlDefaultNode
 	{
 
-		public static readonly CATXmlApplication xmlApplication;
+		public static readonly CATXmlApplication xmlApplication = new CATXmlApplication(java.lang.Class.FromType(typeof(XmlElement)));
 
 		private const string XMLNS = "xmlns";
 

@@ -354,8 +354,9 @@ namespace PPRLoaderNameSpace
             // separating backslash. For example, "C:\tools\PPRLoader.exe" (22 chars) minus
             // "PPRLoader.exe" (13 chars) plus one gives 22 - 14 = 8, so "C:\tools". If the path
             // does not end with the module name, "." is used instead.
-            string test = proc.MainModule.FileName;
-            string fileName = proc.MainModule.ModuleName;
+            // The entry assembly's path (under Mono MainModule is the runtime, not this program).
+            string test = System.Reflection.Assembly.GetEntryAssembly().Location;
+            string fileName = System.IO.Path.GetFileName(test);
 
             int len = test.Length;
             int nlen = fileName.Length;
@@ -585,9 +586,9 @@ namespace PPRLoaderNameSpace
         {
             int exitCode = 0;
 
-            // Application names have no extension, so Process resolves them relative to
+            // Application names get the .exe extension and are resolved relative to
             // installDir. The 64-bit daemon is a relative path that goes up out of that directory.
-            string applName = installDir + "\\" + application ;
+            string applName = System.IO.Path.Combine(installDir, application + ".exe");
 
             // launch application
             Process proc = new Process();
@@ -599,7 +600,15 @@ namespace PPRLoaderNameSpace
             // StartTime is read right after Start and ExitTime right after WaitForExit. The
             // reported duration is the child's own lifetime, so it does not include the one-second
             // sleep.
-            proc.Start();
+            try
+            {
+                proc.Start();
+            }
+            catch (Exception ex)
+            {
+                Console.Write(task + " could not start '" + applName + "' (" + ex.Message + ").\n");
+                return 1;
+            }
             DateTime start = proc.StartTime;
 
             string msg;

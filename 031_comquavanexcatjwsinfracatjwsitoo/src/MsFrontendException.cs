@@ -25,7 +25,7 @@ namespace com.quavanex.catjwsinfra.catjwsitools.frontend.wsdl
             base.printStackTrace();
         }
 
-        public override void printStackTrace(java.io.PrintStream s)
+        public override void printStackTrace(global::java.io.PrintStream s)
         {
             base.printStackTrace(s);
         }
@@ -39,7 +39,7 @@ namespace com.quavanex.catjwsinfra.catjwsitools.frontend.wsdl
 
         public override string ToString()
         {
-            return new java.lang.StringBuffer().append("MsFrontendException:").append(getMessage()).append(" [").append(_exception.ToString()).append("]").ToString();
+            return new global::java.lang.StringBuffer().append("MsFrontendException:").append(getMessage()).append(" [").append(_exception.ToString()).append("]").ToString();
         }
 
         [global::com.ms.vjsharp.cor.JavaThrownExceptions((new string[] {

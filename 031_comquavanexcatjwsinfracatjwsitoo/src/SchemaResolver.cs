@@ -4,8 +4,8 @@ using com.quavanex.catjsystem.catjsyenv;
 using com.quavanex.catjwsinfra;
 using com.ms.vjsharp.cor;
 using com.ms.vjsharp.lang;
-using java.lang;
-using java.util;
+using global::java.lang;
+using global::java.util;
 using System;
 
 namespace com.quavanex.catjwsinfra.catjwsitools.frontend.wsdl
@@ -13,7 +13,7 @@ namespace com.quavanex.catjwsinfra.catjwsitools.frontend.wsdl
 	public class SchemaResolver: XmlUrlResolver
 	{
 		[JavaFlags(24)]
-		public static readonly CATTrace _trace;
+		public static readonly CATTrace _trace = global::com.quavanex.catjsystem.CATTrace.getTrace(typeof(SchemaResolver));
 		
 		[JavaFlags(0)]
 		public Uri _baseUri;
@@ -27,7 +27,7 @@ namespace com.quavanex.catjwsinfra.catjwsitools.frontend.wsdl
 	    {
             if (SchemaResolver._trace.isActivated())
             {
-                java.lang.System.@out.print(new java.lang.StringBuffer().append("ResolveUri(").append(baseUri).append(", ").append(relativeUri).append(")").ToString());
+                global::java.lang.System.@out.print(new global::java.lang.StringBuffer().append("ResolveUri(").append(baseUri).append(", ").append(relativeUri).append(")").ToString());
             }
 
             Uri uri = null;
@@ -54,7 +54,7 @@ namespace com.quavanex.catjwsinfra.catjwsitools.frontend.wsdl
             }
             if (SchemaResolver._trace.isActivated())
             {
-                java.lang.System.@out.println(new java.lang.StringBuffer().append(" = ").append(uri).ToString());
+                global::java.lang.System.@out.println(new global::java.lang.StringBuffer().append(" = ").append(uri).ToString());
             }
 			return uri;
 	    }
@@ -84,7 +84,7 @@ namespace com.quavanex.catjwsinfra.catjwsitools.frontend.wsdl
 					env = CATServiceUtilities.getInstance().getCurrentEnvironment();
 				}
 				
-				java.util.List classpathList = new java.util.ArrayList();
+				global::java.util.List classpathList = new global::java.util.ArrayList();
 				string newPath = null;
 
 				if (env != null)
@@ -113,7 +113,7 @@ namespace com.quavanex.catjwsinfra.catjwsitools.frontend.wsdl
 					// The first install path holding the file wins, so the order of entries in
 					// CATInstallPath decides which copy is used.
 					for(int i = 0, n = classpathList.size(); i < n; i++) {
-						string classpath = (new java.lang.StringBuffer().append((string)classpathList.get(i)).append("\\").append(newPath).ToString());
+						string classpath = (new global::java.lang.StringBuffer().append((string)classpathList.get(i)).append("\\").append(newPath).ToString());
 						if (System.IO.File.Exists(classpath))
 						{
 							value_Renamed = classpath;
@@ -125,7 +125,7 @@ namespace com.quavanex.catjwsinfra.catjwsitools.frontend.wsdl
 
 			if (value_Renamed == null)
 			{
-				throw new java.lang.IllegalStateException(new StringBuffer().append("Unable to find file ").append(path).ToString());
+				throw new global::java.lang.IllegalStateException(new StringBuffer().append("Unable to find file ").append(path).ToString());
 			}
 			return value_Renamed;
 		}

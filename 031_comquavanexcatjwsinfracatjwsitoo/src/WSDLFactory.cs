@@ -1,14 +1,13 @@
 using System.Xml.Schema;
 using System.Xml;
 
-using com.quavanex.catjsystem.catjsyobject;
 using com.quavanex.catjwsinfra;
 using com.quavanex.catjwsinfra.catjwsitools.frontend.modelimpl;
 using com.quavanex.catjwsinfra.catjwsitools.model;
 using com.ms.vjsharp.cor;
 using com.ms.vjsharp.lang;
-using java.lang;
-using java.util;
+using global::java.lang;
+using global::java.util;
 using javax.xml.@namespace;
 using System;
 
@@ -41,7 +40,7 @@ namespace com.quavanex.catjwsinfra.catjwsitools.frontend.wsdl
 				// Name and type are required because hashing and equality read both; the
 				// description may be null.
 				if (name == null || type == null)
-					throw new FrontendException(new java.lang.StringBuffer().append("WSDLFrontend error: invalid ParameterDescription {").append(name).append(", ").append(type).append("}").ToString());
+					throw new FrontendException(new global::java.lang.StringBuffer().append("WSDLFrontend error: invalid ParameterDescription {").append(name).append(", ").append(type).append("}").ToString());
 				this._name = name;
 				this._type = type;
 				this._description = description;
@@ -68,7 +67,7 @@ namespace com.quavanex.catjwsinfra.catjwsitools.frontend.wsdl
 			
 			public override string ToString()
 			{
-				return new java.lang.StringBuffer().append("{").append(_name).append(", ").append(_type).append("}").ToString();
+				return new global::java.lang.StringBuffer().append("{").append(_name).append(", ").append(_type).append("}").ToString();
 			}
 
 			[JavaThrownExceptions("1;java/lang/CloneNotSupportedException;")]
@@ -85,33 +84,33 @@ namespace com.quavanex.catjwsinfra.catjwsitools.frontend.wsdl
 		}
 		
 		[JavaFlags(0)]
-		public java.util.Map _types;
+		public global::java.util.Map _types;
 		[JavaFlags(0)]
-		public java.util.Map _namespacePackageMap;
+		public global::java.util.Map _namespacePackageMap;
 
 		[JavaThrownExceptions("1;com/quavanex/catjwsinfra/catjwsitools/frontend/FrontendException;")]
 		[JavaFlags(0)]
-		public WSDLFactory(java.util.Map types, java.util.Map namespacePackageMap)
+		public WSDLFactory(global::java.util.Map types, global::java.util.Map namespacePackageMap)
 		{
             _types = types;
             _namespacePackageMap = namespacePackageMap;
-			IType type = new TypeBase(IType.BOOLEAN_QNAME);
+			IType type = new TypeBase(IType_Fields.BOOLEAN_QNAME);
 			type.addExtension("java.type", new JavaType("boolean", "false", type));
-			_types.put(IType.BOOLEAN_QNAME, type);
+			_types.put(IType_Fields.BOOLEAN_QNAME, type);
 
-			IType type1 = new TypeBase(IType.BYTE_QNAME);
+			IType type1 = new TypeBase(IType_Fields.BYTE_QNAME);
 			type1.addExtension("java.type", new JavaType("byte", "(byte)0", type1));
-			_types.put(IType.BYTE_QNAME, type1);
+			_types.put(IType_Fields.BYTE_QNAME, type1);
 			_types.put(new javax.xml.@namespace.QName("http://www.w3.org/2001/XMLSchema", "unsignedByte"), type1); 
 
-			IType type2 = new TypeBase(IType.SHORT_QNAME);
+			IType type2 = new TypeBase(IType_Fields.SHORT_QNAME);
 			type2.addExtension("java.type", new JavaType("short", "(short)0", type2));
-			_types.put(IType.SHORT_QNAME, type2);
+			_types.put(IType_Fields.SHORT_QNAME, type2);
 			_types.put(new javax.xml.@namespace.QName("http://www.w3.org/2001/XMLSchema", "unsignedShort"), type2); 
 
-			IType type3 = new TypeBase(IType.INT_QNAME);
+			IType type3 = new TypeBase(IType_Fields.INT_QNAME);
 			type3.addExtension("java.type", new JavaType("int", new System.String('0',1), type3));
-			_types.put(IType.INT_QNAME, type3);
+			_types.put(IType_Fields.INT_QNAME, type3);
 			_types.put(new javax.xml.@namespace.QName("http://www.w3.org/2001/XMLSchema", "integer"), type3); 
 			_types.put(new javax.xml.@namespace.QName("http://www.w3.org/2001/XMLSchema", "positiveInteger"), type3); 
 			_types.put(new javax.xml.@namespace.QName("http://www.w3.org/2001/XMLSchema", "negativeInteger"), type3); 
@@ -119,23 +118,23 @@ namespace com.quavanex.catjwsinfra.catjwsitools.frontend.wsdl
 			_types.put(new javax.xml.@namespace.QName("http://www.w3.org/2001/XMLSchema", "nonNegativeInteger"), type3); 
 			_types.put(new javax.xml.@namespace.QName("http://www.w3.org/2001/XMLSchema", "unsignedInt"), type3); 
 
-			IType type4 = new TypeBase(IType.LONG_QNAME);
+			IType type4 = new TypeBase(IType_Fields.LONG_QNAME);
 			type4.addExtension("java.type", new JavaType("long", new System.String('0',1), type4));
-			_types.put(IType.LONG_QNAME, type4);
+			_types.put(IType_Fields.LONG_QNAME, type4);
 			_types.put(new javax.xml.@namespace.QName("http://www.w3.org/2001/XMLSchema", "unsignedLong"), type4); 
 
-			IType type5 = new TypeBase(IType.FLOAT_QNAME);
+			IType type5 = new TypeBase(IType_Fields.FLOAT_QNAME);
 			type5.addExtension("java.type", new JavaType("float", "0.0f", type5));
-			_types.put(IType.FLOAT_QNAME, type5);
+			_types.put(IType_Fields.FLOAT_QNAME, type5);
 
-			IType type6 = new TypeBase(IType.DOUBLE_QNAME);
+			IType type6 = new TypeBase(IType_Fields.DOUBLE_QNAME);
 			type6.addExtension("java.type", new JavaType("double", "0.0", type6));
-			_types.put(IType.DOUBLE_QNAME, type6);
+			_types.put(IType_Fields.DOUBLE_QNAME, type6);
 			_types.put(new javax.xml.@namespace.QName("http://www.w3.org/2001/XMLSchema", "decimal"), type6); 
 
-			IType type7 = new TypeBase(IType.STRING_QNAME);
+			IType type7 = new TypeBase(IType_Fields.STRING_QNAME);
 			type7.addExtension("java.type", new JavaType("java.lang.String", "null", type7));
-			_types.put(IType.STRING_QNAME, type7);
+			_types.put(IType_Fields.STRING_QNAME, type7);
 			_types.put(new javax.xml.@namespace.QName("http://www.w3.org/2001/XMLSchema", "normalizedString"), type7); 
 			_types.put(new javax.xml.@namespace.QName("http://www.w3.org/2001/XMLSchema", "NMTOKEN"), type7); 
 			_types.put(new javax.xml.@namespace.QName("http://www.w3.org/2001/XMLSchema", "NMTOKENS"), type7); 
@@ -145,22 +144,22 @@ namespace com.quavanex.catjwsinfra.catjwsitools.frontend.wsdl
 			_types.put(new javax.xml.@namespace.QName("http://www.w3.org/2001/XMLSchema", "ENTITY"), type7); 
 			_types.put(new javax.xml.@namespace.QName("http://www.w3.org/2001/XMLSchema", "ENTITIES"), type7); 
 
-			IType type8 = new TypeBase(IType.DATETYPE_QNAME);
+			IType type8 = new TypeBase(IType_Fields.DATETYPE_QNAME);
 			type8.addExtension("java.type", new JavaType("java.util.GregorianCalendar", "null", type8));
-			_types.put(IType.DATETYPE_QNAME, type8);
+			_types.put(IType_Fields.DATETYPE_QNAME, type8);
 
-			IReplicaType untypedType = new ReplicaType(IReplicaType.UNTYPED_QNAME, null, null);
+			IReplicaType untypedType = new ReplicaType(IReplicaType_Fields.UNTYPED_QNAME, null, null);
 			untypedType.addExtension("java.type", new JavaType("com.quavanex.catjsystem.catjsyreplica.Replica", "null", untypedType));
-			_types.put(IReplicaType.UNTYPED_QNAME, untypedType);
+			_types.put(IReplicaType_Fields.UNTYPED_QNAME, untypedType);
 
 			List length = new ArrayList();
 			// The byte array length is given as int.MaxValue, the same value createType uses for
 			// an unbounded maxOccurs.
 			length.add(new Integer(int.MaxValue));
-			ArrayType type9 = new ArrayType(IArrayType.BYTEARRAY_QNAME, length, "");
+			ArrayType type9 = new ArrayType(IArrayType_Fields.BYTEARRAY_QNAME, length, "");
 			type9.setElementType(type1);
 			type9.addExtension("java.type", new JavaType("byte[]", "null", type9));
-			_types.put(IArrayType.BYTEARRAY_QNAME, type9);
+			_types.put(IArrayType_Fields.BYTEARRAY_QNAME, type9);
 		}
 		
 	    [JavaThrownExceptions("1;com/quavanex/catjwsinfra/catjwsitools/frontend/FrontendException;")]
@@ -293,7 +292,7 @@ namespace com.quavanex.catjwsinfra.catjwsitools.frontend.wsdl
 
 	    [JavaFlags(0)]
 	    [JavaThrownExceptions("1;com/quavanex/catjwsinfra/catjwsitools/frontend/FrontendException;")]
-	    public virtual java.util.List processDocumentLiteralWrappedPart(javax.xml.@namespace.QName elementName)
+	    public virtual global::java.util.List processDocumentLiteralWrappedPart(javax.xml.@namespace.QName elementName)
 	    {
 	        List params_Renamed = new ArrayList();
 	        if (_types.get(elementName) is XmlSchemaElement)

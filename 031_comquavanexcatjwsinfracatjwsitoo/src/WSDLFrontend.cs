@@ -3,7 +3,6 @@ using System.Collections.Generic;
 using System.Text;
 
 using com.quavanex.catjwsinfra.catjwsitools.frontend;
-using com.quavanex.catjwsinfra.catjwsitools.backend;
 using com.quavanex.catjwsinfra.catjwsitools.model;
 using com.quavanex.catjwsinfra.catjwsitools;
 
@@ -14,16 +13,17 @@ using System.Xml;
 using System.Xml.Schema;
 using com.quavanex.catjsystem;
 using com.ms.vjsharp.lang;
-using java.util;
+using global::java.util;
 using javax.xml.@namespace;
 
 namespace com.quavanex.catjwsinfra.catjwsitools.frontend.wsdl
-{ public partial class WSDLFrontend : FrontendBase
+{ using XmlElement = System.Xml.XmlElement;
+  public partial class WSDLFrontend : FrontendBase
 {
     /// <summary>
     /// Useful to detect wrong behaviour
     /// </summary>
-    public static readonly CATTrace _trace;
+    public static readonly CATTrace _trace = global::com.quavanex.catjsystem.CATTrace.getTrace(typeof(WSDLFrontend));
     /// <summary>
     /// Constant argument for getPartsForMessage
     /// </summary>
@@ -77,25 +77,25 @@ namespace com.quavanex.catjwsinfra.catjwsitools.frontend.wsdl
         _qnameToHolderMap = new HashMap();
         // Rebuilt on every parse call so a reused frontend starts from the same built-in
         // type-to-holder associations.
-        _qnameToHolderMap.put(IType.BOOLEAN_QNAME, "com.quavanex.catjwsinfra.catjwsitype.BooleanHolder");
-        _qnameToHolderMap.put(IType.BYTE_QNAME, "com.quavanex.catjwsinfra.catjwsitype.ByteHolder");
-        _qnameToHolderMap.put(IType.SHORT_QNAME, "com.quavanex.catjwsinfra.catjwsitype.ShortHolder");
-        _qnameToHolderMap.put(IType.INT_QNAME, "com.quavanex.catjwsinfra.catjwsitype.IntHolder");
-        _qnameToHolderMap.put(IType.LONG_QNAME, "com.quavanex.catjwsinfra.catjwsitype.LongHolder");
-        _qnameToHolderMap.put(IType.FLOAT_QNAME, "com.quavanex.catjwsinfra.catjwsitype.FloatHolder");
-        _qnameToHolderMap.put(IType.DOUBLE_QNAME, "com.quavanex.catjwsinfra.catjwsitype.DoubleHolder");
-        _qnameToHolderMap.put(IType.STRING_QNAME, "com.quavanex.catjwsinfra.catjwsitype.StringHolder");
-        _qnameToHolderMap.put(IType.DATETYPE_QNAME, "com.quavanex.catjwsinfra.catjwsitype.GregorianCalendarHolder");
-        _qnameToHolderMap.put(IArrayType.BOOLEANARRAY_QNAME, "com.quavanex.catjwsinfra.catjwsitype.BooleanArrayHolder");
-        _qnameToHolderMap.put(IArrayType.BYTEARRAY_QNAME, "com.quavanex.catjwsinfra.catjwsitype.ByteArrayHolder");
-        _qnameToHolderMap.put(IArrayType.SHORTARRAY_QNAME, "com.quavanex.catjwsinfra.catjwsitype.ShortArrayHolder");
-        _qnameToHolderMap.put(IArrayType.INTARRAY_QNAME, "com.quavanex.catjwsinfra.catjwsitype.IntArrayHolder");
-        _qnameToHolderMap.put(IArrayType.LONGARRAY_QNAME, "com.quavanex.catjwsinfra.catjwsitype.LongArrayHolder");
-        _qnameToHolderMap.put(IArrayType.FLOATARRAY_QNAME, "com.quavanex.catjwsinfra.catjwsitype.FloatArrayHolder");
-        _qnameToHolderMap.put(IArrayType.DOUBLEARRAY_QNAME, "com.quavanex.catjwsinfra.catjwsitype.DoubleArrayHolder");
-        _qnameToHolderMap.put(IArrayType.STRINGARRAY_QNAME, "com.quavanex.catjwsinfra.catjwsitype.StringArrayHolder");
-        _qnameToHolderMap.put(IArrayType.DATETIMEARRAY_QNAME, "com.quavanex.catjwsinfra.catjwsitype.GregorianCalendarArrayHolder");
-        _qnameToHolderMap.put(IReplicaType.UNTYPED_QNAME, "com.quavanex.catjwsinfra.catjwsitype.ReplicaHolder");
+        _qnameToHolderMap.put(IType_Fields.BOOLEAN_QNAME, "com.quavanex.catjwsinfra.catjwsitype.BooleanHolder");
+        _qnameToHolderMap.put(IType_Fields.BYTE_QNAME, "com.quavanex.catjwsinfra.catjwsitype.ByteHolder");
+        _qnameToHolderMap.put(IType_Fields.SHORT_QNAME, "com.quavanex.catjwsinfra.catjwsitype.ShortHolder");
+        _qnameToHolderMap.put(IType_Fields.INT_QNAME, "com.quavanex.catjwsinfra.catjwsitype.IntHolder");
+        _qnameToHolderMap.put(IType_Fields.LONG_QNAME, "com.quavanex.catjwsinfra.catjwsitype.LongHolder");
+        _qnameToHolderMap.put(IType_Fields.FLOAT_QNAME, "com.quavanex.catjwsinfra.catjwsitype.FloatHolder");
+        _qnameToHolderMap.put(IType_Fields.DOUBLE_QNAME, "com.quavanex.catjwsinfra.catjwsitype.DoubleHolder");
+        _qnameToHolderMap.put(IType_Fields.STRING_QNAME, "com.quavanex.catjwsinfra.catjwsitype.StringHolder");
+        _qnameToHolderMap.put(IType_Fields.DATETYPE_QNAME, "com.quavanex.catjwsinfra.catjwsitype.GregorianCalendarHolder");
+        _qnameToHolderMap.put(IArrayType_Fields.BOOLEANARRAY_QNAME, "com.quavanex.catjwsinfra.catjwsitype.BooleanArrayHolder");
+        _qnameToHolderMap.put(IArrayType_Fields.BYTEARRAY_QNAME, "com.quavanex.catjwsinfra.catjwsitype.ByteArrayHolder");
+        _qnameToHolderMap.put(IArrayType_Fields.SHORTARRAY_QNAME, "com.quavanex.catjwsinfra.catjwsitype.ShortArrayHolder");
+        _qnameToHolderMap.put(IArrayType_Fields.INTARRAY_QNAME, "com.quavanex.catjwsinfra.catjwsitype.IntArrayHolder");
+        _qnameToHolderMap.put(IArrayType_Fields.LONGARRAY_QNAME, "com.quavanex.catjwsinfra.catjwsitype.LongArrayHolder");
+        _qnameToHolderMap.put(IArrayType_Fields.FLOATARRAY_QNAME, "com.quavanex.catjwsinfra.catjwsitype.FloatArrayHolder");
+        _qnameToHolderMap.put(IArrayType_Fields.DOUBLEARRAY_QNAME, "com.quavanex.catjwsinfra.catjwsitype.DoubleArrayHolder");
+        _qnameToHolderMap.put(IArrayType_Fields.STRINGARRAY_QNAME, "com.quavanex.catjwsinfra.catjwsitype.StringArrayHolder");
+        _qnameToHolderMap.put(IArrayType_Fields.DATETIMEARRAY_QNAME, "com.quavanex.catjwsinfra.catjwsitype.GregorianCalendarArrayHolder");
+        _qnameToHolderMap.put(IReplicaType_Fields.UNTYPED_QNAME, "com.quavanex.catjwsinfra.catjwsitype.ReplicaHolder");
 
         // Holds the documentation of the last input processed; earlier inputs' documentation is
         // overwritten.

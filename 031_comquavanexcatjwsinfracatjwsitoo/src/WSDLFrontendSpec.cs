@@ -2,7 +2,7 @@ using System;
 using com.quavanex.catjwsinfra.catjwsitools.frontend;
 using com.quavanex.catjwsinfra.catjwsitools;
 
-using java.util;
+using global::java.util;
 namespace com.quavanex.catjwsinfra.catjwsitools.frontend.wsdl
 {
 /// <summary>

@@ -537,8 +537,8 @@ namespace COImport
         }
 
         /// <summary>
-        /// op chooses the relation that every Existing link is removed from, whatever operation
-        /// each link was loaded with.
+        /// op chooses the relation; the Existing links loaded from that relation are removed from
+        /// it.
         /// </summary>
         public int removePartInstances(EPPartInstanceLink.OperationType op)
         {
@@ -552,7 +552,7 @@ namespace COImport
             int count = 0;
             foreach (EPPartInstanceLink pil in m_partInstances)
             {
-                if (pil.UpdateState == EPPartInstanceLink.UpdateStateType.Existing)
+                if (pil.UpdateState == EPPartInstanceLink.UpdateStateType.Existing && pil.Operation == op)
                 {
                     EPPartInstanceProxy pi = pil.getPartInstance();
                     if (pi != null)
@@ -668,8 +668,8 @@ namespace COImport
             // Attributes are read first, before the related children are loaded.
             loadAttributes();
             // Runs loadPartInstances once for every OperationType whose value lies between Add and
-            // Delete inclusive. Reordering that enum changes which relations are loaded.
-            for (EPPartInstanceLink.OperationType op = EPPartInstanceLink.OperationType.Add; op <= EPPartInstanceLink.OperationType.Delete; op++)
+            // Extend inclusive. Reordering that enum changes which relations are loaded.
+            for (EPPartInstanceLink.OperationType op = EPPartInstanceLink.OperationType.Add; op <= EPPartInstanceLink.OperationType.Extend; op++)
                 loadPartInstances(op);
             loadChildChangeOrders();
         }

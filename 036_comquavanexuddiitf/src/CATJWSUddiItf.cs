@@ -129,6 +129,14 @@ namespace com.quavanex.uddiitf
 	[com.ms.vjsharp.cor.JavaInterface]
 	public interface IAccessPoint
 	{
+
+		string getUrlType();
+		void setUrlType(string urlType);
+		string getText();
+		void setText(string text);
+	}
+	public class IAccessPoint_Fields
+	{
 		/// <summary>
 		/// These are the literal values for setUrlType. Anything outside the named kinds uses
 		/// OTHER.
@@ -140,11 +148,6 @@ namespace com.quavanex.uddiitf
 		public const string MAILTO = "mailto";
 		public const string PHONE = "phone";
 		public const string OTHER = "other";
-
-		string getUrlType();
-		void setUrlType(string urlType);
-		string getText();
-		void setText(string text);
 	}
 	
 	[com.ms.vjsharp.cor.JavaInterface]
@@ -268,6 +271,12 @@ namespace com.quavanex.uddiitf
 	[com.ms.vjsharp.cor.JavaInterface]
 	public interface ICompletionStatus
 	{
+
+		string getText();
+		void setText(string text);
+	}
+	public class ICompletionStatus_Fields
+	{
 		/// <summary>
 		/// These are the three values for ICompletionStatus text, as passed to
 		/// getAssertionStatusReport. Their spelling is the exact UDDI token.
@@ -275,9 +284,6 @@ namespace com.quavanex.uddiitf
 		public const string complete = "complete";
 		public const string fromKeyIncomplete = "fromKeyIncomplete";
 		public const string toKeyIncomplete = "toKeyIncomplete";
-
-		string getText();
-		void setText(string text);
 	}
 
 	[com.ms.vjsharp.cor.JavaInterface]
@@ -309,6 +315,12 @@ namespace com.quavanex.uddiitf
     [com.ms.vjsharp.cor.JavaInterface]
 	public interface IFindQualifier
 	{
+
+		string getValue();
+		void setValue(string value);
+	}
+	public class IFindQualifier_Fields
+	{
 		/// <summary>
 		/// These are the values for createFindQualifier and setValue. Each is a UDDI find qualifier
 		/// token and must match it character for character.
@@ -324,9 +336,6 @@ namespace com.quavanex.uddiitf
 		public const string combineCategoryBags = "combineCategoryBags";
 		public const string serviceSubset = "serviceSubset";
 		public const string andAllKeys = "andAllKeys";
-
-		string getValue();
-		void setValue(string value);
 	}
 
 	[com.ms.vjsharp.cor.JavaInterface]
@@ -431,6 +440,14 @@ namespace com.quavanex.uddiitf
 	[com.ms.vjsharp.cor.JavaInterface]
 	public interface IResult
 	{
+		
+		string getErrInfo();
+		string getErrCode();
+		string getErrNo();
+		string getKeyType();
+	}
+	public class IResult_Fields
+	{
 		/// <summary>
 		/// These four name the kind of key a result refers to, as returned by getKeyType.
 		/// </summary>
@@ -475,11 +492,6 @@ namespace com.quavanex.uddiitf
 		public const string E_unvalidatable = "E_unvalidatable";
 		public const string E_userMismatch = "E_userMismatch";
 		public const string E_valueNotAllowed = "E_valueNotAllowed";
-		
-		string getErrInfo();
-		string getErrCode();
-		string getErrNo();
-		string getKeyType();
 	}
 
 	[com.ms.vjsharp.cor.JavaInterface]
@@ -509,15 +521,18 @@ namespace com.quavanex.uddiitf
 	[com.ms.vjsharp.cor.JavaInterface]
 	public interface ISharedRelationships
 	{
+
+		string getDirection();
+		java.util.Vector getKeyReferences();
+	}
+	public class ISharedRelationships_Fields
+	{
 		/// <summary>
 		/// These are the values getDirection returns. They show which side of the assertion the
 		/// related business is on.
 		/// </summary>
 		public const string fromKey = "fromKey";
 		public const string toKey = "toKey";
-
-		string getDirection();
-		java.util.Vector getKeyReferences();
 	}
 
 	[com.ms.vjsharp.cor.JavaInterface]
@@ -584,6 +599,9 @@ namespace com.quavanex.uddiitf
 
 	[com.ms.vjsharp.cor.JavaInterface]
 	public interface IUddiConstants
+	{
+	}
+	public class IUddiConstants_Fields
 	{
 		/// <summary>
 		/// These are the names of settings, not their values.

@@ -29,11 +29,11 @@ Friend Class CDR_Process
         Modify = enumReturnValue.RV_FALSE
     End Function
 
-    Private Function sName() As String
+    Private Function sName() As String Implements _CDDataObject.sName
 
     End Function
 
-    Public Function sOID() As String
+    Public Function sOID() As String Implements _CDDataObject.sOID
         sOID = mvarsOID
     End Function
 
@@ -124,7 +124,7 @@ Friend Class CDR_Process
         End If
     End Sub
 
-    Public Function sOIDReal() As String
+    Public Function sOIDReal() As String Implements _CDDataObject.sOIDReal
         sOIDReal = mvarsOIDReal
     End Function
 

@@ -124,11 +124,11 @@ Friend Class CDR_ProcessWorkplace
 		_CDDataObject_Modify = enumReturnValue.RV_FALSE
 	End Function
 	
-	Private Function _CDDataObject_sName() As String
+	Private Function _CDDataObject_sName() As String Implements _CDDataObject.sName
 		_CDDataObject_sName = ""
 	End Function
 	
-	Private Function _CDDataObject_sOID() As String
+	Private Function _CDDataObject_sOID() As String Implements _CDDataObject.sOID
         ' With no server relation the OID is Nothing rather than an empty string.
         If m_oRelServerRepresentation Is Nothing Then 'V5.0.0.0 
             _CDDataObject_sOID = Nothing
@@ -137,7 +137,7 @@ Friend Class CDR_ProcessWorkplace
         End If 
 	End Function
 	
-	Private Function _CDDataObject_sOIDReal() As String
+	Private Function _CDDataObject_sOIDReal() As String Implements _CDDataObject.sOIDReal
 	End Function
 	
 	''' <summary>

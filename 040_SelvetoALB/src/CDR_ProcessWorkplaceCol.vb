@@ -101,7 +101,7 @@ Friend Class CDR_ProcessWorkplaceCol
         Next i
     End Sub
 	
-    Public Function AddReference(ByRef oRelationProcWP As CDR_ProcessWorkplace, ByVal lBeforePosition As Integer) As Boolean
+    Public Function AddReference(ByRef oRelationProcWP As CDR_ProcessWorkplace, Optional ByVal lBeforePosition As Integer = -1) As Boolean
         Dim lPos As Integer
 
         lPos = -1

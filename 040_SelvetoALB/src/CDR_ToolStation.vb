@@ -66,17 +66,17 @@ Friend Class CDR_ToolStation
 
     End Function
 
-    Public Function sName() As String
+    Public Function sName() As String Implements _CDDataObject.sName
 
     End Function
 
-    Public Function sOID() As String
+    Public Function sOID() As String Implements _CDDataObject.sOID
 
         sOID = mvarsOID
 
     End Function
 
-    Public Function sOIDReal() As String
+    Public Function sOIDReal() As String Implements _CDDataObject.sOIDReal
 
         sOIDReal = mvarsOIDReal
 

@@ -89,15 +89,15 @@ Friend Class CDR_ToolWorkplace
 
     End Function
 
-    Public Function sName() As String
+    Public Function sName() As String Implements _CDDataObject.sName
 
     End Function
 
-    Public Function sOID() As String
+    Public Function sOID() As String Implements _CDDataObject.sOID
 
     End Function
 
-    Public Function sOIDReal() As String
+    Public Function sOIDReal() As String Implements _CDDataObject.sOIDReal
 
     End Function
 

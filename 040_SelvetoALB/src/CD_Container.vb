@@ -19,8 +19,14 @@ Friend Class CD_Container
     Dim mvarsNummer As String
     Dim mvarsOID As String
     Dim mvarsOIDReal As String
-    Public Function sOIDReal() As String
+    Public Function sOIDReal() As String Implements _CDDataObject.sOIDReal
         sOIDReal = mvarsOIDReal
+    End Function
+    Private Function _CDDataObject_sName() As String Implements _CDDataObject.sName
+        Return sName
+    End Function
+    Private Function _CDDataObject_sOID() As String Implements _CDDataObject.sOID
+        Return sOID
     End Function
     Friend Property lPartsQuantity() As Integer
         Get

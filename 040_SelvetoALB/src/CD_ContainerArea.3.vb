@@ -49,7 +49,7 @@ Partial Friend Class CD_ContainerArea
                         ' Each side from S_LEFT through S_LEFT_REAR, in enum order, is processed
                         ' separately. The list is cleared after each side so no entries carry
                         ' over.
-                        For enSide As enumSide = enumSide.S_LEFT To enumSide.S_LEFT_REAR
+                        For enSide As enumSide = enumSide.S_LEFT To enumSide.S_RIGHT
                             oCArea = oSt.oContainerArea(enSide)
                             For Each oMRel In oCArea.collMatRelation
                                 collMRels.Add(oMRel)

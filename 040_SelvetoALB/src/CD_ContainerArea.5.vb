@@ -315,7 +315,7 @@ Partial Friend Class CD_ContainerArea
 				oShelf = oMatRel.oShelf
 				If IsSomething(oShelf) = True Then
 					' The bin is taken out of its shelf level before the shelf is checked.
-					oMatRel.oShelf.item(oMatRel.lShelfLevel).Remove(oMatRel.sOID)
+					oMatRel.oShelf.collMatRelation(oMatRel.lShelfLevel).Remove(oMatRel.sOID)
 					oMatRel.bIsInShelf = False
 					
 					If oShelf.IsEmpty = False And oGlobalSettings.bAutomaticShelfHandling = True Then

@@ -565,15 +565,15 @@ PLACE_BIN_ON_FLOOR:
 		m_oStation = Nothing
 	End Function
 	
-	Private Function _CDDataObject_sOID() As String
+	Private Function _CDDataObject_sOID() As String Implements _CDDataObject.sOID
 		_CDDataObject_sOID = mvarsOID
 	End Function
 	
-	Private Function _CDDataObject_sName() As String
+	Private Function _CDDataObject_sName() As String Implements _CDDataObject.sName
 		_CDDataObject_sName = "container area of " & oStation.sName
 	End Function
 	
-	Private Function _CDDataObject_sOIDReal() As String
+	Private Function _CDDataObject_sOIDReal() As String Implements _CDDataObject.sOIDReal
 		_CDDataObject_sOIDReal = mvarsOIDReal
 	End Function
 	

@@ -213,7 +213,7 @@ errHandler:
                     oMatRelation = oCDAta.collShelves.Item(oMatRelation.oShelf.sOID).oFatherMatRel
 
                     For j = 1 To oMatRelation.oShelf.lNumberOfLevels
-                        For Each oMatRelationShelf In oMatRelation.oShelf.Item(j)
+                        For Each oMatRelationShelf In oMatRelation.oShelf.collMatRelation(j)
                             oMatRelationShelf.oOutsideCorner = Nothing
                         Next
                     Next
@@ -522,7 +522,7 @@ nextMovedlX:
                 'For the Shelf we have to set the whole Shelf (all containers) in one row
                 If oMatRelation.bIsShelf Then
                     For lLevelIndex = 1 To oMatRelation.oShelf.lNumberOfLevels
-                        oShelfLevelColl = oMatRelation.oShelf.Item(lLevelIndex)
+                        oShelfLevelColl = oMatRelation.oShelf.collMatRelation(lLevelIndex)
                         For Each oMatContInRowOld In oShelfLevelColl
                             oMatContInRowOld.oContainerArea = Me
                             oMatContInRowOld.oOutsideCorner = Nothing

@@ -462,11 +462,11 @@ Friend Class CD_ContainerBunch
 		IsDirty = m_bDirty
 	End Function
 	
-	Private Function _CDDataObject_sOIDReal() As String
+	Private Function _CDDataObject_sOIDReal() As String Implements _CDDataObject.sOIDReal
 		_CDDataObject_sOIDReal = mvarsOIDReal
 	End Function
 	
-	Private Function _CDDataObject_sName() As String
+	Private Function _CDDataObject_sName() As String Implements _CDDataObject.sName
 		_CDDataObject_sName = "container bunch of process " & oProcess.sNR
 	End Function
 	
@@ -480,7 +480,7 @@ Friend Class CD_ContainerBunch
 		MsgBox("Wrong Case in ::CDDataObject_Modify")
 	End Function
 	
-	Private Function _CDDataObject_sOID() As String
+	Private Function _CDDataObject_sOID() As String Implements _CDDataObject.sOID
 		_CDDataObject_sOID = mvarsOID
 	End Function
 	

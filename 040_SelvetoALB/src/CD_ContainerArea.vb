@@ -345,7 +345,7 @@ Partial Friend Class CD_ContainerArea
 	''' and 600, so the sum is 700 and the largest is 600. A relation matching oObject by OID is
 	''' skipped, so its space merges into the next gap.
 	''' </summary>
-	Public Function GetRemainingLength(ByRef bSumAllRemainingLength As Boolean, Optional ByRef oObject As CD_MaterialRelation = Nothing) As Double
+	Public Function GetRemainingLength(Optional ByRef bSumAllRemainingLength As Boolean = False, Optional ByRef oObject As CD_MaterialRelation = Nothing) As Double
 		Dim oMat As CD_MaterialRelation = Nothing
 		Dim dLength As Double
 		Dim dMaxAvailableLength As Double = 0

@@ -12,13 +12,6 @@ Partial Class CD_Data
 
 #Region "Properties"
 
-    ''' <summary>
-    ''' Merging uses this to decide which duplicate relations are reconsidered by their
-    ''' process's product variant.
-    ''' </summary>
-    Friend Property colProductVariant() As CD_ProductVariantColl
-
-    Friend Property oLine() As CD_Line
 
 #End Region
 
@@ -237,7 +230,7 @@ Partial Class CD_Data
                 'Wenn sich die doppelte Materialbez. im Container befindet
                 If Not oMatRel.oContainerArea Is Nothing Then
                     oMatRel.sContAreaOID = oMatRel.oContainerArea.sOID
-                    oMatRel.oContainerArea.RemoveContainer_NEW(oMatRel.sOID)
+                    oMatRel.oContainerArea.RemoveContainer(oMatRel.sOID)
                     If oMatRel.bIsVisibleInContainerArea Then
                         Call oCViewController.Submit(oMatRel, enumHint.H_DELETE)
                         bAreInLeft = True
@@ -264,7 +257,7 @@ Partial Class CD_Data
                 'Wenn sich die doppelte Materialbez. im Container befindet
                 If Not oMatRel.oContainerArea Is Nothing Then
                     oMatRel.sContAreaOID = oMatRel.oContainerArea.sOID
-                    oMatRel.oContainerArea.RemoveContainer_NEW(oMatRel.sOID)
+                    oMatRel.oContainerArea.RemoveContainer(oMatRel.sOID)
                     If oMatRel.bIsVisibleInContainerArea Then
                         Call oCViewController.Submit(oMatRel, enumHint.H_DELETE)
                         bAreInRight = True

@@ -4,8 +4,6 @@ Option Explicit On
 Partial Friend Class CD_Data
     Implements _CDDataObject
 
-    Friend WithEvents oLine As CD_Line
-    Friend WithEvents colProductVariant As CD_ProductVariantColl
 
 #Region "Merge Containers Area"
 

@@ -50,7 +50,7 @@ Partial Friend Class CD_Data
 			' A balancing type other than BT_PROSCEN or BT_TAKTZEIT matches no case, so no work
 			' area is added.
 			Select Case eBalancingType
-				Case enumBalancingType.BT_PROSCEN
+				Case enumBalancingType.BT_THREE_WORKPLACES
 					' Each of the three areas gets one body point whose key matches the area key,
 					' ID_1 to ID_3. These body point keys differ from the ID_11 to ID_34 family
 					' used elsewhere, so they must exist as well. None of these areas is given a
@@ -67,7 +67,7 @@ Partial Friend Class CD_Data
 					With oWorkArea
 						.AddBodyPoint(oCDAta.colAllowedBodyPoints.Item("ID_3"))
 					End With
-				Case enumBalancingType.BT_TAKTZEIT
+				Case enumBalancingType.BT_FREE_WORKPLACES
                     ' Counts 1 to 5 use fixed layouts with area keys numbered from ID_1 in
                     ' creation order. Areas may share body points, so one point can be reachable
                     ' from several areas.

@@ -17,7 +17,7 @@ Partial Class CD_Data
         ' For example, the sum 5 (1 + 4) can only come from right and left.
         Select Case eBalancingType
             ' Automotive uses three points on one line, X = 10, spaced along Y at 0, 50 and 100.
-            Case enumBalancingType.BT_Automotive
+            Case enumBalancingType.BT_THREE_WORKPLACES
                 ' right hand
                 With pMECBodyPoint
                     .X = 10
@@ -38,7 +38,7 @@ Partial Class CD_Data
                 oCDAta.colAllowedBodyPoints.Add("ID_3", 4, pMECBodyPoint, TT("left"), TT("L")) ' left
             ' BT_Nothing uses the same 4 x 3 grid as aerospace. X steps through 10, 35, 60 and 90
             ' from rear to front, and Y steps through 10, 50 and 90 from left to right.
-            Case enumBalancingType.BT_Aerospace, enumBalancingType.BT_Nothing
+            Case enumBalancingType.BT_FREE_WORKPLACES, enumBalancingType.BT_Nothing
                 With pMECBodyPoint
                     .X = 10
                     .Y = 10
@@ -644,7 +644,7 @@ LFound:
     End Function
 
 #Region "CD_DataObject Implementation"
-	Private Function sOIDReal() As String
+	Private Function sOIDReal() As String Implements _CDDataObject.sOIDReal
 
 		sOIDReal = mvarsOIDReal
 	End Function
@@ -652,7 +652,7 @@ LFound:
     ''' <summary>
     ''' A fixed display name, as there is only one data object.
     ''' </summary>
-    Private Function sName() As String
+    Private Function sName() As String Implements _CDDataObject.sName
         sName = "the data object"
     End Function
 
@@ -669,45 +669,45 @@ LFound:
         Dim bOK As Boolean
 
         Select Case oAction.eAction
-            Case enumAction.A_STATION_RUN
+            Case enumAction.A_AUTOREBALANCE
                 ' Run the balancing
                 lRetVal = oCBalancing.DoAutomaticBalancing(True, Nothing, False, False)
-            Case enumAction.A_STATIONMGMT
+            Case enumAction.A_STATIONMANAGEMENT
                 ' Open the station management dialog
                 lRetVal = ShowStationManagementDialog()
-            Case enumAction.A_STATION_MULTI
+            Case enumAction.A_CHANGEMULTMODEVIEW
                 ' Use multiple cycle time (if defined)
                 lRetVal = ChangeMultiModeView()
 
-            Case enumAction.A_PROJECT_SAVE
+            Case enumAction.A_SAVE_TO_E5
                 ' Save the project
                 lRetVal = oCDataMan.ProjectSave
-            Case enumAction.A_PROJECT_SAVE_AS
+            Case enumAction.A_SAVEAS_TO_E5
                 ' Save as a new project
                 lRetVal = oCDataMan.ProjectSaveAs
-            Case enumAction.A_PROJECT_DELETE
+            Case enumAction.A_DELETE_IN_E5
                 ' Remove the project
                 bOK = oCDataMan.ProjectDelete
                 ' CInt(True) is -1 and CInt(False) is 0, so a successful delete returns -1.
                 lRetVal = CInt(bOK)
-            Case enumAction.A_PROJECT_SETTINGS
+            Case enumAction.A_BASEDATASET
                 ' Open the project properties dialog
                 lRetVal = ShowProjectSettingDialog()
-            Case enumAction.A_PROJECT_ORIENT
+            Case enumAction.A_BODYDIRECTION
                 ' Open the body direction dialog
                 lRetVal = ShowBodyDirectionDialog()
-            Case enumAction.A_PRODUCT_VARIANT_ADD
+            Case enumAction.A_ADDPROCESSGRAPH
                 ' Open the product variant add dialog
                 lRetVal = ShowAddProductVariantDialog()
-            Case enumAction.A_PRODUCT_VARIANT_PROP
+            Case enumAction.A_CHANGE_PRODUCT_VARIANT_DATA
                 lRetVal = ShowProductVariantDataDlg(False)
-            Case enumAction.A_PRODUCT_VARIANT_REMOVE
+            Case enumAction.A_REMOVEPRODUCTVARIANT
                 ' Open the product variant remove dialog
                 lRetVal = ShowRemoveProductVariantDialog()
-            Case enumAction.A_PROJECT_UPDATE
+            Case enumAction.A_UPDATE_FROM_E5
                 ' Update Project (e.g. after Balancing)
                 lRetVal = oCDataMan.ProjectUpdate()
-            Case enumAction.A_WORKING_UNIT_ASSIGNMENT
+            Case enumAction.A_ASSIGN_WORKINGUNIT_TO_STATION
                 ' Assign Working Unit to Station
                 lRetVal = AssignWorkingunitToStation()
             Case Else

@@ -16,7 +16,7 @@ Partial Class CD_Data
     Private m_lHugeContAllowance As Integer = 5
     Private m_lCollisionDetectionAllowance As Integer = 80
 
-    Function sOID() As String
+    Function sOID() As String Implements _CDDataObject.sOID
         Return mvarsOID
     End Function
 

@@ -58,7 +58,7 @@ Partial Friend Class CD_Data
             For lLevels = 1 To MyShelf.lShelfLevelsCount
                 ' Returns False at the first visible relation whose material has no container. No
                 ' shelves at all gives True.
-                For Each MyMatRel In MyShelf.Item(lLevels)
+                For Each MyMatRel In MyShelf.collMatRelation(lLevels)
                     If MyMatRel.bIsVisibleInContainerArea And MyMatRel.oMaterial.oContainer Is Nothing Then
                         Return False
                     End If
@@ -252,7 +252,7 @@ lError:
             If oMatRel.bIsShelf Then
                 Dim MyMatRel As CD_MaterialRelation
                 For X As Integer = 1 To oMatRel.oShelf.lShelfLevelsCount
-                    For Each MyMatRel In oMatRel.oShelf.Item(X)
+                    For Each MyMatRel In oMatRel.oShelf.collMatRelation(X)
                         MyMatRel.oContainerArea = oNewContainer
                     Next
                 Next

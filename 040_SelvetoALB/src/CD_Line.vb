@@ -314,7 +314,7 @@ Friend Class CD_Line
         oNewLine.SetDirty(m_bDirty)
         Clone = oNewLine
     End Function
-    Public Function DeleteAllEmptyStations(ByRef bDeleteLockedStations As Boolean) As Boolean
+    Public Function DeleteAllEmptyStations(Optional ByRef bDeleteLockedStations As Boolean = False) As Boolean
         Dim oStation As CD_Station
         Dim bAllWPsOpen As Boolean
         Dim bLockOK As Boolean
@@ -744,7 +744,7 @@ Friend Class CD_Line
             rLevel = m_rLevel
         End Get
     End Property
-    Public Function sOIDReal() As String
+    Public Function sOIDReal() As String Implements _CDDataObject.sOIDReal
         sOIDReal = mvarsOIDReal
     End Function
     Private Function _CDDataObject_Modify(ByRef oAction As CD_Action) As enumReturnValue Implements _CDDataObject.Modify
@@ -752,23 +752,23 @@ Friend Class CD_Line
         Dim oStation As CD_Station
         rc = enumReturnValue.RV_FALSE
         Select Case oAction.eAction
-            Case enumAction.AC_INSERT
+            Case enumAction.A_INSERT
                 ' oObject2 is the station before which the new station is inserted.
                 oStation = InsertStation(, , CType(oAction.oObject2, CD_Station))
                 If IsSomething(oStation) Then
                     rc = enumReturnValue.RV_TRUE
                 End If
-            Case enumAction.AC_DELETE
+            Case enumAction.A_DELETE
                 rc = DeleteStation(CType(oAction.oObject2, CD_Station))
             Case Else
                 MsgBox("Wrong Case in ::CDDatObject_Modify")
         End Select
         _CDDataObject_Modify = rc
     End Function
-    Private Function _CDDataObject_sName() As String
+    Private Function _CDDataObject_sName() As String Implements _CDDataObject.sName
         _CDDataObject_sName = mvarsName
     End Function
-    Private Function _CDDataObject_sOID() As String
+    Private Function _CDDataObject_sOID() As String Implements _CDDataObject.sOID
         _CDDataObject_sOID = mvarsOID
     End Function
     Private Function _CDDataObject_eClass() As enumClassType Implements _CDDataObject.eClass

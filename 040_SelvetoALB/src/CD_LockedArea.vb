@@ -201,15 +201,15 @@ Friend Class CD_LockedArea
         End Select
     End Function
 
-    Private Function _CDDataObject_sName() As String
+    Private Function _CDDataObject_sName() As String Implements _CDDataObject.sName
         'only for coding
     End Function
 
-    Private Function _CDDataObject_sOID() As String
+    Private Function _CDDataObject_sOID() As String Implements _CDDataObject.sOID
         _CDDataObject_sOID = Me.sOID
     End Function
 
-    Private Function _CDDataObject_sOIDReal() As String
+    Private Function _CDDataObject_sOIDReal() As String Implements _CDDataObject.sOIDReal
         'only for coding
     End Function
 

@@ -66,13 +66,13 @@ Friend Class CD_Material
         End If
 
     End Sub
-    Private Function _CDDataObject_sOIDReal() As String
+    Private Function _CDDataObject_sOIDReal() As String Implements _CDDataObject.sOIDReal
         _CDDataObject_sOIDReal = mvarsOIDReal
     End Function
     Public Function sOIDReal() As String
         sOIDReal = mvarsOIDReal
     End Function
-    Private Function _CDDataObject_sName() As String
+    Private Function _CDDataObject_sName() As String Implements _CDDataObject.sName
         _CDDataObject_sName = "material " & sName
     End Function
 
@@ -84,7 +84,7 @@ Friend Class CD_Material
         _CDDataObject_Modify = enumReturnValue.RV_FALSE
     End Function
 
-    Private Function _CDDataObject_sOID() As String
+    Private Function _CDDataObject_sOID() As String Implements _CDDataObject.sOID
         _CDDataObject_sOID = mvarsOID
     End Function
 

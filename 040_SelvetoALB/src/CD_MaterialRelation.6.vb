@@ -226,7 +226,7 @@ Partial Friend Class CD_MaterialRelation
         _CDDataObject_eClass = enumClassType.CT_MATERIALRELATION
     End Function
 
-    Private Function _CDDataObject_sOIDReal() As String
+    Private Function _CDDataObject_sOIDReal() As String Implements _CDDataObject.sOIDReal
         _CDDataObject_sOIDReal = mvarsOIDReal
     End Function
 
@@ -236,11 +236,11 @@ Partial Friend Class CD_MaterialRelation
 
     End Function
 
-    Private Function _CDDataObject_sOID() As String
+    Private Function _CDDataObject_sOID() As String Implements _CDDataObject.sOID
         _CDDataObject_sOID = sOID()
     End Function
 
-    Private Function _CDDataObject_sName() As String
+    Private Function _CDDataObject_sName() As String Implements _CDDataObject.sName
         _CDDataObject_sName = ""
     End Function
 

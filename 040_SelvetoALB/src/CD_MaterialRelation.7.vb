@@ -38,7 +38,7 @@ Partial Friend Class CD_MaterialRelation
 		CD_MaterialRelation_Modify = modMain.enumReturnValue.RV_FALSE
 
 		Select Case oAction.eAction
-			Case modMain.enumAction.ACT_NEW
+			Case modMain.enumAction.A_EDIT
 				Me.GetStation(oStation)
 				If Me.bIsShelf Then
 					If ShowShelfPlanningDialog() Then
@@ -142,7 +142,7 @@ Partial Friend Class CD_MaterialRelation
 				' gets its side fixed.
 				If oMaterialRelation.bIsShelf Then
 					For lCounter2 = 1 To oMaterialRelation.oShelf.lShelfLevelsCount
-						For Each oMaterialRelationTmp In oMaterialRelation.oShelf.collShelfLevels(lCounter2)
+						For Each oMaterialRelationTmp In oMaterialRelation.oShelf.collMatRelation(lCounter2)
 							oMaterialRelationTmp.oContainerArea = oMaterialRelation.oContainerArea
 							oMaterialRelationTmp.bFixSide = True
 						Next
@@ -165,7 +165,7 @@ Partial Friend Class CD_MaterialRelation
 				End If
 #End Region
 
-			Case modMain.enumAction.ACT_FIXSIDE
+			Case modMain.enumAction.A_CONTAINER_SWITCH_FIXPOSFLAG
 				oMaterialRelation = CType(oAction.oObject, CD_MaterialRelation)
 
 				' ----------------------------------------------------
@@ -195,7 +195,7 @@ Partial Friend Class CD_MaterialRelation
 						'   ~~ so if you adjust some more stuff in this method you have to capture the call !!!!!!
 						'---------------------------------------------------
 						For lCounter1 = 1 To oMaterialRelation.oShelf.lShelfLevelsCount
-							For Each oMaterialRelationTmp In oMaterialRelation.oShelf.collShelfLevels(lCounter1)
+							For Each oMaterialRelationTmp In oMaterialRelation.oShelf.collMatRelation(lCounter1)
 								oMaterialRelationTmp.eSide = oMaterialRelation.eSide
 							Next
 						Next
@@ -270,7 +270,7 @@ Partial Friend Class CD_MaterialRelation
 				End If
 				CD_MaterialRelation_Modify = modMain.enumReturnValue.RV_TRUE
 
-			Case modMain.enumAction.ACT_FIXSTATIONSIDE
+			Case modMain.enumAction.A_CONTAINER_SWITCH_FIXSIDEFLAG
 				oMaterialRelation = CType(oAction.oObject, CD_MaterialRelation)
 				' ----------------------------------------------------
 				'if Shelve son -> set all containers in shelve
@@ -293,7 +293,7 @@ Partial Friend Class CD_MaterialRelation
 						'   ~~ so if you adjust some more stuff in this method you have to capture the call !!!!!!
 						'---------------------------------------------------
 						For lCounter1 = 1 To oMaterialRelation.oShelf.lShelfLevelsCount
-							For Each oMaterialRelationTmp In oMaterialRelation.oShelf.collShelfLevels(lCounter1)
+							For Each oMaterialRelationTmp In oMaterialRelation.oShelf.collMatRelation(lCounter1)
 								oMaterialRelationTmp.bFixSide = True
 							Next
 						Next
@@ -362,13 +362,13 @@ Partial Friend Class CD_MaterialRelation
 				CD_MaterialRelation_Modify = modMain.enumReturnValue.RV_TRUE
 
 #Region "Remove from shelf"
-			Case modMain.enumAction.ACT_REMOVEFROMSHELF
+			Case modMain.enumAction.A_CONTAINER_REMOVE_FROM_SHELF
 
 				oMaterialRelation = CType(oAction.oObject, CD_MaterialRelation)
 
 				oShelf = oMaterialRelation.oShelf
 				' The level index is used here before it is reset to 0 below.
-				oMaterialRelation.oShelf.collShelfLevels(oMaterialRelation.lShelfLevel).Remove(oMaterialRelation.sOID)
+				oMaterialRelation.oShelf.collMatRelation(oMaterialRelation.lShelfLevel).Remove(oMaterialRelation.sOID)
 				oMaterialRelation.bIsInShelf = False
 				oMaterialRelation.lShelfLevel = 0
 				' The container is left free of the shelf at a fixed position. X, Z and both
@@ -403,12 +403,12 @@ Partial Friend Class CD_MaterialRelation
 #End Region
 
 #Region "Remove from Corner"
-			Case modMain.enumAction.ACT_REMOVEFROMCORNER
+			Case modMain.enumAction.A_CONTAINER_REMOVE_FROM_SHELF_NEW
 
 				oMaterialRelation = CType(oAction.oObject, CD_MaterialRelation)
 				oShelf = oMaterialRelation.oShelf
 
-				oMaterialRelation.oShelf.collShelfLevels(oMaterialRelation.lShelfLevel).Remove(oMaterialRelation.sOID)
+				oMaterialRelation.oShelf.collMatRelation(oMaterialRelation.lShelfLevel).Remove(oMaterialRelation.sOID)
 				oMaterialRelation.bIsInShelf = False
 				oMaterialRelation.lShelfLevel = 0
 				oMaterialRelation.bManuallyRemovedFromShelf = True
@@ -452,7 +452,7 @@ Partial Friend Class CD_MaterialRelation
 #End Region
 
 #Region "Remove Shelve from co"
-			Case modMain.enumAction.ACT_REMOVESHELVEFROMCO
+			Case modMain.enumAction.A_SHELF_REMOVE
 
 				oMaterialRelation = CType(oAction.oObject, CD_MaterialRelation)
 				' ----------------------------------------------
@@ -465,8 +465,8 @@ Partial Friend Class CD_MaterialRelation
 				For lShelfLevelsCount = oMaterialRelation.oShelf.lNumberOfLevels To 1 Step -1
 					' lModify_RemoveFromShelf must take the item out of this level, because the
 					' loop always reads item 1 and only ends when the level is empty.
-					Do While oMaterialRelation.oShelf.collShelfLevels(lShelfLevelsCount).Count > 0
-						oMaterialRelationTmp = oMaterialRelation.oShelf.collShelfLevels(lShelfLevelsCount)(1)
+					Do While oMaterialRelation.oShelf.collMatRelation(lShelfLevelsCount).Count > 0
+						oMaterialRelationTmp = oMaterialRelation.oShelf.collMatRelation(lShelfLevelsCount)(1)
 						lModify_RemoveFromShelf(oMaterialRelationTmp)
 						' The level index is cleared after the removal, which still needs it.
 						oMaterialRelationTmp.lShelfLevel = 0
@@ -503,7 +503,7 @@ Partial Friend Class CD_MaterialRelation
 #End Region
 
 #Region "Remove Shelve from oc"
-			Case modMain.enumAction.ACT_REMOVEOC
+			Case modMain.enumAction.A_SHELF_REMOVE_NEW
 
 				oMaterialRelation = CType(oAction.oObject, CD_MaterialRelation)
 				Dim oldOutsidecorner As CD_OutsideCorner
@@ -520,8 +520,8 @@ Partial Friend Class CD_MaterialRelation
 				oMaterialRelation.oShelf.Rearrange()
 				' remove the outertshelf
 				For lShelfLevelsCount = oMaterialRelation.oShelf.lNumberOfLevels To 1 Step -1
-					Do While oMaterialRelation.oShelf.collShelfLevels(lShelfLevelsCount).Count > 0
-						oMaterialRelationTmp = oMaterialRelation.oShelf.collShelfLevels(lShelfLevelsCount)(1)
+					Do While oMaterialRelation.oShelf.collMatRelation(lShelfLevelsCount).Count > 0
+						oMaterialRelationTmp = oMaterialRelation.oShelf.collMatRelation(lShelfLevelsCount)(1)
 						' strWasInShelf is set only when the shelf itself lies in an outside
 						' corner.
 						If Not oMaterialRelation.oOutsideCorner Is Nothing Then oMaterialRelationTmp.strWasInShelf = oMaterialRelation.sOID
@@ -569,7 +569,7 @@ Partial Friend Class CD_MaterialRelation
 #End Region
 
 #Region "Change Shelve dialog"
-			Case modMain.enumAction.ACT_CHANGESHELVE
+			Case modMain.enumAction.A_SHELF_REPLACE
 				' all meters are in twwips
 				' ---------------------------------------------------
 				dlgChangeShelf.InitDialog(False, Nothing, oAction.oObject)
@@ -592,10 +592,10 @@ Partial Friend Class CD_MaterialRelation
 				' level before it is tried in the new shelf.
 				Do While oMaterialRelation.oShelf.IsEmpty > 0
 					For lShelfLevelsCount = oMaterialRelation.oShelf.lShelfLevelsCount To 1 Step -1
-						lCounter2 = oMaterialRelation.oShelf.collShelfLevels(lShelfLevelsCount).Count
-						Do While oMaterialRelation.oShelf.collShelfLevels(lShelfLevelsCount).Count > 0
-							oMaterialRelationTmp = oMaterialRelation.oShelf.collShelfLevels(lShelfLevelsCount)(1)
-							oMaterialRelation.oShelf.collShelfLevels(oMaterialRelationTmp.lShelfLevel).Remove(oMaterialRelationTmp.sOID)
+						lCounter2 = oMaterialRelation.oShelf.collMatRelation(lShelfLevelsCount).Count
+						Do While oMaterialRelation.oShelf.collMatRelation(lShelfLevelsCount).Count > 0
+							oMaterialRelationTmp = oMaterialRelation.oShelf.collMatRelation(lShelfLevelsCount)(1)
+							oMaterialRelation.oShelf.collMatRelation(oMaterialRelationTmp.lShelfLevel).Remove(oMaterialRelationTmp.sOID)
 
 							' A container that does not fit asks the user. No returns RV_UNDO
 							' straight away, with the containers moved so far already out of the
@@ -641,7 +641,7 @@ Partial Friend Class CD_MaterialRelation
 #End Region
 
 #Region "Change Shelve dialog Out co"
-			Case modMain.enumAction.ACT_CHANGESHELVEOutCO
+			Case modMain.enumAction.A_SHELF_REPLACE_NEW
 				dlgChangeShelf.InitDialog(False, Nothing, oAction.oObject)
 				modS_HelperFunctions.gShowDialog(dlgChangeShelf)
 
@@ -664,10 +664,10 @@ Partial Friend Class CD_MaterialRelation
 				oShelfBefore = oOutside.AddShelf(oShelfBefore)
 				Do While oMaterialRelation.oShelf.IsEmpty > 0
 					For lShelfLevelsCount = oMaterialRelation.oShelf.lShelfLevelsCount To 1 Step -1
-						lCounter2 = oMaterialRelation.oShelf.collShelfLevels(lShelfLevelsCount).Count
-						Do While oMaterialRelation.oShelf.collShelfLevels(lShelfLevelsCount).Count > 0
-							oMaterialRelationTmp = oMaterialRelation.oShelf.collShelfLevels(lShelfLevelsCount)(1)
-							oMaterialRelation.oShelf.collShelfLevels(oMaterialRelationTmp.lShelfLevel).Remove(oMaterialRelationTmp.sOID)
+						lCounter2 = oMaterialRelation.oShelf.collMatRelation(lShelfLevelsCount).Count
+						Do While oMaterialRelation.oShelf.collMatRelation(lShelfLevelsCount).Count > 0
+							oMaterialRelationTmp = oMaterialRelation.oShelf.collMatRelation(lShelfLevelsCount)(1)
+							oMaterialRelation.oShelf.collMatRelation(oMaterialRelationTmp.lShelfLevel).Remove(oMaterialRelationTmp.sOID)
 
 							If oMaterialRelationTmp.bPutIntoReplacedShelf(oShelfBefore, False) <> modMain.enumShelfReturnValue.SRV_OK Then
 								strPageCount = modS_Language.TT("The container %1 does not fit into new shelf.") & vbCrLf & modS_Language.TT("Do you want to change the shelf anyway?")
@@ -706,7 +706,7 @@ Partial Friend Class CD_MaterialRelation
 #End Region
 
 #Region "Add Shelve"
-			Case modMain.enumAction.ACT_ADDSHELVE
+			Case modMain.enumAction.A_IN_NEW_SHELF
 				oMaterialRelation = CType(oAction.oObject, CD_MaterialRelation)
 				oShelf = CType(oAction.oObject2, CD_Shelf)
 
@@ -734,7 +734,7 @@ Partial Friend Class CD_MaterialRelation
 #End Region
 
 #Region ""
-			Case modMain.enumAction.ACT_ADDSHELFTOOUTSIDECORNER
+			Case modMain.enumAction.A_IN_NEW_SHELF_NEW
 				strPageCount = Nothing
 				oMaterialRelation = CType(oAction.oObject, CD_MaterialRelation)
 				oShelf = CType(oAction.oObject2, CD_Shelf)

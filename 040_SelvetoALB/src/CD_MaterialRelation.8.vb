@@ -69,8 +69,8 @@ Partial Friend Class CD_MaterialRelation
     ''' Along-line, rotation, safety, fix, planned and Beschickung are always overwritten, so
     ''' omitted arguments reset them to their defaults.
     ''' </summary>
-    Friend Sub SetData(ByVal sOID As String, _
-                       ByVal sOIDReal As String, _
+    Friend Sub SetData(Optional ByVal sOID As String = "", _
+                       Optional ByVal sOIDReal As String = "", _
                               Optional ByRef sStationOID As String = "", _
                               Optional ByVal lConQualtity As Integer = 1, _
                               Optional ByVal lNewStaple As Integer = 1, _

@@ -6,47 +6,6 @@ Partial Friend Class CD_MaterialRelation
     Implements _CDDataObject
 
 
-#Region "XML-Exposed Attributes"
-
-    '' Verknüpfungen wie LB_Object.oObject
-    Friend oContainerArea As CD_ContainerArea   'via mat
-
-
-    Friend oOutsideCorner As CD_OutsideCorner
-
-    Public bContainerIsVisible As Boolean
-    Friend oMaterial As CD_Material
-    Friend dFixLength As Double
-    Friend dFixWidth As Double
-    Friend bRotated As Boolean
-    Friend PartId As String
-    Friend PartName As String
-    Friend ProcName As String
-    Friend ProcId As String
-
-    Friend sColourCode As String
-    Friend lContainerPrinciple As Integer
-    Friend lNumberOfContainer As Integer
-    Friend lBehind As Integer
-    ''Attribut um Logistik nach Massenteile ->Logik zusammenführen
-    Friend eSide As enumSide
-    ''' <summary>
-    ''' Decides which group of fields CopyMaterialPlanningAtributesExposedinDlg copies.
-    ''' </summary>
-    Friend eSelectedTab As enumMaterialPlaningTab
-
-    ''' <summary>
-    ''' These three are set together by MergePartBin and UnMergePartBin. Merged means UseMaster
-    ''' True, IsMaster False and the master's OID. Unmerged means UseMaster False, IsMaster True and
-    ''' "".
-    ''' </summary>
-    Public bUseMasterForMaterialPlanning As Boolean
-    Public bIsMasterForMaterialPlanning As Boolean
-    Public sMasterMatRelationOID As String
-
-
-#End Region
-
     ''' <summary>
     ''' kopiert alle attribute aus dem Tab "Logistik" falls die p-n-p-werte gleich sind und bUseMasterForMaterialPlanning true ist
     ''' </summary>

@@ -63,7 +63,7 @@ Friend Class CD_OutsideCorner
         End Get
     End Property
 
-    Public Function sName() As String
+    Public Function sName() As String Implements _CDDataObject.sName
         ' Built from the container area's name rather than m_sName. Calling it without a container
         ' area raises NullReferenceException.
         sName = "outside corner of " & mvaroContainerArea.sName
@@ -81,7 +81,7 @@ Friend Class CD_OutsideCorner
         CDDataObject_sOID = mvarsOID
     End Function
 
-    Private Function _CDDataObject_sOID() As String
+    Private Function _CDDataObject_sOID() As String Implements _CDDataObject.sOID
         _CDDataObject_sOID = CDDataObject_sOID()
     End Function
 
@@ -89,7 +89,7 @@ Friend Class CD_OutsideCorner
     ''' Returns the cached value without recomputing it. After the container area changes, it
     ''' matches sOID only once sOID has been called.
     ''' </summary>
-    Public Function sOIDReal() As String
+    Public Function sOIDReal() As String Implements _CDDataObject.sOIDReal
         sOIDReal = mvarsOID
     End Function
 
@@ -619,7 +619,7 @@ SkipAdjustingContainerPosition:
 
     Private Function GetSortedContainers() As CD_MaterialRelationColl
 
-        Dim settings As CD_Settings
+        Dim settings As C_Settings
         Dim nLastX As Integer
         Dim nLastXMatrelation As CD_MaterialRelation
         Dim oMatRelationVIP As CD_MaterialRelation
@@ -662,7 +662,7 @@ SkipAdjustingContainerPosition:
 
                                             For nlevelCount As Integer = 1 To container.oShelf.lNumberOfLevels
                                                 'Mod CCBUG_1678 : adding matrels in right sequence
-                                                For Each MatRelation As CD_MaterialRelation In container.oShelf.setShelfLevel(nlevelCount)
+                                                For Each MatRelation As CD_MaterialRelation In container.oShelf.collMatRelation(nlevelCount)
 
                                                     'Without sequence checking directly adding
                                                     If collMatRelation.IsItem(MatRelation.sOID) Then
@@ -686,7 +686,7 @@ SkipAdjustingContainerPosition:
                                             ' fetch the containers in shelf and insert them
                                             For nLevelCount As Integer = 1 To container.oShelf.lNumberOfLevels
                                                 'Mod CCBUG_1678 : adding matrels in right sequence
-                                                For Each MatRelation As CD_MaterialRelation In container.oShelf.setShelfLevel(nLevelCount)
+                                                For Each MatRelation As CD_MaterialRelation In container.oShelf.collMatRelation(nLevelCount)
 
                                                     'Without sequence checking directly adding
                                                     If collMatRelation.IsItem(MatRelation.sOID) Then
@@ -837,7 +837,7 @@ SkipAdjustingContainerPosition:
                 ' also remove the shelf as the father in the matrelation
                 With matRelation
                     Dim oldShelf As CD_Shelf = matRelation.oShelf
-                    matRelation.oShelf.setShelfLevel(matRelation.lShelfLevel).Remove(matRelation.sOID)
+                    matRelation.oShelf.collMatRelation(matRelation.lShelfLevel).Remove(matRelation.sOID)
                     matRelation.bIsInShelf = False
                     ' The shelf's father relation is removed through whichever holder it has,
                     ' checking the container area first. Its view and shelf record are then
@@ -1168,11 +1168,11 @@ CONTAINER_WAS_PUT:
 
     Friend Function Clone(ByRef oParent As CD_ContainerArea) As CD_OutsideCorner
         Dim oOldMaterialRelation, oNewMaterialRelation As CD_MaterialRelation
-        Dim collProcessWP As collRelPWList
+        Dim collProcessWP As CD_RelPWListCol
         Dim oStation As CD_Station
         Dim oWorkplace As CD_Workplace
         Dim collWorkplaces As CD_WorkplaceColl
-        Dim collProcessesWP As collProcessWorkplace
+        Dim collProcessesWP As CDR_ProcessWorkplaceCol
 
 
         ' The clone keeps this corner's OID and name but belongs to oParent. Relations are looked

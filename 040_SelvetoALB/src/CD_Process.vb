@@ -2161,7 +2161,7 @@ ERR_Handler:
             ' quantity by dQuantity. The function then returns Nothing, and bIsSamePart tells the
             ' caller why.
             If oGlobalSettings.bLoadPartsPerInstanceModel Then
-                oNewMatRelation.oMaterial.SetQuantitiy(oNewMatRelation.oMaterial(False) + dQuantity)
+                oNewMatRelation.oMaterial.SetQuantitiy(oNewMatRelation.oMaterial.dQuantity(False) + dQuantity)
                 bIsSamePart = True
             Else
                 ' The provisional material is discarded, because only the first assignment is
@@ -3117,7 +3117,7 @@ ERR_Handler:
             If oContainerRelation.bIsFirstLogisticPart Then
                 If oContainerRelation.oMaterial.sNumber = sPartNumber Then
                     'Hier wurde Max hinzugefügt um richtige Anzahl der teile im KAsten ohne multipliziren gettMember() wird in CVReportDefPgBinsBalancing verwendet
-                    GetNumberOfPartsPerProcessForPartNumber += oContainerRelation.oMaterial.GetNumberOfMembers(True)
+                    GetNumberOfPartsPerProcessForPartNumber += oContainerRelation.oMaterial.dQuantity(True)
                 End If
             End If
         Next
@@ -3133,7 +3133,7 @@ ERR_Handler:
     ''' <param name="oProcessFrom">othe process wher we whants settings evalued</param>
     ''' <returns>True if all materials were detetced without creating them</returns>
     ''' <remarks></remarks>
-    Public Function CopyMaterialPlanningData(ByRef oProcessFrom As CD_Process, ByRef bInitMaterialIfNotFound As Boolean) As Boolean
+    Public Function CopyMaterialPlanningData(ByRef oProcessFrom As CD_Process, Optional ByRef bInitMaterialIfNotFound As Boolean = False) As Boolean
 
         Dim bMaterialIsMissing As Boolean
 

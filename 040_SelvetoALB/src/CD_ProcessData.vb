@@ -277,9 +277,9 @@ Friend MustInherit Class CD_ProcessData
 	Friend Property dMaxTime() As Double
 		Get
 			Select Case m_eValidTime
-                Case enumValidTimeType.VT_EST
+                Case enumValidTimeType.VTT_ESTIMATED
                     dMaxTime = System.Math.Round(m_dEstimatedMaxTime, 5)
-                Case enumValidTimeType.VT_CALC
+                Case enumValidTimeType.VTT_CALCULATED
                     dMaxTime = System.Math.Round(m_dCalculatedMaxTime, 5)
                 Case Else
                     Return 0
@@ -287,9 +287,9 @@ Friend MustInherit Class CD_ProcessData
 		End Get
 		Set(ByVal Value As Double)
 			Select Case m_eValidTime
-                Case enumValidTimeType.VT_EST
+                Case enumValidTimeType.VTT_ESTIMATED
                     m_dEstimatedMaxTime = Value
-                Case enumValidTimeType.VT_CALC
+                Case enumValidTimeType.VTT_CALCULATED
                     m_dCalculatedMaxTime = Value
                 Case Else
                     m_dEstimatedMaxTime = 0
@@ -306,9 +306,9 @@ Friend MustInherit Class CD_ProcessData
 	Friend ReadOnly Property dTime() As Double
 		Get
 			Select Case m_eValidTime
-                Case enumValidTimeType.VT_EST
+                Case enumValidTimeType.VTT_ESTIMATED
                     Return System.Math.Round(m_dEstimatedMaxTime * m_dCodeWeight / 100, 5)
-                Case enumValidTimeType.VT_CALC
+                Case enumValidTimeType.VTT_CALCULATED
                     Return System.Math.Round(m_dCalculatedMaxTime * m_dCodeWeight / 100, 5)
                 Case Else
                     Return 0
@@ -367,7 +367,7 @@ Friend MustInherit Class CD_ProcessData
 	''' With bOnlyData the target keeps its own OIDs and modification date, and only the data is
 	''' taken over.
 	''' </summary>
-	Friend Sub CopyAttributesTo(ByVal oToProcessData As CD_ProcessData, ByVal bOnlyData As Boolean)
+	Friend Sub CopyAttributesTo(ByVal oToProcessData As CD_ProcessData, Optional ByVal bOnlyData As Boolean = False)
 		Dim oAttr As CD_ProcessUserAttribute
 		
 		If Not bOnlyData Then 
@@ -471,7 +471,7 @@ Friend MustInherit Class CD_ProcessData
 	''' The dialog is read-only apart from MaxCar. The result comes from its Tag: empty gives
 	''' RV_FALSE, "UNDO" gives RV_UNDO, and "OK" gives RV_TRUE only if SaveData succeeds.
 	''' </summary>
-	Friend Function ShowAVODialog(ByVal bIsMasterProcessForMaterialPlanning As Boolean, ByVal bHasIdenticalProcess As Boolean) As enumReturnValue
+	Friend Function ShowAVODialog(ByVal bIsMasterProcessForMaterialPlanning As Boolean, Optional ByVal bHasIdenticalProcess As Boolean = False) As enumReturnValue
 		Dim sMsg As String
 		
         dlgProcess.LoadData(Me)
@@ -481,7 +481,7 @@ Friend MustInherit Class CD_ProcessData
         'enable the appropriate UI elements which are important for logistic planning
         'only when logistic planning is active
         Select Case oCDAta.oCSettings.oBalancing.eLogisticsPlanning
-            Case enumLogisticsPlanning.LP_OFF
+            Case enumLogisticsPlanning.LP_NONE
 
                 dlgProcess.chkMasterForMaterialPlanning.Visible = False
                 dlgProcess.chkUseMasterForMatPlanning.Visible = False

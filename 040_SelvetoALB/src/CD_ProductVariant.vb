@@ -411,21 +411,21 @@ Public Property sOIDRelation() As String
     End Function
 
 
-    Private Function CDDataObject_sOID() As String
+    Private Function CDDataObject_sOID() As String Implements _CDDataObject.sOID
 
         CDDataObject_sOID = m_sOID
 
     End Function
 
 
-    Private Function CDDataObject_sName() As String
+    Private Function CDDataObject_sName() As String Implements _CDDataObject.sName
 
 		CDDataObject_sName = m_sName
 		
 	End Function
 	
 	
-	Private Function CDDataObject_sOIDReal() As String
+	Private Function CDDataObject_sOIDReal() As String Implements _CDDataObject.sOIDReal
 		
 		CDDataObject_sOIDReal = m_sOIDReal
 		

@@ -100,7 +100,7 @@ Friend Class CD_Shelf
         End Set
     End Property
 
-    Public ReadOnly Property collMatRelation(ByVal lLevel As Integer) As CD_MaterialRelationColl
+    Default Public ReadOnly Property collMatRelation(ByVal lLevel As Integer) As CD_MaterialRelationColl
         Get
             ' Levels are numbered from 1.
             collMatRelation = m_collShelfLevels.Item(lLevel).oGetMatRelColl
@@ -455,7 +455,7 @@ Friend Class CD_Shelf
 
             For Each oMatRel In oShelfLevel.oGetMatRelColl
                 ' False as soon as one bin is longer or wider than the inner geometry.
-                If oMatRel.GetTotalLength() > m_pInnerGeometry.Length() Or oMatRel.GetTotalWidth() > m_pInnerGeometry.Width() Then
+                If oMatRel.GetTotalLength() > m_pInnerGeometry.Length Or oMatRel.GetTotalWidth() > m_pInnerGeometry.Width Then
                     Return False
                 End If
             Next
@@ -993,6 +993,15 @@ Friend Class CD_Shelf
 #End Region
 
 #Region "Add-Ins to Template Classes"
+    Private Function _CDDataObject_sName() As String Implements _CDDataObject.sName
+        Return sName
+    End Function
+    Private Function _CDDataObject_sOID() As String Implements _CDDataObject.sOID
+        Return sOID
+    End Function
+    Private Function _CDDataObject_sOIDReal() As String Implements _CDDataObject.sOIDReal
+        Return sOIDReal
+    End Function
     Public Function eClass() As enumClassType Implements _CDDataObject.eClass
 
     End Function

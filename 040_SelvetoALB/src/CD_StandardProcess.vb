@@ -69,15 +69,15 @@ Friend Class CD_StandardProcess
         Return enumReturnValue.RV_FALSE
     End Function
 
-    Public Function sName() As String
+    Public Function sName() As String Implements _CDDataObject.sName
 
     End Function
 
-    Public Function sOID() As String
+    Public Function sOID() As String Implements _CDDataObject.sOID
 
     End Function
 
-    Public Function sOIDReal() As String
+    Public Function sOIDReal() As String Implements _CDDataObject.sOIDReal
 
 
     End Function

@@ -367,12 +367,15 @@ Friend Class CD_Station
             m_bRotateContainers = value
         End Set
     End Property
+    Private Function _CDDataObject_sName() As String Implements _CDDataObject.sName
+        Return sName
+    End Function
 
-    Public Function sOID() As String
+    Public Function sOID() As String Implements _CDDataObject.sOID
         Return mvarsOID
     End Function
 
-    Public Function sOIDReal() As String
+    Public Function sOIDReal() As String Implements _CDDataObject.sOIDReal
         Return mvarsOIDReal
     End Function
 
@@ -419,7 +422,7 @@ Friend Class CD_Station
             Select Case mvareProcessType
                 Case enumStationType.ST_AUTO
                     Return TT("auto")
-                Case enumStationType.ST_MANUAL
+                Case enumStationType.ST_MANU
                     Return TT("manual")
                 Case enumStationType.ST_NOTHING
                     Return TT("nothing")

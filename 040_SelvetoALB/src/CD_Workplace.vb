@@ -1,6 +1,7 @@
 Option Strict Off
 Option Explicit On
 Imports VB6 = Microsoft.VisualBasic.Compatibility.VB6
+Imports Selveto.ALB.modMain.enumFeature
 Friend Class CD_Workplace
 	Implements _CDDataObject
     Private Const m_rLevel As Single = 5
@@ -467,22 +468,22 @@ Friend Class CD_Workplace
     Private Function Modify(ByRef oAction As CD_Action) As enumReturnValue Implements _CDDataObject.Modify
         Modify = enumReturnValue.RV_TRUE
         Select Case oAction.eAction
-            Case enumAction.A_UNLOCK_WORKPLACE
+            Case enumAction.A_UN_LOCK
                 LockStatus = enumLockStatus.SS_OPEN
-            Case enumAction.A_LOCK_WORKPLACE
+            Case enumAction.A_LOCK
                 LockStatus = enumLockStatus.SS_MANUALLYLOCKED
-            Case enumAction.A_DRIFT_WORKLPACE
+            Case enumAction.A_DRIFT
                 LockStatus = enumLockStatus.SS_MANUAL_DRIFT
             Case enumAction.A_SUPPRESS_MULTICYCLE
                 SuppressMulticycle(oAction.lHint <> 0)
             Case enumAction.A_MOVE_SUBPROCESS
                 gDebugStop()
                 oStation.MoveProcess(oAction.oObject2, oAction.oObject3, Me)
-            Case enumAction.A_RENAME_WORKPLACE
+            Case enumAction.A_EDIT
                 Modify = ShowRenameWorkplaceDialog()
-            Case enumAction.A_MOVE_CONTAINERAREA
+            Case enumAction.A_SET_WORKPLACE_SIDE
                 Modify = SetContainerAreaToOtherSide()
-            Case enumAction.A_MOVE_CONTAINERAREA_OC
+            Case enumAction.A_SET_WORKPLACE_SIDE_NEW
                 Modify = SetContainerAreaToOtherSideOC()
             Case Else
                 MsgBox("Wrong Case in ::CDDatObject_Modify")
@@ -490,11 +491,11 @@ Friend Class CD_Workplace
         End Select
     End Function
 
-    Private Function CDDataObject_sName() As String
+    Private Function CDDataObject_sName() As String Implements _CDDataObject.sName
         CDDataObject_sName = gFPrint("workplace %1 of %2", Me.GetSequenceNumber(), oStation.sName)
     End Function
 
-    Private Function CDDataObject_sOID() As String
+    Private Function CDDataObject_sOID() As String Implements _CDDataObject.sOID
         CDDataObject_sOID = mvarsOID
     End Function
 
@@ -502,7 +503,7 @@ Friend Class CD_Workplace
         eClass = enumClassType.CT_WORKPLACE
     End Function
 
-    Private Function CDDataObject_sOIDReal() As String
+    Private Function CDDataObject_sOIDReal() As String Implements _CDDataObject.sOIDReal
         CDDataObject_sOIDReal = mvarsOIDReal
     End Function
 

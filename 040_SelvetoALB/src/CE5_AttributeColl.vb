@@ -203,7 +203,7 @@ ErrH:
 				
 				Case modS_HelperFunctions.enumDataType.TYPE_BOOL
 					oData(nStep - 1, 1) = Item(nStep).vDefault
-				Case modS_HelperFunctions.enumDataType.TYPE_NUMERIC
+				Case modS_HelperFunctions.enumDataType.TYPE_NUMBER
 					' Numeric defaults are always sent with "." as the decimal separator, whatever
 					' the current culture. For example, under a culture using ",", the default
 					' "2,5" is sent as "2.5".

@@ -826,10 +826,10 @@ ERR1:
         data.Add(enumConfiguration.PT_CONTAINER, m_oPTforContainerArea)
         data.Add(enumConfiguration.PT_LOGICAL_PARTSBIN, m_oPTforLogicalPartBin)
         data.Add(enumConfiguration.PT_PROCESS, m_oPTforBehaviorProcess)
-        data.Add(enumConfiguration.PT_HOMEBASE, m_oPTforWorker)
+        data.Add(enumConfiguration.PT_WORKER, m_oPTforWorker)
         ' The machine type and the locked-area type are required only when the matching
         ' feature is on.
-        If oFeature.IsPMS Then data.Add(enumConfiguration.PT_PMS_PRODFIXTURE, m_oPTforMachine)
+        If oFeature.IsPMS Then data.Add(enumConfiguration.PT_MACHINE, m_oPTforMachine)
         data.Add(enumConfiguration.PT_TSA, m_oPTforTSA)
         If oFeature.IsNewLockedArea Then data.Add(enumConfiguration.PT_LOCKED_AREA, m_oPTforLockedArea)
 
@@ -869,8 +869,8 @@ ERR1:
                     End If
                 End If
                 'remove startconfig types for homebases
-                If data.ContainsKey(enumConfiguration.PT_HOMEBASE) Then
-                    data.Remove(enumConfiguration.PT_HOMEBASE)
+                If data.ContainsKey(enumConfiguration.PT_WORKER) Then
+                    data.Remove(enumConfiguration.PT_WORKER)
                     If oCDAta.oCSettings.lVialeVersion = 301 Then
                         sError = TT("Problems with workers:") & _
                             vbCrLf & TT("The type for workers is not configured correctly!")
@@ -880,8 +880,8 @@ ERR1:
 
                 If oFeature.IsPMS Then
                     'remove startconfig for machine
-                    If data.ContainsKey(enumConfiguration.PT_PMS_PRODFIXTURE) Then
-                        data.Remove(enumConfiguration.PT_PMS_PRODFIXTURE)
+                    If data.ContainsKey(enumConfiguration.PT_MACHINE) Then
+                        data.Remove(enumConfiguration.PT_MACHINE)
                         If oCDAta.oCSettings.lVialeVersion = 301 Then
                             sError = TT("Problems with machine:") & _
                                 vbCrLf & TT("The type for machine is not configured correctly!")
@@ -2430,7 +2430,7 @@ ERR1:
         End If
 
         oDlg = New dlgProjectOpen()
-        oDlg.InitDialog(enumDlgProjectOpenAction.DPOA_SAVE_AS, "")
+        oDlg.InitDialog(enumDlgProjectOpenAction.DLG_PO_SAVEAS, "")
         gShowDialog(oDlg)
 
         oCApp.SetHourglass(True)
@@ -2452,7 +2452,7 @@ ERR1:
         ' if version has not been updated save command has to be enabled
         If ProjectSaveAs = enumReturnValue.RV_FALSE Then
             ' Only after a successful save is the data marked clean and the menu switched.
-            oCDAta.SetDirty(bDirty:=False)
+            oCDAta.SetDirty(bSetValue:=False)
             oCViewController.UpdateMenu("NACH_SPEICHERN")
         End If
 

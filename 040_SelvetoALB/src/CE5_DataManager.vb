@@ -284,8 +284,8 @@ Friend Class CE5_DataManager
            sErrLog = "" : gDebugStop(sErrLog)
 
            openDlg = New dlgProjectOpen
-           openDlg.InitDialog(enumDlgProjectOpenAction.DPOA_DELETE, sErrLog)
-           openDlg.gShowDialog()
+           openDlg.InitDialog(enumDlgProjectOpenAction.DLG_PO_DELETE, sErrLog)
+           gShowDialog(openDlg)
            openDlg.Close()
 
            ' The result is always True, whatever the dialog did.
@@ -339,12 +339,12 @@ Friend Class CE5_DataManager
 
                ' When the same process exists in another variant, it gets a SAMEPROC temporary
                ' OID. For example, OID "ABC" on the third call becomes "SAMEPROC@ABC@000003".
-               If oCDData.IsSameProcInOtherProductVariants(oCDNewProcess.sOID, oCDNewProcess.oProductVariant) Then
+               If oCDAta.IsSameProcInOtherProductVariants(oCDNewProcess.sOID, oCDNewProcess.oProductVariant) Then
                    sOldOID = oCDNewProcess.sOID
                    oCDNewProcess.sOID = oCDataMan.GetSameProcTempOID(oCDNewProcess.sOID)
                End If
 
-               oCDProductVariant = oCDData.colProductVariant(oCDNewProcess.oProductVariant.sOID)
+               oCDProductVariant = oCDAta.colProductVariant(oCDNewProcess.oProductVariant.sOID)
                ' The process is added to the live variant, looked up by OID, before it is removed
                ' from the variant it came in with and before oProductVariant is repointed.
                oCDProductVariant.collProcessGraph.AddReference(oCDNewProcess)
@@ -358,7 +358,7 @@ Friend Class CE5_DataManager
                oCDNewProcess.oProductVariant = oCDProductVariant
 
                With oCDNewProcess
-                   .oCDData = oCDData
+                   .oCDData = oCDAta
                    .bIsNew = True
                    .oTSA = New CD_TSA
                    .oTSA.Init(Nothing, oCDNewProcess)
@@ -450,7 +450,7 @@ Friend Class CE5_DataManager
                    ' Set Material planning attributes
                    Select Case oCDAta.oCSettings.oBalancing.eLogisticsPlanning
 
-                       Case enumLogisticsPlanning.LP_NOTHING
+                       Case enumLogisticsPlanning.LP_NONE
 
                        Case enumLogisticsPlanning.LP_USE_MASTER_FOR_SAME_PROCS
                            nStep = 2
@@ -477,7 +477,7 @@ Friend Class CE5_DataManager
                                            Dim oRelatedMaterialRelation As CD_MaterialRelation _
                                                = oCDOldProcess.oContainerBunch.collMaterialRelation.GetItemByMaterialOIDAndNumber(oCDMatRel.oMaterial.sOID, oCDMatRel.oMaterial.sNumber, oCDMatRel.sColourCode)
                                            If Not oRelatedMaterialRelation Is Nothing Then
-                                               oCDData.CopyMatPlanningData(oRelatedMaterialRelation, oCDMatRel, False)
+                                               oCDAta.CopyMatPlanningData(oRelatedMaterialRelation, oCDMatRel, False)
                                                If Not oRelatedMaterialRelation.oContainerArea Is Nothing Then
                                                    oCDMatRel.oContainerArea = oRelatedMaterialRelation.oContainerArea
                                                    oCDMatRel.pGeometry = oRelatedMaterialRelation.pGeometry
@@ -524,7 +524,7 @@ Friend Class CE5_DataManager
 
                nStep = 70
                ' Same-parts mode recomputes the master attributes once for all deletions.
-               If oCDData.oCSettings.oBalancing.eLogisticsPlanning = enumLogisticsPlanning.LP_USE_MASTER_FOR_SAME_PARTS Then
+               If oCDAta.oCSettings.oBalancing.eLogisticsPlanning = enumLogisticsPlanning.LP_USE_MASTER_FOR_SAME_PARTS Then
                    m_oClient.InitMaterialPlanningAttributesForSamePartsMode()
                End If
 
@@ -543,7 +543,7 @@ Friend Class CE5_DataManager
                Dim oCDProcess As CD_Process
                Dim oCDNewProcess As CD_Process
 
-               For Each oCDVariant In oCDData.colProductVariant
+               For Each oCDVariant In oCDAta.colProductVariant
                    ' Every live variant is found here because oNewData was built from clones of
                    ' them in ProjectUpdate.
                    oCDNewVariant = oNewData.colProductVariant(oCDVariant.sOID)
@@ -562,7 +562,7 @@ Friend Class CE5_DataManager
                                    ' not flag the station: 1.234567 and 1.234568 both give
                                    ' 1.23457.
                                    If Math.Round(oCDNewProcess.dTime, 5) <> Math.Round(oCDProcess.dTime, 5) Then
-                                       oCDData.AddStationToWPWithChangedPRocessTimes(oCDProcess.oWorkplace.oStation)
+                                       oCDAta.AddStationToWPWithChangedPRocessTimes(oCDProcess.oWorkplace.oStation)
                                    End If
                                End If
                            End If
@@ -571,7 +571,7 @@ Friend Class CE5_DataManager
                            ' if it sits on a workplace its station is marked.
                            collDelProcesses.AddReference(oCDProcess)
                            If Not oCDProcess.oWorkplace Is Nothing Then
-                               oCDData.AddStationToWPWithChangedPRocessTimes(oCDProcess.oWorkplace.oStation)
+                               oCDAta.AddStationToWPWithChangedPRocessTimes(oCDProcess.oWorkplace.oStation)
                            End If
                        End If
                    Next
@@ -690,18 +690,18 @@ Friend Class CE5_DataManager
                        ' Relation endpoints from the new data belong to the new data. The
                        ' matching live processes are looked up by OID, and the relation is
                        ' skipped if either one is missing.
-                       oProc1 = oCDData.GetObjFromOID(oProcessRel.oIn.sOID)
-                       oProc2 = oCDData.GetObjFromOID(oProcessRel.oOut.sOID)
+                       oProc1 = oCDAta.GetObjFromOID(oProcessRel.oIn.sOID)
+                       oProc2 = oCDAta.GetObjFromOID(oProcessRel.oOut.sOID)
                        If Not oProc1 Is Nothing AndAlso Not oProc2 Is Nothing Then
                            oCViewController.Submit(oProc2, enumHint.H_UPDATE)
                            ' Assembly relations use their own add method; all others keep their
                            ' relation type.
                            If oProcessRel.eRelationType = enumRelation.REL_AssemblyRelation Then
-                               oCDData.AddAssemblyProcessRelation(oProcessRel.sOID, _
+                               oCDAta.AddAssemblyProcessRelation(oProcessRel.sOID, _
                                 oProcessRel.sOIDRealForTSA, _
                                 oProc1, oProc2, enumRelation.REL_AssemblyRelation, False)
                            Else
-                               oCDData.AddProcessRelation(oProcessRel.sOID, _
+                               oCDAta.AddProcessRelation(oProcessRel.sOID, _
                                 oProcessRel.sOIDRealForTSA, _
                                 oProc1, oProc2, oProcessRel.eRelationType, False)
                            End If
@@ -778,7 +778,7 @@ Friend Class CE5_DataManager
                nStep = 51
                Select Case oCDAta.oCSettings.oBalancing.eLogisticsPlanning
 
-                   Case enumLogisticsPlanning.LP_NOTHING
+                   Case enumLogisticsPlanning.LP_NONE
 
                    Case enumLogisticsPlanning.LP_USE_MASTER_FOR_SAME_PROCS
                        For Each oCDProdV As CD_ProductVariant In oCDAta.colProductVariant
@@ -792,28 +792,28 @@ Friend Class CE5_DataManager
                        ' if loaded from e5 we have to get the corresponding processes for the button process navigation
                        m_oClient.InitMaterialPlanningAttributesForSamePartsMode()
 
-                   Case enumLogisticsPlanning.LP_USE_MASTER_FOR_SAME_PARTS_IN_STATION
+                   Case enumLogisticsPlanning.LP_USE_MASTER_FOR_SAME_PARTS_FOR_SAME_STATION
                        m_oClient.InitMaterialPlanningAttributesForSamePartsModeInStation()
 
-                   Case enumLogisticsPlanning.LP_USE_MASTER_FOR_SAME_PARTS_IN_MATERIAL_AREA
+                   Case enumLogisticsPlanning.LP_USE_MASTER_FOR_SAME_PARTS_FOR_SAME_MATERIALAREA
                        m_oClient.InitMaterialPlanningAttributesForSamePartsModeInMaterialArea()
 
                End Select
 
                nStep = 80
-               If oCDData.colWPWithChangedProcessTimes.Count > 0 Then
+               If oCDAta.colWPWithChangedProcessTimes.Count > 0 Then
                    m_oClient.UpdateWPWithChangedProcTimes()
                End If
 
                nStep = 90
                ' bEmptyVariantDeleted feeds the change check below.
-               bEmptyVariantDeleted = oCDData.RemoveEmptyProductVariants(True)
+               bEmptyVariantDeleted = oCDAta.RemoveEmptyProductVariants(True)
 
                'show dialog with loaded processes
                oCApp.ShowProgress(False, 100)
                Dim dlg As New dlgLoadedProcessses()
                dlg.LoadData(oCDNewProcs, oCDDelProcs, oCDUpdProcs, oCDUpdRelProcs)
-               dlg.gShowDialog()
+               gShowDialog(dlg)
 
                ' Cancel only turns the result into RV_UNDO; the live data has already been
                ' updated by this point.

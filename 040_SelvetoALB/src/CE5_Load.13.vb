@@ -20,7 +20,7 @@ Partial Friend Class CE5_Load
 		Dim strCorruptResults As String
 
         'Übergeordnete Bezugsmaterialbeziehung setzen
-        If oCDAta.oCSettings.lVialeVersion < cLVIALEVERSION200 Then
+        If oCDAta.oCSettings.lVialeVersion < VIALEVERSION200 Then
             strAttName = oConfig.GetAttName(enumConfiguration.PT_PARTSBIN_POSITIONED_IN_SHELF, "note", "note")
         Else
             strAttName = oConfig.GetAttName(enumConfiguration.PT_PARTSBIN_POSITIONED_IN_SHELF, "note", "internalbalancingdata")
@@ -51,7 +51,7 @@ Partial Friend Class CE5_Load
         ' 06.01.2003 Automatic Created Attribute must be set before load shelf and position of shelf layout data
         Dim bDynamicDataAvailable As Boolean = False
         ' The result decides further down whether the shelf is kept or deleted from the database.
-        If oCDAta.oCSettings.lVialeVersion < cLVIALEVERSION200 Then
+        If oCDAta.oCSettings.lVialeVersion < VIALEVERSION200 Then
             bDynamicDataAvailable = LoadMatPlanungDataAttributes(bdoShelf, oFatherMatRel, True)
         Else
             bDynamicDataAvailable = LoadMatPlanungDataAttributes(sciShelf, oFatherMatRel, True)
@@ -65,7 +65,7 @@ Partial Friend Class CE5_Load
 
         ' This writes into oShelf.oFatherMatRel.pGeometry, so it must run after the father
         ' relation is attached above.
-        If oCDAta.oCSettings.lVialeVersion >= cLVIALEVERSION200 Then
+        If oCDAta.oCSettings.lVialeVersion >= VIALEVERSION200 Then
             'LoadShelfLayoutData - load all coordinates of shelf (matrel)
             lLoadShelfLayoutData(sciShelf, bdoShelf, oShelf)
         End If
@@ -205,7 +205,7 @@ Partial Friend Class CE5_Load
 				If oShelf.oFatherMatRel.pGeometry.X <> 0 Or oShelf.oFatherMatRel.pGeometry.Y <> 0 Or oShelf.oFatherMatRel.bContainerIsInOC = False Then
 					' Moved relations are collected only from version 200 on. Older versions still
 					' get the new position below.
-					If oCDAta.oCSettings.lVialeVersion >= cLVIALEVERSION200 Then 'Just don't change AutomaticlyCreated in earlier versions
+					If oCDAta.oCSettings.lVialeVersion >= VIALEVERSION200 Then 'Just don't change AutomaticlyCreated in earlier versions
                         oCDataMan.oCE5_Client.collMovedMatRelsInLayout.AddReference(oShelf.oFatherMatRel)
                     End If
 					oShelf.oFatherMatRel.pGeometry.X = iXpos
@@ -214,7 +214,7 @@ Partial Friend Class CE5_Load
 					oShelf.oFatherMatRel.bFixPos = True
 				End If         
 			Else
-				If oCDAta.oCSettings.lVialeVersion >= cLVIALEVERSION200 Then 'Just don't change AutomaticlyCreated in earlier versions
+				If oCDAta.oCSettings.lVialeVersion >= VIALEVERSION200 Then 'Just don't change AutomaticlyCreated in earlier versions
                     oCDataMan.oCE5_Client.collMovedMatRelsInLayout.AddReference(oShelf.oFatherMatRel)
                 End If
                 oShelf.oFatherMatRel.pGeometry.X = iXpos

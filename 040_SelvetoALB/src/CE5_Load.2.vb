@@ -63,7 +63,7 @@ Partial Friend Class CE5_Load
             If (oCMPASupport.gGetStringItemNo(sNumberOffset, "|") > 1) Then
                 ' The checksum is rounded to a whole number, e.g. "123.6" gives 124. It is
                 ' also passed on to the product variant loader.
-                Me.m_TempProcessCheckSum = System.Math.Round(oCMPASupport.gGetStringItem(sNumberOffset, "|", 2), 0)
+                Me.m_TempProcessCheckSum = System.Math.Round(CDbl(oCMPASupport.gGetStringItem(sNumberOffset, "|", 2)), 0)
                 ' containing the string with summerzied durations
                 Me.m_LoadProductVariant.dTempProcessGraphCheckSum = Me.m_TempProcessCheckSum
 

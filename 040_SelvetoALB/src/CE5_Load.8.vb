@@ -230,7 +230,7 @@ Partial Friend Class CE5_Load
 
                                     If bShow Then
                                         With dlgMsgBox
-                                            .ShowDialog_Renamed(sMsg, TT("Corrupt data encountered on loading!"), enumMsgBoxIcon.MBOX_ICON_WARNING, TT("Do not show this message anymore"), TT("Ok"), "", "", "", "")
+                                            .ShowDialog_Renamed(sMsg, TT("Corrupt data encountered on loading!"), enumMsgBoxIcon.MBI_EXCLAMATION, TT("Do not show this message anymore"), TT("Ok"), "", "", "", "")
                                             If .eMsgBoxResult And enumMsgBoxResult.MBR_CHECKBOX1 Then
                                                 bShow = False
                                             End If

@@ -294,10 +294,10 @@ Partial Friend Class CE5_Load
                 Case enumLogisticsPlanning.LP_USE_MASTER_FOR_SAME_PARTS
                     InitMaterialPlanningAttributesForSamePartsMode()
 
-                Case enumLogisticsPlanning.LP_USE_MASTER_FOR_SAME_PARTS_STATION
+                Case enumLogisticsPlanning.LP_USE_MASTER_FOR_SAME_PARTS_FOR_SAME_STATION
                     InitMaterialPlanningAttributesForSamePartsModeInStation()
 
-                Case enumLogisticsPlanning.LP_USE_MASTER_FOR_SAME_PARTS_MATERIALAREA
+                Case enumLogisticsPlanning.LP_USE_MASTER_FOR_SAME_PARTS_FOR_SAME_MATERIALAREA
                     InitMaterialPlanningAttributesForSamePartsModeInMaterialArea()
 
             End Select

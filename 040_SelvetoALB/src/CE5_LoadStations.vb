@@ -1,3 +1,4 @@
+Imports Selveto.ALB.modMain.enumConfiguration, Selveto.ALB.modMain.enumSide, Selveto.ALB.modMain.enumFeature, Selveto.ALB.modMain.enumStationHeight, Selveto.ALB.modMain.enumStationType, Selveto.ALB.modS_HelperFunctions.enumDataType
 ''' <summary>
 ''' Base loader that reads the stations of Client.oBDO_Line into the model. Derived classes supply
 ''' the sort attributes, the work content handling and the creation of the station object. They can

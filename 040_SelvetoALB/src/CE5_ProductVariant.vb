@@ -45,8 +45,8 @@ Friend MustInherit Class CE5_ProductVariant
     ''' </summary>
     Public Shared Function CreateInstance(ByVal oClient As CE5_Client, ByVal ePlanningMode As modMain.enumPlanningMode) As CE5_ProductVariant
         Select Case ePlanningMode
-            Case modMain.enumPlanningMode.VariantMatrix : Return New CE5_ProductVariant_VariantMatrix(oClient)
-            Case modMain.enumPlanningMode.Workplan : Return New CE5_ProductVariant_Workplan(oClient)
+            Case modMain.enumPlanningMode.PM_VARIANT_MATRIX : Return New CE5_ProductVariant_VariantMatrix(oClient)
+            Case modMain.enumPlanningMode.PM_WORKPLANS : Return New CE5_ProductVariant_Workplan(oClient)
             Case Else : Throw New Exception("Unknown planning mode!")
         End Select
     End Function

@@ -1,4 +1,5 @@
 Imports ERGOPLANDOIMPLLib
+Imports Selveto.ALB.modMain.enumSide
 
 Friend Class CE5_Save
     Implements I_Save
@@ -365,11 +366,11 @@ ErrorHandler:
                             ' plan copy below then receives Nothing as the target folder.
                             dlgMsgBox.ShowDialog_Renamed(TT("There are no parent components of the work plan.") & vbNewLine & TT("Work plan can not be copied.") & vbNewLine & TT("Save anyway?"), TT("Save process"), enumMsgBoxIcon.MBI_EXCLAMATION, "", TT("Yes"), TT("No"), TT("Cancel"), "", "")
                             Select Case dlgMsgBox.eMsgBoxResult
-                                Case enumMsgBoxResult.MBR_YES
+                                Case enumMsgBoxResult.MBR_BUTTON1
                                     bSaveAsCanceled = False
                                     oCApp.SetActualProgress(5, 5, 100, TT("Save progress"))
                                     oCApp.ShowProgress(True, 5, TT("Save progress"), 5, 100, TT("Saving Data"))
-                                Case enumMsgBoxResult.MBR_NO, enumMsgBoxResult.MBR_CANCEL
+                                Case enumMsgBoxResult.MBR_BUTTON2, enumMsgBoxResult.MBR_BUTTON3
                                     bSaveAsCanceled = True
                                     Return False
                             End Select

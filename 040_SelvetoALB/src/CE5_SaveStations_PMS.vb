@@ -198,7 +198,7 @@ Friend Class CE5_SaveStations_PMS
 	End Sub
 
 	Private Sub SetAttributesForWorkingUnit(ByVal currentWorkingUnit As CD_WorkingUnit, ByVal bdoWorkingUnit As ERGOPLANDOIMPLLib.DOProjectRoot)
-		Dim attName As String = oConfig.GetAttName(currentWorkingUnit.ConfigurationKey, sCE5AP_Name, enumLanguage.eLanguageUnspecified)
+		Dim attName As String = oConfig.GetAttName(currentWorkingUnit.ConfigurationKey, sCE5AP_Name, sCE5AP_Name)
 		bdoWorkingUnit.SetAttribute(attName, currentWorkingUnit.CDDataObject_sName())
 	End Sub
 

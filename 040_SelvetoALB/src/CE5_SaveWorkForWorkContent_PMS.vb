@@ -65,7 +65,7 @@ ErrL1:
                             If Not lSaveAPlatzBelegung_CreateRelation(cdProcess) Then GoTo ErrL1
                             ' The time analysis is saved after the process's relations, once
                             ' per assigned process.
-                            If Not TSASave.SaveTSA(cdProcess.oTSA) Then GoTo ErrL1
+                            If Not TSASave.SaveTSA(cdProcess.oTSA, Nothing) Then GoTo ErrL1
                         Next
                     Next
                 Next
@@ -301,7 +301,7 @@ ErrL0:
                 ' The backup copy is passed when one exists.
                 If cdProcBackup Is Nothing Then
                     ' hat keine Kopie dieses Prozesses gegeben
-                    If Not TSASave.SaveTSA(cdProcess.oTSA) Then GoTo ErrL12
+                    If Not TSASave.SaveTSA(cdProcess.oTSA, Nothing) Then GoTo ErrL12
                 Else
                     ' hat schon Kopie gegeben (Update)
                     If Not TSASave.SaveTSA(cdProcess.oTSA, cdProcBackup.oTSA) Then GoTo ErrL12

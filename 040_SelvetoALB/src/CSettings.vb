@@ -159,11 +159,11 @@ Friend Class C_Settings
     Public oWalkways As C_SettingsWalkways
     Public lVialeVersion As Integer 'current viale version
     Public lReadVialeVersion As Integer 'viale version read from CDA file
-    Private Function CDDataObject_sOIDReal() As String
+    Private Function CDDataObject_sOIDReal() As String Implements _CDDataObject.sOIDReal
         CDDataObject_sOIDReal = sOIDReal
     End Function
 
-    Private Function CDDataObject_sName() As String
+    Private Function CDDataObject_sName() As String Implements _CDDataObject.sName
         CDDataObject_sName = "the settings object"
     End Function
 
@@ -171,7 +171,7 @@ Friend Class C_Settings
         CDDataObject_eClass = enumClassType.CT_NOTHING
     End Function
 
-    Private Function CDDataObject_sOID() As String
+    Private Function CDDataObject_sOID() As String Implements _CDDataObject.sOID
         CDDataObject_sOID = ""
     End Function
 

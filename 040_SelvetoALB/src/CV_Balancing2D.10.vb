@@ -11,15 +11,9 @@ Partial Class CV_Balancing2D
 
 
 #Region "Fields"
-    Friend WithEvents oForm As frmBalancing2D
 
 #End Region
 
-    ''' <summary>
-    ''' Once the checkbox is ticked, the warning stays off for the rest of this view's lifetime.
-    ''' bSuppressMess only silences a single call.
-    ''' </summary>
-    Private bDoNotShowHugeContMessage As Boolean
     Public Function CheckForHugeContainers(ByRef oCANode As Node, ByRef oNode As Node, ByRef oSO As CV_ScreenObject, _
                                            ByRef oMatRelation As CD_MaterialRelation, _
                                          Optional bSuppressMess As Boolean = False) As Boolean
@@ -52,7 +46,7 @@ Partial Class CV_Balancing2D
                 Dim oShelfLevelColl As CD_MaterialRelationColl
                 ' Shelf levels start at 1, and a level may have no collection.
                 For lCount As Integer = 1 To oMatRelation.oShelf.lNumberOfLevels
-                    oShelfLevelColl = oMatRelation.oShelf.Item(lCount)
+                    oShelfLevelColl = oMatRelation.oShelf.collMatRelation(lCount)
                     If Not oShelfLevelColl Is Nothing Then
                         For Each oShelfMatRelation As CD_MaterialRelation In oShelfLevelColl
                             oShelfMatRelation.oContainerArea = Nothing

@@ -73,7 +73,7 @@ Partial Friend Class CV_Balancing2D
         ' update below is skipped.
         On Error Resume Next
         'Get the screenobject
-        oScreenObject = m_dictScreenObjects.get_ItemByOID(oLockedArea.sOID)
+        oScreenObject = m_dictScreenObjects.ItemByOID(oLockedArea.sOID)
 
         If Err.Number <> 0 Then Err.Clear()
         On Error GoTo ErrorHandler
@@ -120,7 +120,7 @@ ErrorHandler:
 
         On Error Resume Next
         'Get the screenobject
-        oScreenObject = m_dictScreenObjects.get_ItemByOID(oLockedArea.sOID)
+        oScreenObject = m_dictScreenObjects.ItemByOID(oLockedArea.sOID)
 
         If Err.Number <> 0 Then Err.Clear()
         On Error GoTo ErrorHandler
@@ -214,7 +214,7 @@ ErrorHandler:
         ' Requires a registered screen object for this OID. There is no error handler, so a
         ' failure reaches the caller. The node is removed before the screen object because it is
         ' reached through that object.
-        oFlowNode = m_dictScreenObjects.get_ItemByOID(oLockedArea.sOID).oNode_NET
+        oFlowNode = m_dictScreenObjects.ItemByOID(oLockedArea.sOID).oNode_NET
         oForm.AddFlowALB.Nodes.Remove(oFlowNode)
         RemoveScreenObject(oLockedArea)
     End Sub

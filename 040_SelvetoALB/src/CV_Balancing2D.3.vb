@@ -27,7 +27,7 @@ Partial Class CV_Balancing2D
                 Case enumSide.SD_BOTTOM
                 Case enumSide.SD_TOP
                     Select Case DirectionArrow
-                        Case enumDirection.DC_RIGHT
+                        Case enumDirection.DT_RIGHT
                             str.Width = lScaleViewLength(350, oOutsideCorner)
                             str.Height = 20
                             ' The right arrow ends at the far end of the area. For example, a
@@ -36,30 +36,30 @@ Partial Class CV_Balancing2D
                             ' corner, and the area length by its own container area.
                             strPosition.X = lScaleViewXCoordinate(oOutsideCorner.pGeometry.X, oOutsideCorner) + lScaleViewLength(oOutsideCorner.oContainerArea.pGeometry.Length, oOutsideCorner.oContainerArea) - str.Width
                             strPosition.Y = lScaleViewYCoordinate(oOutsideCorner.pGeometry.Y, oOutsideCorner)
-                        Case enumDirection.DC_LEFT
+                        Case enumDirection.DT_LEFT
                             str.Width = lScaleViewLength(350, oOutsideCorner)
                             str.Height = 20
                             strPosition.X = lScaleViewXCoordinate(oOutsideCorner.pGeometry.X, oOutsideCorner)
                             strPosition.Y = lScaleViewYCoordinate(oOutsideCorner.pGeometry.Y, oOutsideCorner)
                     End Select
                     '===========================================================================
-                Case enumSide.SD_LEFT
+                Case enumSide.S_LEFT
                     Select Case DirectionArrow
-                        Case enumDirection.DC_RIGHT
+                        Case enumDirection.DT_RIGHT
                             str.Width = lScaleViewLength(350, oOutsideCorner)
                             str.Height = 20
                             strPosition.X = lScaleViewXCoordinate(oOutsideCorner.pGeometry.X, oOutsideCorner) + lScaleViewLength(oOutsideCorner.oContainerArea.pGeometry.Length, oOutsideCorner.oContainerArea) - str.Width
                             ' On the left side the arrows sit on the bottom edge of the area, at
                             ' scaled Y plus the area width minus the arrow height of 20.
                             strPosition.Y = lScaleViewYCoordinate(oOutsideCorner.pGeometry.Y, oOutsideCorner) + lScaleViewWidth(oOutsideCorner.oContainerArea.pGeometry.Width, oOutsideCorner.oContainerArea) - str.Height
-                        Case enumDirection.DC_LEFT
+                        Case enumDirection.DT_LEFT
                             str.Width = lScaleViewLength(350, oOutsideCorner)
                             str.Height = 20
                             strPosition.X = lScaleViewXCoordinate(oOutsideCorner.pGeometry.X, oOutsideCorner)
                             strPosition.Y = lScaleViewYCoordinate(oOutsideCorner.pGeometry.Y, oOutsideCorner) + lScaleViewWidth(oOutsideCorner.oContainerArea.pGeometry.Width, oOutsideCorner.oContainerArea) - str.Height
                     End Select
                     '===========================================================================
-                Case enumSide.SD_RIGHT
+                Case enumSide.S_RIGHT
             End Select
             .Size = str
             .Location = strPosition
@@ -71,7 +71,7 @@ Partial Class CV_Balancing2D
                          ByRef DirectionArrow As enumDirection)
         With oNode
             Select Case DirectionArrow
-                Case enumDirection.DC_LEFT
+                Case enumDirection.DT_LEFT
                     ' The key and tag carry the direction prefix plus the outside corner OID, so a
                     ' clicked arrow can be traced to its corner. A direction other than left or
                     ' right leaves both unset.
@@ -81,7 +81,7 @@ Partial Class CV_Balancing2D
                     ' so_90 and so_270 turn the arrow shapes to face opposite ways.
                     oNode.Shape.Orientation = ShapeOrientation.so_90
 
-                Case enumDirection.DC_RIGHT
+                Case enumDirection.DT_RIGHT
                     oNode.Properties("Key").Value = "RIGHTARROW@" & oOutsideCorner.sOID
                     oNode.Tag = "RIGHTARROW@" & oOutsideCorner.sOID
                     oNode.Alignment = Alignment.LeftJustifyMIDDLE

@@ -36,7 +36,7 @@ Partial Friend Class CV_Balancing2D
 
         Select Case eViewModeALBMixmode
 
-            Case enumViewModeMixMode.VMM_DEFAULT
+            Case enumViewModeMixMode.VG_AVERAGE
 
                 'Setzen der Größe abhängig vom gewählten Modus
                 Select Case eViewModeALBZeit
@@ -72,7 +72,7 @@ Partial Friend Class CV_Balancing2D
 
                 End Select
 
-            Case enumViewModeMixMode.VMM_PRODUCTVARIANTS
+            Case enumViewModeMixMode.VG_SEPERATED
 
                 If oCV_Balancing.eViewModeMult = enumViewMultMode.VMM_SHOWACTIVEMODE Then
                     If Not oProcess.oProductVariant.sOID = oCDAta.GetActiveModel.sOID Then

@@ -49,7 +49,7 @@ Friend Partial Class CV_Balancing2D
 				oLockedArea = dicChange.DataObject
 				With oLockedArea
 					Select Case dicChange.Hint
-						Case enumCV_Change.Created ' Update position
+						Case enumHint.H_INSERT ' Update position
 
 							' The feature flag selects which locked-area implementation positions
 							' and creates the area.
@@ -61,7 +61,7 @@ Friend Partial Class CV_Balancing2D
 
 							Me.m_dictChanges.RemoveObject(oLockedArea)
 
-						Case enumCV_Change.Added ' Update format
+						Case enumHint.H_UPDATE ' Update format
 							If oFeature.IsNewLockedArea Then
 								Call lLockedAreaCreateNew(oLockedArea)
 							Else
@@ -72,7 +72,7 @@ Friend Partial Class CV_Balancing2D
 							Call lLockedAreaFormat(oLockedArea)
 							Me.m_dictChanges.RemoveObject(oLockedArea)
 
-						Case enumCV_Change.Removed ' Remove components
+						Case enumHint.H_DELETE ' Remove components
 
 							Call lLockedAreaRemove(oLockedArea)
 							Me.m_dictChanges.RemoveObject(oLockedArea)
@@ -124,7 +124,7 @@ ErrorHandler:
 				oStation = oContainerArea.oStation
 
 				Select Case dicChange.Hint ' Do different things depending on the change
-					Case enumCV_Change.Created ' Container Area has been created
+					Case enumHint.H_INSERT ' Container Area has been created
 
 						' Both sides of the owning station are refreshed, whichever side was
 						' reported. Only the reported area is dropped from the pending changes.
@@ -134,10 +134,10 @@ ErrorHandler:
 
 					' Container areas are expected only with the Created hint. Any other hint is
 					' only flagged and its entry stays pending.
-					Case enumCV_Change.Added
+					Case enumHint.H_UPDATE
 						sErrorMessage = "This should not happen!!!"
 						gDebugStop((sErrorMessage))
-					Case enumCV_Change.Removed
+					Case enumHint.H_DELETE
 						sErrorMessage = "This should not happen!!!"
 						gDebugStop((sErrorMessage))
 					Case Else

@@ -39,28 +39,28 @@ Partial Friend Class CV_Balancing2D
                     If oWorkplace.LockStatus = enumLockStatus.SS_OPEN And modMain.oFeature.IsFeatureSet(enumFeature.F_ERGONOMICS) Then sWPText = " - " & oWorkplace.GetActiveRelWPList.GetErgoString
                     sAnzWork = gFPrint(TT(" - %1 WP"), oWorkplace.lMultiCycleCount)
                     Select Case m_eDisplayedWPValue
-                        Case enumDisplayWPValue.DISPLAY_TIME
+                        Case enumDisplayWPValue.WPV_TOTAL_WORKTIME
                             If modMain.oCV_Balancing.eViewModeALBMixmode = modMain.enumViewModeMixMode.VG_SEPERATED Then
                                 sText = VB6.Format(.GetActiveRelWPList.GetNetTime(eTimeSumType, False), "0.000") & " min"
                             Else
                                 sText = VB6.Format(oWorkplace.GetTotalnetTime(eTimeSumType, False), "0.000") & " min"
                             End If
 
-                        Case enumDisplayWPValue.DISPLAY_UTILISATION
+                        Case enumDisplayWPValue.WPV_UTILIZATION_TOTAL
                             If modMain.oCV_Balancing.eViewModeALBMixmode = modMain.enumViewModeMixMode.VG_SEPERATED Then
                                 sText = VB6.Format(oWorkplace.GetUtilisation(modMain.oCDAta.GetActiveModel, eTimeSumType, False), "0.00%")
                             Else
                                 sText = VB6.Format(oWorkplace.GetTotalUtilization(eTimeSumType, False), "0.00%")
                             End If
 
-                        Case enumDisplayWPValue.DISPLAY_WP_UTILISATION
+                        Case enumDisplayWPValue.WPV_UTILIZATION_VALUE_ADDING
                             If modMain.oCV_Balancing.eViewModeALBMixmode = modMain.enumViewModeMixMode.VG_SEPERATED Then
                                 sText = VB6.Format(oWorkplace.GetUtilisation(modMain.oCDAta.GetActiveModel, eTimeSumType, True), "0.00%")
                             Else
                                 sText = VB6.Format(oWorkplace.GetTotalUtilization(eTimeSumType, True), "0.00%")
                             End If
 
-                        Case enumDisplayWPValue.DISPLAY_IDLE_TIME
+                        Case enumDisplayWPValue.WPV_IDLE_TIME
                             If modMain.oCV_Balancing.eViewModeALBMixmode = modMain.enumViewModeMixMode.VG_SEPERATED Then
                                 sText = VB6.Format(oWorkplace.GetActiveRelWPList().GetIdleTime(eTimeSumType), "0.000") & " min"
                             Else
@@ -364,7 +364,7 @@ ErrHandler:
 
         ' Node Shape markieren bzw. auf Normal zurücksetzen
         Select Case eState
-            Case enumAppearance.APP_SELECTED
+            Case enumAppearance.APP_HIGHLIGHTED
                 ' evtl. markierten Knoten zurüksetzen bzw. nicht löschen
                 If bDeletePreviousHighlightning Then
                     If Not cd Is Nothing Then
@@ -438,10 +438,10 @@ ErrHandler:
 
         Dim i As Integer
         Select Case modMain.oCV_Balancing.eViewModeMult
-            Case enumViewMultMode.VG_SEPERATED
+            Case enumViewMultMode.VMM_SHOWACTIVEMODE
                 oCDAta.GetDataForALBStatusBar(lAnzAP, dBasicTime, lWork, lVA, lOFI, lOBU, lOBW)
 
-            Case enumViewMultMode.VG_MERGED
+            Case enumViewMultMode.VMM_SHOWALLMODE
                 With CType(oCDAta.colProductVariant, CD_ProductVariantColl)
                     ' In merged mode the active model's figures are requested once for each active
                     ' variant that has a process graph.
@@ -474,15 +474,15 @@ ErrHandler:
                 .imgCarbodyDirection.Visible = True
 
                 Select Case oCDAta.oLine.eBodyDirection
-                    Case enumCarBodyDirection.BD_LEFT
+                    Case enumBodyDirection.BD_LEFT
                         ' Image indices 0 to 3 must match left, right, front and rear in
                         ' ImageList1.
                         .imgCarbodyDirection.Image = .ImageList1.Images.Item(0)
-                    Case enumCarBodyDirection.BD_RIGHT
+                    Case enumBodyDirection.BD_RIGHT
                         .imgCarbodyDirection.Image = .ImageList1.Images.Item(1)
-                    Case enumCarBodyDirection.BD_FRONT
+                    Case enumBodyDirection.BD_UP
                         .imgCarbodyDirection.Image = .ImageList1.Images.Item(2)
-                    Case enumCarBodyDirection.BD_REAR
+                    Case enumBodyDirection.BD_DOWN
                         .imgCarbodyDirection.Image = .ImageList1.Images.Item(3)
                 End Select
             End If

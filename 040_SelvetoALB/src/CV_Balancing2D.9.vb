@@ -208,9 +208,9 @@ ErrHandler:
 		End Select
 		
 		Select Case oCV_Balancing.eProcessModeALBZeit
-			Case enumProcessMode.P_WORKAREA
+			Case enumProcessMode.PM_WORKAREA
                 oCApp.frmmain.cmdProcessColor.Text = TT("Work area")
-			Case enumProcessMode.P_WORKHEIGHT
+			Case enumProcessMode.PM_HEIGHT
                 oCApp.frmmain.cmdProcessColor.Text = TT("Work height")
 		End Select
 		
@@ -223,9 +223,9 @@ ErrHandler:
 	Sub SetViewModeText()
 		
 		Select Case oCV_Balancing.eViewModeALBMixmode
-			Case enumViewModeMixMode.VMM_TOGETHER
+			Case enumViewModeMixMode.VG_AVERAGE
                 oCApp.frmmain.cmdMode.Text = TT("PVs together")
-			Case enumViewModeMixMode.VMM_SEPARATE
+			Case enumViewModeMixMode.VG_SEPERATED
                 oCApp.frmmain.cmdMode.Text = TT("PVs separated")
 		End Select
 		
@@ -343,9 +343,9 @@ ErrHandler:
 		lFinalCoord = lCoordinate
 		
 		Select Case eBalancing2DScaleMode
-			Case enumBalancing2DScaleModes.M_FIXED
+			Case enumBalancing2DScaleModes.SB_NONE
 				
-			Case enumBalancing2DScaleModes.M_PROPORTIONAL
+			Case enumBalancing2DScaleModes.SB_BALANCING2D_WHOLEVIEW
 				If (dBalancing2DScaleFactor > 1) Then
 					If (oObjectType.eClass = enumClassType.CT_PROCESS) Then
 						Dim oProcess As CD_Process
@@ -391,7 +391,7 @@ ErrHandler:
 					End If
 				End If
 				
-			Case enumBalancing2DScaleModes.M_ADAPTIVE
+			Case enumBalancing2DScaleModes.SB_WORKPLACES_ONLY
 				If (dBalancing2DScaleFactor > 1) Then
 					Select Case oObjectType.eClass
 						Case enumClassType.CT_CONTAINER_AREA
@@ -531,7 +531,7 @@ ErrHandler:
 								lFinalCoord = lCoordinate + 10
 							End If
 							oWorkplace = Nothing
-						Case enumClassType.CT_OUTSIDE_CORNER
+						Case enumClassType.CT_OUTSIDECORNER
 							Dim oOutsideCorner As CD_OutsideCorner
 							oOutsideCorner = CType(oObjectType, CD_OutsideCorner)
 							

@@ -658,15 +658,15 @@ Partial Friend Class CV_Balancing2D
 
 			Select Case eZoomMode
 
-				Case enumBalancing2DZoomModes.SB_DETAILVIEW
+				Case enumBalancing2DZoomModes.ZM_STANDARD
 
 					modMain.oCV_Balancing.SetScrollZoom(0, 0, 1, 0)
 
-				Case enumBalancing2DZoomModes.SB_FULLVIEW
+				Case enumBalancing2DZoomModes.ZM_INDIVIDUAL
 
 					MsgBox("Should never come here!")
 
-				Case enumBalancing2DZoomModes.SB_NORMALVIEW
+				Case enumBalancing2DZoomModes.ZM_WITH_MATERIAL_AREA
 
 					If modMain.oFeature.IsAdvMatPlan Then
 						lHeight = oLastStation.oContainerArea(enumSide.S_LEFT).oOutsideCorner.pGeometry.Y + oLastStation.oContainerArea(enumSide.S_LEFT).oOutsideCorner.pGeometry.Width + oLastStation.pGeometry.Width + oLastStation.oContainerArea(enumSide.S_LEFT).oOutsideCorner.pGeometry.Width + 10 + 60
@@ -685,7 +685,7 @@ Partial Friend Class CV_Balancing2D
 
 					modMain.oCV_Balancing.SetScrollZoom(-10000, 0, xFactor, 1)
 
-				Case enumBalancing2DZoomModes.SB_HEIGHT
+				Case enumBalancing2DZoomModes.ZM_WITHOUT_MATERIAL_AREA
 
 					lLastStationRightWorkplaceUpperCornerPosY = oLastStation.pGeometry.Y + oLastStation.collWorkPlace.Item(1).pGeometry.Y
 
@@ -715,7 +715,7 @@ Partial Friend Class CV_Balancing2D
 
 					modMain.oCV_Balancing.SetScrollZoom(-10000, lLastStationRightWorkplaceUpperCornerPosY, xFactor, 2)
 
-				Case enumBalancing2DZoomModes.SB_WIDTH
+				Case enumBalancing2DZoomModes.ZM_WHOLE_WIDTH
 
 					lLastStationRightWorkplaceUpperCornerPosX = oLastStation.pGeometry.X + oLastStation.pGeometry.Length + 60
 					lHeight = lLastStationRightWorkplaceUpperCornerPosX
@@ -728,7 +728,7 @@ Partial Friend Class CV_Balancing2D
 					xFactor = (modMain.oCV_Balancing.GetWidth - 265) / lHeight
                     modMain.oCV_Balancing.SetScrollZoom(0, 0, xFactor, 4)
 
-				Case enumBalancing2DZoomModes.SB_WIDTH_HEIGHT
+				Case enumBalancing2DZoomModes.ZM_ALL
 
                     If modMain.oFeature.IsAdvMatPlan Then
                         lLastStationRightWorkplaceUpperCornerPosX = oLastStation.oContainerArea(enumSide.S_LEFT).oOutsideCorner.pGeometry.X + oLastStation.oContainerArea(enumSide.S_LEFT).oOutsideCorner.pGeometry.Width + oLastStation.pGeometry.Length + oLastStation.oContainerArea(enumSide.S_LEFT).oOutsideCorner.pGeometry.Width + 60

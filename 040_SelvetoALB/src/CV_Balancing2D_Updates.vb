@@ -34,13 +34,13 @@ Partial Friend Class CV_Balancing2D
 					Continue For
 				End If
 				Select Case oElement.Hint
-					Case modMain.enumHint.H_CHANGED
+					Case modMain.enumHint.H_UPDATE
 						lUpdateOutsideCorner(oOC)
 						m_dictChanges.RemoveObject(oElement.DataObject)
-					Case modMain.enumHint.H_INSERTED
+					Case modMain.enumHint.H_INSERT
 						Dim sText As String = "This should not happen!!!"
 						gDebugStop(sText)
-					Case modMain.enumHint.H_REMOVED
+					Case modMain.enumHint.H_DELETE
 						Dim sText As String = "This should not happen!!!"
 						gDebugStop(sText)
 					Case Else
@@ -76,9 +76,9 @@ Error_Renamed:
 		If modMain.oFeature.IsAdvMatPlan Then
 			Dim oSO2 As CV_ScreenObject
 			If modMain.oCDAta.oLine.collStations.Count > 0 Then
-				oSO2 = modMain.oCV_Balancing.ScreenObjects.get_ItemByOID(modMain.oCDAta.oLine.collStations.Item(1).oContainerArea(modMain.enumSide.S_LEFT).sOID())
+				oSO2 = modMain.oCV_Balancing.ScreenObjects.ItemByOID(modMain.oCDAta.oLine.collStations.Item(1).oContainerArea(modMain.enumSide.S_LEFT).sOID())
 				If IsSomething(oSO2) Then
-					oMaxContNode_NET = modMain.oCV_Balancing.ScreenObjects.get_ItemByOID(modMain.oCDAta.oLine.collStations.Item(1).oContainerArea(modMain.enumSide.S_LEFT).sOID()).oNode_NET
+					oMaxContNode_NET = modMain.oCV_Balancing.ScreenObjects.ItemByOID(modMain.oCDAta.oLine.collStations.Item(1).oContainerArea(modMain.enumSide.S_LEFT).sOID()).oNode_NET
 				End If
 			End If
 			bDoNotShowHugeContMessage = False
@@ -89,10 +89,10 @@ Error_Renamed:
 			If oElement.DataObject.eClass = modMain.enumClassType.CT_MATERIALRELATION Then
 				oContRel = CType(oElement.DataObject, CD_MaterialRelation)
 				Select Case oElement.Hint
-					Case modMain.enumHint.H_CHANGED
+					Case modMain.enumHint.H_UPDATE
 						Dim oSO2 As CV_ScreenObject
 
-						oSO2 = m_dictScreenObjects.get_ItemByOID(oContRel.sOID())
+						oSO2 = m_dictScreenObjects.ItemByOID(oContRel.sOID())
 						If Not (oSO2 Is Nothing) Then
 
 							oNode = oSO2.oNode_NET
@@ -108,7 +108,7 @@ Error_Renamed:
 							CheckForHugeContainers(oMaxContNode_NET, oNode, oSO2, oContRel, False)
 						End If
 						m_dictChanges.RemoveObject(oContRel)
-					Case modMain.enumHint.H_INSERTED
+					Case modMain.enumHint.H_INSERT
 						' In advanced material planning an inserted container with neither area
 						' nor outside corner has no place in the diagram, so no shape is created.
 						If modMain.oFeature.IsAdvMatPlan And Not (IsSomething(oContRel.oContainerArea)) And Not (IsSomething(oContRel.oOutsideCorner)) Then
@@ -117,7 +117,7 @@ Error_Renamed:
 						End If
 						' A shape for this OID may already be registered, e.g. created by a
 						' container area update. It is reused rather than adding a second node.
-						oNewSO = m_dictScreenObjects.get_ItemByOID(oContRel.sOID())
+						oNewSO = m_dictScreenObjects.ItemByOID(oContRel.sOID())
 						If oNewSO Is Nothing Then
 							oNode = lContainerCreate(oContRel)
 							oSO = New CV_ScreenObject
@@ -140,8 +140,8 @@ Error_Renamed:
 							CheckForHugeContainers(oMaxContNode_NET, oNode, oSO, oContRel, False)
 						End If
 						m_dictChanges.RemoveObject(oElement.DataObject)
-					Case modMain.enumHint.H_REMOVED
-						oSO = m_dictScreenObjects.get_ItemByOID(oContRel.sOID())
+					Case modMain.enumHint.H_DELETE
+						oSO = m_dictScreenObjects.ItemByOID(oContRel.sOID())
 						If Not (oSO Is Nothing) Then
 							' The node is taken off the diagram before its screen object is
 							' removed, while sKey is still readable from oSO.
@@ -176,11 +176,11 @@ Error_Renamed:
 				oProcess = CType(oElement.DataObject, CD_Process)
 				If IsSomething(oProcess) Then
 					Select Case oElement.Hint
-						Case modMain.enumHint.H_CHANGED
+						Case modMain.enumHint.H_UPDATE
 							lUpdateProcess(oProcess)
-						Case modMain.enumHint.H_INSERTED
+						Case modMain.enumHint.H_INSERT
 							lCreateProcess(oProcess)
-						Case modMain.enumHint.H_REMOVED
+						Case modMain.enumHint.H_DELETE
 							lProcessRemove(oProcess)
 					End Select
 				End If
@@ -209,12 +209,12 @@ Error_Renamed:
 				oWorkPlace = CType(oElement.DataObject, CD_Workplace)
 				oStation = oWorkPlace.oStation
 				Select Case oElement.Hint
-					Case modMain.enumHint.H_CHANGED
+					Case modMain.enumHint.H_UPDATE
 						lUpdateWorkplace(oWorkPlace)
-					Case modMain.enumHint.H_INSERTED
+					Case modMain.enumHint.H_INSERT
 						Dim sText As String = ""
 						gDebugStop(sText)
-					Case modMain.enumHint.H_REMOVED
+					Case modMain.enumHint.H_DELETE
 						Dim sText As String = ""
 						gDebugStop(sText)
 				End Select
@@ -251,8 +251,8 @@ Error_Renamed:
 			If oElement.DataObject.eClass = modMain.enumClassType.CT_STATION Then
 				oStation = CType(oElement.DataObject, CD_Station)
 				Select Case oElement.Hint
-					Case modMain.enumHint.H_CHANGED
-						oSO = m_dictScreenObjects.get_ItemByOID(oStation.sOID())
+					Case modMain.enumHint.H_UPDATE
+						oSO = m_dictScreenObjects.ItemByOID(oStation.sOID())
 						If Not (oSO Is Nothing) Then
 							lStationTitleFormat(oSO.oNode_NET, oStation)
 						End If
@@ -265,14 +265,14 @@ Error_Renamed:
 							End If
 						Next
 
-						oSO = m_dictScreenObjects.get_ItemByOID(oStation.oContainerArea(modMain.enumSide.S_LEFT).sOID())
+						oSO = m_dictScreenObjects.ItemByOID(oStation.oContainerArea(modMain.enumSide.S_LEFT).sOID())
 						If Not (oSO Is Nothing) Then
 							lContainerAreaFormat(oSO.oNode_NET, oStation.oContainerArea(modMain.enumSide.S_LEFT))
 							lContainerAreaPosition(oSO.oNode_NET, oStation.oContainerArea(modMain.enumSide.S_LEFT))
 						End If
 						lUpdateContainerArea(oStation.oContainerArea(modMain.enumSide.S_LEFT))
 
-						oSO = m_dictScreenObjects.get_ItemByOID(oStation.oContainerArea(modMain.enumSide.S_RIGHT).sOID())
+						oSO = m_dictScreenObjects.ItemByOID(oStation.oContainerArea(modMain.enumSide.S_RIGHT).sOID())
 						If Not (oSO Is Nothing) Then
 							lContainerAreaFormat(oSO.oNode_NET, oStation.oContainerArea(modMain.enumSide.S_RIGHT))
 							lContainerAreaPosition(oSO.oNode_NET, oStation.oContainerArea(modMain.enumSide.S_RIGHT))
@@ -280,7 +280,7 @@ Error_Renamed:
 						lUpdateContainerArea(oStation.oContainerArea(modMain.enumSide.S_RIGHT))
 
 						If modMain.oFeature.IsAdvMatPlan Then
-							oSO = m_dictScreenObjects.get_ItemByOID(oStation.oContainerArea(modMain.enumSide.S_LEFT).oOutsideCorner.sOID())
+							oSO = m_dictScreenObjects.ItemByOID(oStation.oContainerArea(modMain.enumSide.S_LEFT).oOutsideCorner.sOID())
 							If Not (oSO Is Nothing) Then
 								lOutsideCornerFormat(oSO.oNode_NET, oStation.oContainerArea(modMain.enumSide.S_LEFT).oOutsideCorner)
 								lOutsideCornerPosition(oSO.oNode_NET, oStation.oContainerArea(modMain.enumSide.S_LEFT).oOutsideCorner)
@@ -288,14 +288,14 @@ Error_Renamed:
 							lUpdateOutsideCorner(oStation.oContainerArea(modMain.enumSide.S_LEFT).oOutsideCorner)
 						End If
 						If modMain.oFeature.IsAdvMatPlan Then
-							oSO = m_dictScreenObjects.get_ItemByOID(oStation.oContainerArea(modMain.enumSide.S_RIGHT).oOutsideCorner.sOID())
+							oSO = m_dictScreenObjects.ItemByOID(oStation.oContainerArea(modMain.enumSide.S_RIGHT).oOutsideCorner.sOID())
 							If Not (oSO Is Nothing) Then
 								lOutsideCornerFormat(oSO.oNode_NET, oStation.oContainerArea(modMain.enumSide.S_RIGHT).oOutsideCorner)
 								lOutsideCornerPosition(oSO.oNode_NET, oStation.oContainerArea(modMain.enumSide.S_RIGHT).oOutsideCorner)
 							End If
 							lUpdateOutsideCorner(oStation.oContainerArea(modMain.enumSide.S_RIGHT).oOutsideCorner)
 						End If
-					Case modMain.enumHint.H_INSERTED
+					Case modMain.enumHint.H_INSERT
 						' The position is calculated before lStationCreate so the new shape is
 						' created at the computed place. Stations from the next sequence number on
 						' are then moved, e.g. a new station 3 shifts 4, 5 and onward.
@@ -304,20 +304,20 @@ Error_Renamed:
 						iStationNr = oStation.GetSequenceNumber()
 						lMoveFollowingStations(iStationNr + 1)
 
-						oSO = m_dictScreenObjects.get_ItemByOID(oStation.oContainerArea(modMain.enumSide.S_LEFT).sOID())
+						oSO = m_dictScreenObjects.ItemByOID(oStation.oContainerArea(modMain.enumSide.S_LEFT).sOID())
 						If Not (oSO Is Nothing) Then
 							lContainerAreaFormat(oSO.oNode_NET, oStation.oContainerArea(modMain.enumSide.S_LEFT))
 							lContainerAreaPosition(oSO.oNode_NET, oStation.oContainerArea(modMain.enumSide.S_LEFT))
 						End If
 						lUpdateContainerArea(oStation.oContainerArea(modMain.enumSide.S_LEFT))
 
-						oSO = m_dictScreenObjects.get_ItemByOID(oStation.oContainerArea(modMain.enumSide.S_RIGHT).sOID())
+						oSO = m_dictScreenObjects.ItemByOID(oStation.oContainerArea(modMain.enumSide.S_RIGHT).sOID())
 						If Not (oSO Is Nothing) Then
 							lContainerAreaFormat(oSO.oNode_NET, oStation.oContainerArea(modMain.enumSide.S_RIGHT))
 							lContainerAreaPosition(oSO.oNode_NET, oStation.oContainerArea(modMain.enumSide.S_RIGHT))
 						End If
 						lUpdateContainerArea(oStation.oContainerArea(modMain.enumSide.S_RIGHT))
-					Case modMain.enumHint.H_REMOVED
+					Case modMain.enumHint.H_DELETE
 						' The sequence number is read before lStationRemove, and the stations from
 						' that number on are moved into the freed place.
 						iStationNr = oStation.GetSequenceNumber()
@@ -352,7 +352,7 @@ Error_Renamed:
 		Dim oLockedSO As CV_ScreenObject
 		Dim oChild As Node
 
-		oSOArea = m_dictScreenObjects.get_ItemByOID(oContainerArea.sOID())
+		oSOArea = m_dictScreenObjects.ItemByOID(oContainerArea.sOID())
 		If IsSomething(oSOArea) Then
 			oAreaNode = oSOArea.oNode_NET
 			If IsSomething(oAreaNode) Then lContainerAreaPosition(oAreaNode, oContainerArea)
@@ -362,7 +362,7 @@ Error_Renamed:
 			oContRel = oContainerArea.collMatRelation(iIndex)
 			If IsSomething(oContRel) Then
 				If oContRel.bIsLockedArea Then
-					oLockedSO = m_dictScreenObjects.get_ItemByOID(oContRel.sOID())
+					oLockedSO = m_dictScreenObjects.ItemByOID(oContRel.sOID())
 					If oLockedSO Is Nothing Then
 						gDebugStop("CHECK")
 					End If
@@ -385,7 +385,7 @@ Error_Renamed:
 					End If
 				Else
 					If Not oContRel.bIsInShelf And oContRel.bIsVisibleInContainerArea() Then
-						oExistingSO = m_dictScreenObjects.get_ItemByOID(oContRel.sOID())
+						oExistingSO = m_dictScreenObjects.ItemByOID(oContRel.sOID())
 						If oExistingSO Is Nothing Then
 							oSO = New CV_ScreenObject
 							oNode = lContainerCreate(oContRel)
@@ -436,7 +436,7 @@ Error_Renamed:
 		Dim oSO As CV_ScreenObject
 		Dim oExistingSO As CV_ScreenObject
 
-		oSOOC = m_dictScreenObjects.get_ItemByOID(oOutsideCorner.sOID())
+		oSOOC = m_dictScreenObjects.ItemByOID(oOutsideCorner.sOID())
 		If IsSomething(oSOOC) Then
 			oOCNode = oSOOC.oNode_NET
 			If IsSomething(oOCNode) Then lOutsideCornerPosition(oOCNode, oOutsideCorner)
@@ -446,7 +446,7 @@ Error_Renamed:
 			' Containers that are in a shelf or hidden in the corner lose their shape. Visible
 			' ones are created or reused and positioned in the outside corner.
 			If Not oContRel.bIsInShelf And (oContRel.bIsVisibleInContainerArea() And oContRel.bContainerIsVisibleInOC) Then
-				oExistingSO = m_dictScreenObjects.get_ItemByOID(oContRel.sOID())
+				oExistingSO = m_dictScreenObjects.ItemByOID(oContRel.sOID())
 				If oExistingSO Is Nothing Then
 					oSO = New CV_ScreenObject
 					oNode = lContainerCreate(oContRel)
@@ -463,7 +463,7 @@ Error_Renamed:
 					If Not (oExistingSO Is Nothing) Then CheckForHugeContainers(oOCNode, oNode, oExistingSO, oContRel, False)
 				End If
 			Else
-				oSO = m_dictScreenObjects.get_ItemByOID(oContRel.sOID())
+				oSO = m_dictScreenObjects.ItemByOID(oContRel.sOID())
 				If Not (oSO Is Nothing) Then
 					oForm.AddFlowALB.Nodes.Remove(oSO.oNode_NET)
 					m_dictScreenObjects.RemoveByKey(oSO.sKey)

@@ -698,7 +698,7 @@ ShowList:
                 If oDataObject.DataObject.eClass() = enumClassType.CT_STATION Then
                     oStation = oDataObject.DataObject
                     Select Case oDataObject.Hint
-                        Case enumHint.H_CHANGED
+                        Case enumHint.H_UPDATE
 
                             ' The station must already have a cell registered under its OID,
                             ' otherwise the lookup result has no node.
@@ -721,11 +721,11 @@ ShowList:
 
                             Next
 
-                        Case enumHint.H_NEW
+                        Case enumHint.H_INSERT
                             lUpdateAll()
                             Exit For
 
-                        Case enumHint.H_REMOVED
+                        Case enumHint.H_DELETE
                             lUpdateAll()
                             Exit For
                     End Select
@@ -756,13 +756,13 @@ ShowList:
 
                     If IsSomething(oProcess) Then
                         Select Case oDataObject.Hint
-                            Case enumHint.H_CHANGED
+                            Case enumHint.H_UPDATE
                                 lUpdateProcess(oProcess, True)
 
-                            Case enumHint.H_NEW
+                            Case enumHint.H_INSERT
                                 lCreateProcess(oProcess)
 
-                            Case enumHint.H_REMOVED
+                            Case enumHint.H_DELETE
                                 lProcessRemove(oProcess)
                         End Select
                     End If
@@ -846,11 +846,11 @@ ShowList:
                     oStation = oWorkplace.oStation
 
                     Select Case oDataObject.Hint
-                        Case enumHint.H_CHANGED
+                        Case enumHint.H_UPDATE
                             lUpdateWorkplace(oWorkplace)
-                        Case enumHint.H_NEW
+                        Case enumHint.H_INSERT
                             gDebugStop("")
-                        Case enumHint.H_REMOVED
+                        Case enumHint.H_DELETE
                             gDebugStop("")
                     End Select
 
@@ -2126,28 +2126,28 @@ ShowList:
                     ' all variants.
                     Select Case m_eDisplayedWPValue
 
-                        Case enumDisplayWPValue.WPV_TIME_MIN
+                        Case enumDisplayWPValue.WPV_TOTAL_WORKTIME
                             If oCV_BarGraph.eViewModeALBMixmode = enumViewModeMixMode.VG_SEPERATED Then
                                 sWP_Takt_Multi = VB6.Format(oWorkplace.GetActiveRelWPList.GetNetTime(eTimeSumType, False), "0.000") & " min"
                             Else
                                 sWP_Takt_Multi = VB6.Format(oWorkplace.GetTotalnetTime(eTimeSumType, False), "0.000") & " min"
                             End If
 
-                        Case enumDisplayWPValue.WPV_USAGE_PERCENT
+                        Case enumDisplayWPValue.WPV_UTILIZATION_TOTAL
                             If oCV_BarGraph.eViewModeALBMixmode = enumViewModeMixMode.VG_SEPERATED Then
                                 sWP_Takt_Multi = VB6.Format(oWorkplace.GetUtilisation(oCDAta.GetActiveModel, eTimeSumType, False), "0.00%")
                             Else
                                 sWP_Takt_Multi = VB6.Format(oWorkplace.GetTotalUtilization(eTimeSumType, False), "0.00%")
                             End If
 
-                        Case enumDisplayWPValue.WPV_CAP_PERCENT
+                        Case enumDisplayWPValue.WPV_UTILIZATION_VALUE_ADDING
                             If oCV_BarGraph.eViewModeALBMixmode = enumViewModeMixMode.VG_SEPERATED Then
                                 sWP_Takt_Multi = VB6.Format(oWorkplace.GetUtilisation(oCDAta.GetActiveModel, eTimeSumType, True), "0.00%")
                             Else
                                 sWP_Takt_Multi = VB6.Format(oWorkplace.GetTotalUtilization(eTimeSumType, True), "0.00%")
                             End If
 
-                        Case enumDisplayWPValue.WPV_IDLETIME_MIN
+                        Case enumDisplayWPValue.WPV_IDLE_TIME
                             If oCV_BarGraph.eViewModeALBMixmode = enumViewModeMixMode.VG_SEPERATED Then
                                 sWP_Takt_Multi = VB6.Format(oWorkplace.GetActiveRelWPList.GetIdleTime(eTimeSumType), "0.000") & " min"
                             Else
@@ -2247,7 +2247,7 @@ ShowList:
                                 End If
                             End With
 
-                        Case enumClassType.CT_MATERIAL_RELATION
+                        Case enumClassType.CT_MATERIALRELATION
                             Dim q As Integer, z As Integer
                             ' q = Breite aller Arbeitsplätze
                             ' z = skalierte Breite aller Arbeitsplätze

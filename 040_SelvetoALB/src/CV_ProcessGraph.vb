@@ -278,7 +278,7 @@ Partial Friend Class CV_ProcessGraph
                     Next
                 End If
 
-            Case enumViewMultMode.VMM_SINGLEMODE
+            Case enumViewMultMode.VMM_SHOWACTIVEMODE
 
                 ' Only the active model is drawn, without an offset, so its processes keep their
                 ' stored Y.
@@ -507,7 +507,7 @@ Partial Friend Class CV_ProcessGraph
 
             ' The lookup uses the key from lCreateProcessNode, so it finds both process and
             ' variant nodes by their sOID.
-            oScreenObjectLocal = m_dictScreenObjects.Item(CV_ScreenObject.buildKey(oScreenObject.sOID, enumView.V_VRG, enumHint.H_NOTHING))
+            oScreenObjectLocal = m_dictScreenObjects.ItemByKey(CV_ScreenObject.buildKey(oScreenObject.sOID, enumView.V_VRG, enumHint.H_NOTHING))
 
             If IsSomething(oScreenObjectLocal) Then
 

@@ -542,7 +542,7 @@ Partial Friend Class CV_ProcessList
         ' An object from another view is mapped through buildKey with its OID to this view's
         ' entry, so its line in this list is used.
         If Not oScreenObject.eView = enumView.V_PROCESSLIST Then
-            Dim tmp As CV_ScreenObject = CType(Me.m_dictScreenObjects.Item(CV_ScreenObject.buildKey(oScreenObject.sOID, enumView.V_PROCESSLIST, enumHint.H_NOTHING)), CV_ScreenObject)
+            Dim tmp As CV_ScreenObject = CType(Me.m_dictScreenObjects.ItemByKey(CV_ScreenObject.buildKey(oScreenObject.sOID, enumView.V_PROCESSLIST, enumHint.H_NOTHING)), CV_ScreenObject)
             If IsSomething(tmp) Then
                 lNewNode = tmp.lLine
             End If

@@ -70,17 +70,17 @@ Partial Friend Class CV_ResourceBarGraph
     End Get
   End Property
 
-  Public Sub SetScrollZoom(Optional ByRef iMode As Short = modMain.enumZoom.ZOOM_MANUELL_200)
+  Public Sub SetScrollZoom(Optional ByRef iMode As Short = modMain.enumZoom.Z_ZoomIn)
     If Not Me.Visible Then Exit Sub
     ' Must be set before SetScrollBars, which reads it.
     m_iZoomMode = iMode
 
     Select Case iMode
-      Case modMain.enumZoom.ZOOM_FULLSIZE
+      Case modMain.enumZoom.Z_SetActual
         oAddFlowBarGraph.Zoom.X = 1
         oAddFlowBarGraph.Zoom.Y = 1
 
-      Case modMain.enumZoom.ZOOM_FITWIDTH
+      Case modMain.enumZoom.Z_FitVertically
         oAddFlowBarGraph.Zoom.X = 1
         oAddFlowBarGraph.Zoom.Y = 1
 
@@ -92,7 +92,7 @@ Partial Friend Class CV_ResourceBarGraph
           .ScrollPosition = pPointEinsX
         End With
 
-      Case modMain.enumZoom.ZOOM_MANUELL_200
+      Case modMain.enumZoom.Z_ZoomIn
         oAddFlowBarGraph.Zoom.X = 1.5
         oAddFlowBarGraph.Zoom.Y = 1
 
@@ -109,11 +109,11 @@ Partial Friend Class CV_ResourceBarGraph
   End Sub
   Private Sub SetScrollBars()
     Select Case m_iZoomMode
-      Case modMain.enumZoom.ZOOM_FULLSIZE
+      Case modMain.enumZoom.Z_SetActual
         oAddFlowBarGraph.ScrollbarsDisplayMode = Lassalle.Flow.ScrollbarsDisplayMode.None
-      Case modMain.enumZoom.ZOOM_FITWIDTH
+      Case modMain.enumZoom.Z_FitVertically
         oAddFlowBarGraph.ScrollbarsDisplayMode = Lassalle.Flow.ScrollbarsDisplayMode.None
-      Case modMain.enumZoom.ZOOM_MANUELL_200
+      Case modMain.enumZoom.Z_ZoomIn
         oAddFlowBarGraph.ScrollbarsDisplayMode = Lassalle.Flow.ScrollbarsDisplayMode.Auto
     End Select
   End Sub
@@ -145,7 +145,7 @@ Partial Friend Class CV_ResourceBarGraph
     If oScreenObject.eView = modMain.enumView.V_RESOURCEBARGRAPH Then Exit Sub
 
     'zu selektierenden Knoten suchen
-    Dim oScrObj As CV_ScreenObject = m_dictScreenObjects.Item(CV_ScreenObject.buildKey(oScreenObject.sOID, E_VIEW, modMain.enumHint.H_NOTHING))
+    Dim oScrObj As CV_ScreenObject = m_dictScreenObjects.ItemByKey(CV_ScreenObject.buildKey(oScreenObject.sOID, E_VIEW, modMain.enumHint.H_NOTHING))
     If modS_HelperFunctions.IsSomething(oScrObj) Then
       'wenn gefunden
       Me.oAddFlowBarGraph.SelectedItem = oScrObj.oNode_NET
@@ -837,7 +837,7 @@ Err_Handler:
             ' In average mode only max-car processes get a height, weighted by the variant's
             ' dWeight.
             iWPOffset = ((IIf(oProcess.bMaxCar, oProcess.dMaxTime, 0) * m_TwipsPerMinute * oProcess.oProductVariant.dWeight))
-          Case modMain.enumViewMode.VM_WEIGHTEDTIME
+          Case modMain.enumViewMode.VM_TIME
             iWPOffset = CInt(oProcess.dTime * m_TwipsPerMinute * oProcess.oProductVariant.dWeight)
         End Select
         pLPoint.Y = m_OffsetY + iNextY - iWPOffset
@@ -870,7 +870,7 @@ Err_Handler:
             iWPOffset = ((IIf(oProcess.bMaxCar, oProcess.dMaxTime, 0.0)) * m_TwipsPerMinute)
             pLPoint.Y = CInt(m_OffsetY - (oProcess.dGetMaxTimeStartTime * m_TwipsPerMinute) - iWPOffset)
 
-          Case modMain.enumViewMode.VM_WEIGHTEDTIME
+          Case modMain.enumViewMode.VM_TIME
             'Workplace Height of one
             iWPOffset = ((oProcess.dTime * m_TwipsPerMinute))
             pLPoint.Y = CInt(m_OffsetY - (oProcess.GetStartTime(False) * m_TwipsPerMinute) - iWPOffset)
@@ -1443,13 +1443,13 @@ Err_Handler:
         sMaxCycleFactor = gFPrint(modS_Language.TT(" - %1 WP"), oWorkplace.lMultiCycleCount)
 
         Select Case m_eDisplayedWPValue
-          Case modMain.enumDisplayWPValue.DVWP_TIME
+          Case modMain.enumDisplayWPValue.WPV_TOTAL_WORKTIME
             If CBool(Me.eViewModeALBMixmode = modMain.enumViewModeMixMode.VG_SEPERATED) Then
               sTotalNodeTime = VB6.Format(oWorkplace.GetActiveRelWPList().GetNetTime(eTimeSumType, False), "0.000") & " min"
             Else
               sTotalNodeTime = VB6.Format(oWorkplace.GetTotalnetTime(eTimeSumType, False), "0.000") & " min"
             End If
-          Case modMain.enumDisplayWPValue.DVWP_UTILISATION
+          Case modMain.enumDisplayWPValue.WPV_UTILIZATION_TOTAL
             'If ALBMode is seperated, get Utilisation Factor for the active PV,
             'else get Utilisation Factor for the total
             If CBool(Me.eViewModeALBMixmode = modMain.enumViewModeMixMode.VG_SEPERATED) Then
@@ -1457,7 +1457,7 @@ Err_Handler:
             Else
               sTotalNodeTime = VB6.Format(oWorkplace.GetTotalUtilization(eTimeSumType, False), "0.00%")
             End If
-          Case modMain.enumDisplayWPValue.DVWP_TOTALUTILISATION
+          Case modMain.enumDisplayWPValue.WPV_UTILIZATION_VALUE_ADDING
             'If ALBMode is seperated, get totalUtilisation Factor for the active PV,
             'else get totalUtilisation Factor for the total
             If CBool(Me.eViewModeALBMixmode = modMain.enumViewModeMixMode.VG_SEPERATED) Then
@@ -1466,7 +1466,7 @@ Err_Handler:
               sTotalNodeTime = VB6.Format(oWorkplace.GetTotalUtilization(eTimeSumType, True), "0.00%")
             End If
 
-          Case modMain.enumDisplayWPValue.DVWP_IDLETIME
+          Case modMain.enumDisplayWPValue.WPV_IDLE_TIME
               If CBool(Me.eViewModeALBMixmode = modMain.enumViewModeMixMode.VG_SEPERATED) Then
                 sTotalNodeTime = VB6.Format(oWorkplace.GetActiveRelWPList().GetIdleTime(eTimeSumType), "0.000") & " min"
               Else
@@ -1541,7 +1541,7 @@ Err_Handler:
 
         End If
 
-      Case modMain.enumBalancing2DScaleModes.SB_WORKPLACES
+      Case modMain.enumBalancing2DScaleModes.SB_WORKPLACES_ONLY
         'This is the carriage return function, instead to write
         'cut down to Station with too many workplaces, it writes down a linecarriage at the level
         'of the first WorkplaceColumn of the next row
@@ -1556,7 +1556,7 @@ Err_Handler:
                 If pContainerArea.eSide = modMain.enumSide.S_RIGHT Then
                   lResultCoordinate = CInt(pContainerArea.pGeometry.Width + pContainerArea.oStation.collWorkPlace.Item(1).pGeometry.Width * dBalancing2DScaleFactor * pContainerArea.oStation.collWorkPlace.Count + pContainerArea.oStation.collWorkPlace.Count * 10)
                 End If
-              Case modMain.enumClassType.CT_MATERIAL_RELATION
+              Case modMain.enumClassType.CT_MATERIALRELATION
                 Dim WorkplaceWidthOriginal As Integer
                 Dim TotalWorkplaceWidthConsumeByBalancing As Integer
                 Dim AllowedStationWidth As Double
@@ -1624,7 +1624,7 @@ Err_Handler:
           lResultCoordinate = CInt(lCoordinate * Me.dBalancing2DScaleFactor)
         End If
 
-      Case modMain.enumBalancing2DScaleModes.SB_WORKPLACES
+      Case modMain.enumBalancing2DScaleModes.SB_WORKPLACES_ONLY
         'This is the carriage return function, instead to write
         'cut down to Station with too many workplaces, it writes down a linecarriage at the level
         'of the first WorkplaceColumn of the next row

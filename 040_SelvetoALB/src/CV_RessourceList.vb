@@ -93,7 +93,7 @@ Partial Class CV_RessourceList
 
         ' Objects that already belong to the bar-graph view are not looked up.
         If oScreenObject.eView <> enumView.V_BARGRAPH Then
-            oCVScreenObject = m_dictScreenObjects.Item(CV_ScreenObject.buildKey(oScreenObject.sOID, enumView.V_BARGRAPH, enumHint.H_NOTHING))
+            oCVScreenObject = m_dictScreenObjects.ItemByKey(CV_ScreenObject.buildKey(oScreenObject.sOID, enumView.V_BARGRAPH, enumHint.H_NOTHING))
             If IsSomething(oCVScreenObject) Then
                 m_AddFlow.SelectedItem = oCVScreenObject.oNode
                 SetSelectedNode = m_AddFlow.SelectedItem

@@ -35,7 +35,7 @@ Friend Class CV_ViewController
     End Sub
 
     ' -----------------------------------------------------------------------------------------------------------------------------------------'
-    Public Sub Submit(ByRef oDataObject As _CDDataObject, ByRef eHint As enumHint)
+    Public Sub Submit(ByRef oDataObject As _CDDataObject, Optional ByRef eHint As enumHint = enumHint.H_UPDATE)
         ' -----------------------------------------------------------------------------------------------------------------------------------------'
         m_dictChanges.Add(oDataObject, eHint)
         oCDAta.SetDirty(True)
@@ -113,7 +113,7 @@ lTryAgain:
                     Loop
 
 
-                Case enumReturnValue.RV_NO_CHANGE
+                Case enumReturnValue.RV_TRUE_NO_DATA_CHANGE
 
                     ' RV_NO_CHANGE still refreshes the views if something was submitted, so views
                     ' cannot be left showing stale data.
@@ -840,12 +840,12 @@ lExit:
 
         Select Case oCV_Balancing.eProcessModeALBZeit
 
-            Case enumProcessMode.ePROCESS_ALB
+            Case enumProcessMode.PM_WORKAREA
 
                 oCApp.frmmain.cmdProcessColor.Text = TT("Work area")
 
 
-            Case enumProcessMode.ePROCESS_WORK_HEIGHT
+            Case enumProcessMode.PM_HEIGHT
 
                 oCApp.frmmain.cmdProcessColor.Text = TT("Work height")
 

@@ -31,7 +31,7 @@ Friend Class CV_ViewSupport
             ' DrawColor keep the link's current color.
             Select Case oRelation.eRelationType
 
-            Case enumRelation.PROC_PROC
+            Case enumRelation.REL_Normalrelation
                 ' Visible Process dependencies
                 .DrawWidth = 1
                 .DashStyle = Drawing.Drawing2D.DashStyle.Solid

@@ -973,15 +973,15 @@ ERROR_HANDLER:
 
                 Select Case m_eDisplayedWPValue
                     ' DW_UTILISATION shows the weighted net time in minutes, not a percentage.
-                    Case enumDisplayWPValue.DW_UTILISATION
+                    Case enumDisplayWPValue.WPV_TOTAL_WORKTIME
                         strText3 = VB6.Format(oWorkplace.GetActiveRelWPList().GetNetTime(enumTimeSumType.TST_WEIGHTED, False), "0.000") & " min"
-                    Case enumDisplayWPValue.DW_UTILISATION_PERCENT
+                    Case enumDisplayWPValue.WPV_UTILIZATION_TOTAL
                         ' Utilisation is a fraction formatted as a percentage, so 0.857 becomes
                         ' "85.70%". Both percent modes show the same value.
                         strText3 = VB6.Format(oWorkplace.GetUtilisation(oCDAta.GetActiveModel, enumTimeSumType.TST_WEIGHTED, False), "0.00%")
-                    Case enumDisplayWPValue.DW_UTILISATION_PERCENT_IDLE_TIME
+                    Case enumDisplayWPValue.WPV_UTILIZATION_VALUE_ADDING
                         strText3 = VB6.Format(oWorkplace.GetUtilisation(oCDAta.GetActiveModel, enumTimeSumType.TST_WEIGHTED, False), "0.00%")
-                    Case enumDisplayWPValue.DW_IDLE_TIME
+                    Case enumDisplayWPValue.WPV_IDLE_TIME
                         strText3 = VB6.Format(oWorkplace.GetActiveRelWPList.GetIdleTime(enumTimeSumType.TST_WEIGHTED), "0.000") & " min"
                 End Select
 
@@ -1935,13 +1935,13 @@ ERROR_HANDLER:
         Dim oSize1 As SizeF
 
         Select Case oCDAta.oLine.eBodyDirection
-            Case enumBodyDirection.BD_North
+            Case enumBodyDirection.BD_UP
                 strFileName = "balancing_cart.gif"
-            Case enumBodyDirection.BD_West
+            Case enumBodyDirection.BD_LEFT
                 strFileName = "balancing_cart360.gif"
-            Case enumBodyDirection.BD_South
+            Case enumBodyDirection.BD_DOWN
                 strFileName = "balancing_cart180.gif"
-            Case enumBodyDirection.BD_East
+            Case enumBodyDirection.BD_RIGHT
                 strFileName = "balancing_cart90.gif"
         End Select
 

@@ -215,7 +215,7 @@ Friend Class CV_WorkplaceList
 					Select Case oCV_Balancing.eViewModeALBZeit
 						Case enumViewMode.VM_UNWEIGHTED
 							eMode = enumTimeSumType.TST_WEIGHTED
-						Case enumViewMode.VM_WEIGHTED
+						Case enumViewMode.VM_TIME
 							eMode = enumTimeSumType.TST_WEIGHTED
 						Case enumViewMode.VM_MAXCAR
 							eMode = enumTimeSumType.TST_MAXCAR
@@ -453,7 +453,7 @@ Friend Class CV_WorkplaceList
 ' On error the workplace is cleared, the form is hidden and the function returns False.
 Err_Function:
         If Err.Number Then
-            gReportError("CV_WorkplaceList::Show")
+            gReportError("CV_WorkplaceList::Show", Err.Number, Err.Description)
             m_oWorkplace = Nothing
             oForm.Visible = False
         End If

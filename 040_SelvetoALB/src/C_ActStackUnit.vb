@@ -46,9 +46,9 @@ Friend Class C_ActStackUnit
 
         ' Only these two actions get a text; any other action leaves sText unset.
         Select Case mvaroAction.eAction
-            Case enumAction.A_CALCULATE_AGAIN
+            Case enumAction.A_AUTOREBALANCE
                 mvarsText = "Recalculate again"
-            Case enumAction.A_MOVE_PROCESS
+            Case enumAction.A_PROCESSMOVE
                 ' The third object is either the process the moved one now precedes or, otherwise,
                 ' the target workplace.
                 If TypeOf oAction.oObject3 Is CD_Process Then

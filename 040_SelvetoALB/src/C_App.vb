@@ -352,7 +352,7 @@ Friend Class C_App
     End Sub
 
     Public Sub ShowProgress(ByVal bShow As Boolean,
-                            ByVal lActual As Integer,
+                            Optional ByVal lActual As Integer = 0,
                             Optional ByRef sTitle As String = "",
                             Optional ByRef lMin As Integer = Nothing,
                             Optional ByRef lMax As Integer = Nothing,
@@ -868,7 +868,7 @@ ERR_InitApp:
             eBalancingType = oCDataMan.DetectBalancingType(iAllowedWorkareaCount)
 
             Select Case eBalancingType
-                Case enumBalancingType.BT_ALBTRA_VIA_GUI
+                Case enumBalancingType.BT_NOTHING
                     oCDAta.SetNewBalancing(True)
 
                     oCDAta.WPCFillAllowedBodyPoints(eBalancingType)
@@ -883,14 +883,14 @@ ERR_InitApp:
                         oCDAta.WPCFillAllowedWorkAreas(enumBalancingType.BT_FREE_WORKPLACES, iAllowedWorkareaCount)
                     End If
 
-                Case enumBalancingType.BT_ALB_VIEW
+                Case enumBalancingType.BT_THREE_WORKPLACES
                     oCDAta.WPCFillAllowedBodyPoints(eBalancingType)
                     oCDAta.WPCFillAllowedWorkAreas(eBalancingType, 4)
-                Case enumBalancingType.BT_ALBTRA_VIA_TEMPLATE
+                Case enumBalancingType.BT_FREE_WORKPLACES
                     oCDAta.WPCFillAllowedBodyPoints(eBalancingType)
                     ' Returning False makes InitApp abort with its own message.
                     If oCDataMan.LoadAllowedWorkAreas(iAllowedWorkareaCount) = False Then Return False
-                Case enumBalancingType.BT_UNKNOWN
+                Case enumBalancingType.BT_ERROR
                     Throw New CE_InitAppException(TT("Detection of the balancing type failed."))
                 Case Else
                     ' Unexpected types raise a plain ApplicationException, which InitApp's general

@@ -201,7 +201,7 @@ Friend Class C_GeometryEx
             Case enumClassType.CT_STATION
                 oStatLayout = oActObject
                 GlobalX = oStatLayout.pGeometry.RealX + oStatLayout.oLine.pGeometry.GlobalX
-            Case enumClassType.CT_CONTAINERAREA
+            Case enumClassType.CT_CONTAINER_AREA
                 oCA = oActObject
                 GlobalX = oCA.pGeometry.RealX + oCA.oStation.pGeometry.GlobalX
             Case enumClassType.CT_MATERIALRELATION
@@ -235,7 +235,7 @@ Friend Class C_GeometryEx
             Case enumClassType.CT_STATION
                 oStatLayout = oActObject
                 GlobalY = oStatLayout.pGeometry.RealY + oStatLayout.oLine.pGeometry.GlobalY
-            Case enumClassType.CT_CONTAINERAREA
+            Case enumClassType.CT_CONTAINER_AREA
                 oCA = oActObject
                 GlobalY = oCA.pGeometry.RealY + oCA.oStation.pGeometry.GlobalY
             Case enumClassType.CT_MATERIALRELATION
@@ -312,7 +312,7 @@ ErrHandler:
                 TransformRealYToInternal = m_RealY * -1
             Case enumClassType.CT_STATION
                 TransformRealYToInternal = m_RealY * -1
-            Case enumClassType.CT_CONTAINERAREA
+            Case enumClassType.CT_CONTAINER_AREA
                 oCA = oActObject
                 TransformRealYToInternal = (oCA.oStation.pGeometry.Width - Width) / 2 - m_RealY
             Case enumClassType.CT_MATERIALRELATION
@@ -399,7 +399,7 @@ ErrHandler:
             Case enumClassType.CT_STATION
                 TransformInternalYToReal = m_Y * -1
                 Exit Function
-            Case enumClassType.CT_CONTAINERAREA
+            Case enumClassType.CT_CONTAINER_AREA
                 oCA = oActObject
                 TransformInternalYToReal = (oCA.oStation.pGeometry.Width - Width) / 2 - m_Y
             Case enumClassType.CT_MATERIALRELATION
@@ -468,7 +468,7 @@ Errorhandler:
                 oGeometry.RealX = m_X
                 oGeometry.RealY = m_Y * -1
                 oGeometry.RealZ = m_Z
-            Case enumClassType.CT_CONTAINERAREA
+            Case enumClassType.CT_CONTAINER_AREA
                 oCA = oActObject
                 oGeometry.RealX = m_X
                 ' Width is this geometry's own, even when a different object is passed in.
@@ -550,7 +550,7 @@ NormalExit:
                 oGeometry.X = m_RealX
                 oGeometry.Y = m_RealY * -1
                 oGeometry.Z = m_RealZ
-            Case enumClassType.CT_CONTAINERAREA
+            Case enumClassType.CT_CONTAINER_AREA
                 oCA = oActObject
                 oGeometry.X = m_RealX
                 oGeometry.Y = (oCA.oStation.pGeometry.Width - Width) / 2 - m_RealY
@@ -618,7 +618,7 @@ NormalExit:
                 oStatLayout.pGeometry.X = m_RealX                                               ' Plats etc. "angeflanscht", somit abs0 in CATIA == abs 0 in Balancing!
                 oStatLayout.pGeometry.Y = m_RealY * -1                                          ' y Koordinate passt dann
                 oStatLayout.pGeometry.Z = m_RealZ
-            Case enumClassType.CT_CONTAINERAREA
+            Case enumClassType.CT_CONTAINER_AREA
                 oCA = oObject
                 oCA.pGeometry.X = m_RealX
                 oCA.pGeometry.Y = (oCA.oStation.pGeometry.Width - Width) / 2 - m_RealY
@@ -639,7 +639,7 @@ NormalExit:
                     oMaterialRelation.pGeometry.Z = 0
                 End If
 
-            Case enumClassType.CT_GRAPHIC_INFO
+            Case enumClassType.CT_GRAPHICINFO
                 oGraph = oObject
                 If oGraph.oMatRelation.bIsInShelf = True Then
                     ' In a shelf, X is measured from the shelf's outer centre. Example: RealX 0,
@@ -723,7 +723,7 @@ NormalExit:
                     m_RealY = (m_Y - 60) * -1
                 End If
                 m_RealZ = m_Z
-            Case enumClassType.CT_CONTAINERAREA
+            Case enumClassType.CT_CONTAINER_AREA
                 oCA = oActObject
                 m_RealX = m_X
                 ' Always use Y width from <line> layout
@@ -943,7 +943,7 @@ Errorhandler:
                     Dim oSize As New Size(Length, Width)
                     GetAbsolutePosition = New Rectangle(oPath, oSize)
 
-                Case enumClassType.CT_CONTAINERAREA
+                Case enumClassType.CT_CONTAINER_AREA
                     Dim oContainerArea As CD_ContainerArea
                     oContainerArea = m_oObject
 

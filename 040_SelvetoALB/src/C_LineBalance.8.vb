@@ -42,7 +42,7 @@ Partial Friend Class C_LineBalance
                     End If
 
                     'MatRel auf den neuen Punkt setzen
-                    Call oContainerArea.oOutsideCorner.AddMatRel(oMatRel, bUpdateSort:=False, bIsUserInteraction:=True, bInhibitCleanUp:=True)
+                    Call oContainerArea.oOutsideCorner.AddMatRel(oMatRel, bShowShelfIsFullHint:=True)
                 End If
 
             Next

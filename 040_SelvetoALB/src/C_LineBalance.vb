@@ -407,15 +407,15 @@ Error_Renamed:
         Return enumClassType.CT_STATION
     End Function
 
-    Private Function sName() As String
+    Private Function sName() As String Implements _CDDataObject.sName
         Return ""
     End Function
 
-    Private Function sOID() As String
+    Private Function sOID() As String Implements _CDDataObject.sOID
         Return ""
     End Function
 
-    Private Function sOIDReal() As String
+    Private Function sOIDReal() As String Implements _CDDataObject.sOIDReal
         Return ""
     End Function
 

@@ -42,7 +42,7 @@ Partial Friend Class C_LineBalance
 		
 		Try
 			Select Case oAction.eAction
-				Case modMain.enumAction.AC_MOVE_PROCESS
+				Case modMain.enumAction.A_PROCESSMOVE
 					
 					' A process target supplies both the insert position and its workplace. Any
 					' other object is taken as the workplace itself. If oObject3 is Nothing, both
@@ -66,7 +66,7 @@ Partial Friend Class C_LineBalance
 						lReturn = lMoveProcesses(oProcessColl, CADProcess, oWorkplace)
 					End If
 					
-				Case modMain.enumAction.AC_MoveMaterialRelation
+				Case modMain.enumAction.A_CONTAINERMOVE
 					
 					Dim lStationLength As Integer
 					lStationLength = oCDAta.oCSettings.oProject.DefaultStationLength
@@ -121,7 +121,7 @@ Partial Friend Class C_LineBalance
 					
 					lReturn = lMoveContainer(MateriaRel1, MatRel, ContainerArea1)
 					
-				Case modMain.enumAction.AC_InsertProcess
+				Case modMain.enumAction.A_PROCESSESMOVE
 					
 					Dim boolCheck As Boolean '# used to check if it is worth to continue doing the rest of this code because oAction.oObject3 is nothing
 					boolCheck = False
@@ -143,7 +143,7 @@ Partial Friend Class C_LineBalance
 						End If
 					End If
 					
-				Case modMain.enumAction.AC_MoveMaterialRelationToShelf
+				Case modMain.enumAction.A_ADD_CONTAINER_TO_SHELF
 					
 					MatRel = oAction.oObject3
 					MateriaRel1 = oAction.oObject2
@@ -220,7 +220,7 @@ Partial Friend Class C_LineBalance
 							MsgBox(TT("The container does not fit in this shelf"), MsgBoxStyle.Exclamation)
 					End Select
 					
-				Case modMain.enumAction.AC_MaterialRelationshiftShelf
+				Case modMain.enumAction.A_ADD_CONTAINER_TO_SHELF_NEW
 					
 					'It is called from the more Balancing view
 					MatRel = oAction.oObject3
@@ -380,11 +380,11 @@ Partial Friend Class C_LineBalance
 					
 					lReturn = modMain.enumReturnValue.RV_TRUE
 					
-				Case modMain.enumAction.AC_RemoveProcess
+				Case modMain.enumAction.A_REMOVE_PROCESSES
 					
 					lReturn = lRemoveProcesses(oAction.oObject2)
 					
-				Case modMain.enumAction.AC_INSERTSTANDARDPROC
+				Case modMain.enumAction.A_INSERT_STANDARD_PROCESSES
 					
 					Dim boolCheck As Boolean '# used to check if it is worth to continue doing the rest of this code because oAction.oObject3 is nothing
 					boolCheck = False
@@ -403,7 +403,7 @@ Partial Friend Class C_LineBalance
 						lReturn = lInsertStandardProcesses(oAction.oObject2, CADProcess, oWorkplace)
 					End If
 					
-				Case modMain.enumAction.AC_ShowMoreContainers
+				Case modMain.enumAction.A_DIRECTION_CLICK
 					
 					If IsSomething(oAction.oObject3) Then
 						If TypeOf oAction.oObject3 Is CD_OutsideCorner Then
@@ -414,7 +414,7 @@ Partial Friend Class C_LineBalance
 						lReturn = lShowMoreContainers(oOCorner, oAction.oObject2)
 					End If
 					
-				Case modMain.enumAction.AC_CheckAllowLeftMove
+				Case modMain.enumAction.A_REARRANGE_MATAREA
 					
 					If IsSomething(oAction.oObject) Then
 						If TypeOf oAction.oObject Is CD_ContainerArea Then

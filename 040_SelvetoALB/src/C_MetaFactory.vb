@@ -19,10 +19,10 @@ Friend Class C_MetaFactory
         Dim oI_Factory As I_Factory
 
         Select Case eBDSSource
-            Case enumBDSSource.E5_CLIENT
+            Case enumBDSSource.BDS_E5Client
                 oI_Factory = New CE5_Factory()
 
-            Case enumBDSSource.XML_CLIENT
+            Case enumBDSSource.BDS_XMLFile
                 oI_Factory = New CV6_Factory()
 
             Case Else

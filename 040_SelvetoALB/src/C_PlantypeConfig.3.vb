@@ -15,16 +15,6 @@ Imports EPBalancing.modS_HelperFunctions
 Partial Class C_PlantypeConfig
 
 #Region "Constant"
-    ''' <summary>
-    ''' Root settings path for the Operation. Its Type, Attribute and Value entries hold the
-    ''' element's type, key attribute and label.
-    ''' </summary>
-    Private Const sConstCfgProc As String = "Balancing/configuration/ALB/Process"
-    ''' <summary>
-    ''' The trailing slash is required because slot names such as "Attribute1" are appended directly
-    ''' to this path.
-    ''' </summary>
-    Private Const sConstCfgProcAttr As String = "Balancing/configuration/ALB/Process/Attributes/"
 #End Region 'Constant
 
 #Region "Set Data"

@@ -11,14 +11,6 @@ Partial Friend Class C_PlantypeConfig
 
 #Region "Constants"
 
-    ''' <summary>
-    ''' Node passed to SetConfigType for the process type, attribute and value.
-    ''' </summary>
-    Private Const scPathTSA As String = "Balancing/configuration/ALB/TSA"
-    ''' <summary>
-    ''' Unlike scPathTSA, this ends in a slash. It is the node handed to lReadUdfAttributes.
-    ''' </summary>
-    Private Const scPathTSAAttr As String = "Balancing/configuration/ALB/TSA/Attributes/"
 
 #End Region
 

@@ -42,24 +42,24 @@ Friend Class C_StationHeight
 
             ' Every hit leaves the True set above and exits, so the order of the checks does not
             ' change the result.
-            If Me.MatchesExact(enumStationHeight.SH_SCAFFOLD) Then
+            If Me.MatchesExact(enumStationHeight.SH_VERYHIGH) Then
                 'station is SC
-                If oComp.Matches(enumStationHeight.SH_SCAFFOLD) Then
+                If oComp.Matches(enumStationHeight.SH_VERYHIGH) Then
                     Exit Function
                 End If
             End If
 
 
-            If Me.MatchesExact(enumStationHeight.SH_STD_HIGH) Then
+            If Me.MatchesExact(enumStationHeight.SH_HIGH) Then
                 'station is H2
-                If oComp.Matches(enumStationHeight.SH_STD_HIGH) Then
+                If oComp.Matches(enumStationHeight.SH_HIGH) Then
                     Exit Function
                 End If
             End If
 
-            If Me.MatchesExact(enumStationHeight.SH_HIGH_FLOOR) Then
+            If Me.MatchesExact(enumStationHeight.SH_MEDIUM) Then
                 'station is HI
-                If oComp.Matches(enumStationHeight.SH_HIGH_FLOOR) Then
+                If oComp.Matches(enumStationHeight.SH_MEDIUM) Then
                     Exit Function
                 End If
             End If
@@ -72,9 +72,9 @@ Friend Class C_StationHeight
 
             End If
 
-            If Me.MatchesExact(enumStationHeight.SH_STD_LOW) Then
+            If Me.MatchesExact(enumStationHeight.SH_VERYLOW) Then
                 'station is L2
-                If oComp.Matches(enumStationHeight.SH_STD_LOW) Then
+                If oComp.Matches(enumStationHeight.SH_VERYLOW) Then
                     Exit Function
                 End If
             End If
@@ -89,13 +89,13 @@ Friend Class C_StationHeight
     ''' nor low.
     ''' </summary>
     Public Function bIsHigh() As Boolean
-        bIsHigh = (Me.MatchesExact(enumStationHeight.SH_SCAFFOLD) Or Me.MatchesExact(enumStationHeight.SH_STD_HIGH)) _
-                        And Not (Me.MatchesExact(enumStationHeight.SH_STD_LOW) Or Me.MatchesExact(enumStationHeight.SH_LOW))
+        bIsHigh = (Me.MatchesExact(enumStationHeight.SH_VERYHIGH) Or Me.MatchesExact(enumStationHeight.SH_HIGH)) _
+                        And Not (Me.MatchesExact(enumStationHeight.SH_VERYLOW) Or Me.MatchesExact(enumStationHeight.SH_LOW))
     End Function
 
     Public Function bIsLow() As Boolean
-        bIsLow = (Me.MatchesExact(enumStationHeight.SH_STD_LOW) Or Me.MatchesExact(enumStationHeight.SH_LOW)) _
-      And Not (Me.MatchesExact(enumStationHeight.SH_SCAFFOLD) Or Me.MatchesExact(enumStationHeight.SH_STD_HIGH))
+        bIsLow = (Me.MatchesExact(enumStationHeight.SH_VERYLOW) Or Me.MatchesExact(enumStationHeight.SH_LOW)) _
+      And Not (Me.MatchesExact(enumStationHeight.SH_VERYHIGH) Or Me.MatchesExact(enumStationHeight.SH_HIGH))
     End Function
 
     Public Sub SetHeight(ByVal eData As enumStationHeight)
@@ -162,12 +162,12 @@ Friend Class C_StationHeight
         ElseIf lHeight <= enumStationHeight.SH_UNDEFINED Or lHeight > 5 Then
             Matches = True
         Else
-            If lHeight < enumStationHeight.SH_SCAFFOLD Then
+            If lHeight < enumStationHeight.SH_VERYHIGH Then
                 If MatchesExact(lHeight + 1) Then
                     Matches = True
                 End If
             End If
-            If lHeight > enumStationHeight.SH_STD_LOW Then
+            If lHeight > enumStationHeight.SH_VERYLOW Then
                 If MatchesExact(lHeight - 1) Then
                     Matches = True
                 End If

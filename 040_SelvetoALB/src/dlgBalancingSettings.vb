@@ -15,11 +15,11 @@ Friend Class dlgBalancingSettings
 		
 		Select Case m_eMode
 			
-			Case enumShowMode.MODE_PROCESS_BALANCING
+			Case enumShowMode.SM_E5
 				
-			Case enumShowMode.MODE_PROCESSOR
+			Case enumShowMode.SM_NEW
 				
-			Case enumShowMode.MODE_USER
+			Case enumShowMode.SM_READONLY
 				
 				txtLine.Text = oCDAta.oLine.sName
 				txtProzessGraph.Text = oCDAta.oCSettings.oProject.sProcName
@@ -52,7 +52,7 @@ Friend Class dlgBalancingSettings
 				optZufaellig.Checked = True
 			Case enumWPSelection.WPS_USE_MINLOAD, enumWPSelection.WPS_ENUMERATE_MINIMUM
 				optMinSTAZeit.Checked = True
-			Case enumWPSelection.WPS_UNDEF
+			Case enumWPSelection.WPS_UNDEFINED
 				MsgBox("dlgBalancingSettings::InitData Error")
 			Case Else
 				MsgBox("dlgBalancingSettings::InitData Error")
@@ -66,11 +66,11 @@ Friend Class dlgBalancingSettings
 		
 		Select Case m_eMode
 			
-			Case enumShowMode.MODE_PROCESS_BALANCING
+			Case enumShowMode.SM_E5
 				Text = TT("Parameter for Automatic Balancing")
 				
 				
-			Case enumShowMode.MODE_PROCESSOR
+			Case enumShowMode.SM_NEW
 				Text = TT("Parameters for new planning")
 				
 				
@@ -84,7 +84,7 @@ Friend Class dlgBalancingSettings
 				ToolTip1.SetToolTip(cmdStarten, TT("accept parameter(s)"))
 				cmdAbbruch.Top = CInt(VB6.TwipsToPixelsY(4000))
 				
-			Case enumShowMode.MODE_USER
+			Case enumShowMode.SM_READONLY
 				Text = TT("Planning-Parameter")
 				
 				Me.Height = CInt(VB6.TwipsToPixelsY(4500))

@@ -1,9 +1,9 @@
 Option Strict Off
 Option Explicit On
 
-Imports orp = Selveto.ALB.Model
-Imports E5PdcExport = Interop.EPIPDCLIENTLib
-Imports E5Xsystems = Interop.CSOBJECTCACHELib
+Imports orp = Selveto.ALB
+Imports E5PdcExport = EPIPDCLIENTLib
+Imports E5Xsystems = CSObjectCacheLib
 
 Friend Class dlgCustomerWorkareas
 	Inherits System.Windows.Forms.Form

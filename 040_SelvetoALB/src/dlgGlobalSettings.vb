@@ -121,11 +121,11 @@ Partial Friend Class dlgGlobalSettings
         ' cmbTSAMode stays disabled and SaveData never writes eTsaOption, so this only shows the
         ' current option.
         Select Case oGlobalSettings.eTsaOption
-            Case enumTSAOptions.TSAOPT_ALWAYSSAVE
+            Case enumTSAOptions.TSA_SaveTSAs
                 cmbTSAMode.SelectedIndex = 0
-            Case enumTSAOptions.TSAOPT_ASK
+            Case enumTSAOptions.TSA_AskForTSAs
                 cmbTSAMode.SelectedIndex = 1
-            Case enumTSAOptions.TSAOPT_NEVERSAVE
+            Case enumTSAOptions.TSA_NoTSA
                 cmbTSAMode.SelectedIndex = 2
         End Select
     End Sub
@@ -232,7 +232,7 @@ Partial Friend Class dlgGlobalSettings
         Dim vol As CD_MaterialRelation
         Dim oTry As CD_Process
         Dim oTry2 As CD_ProductVariant
-        Dim oObject As CDBase._CDDataObject
+        Dim oObject As _CDDataObject
         Dim eHint As enumHint
 
         oGlobalSettings.bLoadPartsPerInstanceModel = IIf(chkLoadPartsPerInstanceModel.CheckState = System.Windows.Forms.CheckState.Checked, True, False)

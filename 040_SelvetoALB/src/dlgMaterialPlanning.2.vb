@@ -91,11 +91,11 @@ Partial Friend Class dlgMaterialPlanning
                 End If
 
                 Select Case m_oMatRelation.eSelectedTab
-                    Case enumMaterialPlaningTab.MPTAB_MONT1
+                    Case enumMaterialPlaningTab.MPTAB_MONTAGE
                         lContainerPrinciple = cmbStapel.Text
                         lContainerQuantity = txtBeschickung.Text
 
-                    Case enumMaterialPlaningTab.MPTAB_MONT2
+                    Case enumMaterialPlaningTab.MPTAB_MONTAGENEW
                         lContainerQuantity = txtContainerCount.Text
                         lContainerPrinciple = txtContainerPrinciple.Text
 
@@ -132,7 +132,7 @@ Partial Friend Class dlgMaterialPlanning
 
             'MontageÄnderungen für die Gruppierung 10.12.2000
             Select Case m_oMatRelation.eSelectedTab
-                Case enumMaterialPlaningTab.MPTAB_MONT1
+                Case enumMaterialPlaningTab.MPTAB_MONTAGE
                     If optFixLength(1).Checked Then
                         m_ChangedVars.sFixDepth = txtFixTiefe.Text
                         m_ChangedVars.sFixLength = txtFixLaenge.Text
@@ -152,7 +152,7 @@ Partial Friend Class dlgMaterialPlanning
                         ' InvalidCastException on non-numeric input.
                         m_ChangedVars.lContainerQuantity = m_oMatRelation.lContainerQuantity(CShort(txtBeschickung.Text), m_ChangedVars.dSafety)
                     End If
-                Case enumMaterialPlaningTab.MPTAB_MONT2
+                Case enumMaterialPlaningTab.MPTAB_MONTAGENEW
                     lContainerHeight = m_lContainersPerRow
                     m_ChangedVars.bRotated = chkRotated.CheckState
 
@@ -187,7 +187,7 @@ Partial Friend Class dlgMaterialPlanning
                         oCViewController.Submit(oMatToRelation, enumHint.H_UPDATE)
                     Next 'Next Partbin Relation
 
-                Case enumMaterialPlaningTab.MPTAB_FESTEFLAECHE
+                Case enumMaterialPlaningTab.MPTAB_FIXEDAREA
                     m_ChangedVars.sFixDepth = txtFixDepth.Text
                     m_ChangedVars.sFixLength = txtFixLength.Text
                     bFixedLength = True

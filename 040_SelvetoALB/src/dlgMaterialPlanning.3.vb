@@ -244,7 +244,7 @@ ERROR_HANDLER:
                 Dim oShelfMatRel As CD_MaterialRelation
                 ' Sums all relations on this shelf level. This relation's own entry is replaced by
                 ' the newly planned width, so its old length is not counted.
-                For Each oShelfMatRel In m_oMatRelation.oShelf.Item(m_oMatRelation.lShelfLevel)
+                For Each oShelfMatRel In m_oMatRelation.oShelf.collMatRelation(m_oMatRelation.lShelfLevel)
 
                     If oShelfMatRel.sOID = m_oMatRelation.sOID Then
                         dGesamtbreite = dGesamtbreite + fContainerWidthSum

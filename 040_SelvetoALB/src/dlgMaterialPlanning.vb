@@ -201,8 +201,8 @@ Partial Friend Class dlgMaterialPlanning
 
         ' Unknown tab values fall back to Montage1.
         Select Case m_oMatRelation.eSelectedTab
-            Case enumMaterialPlaningTab.MPTAB_MONTAGE1 : m_iMPSelTab = Me.tabInputData.TabPages.IndexOf(TPMontage1)
-            Case enumMaterialPlaningTab.MPTAB_MONTAGE2 : m_iMPSelTab = Me.tabInputData.TabPages.IndexOf(TPMontage2)
+            Case enumMaterialPlaningTab.MPTAB_MONTAGE : m_iMPSelTab = Me.tabInputData.TabPages.IndexOf(TPMontage1)
+            Case enumMaterialPlaningTab.MPTAB_MONTAGENEW : m_iMPSelTab = Me.tabInputData.TabPages.IndexOf(TPMontage2)
             Case enumMaterialPlaningTab.MPTAB_LOGISTIK : m_iMPSelTab = Me.tabInputData.TabPages.IndexOf(TPLogistik)
             Case enumMaterialPlaningTab.MPTAB_FIXEDAREA : m_iMPSelTab = Me.tabInputData.TabPages.IndexOf(TPFesteFlaeche)
             Case Else : m_iMPSelTab = Me.tabInputData.TabPages.IndexOf(TPMontage1)
@@ -216,7 +216,7 @@ Partial Friend Class dlgMaterialPlanning
             .lblAVO.Text = Trim$(m_oProcess.sName)        ' AVO
             .lblTTNR.Text = If(oMaterial Is Nothing, "", oMaterial.sNumber)  ' Teilenummer
             .lblAVOHaeuf.Text = CStr(m_oProcess.dCodeweight)     ' Häufigkeit
-            .lblAnz.Text = If(oMaterial Is Nothing, "", CStr(oMaterial(False)))       ' Anzahl
+            .lblAnz.Text = If(oMaterial Is Nothing, "", CStr(oMaterial.dQuantity(False)))       ' Anzahl
 
             '(4) Aktuellen Behälter laden
             If IsSomething(oContainer) Then

@@ -1,6 +1,7 @@
 Option Strict Off
 Option Explicit On
 Imports VB = Microsoft.VisualBasic
+Imports Microsoft.VisualBasic.Compatibility.VB6
 Friend Class dlgMsgBox
 	Inherits System.Windows.Forms.Form
 	
@@ -114,15 +115,15 @@ Friend Class dlgMsgBox
 		
 		'Icon visible setzen und MsgBoxTitle übergeben
         Select Case eIcon
-            Case enumMsgBoxIcon.MB_ICON_CRITICAL
+            Case enumMsgBoxIcon.MBI_CRITICAL
                 CriticalImage.Visible = True
-            Case enumMsgBoxIcon.MB_ICON_EXCLAMATION
+            Case enumMsgBoxIcon.MBI_EXCLAMATION
                 ExclamationImage.Visible = True
-            Case enumMsgBoxIcon.MB_ICON_INFORMATION
+            Case enumMsgBoxIcon.MBI_INFORMATION
                 InformationImage.Visible = True
-            Case enumMsgBoxIcon.MB_ICON_QUESTION
+            Case enumMsgBoxIcon.MBI_QUESTION
                 QuestionImage.Visible = True
-            Case enumMsgBoxIcon.MB_ICON_NONE
+            Case enumMsgBoxIcon.MBI_NONE
                 bIsIconVisible = False
                 ' Without an icon, the label starts 120 twips from the left edge.
                 MsgLabel.Left = TwipsToPixelsX(120)

@@ -21,13 +21,13 @@ Friend Class dlgProjectOpen
 		
 		modMain.oCApp.SetHourglass(True)
 		Select Case m_eDlgType
-			Case enumDlgProjectOpenAction.OPEN_DLG_SELECT
+			Case enumDlgProjectOpenAction.DLG_PO_SELECT
 				InitSelection()
-			Case enumDlgProjectOpenAction.OPEN_DLG_GET
+			Case enumDlgProjectOpenAction.DLG_PO_OPEN
 				InitOpen()
-			Case enumDlgProjectOpenAction.OPEN_DLG_DELETE
+			Case enumDlgProjectOpenAction.DLG_PO_DELETE
 				InitDelete()
-			Case enumDlgProjectOpenAction.OPEN_DLG_SAVE_AS
+			Case enumDlgProjectOpenAction.DLG_PO_SAVEAS
 				InitSaveAs(sOldName)
 		End Select
 		modMain.oCApp.SetHourglass(False)
@@ -119,9 +119,9 @@ Friend Class dlgProjectOpen
 	
 	Private Sub dlgProjectOpen_Activated(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Activated
 		Select Case m_eDlgType
-			Case enumDlgProjectOpenAction.OPEN_DLG_GET, enumDlgProjectOpenAction.OPEN_DLG_DELETE
+			Case enumDlgProjectOpenAction.DLG_PO_OPEN, enumDlgProjectOpenAction.DLG_PO_DELETE
 				lvListView.Focus()
-			Case enumDlgProjectOpenAction.OPEN_DLG_SAVE_AS
+			Case enumDlgProjectOpenAction.DLG_PO_SAVEAS
 				txtName.Focus()
 		End Select
 	End Sub
@@ -202,10 +202,10 @@ Friend Class dlgProjectOpen
 	
 	Private Sub cmdCancel_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdCancel.Click
 		Select Case m_eDlgType
-			Case enumDlgProjectOpenAction.OPEN_DLG_GET, enumDlgProjectOpenAction.OPEN_DLG_DELETE
+			Case enumDlgProjectOpenAction.DLG_PO_OPEN, enumDlgProjectOpenAction.DLG_PO_DELETE
 				' SELECT mode leaves Tag as it was.
 				Me.Tag = 0
-			Case enumDlgProjectOpenAction.OPEN_DLG_SAVE_AS
+			Case enumDlgProjectOpenAction.DLG_PO_SAVEAS
 				Me.Tag = ""
 		End Select
 		Me.Hide()
@@ -215,14 +215,14 @@ Friend Class dlgProjectOpen
 		Dim strOIDReal As String
 		
 		Select Case m_eDlgType
-			Case enumDlgProjectOpenAction.OPEN_DLG_SELECT, enumDlgProjectOpenAction.OPEN_DLG_GET
+			Case enumDlgProjectOpenAction.DLG_PO_SELECT, enumDlgProjectOpenAction.DLG_PO_OPEN
 				lSelect()
-			Case enumDlgProjectOpenAction.OPEN_DLG_DELETE
+			Case enumDlgProjectOpenAction.DLG_PO_DELETE
 				If Me.lvListView.SelectedItems.Count = 0 Then Exit Sub
 				
 				strOIDReal = lvListView.SelectedItems(0).SubItems(1).Text
 				PerformDelete(strOIDReal)
-			Case enumDlgProjectOpenAction.OPEN_DLG_SAVE_AS
+			Case enumDlgProjectOpenAction.DLG_PO_SAVEAS
 				PrepareSaveAs()
 		End Select
 	End Sub
@@ -238,9 +238,9 @@ Friend Class dlgProjectOpen
 	
 	Private Sub lvListView_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lvListView.SelectedIndexChanged
 		Select Case m_eDlgType
-			Case enumDlgProjectOpenAction.OPEN_DLG_GET, enumDlgProjectOpenAction.OPEN_DLG_DELETE
+			Case enumDlgProjectOpenAction.DLG_PO_OPEN, enumDlgProjectOpenAction.DLG_PO_DELETE
 				cmdClose.Enabled = True
-			Case enumDlgProjectOpenAction.OPEN_DLG_SAVE_AS
+			Case enumDlgProjectOpenAction.DLG_PO_SAVEAS
 				cmdClose.Enabled = True
 				' Picking a listed line copies its name, which the duplicate check then refuses
 				' unless it is edited.

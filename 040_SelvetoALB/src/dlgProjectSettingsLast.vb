@@ -114,9 +114,9 @@ Partial Friend Class dlgProjectSettings
         Dim iWidth As Integer
 
         Select Case m_eMode
-            Case modS_HelperFunctions.enumShowMode.MODE_TIME_PLANNING
-            Case modS_HelperFunctions.enumShowMode.MODE_NEW_PLANNING
-            Case modS_HelperFunctions.enumShowMode.MODE_CHANGE_PLANNING
+            Case modS_HelperFunctions.enumShowMode.SM_READONLY
+            Case modS_HelperFunctions.enumShowMode.SM_NEW
+            Case modS_HelperFunctions.enumShowMode.SM_E5
                 txtLine.Text = oCDAta.oLine.sName
                 txtBezeichnung.Text = oCDAta.oCSettings.oProject.sManuConcept
                 txtProzessGraph.Text = oCDAta.oCSettings.oProject.sProcName
@@ -255,7 +255,7 @@ Partial Friend Class dlgProjectSettings
             Select Case oCDAta.oCSettings.oBalancing.eLogisticsPlanning
                 ' A stored mode outside LP_NONE..LP_SamePartInSamePB falls back to the first
                 ' entry.
-                Case Is < enumLogisticsPlanning.LP_NONE, Is > enumLogisticsPlanning.LP_SamePartInSamePB
+                Case Is < enumLogisticsPlanning.LP_NONE, Is > enumLogisticsPlanning.LP_USE_MASTER_FOR_SAME_PARTS_FOR_SAME_MATERIALAREA
                     cmbLogisticsPlanning.SelectedIndex = enumLogisticsPlanning.LP_NONE
                 Case Else
                     If oFeature.IsFeatureSet(enumFeature.F_DC_CONFIG) = False Then
@@ -266,7 +266,7 @@ Partial Friend Class dlgProjectSettings
                         ' SaveData adds the one back. Keep this mapping in step with the insert
                         ' order of the combo items below.
                         iWidth = Int(oCDAta.oCSettings.oBalancing.eLogisticsPlanning)
-                        If iWidth > enumLogisticsPlanning.LP_SamePartInSameWP Then
+                        If iWidth > enumLogisticsPlanning.LP_USE_MASTER_FOR_SAME_PARTS_FOR_SAME_STATION Then
                             cmbLogisticsPlanning.SelectedIndex = iWidth - 1
                         Else
                             cmbLogisticsPlanning.SelectedIndex = oCDAta.oCSettings.oBalancing.eLogisticsPlanning
@@ -275,7 +275,7 @@ Partial Friend Class dlgProjectSettings
             End Select
         Else
             Select Case oCDAta.oCSettings.oBalancing.eLogisticsPlanning
-                Case Is < enumLogisticsPlanning.LP_NONE, Is > enumLogisticsPlanning.LP_SamePartInSamePB
+                Case Is < enumLogisticsPlanning.LP_NONE, Is > enumLogisticsPlanning.LP_USE_MASTER_FOR_SAME_PARTS_FOR_SAME_MATERIALAREA
                     cmbLogisticsPlanning.SelectedIndex = enumLogisticsPlanning.LP_NONE
                 Case Else
                     cmbLogisticsPlanning.SelectedIndex = oCDAta.oCSettings.oBalancing.eLogisticsPlanning
@@ -657,7 +657,7 @@ Partial Friend Class dlgProjectSettings
             ' Without this, an unchanged F_DC_CONFIG selection above LP_SamePartInSameWP would
             ' count as a change and start a full material-planning recalculation.
             iTmpolP = Int(oCDAta.oCSettings.oBalancing.eLogisticsPlanning)
-            If iTmpolP > enumLogisticsPlanning.LP_SamePartInSameWP Then
+            If iTmpolP > enumLogisticsPlanning.LP_USE_MASTER_FOR_SAME_PARTS_FOR_SAME_STATION Then
                 iTmpolP = iTmpolP - 1
             End If
             If cmbLogisticsPlanning.SelectedIndex <> iTmpolP Then
@@ -947,7 +947,7 @@ Partial Friend Class dlgProjectSettings
                 'check whether enable DC_CONFIG (F1 or F2 licence)
                 oCDAta.oCSettings.oBalancing.eLogisticsPlanning = cmbLogisticsPlanning.SelectedIndex
                 If oFeature.IsFeatureSet(enumFeature.F_DC_CONFIG) = True Then
-                    If cmbLogisticsPlanning.SelectedIndex > enumLogisticsPlanning.LP_SamePartInSameWP Then
+                    If cmbLogisticsPlanning.SelectedIndex > enumLogisticsPlanning.LP_USE_MASTER_FOR_SAME_PARTS_FOR_SAME_STATION Then
                         ' The combo has one entry fewer when F_DC_CONFIG is set. So an index above
                         ' LP_SamePartInSameWP is stored one higher: index LP_SamePartInSameWP + 1
                         ' is saved as LP_SamePartInSameWP + 2. InitData and the check at the top
@@ -1088,9 +1088,9 @@ Partial Friend Class dlgProjectSettings
 
         m_eMode = eMode
         Select Case m_eMode
-            Case modS_HelperFunctions.enumShowMode.MODE_CHANGE_PLANNING
+            Case modS_HelperFunctions.enumShowMode.SM_E5
                 Text = TT("Parameter for Automatic Balancing")
-            Case modS_HelperFunctions.enumShowMode.MODE_NEW_PLANNING
+            Case modS_HelperFunctions.enumShowMode.SM_NEW
                 Text = TT("Parameters for new planning")
                 ' At 96 DPI, 15 twips make one pixel, so 4900 twips is about 327 pixels.
                 Me.Height = VB6.TwipsToPixelsY(4900)
@@ -1108,7 +1108,7 @@ Partial Friend Class dlgProjectSettings
                 lblErsteStation.Visible = False
                 lblBez.Visible = True
                 lblBez.Top = VB6.TwipsToPixelsY(3800)
-            Case modS_HelperFunctions.enumShowMode.MODE_TIME_PLANNING
+            Case modS_HelperFunctions.enumShowMode.SM_READONLY
                 Text = TT("Planning-Parameter")
                 Me.Height = VB6.TwipsToPixelsY(4500)
                 cmdStarten.Visible = False

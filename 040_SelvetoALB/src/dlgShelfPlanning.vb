@@ -129,7 +129,7 @@ Partial Friend Class dlgShelfPlanning
         Dim stationname As String
         Dim areaname As String
         For i As Integer = 1 To m_oShelf.lShelfLevelsCount
-            For Each oMatRel In m_oShelf.colMaterialRelations(i)
+            For Each oMatRel In m_oShelf.collMatRelation(i)
                 If IsSomething(oMatRel.oMaterial) And oMatRel.bIsVisibleInContainerArea Then
                     If IsSomething(oMatRel.oMaterial.oContainer) Then
                         ' Station and area come from the first visible bin that has a container,
@@ -328,7 +328,7 @@ Partial Friend Class dlgShelfPlanning
                 ' H_NO_HINT and is not counted as a planning change. Otherwise only a true Modify
                 ' result marks the shelf changed and refreshes the other views.
                 If (cmdOk.Enabled = False) Or (cmdOk.Visible = False) Then
-                    oAction.lHint = enumHint.H_NO_HINT
+                    oAction.lHint = enumHint.H_NOTHING
                     .Modify(oAction)
                     UpdateContainerList()
                     lvContainers.Refresh()
@@ -406,7 +406,7 @@ Partial Friend Class dlgShelfPlanning
             oAction.eAction = enumAction.A_EDIT
 
             If (cmdOk.Enabled = False) Or (cmdOk.Visible = False) Then
-                oAction.lHint = enumHint.H_NO_HINT
+                oAction.lHint = enumHint.H_NOTHING
                 oMatRel.Modify(oAction)
                 UpdateContainerList()
                 lvContainers.Refresh()
@@ -513,12 +513,12 @@ Partial Friend Class dlgShelfPlanning
         Try
             ' Looks the bin up by the OID in the hidden column 7. If that throws, it falls back to
             ' a search over all levels for a bin with the same container, part name and process.
-            matRel = m_oShelf.colMaterialRelations(iLevelIndex).GetObjFromOID(lvContainers.Items.Item(index).SubItems(7).Text)
+            matRel = m_oShelf.collMatRelation(iLevelIndex).GetObjFromOID(lvContainers.Items.Item(index).SubItems(7).Text)
         Catch ex As Exception
             Dim iLevel As Integer
             For iLevel = firstLevelRowIndex To m_oShelf.lShelfLevelsCount
                 Dim oMatRel As CD_MaterialRelation
-                For Each oMatRel In m_oShelf.colMaterialRelations(iLevel)
+                For Each oMatRel In m_oShelf.collMatRelation(iLevel)
                     If oMatRel.oMaterial.oContainer.sName = lvContainers.Items.Item(index).SubItems(1).Text AndAlso _
                        oMatRel.oMaterial.sName = lvContainers.Items.Item(index).SubItems(2).Text AndAlso _
                        oMatRel.oMaterial.oProcess.sName = lvContainers.Items.Item(index).SubItems(4).Text Then
@@ -598,7 +598,7 @@ Partial Friend Class dlgShelfPlanning
                 iCurRow.BackColor = ColorTranslator.FromOle(BALLIST_WP_HEADER)
             End If
 
-            For Each oMatRel In m_oShelf.colMaterialRelations(LevelLoopVar)
+            For Each oMatRel In m_oShelf.collMatRelation(LevelLoopVar)
                 If IsSomething(oMatRel.oMaterial) And oMatRel.bIsVisibleInContainerArea Then
 
                     'kurze statt lange aufrufe
@@ -709,12 +709,12 @@ Partial Friend Class dlgShelfPlanning
             previousLevel = oPointedMatRel.lShelfLevel
         End If
         ' previousLevel stays 0 when no bin is pointed at, and the removal is then skipped.
-        If (previousLevel > 0) AndAlso (m_oShelf.colMaterialRelations(previousLevel).Count > 0) Then
-            m_oShelf.colMaterialRelations(previousLevel).Remove(oPointedMatRel.sOID)
+        If (previousLevel > 0) AndAlso (m_oShelf.collMatRelation(previousLevel).Count > 0) Then
+            m_oShelf.collMatRelation(previousLevel).Remove(oPointedMatRel.sOID)
         End If
         oPointedMatRel.lShelfLevel = level
         ' The moved bin always goes to the end of the target level.
-        m_oShelf.colMaterialRelations(level).AddReferenceAtEnd(oPointedMatRel, 1)
+        m_oShelf.collMatRelation(level).AddReferenceAtEnd(oPointedMatRel, 1)
         lvContainers.Update()
         UpdateContainerListforLevel()
 
@@ -761,7 +761,7 @@ Partial Friend Class dlgShelfPlanning
                 ' Different level: the bin leaves its old level collection before its level number
                 ' changes, because the removal looks it up under oMatrel.lShelfLevel.
                 If IsSomething(targetitem.SubItems(5).Text) And targetitem.SubItems(5).Text <> selecteditem.SubItems(5).Text Then
-                    m_oShelf.colMaterialRelations(oMatrel.lShelfLevel).Remove(oMatrel.sOID)
+                    m_oShelf.collMatRelation(oMatrel.lShelfLevel).Remove(oMatrel.sOID)
                     If targetitem.SubItems(5).Text <> "" Then
                         oMatrel.lShelfLevel = CInt(targetitem.SubItems(5).Text)
                     ElseIf targetitem.SubItems(7).Text = "" Then
@@ -777,28 +777,28 @@ Partial Friend Class dlgShelfPlanning
                         End If
                         oMatrel.lShelfLevel = level
                     End If
-                    If (m_oShelf.colMaterialRelations(oMatrel.lShelfLevel).Count > 0) Then
+                    If (m_oShelf.collMatRelation(oMatrel.lShelfLevel).Count > 0) Then
                         ' Dropped on a bin: insert before the first bin of that level with the
                         ' same container name. If the target's OID is still not in the level
                         ' afterwards, append the dragged bin with AddReference instead.
                         If targetitem.SubItems(7).Text <> "" Then
                             Dim iter As Integer = 1
-                            While iter <= m_oShelf.colMaterialRelations(oMatrel.lShelfLevel).Count
-                                If targetitem.SubItems(1).Text = m_oShelf.colMaterialRelations(oMatrel.lShelfLevel)(iter).oMaterial.oContainer.sName Then
-                                    m_oShelf.colMaterialRelations(oMatrel.lShelfLevel).AddReferenceAtBegining(oMatrel, iter)
+                            While iter <= m_oShelf.collMatRelation(oMatrel.lShelfLevel).Count
+                                If targetitem.SubItems(1).Text = m_oShelf.collMatRelation(oMatrel.lShelfLevel)(iter).oMaterial.oContainer.sName Then
+                                    m_oShelf.collMatRelation(oMatrel.lShelfLevel).AddReferenceAtBegining(oMatrel, iter)
                                     Exit While
                                 End If
                                 iter += 1
                             End While
-                            If Not m_oShelf.colMaterialRelations(oMatrel.lShelfLevel).IsItem(targetitem.SubItems(7).Text) Then
-                                m_oShelf.colMaterialRelations(oMatrel.lShelfLevel).AddReference(oMatrel, False, False)
+                            If Not m_oShelf.collMatRelation(oMatrel.lShelfLevel).IsItem(targetitem.SubItems(7).Text) Then
+                                m_oShelf.collMatRelation(oMatrel.lShelfLevel).AddReference(oMatrel, False, False)
                             End If
                         Else
                             ' Dropped on a closing row: the bin goes to the end of the level.
-                            m_oShelf.colMaterialRelations(oMatrel.lShelfLevel).AddReferenceAtEnd(oMatrel, 1)
+                            m_oShelf.collMatRelation(oMatrel.lShelfLevel).AddReferenceAtEnd(oMatrel, 1)
                         End If
                     Else
-                        m_oShelf.colMaterialRelations(oMatrel.lShelfLevel).AddReference(oMatrel, False, False)
+                        m_oShelf.collMatRelation(oMatrel.lShelfLevel).AddReference(oMatrel, False, False)
                     End If
                     lvContainers.Update()
                     UpdateContainerListforLevel()
@@ -806,17 +806,17 @@ Partial Friend Class dlgShelfPlanning
                     Dim targetmatrel As CD_MaterialRelation = oCDAta.GetMatRelFromOID(targetitem.SubItems(7).Text)
                     Dim matrel As CD_MaterialRelation
                     Dim targenindex As Integer
-                    For index As Integer = 1 To m_oShelf.colMaterialRelations(oMatrel.lShelfLevel).Count
-                        matrel = m_oShelf.colMaterialRelations(oMatrel.lShelfLevel)(index)
+                    For index As Integer = 1 To m_oShelf.collMatRelation(oMatrel.lShelfLevel).Count
+                        matrel = m_oShelf.collMatRelation(oMatrel.lShelfLevel)(index)
                         If matrel.sOID = targetmatrel.sOID Then
                             targenindex = index
                         End If
                     Next
-                    For ind As Integer = 1 To m_oShelf.colMaterialRelations(oMatrel.lShelfLevel).Count
-                        matrel = m_oShelf.colMaterialRelations(oMatrel.lShelfLevel)(ind)
+                    For ind As Integer = 1 To m_oShelf.collMatRelation(oMatrel.lShelfLevel).Count
+                        matrel = m_oShelf.collMatRelation(oMatrel.lShelfLevel)(ind)
                         If matrel.sOID = oMatrel.sOID Then
-                            m_oShelf.colMaterialRelations(oMatrel.lShelfLevel).Remove(oMatrel.sOID)
-                            m_oShelf.colMaterialRelations(oMatrel.lShelfLevel).AddReferenceAtBegining(oMatrel, targenindex)
+                            m_oShelf.collMatRelation(oMatrel.lShelfLevel).Remove(oMatrel.sOID)
+                            m_oShelf.collMatRelation(oMatrel.lShelfLevel).AddReferenceAtBegining(oMatrel, targenindex)
                             Exit For
                         End If
                     Next

@@ -324,7 +324,7 @@ Friend Class dlgShowConsistencyErrors
                 ' Shelf levels are numbered from 1, and Item(i) holds the material relations
                 ' stored on level i.
                 For i = 1 To oShelf.lNumberOfLevels
-                    For Each oContainerMatRel As CD_MaterialRelation In oShelf.Item(i)
+                    For Each oContainerMatRel As CD_MaterialRelation In oShelf.collMatRelation(i)
                         If oContainerMatRel.bIsVisibleInContainerArea() Then
                             ' VB Or does not short-circuit, so all three checks run for every
                             ' visible container.

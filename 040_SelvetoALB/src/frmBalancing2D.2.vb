@@ -461,8 +461,8 @@ Partial Friend Class frmBalancing2D
     Private Sub frmALB_Load(ByVal eventSender As Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
 
         Dim i As Integer
-        Dim oDragDrop As Lassalle.Flow.IDragDropProvider
-        Dim oDragDropExt As Lassalle.Flow.DragDropExtender
+        Dim oDragDrop As IDragDropProvider
+        Dim oDragDropExt As DragDropExtender
 
         Call InitAddFLowALB()
 

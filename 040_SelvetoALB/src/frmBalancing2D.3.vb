@@ -28,7 +28,7 @@ Partial Friend Class frmBalancing2D
 		Dim bReturnCode As Boolean
 		Dim lErrorNumber As Integer
 		Dim sErrorAdditionalText As String
-		Dim nAVO As _CV_NodeAVO
+		Dim nAVO As Node
 		Dim vOID As Object
 		
 		' For containers, the MouseDown before a double click sets m_SnapOn when advanced material
@@ -62,7 +62,7 @@ Partial Friend Class frmBalancing2D
 						oAction.eAction = enumAction.A_EDIT
 						oCViewController.Modify(oAction)
 						
-					Case enumClassType.CT_CONTAINERAREA
+					Case enumClassType.CT_CONTAINER_AREA
 						
 					Case enumClassType.CT_OUTSIDECORNER
 						oAction.eAction = enumAction.A_EDIT
@@ -258,7 +258,7 @@ Partial Friend Class frmBalancing2D
 							oProcessColl = Nothing
 							oCApp.frmmain.UpdateActiveProductVariantLabel()
 							
-						Case enumClassType.CT_CONTAINERAREA
+						Case enumClassType.CT_CONTAINER_AREA
 							oCApp.frmmain.UpdateActiveProductVariantLabel()
 							
 						Case enumClassType.CT_OUTSIDECORNER
@@ -305,7 +305,6 @@ ErrorHandler:
 	Private Sub AddFlowALB_MouseDownEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.MouseEventArgs) Handles AddFlowALB.MouseDown
 		Dim bReturnCode As Boolean
 		Dim enumClass As enumClassType
-		Dim oGroupInfoEntry As CD_GroupInfoEntry
 		Dim lFirstStation As Integer
 		Dim lStation As Integer
 		Dim sOIDAndZO As String

@@ -90,7 +90,7 @@ Partial Friend Class frmBalancing2D
 
             Select Case eNodeType
 
-                Case modMain.enumClassType.CT_BOARD, modMain.enumClassType.CT_LINE, modMain.enumClassType.CT_WORK_PLACE
+                Case modMain.enumClassType.CT_BOARD, modMain.enumClassType.CT_LINE, modMain.enumClassType.CT_WORKPLACE
                     GoTo lMoveToOldPosition
                 Case modMain.enumClassType.CT_SHELF
 
@@ -298,7 +298,7 @@ lMoveToOldPosition:
             End If
             eNodeType = dTest.Properties("UserData").Value
             Select Case eNodeType
-                Case modMain.enumClassType.CT_BOARD, modMain.enumClassType.CT_LINE, modMain.enumClassType.CT_WORK_PLACE
+                Case modMain.enumClassType.CT_BOARD, modMain.enumClassType.CT_LINE, modMain.enumClassType.CT_WORKPLACE
                     GoTo lMoveToOldPosition
                 Case modMain.enumClassType.CT_SHELF
 

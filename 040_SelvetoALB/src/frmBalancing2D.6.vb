@@ -149,7 +149,7 @@ Partial Friend Class frmBalancing2D
                 Me.mnuContainerAreaPopUp.Show(Me, x, y)
             ' Shelf and container relations share one menu; a relation that is neither leaves the
             ' shelf and graphic entries as they were.
-            Case enumClassType.CT_MATERIAL_RELATION_CONTAINER, enumClassType.CT_MATERIAL_RELATION_SHELF  'material
+            Case enumClassType.CT_MATERIALRELATION, enumClassType.CT_MATERIALRELATION  'material
                 cmContainers = oCViewController.GetObjectFromOID(CStr(cvPointedNode.Tag))
 
                 If cmContainers.bIsShelf Then

@@ -13,21 +13,11 @@ Partial Friend Class frmBalancing2D
     Inherits System.Windows.Forms.Form
 
 
-    ''' <summary>
-    ''' Shared, so one flag governs snapping for every instance of this form.
-    ''' </summary>
-    Private Shared m_SnapOn As Boolean
-    Private m_pContainerPos As typeLPoint
 
-    Private parallelStn As dlgParallel_Station
 
 #Region "Properties"
 
-    Friend WithEvents mnuPopupMat As ContextMenuStrip
 
-    Public WithEvents AddFlowALB As AddFlow
-    Friend WithEvents mnuContainerAreaPopUpRotatePartbins As ToolStripMenuItem
-    Friend WithEvents mnuSnapContainers As ToolStripMenuItem
 #End Region
 
 
@@ -368,7 +358,7 @@ Partial Friend Class frmBalancing2D
 
     Private Sub mnuPopUpStationTools_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles mnuPopUpStationTools.Click
         ' Tool editing goes through DoStationAction, like the parallel station actions.
-        DoStationAction(enumAction.A_TOOL_EDIT)
+        DoStationAction(enumStationAction.STA_TOOL_EDIT)
     End Sub
 
     Private Sub picSTALeiste_MouseDown(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.MouseEventArgs) Handles picSTALeiste.MouseDown
@@ -392,12 +382,12 @@ Partial Friend Class frmBalancing2D
         End If
 
         ' Sends the edit so the changed rotation flag is applied to the container area.
-        DoContainerAreaAction(enumAction.A_EDIT)
+        DoContainerAreaAction(enumContainerAreaAction.CAA_ROTATE_PARTBINS)
     End Sub
 
     Private Sub ReArrangeMaterialToolStripMenuItem_Click(eventSender As Object, eventArgs As EventArgs) Handles mnuReArrangeMaterialArea.Click
         ' Rearranging is delegated to DoContainerAreaAction with its own action code.
-        DoContainerAreaAction(enumAction.A_CONTAINER_AREA_REARRANGE)
+        DoContainerAreaAction(enumContainerAreaAction.CAA_REARRANGE_MATAREA)
     End Sub
 
     Private Sub SnapToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles mnuSnapContainers.Click

@@ -265,7 +265,7 @@ ErrorHandler:
                     Me.Focus()
 
                     ''====== Insert Drift Area =====
-                Case enumAction.A_INSERT_DRIFT_AREA
+                Case enumAction.A_LOCK
                     ' This case is reached from the Block Workplace item. It issues A_LOCK on the
                     ' workplace rather than a drift action.
                     act.SetData(oWP, enumAction.A_LOCK, Nothing, Nothing, 8)
@@ -273,14 +273,14 @@ ErrorHandler:
                     oCViewController.Modify(act)
 
                     '====== Insert Drift Area =====
-                Case enumAction.A_CREATE_DRIFT_AREA
+                Case enumAction.A_DRIFT
                     ' This case is reached from the Insert Drift Area item and issues A_DRIFT on
                     ' the workplace.
                     act.SetData(oWP, enumAction.A_DRIFT, Nothing, Nothing, 32)
 
                     oCViewController.Modify(act)
                     '===== Delete Drift Area ====
-                Case enumAction.A_DELETE_DRIFT_AREA
+                Case enumAction.A_UN_LOCK
                     ' This case is reached from the Release Workplace item and issues A_UN_LOCK on
                     ' the workplace.
                     act.SetData(oWP, enumAction.A_UN_LOCK, Nothing, Nothing, 1)
@@ -317,14 +317,14 @@ ErrorHandler:
         DoStationAction(enumAction.A_MOVE_TO + 1)
     End Sub
     Private Sub mnuPopUpListALBLockWorkplace_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuPopUpListALBLockArbeitsplatz.Click
-        DoStationAction(enumAction.A_INSERT_DRIFT_AREA + 1)
+        DoStationAction(enumAction.A_LOCK + 1)
     End Sub
     Private Sub mnuPopUpListALBCreateDrift_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuPopUpListALBCreateDrift.Click
-        DoStationAction(enumAction.A_CREATE_DRIFT_AREA + 1)
+        DoStationAction(enumAction.A_DRIFT + 1)
     End Sub
 
     Private Sub mnuPopUpListALBReleaseWorkplace_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuPopUpListALBReleaseWorkplace.Click
-        DoStationAction(enumAction.A_DELETE_DRIFT_AREA + 1)
+        DoStationAction(enumAction.A_UN_LOCK + 1)
     End Sub
     Private Sub frmListALB_MouseClick(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.MouseEventArgs) Handles Me.MouseClick
         Me.Activate()
@@ -404,7 +404,7 @@ ErrorHandler:
 
                             ' Station-class rows hold workplaces, so the object is taken as a
                             ' CD_Workplace.
-                            Case enumClassType.C_CLASS_STATION
+                            Case enumClassType.CT_STATION
                                 Dim oWP As CD_Workplace = oObj
                                 ' A drift area can be inserted only on an open workplace that has
                                 ' no process.
@@ -442,7 +442,7 @@ ErrorHandler:
                                     End If
                                 End If
 
-                            Case enumClassType.C_CLASS_PROCESS
+                            Case enumClassType.CT_PROCESS
 
                                 Dim bIsStandardProcess As Boolean = False
                                 Dim oProcess As CD_Process = oObj
@@ -501,7 +501,7 @@ ErrorHandler:
                 If e.Button = Windows.Forms.MouseButtons.Right Then
 
                     'Display Menu With Production Data
-                    oCApp.TranslateContextMenu(Me.mnuListALBPopUp)
+                    TranslateContextMenu(Me.mnuListALBPopUp)
                     ShowPopup(bInsStation, bDelStation, bDriftIns, bDriftIns, bDriftDel, bProcUnbl, bProcHighlight, bTools, e.X, e.Y)
 
                 Else

@@ -102,11 +102,11 @@ Friend Class frmProcessGraph
        ' unknown type is reported with code 9999.
        Select Case iClassType
            Case Is = enumClassType.CLASSTYPECONST_DATA
-           Case Is = enumClassType.CLASSTYPECONST_LINE
+           Case Is = enumClassType.CT_LINE
            Case Is = enumClassType.CLASSTYPECONST_WORKAREA
-           Case Is = enumClassType.CLASSTYPECONST_STATION
-           Case Is = enumClassType.CLASSTYPECONST_WORKPLACE
-           Case Is = enumClassType.CLASSTYPECONST_PROCESS
+           Case Is = enumClassType.CT_STATION
+           Case Is = enumClassType.CT_WORKPLACE
+           Case Is = enumClassType.CT_PROCESS
                oActionLoc.eAction = enumAction.A_EDIT
                oActionLoc.oObject = oCViewController.GetObjectFromOID(sOID)
                oCViewController.Modify(oActionLoc)

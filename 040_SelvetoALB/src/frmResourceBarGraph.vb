@@ -183,7 +183,7 @@ Friend Class frmResourceBarGraph
 
                 Case enumClassType.CT_INCOMING
 
-                Case enumClassType.CT_RESSOURCE
+                Case enumClassType.CT_RESOURCE
 
                     oAction.eAction = enumAction.A_EDIT
                     Call oCViewController.Modify(oAction)
@@ -250,7 +250,7 @@ Friend Class frmResourceBarGraph
 
                 Case enumClassType.CT_INCOMING
 
-                Case enumClassType.CT_RESSOURCE
+                Case enumClassType.CT_RESOURCE
 
                     oAction.eAction = enumAction.A_EDIT
                     Call oCViewController.Modify(oAction)

@@ -324,13 +324,13 @@ Friend Class frmWalkway2D
         ' The cart image matches the line's body direction. If the file is missing, nothing is
         ' added to the diagram images.
         Select Case oCData.oLine.eBodyDirection
-            Case enumBodyDirection.eFrontLeft
+            Case enumBodyDirection.BD_RIGHT
                 sFile1 = "balancing_cart.gif"
-            Case enumBodyDirection.eRearRight
+            Case enumBodyDirection.BD_UP
                 sFile1 = "balancing_cart360.gif"
-            Case enumBodyDirection.eFrontRight
+            Case enumBodyDirection.BD_LEFT
                 sFile1 = "balancing_cart180.gif"
-            Case enumBodyDirection.eRearLeft
+            Case enumBodyDirection.BD_DOWN
                 sFile1 = "balancing_cart90.gif"
         End Select
         Dim sFilePath1 As String = oCDataMan.oCE5_Client.GetDirectoryPathForPictures
@@ -391,19 +391,19 @@ Friend Class frmWalkway2D
             oNode = CType(AddFlow.SelectedItem, Lassalle.Flow.Node)
             oClassType = CType(oNode.Properties.Item("UserData").Value, enumClassType)
             sTag = CStr(AddFlow.PointedItem.tag)
-            oAction.oObject = CType(oCV_Walkway2D.ScreenObjects.ItemByOID(sTag), CV_Base).oDataObject
+            oAction.oObject = CType(oCV_Walkway2D.ScreenObjects.ItemByOID(sTag), CV_ScreenObject).oDataObject
             Select Case oClassType
-                Case enumClassType.eIWorkplace
+                Case enumClassType.CT_WORKPLACE
                     oAction.eAction = enumAction.A_EDIT
                     oCViewController.Modify(oAction)
-                Case enumClassType.eIStation
+                Case enumClassType.CT_STATION
                    
-                Case enumClassType.eIOperator
+                Case enumClassType.CT_WORKER
                     oAction.eAction = enumAction.A_EDIT
                     oCViewController.Modify(oAction)
-                Case enumClassType.eIMachine
+                Case enumClassType.CT_MACHINE
                    
-                Case enumClassType.eIProcess
+                Case enumClassType.CT_PROCESS
                     oAction.eAction = enumAction.A_EDIT
                     oCViewController.Modify(oAction)
                 Case Else

@@ -52,7 +52,7 @@ Friend Class frmWalkwayList
 			With lvWorkplaceList.GetItemAt(e.X, e.Y)
 				If Not String.IsNullOrEmpty(.Text) Then
 					
-					oWPViewObject = oCV_WalkwayList.ScreenObjects.get_ItemByLine(.Index)
+					oWPViewObject = oCV_WalkwayList.ScreenObjects.ItemByLine(.Index)
 					If IsSomething(oWPViewObject) Then
 						Call oWPViewObject.SetData(Nothing, .Index, "", Nothing, enumView.V_NOTHING, enumHint.H_NOTHING)
 						Call oCViewController.SetSelectedObject(oWPViewObject, enumView.V_WALKWAY)

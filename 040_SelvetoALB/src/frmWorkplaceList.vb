@@ -66,7 +66,7 @@ Partial Friend Class frmWorkplaceList
 
         ' The row text is the object's OID, and the screen object is looked up under that OID with
         ' V_WORKPLACE and H_NOTHING; a row without a matching entry is not selected.
-        Dim oWPScreenObject As CV_ScreenObject = oCV_WPList.ScreenObjects.Item(CV_ScreenObject.buildKey(oItem.Text, enumView.V_WORKPLACE, enumHint.H_NOTHING))
+        Dim oWPScreenObject As CV_ScreenObject = oCV_WPList.ScreenObjects.ItemByKey(CV_ScreenObject.buildKey(oItem.Text, enumView.V_WORKPLACE, enumHint.H_NOTHING))
 
         If Not IsSomething(oWPScreenObject) Then
             Exit Sub
@@ -151,7 +151,7 @@ Partial Friend Class frmWorkplaceList
             Exit Sub
         End If
 
-        Dim oWPScreenObject As CV_ScreenObject = oCV_WPList.ScreenObjects.Item(CV_ScreenObject.buildKey(oItem.Text, enumView.V_WORKPLACE, enumHint.H_NOTHING))
+        Dim oWPScreenObject As CV_ScreenObject = oCV_WPList.ScreenObjects.ItemByKey(CV_ScreenObject.buildKey(oItem.Text, enumView.V_WORKPLACE, enumHint.H_NOTHING))
 
         If Not IsSomething(oWPScreenObject) Then
             Exit Sub

@@ -39,6 +39,10 @@ Module modMain
         PM_NOTHING = 0
         PM_WORKAREA
         PM_HEIGHT
+        PM_ALB_TIME
+        PM_NORMAL
+        PM_WALKWAY_TIME
+        PM_MIXED
     End Enum
 
     ''' <summary>
@@ -54,6 +58,8 @@ Module modMain
         SB_NONE = 0
         SB_WORKPLACES_ONLY
         SB_BALANCING2D_WHOLEVIEW
+        SB_WALK
+        SB_BALANCING2D_VARIANCE
     End Enum
 
     Public Enum enumBalancing2DZoomModes
@@ -63,6 +69,7 @@ Module modMain
         ZM_WITHOUT_MATERIAL_AREA
         ZM_WHOLE_WIDTH
         ZM_ALL
+        SB_OLD_ZOOM
     End Enum
 
     Public Enum enumTSAOptions
@@ -108,6 +115,9 @@ Module modMain
         H_UPDATE
         H_DELETE
         H_INSERT
+        H_COLWORKINGUNIT_CHANGED
+        H_STATIONSPARALLEL_CHANGED
+        H_STATIONNAME_CHANGED
     End Enum
 
     Public Enum enumViewModeMixMode
@@ -119,6 +129,7 @@ Module modMain
     Public Enum enumPlanningMode
         PM_WORKPLANS = 0
         PM_VARIANT_MATRIX
+        PM_GPLIB
     End Enum
 
     'defines views
@@ -137,6 +148,9 @@ Module modMain
         V_RESOURCEBARGRAPH
         V_RES_LIST
         V_WORKPLACETOOLLIST
+        V_MULTI_RELATION
+        V_LAYOUT
+        V_WEB
     End Enum
 
     Public Enum enumViewMode
@@ -144,6 +158,21 @@ Module modMain
         VM_MAXTIME
         VM_TIME
         VM_FIXEDLENGTH
+        VM_EDIT
+        VM_REPLAY
+        VM_FIXEDWIDTH
+        VM_SEQTIME
+        VM_EXACTTIME
+        V_COMPARE
+        VM_SEQUENZ
+        VM_MOVTIME
+        VM_CUMULATED
+        VM_CURRENT
+        VM_MAXCAR
+        VM_NORMALLENGTH
+        VM_PROPERWIDTH
+        VM_SPEEDADJ
+        VM_UNWEIGHTED
     End Enum
 
     ''' <summary>
@@ -169,6 +198,11 @@ Module modMain
         SS_LOCKED = 8
         SS_MANUALLYLOCKED = 16
         SS_MANUAL_DRIFT = 32
+        SS_NOWORKINGUNIT = 64
+        SS_LOCKEDBYLOCKEDCA = 128
+        SS_PREPAREDFORDRIFT = 256
+        SS_PREPAREDFORMC = 512
+        SS_NO_DRIFT = 1024
     End Enum
 
     ''' <summary>
@@ -202,6 +236,10 @@ Module modMain
         REL_SameProcessInVariant = 3
         REL_IsAlternative = 4
         REL_AssemblyRelation = 5
+        PROC_MASTER_PROC
+        BUFFER_PROC
+        INVENT_PROC
+        BS_PROCESS
     End Enum
 
     Public Enum enumProcessPoolMode
@@ -300,6 +338,11 @@ Module modMain
         A_ASSIGN_WORKINGUNIT_TO_STATION
         A_DIRECTION_CLICK
         A_REARRANGE_MATAREA
+        A_MOVE_TO
+        A_TOOLS_VIEW
+        A_MOVE_SUBPROCESS
+        ACT_COPY
+        ACT_MOVETONEXT
     End Enum
 
     Public Enum enumShelfUndoRedo
@@ -314,6 +357,7 @@ Module modMain
         SRV_FULL
         SRV_DOESNTFIT
         SRV_ERROR
+        SRV_SHELFALREADYEXISTS
     End Enum
 
 
@@ -341,6 +385,31 @@ Module modMain
         CT_OUTSIDECORNER
         CT_DIRECTION
         CT_PAGEINFO
+        CLASSTYPECONST_DATA
+        CLASSTYPECONST_WORKAREA
+        CT_BARGRAPH
+        CT_ANNOTATION
+        CT_SHELF
+        CT_QUEUEAREA
+        CT_RESOURCE
+        CT_BOARD
+        CT_MATERIALFLOW
+        CT_AGENTGROUP
+        CT_MATERIALCONTROL
+        CT_INCOMING
+        CT_OUTGOING
+        CT_CONTROL
+        CT_CONNECTION
+        CT_STORE
+        CT_RADIO
+        CT_TOOL
+        CT_USER
+        CT_WALKWAY
+        CT_MATERIAL
+        CT_PART_ITEM
+        CT_AUTOID_VEHICLE_OPERATION
+        CT_STATION_GROUP
+        CT_EMPTY_CONTAINER_AREA
     End Enum
 
     ''' <summary>
@@ -415,6 +484,8 @@ Module modMain
         MPTAB_MONTAGENEW
         MPTAB_LOGISTIK
         MPTAB_FIXEDAREA
+        MPTAB_BRUTTO
+        MPTAB_TRANSFERBELT
     End Enum
 
 
@@ -424,6 +495,18 @@ Module modMain
         LP_USE_MASTER_FOR_SAME_PARTS
         LP_USE_MASTER_FOR_SAME_PARTS_FOR_SAME_STATION
         LP_USE_MASTER_FOR_SAME_PARTS_FOR_SAME_MATERIALAREA
+        LP_ADVANCED
+        LP_AS_ASSEMBLY
+        LP_INDIVIDUAL
+        LP_NEW
+        LP_USE_MASTER_FOR_NEW_MODE
+        LP_USE_MASTER_FOR_ALL_PROCS_NEW
+        LP_USE_MASTER_FOR_SAME_PARTS_FOR_SAME_STATION_AVAILABLE_SYSTEM
+        LP_USE_MASTER_FOR_SAME_PARTS_FOR_SAME_STATION_FLOW
+        LP_USE_MASTER_FOR_SAME_PARTS_FOR_SAME_MATERIALAREA_FLOW
+        LogPlan_PartsPerProcess
+        LogPlan_PartsPerExtendedStation
+        LogPlan_PartsPerSuperStation
     End Enum
 
 
@@ -434,6 +517,9 @@ Module modMain
         CP_FIXED = 1
         CP_FLOATING = 2
         CP_ALL = 3
+        C_POS_BODY
+        C_POS_BODY_END
+        C_POS_AFTER_BODY
     End Enum
 
 
@@ -458,6 +544,10 @@ Module modMain
         S_LEFT = 1
         S_RIGHT = 2
         S_BOTH = 3
+        SD_TOP
+        SD_BOTTOM
+        ST_Above
+        ST_Below
     End Enum
 
     ''' <summary>
@@ -561,6 +651,8 @@ Module modMain
         SR_WEIGHT_SUM
         SR_WEIGHT_MAX
         SR_RANDOM
+        SR_WEIGHT_COMBINED
+        SR_WAY_TIME
     End Enum
 
     Public Enum enumConfiguration
@@ -648,6 +740,7 @@ Module modMain
         WPS_RANDOM
         WPS_USE_MINLOAD
         WPS_USE_MAXLOAD
+        WPS_ENUMERATE_MINIMUM
     End Enum
 
     ''' <summary>
@@ -781,4 +874,67 @@ Module modMain
         ' finish before this line, since Run does not return until the loop ends.
         System.Windows.Forms.Application.Run()
     End Sub
+
+    ''' <summary>
+    ''' Station popup entries of the 2D view; the values are the Index cases of frmBalancing2D.DoStationAction.
+    ''' </summary>
+    Public Enum enumStationAction
+        STA_INSERT = 1
+        STA_DELETE = 2
+        STA_LOCK_WP = 4
+        STA_INSERT_DRIFT = 5
+        STA_RELEASE_WP = 6
+        STA_DEL_MULTICYCLE = 8
+        STA_RECREATE_MULTICYCLE = 9
+        STA_EDIT_WORKPLACE = 11
+        STA_RENAME_WORKPLACE = 12
+        STA_SHOW_WALKWAYS = 14
+        STA_TOOL_EDIT = 15
+    End Enum
+
+    ''' <summary>
+    ''' Container area popup entries of the 2D view; the values are the Index cases of frmBalancing2D.DoContainerAreaAction.
+    ''' </summary>
+    Public Enum enumContainerAreaAction
+        CAA_LOCK_ALL = 1
+        CAA_RELEASE = 2
+        CAA_RELEASE_ALL = 3
+        CAA_EDIT_RESTRICTED_AREAS = 5
+        CAA_SHOW_CONTAINERS = 6
+        CAA_ROTATE_PARTBINS = 7
+        CAA_REARRANGE_MATAREA = 8
+    End Enum
+
+    ''' <summary>
+    ''' Zoom entries of the bar chart combos: 100%, whole height, all.
+    ''' </summary>
+    Public Enum enumZoom
+        Z_SetActual = 0
+        Z_FitVertically = 1
+        Z_ZoomIn = 2
+    End Enum
+
+    ''' <summary>
+    ''' The rLevel values of the data objects, from a process (1) up to the objects outside the line (8).
+    ''' </summary>
+    Public Enum enumDataChangedLevel
+        DC_PROCESS = 1
+        DC_CONTAINER_BUNCH = 2
+        DC_CONTAINER_AREA = 3
+        DC_LOCKEDAREA = 4
+        DC_WORKPLACE = 5
+        DC_STATION = 6
+        DC_MODEL = 7
+        DC_EXTERNALSHAPECHANGES = 8
+    End Enum
+
+    ''' <summary>
+    ''' Snap setting of the container menu; the order follows CheckState Unchecked, Checked, Indeterminate.
+    ''' </summary>
+    Public Enum eSnap
+        snapNone = 0
+        yes = 1
+        no = 2
+    End Enum
+
 End Module

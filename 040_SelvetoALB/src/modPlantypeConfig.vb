@@ -105,90 +105,90 @@ Partial Friend Class C_PlantypeConfig
             Exit Function
         End If
         Select Case eConfiguration
-            Case enumConfiguration.CONF_PROCESSPLAN
+            Case enumConfiguration.PT_PROCESSPLAN
                 SetDataForProcessPlan(oSessMan, oBDOProject)
-            Case enumConfiguration.CONF_LINE
+            Case enumConfiguration.PT_LINE
                 SetDataForLine(oSessMan, oBDOProject)
-            Case enumConfiguration.CONF_STATION
+            Case enumConfiguration.PT_STATION
                 SetDataForStation(oSessMan, oBDOProject)
-            Case enumConfiguration.CONF_WORKPLACE
+            Case enumConfiguration.PT_WORKPLACE
                 SetDataForWorkplace(oSessMan, oBDOProject)
-            Case enumConfiguration.CONF_WORKER
+            Case enumConfiguration.PT_WORKER
                 SetDataForWorker(oSessMan, oBDOProject)
-            Case enumConfiguration.CONF_MACHINE
+            Case enumConfiguration.PT_MACHINE
                 SetDataForMachine(oSessMan, oBDOProject)
-            Case enumConfiguration.CONF_BEHAVIOR
+            Case enumConfiguration.PT_BEHAVIOR
                 SetDataForBehavior(oSessMan, oBDOProject)
-            Case enumConfiguration.CONF_CONTAINERAREA
+            Case enumConfiguration.PT_CONTAINER_AREA
                 SetDataForContainerArea(oSessMan, oBDOProject)
-            Case enumConfiguration.CONF_PROCESS
+            Case enumConfiguration.PT_PROCESS
                 SetDataForProcess(oSessMan, oBDOProject)
-            Case enumConfiguration.CONF_TSA
+            Case enumConfiguration.PT_TSA
                 SetDataForTSA(oSessMan, oBDOProject)
-            Case enumConfiguration.CONF_PART
+            Case enumConfiguration.PT_PART
                 SetDataForPart(oSessMan, oBDOProject)
-            Case enumConfiguration.CONF_CONTAINER
+            Case enumConfiguration.PT_CONTAINER
                 SetDataForContainer(oSessMan, oBDOProject)
-            Case enumConfiguration.CONF_LOGICALPARTSBIN
+            Case enumConfiguration.PT_LOGICAL_PARTSBIN
                 SetDataForLogicalPartsBin(oSessMan, oBDOProject)
-            Case enumConfiguration.CONF_RESOURCE
+            Case enumConfiguration.PT_TOOL
                 SetDataResource(oSessMan, oBDOProject)
-            Case enumConfiguration.CONF_PROC_RUNNING_ON_PLANT
+            Case enumConfiguration.PT_PROC_RUNNINGON_PLANT
                 SetDataProcRunningonPlant(oSessMan, oBDOProject)
-            Case enumConfiguration.CONF_PROC_MUSTPRECEDE_PROC
+            Case enumConfiguration.PT_PROCESS_MUSTPRECEDE_PROCESS
                 SetDataProcessMustprecedeProcess(oSessMan, oBDOProject)
-            Case enumConfiguration.CONF_PROC_FIRSTPROCESSES_PROD
+            Case enumConfiguration.PT_PROC_FIRSTPROCESSES_PROD
                 SetDataProcFirstprocessesProd(oSessMan, oBDOProject)
-            Case enumConfiguration.CONF_PROC_TO_PARTSBIN
+            Case enumConfiguration.PT_PROC_UESESCONTAINERFROM_PROD
                 m_collAttributes.Add("note", CStr(oSessMan.GetObjectDataVB(oBDOProject, "Balancing/configuration/ALB/Process/Relations/ToPartsbin/Attributes/Attribute1", "Attribute", 1)), "", "", False, False, False, enumDataType.TYPE_STRING, -1, 0, enumPageMode.PG_USERDEFINED, 0, "")
                 m_sConfigType = CStr(oSessMan.GetObjectDataVB(oBDOProject, "Balancing/configuration/ALB/Process/Relations/ToPartsbin", "RelationName", 1))
-            Case enumConfiguration.CONF_PLANT_PROVIDES_PROD
+            Case enumConfiguration.PT_PLANT_PROVIDES_PROD
                 SetDataPlantProvidesProd(oSessMan, oBDOProject)
-            Case enumConfiguration.CONF_PROC_USES_PLANT
+            Case enumConfiguration.PT_PROC_USES_PLANT
                 SetDataProcUsesPlant(oSessMan, oBDOProject)
-            Case enumConfiguration.CONF_PROC_ALIKE_PROC
+            Case enumConfiguration.PT_PROC_ALIKE_PROC
                 SetDataProcAlikeProc(oSessMan, oBDOProject)
-            Case enumConfiguration.CONF_PROC_IS_ALTERNATIVE_PROC
+            Case enumConfiguration.PT_PROC_ISALTERNATIVE_PROC
                 SetDataProcIsAlternativeProc(oSessMan, oBDOProject)
-            Case enumConfiguration.CONF_PROC_USES_PROD
+            Case enumConfiguration.PT_PROC_USES_PROD
                 ' This relation has a fixed type name and reads nothing from the stored
                 ' configuration.
                 m_sConfigType = "proc_uses_prod"
-            Case enumConfiguration.CONF_PROC_IMPLEMENTS_PROC
+            Case enumConfiguration.PT_PROC_IMPLEMENTS_PROC
                 SetDataProcImplementsProc(oSessMan, oBDOProject)
-            Case enumConfiguration.CONF_TSA_FIRSTPROCESSES_PROD
+            Case enumConfiguration.PT_TSA_FIRSTPROCESSES_PROD
                 SetDataTSAFirstProcessesProd(oSessMan, oBDOProject)
-            Case enumConfiguration.CONF_TSA_RUNSBEFORE_TSA
+            Case enumConfiguration.PT_TSA_RUNSBEFORE_TSA
                 SetDataTSARunsBeforeTSA(oSessMan, oBDOProject)
-            Case enumConfiguration.CONF_TSA_MUSTPRECEDE_TSA
+            Case enumConfiguration.PT_TSA_MUSTPRECEDE_TSA
                 SetDataTSAMustPrecedeTSA(oSessMan, oBDOProject)
-            Case enumConfiguration.CONF_TSA_USES_WORKER
+            Case enumConfiguration.PT_TSA_USES_WORKER
                 SetDataTSAusesWorker(oSessMan, oBDOProject)
-            Case enumConfiguration.CONF_PROCPLAN_RUNNING_ON_PLANT
+            Case enumConfiguration.PT_PROCPLAN_RUNNINGON_PLANT
                 SetDataProcplanRunningOnPlant(oSessMan, oBDOProject)
-            Case enumConfiguration.CONF_SHELF
+            Case enumConfiguration.PT_SHELF
                 SetDataShelf(oSessMan, oBDOProject)
-            Case enumConfiguration.CONF_PARTSBIN_TO_SHELF
+            Case enumConfiguration.PT_PARTSBIN_POSITIONED_IN_SHELF
                 SetDataPartsbinToShelf(oSessMan, oBDOProject)
-            Case enumConfiguration.CONF_PARTSBIN_TO_CONTAINERAREA
+            Case enumConfiguration.PT_RELATION_FROM_CONTAINERAREA_TO_PARTSBIN
                 SetDataPartsbinToContainerArea(oSessMan, oBDOProject)
-            Case enumConfiguration.CONF_WORKPLACE_TO_BEHAVIOR
+            Case enumConfiguration.PT_RELATION_WORKPLACE_TO_BEHAVIOR
                 SetDataWorkplaceToBehavior(oSessMan, oBDOProject)
-            Case enumConfiguration.CONF_BEHAVIOR_TO_BEHAVIOR
+            Case enumConfiguration.PT_RELATION_BEHAVIOR_TO_BEHAVIOR
                 SetDataBehaviorToBehavior(oSessMan, oBDOProject)
-            Case enumConfiguration.CONF_SHELFLIBRARY
+            Case enumConfiguration.PT_SHELF_LIBRARY
                 SetDataShelfLibrary(oSessMan, oBDOProject)
-            Case enumConfiguration.CONF_STANDARDPROCESSLIBRARY
+            Case enumConfiguration.PT_STD_PROC_LIBRARY
                 SetDataStandardProcessLibrary(oSessMan, oBDOProject)
-            Case enumConfiguration.CONF_PROC_TO_CALCMODEL
+            Case enumConfiguration.PT_RELATION_PROC_TO_CALCMODEL
                 SetDataProcToCalcModel(oSessMan, oBDOProject)
-            Case enumConfiguration.CONF_LINE_TO_CALCMODEL
+            Case enumConfiguration.PT_RELATION_LINE_TO_CALCMODEL
                 SetDataLineToCalcModel(oSessMan, oBDOProject)
-            Case enumConfiguration.CONF_CALCMODEL
+            Case enumConfiguration.PT_CALCMODEL
                 SetDataCalcModel(oSessMan, oBDOProject)
-            Case enumConfiguration.CONF_LOCKEDAREA
+            Case enumConfiguration.PT_LOCKED_AREA
                 SetDataForLockedArea(oSessMan, oBDOProject)
-            Case enumConfiguration.CONF_PROC_ASSEMBLY_PROC
+            Case enumConfiguration.PT_PROC_ASSEMBLY_PROC
                 SetDataProcAssemblyProc(oSessMan, oBDOProject)
         End Select
         SetData = True

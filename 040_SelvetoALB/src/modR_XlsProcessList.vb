@@ -150,7 +150,7 @@ Module modR_XlsProcessList
 ' Normal completion also passes through here, where Err.Number is 0.
 L0:
     If Err.Number <> 0 Then
-      Call gReportError("modR_XlsProcessList::pShowProcessList", Err.Number, Err.Description, bThisSubAllowReusability:=False, iWarningFlags:=(MsgBoxStyle.Critical + MsgBoxStyle.OKOnly)) : Exit Sub
+      Call gReportError("modR_XlsProcessList::pShowProcessList", Err.Number, Err.Description, msgStyle:=(MsgBoxStyle.Critical + MsgBoxStyle.OKOnly)) : Exit Sub
     End If
 
   End Sub

@@ -1020,10 +1020,10 @@ ErrHandler: ' Error-handling routine.
 			Else
 				' Process types other than manual and automatic get no label, only the time.
 				Select Case oWorkplace.GetProcessType
-					Case enumStationType.ST_MANUAL
+					Case enumStationType.ST_MANU
 						'UPGRADE_WARNING: Couldn't resolve default property of object oXLSheet.cells().Value. Click for more: 'FD1C8D9A-AE30-45C9-98AA-DD17ED1DB358'
 						oXLSheet.cells(SaZeile, 8).Value = TT("Walk Time")
-					Case enumStationType.ST_AUTOMATIC
+					Case enumStationType.ST_AUTO
 						'UPGRADE_WARNING: Couldn't resolve default property of object oXLSheet.cells().Value. Click for more: 'FD1C8D9A-AE30-45C9-98AA-DD17ED1DB358'
 						oXLSheet.cells(SaZeile, 8).Value = TT("Idle time")
 				End Select

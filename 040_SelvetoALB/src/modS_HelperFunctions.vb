@@ -343,7 +343,7 @@ Module modS_HelperFunctions
 
     End Sub
 
-    Public Function IsSomething(ByRef oObj As Object) As Boolean
+    Public Function IsSomething(ByVal oObj As Object) As Boolean
         If oObj Is Nothing Then
             Return False
         End If

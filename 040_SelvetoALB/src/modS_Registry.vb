@@ -112,7 +112,7 @@ Reg_lQueryValueEx:
     ''' vDefault. Read-only mode opens with query access only and returns vDefault without writing.
     ''' A value that exists but cannot be read comes back as "", because CStr(Nothing) is "".
     ''' </summary>
-    Public Function gGetKeyValue(ByRef sKeyName As String, ByRef sValueName As String, ByRef lPredefinedKey As Integer, ByVal vDefault As Object, Optional ByRef bReadonly As Boolean = False) As String
+    Public Function gGetKeyValue(ByRef sKeyName As String, ByRef sValueName As String, Optional ByRef lPredefinedKey As Integer = HKEY_CURRENT_USER, Optional ByVal vDefault As Object = Nothing, Optional ByRef bReadonly As Boolean = False) As String
         Dim lhKey As Integer
         Dim sTmpKeyName As String
         Dim lResult As Integer

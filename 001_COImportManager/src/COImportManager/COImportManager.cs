@@ -1051,14 +1051,14 @@ namespace COImportManager
                                 // and given a null object.
                                 token = NewObject(m_currentProject, "mfgchangeorder", "mfgchangeorder");
 
-                                co.UpdateState = EPChangeOrder.UpdateStateType.UST_NewCO;
+                                co.UpdateState = EPChangeOrder.UpdateStateType.New;
 
                                 string msg = "New change order '" + co.Name + "' (" + coId + ").";
                                 COLogger.Instance.Log(msg);
                             }
                             else
                             {
-                                co.UpdateState = EPChangeOrder.UpdateStateType.UST_UpdateCO;
+                                co.UpdateState = EPChangeOrder.UpdateStateType.Existing;
                             }
                             co.setObject(token);
                         }
@@ -1076,7 +1076,7 @@ namespace COImportManager
                         co.link(calcModel);
 
                         // Iterate add, cut and extend part instances
-                        for (EPPartInstanceLink.OperationType op = EPPartInstanceLink.OperationType.PILOT_Add; op <= EPPartInstanceLink.OperationType.PILOT_Extend; op++)
+                        for (EPPartInstanceLink.OperationType op = EPPartInstanceLink.OperationType.Add; op <= EPPartInstanceLink.OperationType.Extend; op++)
                         {
                             co.loadPartInstances(op);
                         }
@@ -1114,9 +1114,9 @@ namespace COImportManager
                             }
                             if (pi != null && pi.getObject() != null)
                             {
-                                // Links whose state is Unchanged are skipped, which avoids
+                                // Links whose state is Existing (loaded from the database) are skipped, which avoids
                                 // re-linking relations that already exist.
-                                if (pil.UpdateState != EPPartInstanceLink.UpdateStateType.UST_Unchanged)
+                                if (pil.UpdateState != EPPartInstanceLink.UpdateStateType.Existing)
                                 {
                                     co.link(pi, operation);
                                 }
@@ -1130,7 +1130,7 @@ namespace COImportManager
                         co.resetPartInstances();
 
                         // Iterate remove part instances
-                        for (EPPartInstanceLink.OperationType op = EPPartInstanceLink.OperationType.PILOT_Add; op <= EPPartInstanceLink.OperationType.PILOT_Extend; op++)
+                        for (EPPartInstanceLink.OperationType op = EPPartInstanceLink.OperationType.Add; op <= EPPartInstanceLink.OperationType.Extend; op++)
                         {
                             co.removePartInstances(op);
                         }
@@ -1182,7 +1182,7 @@ namespace COImportManager
                             co.link(cox);
 
                             // Child inherits status from parent
-                            if (cox.Status == EPChangeOrder.StatusType.ST_Unknown)
+                            if (cox.Status == EPChangeOrder.StatusType.Unknown)
                             {
                                 cox.Status = co.Status;
                             }
@@ -1231,8 +1231,8 @@ namespace COImportManager
             m_foundPRCEnvTable = false;
 
             EPChangeOrder currentChangeOrder = null;
-            EPChangeOrder.StatusType currentStatus = EPChangeOrder.StatusType.ST_Unknown;
-            EPPartInstanceLink.OperationType currentOperation = EPPartInstanceLink.OperationType.PILOT_Unknown;
+            EPChangeOrder.StatusType currentStatus = EPChangeOrder.StatusType.Unknown;
+            EPPartInstanceLink.OperationType currentOperation = EPPartInstanceLink.OperationType.Unknown;
             EPPartInstanceLink currentLink = null;
 
             string currentChangeInstance = "";
@@ -1269,13 +1269,13 @@ namespace COImportManager
                     COXMLReader.COXMLReader.ElementType nodeType = xml.GetElement();
                     switch (nodeType)
                     {
-                        case COXMLReader.COXMLReader.ElementType.ET_Package:
+                        case COXMLReader.COXMLReader.ElementType.Package:
                             {
                                 xml.ReadPackage();
                             }
                             break;
 
-                        case COXMLReader.COXMLReader.ElementType.ET_Instance:
+                        case COXMLReader.COXMLReader.ElementType.Instance:
                             {
                                 // Read
                                 xml.ReadInstance();
@@ -1284,7 +1284,7 @@ namespace COImportManager
                                 COXMLReader.COXMLReader.InstanceType nodeInstance = xml.GetInstance();
                                 switch (nodeInstance)
                                 {
-                                    case COXMLReader.COXMLReader.InstanceType.IT_ChangeInstance:
+                                    case COXMLReader.COXMLReader.InstanceType.ChangeOrder:
                                         {
                                             string id = xml.GetId();
                                             if (id != currentChangeInstance)
@@ -1294,13 +1294,13 @@ namespace COImportManager
                                         }
                                         break;
 
-                                    case COXMLReader.COXMLReader.InstanceType.IT_ChangePartInstance:
+                                    case COXMLReader.COXMLReader.InstanceType.PartInstance:
                                         {
                                             currentChangePartInstance = xml.GetId();
                                         }
                                         break;
 
-                                    case COXMLReader.COXMLReader.InstanceType.IT_GlobalReference:
+                                    case COXMLReader.COXMLReader.InstanceType.ProductSpecification:
                                         {
                                             string id = xml.GetId();
                                             // Only the first global reference is used as the root.
@@ -1329,14 +1329,14 @@ namespace COImportManager
                             }
                             break;
 
-                        case COXMLReader.COXMLReader.ElementType.ET_Attribute:
+                        case COXMLReader.COXMLReader.ElementType.Attribute:
                             {
                                 // Read attribute
                                 xml.ReadAttribute();
 
                                 // Cache attribute
                                 string attribute = xml.GetAttribute();
-                                if (xml.GetInstance() == COXMLReader.COXMLReader.InstanceType.IT_ChangeInstance || xml.GetInstance() == COXMLReader.COXMLReader.InstanceType.IT_ChangePartInstance)
+                                if (xml.GetInstance() == COXMLReader.COXMLReader.InstanceType.ChangeOrder || xml.GetInstance() == COXMLReader.COXMLReader.InstanceType.PartInstance)
                                 {
                                     // Attribute names select the link operation for the part
                                     // instance values that follow. "ChangeOrder" resets it to
@@ -1344,59 +1344,59 @@ namespace COImportManager
                                     // operation name appears.
                                     if (attribute == "AddII")
                                     {
-                                        currentOperation = EPPartInstanceLink.OperationType.PILOT_Add;
+                                        currentOperation = EPPartInstanceLink.OperationType.Add;
                                     }
                                     else if (attribute == "CutII")
                                     {
-                                        currentOperation = EPPartInstanceLink.OperationType.PILOT_Cut;
+                                        currentOperation = EPPartInstanceLink.OperationType.Cut;
                                     }
                                     else if (attribute == "ExtII" || attribute == "ExtendII")
                                     {
-                                        currentOperation = EPPartInstanceLink.OperationType.PILOT_Extend;
+                                        currentOperation = EPPartInstanceLink.OperationType.Extend;
                                     }
                                     else if (attribute == "ChangeOrder")
                                     {
-                                        currentOperation = EPPartInstanceLink.OperationType.PILOT_Unknown;
+                                        currentOperation = EPPartInstanceLink.OperationType.Unknown;
                                     }
                                 }
-                                else if (xml.GetInstance() == COXMLReader.COXMLReader.InstanceType.IT_GlobalReference)
+                                else if (xml.GetInstance() == COXMLReader.COXMLReader.InstanceType.ProductSpecification)
                                 {
                                     if (attribute == "Available")
                                     {
-                                        currentStatus = EPChangeOrder.StatusType.ST_Available;
+                                        currentStatus = EPChangeOrder.StatusType.Available;
                                     }
                                     else if (attribute == "In Work")
                                     {
-                                        currentStatus = EPChangeOrder.StatusType.ST_InWork;
+                                        currentStatus = EPChangeOrder.StatusType.InWork;
                                     }
                                     else if (attribute == "Incorporated")
                                     {
-                                        currentStatus = EPChangeOrder.StatusType.ST_Incorporated;
+                                        currentStatus = EPChangeOrder.StatusType.Incorporated;
                                     }
                                     else if (attribute == "Non-Incorporated")
                                     {
-                                        currentStatus = EPChangeOrder.StatusType.ST_NonIncorporated;
+                                        currentStatus = EPChangeOrder.StatusType.NonIncorporated;
                                     }
                                     else if (attribute == "Obsolete")
                                     {
-                                        currentStatus = EPChangeOrder.StatusType.ST_Obsolete;
+                                        currentStatus = EPChangeOrder.StatusType.Obsolete;
                                     }
                                     else if (attribute == "Removed")
                                     {
-                                        currentStatus = EPChangeOrder.StatusType.ST_Removed;
+                                        currentStatus = EPChangeOrder.StatusType.Removed;
                                     }
                                     else
                                     {
                                         // An unrecognised status name resets the status to
                                         // Unknown. Targets that follow then get Unknown, and they
                                         // can later inherit their parent's status.
-                                        currentStatus = EPChangeOrder.StatusType.ST_Unknown;
+                                        currentStatus = EPChangeOrder.StatusType.Unknown;
                                     }
                                 }
                             }
                             break;
 
-                        case COXMLReader.COXMLReader.ElementType.ET_Value:
+                        case COXMLReader.COXMLReader.ElementType.Value:
                             {
                                 // Read value
                                 xml.ReadValue();
@@ -1409,7 +1409,7 @@ namespace COImportManager
                                 string value = xml.GetValue();
                                 switch (nodeInstance)
                                 {
-                                    case COXMLReader.COXMLReader.InstanceType.IT_ChangeInstance:
+                                    case COXMLReader.COXMLReader.InstanceType.ChangeOrder:
                                         {
                                             if (attribute == "UUID")
                                             {
@@ -1444,7 +1444,7 @@ namespace COImportManager
                                         }
                                         break;
 
-                                    case COXMLReader.COXMLReader.InstanceType.IT_ChangePartInstance:
+                                    case COXMLReader.COXMLReader.InstanceType.PartInstance:
                                         {
                                             if (currentChangePartInstance == "")
                                             {
@@ -1460,7 +1460,7 @@ namespace COImportManager
                                                     // A link is created only when the preceding
                                                     // attribute named an operation. LinkUUID attaches to
                                                     // this most recent link.
-                                                    if (currentOperation != EPPartInstanceLink.OperationType.PILOT_Unknown)
+                                                    if (currentOperation != EPPartInstanceLink.OperationType.Unknown)
                                                     {
                                                         currentLink = currentChangeOrder.addPartInstance(pid, currentOperation);
                                                         currentLink.Uuid = currentChangePartInstance;
@@ -1478,7 +1478,7 @@ namespace COImportManager
                                         }
                                         break;
 
-                                    case COXMLReader.COXMLReader.InstanceType.IT_GlobalReference:
+                                    case COXMLReader.COXMLReader.InstanceType.ProductSpecification:
                                         {
                                             if (currentRootPRC == "")
                                             {
@@ -1506,14 +1506,14 @@ namespace COImportManager
                             }
                             break;
 
-                        case COXMLReader.COXMLReader.ElementType.ET_Target:
+                        case COXMLReader.COXMLReader.ElementType.Target:
                             {
                                 // Read target
                                 xml.ReadTarget();
 
                                 // Cache target
                                 string target = xml.GetTarget();
-                                if (xml.GetInstance() == COXMLReader.COXMLReader.InstanceType.IT_GlobalReference)
+                                if (xml.GetInstance() == COXMLReader.COXMLReader.InstanceType.ProductSpecification)
                                 {
                                     if (target != "")
                                     {
@@ -1529,7 +1529,7 @@ namespace COImportManager
                                         }
                                     }
                                 }
-                                else if (xml.GetInstance() == COXMLReader.COXMLReader.InstanceType.IT_ChangeInstance)
+                                else if (xml.GetInstance() == COXMLReader.COXMLReader.InstanceType.ChangeOrder)
                                 {
                                     if (currentChangeOrder != null && target != "")
                                     {
@@ -1651,7 +1651,7 @@ namespace COImportManager
                             if (cox != null)
                             {
                                 // Child inherits status from parent
-                                if (cox.Status == EPChangeOrder.StatusType.ST_Unknown)
+                                if (cox.Status == EPChangeOrder.StatusType.Unknown)
                                 {
                                     cox.Status = co.Status;
                                 }

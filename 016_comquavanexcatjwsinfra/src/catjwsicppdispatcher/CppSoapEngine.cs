@@ -4,7 +4,7 @@ namespace com.quavanex.catjwsinfra.catjwsicppdispatcher
 {
 	public class CppSoapEngine
 	{
-		private static com.quavanex.catjsystem.CATTrace _trace;
+		private static com.quavanex.catjsystem.CATTrace _trace = global::com.quavanex.catjsystem.CATTrace.getTrace(typeof(CppSoapEngine));
 		private java.util.Map _instances;
 		public java.io.InputStream _in;
 		public java.io.OutputStream _out;

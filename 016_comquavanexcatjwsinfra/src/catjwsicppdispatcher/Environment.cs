@@ -11,7 +11,7 @@ namespace com.quavanex.catjwsinfra.catjwsicppdispatcher
 		private static bool _initialized;
 		private static com.quavanex.catjsystem.CATSession _session;
 		private static com.quavanex.catjsystem.catjsyenv.CATEnvironment _env;
-		private static com.quavanex.catjsystem.CATTrace _trace;
+		private static com.quavanex.catjsystem.CATTrace _trace = global::com.quavanex.catjsystem.CATTrace.getTrace(typeof(Environment));
 		
 		/// <summary> Method to setup the environment.</summary>
 		public static void  setup()

@@ -20,7 +20,7 @@ namespace com.quavanex.catjwsinfra.catjwsicppdispatcher
 		private bool _isDead;
 		private com.quavanex.catjsystem.CATSession _session;
 		private static int _connectionNumber;
-		private static com.quavanex.catjsystem.catjsymonitor.CATIMonitor _monitor;
+		private static com.quavanex.catjsystem.catjsymonitor.CATIMonitor _monitor = global::com.quavanex.catjsystem.catjsymonitor.CATMonitorMgr.Get("RemoteConnection.WS");
 		public virtual void  beginService()
 		{
 			_beginServiceTime = java.lang.System.currentTimeMillis();
@@ -65,6 +65,57 @@ namespace com.quavanex.catjwsinfra.catjwsicppdispatcher
 			// Wakes a thread waiting on this connection for its socket to be assigned.
 			System.Threading.Monitor.Pulse(this);
 		}
+		/// <summary>
+		/// Has the mapped host start a server that connects back to the socket manager (arguments:
+		/// this machine, the manager's port, the SSO token) and waits at most maxTimeToWait ms for
+		/// that connection; false when it does not come.
+		/// </summary>
+		public virtual bool init(com.quavanex.catjwsinfra.catjwsicppdispatcher.SocketManager mngr, System.String hostName, int port, System.String ssoToken, int maxTimeToWait)
+		{
+			System.Threading.Monitor.Enter(this);
+			try
+			{
+				mngr.addWaitingConnection(this);
+				_serverId = _host.startServer(_clientId, new System.String[]{hostName, "" + port, ssoToken});
+				if (_serverId != null && _socket == null)
+					System.Threading.Monitor.Wait(this, maxTimeToWait);
+				if (_socket == null)
+				{
+					mngr.removeWaitingConnection(this);
+					if (_monitor.isTracing(1))
+						_monitor.traceText("RemoteConnection.init: no connection from " + _host);
+					return false;
+				}
+				_input = _socket.getInputStream();
+				_output = _socket.getOutputStream();
+				_curname = "RemoteConnection" + (++_connectionNumber);
+				_endServiceTime = java.lang.System.currentTimeMillis();
+				return true;
+			}
+			finally
+			{
+				System.Threading.Monitor.Exit(this);
+			}
+		}
+
+		/// <summary> Closes the socket and has the host stop the server. </summary>
+		public virtual void  close()
+		{
+			_isDead = true;
+			try
+			{
+				if (_socket != null)
+					_socket.close();
+				if (_serverId != null)
+					new com.quavanex.catjwsinfra.catjwsicppdispatcher.ServerManagerClient(_host.getHostName(), _host.getHostPort(), false).stopServer(_clientId, _serverId);
+			}
+			catch (System.Exception e)
+			{
+				if (_monitor.isTracing(1))
+					_monitor.traceException("RemoteConnection close", com.ms.vjsharp.lang.ThrowableWrapper.wrapThrowable(e));
+			}
+		}
+
 		public virtual java.io.InputStream getInputStream()
 		{
 			return _input;

@@ -126,7 +126,7 @@ public class RemoteConnectionManager
         }
     }
 
-    private static CATTrace _trace;
+    private static CATTrace _trace = global::com.quavanex.catjsystem.CATTrace.getTrace(typeof(RemoteConnectionManager));
 
     private const string httpServ = "HTTP.Server";
 

@@ -199,7 +199,7 @@ public class RemoteConnectionPool
         }
     }
 
-    private static CATTrace _trace;
+    private static CATTrace _trace = global::com.quavanex.catjsystem.CATTrace.getTrace(typeof(RemoteConnectionPool));
 
     public const string undefAppli = "UNDEFINED_APPLI";
 

@@ -7,7 +7,7 @@ namespace com.quavanex.catjwsinfra.catjwsicppdispatcher {
     /// server manager client exists only after authenticate() has run.
     /// </summary>
     public class RemoteHost {
-        private static CATIMonitor _monitor;
+        private static CATIMonitor _monitor = global::com.quavanex.catjsystem.catjsymonitor.CATMonitorMgr.Get("RemoteHost.WS");
         private string _hostName;
         private int _hostPort;
         private int _maxInstances;

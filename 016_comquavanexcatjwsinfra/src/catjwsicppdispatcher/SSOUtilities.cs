@@ -13,7 +13,7 @@ namespace com.quavanex.catjwsinfra.catjwsicppdispatcher
 	/// </summary>
 	public class SSOUtilities
 	{
-		private static CATIMonitor _monitor;
+		private static CATIMonitor _monitor = global::com.quavanex.catjsystem.catjsymonitor.CATMonitorMgr.Get("SSOUtilities.WS");
 		/// <summary>
 		/// Receiver for every reflected client call; the Method fields below must match its class.
 		/// </summary>

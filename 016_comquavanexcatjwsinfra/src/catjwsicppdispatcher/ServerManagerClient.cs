@@ -15,7 +15,7 @@ namespace com.quavanex.catjwsinfra.catjwsicppdispatcher {
         private int _port;
         private bool _useSocket;
         private const string CONTENT_LENGTH_HEADER = "Content-Length: ";
-        private static CATIMonitor _monitor;
+        private static CATIMonitor _monitor = global::com.quavanex.catjsystem.catjsymonitor.CATMonitorMgr.Get("ServerManagerClient.WS");
 
         /// <summary>
         /// This constructor defaults to the raw-socket transport.

@@ -10,7 +10,7 @@ namespace com.quavanex.catjwsinfra.catjwsicppdispatcher {
     public class ServerManagerLauncher {
         private static java.lang.Process _serverProcess;
         private static ServerManagerSimulator _simulator;
-        private static CATIMonitor _monitor;
+        private static CATIMonitor _monitor = global::com.quavanex.catjsystem.catjsymonitor.CATMonitorMgr.Get("ServerManagerLauncher.WS");
 
         public virtual void start(int port) {
             // The simulator is used only when the system property equals "true", ignoring case. A

@@ -10,7 +10,7 @@ namespace com.quavanex.catjwsinfra.catjwsicppdispatcher {
     /// connection.
     /// </summary>
     public class SocketManager : java.lang.Thread {
-        private static CATIMonitor mon;
+        private static CATIMonitor mon = global::com.quavanex.catjsystem.catjsymonitor.CATMonitorMgr.Get("SocketManager.WS");
         /**
          * The serverSocket used to build each connection
          */

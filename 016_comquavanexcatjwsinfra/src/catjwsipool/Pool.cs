@@ -7,6 +7,25 @@ namespace com.quavanex.catjwsinfra.catjwsipool
 		private java.util.Stack _unusedObjects;
 		private int _minSize;
 		private com.quavanex.catjwsinfra.catjwsipool.PooledObjectFactory _factory;
+
+		/// <summary> A pool keeping at least <code>minSize</code> unused objects once they have been made. </summary>
+		public Pool(int minSize, com.quavanex.catjwsinfra.catjwsipool.PooledObjectFactory factory)
+		{
+			_unusedObjects = new java.util.Stack();
+			_minSize = minSize;
+			_factory = factory;
+		}
+
+		/// <summary> Takes an unused object, or makes a new one when none is left. </summary>
+		public virtual System.Object get()
+		{
+			lock (_unusedObjects)
+			{
+				if (!_unusedObjects.isEmpty())
+					return _unusedObjects.pop();
+			}
+			return _factory.createObject();
+		}
 		/// <summary>
 		/// Returns an object to the pool; pushes are serialized on the stack so they do not
 		/// interleave with a concurrent cleanPool.

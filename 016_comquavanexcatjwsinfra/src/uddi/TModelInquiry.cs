@@ -1,7 +1,7 @@
 using System;
 
 using com.quavanex.catjsystem;
-using com.quavanex.catjwsmodel;
+using com.quavanex.catjwsinfra.catjwsitools.model;
 using com.quavanex.uddiitf;
 
 namespace com.quavanex.catjwsinfra.uddi

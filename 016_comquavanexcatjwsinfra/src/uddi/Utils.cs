@@ -1,7 +1,6 @@
 using System;
 
 using com.quavanex.catjsystem;
-using com.quavanex.catjwsdlmsimpl;
 using com.quavanex.uddiitf;
 
 namespace com.quavanex.catjwsinfra.uddi
@@ -364,7 +363,7 @@ namespace com.quavanex.catjwsinfra.uddi
 
     #region Instance variables
 		/// <summary>this component trace</summary>
-		private static CATTrace _trace;
+		private static CATTrace _trace = global::com.quavanex.catjsystem.CATTrace.getTrace(typeof(Utils));
     #endregion
 	}
 }

@@ -22,7 +22,7 @@ public abstract class FrontendBase : IFrontend
     /// a Map whose keys are option names, and whose values are option values.
     /// </param>
     [com.ms.vjsharp.cor.JavaThrownExceptions("1;com/quavanex/catjwsinfra/catjwsitools/frontend/FrontendException;")]
-    public abstract void  setOptions(java.util.Map options);
+    public abstract void  setOptions(global::java.util.Map options);
 
     /// <summary>
     /// Every concrete frontend must supply its spec at construction. The stored reference is not

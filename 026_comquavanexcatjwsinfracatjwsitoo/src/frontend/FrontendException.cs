@@ -10,7 +10,7 @@ namespace com.quavanex.catjwsinfra.catjwsitools.frontend
         /// <summary>
         /// Keeps the underlying cause so that ToString and printStackTrace can report it.
         /// </summary>
-        public FrontendException(System.String message, java.lang.Throwable cause) : base(message, cause)
+        public FrontendException(System.String message, global::java.lang.Throwable cause) : base(message, cause)
         {
         }
     }

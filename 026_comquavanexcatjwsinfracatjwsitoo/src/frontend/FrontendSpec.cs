@@ -6,7 +6,7 @@ public class FrontendSpec
 {
     // map of options (option name, option value)
     [com.ms.vjsharp.cor.JavaFlags(4)]
-    public java.util.Map _options;
+    public global::java.util.Map _options;
     // classname to instanciate it
     [com.ms.vjsharp.cor.JavaFlags(4)]
     public System.String _className;
@@ -15,7 +15,7 @@ public class FrontendSpec
     public System.String _description;
     // the list of valid options (option name, option desctiption)
     [com.ms.vjsharp.cor.JavaFlags(4)]
-    public java.util.Map _validOptions;
+    public global::java.util.Map _validOptions;
     // the name of this frontend
     [com.ms.vjsharp.cor.JavaFlags(4)]
     public System.String _name;
@@ -26,7 +26,7 @@ public class FrontendSpec
     public FrontendSpec(System.String className)
     {
         _className = className;
-        _options = new java.util.HashMap();
+        _options = new global::java.util.HashMap();
     }
     
     /// <summary> * Returns the classname to use for the frontend
@@ -63,13 +63,13 @@ public class FrontendSpec
             System.Object existingValue = _options.get(optionName);
             // If the first value added was itself a List, later values are appended into that
             // caller's list instead of wrapping it in a new one.
-            if (existingValue is java.util.List)
+            if (existingValue is global::java.util.List)
             {
-                ((java.util.List) existingValue).add(optionValue);
+                ((global::java.util.List) existingValue).add(optionValue);
             }
             else
             {
-                java.util.List list = new java.util.ArrayList();
+                global::java.util.List list = new global::java.util.ArrayList();
                 list.add(existingValue);
                 list.add(optionValue);
                 this._options.put(optionName, list);
@@ -92,7 +92,7 @@ public class FrontendSpec
     /// </summary>
     /// <returns> a Map whose keys are options name, and values "Object"
     /// </returns>
-    public virtual java.util.Map getOptions()
+    public virtual global::java.util.Map getOptions()
     {
         return _options;
     }
@@ -103,16 +103,16 @@ public class FrontendSpec
     /// </summary>
     public virtual System.String getUserDescription()
     {
-        java.lang.StringBuffer buffer;
-        buffer = new java.lang.StringBuffer();
+        global::java.lang.StringBuffer buffer;
+        buffer = new global::java.lang.StringBuffer();
         buffer.append(_name + " : " + _description);
         if (_validOptions.size() > 0)
         {
             buffer.append("\nSupported options for this frontend are:");
-            java.util.Iterator iter = _validOptions.entrySet().iterator();
+            global::java.util.Iterator iter = _validOptions.entrySet().iterator();
             while (iter.hasNext())
             {
-                java.util.Map.Entry entry = (java.util.Map.Entry)iter.next();
+                global::java.util.Map.Entry entry = (global::java.util.Map.Entry)iter.next();
                 buffer.append("\n  " + entry.getKey() + " = " + entry.getValue());
             }
         }
@@ -129,13 +129,13 @@ public class FrontendSpec
     /// </summary>
     public override System.String ToString()
     {
-        java.lang.StringBuffer buffer;
+        global::java.lang.StringBuffer buffer;
         
-        java.util.Iterator iter;
+        global::java.util.Iterator iter;
         
-        java.util.Iterator iter1;
+        global::java.util.Iterator iter1;
         
-        buffer = new java.lang.StringBuffer();
+        buffer = new global::java.lang.StringBuffer();
         buffer.append("<FrontendSpec");
         buffer.append("\n  name = " + _name);
         buffer.append("\n  classname = " + _className);
@@ -144,14 +144,14 @@ public class FrontendSpec
         iter = _validOptions.entrySet().iterator();
         while (iter.hasNext())
         {
-            java.util.Map.Entry entry = (java.util.Map.Entry)iter.next();
+            global::java.util.Map.Entry entry = (global::java.util.Map.Entry)iter.next();
             buffer.append("\n    " + entry.getKey() + " = " + entry.getValue());
         }
         buffer.append("\n  options = ");
         iter1 = _options.entrySet().iterator();
         while (iter1.hasNext())
         {
-            java.util.Map.Entry entry = (java.util.Map.Entry)iter1.next();
+            global::java.util.Map.Entry entry = (global::java.util.Map.Entry)iter1.next();
             buffer.append("\n    " + entry.getKey() + " = " + entry.getValue());
         }
         buffer.append(">");

@@ -1,10 +1,10 @@
 namespace com.quavanex.catjwsinfra.catjwsitools.frontend
 {
-	using java.io;
-	using java.lang;
-	using java.net;
+	using global::java.io;
+	using global::java.lang;
+	using global::java.net;
 	using com.ms.vjsharp.lang;
-	using java.util;
+	using global::java.util;
 	using com.quavanex.catjsystem;
 	using javax.xml.@namespace;
 	using org.w3c.dom;
@@ -218,8 +218,8 @@ namespace com.quavanex.catjwsinfra.catjwsitools.frontend
 			}
 			return tokens;
 		}
-		public static readonly CATTrace trace;
-		public static readonly CATTrace intTrace;
+		public static readonly CATTrace trace = global::com.quavanex.catjsystem.CATTrace.getTrace(typeof(MainUtils));
+		public static readonly CATTrace intTrace = global::com.quavanex.catjsystem.CATTrace.getTrace(typeof(MainUtils).FullName + ".internal");
 		public MainUtils()
 		{
 		}

@@ -40,8 +40,8 @@ public interface IMethod : IModelElement
         /// The two styles are singletons, so callers may compare them by reference; valueOf only
         /// ever hands back one of these two instances.
         /// </summary>
-        public static readonly com.quavanex.catjwsinfra.catjwsitools.model.IMethod.Style DOCUMENT;
-        public static readonly com.quavanex.catjwsinfra.catjwsitools.model.IMethod.Style RPC;
+        public static readonly com.quavanex.catjwsinfra.catjwsitools.model.IMethod.Style DOCUMENT = new com.quavanex.catjwsinfra.catjwsitools.model.IMethod.Style("document");
+        public static readonly com.quavanex.catjwsinfra.catjwsitools.model.IMethod.Style RPC = new com.quavanex.catjwsinfra.catjwsitools.model.IMethod.Style("rpc");
         string _value;
         
         private Style(string value)

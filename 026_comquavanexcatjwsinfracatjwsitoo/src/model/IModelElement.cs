@@ -18,19 +18,15 @@ namespace com.quavanex.catjwsinfra.catjwsitools.model
 		
 		/// <summary>Value for the <code>caa2Level</code> property of the model elements: <code>CAA_L0</code> </summary>
 		
-		const int CAA_L0 = 0;
 		
 		/// <summary>Value for the <code>caa2Level</code> property of the model elements: <code>CAA_L1</code> </summary>
 		
-		const int CAA_L1 = 1;
 		
 		/// <summary>Value for the <code>caa2Level</code> property of the model elements: <code>CAA_INTERNAL</code> </summary>
 		
-		const int CAA_INTERNAL = - 1;
 		
 		/// <summary>* Javadoc Tags </summary>
 
-    	const System.String CAA_TAG = "CAA2Level";
 
 		
 		/// <summary>* Getters:
@@ -109,5 +105,12 @@ namespace com.quavanex.catjwsinfra.catjwsitools.model
 		/// </summary>
 		
 		int getCaaLevel();
+	}
+	public class IModelElement_Fields
+	{
+		public const int CAA_L0 = 0;
+		public const int CAA_L1 = 1;
+		public const int CAA_INTERNAL = - 1;
+    	public const System.String CAA_TAG = "CAA2Level";
 	}
 }

@@ -63,8 +63,8 @@ public interface IParameter : IModelElement
         /// Equality and hashing depend on _name alone, so two Direction objects with the same name
         /// are equal even if their _intValue differs.
         /// </summary>
-        public static readonly com.quavanex.catjwsinfra.catjwsitools.model.IParameter.Direction IN;
-        public static readonly com.quavanex.catjwsinfra.catjwsitools.model.IParameter.Direction OUT;
+        public static readonly com.quavanex.catjwsinfra.catjwsitools.model.IParameter.Direction IN = new com.quavanex.catjwsinfra.catjwsitools.model.IParameter.Direction("in", 0);
+        public static readonly com.quavanex.catjwsinfra.catjwsitools.model.IParameter.Direction OUT = new com.quavanex.catjwsinfra.catjwsitools.model.IParameter.Direction("out", 1);
         string _name;
         int _intValue;
         
@@ -135,8 +135,8 @@ public interface IParameter : IModelElement
         /// The two uses are singletons and Use does not override Equals, so comparison is by
         /// reference. Use has no valueOf either, so these two are its only values.
         /// </summary>
-        public static readonly com.quavanex.catjwsinfra.catjwsitools.model.IParameter.Use LITERAL;
-        public static readonly com.quavanex.catjwsinfra.catjwsitools.model.IParameter.Use ENCODED;
+        public static readonly com.quavanex.catjwsinfra.catjwsitools.model.IParameter.Use LITERAL = new com.quavanex.catjwsinfra.catjwsitools.model.IParameter.Use("literal");
+        public static readonly com.quavanex.catjwsinfra.catjwsitools.model.IParameter.Use ENCODED = new com.quavanex.catjwsinfra.catjwsitools.model.IParameter.Use("encoded");
         string _value;
         
         private Use(string value)

@@ -18,7 +18,6 @@ namespace com.quavanex.catjwsinfra.catjwsitools.model
 		"UNTYPED")]/)}@*/
 		/*@FieldConstraints ReadOnly(UNTYPED_QNAME)@*/
 		
-		static readonly QName UNTYPED_QNAME;
 		
 		/*@ThrowsAll@{Returned=(1;java/lang/String);
 		ReturnValue=getElement().getText();}@*/
@@ -51,5 +50,9 @@ namespace com.quavanex.catjwsinfra.catjwsitools.model
 		/// 
 		/// </summary>
 		com.quavanex.catjsystem.catjsyreplica.Replica getReplica();
+	}
+	public class IReplicaType_Fields
+	{
+		public static readonly QName UNTYPED_QNAME = new QName("http://www.w3.org/2001/XMLSchema/", "UNTYPED");
 	}
 }

@@ -12,70 +12,60 @@ namespace com.quavanex.catjwsinfra.catjwsitools.model
 		"boolean")]/)}@*/
 		/*@FieldConstraints ReadOnly(BOOLEAN_QNAME)@*/
 		
-		static readonly QName BOOLEAN_QNAME;
 		
 		/*@ThrowsAll@{Returned=(1;javax/xml/namespace/QName); ReturnValue=null;
 		FieldValue=(/*[ new QNameImpl("http://www.w3.org/2001/XMLSchema",
 		"byte")]/)}@*/
 		/*@FieldConstraints ReadOnly(BYTE_QNAME)@*/
 		
-		static readonly QName BYTE_QNAME;
 		
 		/*@ThrowsAll@{Returned=(1;javax/xml/namespace/QName); ReturnValue=null;
 		FieldValue=(/*[ new QNameImpl("http://www.w3.org/2001/XMLSchema",
 		"short")]/)}@*/
 		/*@FieldConstraints ReadOnly(SHORT_QNAME)@*/
 		
-		static readonly QName SHORT_QNAME;
 		
 		/*@ThrowsAll@{Returned=(1;javax/xml/namespace/QName); ReturnValue=null;
 		FieldValue=(/*[ new QNameImpl("http://www.w3.org/2001/XMLSchema",
 		"int")]/)}@*/
 		/*@FieldConstraints ReadOnly(INT_QNAME)@*/
 		
-		static readonly QName INT_QNAME;
 		
 		/*@ThrowsAll@{Returned=(1;javax/xml/namespace/QName); ReturnValue=null;
 		FieldValue=(/*[ new QNameImpl("http://www.w3.org/2001/XMLSchema",
 		"long")]/)}@*/
 		/*@FieldConstraints ReadOnly(LONG_QNAME)@*/
 		
-		static readonly QName LONG_QNAME;
 		
 		/*@ThrowsAll@{Returned=(1;javax/xml/namespace/QName); ReturnValue=null;
 		FieldValue=(/*[ new QNameImpl("http://www.w3.org/2001/XMLSchema",
 		"float")]/)}@*/
 		/*@FieldConstraints ReadOnly(FLOAT_QNAME)@*/
 		
-		static readonly QName FLOAT_QNAME;
 		
 		/*@ThrowsAll@{Returned=(1;javax/xml/namespace/QName); ReturnValue=null;
 		FieldValue=(/*[ new QNameImpl("http://www.w3.org/2001/XMLSchema",
 		"double")]/)}@*/
 		/*@FieldConstraints ReadOnly(DOUBLE_QNAME)@*/
 		
-		static readonly QName DOUBLE_QNAME;
 		
 		/*@ThrowsAll@{Returned=(1;javax/xml/namespace/QName); ReturnValue=null;
 		FieldValue=(/*[ new QNameImpl("http://www.w3.org/2001/XMLSchema",
 		"string")]/)}@*/
 		/*@FieldConstraints ReadOnly(STRING_QNAME)@*/
 		
-		static readonly QName STRING_QNAME;
 		
 		/*@ThrowsAll@{Returned=(1;javax/xml/namespace/QName); ReturnValue=null;
 		FieldValue=(/*[ new QNameImpl("http://www.w3.org/2001/XMLSchema",
 		"QName")]/)}@*/
 		/*@FieldConstraints ReadOnly(DATETYPE_QNAME)@*/
 		
-		static readonly QName DATETYPE_QNAME;
 		
 		/*@ThrowsAll@{Returned=(1;javax/xml/namespace/QName); ReturnValue=null;
 		FieldValue=(/*[ new QNameImpl("http://www.w3.org/2001/XMLSchema",
 		"anyType")]/)}@*/
 		/*@FieldConstraints ReadOnly(ANY_QNAME)@*/
 		
-		static readonly QName ANY_QNAME;
 		
 		/// <summary> This method is essential to the dispatcher that will order the way and
 		/// sort the files to be generated. This list represent the references of
@@ -88,5 +78,18 @@ namespace com.quavanex.catjwsinfra.catjwsitools.model
         /// </returns>        
 		
 		java.util.Set getReferents();
+	}
+	public class IType_Fields
+	{
+		public static readonly QName BOOLEAN_QNAME = new QName("http://www.w3.org/2001/XMLSchema", "boolean");
+		public static readonly QName BYTE_QNAME = new QName("http://www.w3.org/2001/XMLSchema", "byte");
+		public static readonly QName SHORT_QNAME = new QName("http://www.w3.org/2001/XMLSchema", "short");
+		public static readonly QName INT_QNAME = new QName("http://www.w3.org/2001/XMLSchema", "int");
+		public static readonly QName LONG_QNAME = new QName("http://www.w3.org/2001/XMLSchema", "long");
+		public static readonly QName FLOAT_QNAME = new QName("http://www.w3.org/2001/XMLSchema", "float");
+		public static readonly QName DOUBLE_QNAME = new QName("http://www.w3.org/2001/XMLSchema", "double");
+		public static readonly QName STRING_QNAME = new QName("http://www.w3.org/2001/XMLSchema", "string");
+		public static readonly QName DATETYPE_QNAME = new QName("http://www.w3.org/2001/XMLSchema", "dateTime");
+		public static readonly QName ANY_QNAME = new QName("http://www.w3.org/2001/XMLSchema", "anyType");
 	}
 }

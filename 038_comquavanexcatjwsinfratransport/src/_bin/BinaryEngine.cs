@@ -11,7 +11,7 @@ namespace com.quavanex.catjwsinfra.transport.bin
     /// </summary>
     public class BinaryEngine : com.quavanex.catjsystem.catjsyhttp.ISerializable, com.quavanex.catjsystem.catjsyhttp.IDeserializable
     {
-        private static CATTrace _trace = null;
+        private static CATTrace _trace = CATTrace.getTrace(typeof(BinaryEngine));
         /// <summary>
         /// Version tag of the binary format.
         /// </summary>

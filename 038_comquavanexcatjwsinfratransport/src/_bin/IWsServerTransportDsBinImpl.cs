@@ -12,7 +12,7 @@ namespace com.quavanex.catjwsinfra.transport.bin
 	/// </summary>
 	public class IWsServerTransportDsBinImpl:IWsServerTransport
 	{
-		private static CATTrace _trace = null;
+		private static CATTrace _trace = CATTrace.getTrace(typeof(IWsServerTransportDsBinImpl));
 
 		/// <summary>
 		/// Held statically, so it is shared by all instances.

@@ -5,7 +5,7 @@ namespace com.quavanex.catjwsinfra.transport.soap
 
 public class IWsServerTransportDsSoapImpl : IWsServerTransport
 {
-	private static com.quavanex.catjsystem.CATTrace _trace;
+	private static com.quavanex.catjsystem.CATTrace _trace = global::com.quavanex.catjsystem.CATTrace.getTrace(typeof(IWsServerTransportDsSoapImpl));
 	//Information specific to .NET execution
 	private static java.lang.Class _environmentClr = null;
 	private static java.lang.reflect.Method _getErrorInfo = null;

@@ -11,7 +11,7 @@ namespace com.quavanex.catjwsinfra.transport.soap
 [com.ms.vjsharp.cor.JavaInterfaces("2;com/quavanex/catjsystem/catjsyxmlparser/ISaxParser;com/quavanex/catjwsinfra/transport/soap/IDecodingContext;")]
 public class ParserEngine : ISaxParser, IDecodingContext
 {
-	private static CATTrace _trace;
+	private static CATTrace _trace = global::com.quavanex.catjsystem.CATTrace.getTrace(typeof(ParserEngine));
 	
 	private InterfaceDescriptor _descriptor;
 	private Envelope _request;

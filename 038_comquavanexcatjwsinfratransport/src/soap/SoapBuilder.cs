@@ -19,7 +19,7 @@ namespace com.quavanex.catjwsinfra.transport.soap
     {
 		#region ---- IEncodingContext implementation
 
-        private static CATTrace _trace = null;
+        private static CATTrace _trace = CATTrace.getTrace(typeof(SoapBuilder));
 
         private Map _class2Encoder = null;
 

@@ -4,7 +4,7 @@ Imports System
 
 #End Region ' Imports
 
-Namespace Windows
+Namespace WinForms ' not "Windows": that name hid System.Windows for every Windows.Forms.X in the project
     ''' <summary>
     ''' A Generic Type Combobox-Dataitem
     ''' </summary>

@@ -28,7 +28,7 @@ namespace com.quavanex.catjwsinfra.directory.impl
 		/// <summary>
 		/// One monitor is shared by every instance and by the nested deserializer.
 		/// </summary>
-		private static readonly CATIMonitor mon;
+		private static readonly CATIMonitor mon = global::com.quavanex.catjsystem.catjsymonitor.CATMonitorMgr.Get("ServiceDirectory.WS");
 		
 		// arbitrary limit
 		private const int MAXCHARLENGTH = 255;

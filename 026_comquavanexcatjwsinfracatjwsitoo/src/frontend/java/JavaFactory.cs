@@ -2,18 +2,18 @@ using System;
 using System.Collections;
 using System.ComponentModel;
 using QName = javax.xml.@namespace.QName;
-using Throwable = java.lang.Throwable;
-using Class = java.lang.Class;
-using ClassNotFoundException = java.lang.ClassNotFoundException;
-using NoSuchMethodException = java.lang.NoSuchMethodException;
-using StringBuffer = java.lang.StringBuffer;
-using Integer = java.lang.Integer;
-using File = java.io.File;
-using Set = java.util.Set;
-using HashSet = java.util.HashSet;
-using Map = java.util.Map;
-using ArrayList = java.util.ArrayList;
-using Iterator = java.util.Iterator;
+using Throwable = global::java.lang.Throwable;
+using Class = global::java.lang.Class;
+using ClassNotFoundException = global::java.lang.ClassNotFoundException;
+using NoSuchMethodException = global::java.lang.NoSuchMethodException;
+using StringBuffer = global::java.lang.StringBuffer;
+using Integer = global::java.lang.Integer;
+using File = global::java.io.File;
+using Set = global::java.util.Set;
+using HashSet = global::java.util.HashSet;
+using Map = global::java.util.Map;
+using ArrayList = global::java.util.ArrayList;
+using Iterator = global::java.util.Iterator;
 using Replica = com.quavanex.catjsystem.catjsyreplica.Replica;
 using CATEnvironment = com.quavanex.catjsystem.catjsyenv.CATEnvironment;
 using CommentResult = com.quavanex.catjwsinfra.catjwsitools.frontend.javadoc.parser.CommentResult;
@@ -32,6 +32,9 @@ using StructureType = com.quavanex.catjwsinfra.catjwsitools.frontend.modelimpl.S
 using IReplicaType = com.quavanex.catjwsinfra.catjwsitools.model.IReplicaType;
 using IType = com.quavanex.catjwsinfra.catjwsitools.model.IType;
 using IArrayType = com.quavanex.catjwsinfra.catjwsitools.model.IArrayType;
+using IType_Fields = com.quavanex.catjwsinfra.catjwsitools.model.IType_Fields;
+using IArrayType_Fields = com.quavanex.catjwsinfra.catjwsitools.model.IArrayType_Fields;
+using IReplicaType_Fields = com.quavanex.catjwsinfra.catjwsitools.model.IReplicaType_Fields;
 using IModelElement = com.quavanex.catjwsinfra.catjwsitools.model.IModelElement;
 using IField = com.quavanex.catjwsinfra.catjwsitools.model.IField;
 using Namespaces = com.quavanex.catjwsinfra.catjwsitools.model.Namespaces;
@@ -98,7 +101,17 @@ namespace com.quavanex.catjwsinfra.catjwsitools.frontend.java
 			return buf.ToString();
 		}
 
-		private static global::java.util.Map _nativeTypes;
+		private static global::java.util.Map _nativeTypes = nativeTypes();
+
+		/// <summary>Java primitive names and their letters in array class names (int[] is "[I").</summary>
+		private static global::java.util.Map nativeTypes()
+		{
+			global::java.util.Map map = new global::java.util.HashMap();
+			string[] pairs = { "boolean", "Z", "byte", "B", "char", "C", "short", "S", "int", "I", "long", "J", "float", "F", "double", "D" };
+			for (int i = 0; i < pairs.Length; i += 2)
+				map.put(pairs[i], pairs[i + 1]);
+			return map;
+		}
 
 		/**
 		 * Constructor
@@ -116,44 +129,44 @@ namespace com.quavanex.catjwsinfra.catjwsitools.frontend.java
 			_types = new global::java.util.HashMap();
 
 			// Initialize fundamental types
-			IType q = new TypeBase(IType.BOOLEAN_QNAME, "element type for the booleanArrayType complexType.", null);
+			IType q = new TypeBase(IType_Fields.BOOLEAN_QNAME, "element type for the booleanArrayType complexType.", null);
 			q.addExtension("java.type", new JavaType("boolean", "false", q));
 			_types.put(MainUtils.typeNameToQName("boolean"), q);
 
-			IType b = new TypeBase(IType.BYTE_QNAME);
+			IType b = new TypeBase(IType_Fields.BYTE_QNAME);
 			b.addExtension("java.type", new JavaType("byte", "(byte)0", b));
 			_types.put(MainUtils.typeNameToQName("byte"), b);
 
-			IType s = new TypeBase(IType.SHORT_QNAME, "element type for the shortArrayType complexType.", null);
+			IType s = new TypeBase(IType_Fields.SHORT_QNAME, "element type for the shortArrayType complexType.", null);
 			s.addExtension("java.type", new JavaType("short", "(short)0", s));
 			_types.put(MainUtils.typeNameToQName("short"), s);
 
-			IType i = new TypeBase(IType.INT_QNAME, "element type for the intArrayType complexType.", null);
+			IType i = new TypeBase(IType_Fields.INT_QNAME, "element type for the intArrayType complexType.", null);
 			i.addExtension("java.type", new JavaType("int", "0", i));
 			_types.put(MainUtils.typeNameToQName("int"), i);
 
-			IType l = new TypeBase(IType.LONG_QNAME, "element type for the longArrayType complexType.", null);
+			IType l = new TypeBase(IType_Fields.LONG_QNAME, "element type for the longArrayType complexType.", null);
 			l.addExtension("java.type", new JavaType("long", "0", l));
 			_types.put(MainUtils.typeNameToQName("long"), l);
 
-			IType f = new TypeBase(IType.FLOAT_QNAME, "element type for the floatArrayType complexType.", null);
+			IType f = new TypeBase(IType_Fields.FLOAT_QNAME, "element type for the floatArrayType complexType.", null);
 			f.addExtension("java.type", new JavaType("float", "0.0f", f));
 			_types.put(MainUtils.typeNameToQName("float"), f);
 
-			IType d = new TypeBase(IType.DOUBLE_QNAME, "element type for the doubleArrayType complexType.", null);
+			IType d = new TypeBase(IType_Fields.DOUBLE_QNAME, "element type for the doubleArrayType complexType.", null);
 			d.addExtension("java.type", new JavaType("double", "0.0", d));
 			_types.put(MainUtils.typeNameToQName("double"), d);
 
-			IType st = new TypeBase(IType.STRING_QNAME, "element type for the stringArrayType complexType.", null);
+			IType st = new TypeBase(IType_Fields.STRING_QNAME, "element type for the stringArrayType complexType.", null);
 			st.addExtension("java.type", new JavaType("java.lang.String", "null", st));
 			_types.put(MainUtils.typeNameToQName("java.lang.String"), st);
 
-			IType dt = new TypeBase(IType.DATETYPE_QNAME, "element type for the dateTimeArrayType complexType.", null);
+			IType dt = new TypeBase(IType_Fields.DATETYPE_QNAME, "element type for the dateTimeArrayType complexType.", null);
 			dt.addExtension("java.type", new JavaType("java.util.GregorianCalendar", "null", dt));
 			_types.put(MainUtils.typeNameToQName("java.util.GregorianCalendar"), dt);
 
 			// Initialize special type
-			IReplicaType sz = new ReplicaType(IReplicaType.UNTYPED_QNAME, null, null);
+			IReplicaType sz = new ReplicaType(IReplicaType_Fields.UNTYPED_QNAME, null, null);
 			sz.addExtension("java.type", new JavaType("com.quavanex.catjsystem.catjsyreplica.Replica", "null", sz));
 			_types.put(MainUtils.typeNameToQName("com.quavanex.catjsystem.catjsyreplica.Replica"), sz);
 
@@ -165,39 +178,39 @@ namespace com.quavanex.catjwsinfra.catjwsitools.frontend.java
 			// once.
 			dims.add(new Integer(int.MaxValue));
 
-			IArrayType q_array = new ArrayType(IArrayType.BOOLEANARRAY_QNAME, dims, q, "booleanItem", "Defines an array of boolean complexType for V5 web services.");
+			IArrayType q_array = new ArrayType(IArrayType_Fields.BOOLEANARRAY_QNAME, dims, q, "booleanItem", "Defines an array of boolean complexType for V5 web services.");
 			q_array.addExtension("java.type", new JavaType("boolean[]", "null", q_array));
 			_types.put(MainUtils.typeNameToQName("boolean[]"), q_array);
 
-			IArrayType b_array = new ArrayType(IArrayType.BYTEARRAY_QNAME, dims, b, null, null);
+			IArrayType b_array = new ArrayType(IArrayType_Fields.BYTEARRAY_QNAME, dims, b, null, null);
 			b_array.addExtension("java.type", new JavaType("byte[]", "null", b_array));
 			_types.put(MainUtils.typeNameToQName("byte[]"), b_array);
 
-			IArrayType s_array = new ArrayType(IArrayType.SHORTARRAY_QNAME, dims, s, "shortItem", "Defines an array of short complexType for V5 web services.");
+			IArrayType s_array = new ArrayType(IArrayType_Fields.SHORTARRAY_QNAME, dims, s, "shortItem", "Defines an array of short complexType for V5 web services.");
 			s_array.addExtension("java.type", new JavaType("short[]", "null", s_array));
 			_types.put(MainUtils.typeNameToQName("short[]"), s_array);
 
-			IArrayType i_array = new ArrayType(IArrayType.INTARRAY_QNAME, dims, i, "intItem", "Defines an array of int complexType for V5 web services.");
+			IArrayType i_array = new ArrayType(IArrayType_Fields.INTARRAY_QNAME, dims, i, "intItem", "Defines an array of int complexType for V5 web services.");
 			i_array.addExtension("java.type", new JavaType("int[]", "null", i_array));
 			_types.put(MainUtils.typeNameToQName("int[]"), i_array);
 
-			IArrayType l_array = new ArrayType(IArrayType.LONGARRAY_QNAME, dims, l, "longItem", "Defines an array of long complexType for V5 web services.");
+			IArrayType l_array = new ArrayType(IArrayType_Fields.LONGARRAY_QNAME, dims, l, "longItem", "Defines an array of long complexType for V5 web services.");
 			l_array.addExtension("java.type", new JavaType("long[]", "null", l_array));
 			_types.put(MainUtils.typeNameToQName("long[]"), l_array);
 
-			IArrayType f_array = new ArrayType(IArrayType.FLOATARRAY_QNAME, dims, f, "floatItem", "Defines an array of float complexType for V5 web services.");
+			IArrayType f_array = new ArrayType(IArrayType_Fields.FLOATARRAY_QNAME, dims, f, "floatItem", "Defines an array of float complexType for V5 web services.");
 			f_array.addExtension("java.type", new JavaType("float[]", "null", f_array));
 			_types.put(MainUtils.typeNameToQName("float[]"), f_array);
 
-			IArrayType d_array = new ArrayType(IArrayType.DOUBLEARRAY_QNAME, dims, d, "doubleItem", "Defines an array of double complexType for V5 web services.");
+			IArrayType d_array = new ArrayType(IArrayType_Fields.DOUBLEARRAY_QNAME, dims, d, "doubleItem", "Defines an array of double complexType for V5 web services.");
 			d_array.addExtension("java.type", new JavaType("double[]", "null", d_array));
 			_types.put(MainUtils.typeNameToQName("double[]"), d_array);
 
-			IArrayType st_array = new ArrayType(IArrayType.STRINGARRAY_QNAME, dims, st, "stringItem", "Defines an array of string complexType for V5 web services.");
+			IArrayType st_array = new ArrayType(IArrayType_Fields.STRINGARRAY_QNAME, dims, st, "stringItem", "Defines an array of string complexType for V5 web services.");
 			st_array.addExtension("java.type", new JavaType("java.lang.String[]", "null", st_array));
 			_types.put(MainUtils.typeNameToQName("java.lang.String[]"), st_array);
 
-			IArrayType dt_array = new ArrayType(IArrayType.DATETIMEARRAY_QNAME, dims, dt, "dateTimeItem", "Defines an array of dateTime complexType for V5 web services.");
+			IArrayType dt_array = new ArrayType(IArrayType_Fields.DATETIMEARRAY_QNAME, dims, dt, "dateTimeItem", "Defines an array of dateTime complexType for V5 web services.");
 			dt_array.addExtension("java.type", new JavaType("java.util.GregorianCalendar[]", "null", dt_array));
 			_types.put(MainUtils.typeNameToQName("java.util.GregorianCalendar[]"), dt_array);
 

@@ -40,7 +40,7 @@ namespace com.quavanex.catjwsinfra.catjwsitools.frontend.java
         /// <summary>
         /// Javadoc parser to parse javadoc comments into a model.
         /// </summary>
-        public static CommentModel _commentParser;
+        public static CommentModel _commentParser = new CommentModel();
 
         /// <summary>
         /// Mapping between java classes of holders and the ParserResult of the corresponding source.

@@ -3,8 +3,8 @@ namespace com.quavanex.catjwsinfra.catjwsitools.frontend.modelimpl
     using com.quavanex.catjwsinfra.catjwsitools.frontend;
     using com.quavanex.catjwsinfra.catjwsitools.model;
     using com.quavanex.catjwsinfra.catjwsitools.model.traversal;
-    using java.lang;
-    using java.util;
+    using global::java.lang;
+    using global::java.util;
     using javax.xml.@namespace;
 
     /// <summary>

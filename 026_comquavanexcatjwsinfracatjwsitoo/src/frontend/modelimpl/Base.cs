@@ -5,8 +5,8 @@ namespace com.quavanex.catjwsinfra.catjwsitools.frontend.modelimpl
 	using com.quavanex.catjwsinfra.catjwsitools.model;
 	using com.quavanex.catjwsinfra.catjwsitools.model.traversal;
 	using com.ms.vjsharp.lang;
-    using java.util;
-    using java.lang;
+    using global::java.util;
+    using global::java.lang;
 
     /// <summary>
     /// Common base for model elements: a name, documentation, extensions keyed by identifier, and

@@ -3,7 +3,7 @@ namespace com.quavanex.catjwsinfra.catjwsitools.frontend.modelimpl
 	using javax.xml.@namespace;
 	using com.quavanex.catjwsinfra.catjwsitools.frontend;
 	using com.quavanex.catjwsinfra.catjwsitools.model;
-    using java.util;
+    using global::java.util;
 
     /// <summary>
     /// Default factory: each create call builds the matching concrete model class, and subclasses
@@ -36,6 +36,13 @@ namespace com.quavanex.catjwsinfra.catjwsitools.frontend.modelimpl
 		public virtual IField createField(QName fieldName, string documentation, List additionalDocumentation, IType type)
 		{
 			return new Field(fieldName, documentation, additionalDocumentation, type);
+		}
+
+		[com.ms.vjsharp.cor.JavaThrownExceptions("1;java/lang/CloneNotSupportedException;")]
+		public virtual object MemberwiseClone()
+		{
+			com.ms.vjsharp.lang.ObjectImpl.clone(this);
+			return base.MemberwiseClone();
 		}
 	}
 }

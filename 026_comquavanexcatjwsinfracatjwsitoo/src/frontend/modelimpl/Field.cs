@@ -4,8 +4,8 @@ namespace com.quavanex.catjwsinfra.catjwsitools.frontend.modelimpl
 	using com.quavanex.catjwsinfra.catjwsitools.frontend;
 	using com.quavanex.catjwsinfra.catjwsitools.model;
 	using com.quavanex.catjwsinfra.catjwsitools.model.traversal;
-    using java.lang;
-    using java.util;
+    using global::java.lang;
+    using global::java.util;
 
     /// <summary>
     /// Structure member; it registers itself as a referent of its type when constructed.
@@ -19,7 +19,7 @@ namespace com.quavanex.catjwsinfra.catjwsitools.frontend.modelimpl
 		{
 			if (fieldName == null)
 			{
-				throw new java.lang.NullPointerException("Null field name");
+				throw new global::java.lang.NullPointerException("Null field name");
 			}
 			// The type must be a TypeBase, otherwise the cast throws; a null type fails here too.
 			_type = type;

@@ -10,7 +10,7 @@ namespace com.quavanex.catjwsinfra.catjwsitools.frontend.modelimpl
 	/// A 128-bit identifier held as one 32-bit group, two 16-bit groups and eight bytes, each kept
 	/// in a wider integer. Ordering is by the hyphenated text form.
 	/// </summary>
-	public class GUID : java.lang.Comparable
+	public class GUID : global::java.lang.Comparable
 	{
 		/**
 		*
@@ -35,7 +35,7 @@ namespace com.quavanex.catjwsinfra.catjwsitools.frontend.modelimpl
 			_data2 = value2;
 			_data3 = value3;
 			_data4 = new int[8];
-			java.lang.System.arraycopy(value4, 0, _data4, 0, 8);
+			global::java.lang.System.arraycopy(value4, 0, _data4, 0, 8);
 		}
 
 		/**
@@ -45,24 +45,24 @@ namespace com.quavanex.catjwsinfra.catjwsitools.frontend.modelimpl
 		public override String ToString()
 		{
 			GUID stringUUID = this;
-			java.lang.StringBuffer uidBuf = new java.lang.StringBuffer(36);
+			global::java.lang.StringBuffer uidBuf = new global::java.lang.StringBuffer(36);
 			// Each group is left-padded to a fixed width, giving 8-4-4-4-12 hex digits. For
 			// example, _data2 = 0x1a becomes "001a".
-			uidBuf.append(stringUUID.prependZero(java.lang.Long.toHexString(this._data1), 8));
+			uidBuf.append(stringUUID.prependZero(global::java.lang.Long.toHexString(this._data1), 8));
 			uidBuf.append("-");
-			uidBuf.append(stringUUID.prependZero(java.lang.Integer.toHexString(this._data2), 4));
+			uidBuf.append(stringUUID.prependZero(global::java.lang.Integer.toHexString(this._data2), 4));
 			uidBuf.append("-");
-			uidBuf.append(stringUUID.prependZero(java.lang.Integer.toHexString(this._data3), 4));
+			uidBuf.append(stringUUID.prependZero(global::java.lang.Integer.toHexString(this._data3), 4));
 			uidBuf.append("-");
-			uidBuf.append(stringUUID.prependZero(java.lang.Integer.toHexString(this._data4[0]), 2));
-			uidBuf.append(stringUUID.prependZero(java.lang.Integer.toHexString(this._data4[1]), 2));
+			uidBuf.append(stringUUID.prependZero(global::java.lang.Integer.toHexString(this._data4[0]), 2));
+			uidBuf.append(stringUUID.prependZero(global::java.lang.Integer.toHexString(this._data4[1]), 2));
 			uidBuf.append("-");
-			uidBuf.append(stringUUID.prependZero(java.lang.Integer.toHexString(this._data4[2]), 2));
-			uidBuf.append(stringUUID.prependZero(java.lang.Integer.toHexString(this._data4[3]), 2));
-			uidBuf.append(stringUUID.prependZero(java.lang.Integer.toHexString(this._data4[4]), 2));
-			uidBuf.append(stringUUID.prependZero(java.lang.Integer.toHexString(this._data4[5]), 2));
-			uidBuf.append(stringUUID.prependZero(java.lang.Integer.toHexString(this._data4[6]), 2));
-			uidBuf.append(stringUUID.prependZero(java.lang.Integer.toHexString(this._data4[7]), 2));
+			uidBuf.append(stringUUID.prependZero(global::java.lang.Integer.toHexString(this._data4[2]), 2));
+			uidBuf.append(stringUUID.prependZero(global::java.lang.Integer.toHexString(this._data4[3]), 2));
+			uidBuf.append(stringUUID.prependZero(global::java.lang.Integer.toHexString(this._data4[4]), 2));
+			uidBuf.append(stringUUID.prependZero(global::java.lang.Integer.toHexString(this._data4[5]), 2));
+			uidBuf.append(stringUUID.prependZero(global::java.lang.Integer.toHexString(this._data4[6]), 2));
+			uidBuf.append(stringUUID.prependZero(global::java.lang.Integer.toHexString(this._data4[7]), 2));
 			
 			return uidBuf.ToString();
 		}
@@ -70,31 +70,31 @@ namespace com.quavanex.catjwsinfra.catjwsitools.frontend.modelimpl
 		public virtual String toCString()
 		{
 			GUID stringUUID = this;
-			java.lang.StringBuffer uidBuf = new java.lang.StringBuffer(81);
+			global::java.lang.StringBuffer uidBuf = new global::java.lang.StringBuffer(81);
 			// The same values are written as a brace-initialiser literal, for example
 			// "{0x0000001a, 0x0001, ...}", with the eight trailing bytes nested in their own
 			// braces.
-			uidBuf.append("{" + "0x" + stringUUID.prependZero(java.lang.Long.toHexString(this._data1), 8));
+			uidBuf.append("{" + "0x" + stringUUID.prependZero(global::java.lang.Long.toHexString(this._data1), 8));
 			uidBuf.append(", ");
-			uidBuf.append("0x" + stringUUID.prependZero(java.lang.Integer.toHexString(this._data2), 4));
+			uidBuf.append("0x" + stringUUID.prependZero(global::java.lang.Integer.toHexString(this._data2), 4));
 			uidBuf.append(", ");
-			uidBuf.append("0x" + stringUUID.prependZero(java.lang.Integer.toHexString(this._data3), 4));
+			uidBuf.append("0x" + stringUUID.prependZero(global::java.lang.Integer.toHexString(this._data3), 4));
 			uidBuf.append(", {");
-			uidBuf.append("0x" + stringUUID.prependZero(java.lang.Integer.toHexString(this._data4[0]), 2));
+			uidBuf.append("0x" + stringUUID.prependZero(global::java.lang.Integer.toHexString(this._data4[0]), 2));
 			uidBuf.append(", ");
-			uidBuf.append("0x" + stringUUID.prependZero(java.lang.Integer.toHexString(this._data4[1]), 2));
+			uidBuf.append("0x" + stringUUID.prependZero(global::java.lang.Integer.toHexString(this._data4[1]), 2));
 			uidBuf.append(", ");
-			uidBuf.append("0x" + stringUUID.prependZero(java.lang.Integer.toHexString(this._data4[2]), 2));
+			uidBuf.append("0x" + stringUUID.prependZero(global::java.lang.Integer.toHexString(this._data4[2]), 2));
 			uidBuf.append(", ");
-			uidBuf.append("0x" + stringUUID.prependZero(java.lang.Integer.toHexString(this._data4[3]), 2));
+			uidBuf.append("0x" + stringUUID.prependZero(global::java.lang.Integer.toHexString(this._data4[3]), 2));
 			uidBuf.append(", ");
-			uidBuf.append("0x" + stringUUID.prependZero(java.lang.Integer.toHexString(this._data4[4]), 2));
+			uidBuf.append("0x" + stringUUID.prependZero(global::java.lang.Integer.toHexString(this._data4[4]), 2));
 			uidBuf.append(", ");
-			uidBuf.append("0x" + stringUUID.prependZero(java.lang.Integer.toHexString(this._data4[5]), 2));
+			uidBuf.append("0x" + stringUUID.prependZero(global::java.lang.Integer.toHexString(this._data4[5]), 2));
 			uidBuf.append(", ");
-			uidBuf.append("0x" + stringUUID.prependZero(java.lang.Integer.toHexString(this._data4[6]), 2));
+			uidBuf.append("0x" + stringUUID.prependZero(global::java.lang.Integer.toHexString(this._data4[6]), 2));
 			uidBuf.append(", ");
-			uidBuf.append("0x" + stringUUID.prependZero(java.lang.Integer.toHexString(this._data4[7]), 2));
+			uidBuf.append("0x" + stringUUID.prependZero(global::java.lang.Integer.toHexString(this._data4[7]), 2));
 			uidBuf.append("}}");
 			
 			return uidBuf.ToString();
@@ -136,7 +136,7 @@ namespace com.quavanex.catjwsinfra.catjwsitools.frontend.modelimpl
 			if (length == size)
 				return string_;
 			else
-				return new java.lang.StringBuffer().append("00000000".Substring(0, size - length)).append(string_).ToString();
+				return new global::java.lang.StringBuffer().append("00000000".Substring(0, size - length)).append(string_).ToString();
 		}
 
         public virtual int compareTo(Object o)

@@ -1,5 +1,5 @@
 using System;
-using java.util;
+using global::java.util;
 using javax.xml.@namespace;
 using com.quavanex.catjwsinfra.catjwsitools.frontend;
 using com.quavanex.catjwsinfra.catjwsitools.model;
@@ -25,7 +25,7 @@ namespace com.quavanex.catjwsinfra.catjwsitools.frontend.modelimpl
 		public Interface(QName name, String documentation, List additionalDocumentation, List methods, int caaLevel): base(name, documentation, additionalDocumentation)
 		{
 			if (name == null)
-				throw new java.lang.NullPointerException("Null interface name");
+				throw new global::java.lang.NullPointerException("Null interface name");
 			_caaLevel = caaLevel;
 			_methods = new TreeSet();
 			if (methods != null)

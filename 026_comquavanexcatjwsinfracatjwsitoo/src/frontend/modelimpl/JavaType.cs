@@ -45,7 +45,7 @@ namespace com.quavanex.catjwsinfra.catjwsitools.frontend.modelimpl
 
         public override String ToString()
         {
-            return new java.lang.StringBuffer().append(_name).append("(").append(_nullValue).append(")").ToString();
+            return new global::java.lang.StringBuffer().append(_name).append("(").append(_nullValue).append(")").ToString();
         }
         
         public virtual String getExtensionIdentifier()

@@ -1,7 +1,7 @@
 using System;
 using javax.xml.@namespace;
 using com.quavanex.catjwsinfra.catjwsitools.model;
-using java.util;
+using global::java.util;
 using com.quavanex.catjwsinfra.catjwsitools.model.traversal;
 
 namespace com.quavanex.catjwsinfra.catjwsitools.frontend.modelimpl
@@ -26,7 +26,7 @@ namespace com.quavanex.catjwsinfra.catjwsitools.frontend.modelimpl
 		public Method(QName methodName,String documentation, List additionalDocumentation, List parameters, IParameter returnParameter, String soapAction, IMethod.Style style): base(methodName, documentation, additionalDocumentation)
 		{
 			if (methodName == null)
-				throw new java.lang.NullPointerException("Null method name");
+				throw new global::java.lang.NullPointerException("Null method name");
 			if (parameters != null)
 			{
 				Set names = new HashSet(parameters.size());
@@ -80,7 +80,7 @@ namespace com.quavanex.catjwsinfra.catjwsitools.frontend.modelimpl
 
 		public override String ToString()
 		{
-			java.lang.StringBuffer s = new java.lang.StringBuffer();
+			global::java.lang.StringBuffer s = new global::java.lang.StringBuffer();
 			if (_returnParameter != null)
 				s.append(_returnParameter.ToString());
 			else
@@ -176,10 +176,10 @@ namespace com.quavanex.catjwsinfra.catjwsitools.frontend.modelimpl
 			for (int i = 0, size = _parameters.size(); i < size; i++)
 			{
 				Parameter p = (Parameter)_parameters.get(i);
-				level = java.lang.Math.min(level, p.getCaaLevel());
+				level = global::java.lang.Math.min(level, p.getCaaLevel());
 			}
 			if (_returnParameter != null)
-				level = java.lang.Math.min(level, _returnParameter.getCaaLevel());
+				level = global::java.lang.Math.min(level, _returnParameter.getCaaLevel());
 			return level;
 		}
 	}

@@ -1,6 +1,6 @@
 using System;
 using javax.xml.@namespace;
-using java.util;
+using global::java.util;
 using com.quavanex.catjwsinfra.catjwsitools.model;
 using com.quavanex.catjwsinfra.catjwsitools.model.traversal;
 
@@ -18,7 +18,7 @@ namespace com.quavanex.catjwsinfra.catjwsitools.frontend.modelimpl
 		public Model(QName name, String documentation, List additionalDocumentation, Set interfaces): base(name, documentation, additionalDocumentation)
 		{
 			if (name == null)
-				throw new java.lang.NullPointerException("Null model name");
+				throw new global::java.lang.NullPointerException("Null model name");
 			_interfaces = new HashSet(interfaces);
 			_exceptions = new HashSet();
 			Iterator i;
@@ -113,7 +113,7 @@ namespace com.quavanex.catjwsinfra.catjwsitools.frontend.modelimpl
 			while (i.hasNext())
 			{
 				Interface interf = (Interface)i.next();
-				level = java.lang.Math.min(level, interf.getCaaLevel());
+				level = global::java.lang.Math.min(level, interf.getCaaLevel());
 			}
 			return level;
 		}

@@ -1,5 +1,5 @@
 using System;
-using java.util;
+using global::java.util;
 using javax.xml.@namespace;
 using com.quavanex.catjwsinfra.catjwsitools.model;
 using com.quavanex.catjwsinfra.catjwsitools.model.traversal;
@@ -28,7 +28,7 @@ namespace com.quavanex.catjwsinfra.catjwsitools.frontend.modelimpl
             : base(paramName, documentation, additionalDocumentation)
 		{
 			if (paramName == null)
-				throw new java.lang.NullPointerException("Null parameter name");
+				throw new global::java.lang.NullPointerException("Null parameter name");
 			_type = type;
 			_directions = directions;
 			((TypeBase)_type).addReferent(this);
@@ -53,7 +53,7 @@ namespace com.quavanex.catjwsinfra.catjwsitools.frontend.modelimpl
 
 		public override String ToString()
 		{
-			java.lang.StringBuffer b = new java.lang.StringBuffer();
+			global::java.lang.StringBuffer b = new global::java.lang.StringBuffer();
 			b.append("[");
 			Iterator i = _directions.iterator();
 			while (i.hasNext())

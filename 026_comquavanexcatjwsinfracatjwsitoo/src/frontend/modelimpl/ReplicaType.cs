@@ -32,7 +32,7 @@ namespace com.quavanex.catjwsinfra.catjwsitools.frontend.modelimpl
 			return false;
 		}
 
-		public ReplicaType(QName name, String documentation, java.util.List additionalDocumentation) :
+		public ReplicaType(QName name, String documentation, global::java.util.List additionalDocumentation) :
 			base(name, documentation, additionalDocumentation)
 		{
 		}
@@ -41,13 +41,13 @@ namespace com.quavanex.catjwsinfra.catjwsitools.frontend.modelimpl
 		{
 			// The namespace is expected to start with the dataset urn prefix and one separator
 			// character. The schema is whatever follows it.
-			return _name.Equals(IReplicaType.UNTYPED_QNAME) ? null : _name.getNamespaceURI().Substring(
+			return _name.Equals(IReplicaType_Fields.UNTYPED_QNAME) ? null : _name.getNamespaceURI().Substring(
 									"urn:com:quavanex:plmdataset".Length + 1);
 		}
 
 		public virtual String getSchemaType()
 		{
-			return _name.Equals(IReplicaType.UNTYPED_QNAME) ? null : _name.getLocalPart();
+			return _name.Equals(IReplicaType_Fields.UNTYPED_QNAME) ? null : _name.getLocalPart();
 		}
 
 		public override void acceptVisitor(IVisitor visitor)

@@ -1,5 +1,5 @@
 using System;
-using java.util;
+using global::java.util;
 using com.quavanex.catjwsinfra.catjwsitools.model;
 using javax.xml.@namespace;
 using com.quavanex.catjwsinfra.catjwsitools.model.traversal;
@@ -19,7 +19,7 @@ namespace com.quavanex.catjwsinfra.catjwsitools.frontend.modelimpl
 		{
 			// This starts empty; until setFields is called, the structure reports no fields and no
 			// direct types.
-			_fields = java.util.Collections.EMPTY_SET;
+			_fields = global::java.util.Collections.EMPTY_SET;
 			_caaLevel = caaLevel;
 		}
 

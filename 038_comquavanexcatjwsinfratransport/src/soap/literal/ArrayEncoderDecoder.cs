@@ -126,58 +126,58 @@ namespace com.quavanex.catjwsinfra.transport.soap.literal
                 System.Object[] objArray = null;
                 // Primitive arrays are boxed element by element so all items can go through the
                 // one object loop; e.g. an int array of 3 becomes three Integer objects.
-                if (((IArrayType) type).getName().Equals(IArrayType.BOOLEANARRAY_QNAME))
+                if (((IArrayType) type).getName().Equals(IArrayType_Fields.BOOLEANARRAY_QNAME))
                 {
                     bool[] boolArray = (bool[]) value;
                     objArray = new java.lang.Boolean[boolArray.Length];
                     for (int i = 0; i < boolArray.Length; i++)
                         objArray[i] = new java.lang.Boolean(boolArray[i]);
                 }
-                else if (((IArrayType) type).getName().Equals(IArrayType.SHORTARRAY_QNAME))
+                else if (((IArrayType) type).getName().Equals(IArrayType_Fields.SHORTARRAY_QNAME))
                 {
                     short[] shortArray = (short[]) value;
                     objArray = new java.lang.Short[shortArray.Length];
                     for (int i = 0; i < shortArray.Length; i++)
                         objArray[i] = new java.lang.Short(shortArray[i]);
                 }
-                else if (((IArrayType) type).getName().Equals(IArrayType.INTARRAY_QNAME))
+                else if (((IArrayType) type).getName().Equals(IArrayType_Fields.INTARRAY_QNAME))
                 {
                     int[] intArray = (int[]) value;
                     objArray = new java.lang.Integer[intArray.Length];
                     for (int i = 0; i < intArray.Length; i++)
                         objArray[i] = new java.lang.Integer(intArray[i]);
                 }
-                else if (((IArrayType) type).getName().Equals(IArrayType.BYTEARRAY_QNAME))
+                else if (((IArrayType) type).getName().Equals(IArrayType_Fields.BYTEARRAY_QNAME))
                 {
                     sbyte[] byteArray = (sbyte[]) value;
                     objArray = new java.lang.Byte[byteArray.Length];
                     for (int i = 0; i < byteArray.Length; i++)
                         objArray[i] = new java.lang.Byte(byteArray[i]);
                 }
-                else if (((IArrayType) type).getName().Equals(IArrayType.LONGARRAY_QNAME))
+                else if (((IArrayType) type).getName().Equals(IArrayType_Fields.LONGARRAY_QNAME))
                 {
                     long[] longArray = (long[]) value;
                     objArray = new java.lang.Long[longArray.Length];
                     for (int i = 0; i < longArray.Length; i++)
                         objArray[i] = new java.lang.Long(longArray[i]);
                 }
-                else if (((IArrayType) type).getName().Equals(IArrayType.FLOATARRAY_QNAME))
+                else if (((IArrayType) type).getName().Equals(IArrayType_Fields.FLOATARRAY_QNAME))
                 {
                     float[] floatArray = (float[]) value;
                     objArray = new java.lang.Float[floatArray.Length];
                     for (int i = 0; i < floatArray.Length; i++)
                         objArray[i] = new java.lang.Float(floatArray[i]);
                 }
-                else if (((IArrayType) type).getName().Equals(IArrayType.DOUBLEARRAY_QNAME))
+                else if (((IArrayType) type).getName().Equals(IArrayType_Fields.DOUBLEARRAY_QNAME))
                 {
                     double[] doubleArray = (double[]) value;
                     objArray = new java.lang.Double[doubleArray.Length];
                     for (int i = 0; i < doubleArray.Length; i++)
                         objArray[i] = new java.lang.Double(doubleArray[i]);
                 }
-                else if (((IArrayType) type).getName().Equals(IArrayType.STRINGARRAY_QNAME))
+                else if (((IArrayType) type).getName().Equals(IArrayType_Fields.STRINGARRAY_QNAME))
                     objArray = (System.Object[]) value;
-                else if (((IArrayType) type).getName().Equals(IArrayType.DATETIMEARRAY_QNAME))
+                else if (((IArrayType) type).getName().Equals(IArrayType_Fields.DATETIMEARRAY_QNAME))
                     objArray = (java.util.GregorianCalendar[]) value;
                 else
                     objArray = (System.Object[]) value;

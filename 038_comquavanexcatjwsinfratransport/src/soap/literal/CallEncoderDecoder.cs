@@ -32,7 +32,7 @@ namespace com.quavanex.catjwsinfra.transport.soap.literal {
         private string _globalId;
         private string _hrefId;
         private java.util.List _entries; // The entires for the body
-        private static CATTrace _trace;
+        private static CATTrace _trace = global::com.quavanex.catjsystem.CATTrace.getTrace(typeof(CallEncoderDecoder));
 
         // constructor used by deserialization call.
         public CallEncoderDecoder(java.util.List iEntries) {

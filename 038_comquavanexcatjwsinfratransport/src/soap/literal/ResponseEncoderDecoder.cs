@@ -86,6 +86,6 @@ namespace com.quavanex.catjwsinfra.transport.soap.literal
             return parser;
         }
 
-        private static CATTrace _trace = null; //Logger instance
+        private static CATTrace _trace = CATTrace.getTrace(typeof(ResponseEncoderDecoder)); //Logger instance
     }
 }

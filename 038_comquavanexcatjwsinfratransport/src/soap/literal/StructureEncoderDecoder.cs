@@ -82,6 +82,6 @@ namespace com.quavanex.catjwsinfra.transport.soap.literal
             public System.String _hrefId;
         }
 
-		private static CATTrace _trace = null; //Logger instance
+		private static CATTrace _trace = CATTrace.getTrace(typeof(StructureEncoderDecoder)); //Logger instance
 	}
 }

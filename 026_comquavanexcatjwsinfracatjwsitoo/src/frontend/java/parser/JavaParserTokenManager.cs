@@ -3,7 +3,7 @@ namespace com.quavanex.catjwsinfra.catjwsitools.frontend.java.parser {
     using com.ms.vjsharp.util;
     using System.IO;
     using com.ms.vjsharp.cor;
-    using java.io;
+    using global::java.io;
     
     
     [com.ms.vjsharp.cor.JavaInterfaces("1;com/quavanex/catjwsinfra/catjwsitools/frontend/java/parser/JavaParserConstan" +

@@ -1,8 +1,8 @@
+using java.lang;
 namespace com.quavanex.catjwsinfra.catjwsitools.frontend.java.parser
 {
 	
 	using System;
-	using global::java.lang;
     
 	/// <summary>** Describes the input token stream. */
 	

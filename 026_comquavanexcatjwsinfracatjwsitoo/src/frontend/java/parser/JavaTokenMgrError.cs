@@ -1,7 +1,7 @@
+using java.lang;
 namespace com.quavanex.catjwsinfra.catjwsitools.frontend.java.parser
 {
 	
-	using global::java.lang;
 	
 	/// <summary>** Token Manager Error. */
 	

@@ -1,12 +1,13 @@
+using java.lang;
 using System;
 using CATTrace = com.quavanex.catjsystem.CATTrace;
 namespace com.quavanex.catjwsinfra.catjwsitools.frontend.java.parser
 {
     using FrontendException = com.quavanex.catjwsinfra.catjwsitools.frontend.FrontendException;
+    using JavaParseException = com.quavanex.catjwsinfra.catjwsitools.frontend.javadoc.parser.ParseException;
 	
 	using global::java.io;
 	
-	using global::java.lang;
 	
 	using global::java.util;
 	
@@ -23,11 +24,11 @@ namespace com.quavanex.catjwsinfra.catjwsitools.frontend.java.parser
 		
 		/// <summary>* trace for this class */
 		
-		private static readonly CATTrace _trace;
+		private static readonly CATTrace _trace = global::com.quavanex.catjsystem.CATTrace.getTrace(typeof(ParserModel));
 		
 		/// <summary>* trace for internals */
 		
-		private static readonly CATTrace _intTrace;
+		private static readonly CATTrace _intTrace = global::com.quavanex.catjsystem.CATTrace.getTrace(typeof(ParserModel).FullName + ".internal");
 		
 		/// <summary>* JavaParser */
 		public IJavaParser _parser;
@@ -37,6 +38,13 @@ namespace com.quavanex.catjwsinfra.catjwsitools.frontend.java.parser
 		
 		/// <summary>* does the parser run in debug mode */
 		public bool _debugMode;
+
+		/// <summary>* A model reading the sources found under the given directories */
+		public ParserModel(Set srcDirs)
+		{
+			_srcDirs = srcDirs;
+			_parser = new JavaParser();
+		}
 		
 		// --------------------------------------------
 		// Methods -----------------------------------

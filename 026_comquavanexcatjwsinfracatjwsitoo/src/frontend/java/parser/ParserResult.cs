@@ -1,3 +1,4 @@
+using java.lang;
 using System;
 using CATTrace = com.quavanex.catjsystem.CATTrace;
 namespace com.quavanex.catjwsinfra.catjwsitools.frontend.java.parser
@@ -5,7 +6,6 @@ namespace com.quavanex.catjwsinfra.catjwsitools.frontend.java.parser
 	
 	using global::java.io;
 	
-	using global::java.lang;
 	
 	using global::java.util;
 	
@@ -13,7 +13,7 @@ namespace com.quavanex.catjwsinfra.catjwsitools.frontend.java.parser
 	public class ParserResult
 	{
 		/// <summary>* trace for internals */
-		private static readonly CATTrace _intTrace;
+		private static readonly CATTrace _intTrace = global::com.quavanex.catjsystem.CATTrace.getTrace(typeof(ParserResult).FullName + ".internal");
 		
 		/// <summary>* maps the local name to the qualified name */
 		private Map _importedClassMap;

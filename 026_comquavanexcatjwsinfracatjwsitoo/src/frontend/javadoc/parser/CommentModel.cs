@@ -5,9 +5,9 @@ namespace com.quavanex.catjwsinfra.catjwsitools.frontend.javadoc.parser
 	public class CommentModel
 	{
 		[JavaFlags(0x18)]
-		public static readonly com.quavanex.catjsystem.CATTrace _trace;
+		public static readonly com.quavanex.catjsystem.CATTrace _trace = global::com.quavanex.catjsystem.CATTrace.getTrace(typeof(CommentModel));
 		[JavaFlags(0)]
-		public IJavadocParser _parser;
+		public IJavadocParser _parser = new JavadocParser();
 		[JavaFlags(0)]
 		public bool _debugMode;
 		/// <summary>

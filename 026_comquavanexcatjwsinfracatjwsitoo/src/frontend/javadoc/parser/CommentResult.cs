@@ -8,7 +8,7 @@ namespace com.quavanex.catjwsinfra.catjwsitools.frontend.javadoc.parser
 	/// </summary>
 	public class CommentResult
 	{
-		private static readonly com.quavanex.catjsystem.CATTrace _intTrace;
+		private static readonly com.quavanex.catjsystem.CATTrace _intTrace = global::com.quavanex.catjsystem.CATTrace.getTrace(typeof(CommentResult).FullName + ".internal");
 		private System.String _description;
 		private int _caaLevel;
 		private global::java.util.Map _parameterNameToDescription;

@@ -2,6 +2,7 @@ using com.ms.vjsharp.cor;
 using com.ms.vjsharp.lang;
 namespace com.quavanex.catjwsinfra.catjwsitools.frontend.javadoc.parser
 {
+    using Token = com.quavanex.catjwsinfra.catjwsitools.frontend.java.parser.JavaToken;
 	[JavaInterfaces( "2;com/quavanex/catjwsinfra/catjwsitools/frontend/javadoc/parser/IJavadocParser;com/quavanex/catjwsinfra/catjwsitools/frontend/javadoc/parser/JavadocParserConstants;")]
 	public partial class JavadocParser : IJavadocParser, JavadocParserConstants
 	{

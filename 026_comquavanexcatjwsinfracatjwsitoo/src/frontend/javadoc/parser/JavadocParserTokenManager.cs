@@ -7,6 +7,8 @@ using com.ms.vjsharp.lang;
 using System.Runtime.CompilerServices;
 
 namespace com.quavanex.catjwsinfra.catjwsitools.frontend.javadoc.parser{
+    using Token = com.quavanex.catjwsinfra.catjwsitools.frontend.java.parser.JavaToken;
+    using TokenMgrError = com.quavanex.catjwsinfra.catjwsitools.frontend.java.parser.JavaTokenMgrError;
     [com.ms.vjsharp.cor.JavaInterfaces("1;com/quavanex/catjwsinfra/catjwsitools/frontend/javadoc/parser/JavadocParserConstants;")]
     public partial class JavadocParserTokenManager : JavadocParserConstants
     {
@@ -14,7 +16,7 @@ namespace com.quavanex.catjwsinfra.catjwsitools.frontend.javadoc.parser{
         /// Replaces the stream used for debug output, which the constructor sets to standard
         /// output.
         /// </summary>
-        virtual public void  setDebugStream(java.io.PrintStream ds)
+        virtual public void  setDebugStream(global::java.io.PrintStream ds)
         {
             debugStream = ds;
         }
@@ -76,13 +78,13 @@ namespace com.quavanex.catjwsinfra.catjwsitools.frontend.javadoc.parser{
         public static readonly long[] jjbitVec0;
         [com.ms.vjsharp.cor.JavaFlags(24)]
         public static readonly int[] jjnextStates;
-        public static readonly System.String[] jjstrLiteralImages;
-        public static readonly System.String[] lexStateNames;
-        public static readonly int[] jjnewLexState;
+        public static readonly System.String[] jjstrLiteralImages = new System.String[]{"", null, null, null, "\n", "*", null, "*/", "@param", "@replica", "@return", "@throws", "@CAA2Level", "@GUID", null, null, null, null, null};
+        public static readonly System.String[] lexStateNames = new System.String[]{"DEFAULT", "GUIDSTATE"};
+        public static readonly int[] jjnewLexState = new int[]{-1, -1, -1, -1, -1, -1, -1, -1, -1, -1, -1, -1, -1, 1, -1, -1, -1, -1, 0};
         [com.ms.vjsharp.cor.JavaFlags(24)]
-        public static readonly long[] jjtoToken;
+        public static readonly long[] jjtoToken = new long[]{0x4fff1L};
         [com.ms.vjsharp.cor.JavaFlags(24)]
-        public static readonly long[] jjtoSkip;
+        public static readonly long[] jjtoSkip = new long[]{0xeL};
 
         [com.ms.vjsharp.cor.JavaFlags(18)]
         private int jjStopStringLiteralDfa_0(int pos, long active0)
@@ -221,7 +223,7 @@ namespace com.quavanex.catjwsinfra.catjwsitools.frontend.javadoc.parser{
                 {
                     curChar = input_stream.readChar();
                 }
-                catch (java.io.IOException)
+                catch (global::java.io.IOException)
                 {
                     // End of input is not an error here: the match recorded above is returned with
                     // pos + 1 characters.
@@ -258,7 +260,7 @@ namespace com.quavanex.catjwsinfra.catjwsitools.frontend.javadoc.parser{
                 {
                     curChar = input_stream.readChar();
                 }
-                catch (java.io.IOException)
+                catch (global::java.io.IOException)
                 {
                     // The input ended after one character, so the stop state is computed from the
                     // literals still possible, and 1 character is reported as consumed.
@@ -302,7 +304,7 @@ namespace com.quavanex.catjwsinfra.catjwsitools.frontend.javadoc.parser{
                 {
                     curChar = input_stream.readChar();
                 }
-                catch (java.io.IOException)
+                catch (global::java.io.IOException)
                 {
                     jjStopStringLiteralDfa_0(1, active0);
                     return 2;
@@ -336,7 +338,7 @@ namespace com.quavanex.catjwsinfra.catjwsitools.frontend.javadoc.parser{
                 {
                     curChar = input_stream.readChar();
                 }
-                catch (java.io.IOException)
+                catch (global::java.io.IOException)
                 {
                     jjStopStringLiteralDfa_0(2, active0);
                     return 3;
@@ -370,7 +372,7 @@ namespace com.quavanex.catjwsinfra.catjwsitools.frontend.javadoc.parser{
                 {
                     curChar = input_stream.readChar();
                 }
-                catch (java.io.IOException)
+                catch (global::java.io.IOException)
                 {
                     jjStopStringLiteralDfa_0(3, active0);
                     return 4;
@@ -407,7 +409,7 @@ namespace com.quavanex.catjwsinfra.catjwsitools.frontend.javadoc.parser{
                 {
                     curChar = input_stream.readChar();
                 }
-                catch (java.io.IOException)
+                catch (global::java.io.IOException)
                 {
                     jjStopStringLiteralDfa_0(4, active0);
                     return 5;
@@ -448,7 +450,7 @@ namespace com.quavanex.catjwsinfra.catjwsitools.frontend.javadoc.parser{
                 {
                     curChar = input_stream.readChar();
                 }
-                catch (java.io.IOException)
+                catch (global::java.io.IOException)
                 {
                     jjStopStringLiteralDfa_0(5, active0);
                     return 6;
@@ -486,7 +488,7 @@ namespace com.quavanex.catjwsinfra.catjwsitools.frontend.javadoc.parser{
                 {
                     curChar = input_stream.readChar();
                 }
-                catch (java.io.IOException)
+                catch (global::java.io.IOException)
                 {
                     jjStopStringLiteralDfa_0(6, active0);
                     return 7;
@@ -516,7 +518,7 @@ namespace com.quavanex.catjwsinfra.catjwsitools.frontend.javadoc.parser{
                 {
                     curChar = input_stream.readChar();
                 }
-                catch (java.io.IOException)
+                catch (global::java.io.IOException)
                 {
                     jjStopStringLiteralDfa_0(7, active0);
                     return 8;
@@ -541,7 +543,7 @@ namespace com.quavanex.catjwsinfra.catjwsitools.frontend.javadoc.parser{
                 {
                     curChar = input_stream.readChar();
                 }
-                catch (java.io.IOException)
+                catch (global::java.io.IOException)
                 {
                     jjStopStringLiteralDfa_0(8, active0);
                     return 9;
@@ -563,7 +565,7 @@ namespace com.quavanex.catjwsinfra.catjwsitools.frontend.javadoc.parser{
         public JavadocParserTokenManager(SimpleCharStream stream)
         {
             // Debug output goes to standard output until setDebugStream is called.
-            debugStream = java.lang.System.@out;
+            debugStream = global::java.lang.System.@out;
             // Both arrays are sized to the 56 NFA states. The state set is doubled to 112, which
             // suggests it holds two halves, current and next.
             jjrounds = new int[56];
@@ -623,7 +625,7 @@ namespace com.quavanex.catjwsinfra.catjwsitools.frontend.javadoc.parser{
                 return t;
         }
 
-        public java.io.PrintStream debugStream;
+        public global::java.io.PrintStream debugStream;
         [com.ms.vjsharp.cor.JavaFlags(4)]
         public SimpleCharStream input_stream;
         private readonly int[] jjrounds;

@@ -7,7 +7,8 @@ using com.ms.vjsharp.lang;
 using System.Runtime.CompilerServices;
 
 namespace com.quavanex.catjwsinfra.catjwsitools.frontend.javadoc.parser{
-    public class ParseException : java.lang.Exception
+    using Token = com.quavanex.catjwsinfra.catjwsitools.frontend.java.parser.JavaToken;
+    public class ParseException : global::java.lang.Exception
     {
         // This variable determines which constructor was used when creating
         // this object and thereby affects the semantics of the
@@ -36,7 +37,7 @@ namespace com.quavanex.catjwsinfra.catjwsitools.frontend.javadoc.parser{
 
         public ParseException()
         {
-                eol = java.lang.System.getProperty("line.separator", "\n");
+                eol = global::java.lang.System.getProperty("line.separator", "\n");
                 specialConstructor = false;
         }
 
@@ -107,7 +108,7 @@ namespace com.quavanex.catjwsinfra.catjwsitools.frontend.javadoc.parser{
         [com.ms.vjsharp.cor.JavaFlags(4)]
         public virtual System.String add_escapes(System.String str)
         {
-                java.lang.StringBuffer retval = new java.lang.StringBuffer();
+                global::java.lang.StringBuffer retval = new global::java.lang.StringBuffer();
                 for (int i = 0; i < str.Length; i++)
                 {
                     switch (str[i])
@@ -181,7 +182,7 @@ namespace com.quavanex.catjwsinfra.catjwsitools.frontend.javadoc.parser{
 
         public ParseException(Token currentTokenVal, int[][] expectedTokenSequencesVal, System.String[] tokenImageVal):base("")
         {
-                eol = java.lang.System.getProperty("line.separator", "\n");
+                eol = global::java.lang.System.getProperty("line.separator", "\n");
                 // This constructor turns on the detailed getMessage text. The base message is
                 // empty because getMessage builds the message itself.
                 specialConstructor = true;
@@ -199,7 +200,7 @@ namespace com.quavanex.catjwsinfra.catjwsitools.frontend.javadoc.parser{
         /// </summary>
         public ParseException(System.String message):base(message)
         {
-            eol = java.lang.System.getProperty("line.separator", "\n");
+            eol = global::java.lang.System.getProperty("line.separator", "\n");
             specialConstructor = false;
         }
 

@@ -1,0 +1,10 @@
+// helper-issue12: part of the maker's framework (com.quavanex.catjsystem), written from its callers in 016/021/024.
+namespace com.quavanex.catjsystem
+{
+	/// <summary>Called back by <see cref="CATAlarmManager"/> when its delay has passed.</summary>
+	[com.ms.vjsharp.cor.JavaInterface]
+	public interface CATIAlarmListener
+	{
+		void alarm();
+	}
+}

@@ -1,0 +1,14 @@
+// helper-issue12: part of the maker's framework (com.quavanex.catjsystem), written from its callers in 016/021/024.
+namespace com.quavanex.catjsystem
+{
+	/// <summary>
+	/// Login exit: given the authentication challenge header of a server (or proxy), returns the
+	/// header lines to send back (e.g. "Authorization: Basic ..."), or null when it has none.
+	/// </summary>
+	[com.ms.vjsharp.cor.JavaInterface]
+	public interface CATILogin
+	{
+		string[] login(string header);
+		string[] proxyLogin(string header);
+	}
+}

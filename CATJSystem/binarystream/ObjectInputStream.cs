@@ -1,0 +1,97 @@
+// helper-issue12: part of the maker's framework (com.quavanex.catjsystem.binarystream), written from its callers in 038 and 014.
+namespace com.quavanex.catjsystem.binarystream
+{
+	/// <summary>Reads what <see cref="ObjectOutputStream"/> wrote, in the same order.</summary>
+	public class ObjectInputStream
+	{
+		private readonly Data _in;
+
+		public ObjectInputStream(java.io.InputStream @in)
+		{
+			_in = new Data(@in);
+		}
+
+		public virtual int readInt() => _in.readInt();
+		public virtual sbyte readByte() => _in.readByte();
+		public virtual bool readBoolean() => _in.readBoolean();
+		public virtual long readLong() => _in.readLong();
+		public virtual double readDouble() => _in.readDouble();
+		public virtual string readString() => _in.readUTF();
+
+		public virtual void finish()
+		{
+		}
+
+		/// <summary>Big-endian primitives from the input stream, as written by ObjectOutputStream.</summary>
+		private class Data
+		{
+			private readonly java.io.InputStream _i;
+			public Data(java.io.InputStream i) { _i = i; }
+			private byte[] take(int n)
+			{
+				sbyte[] b = new sbyte[n];
+				for (int off = 0; off < n; )
+				{
+					int r = _i.read(b, off, n - off);
+					if (r < 0) throw new java.io.IOException("End of binary stream");
+					off += r;
+				}
+				byte[] u = (byte[])(System.Array)b;
+				return u;
+			}
+			private byte[] num(int n) { byte[] b = take(n); if (System.BitConverter.IsLittleEndian) System.Array.Reverse(b); return b; }
+			public sbyte readByte() => (sbyte)take(1)[0];
+			public bool readBoolean() => take(1)[0] != 0;
+			public short readShort() => System.BitConverter.ToInt16(num(2), 0);
+			public char readChar() => System.BitConverter.ToChar(num(2), 0);
+			public int readInt() => System.BitConverter.ToInt32(num(4), 0);
+			public long readLong() => System.BitConverter.ToInt64(num(8), 0);
+			public float readFloat() => System.BitConverter.ToSingle(num(4), 0);
+			public double readDouble() => System.BitConverter.ToDouble(num(8), 0);
+			public string readUTF() => System.Text.Encoding.UTF8.GetString(take(readInt()));
+		}
+
+		public virtual object readObject()
+		{
+			int tag = _in.readByte();
+			switch (tag)
+			{
+				case ObjectOutputStream.NULL: return null;
+				case ObjectOutputStream.STRING: return _in.readUTF();
+				case ObjectOutputStream.INT: return _in.readInt();
+				case ObjectOutputStream.LONG: return _in.readLong();
+				case ObjectOutputStream.SHORT: return _in.readShort();
+				case ObjectOutputStream.BYTE: return _in.readByte();
+				case ObjectOutputStream.BOOLEAN: return _in.readBoolean();
+				case ObjectOutputStream.FLOAT: return _in.readFloat();
+				case ObjectOutputStream.DOUBLE: return _in.readDouble();
+				case ObjectOutputStream.CHAR: return _in.readChar();
+				case ObjectOutputStream.CALENDAR:
+					java.util.GregorianCalendar cal = new java.util.GregorianCalendar();
+					cal.setTime(new java.util.Date(_in.readLong()));
+					return cal;
+				case ObjectOutputStream.ARRAY:
+					System.Type et = System.Type.GetType(_in.readUTF(), true);
+					System.Array a = System.Array.CreateInstance(et, _in.readInt());
+					for (int i = 0; i < a.Length; i++) a.SetValue(readObject(), i);
+					return a;
+				case ObjectOutputStream.STREAMABLE:
+					Streamable st = (Streamable)System.Activator.CreateInstance(System.Type.GetType(_in.readUTF(), true), true);
+					st.readObject(this);
+					return st;
+				case ObjectOutputStream.THROWABLE:
+					System.Type tt = System.Type.GetType(_in.readUTF(), true);
+					string message = (string)readObject();
+					System.Reflection.ConstructorInfo withMessage = tt.GetConstructor(new[] { typeof(string) });
+					return withMessage != null ? withMessage.Invoke(new object[] { message }) : System.Activator.CreateInstance(tt, true);
+				case ObjectOutputStream.FIELDS:
+					System.Type ft = System.Type.GetType(_in.readUTF(), true);
+					object o = System.Activator.CreateInstance(ft, true);
+					foreach (System.Reflection.FieldInfo f in ObjectOutputStream.fields(ft))
+						f.SetValue(o, readObject());
+					return o;
+			}
+			throw new java.io.IOException("Unknown binary stream tag " + tag);
+		}
+	}
+}

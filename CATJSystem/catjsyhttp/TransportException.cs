@@ -1,0 +1,10 @@
+// helper-issue12: part of the maker's framework (com.quavanex.catjsystem.catjsyhttp), written from its callers in 016/038.
+namespace com.quavanex.catjsystem.catjsyhttp
+{
+	/// <summary>A request that could not be sent, answered or read; getCause gives the underlying failure.</summary>
+	public class TransportException : java.lang.Exception
+	{
+		public TransportException(string message) : base(message) { }
+		public TransportException(string message, java.lang.Throwable cause) : base(message, cause) { }
+	}
+}

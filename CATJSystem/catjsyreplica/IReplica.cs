@@ -1,0 +1,11 @@
+// helper-issue12: part of the maker's framework (com.quavanex.catjsystem.catjsyreplica), written from its callers (021 ClrConverter).
+namespace com.quavanex.catjsystem.catjsyreplica
+{
+	/// <summary>What a replica shows to the CLR bridge; <see cref="Replica"/> implements it.</summary>
+	[com.ms.vjsharp.cor.JavaInterface]
+	public interface IReplica
+	{
+		string getName();
+		bool isRuntimeViewDefined();
+	}
+}

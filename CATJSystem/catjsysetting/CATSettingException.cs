@@ -1,0 +1,9 @@
+// helper-issue12: part of the maker's framework, written from its callers in 016.
+namespace com.quavanex.catjsystem.catjsysetting
+{
+	/// <summary>A setting repository that cannot be read or written.</summary>
+	public class CATSettingException : java.lang.Exception
+	{
+		public CATSettingException(string message) : base(message) { }
+	}
+}

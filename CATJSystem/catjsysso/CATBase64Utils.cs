@@ -1,0 +1,10 @@
+// helper-issue12: part of the maker's framework, written from its callers in 016.
+namespace com.quavanex.catjsystem.catjsysso
+{
+	/// <summary>Base64 text of bytes and back (credentials are kept base64-encoded in settings).</summary>
+	public class CATBase64Utils
+	{
+		public static string encode(sbyte[] data) => System.Convert.ToBase64String((byte[])(System.Array)data);
+		public static sbyte[] decode(string text) => (sbyte[])(System.Array)System.Convert.FromBase64String(text);
+	}
+}

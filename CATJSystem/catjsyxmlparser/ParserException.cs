@@ -1,0 +1,10 @@
+// helper-issue12: part of the maker's framework (com.quavanex.catjsystem.catjsyxmlparser), written from its callers.
+namespace com.quavanex.catjsystem.catjsyxmlparser
+{
+	/// <summary>Raised by a SAX handler or by the parser when a document cannot be read.</summary>
+	public class ParserException : java.lang.Exception
+	{
+		public ParserException() { }
+		public ParserException(string message) : base(message) { }
+	}
+}
