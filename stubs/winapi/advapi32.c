@@ -22,7 +22,7 @@ typedef struct { int root; char *path; } regkey;
 
 static regkey *keys; static int nkeys;
 static regval *vals; static int nvals;
-static regkey handles[256];
+static regkey handles[4096];
 static int loaded;
 
 static char *store_path(void)
@@ -49,6 +49,13 @@ static int unescape(char *s)
     }
     s[o] = 0;
     return o;
+}
+
+static int utf8_chars(const unsigned char *s, int n)
+{
+    int c = 0;
+    for (int i = 0; i < n; i++) c += (s[i] & 0xC0) != 0x80;
+    return c;
 }
 
 static regkey *find_key(int root, const char *path)
@@ -124,7 +131,7 @@ static int resolve(int hKey, const char *sub, int *root, char *path, size_t size
 {
     const char *base;
     if ((unsigned)hKey >= 0x80000000u && (unsigned)hKey <= 0x80000006u) { *root = hKey; base = ""; }
-    else if (hKey >= 0x100 && hKey < 0x100 + 256 && handles[hKey - 0x100].path) { *root = handles[hKey - 0x100].root; base = handles[hKey - 0x100].path; }
+    else if (hKey >= 0x100 && hKey < 0x100 + 4096 && handles[hKey - 0x100].path) { *root = handles[hKey - 0x100].root; base = handles[hKey - 0x100].path; }
     else return ERROR_INVALID_HANDLE;
     if (!sub) sub = "";
     snprintf(path, size, "%s%s%s", base, *base && *sub ? "\\" : "", sub);
@@ -133,7 +140,7 @@ static int resolve(int hKey, const char *sub, int *root, char *path, size_t size
 
 static int new_handle(int root, const char *path, int *phkResult)
 {
-    for (int i = 0; i < 256; i++)
+    for (int i = 0; i < 4096; i++)
         if (!handles[i].path) { handles[i].root = root; handles[i].path = strdup(path); *phkResult = 0x100 + i; return ERROR_SUCCESS; }
     return 1450; /* ERROR_NO_SYSTEM_RESOURCES */
 }
@@ -175,6 +182,10 @@ int RegQueryValueExA(int hKey, const char *lpValueName, int *lpReserved, int *lp
         if (!lpcbData) return 998; /* ERROR_NOACCESS */
         if (*lpcbData < v->len) { *lpcbData = v->len; return ERROR_MORE_DATA; }
         memcpy(lpData, v->data, v->len);
+        /* Mono passes "ANSI" text as UTF-8 and VB cuts the returned buffer at this count, which
+         * for text data is given in characters, as a single-byte code page would have them */
+        *lpcbData = v->type == 1 || v->type == 2 ? utf8_chars(v->data, v->len) : v->len;
+        return ERROR_SUCCESS;
     }
     if (lpcbData) *lpcbData = v->len;
     return ERROR_SUCCESS;
@@ -198,7 +209,7 @@ int RegSetValueExA(int hKey, const char *lpValueName, int Reserved, int dwType, 
     }
     v->type = dwType;
     v->data = realloc(v->data, cbData + 1);
-    memcpy(v->data, lpData, cbData);
+    if (cbData) memcpy(v->data, lpData, cbData);
     v->len = cbData;
     return save() ? 5 : ERROR_SUCCESS;
 }
@@ -213,7 +224,7 @@ int RegFlushKey(int hKey)
 
 int RegCloseKey(int hKey)
 {
-    if (hKey < 0x100 || hKey >= 0x100 + 256 || !handles[hKey - 0x100].path) return ERROR_INVALID_HANDLE;
+    if (hKey < 0x100 || hKey >= 0x100 + 4096 || !handles[hKey - 0x100].path) return ERROR_INVALID_HANDLE;
     free(handles[hKey - 0x100].path);
     handles[hKey - 0x100].path = NULL;
     return ERROR_SUCCESS;

@@ -13,6 +13,15 @@
 
 typedef struct { char **line; int n; } inifile;
 
+/* Mono passes "ANSI" text as UTF-8, and VB cuts the returned buffer at the count these functions
+ * return: the count is given in characters, as a single-byte code page would have them */
+static int utf8_chars(const char *s, int n)
+{
+    int c = 0;
+    for (int i = 0; i < n; i++) c += ((unsigned char)s[i] & 0xC0) != 0x80;
+    return c;
+}
+
 static void unix_path(const char *in, char *out, size_t size)
 {
     snprintf(out, size, "%s", in);
@@ -79,9 +88,9 @@ static int list_add(char *buf, int size, int *pos, const char *name)
 {
     int len = strlen(name);
     if (*pos + len + 2 > size) {
-        int room = size - 2 - *pos;
-        if (room > 0) { memcpy(buf + *pos, name, room); *pos += room; }
-        buf[*pos] = 0; buf[*pos + 1] = 0;
+        /* the last name is cut and the list ends in two nulls at the end of the buffer */
+        if (size - 2 > *pos) memcpy(buf + *pos, name, size - 2 - *pos);
+        buf[size - 2] = buf[size - 1] = 0;
         return 0;
     }
     memcpy(buf + *pos, name, len + 1);
@@ -111,7 +120,7 @@ int GetPrivateProfileStringA(const char *lpAppName, const char *lpKeyName, const
     }
     ini_free(&ini);
     if (!lpAppName || !lpKeyName)
-        return full ? nSize - 2 : pos;
+        return utf8_chars(lpReturnedString, full ? nSize - 2 : pos);
     if (found) {
         /* a value in matching quotes is returned without them */
         size_t l = strlen(val);
@@ -122,7 +131,7 @@ int GetPrivateProfileStringA(const char *lpAppName, const char *lpKeyName, const
         strcpy(val, def);
     }
     snprintf(lpReturnedString, nSize, "%s", val);
-    return strlen(lpReturnedString);
+    return utf8_chars(lpReturnedString, strlen(lpReturnedString));
 }
 
 int WritePrivateProfileStringA(const char *lpAppName, const char *lpKeyName, const char *lpString, const char *lpFileName)
@@ -175,7 +184,7 @@ int GetTempPathA(int nBufferLength, char *lpBuffer)
     if (dir[len - 1] != '/') { dir[len++] = '/'; dir[len] = 0; }
     if (len + 1 > nBufferLength) return len + 1;
     memcpy(lpBuffer, dir, len + 1);
-    return len;
+    return utf8_chars(dir, len);
 }
 
 void Sleep(int dwMilliseconds)
