@@ -1,5 +1,5 @@
 namespace com.quavanex.catjsystem.catjsyreporting {
-	using CATSession = com.quavanex.catjsystem.catjsysession.CATSession;
+	using CATSession = com.quavanex.catjsystem.CATSession;
 	using Hashtable = java.util.Hashtable;
 
 	/// <summary>

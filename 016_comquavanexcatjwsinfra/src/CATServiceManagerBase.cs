@@ -179,8 +179,23 @@ namespace com.quavanex.catjwsinfra
 		
 		/// <summary> Client transports.
 		/// </summary>
-		public IWsClientTransport _dsTransport;
-    public IWsClientTransport _caaTransport;
+		public IWsClientTransport _dsTransport = newTransport("com.quavanex.catjwsinfra.transport.bin.IWsClientTransportDsBinImpl");
+    public IWsClientTransport _caaTransport = newTransport("com.quavanex.catjwsinfra.transport.soap.IWsClientTransportDsSoapImpl");
+
+    /// <summary> A client transport of the transport assembly, found by name; null when it is not there. </summary>
+    private static IWsClientTransport newTransport(String className)
+    {
+      try
+      {
+        return (IWsClientTransport)java.lang.Class.forName(className + ", CATJWSInfraTransport").newInstance();
+      }
+      catch (System.Exception ex)
+      {
+        if (mon.isTracing(1))
+          mon.traceException("No transport " + className, ThrowableWrapper.wrapThrowable(ex));
+        return (null);
+      }
+    }
 
     /// <summary> Service Directory proxy. 
 		/// </summary>

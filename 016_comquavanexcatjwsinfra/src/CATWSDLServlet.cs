@@ -79,7 +79,7 @@ namespace com.quavanex.catjwsinfra
 							docGenerated = true;                                
 						}
 					}
-					catch (System.Exception e)
+					catch (global::System.Exception e)
 					{
 						// Converts the .NET exception into a java.lang.Throwable so the trace
 						// utilities can log it.

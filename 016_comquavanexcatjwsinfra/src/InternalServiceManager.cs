@@ -4,7 +4,7 @@ namespace com.quavanex.catjwsinfra
 	{
 		[com.ms.vjsharp.cor.JavaFlags(32778)]
 		[System.ComponentModel.EditorBrowsable(System.ComponentModel.EditorBrowsableState.Never)]
-		private static java.lang.Class classLock;
+		private static java.lang.Class classLock = java.lang.Class.FromType(typeof(InternalServiceManager));
 		private static com.quavanex.catjsystem.catjsymonitor.CATIMonitor mon = global::com.quavanex.catjsystem.catjsymonitor.CATMonitorMgr.Get("InternalServiceManager.WS");
 		private const string SSO_SERVICE_DESCRIPTOR_ID = ("com:quavanex:plmsecssoserver:plmsecssosrvimpl:SSOServerImpl");
 		private const string SSO_INTERFACE_DESCRIPTOR_ID = ("urn:com:quavanex:PLMSecuritySSOServer:PLMSecSSOSrvInterfaces:SSOIServer");

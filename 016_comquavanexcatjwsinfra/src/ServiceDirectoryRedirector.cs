@@ -24,7 +24,7 @@ namespace com.quavanex.catjwsinfra {
             if (mon.isTracing(1)) mon.traceText("ServiceDirectoryRedirector.addServices");
             // The target is fetched from the manager on every call, never cached, so a replacement
             // directory is picked up at once.
-            CATServiceManager.getInstance().getServiceDirectory().addServices(services);
+            ((CATServiceManagerBase)CATServiceManager.getInstance()).getServiceDirectory().addServices(services);
         }
 
         /// <summary>
@@ -39,7 +39,7 @@ namespace com.quavanex.catjwsinfra {
         public virtual ServiceInfo queryService(String serviceId) {
             if (mon.isTracing(1)) mon.traceText("ServiceDirectoryRedirector.queryService");
             // A missing service gives back the manager directory's own null result unchanged.
-            return CATServiceManager.getInstance().getServiceDirectory().queryService(serviceId);
+            return ((CATServiceManagerBase)CATServiceManager.getInstance()).getServiceDirectory().queryService(serviceId);
         }
 
         /// <summary>
@@ -55,7 +55,7 @@ namespace com.quavanex.catjwsinfra {
         public virtual ServiceInfo[] queryServices(CategorizationInfo[] categorizations) {
             if (mon.isTracing(1)) mon.traceText("ServiceDirectoryRedirector.queryServices");
             // Exceptions from the manager's directory pass through with nothing caught here.
-            return CATServiceManager.getInstance().getServiceDirectory().queryServices(categorizations);
+            return ((CATServiceManagerBase)CATServiceManager.getInstance()).getServiceDirectory().queryServices(categorizations);
         }
 
         /// <summary>
@@ -69,7 +69,7 @@ namespace com.quavanex.catjwsinfra {
             if (mon.isTracing(1)) mon.traceText("ServiceDirectoryRedirector.removeServices");
             // The ids are forwarded as given, so checking for unknown or duplicate ids is left to
             // the target directory.
-            CATServiceManager.getInstance().getServiceDirectory().removeServices(serviceIds);
+            ((CATServiceManagerBase)CATServiceManager.getInstance()).getServiceDirectory().removeServices(serviceIds);
         }
     }
 }

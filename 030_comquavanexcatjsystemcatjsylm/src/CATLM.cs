@@ -274,6 +274,57 @@ namespace com.quavanex.catjsystem.catjsylm
 
 
 		///<summary>
+		/// The checking thread: while licenses are held, every period asks the low level manager
+		/// whether each automatically checked transaction still holds its license, and tells the
+		/// transaction's listener and the license listeners of each one that does not.</summary>
+		public override void  run()
+		{
+			while (running)
+			{
+				try
+				{
+					java.lang.Thread.sleep(CHECK_PERIOD);
+				}
+				catch (System.Exception)
+				{
+					// interrupted by the last release
+				}
+				if (!running)
+					break;
+				iterationCount++;
+				ArrayList held;
+				lock (transactions)
+				{
+					held = new ArrayList(transactions.Keys);
+				}
+				foreach (CATLMTransaction tran in held)
+				{
+					if (tran.manualCheck)
+						continue;
+					try
+					{
+						lm.check(tran.id);
+					}
+					catch (CATLMException e)
+					{
+						traceln("Check failed for " + tran + ": " + e.Message);
+						CATLMLicenseEvent evt = new CATLMLicenseEvent(tran);
+						if (tran.listener != null)
+							tran.listener.checkFailed(evt);
+						ArrayList toTell;
+						lock (listeners)
+						{
+							toTell = new ArrayList(listeners);
+						}
+						foreach (CATLMLicenseListener listener in toTell)
+							listener.checkFailed(evt);
+					}
+				}
+			}
+			traceln("Stop checking");
+		}
+
+		///<summary>
 		/// called by client to check that all licenses are ok.
 		/// <para>Throws CATLMException if some licenses are not held anymore.</para></summary>
 		public virtual void  check(CATLMTransaction tran)

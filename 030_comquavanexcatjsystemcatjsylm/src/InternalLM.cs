@@ -6,11 +6,16 @@ namespace com.quavanex.catjsystem.catjsylm
 	/// <summary>
 	/// Java to C# conversion for package com.quavanex.catjsystem.catjsylm
 	/// </summary>
-	public interface InternalLM
+	// the interface's constant (interfaces hold no constants on net48)
+	public static class InternalLM_Fields
 	{
 		/// <summary>
 		/// returned when an error occured during license checkout.</summary>
-		const int NULL_TRANID = - 1;
+		public const int NULL_TRANID = - 1;
+	}
+
+	public interface InternalLM
+	{
 		
 		/// <summary>
 		/// Initialize the InternalLM variables. Must be called

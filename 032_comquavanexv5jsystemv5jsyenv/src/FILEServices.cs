@@ -9,8 +9,8 @@ public abstract class FILEServices
 {
     [System.ComponentModel.EditorBrowsable(System.ComponentModel.EditorBrowsableState.Never)]
     [JavaFlags(32778)]
-    private static java.lang.Class classObject;
-    private static global::System.DateTime _UnixEpoch;
+    private static java.lang.Class classObject = java.lang.Class.FromType(typeof(FILEServices));
+    private static global::System.DateTime _UnixEpoch = new global::System.DateTime(1970, 1, 1, 0, 0, 0, global::System.DateTimeKind.Utc);
     [System.Runtime.InteropServices.DllImport("V5JsyEnvDotNet.dll", CharSet=System.Runtime.InteropServices.CharSet.Unicode, CallingConvention=System.Runtime.InteropServices.CallingConvention.Cdecl)]
     [JavaFlags(265)]
     public static extern int nativeChmod(string iFileFullPathName, int iFilesAccessRights);

@@ -12,8 +12,8 @@ public abstract class OID
 {
     [System.ComponentModel.EditorBrowsable(System.ComponentModel.EditorBrowsableState.Never)]
     [JavaFlags(32778)]
-    private static java.lang.Class classObject;
-    private static byte[] _buffer;
+    private static java.lang.Class classObject = java.lang.Class.FromType(typeof(OID));
+    private static byte[] _buffer = new byte[16];
     
 	[System.Runtime.InteropServices.DllImport("V5JsyEnvDotNet.dll", CallingConvention=System.Runtime.InteropServices.CallingConvention.Cdecl)]
 	[JavaFlags(266)]

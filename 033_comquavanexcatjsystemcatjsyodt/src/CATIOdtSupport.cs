@@ -1,13 +1,18 @@
 namespace com.quavanex.catjsystem.catjsyodt
 {
 
-	public interface CATIOdtSupport
+	// the interface's constants (interfaces hold no constants on net48)
+	public static class CATIOdtSupport_Fields
 	{
 		/// <summary>  Transport mode: object calls are shared.</summary>
-		const int LOCAL_MODE = 1;
+		public const int LOCAL_MODE = 1;
 		
 		/// <summary>  Transport mode: object calls are serialized.</summary>
-		const int REMOTE_MODE = 2;
+		public const int REMOTE_MODE = 2;
+	}
+
+	public interface CATIOdtSupport
+	{
 		
 		/// <summary>  Gets the Odt name.</summary>
 		System.String getOdtName();

@@ -17,6 +17,19 @@ namespace com.quavanex.catjsystem.catjsyodt
         /// or RemoteOdt starters.
         /// </summary>
         /// <param name="args">arguments passed to the process</param>
+        // the program's entry point: -Dname=value arguments become system properties, as the
+        // J# launcher gave them; the others go to main
+        public static void Main(String[] args)
+        {
+            java.util.Properties props = com.quavanex.v5jsystem.v5jsybase.PlatformUtils.getSystemProperties(args);
+            for (java.util.Enumeration e = props.keys(); e.hasMoreElements(); )
+            {
+                String key = (String)e.nextElement();
+                java.lang.System.getProperties().put(key, props.getProperty(key));
+            }
+            main(System.Array.FindAll(args, a => !a.StartsWith("-D")));
+        }
+
         public static void main(String[] args)
         {
             // The J# Object helpers must be initialised before any Java library call below.

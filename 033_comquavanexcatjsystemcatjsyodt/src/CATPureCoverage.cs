@@ -1,4 +1,3 @@
-using com.quavanex.catjsystem.catjsyxcp;
 using com.ms.vjsharp.cor;
 using com.ms.vjsharp.lang;
 using System;

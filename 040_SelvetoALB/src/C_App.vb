@@ -22,8 +22,8 @@ Friend Class C_App
     Private m_bProcessGraphLicense As Boolean = False
 
 
-    Private Declare Sub CoCheckInLicense Lib "COLICENSE.DLL" Alias "COCHECKINLICENSE" (ByRef sFeature As String)
-    Private Declare Function CoCheckOutLicense Lib "COLICENSE.DLL" Alias "COCHECKOUTLICENSE" (ByRef sFeature As String, ByRef sVersion As String) As Boolean
+    Private Declare Sub CoCheckInLicense Lib "COLICENSE.DLL" Alias "COCHECKINLICENSE" (ByVal sFeature As String)
+    Private Declare Function CoCheckOutLicense Lib "COLICENSE.DLL" Alias "COCHECKOUTLICENSE" (ByVal sFeature As String, ByVal sVersion As String) As Boolean
 
     Public Property lLanguageID() As Integer
         Get
@@ -207,10 +207,10 @@ Friend Class C_App
             End If
 
         Next
-        ' Unbalanced processes force the process list open even without a stored position.
+        ' Unbalanced processes force the process list open even without a stored position; it is no
+        ' restored window, so the default view below still opens.
         If bProcListVisible And Not oCV_ProcList.Visible Then
             oCV_ProcList.Show("", "", "", "", "")
-            bShowedOneWindow = True
         End If
 
         ' If no window was restored, exactly one default view opens: the list view with the

@@ -189,7 +189,8 @@ Friend Class C_Configuration
         If Not oPTConfig Is Nothing Then
             Return oPTConfig.collAttributes
         End If
-        Exit Function
+        ' no plan type configured (the XML source reads none): no attributes
+        Return New C_AttributeConfigColl
 
 ErrorHandler:
         GetPTAttributes = Nothing

@@ -31,8 +31,8 @@ Public Class C_Font
             Dim fontFamilies As FontFamily() = installedFonts.Families()
 
             For i As Integer = 0 To fontFamilies.Length - 1
-                ' insert to dictionary (will throw exception in case of duplicate font name)
-                dicFonts.Add(fontFamilies(i).Name, fontFamilies(i))
+                ' insert to dictionary (Mono lists some names twice, e.g. for condensed faces: one entry per name)
+                dicFonts(fontFamilies(i).Name) = fontFamilies(i)
             Next
         End If
     End Sub

@@ -537,7 +537,7 @@ ERROR_FUNCTION:
         Dim lvLoop As ColumnHeader = New ColumnHeader
         ' Columns tagged "PV" are product-variant columns. Removing them first keeps a repeated
         ' call from duplicating them.
-        For Each lvLoop In Me.lvProcesses.Columns
+        For Each lvLoop In New ArrayList(Me.lvProcesses.Columns)
             If IsSomething(lvLoop.Tag) Then
                 If lvLoop.Tag.ToString = "PV" Then
                     Me.lvProcesses.Columns.Remove(lvLoop)

@@ -81,7 +81,7 @@ Module modS_ExcelFunctions
         TaskId = oCApp.frmmain.Handle.ToInt32
 
         ' The "open" verb starts the file in the program associated with its extension.
-        ShellExecute(TaskId, "open", sExcelDatei, vbNullString, "", 5)
+        ShellExecute(TaskId, "open", sExcelDatei, "", "", 5)
 
     End Sub
 

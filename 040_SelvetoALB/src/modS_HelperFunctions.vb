@@ -797,7 +797,7 @@ cleaner:
             ' is reported only if an error is raised afterwards.
             Case 1
                 ' handle shellexecute
-                hInstance = ShellExecute(hWndHandle, "open", sDatei, vbNullString, System.IO.Path.GetDirectoryName(sDatei), 5)
+                hInstance = ShellExecute(hWndHandle, "open", sDatei, "", System.IO.Path.GetDirectoryName(sDatei), 5)
 
                 sErrMsg = gFPrint(TT("The application registered for documents like '%1' could not be started."), sDatei)
 

@@ -246,7 +246,7 @@ Reg_lSetValueEx:
 
         On Error GoTo Reg_gCreateNewKey
 
-        lResult = RegCreateKeyEx(lPredefinedKey, sNewKeyName, 0, vbNullString, REG_OPTION_NON_VOLATILE, KEY_ALL_ACCESS, 0, lhKey, lResult)
+        lResult = RegCreateKeyEx(lPredefinedKey, sNewKeyName, 0, "", REG_OPTION_NON_VOLATILE, KEY_ALL_ACCESS, 0, lhKey, lResult)
         Call RegFlushKey(lhKey)
         Call RegCloseKey(lhKey)
 

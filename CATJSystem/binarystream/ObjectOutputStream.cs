@@ -5,7 +5,7 @@ namespace com.quavanex.catjsystem.binarystream
 	/// Writes values in the binary format read by <see cref="ObjectInputStream"/>: a tag byte then the
 	/// value, big-endian. writeObject handles null, strings, boxed primitives, arrays, calendars,
 	/// <see cref="Streamable"/> objects, throwables (class and message) and other objects through
-	/// their public instance fields. finish() flushes the underlying stream.
+	/// their instance fields. finish() flushes the underlying stream.
 	/// </summary>
 	public class ObjectOutputStream
 	{
@@ -102,7 +102,7 @@ namespace com.quavanex.catjsystem.binarystream
 
 		internal static System.Reflection.FieldInfo[] fields(System.Type t)
 		{
-			System.Reflection.FieldInfo[] all = t.GetFields(System.Reflection.BindingFlags.Public | System.Reflection.BindingFlags.Instance);
+			System.Reflection.FieldInfo[] all = t.GetFields(System.Reflection.BindingFlags.Public | System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance);
 			System.Array.Sort(all, (x, y) => string.CompareOrdinal(x.Name, y.Name));
 			return all;
 		}

@@ -93,10 +93,15 @@ namespace com.ms.vjsharp.lang
 	{
 		public static Throwable wrapThrowable(System.Exception e)
 		{
+			if (e == null || e is Throwable) return (Throwable)e;
+			Throwable t = make(e);
+			t.wrapped = e;
+			return t;
+		}
+		private static Throwable make(System.Exception e)
+		{
 			switch (e)
 			{
-				case null: return null;
-				case Throwable t: return t;
 				case NullReferenceException _: return new NullPointerException(e.Message, e);
 				case IndexOutOfRangeException _: return new ArrayIndexOutOfBoundsException(e.Message, e);
 				case InvalidCastException _: return new ClassCastException(e.Message, e);

@@ -12,18 +12,20 @@ namespace java.lang
 	public class Throwable : global::System.Exception
 	{
 		private readonly string msg;
+		/// <summary>The .NET exception this one was made from by ThrowableWrapper.wrapThrowable, if any.</summary>
+		internal global::System.Exception wrapped;
 		public Throwable() { }
 		public Throwable(string message) : base(message) { msg = message; }
 		public Throwable(string message, global::System.Exception cause) : base(message, cause) { msg = message; }
 		public override string Message => msg ?? base.Message;
 		public virtual string getMessage() => msg;
 		public virtual string getLocalizedMessage() => getMessage();
-		public virtual Throwable getCause() => InnerException == null ? null : com.ms.vjsharp.lang.ThrowableWrapper.wrapThrowable(InnerException);
+		public virtual Throwable getCause() { var c = wrapped != null ? wrapped.InnerException : InnerException; return c == null ? null : com.ms.vjsharp.lang.ThrowableWrapper.wrapThrowable(c); }
 		public virtual Throwable fillInStackTrace() => this;
 		public virtual object MemberwiseClone() => base.MemberwiseClone();
 		public virtual string toString() => ToString();
 		public override string ToString() { string m = getLocalizedMessage(); return Class.nameOf(GetType()) + (m != null ? ": " + m : ""); }
-		internal string trace() => ToString() + Environment.NewLine + StackTrace + (InnerException != null ? Environment.NewLine + "Caused by: " + getCause().trace() : "");
+		internal string trace() { Throwable c = getCause(); return ToString() + Environment.NewLine + (wrapped ?? this).StackTrace + (c != null ? Environment.NewLine + "Caused by: " + c.trace() : ""); }
 		public virtual void printStackTrace() => printStackTrace(System.err);
 		public virtual void printStackTrace(java.io.PrintStream s) => s.println(trace());
 		public virtual void printStackTrace(java.io.PrintWriter s) => s.println(trace());

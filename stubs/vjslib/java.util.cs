@@ -96,8 +96,32 @@ namespace java.util
 		public virtual bool addAll(Collection c) { bool changed = false; for (Iterator i = c.iterator(); i.hasNext();) changed |= add(i.next()); return changed; }
 		internal static int indexIn(IList<object> l, object o)
 		{
-			for (int i = 0; i < l.Count; i++) if (o == null ? l[i] == null : o.Equals(l[i])) return i;
+			for (int i = 0; i < l.Count; i++) if (NullSafe.eq(o, l[i])) return i;
 			return -1;
+		}
+		/// <summary>Java's equality of collections: lists equal element by element in order, sets equal when they hold the same elements.</summary>
+		public override bool Equals(object o)
+		{
+			if (ReferenceEquals(o, this)) return true;
+			if (this is List)
+			{
+				if (!(o is List l) || l.size() != items.Count) return false;
+				for (int i = 0; i < items.Count; i++) if (!NullSafe.eq(items[i], l.get(i))) return false;
+				return true;
+			}
+			if (this is Set)
+			{
+				if (!(o is Set s) || s.size() != items.Count) return false;
+				foreach (object x in items) if (!s.contains(x)) return false;
+				return true;
+			}
+			return false;
+		}
+		public override int GetHashCode()
+		{
+			int h = this is List ? 1 : 0;
+			foreach (object x in items) h = (this is List ? 31 * h : h) + (x == null ? 0 : x.GetHashCode());
+			return h;
 		}
 		public override string ToString()
 		{
@@ -136,7 +160,7 @@ namespace java.util
 		public virtual bool removeElement(object o) => remove(o);
 		public virtual void removeElementAt(int index) => remove(index);
 		public virtual void removeAllElements() => list.Clear();
-		public virtual int indexOf(object o, int index) { for (int i = index; i < list.Count; i++) if (o == null ? list[i] == null : o.Equals(list[i])) return i; return -1; }
+		public virtual int indexOf(object o, int index) { for (int i = index; i < list.Count; i++) if (NullSafe.eq(o, list[i])) return i; return -1; }
 		public virtual void copyInto(object[] array) => list.CopyTo(array, 0);
 		public virtual Enumeration elements() => new ListCursor(list, null);
 		public virtual object MemberwiseClone() => base.MemberwiseClone();
@@ -188,7 +212,8 @@ namespace java.util
 	internal sealed class NullSafe : IEqualityComparer<object>
 	{
 		internal static readonly object NULL = new object();
-		public new bool Equals(object a, object b) => a == null ? b == null : a.Equals(b);
+		internal static bool eq(object a, object b) => a == null ? b == null : a.Equals(b);
+		public new bool Equals(object a, object b) => eq(a, b);
 		public int GetHashCode(object o) => o == null ? 0 : o.GetHashCode();
 	}
 
@@ -200,10 +225,9 @@ namespace java.util
 		public object getKey() => key;
 		public object getValue() => map.get(key);
 		public object setValue(object value) => map.put(key, value);
-		public override bool Equals(object o) => o is Map.Entry e && NullSafe0(key, e.getKey()) && NullSafe0(getValue(), e.getValue());
+		public override bool Equals(object o) => o is Map.Entry e && NullSafe.eq(key, e.getKey()) && NullSafe.eq(getValue(), e.getValue());
 		public override int GetHashCode() => (key == null ? 0 : key.GetHashCode()) ^ (getValue()?.GetHashCode() ?? 0);
 		public override string ToString() => com.ms.vjsharp.lang.StringImpl.valueOf(key) + "=" + com.ms.vjsharp.lang.StringImpl.valueOf(getValue());
-		private static bool NullSafe0(object a, object b) => a == null ? b == null : a.Equals(b);
 	}
 
 	/// <summary>A live view of a map's keys, values or entries (removal goes through to the map).</summary>
@@ -227,12 +251,11 @@ namespace java.util
 		public override bool remove(object o)
 		{
 			if (kind == 0) { bool had = map.containsKey(o); map.remove(o); return had; }
-			foreach (object k in map.keys0) if (NullSafeEq(kind == 1 ? map.get(k) : new Entry(map, k), o)) { map.remove(k); return true; }
+			foreach (object k in map.keys0) if (NullSafe.eq(kind == 1 ? map.get(k) : new Entry(map, k), o)) { map.remove(k); return true; }
 			return false;
 		}
 		public override void clear() => map.clear();
 		public override Iterator iterator() => new ListCursor(items, kind == 2 ? (Action<object>)(e => map.remove(((Map.Entry)e).getKey())) : x => remove(x));
-		private static bool NullSafeEq(object a, object b) => a == null ? b == null : a.Equals(b);
 	}
 
 	/// <summary>Hash map that keeps insertion order; null keys and values allowed.</summary>
@@ -266,7 +289,7 @@ namespace java.util
 			return old;
 		}
 		public virtual bool containsKey(object key) { check(key, ""); return map.ContainsKey(wrap(key)); }
-		internal bool containsValue(object value) { foreach (object v in map.Values) if (value == null ? v == null : value.Equals(v)) return true; return false; }
+		internal bool containsValue(object value) { foreach (object v in map.Values) if (NullSafe.eq(value, v)) return true; return false; }
 		public virtual void clear() { map.Clear(); order.Clear(); }
 		public virtual Set keySet() => new MapView(this, 0);
 		public virtual Collection values() => new MapView(this, 1);

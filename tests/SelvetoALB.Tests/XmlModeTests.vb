@@ -42,7 +42,10 @@ Public Class XmlModeTests
     Private Shared Function Load() As String
         Dim sFile As String = WriteProject()
         Environment.SetEnvironmentVariable("Path_V5_ALB_XMLFILE", sFile)
+        ' One load per run in the program: the module state a load fills starts anew
         oCDAta = New CD_Data
+        oFeature = New C_Feature
+        oActionStack = New C_ActStack
         oCDataMan.Init(enumBDSSource.BDS_XMLFile)
         Assert.True(oCDataMan.oCE5_Client.LoadProjectData(True))
         Dim mInit As MethodInfo = GetType(C_App).GetMethod("InitWorkplaceConfiguration", BindingFlags.NonPublic Or BindingFlags.Instance)
@@ -105,6 +108,36 @@ Public Class XmlModeTests
         Dim oRel As Proc_runningon_plant = Assert.Single(oChange.relationSectionChange.CollectionOf_proc_runningon_plant)
         Assert.Equal("P1", oRel.IDProcess)
         Assert.Equal("S2W1", oRel.IDPlant)
+    End Sub
+
+    ' Station popup Insert/Delete (frmBalancing2D.DoStationAction 1 and 2) reach CD_Line's cases
+    <Fact>
+    Public Sub StationPopupInsertsAndDeletesAStation()
+        Load()
+        Dim oAction As New CD_Action
+        oAction.SetData(oCDAta.oLine, enumAction.A_INSERT, oCDAta.oLine.collStations(2), Nothing, -1)
+        oCViewController.Modify(oAction)
+        Assert.Equal(3, oCDAta.oLine.collStations.Count)
+
+        oAction = New CD_Action
+        oAction.SetData(oCDAta.oLine, enumAction.A_DELETE, oCDAta.oLine.collStations(3), Nothing, -1)
+        oCViewController.Modify(oAction)
+        Assert.Equal(2, oCDAta.oLine.collStations.Count)
+    End Sub
+
+    ' Block and release a workplace (station popup, balancing list) reach CD_Workplace's cases
+    <Fact>
+    Public Sub BlockedWorkplaceIsLockedUntilReleased()
+        Load()
+        Dim oAction As New CD_Action
+        oAction.SetData(Workplace(1, 1), enumAction.A_LOCK, Nothing, Nothing, 8)
+        oCViewController.Modify(oAction)
+        Assert.Equal(enumLockStatus.SS_MANUALLYLOCKED, Workplace(1, 1).LockStatus)
+
+        oAction = New CD_Action
+        oAction.SetData(Workplace(1, 1), enumAction.A_UN_LOCK, Nothing, Nothing, 1)
+        oCViewController.Modify(oAction)
+        Assert.Equal(enumLockStatus.SS_OPEN, Workplace(1, 1).LockStatus)
     End Sub
 
 End Class

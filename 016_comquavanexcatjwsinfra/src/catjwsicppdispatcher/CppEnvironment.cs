@@ -20,7 +20,28 @@ namespace com.quavanex.catjwsinfra.catjwsicppdispatcher
 		private static CATTrace _trace = CATTrace.getTrace(typeof(CppEnvironment));
 		private static CppEnvironment _instance = null;
 
-		// Has to be called to initialize the environment
+
+
+		/// <summary>
+		/// The environment of the host process: the CLR bridge's CppEnvironmentClr, found by name
+		/// because the bridge assembly builds on this one. Null when the bridge is not loaded.
+		/// </summary>
+		public static CppEnvironment getInstance()
+		{
+			if (_instance == null)
+			{
+				try
+				{
+					_instance = (CppEnvironment)global::java.lang.Class.forName("com.quavanex.catjwsinfra.clrbridge.CppEnvironmentClr").newInstance();
+				}
+				catch (global::System.Exception e)
+				{
+					if (_trace.isActivated())
+						_trace.printStackTrace(global::com.ms.vjsharp.lang.ThrowableWrapper.wrapThrowable(e));
+				}
+			}
+			return _instance;
+		}		// Has to be called to initialize the environment
 		public abstract void setup();
 
 		public static void setClrVmOptions(string clrVmOptions)
@@ -75,6 +96,24 @@ namespace com.quavanex.catjwsinfra.catjwsicppdispatcher
 		// ===============
 		private static CATTrace _trace = CATTrace.getTrace(typeof(CppServerBridge));
 		private static CppServerBridge _instance = null;
+
+		/// <summary> The bridge of the host process (the CLR bridge's CppServerBridgeClr, found by name); null without it. </summary>
+		public static CppServerBridge getInstance()
+		{
+			if (_instance == null)
+			{
+				try
+				{
+					_instance = (CppServerBridge)global::java.lang.Class.forName("com.quavanex.catjwsinfra.clrbridge.CppServerBridgeClr").newInstance();
+				}
+				catch (global::System.Exception e)
+				{
+					if (_trace.isActivated())
+						_trace.printStackTrace(global::com.ms.vjsharp.lang.ThrowableWrapper.wrapThrowable(e));
+				}
+			}
+			return _instance;
+		}
 
 		public abstract object instantiateService(ServiceDescriptor descriptor);
 

@@ -15,8 +15,8 @@ namespace com.quavanex.catjwsinfra.catjwsicppdispatcher
 		public int _status;
 		private com.quavanex.catjwsinfra.IWsServerTransport _dsTransport;
 		private com.quavanex.catjwsinfra.IWsServerTransport _caaTransport;
-		private static com.quavanex.catjwsinfra.catjwsicppdispatcher.CppServerBridge _bridge;
-		private static java.util.Stack _messages;
+		private static com.quavanex.catjwsinfra.catjwsicppdispatcher.CppServerBridge _bridge = com.quavanex.catjwsinfra.catjwsicppdispatcher.CppServerBridge.getInstance();
+		private static java.util.Stack _messages = new java.util.Stack();
 		public virtual void  setSocket(java.net.Socket socket)
 		{
 			_in = socket.getInputStream();

@@ -96,6 +96,35 @@ namespace com.quavanex.catjwsinfra.catjwsicppdispatcher
 			
 		}
 		
+		/// <summary>
+		/// Takes the variables the C++ host passes (name -> value, see convertToMap) as the
+		/// environment of the services, and activates the traces named in CATJWS_TRACE_LIST
+		/// (separated by ',' or ';'). Only the first call counts.
+		/// </summary>
+		public static void  setup(java.util.Hashtable variables)
+		{
+			lock (typeof(Environment))
+			{
+				if (_initialized)
+					return;
+				_env = com.quavanex.catjsystem.catjsyenv.CATEnvironment.getEnvironment(TRACENAME);
+				java.util.Enumeration keys = variables.keys();
+				while (keys.hasMoreElements())
+				{
+					System.String key = (System.String) keys.nextElement();
+					_env.setValue(key, (System.String) variables.get(key));
+				}
+				com.quavanex.catjwsinfra.CATServiceUtilities.getInstance().setCurrentEnvironment(_env);
+				System.String traces = (System.String) variables.get(CATJWS_TRACE_LIST);
+				java.util.StringTokenizer names = new java.util.StringTokenizer(traces == null ? "" : traces, ",;");
+				while (names.hasMoreTokens())
+					com.quavanex.catjsystem.CATTrace.getTrace(names.nextToken().Trim()).activate(true);
+				if (_trace.isActivated())
+					_trace.println("Environment.setup " + variables);
+				_initialized = true;
+			}
+		}
+
 		/// <summary> Private constructor to avoid instantiation</summary>
 		private Environment()
 		{

@@ -101,6 +101,34 @@ public class RemoteConnectionManager
             _poolSize = poolSize;
         }
 
+        /// <summary>
+        /// Reads ServerPool.xml: the root's poolSize attribute (5 when absent) and one child per
+        /// host with the attributes name, port, maxInstances, application, instance, shell,
+        /// argument, user, password, timeOut and maxAttempts.
+        /// </summary>
+        public static Servers fromXML(XmlElement root)
+        {
+            java.util.Vector hosts = new java.util.Vector();
+            java.util.Enumeration children = root.getChildren();
+            while (children != null && children.hasMoreElements())
+            {
+                object child = children.nextElement();
+                if (!(child is XmlElement))
+                    continue;
+                XmlElement e = (XmlElement)child;
+                hosts.addElement(new RemoteHost(e.getAttributeValue("name"), intValue(e, "port", 0), intValue(e, "maxInstances", 1),
+                    e.getAttributeValue("application"), e.getAttributeValue("instance"), e.getAttributeValue("shell"), e.getAttributeValue("argument"),
+                    e.getAttributeValue("user"), e.getAttributeValue("password"), intValue(e, "timeOut", 1000000), intValue(e, "maxAttempts", 3)));
+            }
+            return new Servers(hosts, intValue(root, "poolSize", 5));
+        }
+
+        private static int intValue(XmlElement e, string name, int defaultValue)
+        {
+            string value = e.getAttributeValue(name);
+            return (value == null || value.Length == 0) ? defaultValue : java.lang.Integer.parseInt(value);
+        }
+
         public virtual java.util.Enumeration getChildren()
         {
             return _hosts.elements();

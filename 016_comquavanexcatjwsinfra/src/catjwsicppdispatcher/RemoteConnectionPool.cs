@@ -223,6 +223,12 @@ public class RemoteConnectionPool
 
     private java.util.Hashtable _hostParams;
 
+    /// <summary> Same as the three-argument init, with this machine's name as the host the servers call back. </summary>
+    public virtual bool init(IRemoteConnectionFactory factory, int poolSize)
+    {
+        return init(factory, java.net.InetAddress.getLocalHost().getHostName(), poolSize);
+    }
+
     public virtual bool init(IRemoteConnectionFactory factory, string lastVal, int poolSize)
     {
         if (_trace.isActivated())

@@ -28,6 +28,39 @@ namespace com.quavanex.catjwsinfra.catjwsicppdispatcher
 		private static Method _getCredentialApplicationID;
 		private static Class _credentialClass;
 
+		/// <summary>
+		/// Finds the SSO client (plmsecssojclient.SecuritySSOJClientImpl) and its credential class
+		/// (plmsecssobase.SSOCredential) by name; without them every field stays null and the calls
+		/// below do nothing.
+		/// </summary>
+		static SSOUtilities()
+		{
+			try
+			{
+				Class clientClass = Class.forName("com.quavanex.plmsecssojclient.SecuritySSOJClientImpl");
+				_credentialClass = Class.forName("com.quavanex.plmsecssobase.SSOCredential");
+				Class stringClass = Class.FromType(typeof(string));
+				_getCredentialName = _credentialClass.getMethod("getCredentialName", new Class[0]);
+				_getCredentialValue = _credentialClass.getMethod("getCredentialValue", new Class[0]);
+				_setCredentialName = _credentialClass.getMethod("setCredentialName", new Class[]{stringClass});
+				_setCredentialValue = _credentialClass.getMethod("setCredentialValue", new Class[]{stringClass});
+				_getCredentialApplicationID = _credentialClass.getMethod("getCredentialApplicationID", new Class[0]);
+				_getAuthenticationCredential = clientClass.getMethod("getAuthenticationCredential", new Class[0]);
+				_setAuthenticationCredential = clientClass.getMethod("setAuthenticationCredential", new Class[]{_credentialClass});
+				_ssoClient = clientClass.newInstance();
+				_getAllCredentialsForApplication = clientClass.getMethod("getAllCredentialsForApplication", new Class[]{stringClass, stringClass});
+			}
+			catch (System.Exception e)
+			{
+				if (_monitor.isTracing(1))
+				{
+					StringWriter stringWriter = new StringWriter();
+					global::com.ms.vjsharp.lang.ThrowableWrapper.wrapThrowable(e).printStackTrace(new PrintWriter(stringWriter));
+					_monitor.traceText("SSOUtilities initialization error: " + stringWriter.getBuffer().ToString());
+				}
+			}
+		}
+
 		public static object[] getCredentialsForApplication(string application, string instance)
 		{
 			object[] credentials = null;

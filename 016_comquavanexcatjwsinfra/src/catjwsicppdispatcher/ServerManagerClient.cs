@@ -197,6 +197,41 @@ namespace com.quavanex.catjwsinfra.catjwsicppdispatcher {
             throw new ServerManagerException("i/o error:" + ((java.lang.Throwable)exception).getMessage());
         }
 
+        /// <summary>
+        /// The password as sent when it is not in clear (no "code=1" in the request): base64 of its
+        /// UTF-8 bytes.
+        /// </summary>
+        private static string _cryptPassword(string passwd) {
+            if (passwd == null) {
+                return (null);
+            }
+            return (Convert.ToBase64String(System.Text.Encoding.UTF8.GetBytes(passwd)));
+        }
+
+        /// <summary>
+        /// Reads the status line and headers of an HTTP reply up to the empty line and returns the
+        /// Content-Length value; -1 when the status is not 200 or no length is given.
+        /// </summary>
+        private int _readHeaders(java.io.BufferedReader reader) {
+            string status = reader.readLine();
+            if (_monitor.isTracing(CATIMonitor_Fields.M_kGeneralTrace)) {
+                _monitor.traceText(status);
+            }
+            int length = -1;
+            for (string line = reader.readLine(); line != null && line.Length > 0; line = reader.readLine()) {
+                if (_monitor.isTracing(CATIMonitor_Fields.M_kGeneralTrace)) {
+                    _monitor.traceText(line);
+                }
+                if (line.StartsWith(CONTENT_LENGTH_HEADER, StringComparison.OrdinalIgnoreCase)) {
+                    length = java.lang.Integer.parseInt(line.Substring(CONTENT_LENGTH_HEADER.Length).Trim());
+                }
+            }
+            if (status == null || status.IndexOf(" 200") < 0) {
+                return (-1);
+            }
+            return (length);
+        }
+
         private string _callServer(string request) {
             if (_useSocket) {
                 return (_callServerSocket(request));

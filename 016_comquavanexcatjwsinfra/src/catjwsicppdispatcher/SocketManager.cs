@@ -35,6 +35,25 @@ namespace com.quavanex.catjwsinfra.catjwsicppdispatcher {
             return (serverSocket.getLocalPort());
         }
 
+        /// <summary>
+        /// Binds the server socket on a free port and starts accepting the servers' connections
+        /// on a daemon thread; false when no port can be bound.
+        /// </summary>
+        public virtual bool init() {
+            try {
+                serverSocket = new java.net.ServerSocket(0);
+            }
+            catch (java.io.IOException ex) {
+                if (mon.isTracing(CATIMonitor_Fields.M_kGeneralTrace)) {
+                    mon.traceException("SocketManager.init", ex);
+                }
+                return (false);
+            }
+            setDaemon(true);
+            start();
+            return (true);
+        }
+
         public virtual void addWaitingConnection(IRemoteConnection connection) {
             // Connections are inserted at index 0 while pop() takes from the end, so the earliest
             // registered connection is served first.

@@ -370,8 +370,9 @@ namespace com.quavanex.catjwsinfra.uddi
         Connection _connection;
         /// <summary>
         /// Names of the category tModels that must already be in the registry before publishing.
-        /// The array is never assigned in this class.
+        /// These are the canonical tModels of the OASIS Technical Note (WSDL in UDDI 2.0.2).
         /// </summary>
-        private static string[] requiredTModelCategoryNames;
+        private static string[] requiredTModelCategoryNames = {Constants.WSDL_ENTITY_TYPE_TMODEL_NAME, Constants.XML_NAMESPACE_TMODEL_NAME, Constants.XML_LOCAL_NAME_TMODEL_NAME,
+            Constants.WSDL_PORTTYPE_REFERENCE_TMODEL_NAME, Constants.PROTOCOL_CATEGORIZATION_TMODEL_NAME, Constants.TRANSPORT_CATEGORIZATION_TMODEL_NAME};
 	} //End of class: public sealed class Publish
 } //End of namespace: com.quavanex.catjwsinfra.uddi

@@ -9,7 +9,7 @@ namespace com.quavanex.catjwsinfra.transport.bin
     /// <summary>
     /// Carries one binary call: the method, its arguments and, for a response, the return value.
     /// </summary>
-    public class BinaryEngine : com.quavanex.catjsystem.catjsyhttp.ISerializable, com.quavanex.catjsystem.catjsyhttp.IDeserializable
+    public partial class BinaryEngine : com.quavanex.catjsystem.catjsyhttp.ISerializable, com.quavanex.catjsystem.catjsyhttp.IDeserializable
     {
         private static CATTrace _trace = CATTrace.getTrace(typeof(BinaryEngine));
         /// <summary>

@@ -40,7 +40,7 @@ namespace com.quavanex.catjwsinfra.transport.bin
 
             try
             {
-                java.util.Map wsdlmap = Utilities.getJavaToWsdlMethodMap(descriptor);
+                java.util.Map wsdlmap = com.quavanex.catjwsinfra.transport.soap.Utilities.getJavaToWsdlMethodMap(descriptor);
                 // Null if the Java method is not in the descriptor; the later getSoapAction call
                 // then fails and is wrapped as CATServiceException.
                 IMethod method = (IMethod)wsdlmap.get(javaMethod);
@@ -61,7 +61,7 @@ namespace com.quavanex.catjwsinfra.transport.bin
             catch (System.Exception e)
             {
                 // Every failure, transport ones included, surfaces as a CATServiceException.
-                throw new CATServiceException(e);
+                throw new CATServiceException(com.ms.vjsharp.lang.ThrowableWrapper.wrapThrowable(e));
             }
             System.Object retValue = b.getReturnValue();
             // A fault comes back as the return value and is thrown again here.

@@ -10,7 +10,19 @@ public class Fault
     /// </summary>
     private CATServiceException _exception;
     private string _code;
-    private static java.util.Set _codeValues;
+    private static java.util.Set _codeValues = codeValues();
+
+    /// <summary> The SOAP fault codes (Constants.ELEM_FAULT_CODE_*). </summary>
+    private static java.util.Set codeValues()
+    {
+        java.util.Set codes = new java.util.HashSet();
+        codes.add(Constants.ELEM_FAULT_CODE_VERSION_MISMATCH);
+        codes.add(Constants.ELEM_FAULT_CODE_MUST_UNDERSTAND);
+        codes.add(Constants.ELEM_FAULT_CODE_DATA_ENCODING_UNKNOWN);
+        codes.add(Constants.ELEM_FAULT_CODE_SENDER);
+        codes.add(Constants.ELEM_FAULT_CODE_RECEIVER);
+        return codes;
+    }
 
     /// <summary>
     /// Leaves exception and code null.

@@ -2,7 +2,6 @@ using com;
 using System;
 using com.quavanex.catjsystem;
 using com.quavanex.catjsystem.catjsyxmlparser;
-using com.quavanex.catjwsinfra.catjwsitools.proxy;
 using System.ComponentModel;
 
 
@@ -113,6 +112,25 @@ public class ParserEngine : ISaxParser, IDecodingContext
 		}
 		
 	} //startElement
+	
+	
+	/// <summary>
+	/// Ends the element on top of the stack: a codec gets the context-aware endElement, any other
+	/// parser the plain SAX call; the handler below it, when it is a different codec, is then told
+	/// that its child ended so it can take the child's value from the context.
+	/// </summary>
+	[com.ms.vjsharp.cor.JavaThrownExceptions("1;com/quavanex/catjsystem/catjsyxmlparser/ParserException;")]
+	public virtual void endElement(string uri, string localName, string qName)
+	{
+		ISaxParser ended = _xmlStack.pop();
+		if (ended is com.quavanex.catjwsinfra.transport.soap.literal.EncoderDecoder)
+			((ISoapDeserializable) ended).endElement(uri, localName, this);
+		else
+			ended.endElement(uri, localName, qName);
+		ISaxParser parent = _xmlStack.peek();
+		if (parent != ended && parent is ISoapDeserializable)
+			((ISoapDeserializable) parent).endSubElement(uri, localName, this);
+	} //endElement
 	
 	
 	[com.ms.vjsharp.cor.JavaThrownExceptions("1;com/quavanex/catjsystem/catjsyxmlparser/ParserException;")]

@@ -4,7 +4,6 @@ using javax.xml.@namespace;
 using com.quavanex.catjsystem;
 using com.quavanex.catjsystem.catjsyhttp;
 using com.quavanex.catjwsinfra.catjwsitools.model;
-using com.quavanex.catjwsinfra.catjwsitools.@internal.type;
 using com.quavanex.catjsystem.catjsyxmlparser;
  
 namespace com.quavanex.catjwsinfra.transport.soap.literal {

@@ -5,7 +5,6 @@ using com.ms.vjsharp.lang;
 using com.quavanex.catjsystem;
 using com.quavanex.catjsystem.catjsyhttp;
 using com.quavanex.catjwsinfra.catjwsitools.model;
-using com.quavanex.catjwsinfra.catjwsitools.@internal.type;
 using com.quavanex.catjsystem.catjsyxmlparser;
 
 namespace com.quavanex.catjwsinfra.transport.soap.literal {
@@ -20,7 +19,7 @@ namespace com.quavanex.catjwsinfra.transport.soap.literal {
         public string localizedMessage;
         public string message;
         public string[] errorArguments;
-        public java.util.List list;
+        public java.util.List list = new java.util.ArrayList();
         public string currentTag;
 
         /// @java.throws com.quavanex.catjsystem.catjsyxmlparser.ParserException

@@ -4,7 +4,6 @@ using com.ms.vjsharp.lang;
 using com.quavanex.catjsystem;
 using com.quavanex.catjsystem.catjsyhttp;
 using com.quavanex.catjwsinfra.catjwsitools.model;
-using com.quavanex.catjwsinfra.catjwsitools.@internal.type;
 using com.quavanex.catjwsinfra.transport.soap;
 using com.quavanex.catjsystem.catjsyxmlparser;
 
@@ -15,7 +14,7 @@ namespace com.quavanex.catjwsinfra.transport.soap.literal {
      /// with one child element per parameter; on decoding it builds a Call and adds it to the body
      /// entries.
      /// </summary>
-     public class CallEncoderDecoder : EncoderDecoder {
+     public partial class CallEncoderDecoder : EncoderDecoder {
         
 
         private IInterface _interface; // The method interface
@@ -266,6 +265,21 @@ namespace com.quavanex.catjwsinfra.transport.soap.literal {
                 _rank = rank;
                 _paramClass = paramClass;
                 _valueClass = valueClass;
+            }
+
+            /// <summary>
+            /// Puts the value referenced by an href in its place: into the holder of an out or
+            /// in/out parameter (created if needed), otherwise as the parameter itself.
+            /// </summary>
+            public virtual void resolve(object value) {
+                if (java.lang.Class.FromType(typeof(com.quavanex.catjwsinfra.catjwsitype.Holder)).isAssignableFrom(_paramClass)) {
+                    if (_params[_rank] == null) {
+                        _params[_rank] = _paramClass.newInstance();
+                    }
+                    _paramClass.getMethod("setValue", new java.lang.Class[] { _valueClass }).invoke(_params[_rank], new object[] { value });
+                } else {
+                    _params[_rank] = value;
+                }
             }
         }
        

@@ -7,7 +7,7 @@ namespace com.quavanex.catjwsinfra.transport.soap.literal
 {
     /// <summary> Class to do the deserialization of the response message
     /// </summary>
-    public class ResponseEncoderDecoder : EncoderDecoder
+    public partial class ResponseEncoderDecoder : EncoderDecoder
     {
         /// <summary>
         /// With this constructor endElement reads the first entry of the list as the Response.

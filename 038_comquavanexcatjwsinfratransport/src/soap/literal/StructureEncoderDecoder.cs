@@ -9,7 +9,7 @@ namespace com.quavanex.catjwsinfra.transport.soap.literal
 	/// <summary>
 	/// Decodes a structure by creating an instance of the class on top of the current-class stack.
 	/// </summary>
-	public class StructureEncoderDecoder : EncoderDecoder
+	public partial class StructureEncoderDecoder : EncoderDecoder
 	{
 		/// <exception cref="com.quavanex.catjsystem.catjsyxmlparser.ParserException">
 		/// </exception>
@@ -65,6 +65,12 @@ namespace com.quavanex.catjwsinfra.transport.soap.literal
 			
 			private StructureContext _structureContext;
 			private java.lang.reflect.Method _setter;
+
+			/// <summary> Assigns the value referenced by an href through the remembered setter. </summary>
+			public virtual void resolve(System.Object value)
+			{
+				_setter.invoke(_structureContext._structureObject, new System.Object[]{value});
+			}
 		}
 
 		private class StructureContext

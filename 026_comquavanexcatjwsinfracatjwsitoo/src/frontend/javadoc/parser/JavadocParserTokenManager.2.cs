@@ -8,7 +8,7 @@ namespace com.quavanex.catjwsinfra.catjwsitools.frontend.javadoc.parser
     /// tags) are matched by the string-literal automaton of the other half; the NFA methods here
     /// match the remaining tokens by hand from the characters of the current token:
     /// DEFAULT: blanks (kind 1, skipped), "\r" (kind 2, skipped; "\r\n" is an EOL), "\n" (EOL),
-    /// "/**" followed by more '*' (DOCSTART), '@' + letters/digits (OTHER_TAG), and any other run of
+    /// "/**" followed by more '*' (DOCSTART), "@GUID" (GUID_TAG), '@' + letters/digits (OTHER_TAG), and any other run of
     /// non-blank characters without '*' not starting with '@' (WORD).
     /// GUIDSTATE: blanks (skipped) and a GUID, hex digits in 8-4-4-4-12 groups, optionally in braces.
     /// A start state of -1 means the literal automaton found no longer token to continue.
@@ -36,7 +36,7 @@ namespace com.quavanex.catjwsinfra.catjwsitools.frontend.javadoc.parser
             if (c == '@')
             {
                 for (int i = 1; i < s.Length; i++) if (!isTagChar(s[i])) return -2;
-                return 14;
+                return s == "@GUID" ? 13 : 14;
             }
             if (s == "/*") return NOMATCH;
             if (c == '/' && s.Length >= 3 && s.StartsWith("/**"))

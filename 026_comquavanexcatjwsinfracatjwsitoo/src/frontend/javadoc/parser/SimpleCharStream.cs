@@ -86,7 +86,7 @@ namespace com.quavanex.catjwsinfra.catjwsitools.frontend.javadoc.parser
 
 		public virtual System.String GetImage()
 		{
-			return buffer.ToString(tokenBegin, bufpos - tokenBegin + 1);
+			return bufpos < tokenBegin ? "" : buffer.ToString(tokenBegin, bufpos - tokenBegin + 1);
 		}
 
 		public virtual char[] GetSuffix(int len)
@@ -94,10 +94,12 @@ namespace com.quavanex.catjwsinfra.catjwsitools.frontend.javadoc.parser
 			return buffer.ToString(bufpos - len + 1, len).ToCharArray();
 		}
 
-		public virtual int getBeginLine() => lines[tokenBegin];
-		public virtual int getBeginColumn() => columns[tokenBegin];
-		public virtual int getEndLine() => lines[bufpos];
-		public virtual int getEndColumn() => columns[bufpos];
+		// At the end of the input no character is left in the buffer: the position is then the
+		// one after the last character read.
+		public virtual int getBeginLine() => tokenBegin >= 0 && tokenBegin < lines.Count ? lines[tokenBegin] : line;
+		public virtual int getBeginColumn() => tokenBegin >= 0 && tokenBegin < columns.Count ? columns[tokenBegin] : column;
+		public virtual int getEndLine() => bufpos >= 0 && bufpos < lines.Count ? lines[bufpos] : line;
+		public virtual int getEndColumn() => bufpos >= 0 && bufpos < columns.Count ? columns[bufpos] : column;
 		public virtual int getLine() => getEndLine();
 		public virtual int getColumn() => getEndColumn();
 

@@ -1,0 +1,10 @@
+// helper-issue10: part of the maker's framework (com.quavanex.catjsystem.catjsymonitor), written from its callers (016).
+namespace com.quavanex.catjsystem.catjsymonitor
+{
+	/// <summary>Trace levels passed to CATIMonitor.isTracing.</summary>
+	public static class CATIMonitor_Fields
+	{
+		// the level CATMonitorManager.activateTrace(name, flag) switches on
+		public const int M_kGeneralTrace = 1;
+	}
+}

@@ -1,0 +1,53 @@
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports Selveto.ALB
+
+''' <summary>
+''' Entry point of this assembly when StartTests runs it as a child process: it runs the program's own Sub Main
+''' (modMain.Main) with the child's command line and environment. Every message box the program opens is written to
+''' the output ("MSGBOX text") and answered with its default button. Once the start has ended in the main window with
+''' the Balancing 2D view, the view is written out ("VIEW ...", "PROCESSLIST ...") and Project > Exit is clicked.
+''' The program ends the process itself (its End statement).
+''' </summary>
+Module ProgramRun
+
+    Private m_bExitClicked As Boolean
+
+    Sub Main()
+        Dim oTimer As New Timer With {.Interval = 200}
+        AddHandler oTimer.Tick, AddressOf Watch
+        oTimer.Start()
+        modMain.Main()
+    End Sub
+
+    Private Sub Watch(ByVal sender As Object, ByVal e As EventArgs)
+        Dim colForms As New List(Of Form)
+        For Each oForm As Form In Application.OpenForms
+            colForms.Add(oForm)
+        Next
+        For Each oForm As Form In colForms
+            If oForm.GetType().Name = "MessageBoxForm" Then
+                Dim sText As String = CStr(oForm.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(oForm))
+                Console.WriteLine("MSGBOX " & sText.Replace(vbCr, " ").Replace(vbLf, " "))
+                oForm.AcceptButton.PerformClick()
+                Return
+            End If
+        Next
+        ' the start has ended: the message loop of Sub Main runs, and only the main window and its views are open
+        If m_bExitClicked OrElse Not Application.MessageLoop Then Return
+        For Each oForm As Form In colForms
+            If oForm.Visible And Not oForm Is oCApp.frmmain And Not oForm.IsMdiChild Then Return
+        Next
+        If Not oCV_Balancing.Visible Then Return
+        m_bExitClicked = True
+        Dim colNodes As New List(Of String)
+        For Each oNode As Lassalle.Flow.Node In oCV_Balancing.oAddFlowALB.Nodes
+            If Not String.IsNullOrEmpty(oNode.Text) Then colNodes.Add(oNode.Text.Trim())
+        Next
+        Console.WriteLine("VIEW " & oCV_Balancing.oForm.Text & ": " & String.Join("|", colNodes))
+        Console.WriteLine("PROCESSLIST " & oCDAta.colProductVariant(1).collProcessGraph.Count)
+        ' after this tick: a message box opened inside the tick would stop the timer
+        oCApp.frmmain.BeginInvoke(New MethodInvoker(AddressOf oCApp.frmmain.mnuBeenden.PerformClick))
+    End Sub
+
+End Module
