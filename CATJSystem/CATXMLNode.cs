@@ -37,6 +37,17 @@ namespace com.quavanex.catjsystem
 			}
 		}
 
+		/// <summary>Tags are written with XmlConvert.EncodeName (a tag may hold spaces), so they are read back decoded.</summary>
+		public override void setTag(string tag)
+		{
+			base.setTag(System.Xml.XmlConvert.DecodeName(tag));
+		}
+
+		public override void addAttribute(string name, string value)
+		{
+			base.addAttribute(System.Xml.XmlConvert.DecodeName(name), value);
+		}
+
 		public virtual string getAttr(string name, string defaultValue)
 		{
 			string value = getAttributeValue(name);
@@ -62,11 +73,11 @@ namespace com.quavanex.catjsystem
 		private void streamNode(java.io.Writer writer, string indent, string margin)
 		{
 			System.Text.StringBuilder sb = new System.Text.StringBuilder();
-			sb.Append(margin).Append('<').Append(escape(getTag()));
+			sb.Append(margin).Append('<').Append(System.Xml.XmlConvert.EncodeName(getTag()));
 			for (java.util.Enumeration e = getAttributeNames(); e.hasMoreElements(); )
 			{
 				string name = (string)e.nextElement();
-				sb.Append(' ').Append(escape(name)).Append("=\"").Append(escape(getAttributeValue(name))).Append('"');
+				sb.Append(' ').Append(System.Xml.XmlConvert.EncodeName(name)).Append("=\"").Append(escape(getAttributeValue(name))).Append('"');
 			}
 			java.util.Enumeration children = getChildren();
 			string content = getContent();
@@ -83,7 +94,7 @@ namespace com.quavanex.catjsystem
 				while (children.hasMoreElements()) ((CATXMLNode)children.nextElement()).streamNode(writer, indent, margin + indent);
 				sb = new System.Text.StringBuilder(margin);
 			}
-			writer.write(sb.Append("</").Append(escape(getTag())).Append(">\n").ToString());
+			writer.write(sb.Append("</").Append(System.Xml.XmlConvert.EncodeName(getTag())).Append(">\n").ToString());
 		}
 
 		private static string escape(string s)

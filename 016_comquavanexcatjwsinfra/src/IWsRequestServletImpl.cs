@@ -69,7 +69,7 @@ namespace com.quavanex.catjwsinfra {
         /// <exception cref="IOException">Thrown when an Input/Output error occured</exception>
         public virtual void sendError(int iStatus) {
             // The status code goes through unchanged, so the caller picks the status value.
-            request.sendError(iStatus);
+            request.sendError(iStatus, null);
         }
 
         /// <summary>

@@ -79,7 +79,7 @@ namespace com.quavanex.catjwsinfra
 		/// <summary>
 		/// Trace object for this class.
 		/// </summary>
-		private static CATTrace trace = new CATTrace("WSInfra");
+		private static CATTrace trace = CATTrace.getTrace("WSInfra");
 
 		/// <summary>
 		/// Cache for interface descriptors indexed by their id.

@@ -4,11 +4,16 @@ namespace com.quavanex.catjsystem.catjsyscriptengine
 	// CATScriptInterpretor.cs and from CATScriptWriter, which writes what this reads.
 	public partial class CATScriptInterpretor
 	{
+		// the script's characters, decoded with the default charset CATScriptWriter writes in
+		private java.io.Reader _reader;
+
 		// reads the next character of the script into curChar (-1 at the end), keeping the
 		// position and the text of the current line for error messages
 		private void nextChar()
 		{
-			curChar = _input.read();
+			if(_reader == null)
+				_reader = new java.io.InputStreamReader(_input);
+			curChar = _reader.read();
 			if(curChar == '\n') {
 				lineNb++;
 				colNb = 0;

@@ -314,6 +314,11 @@ namespace com.quavanex.catjsystem.catjsyprofiler
 				_obj = iObj;
 				_tracker.objCreated(_obj);
 			}
+			// the sticker dies with its holder: one destroyed object of the class
+			~ObjectSticker()
+			{
+				_tracker.objDestroyed(_obj);
+			}
 		}
 	}
 }

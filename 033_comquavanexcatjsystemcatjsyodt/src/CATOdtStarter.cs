@@ -11,12 +11,6 @@ namespace com.quavanex.catjsystem.catjsyodt
     public sealed class CATOdtStarter
     {
 
-        /// <summary>
-        /// Main system function of CATOdtStarter. It reads the 'odt=' parameter in
-        /// the java command line to decide which starter to use: LocalOdt
-        /// or RemoteOdt starters.
-        /// </summary>
-        /// <param name="args">arguments passed to the process</param>
         // the program's entry point: -Dname=value arguments become system properties, as the
         // J# launcher gave them; the others go to main
         public static void Main(String[] args)
@@ -27,9 +21,16 @@ namespace com.quavanex.catjsystem.catjsyodt
                 String key = (String)e.nextElement();
                 java.lang.System.getProperties().put(key, props.getProperty(key));
             }
+            com.quavanex.v5jsystem.v5jsybase.Environment.initFromCommandLine(args);
             main(System.Array.FindAll(args, a => !a.StartsWith("-D")));
         }
 
+        /// <summary>
+        /// Main system function of CATOdtStarter. It reads the 'odt=' parameter in
+        /// the java command line to decide which starter to use: LocalOdt
+        /// or RemoteOdt starters.
+        /// </summary>
+        /// <param name="args">arguments passed to the process</param>
         public static void main(String[] args)
         {
             // The J# Object helpers must be initialised before any Java library call below.

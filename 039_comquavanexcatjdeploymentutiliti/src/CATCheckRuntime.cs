@@ -15,13 +15,13 @@ namespace com.quavanex.catjdeploymentutilities.catjdearchive
 		public CATCheckRuntime() : base()
 		{
 		}
+		// the program's entry point: runs the J# main
+		public static void Main(System.String[] args) { main(args); }
+
 		/// <summary>
 		/// Entry point. With no arguments, or when the first argument is "DB", the process ends
 		/// through exit; only another first argument reaches the cleanup below.
 		/// </summary>
-		// the program's entry point: runs the J# main
-		public static void Main(System.String[] args) { main(args); }
-
 		public static void  main(System.String[] args)
 		{
 			System.Runtime.CompilerServices.RuntimeHelpers.RunClassConstructor(typeof(com.ms.vjsharp.lang.ObjectImpl).TypeHandle);

@@ -150,6 +150,11 @@ Public Class dlgProblemReport
         End If
     End Sub
 
+    ' The details row has its real height only once the dialog is shown: it is measured and collapsed here.
+    Private Sub dlgProblemReport_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
+        Me.lCollapseDetails()
+    End Sub
+
     Private Sub btnOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOk.Click
         Me.DialogResult = Windows.Forms.DialogResult.OK
         Me.Close()

@@ -423,4 +423,39 @@ Partial Friend Class frmBalancing2D
         Return bSnapOn
     End Function
 
+    ''' <summary>
+    ''' Container snapping while a container is dragged (IsSnapOn, prepared by MouseDown): the drag repaints the view,
+    ''' and a container whose left or right end comes within m_SnapDist of the same end of its material area is put on
+    ''' that end (m_CntAreaSnpPos, m_Snapped; MouseUp clears them). Further away it follows the pointer again.
+    ''' </summary>
+    Private Sub AddFlowALB_Paint(ByVal eventSender As Object, ByVal eventArgs As PaintEventArgs) Handles AddFlowALB.Paint
+        Dim oNode As Node
+        Dim oMatRelation As CD_MaterialRelation
+        Dim rArea As RectangleF
+        Dim sngX As Single
+
+        If Not IsSnapOn() Or Control.MouseButtons <> MouseButtons.Left Then Exit Sub
+        oNode = TryCast(AddFlowALB.SelectedItem, Node)
+        If oNode Is Nothing Then Exit Sub
+        If oNode.Properties("UserData").Value <> enumClassType.CT_CONTAINER Then Exit Sub
+        oMatRelation = oCV_Balancing.ScreenObjects.ItemByOID(CStr(oNode.Properties("Key").Value)).oDataObject
+        If oMatRelation.oContainerArea Is Nothing Then Exit Sub
+        rArea = oCV_Balancing.ScreenObjects.ItemByOID(oMatRelation.oContainerArea.sOID).oNode.Rect
+
+        sngX = oNode.Location.X
+        m_Snapped = True
+        If Math.Abs(sngX - rArea.Left) <= m_SnapDist Then
+            sngX = rArea.Left
+        ElseIf Math.Abs(sngX + oNode.Size.Width - rArea.Right) <= m_SnapDist Then
+            sngX = rArea.Right - oNode.Size.Width
+        Else
+            m_Snapped = False
+        End If
+        If m_Snapped Then
+            m_CntAreaSnpPos = New PointF(sngX, oNode.Location.Y)
+            ' only a change moves the node (and repaints)
+            If sngX <> oNode.Location.X Then oNode.Location = m_CntAreaSnpPos
+        End If
+    End Sub
+
 End Class

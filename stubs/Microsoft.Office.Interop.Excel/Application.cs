@@ -9,7 +9,7 @@ using System.Runtime.CompilerServices;
 
 namespace Microsoft.Office.Interop.Excel
 {
-    public enum XlSaveAsAccessMode { xlExclusive = 3, xlNoChange = 1, xlShared = 2 }
+    public enum XlSaveAsAccessMode { xlNoChange = 1 }
 
     // Holds the Application property, which a C# class cannot declare under its own name.
     public abstract class _Application

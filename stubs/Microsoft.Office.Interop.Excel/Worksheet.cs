@@ -75,20 +75,20 @@ namespace Microsoft.Office.Interop.Excel
         public Range Columns(object ColumnIndex = null)
         {
             if (ColumnIndex == null) return new Range(this, 1, 1, MaxRows, MaxCols);
-            if (!(ColumnIndex is string)) ColumnIndex = ColumnIndex + ":" + ColumnIndex;
-            else if (!((string)ColumnIndex).Contains(":")) ColumnIndex = ColumnIndex + ":" + ColumnIndex;
-            return Parse((string)ColumnIndex);
+            if (!(ColumnIndex is string)) return new Range(this, 1, Convert.ToInt32(ColumnIndex), MaxRows, Convert.ToInt32(ColumnIndex));
+            string s = (string)ColumnIndex;
+            return Parse(s.Contains(":") ? s : s + ":" + s);
         }
 
         // "2:7" or a row number.
         public Range Rows(object RowIndex = null)
         {
-            if (RowIndex == null) return new Range(this, 1, 1, MaxRows, MaxCols);
+            if (RowIndex == null) return new Range(this, 1, 1, MaxRows, MaxCols, true);
             string s = Convert.ToString(RowIndex, CultureInfo.InvariantCulture);
-            return Parse(s.Contains(":") ? s : s + ":" + s);
+            return Parse(s.Contains(":") ? s : s + ":" + s).Rows();
         }
 
-        // An A1-style address: "B2", "A1:K1", "A:K" (whole columns), "2:7" (whole rows); numeric column parts as in "3:3".
+        // An A1-style address: "B2", "A1:K1", "A:K" (whole columns), "2:7" (whole rows).
         private Range Parse(string address)
         {
             string[] parts = address.Replace("$", "").Split(':');
@@ -170,25 +170,25 @@ namespace Microsoft.Office.Interop.Excel
             if (merge && (rg.r1 != rg.r2 || rg.c1 != rg.c2)) merged.Add(new[] { rg.r1, rg.c1, rg.r2, rg.c2 });
         }
 
-        // Width from the longest line of text in each column (merged cells left out), in characters of the
-        // standard font, like Excel's AutoFit.
-        internal void AutoFitColumns(int c1, int c2)
+        // Width from the longest line of text in each column within rows r1..r2 (merged cells left out), in
+        // characters of the standard font, like Excel's AutoFit; hidden columns stay hidden.
+        internal void AutoFitColumns(int r1, int c1, int r2, int c2)
         {
             Dictionary<int, double> widths = new Dictionary<int, double>();
             foreach (KeyValuePair<long, object> kv in values)
             {
                 int r = (int)(kv.Key >> 16), c = (int)(kv.Key & 0xFFFF);
-                if (c < c1 || c > c2 || merged.Any(m => m[0] <= r && r <= m[2] && m[1] <= c && c <= m[3])) continue;
+                if (c < c1 || c > c2 || r < r1 || r > r2 || merged.Any(m => m[0] <= r && r <= m[2] && m[1] <= c && c <= m[3])) continue;
                 string text = Writer.Display(kv.Value, Convert.ToString(GetFormat(r, c, "NumberFormat")));
                 double size = Convert.ToDouble(GetFormat(r, c, "Font.Size") ?? 10.0);
                 double w = text.Split('\n').Max(l => l.Length) * size / 10.0 + 1;
                 if (!widths.TryGetValue(c, out double old) || w > old) widths[c] = w;
             }
-            for (int c = c1; c <= Math.Min(c2, MaxCols); c++)
+            for (int c = c1; c <= c2; c++)
             {
+                if (hiddenColumns.Contains(c)) continue;
                 if (widths.TryGetValue(c, out double w)) columnWidths[c] = w;
                 else columnWidths.Remove(c);
-                hiddenColumns.Remove(c);
             }
         }
     }
@@ -212,11 +212,14 @@ namespace Microsoft.Office.Interop.Excel
     {
         internal readonly Worksheet ws;
         internal readonly int r1, c1, r2, c2;
+        private readonly bool rows;
 
-        internal Range(Worksheet ws, int r1, int c1, int r2, int c2)
+        // rows: the range stands for its rows (Rows), not its columns, as to AutoFit.
+        internal Range(Worksheet ws, int r1, int c1, int r2, int c2, bool rows = false)
         {
             this.ws = ws;
             this.r1 = r1; this.c1 = c1; this.r2 = r2; this.c2 = c2;
+            this.rows = rows;
         }
 
         private bool WholeColumns { get { return r1 <= 1 && r2 >= Worksheet.MaxRows; } }
@@ -290,18 +293,21 @@ namespace Microsoft.Office.Interop.Excel
 
         public Range Columns(object ColumnIndex = null)
         {
-            return ColumnIndex == null ? this : new Range(ws, r1, c1 + Convert.ToInt32(ColumnIndex) - 1, r2, c1 + Convert.ToInt32(ColumnIndex) - 1);
+            int c = ColumnIndex == null ? 0 : c1 + Convert.ToInt32(ColumnIndex) - 1;
+            return ColumnIndex == null ? new Range(ws, r1, c1, r2, c2) : new Range(ws, r1, c, r2, c);
         }
 
         public Range Rows(object RowIndex = null)
         {
-            return RowIndex == null ? this : new Range(ws, r1 + Convert.ToInt32(RowIndex) - 1, c1, r1 + Convert.ToInt32(RowIndex) - 1, c2);
+            int r = RowIndex == null ? 0 : r1 + Convert.ToInt32(RowIndex) - 1;
+            return RowIndex == null ? new Range(ws, r1, c1, r2, c2, true) : new Range(ws, r, c1, r, c2, true);
         }
 
-        // Column widths fit their text; row heights are left to Excel, which sizes rows to their text on opening.
+        // Columns fit the widest text of their cells in the range; rows keep no height here, so that Excel sizes
+        // them to their text when it opens the file.
         public object AutoFit()
         {
-            if (WholeColumns) ws.AutoFitColumns(c1, c2);
+            if (!rows) ws.AutoFitColumns(r1, c1, r2, c2);
             return true;
         }
 

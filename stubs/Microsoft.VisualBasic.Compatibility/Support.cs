@@ -99,13 +99,15 @@ namespace Microsoft.VisualBasic.Compatibility.VB6
             else Form.Show(OwnerForm);
         }
 
-        // VB6 Format: numeric strings are formatted as numbers; date styles are read the VB6 way (case-insensitive
-        // letters, m = month except right after an hour, n = minute, h = 24-hour clock unless AM/PM is given).
+        // VB6 Format: numeric strings are formatted as numbers, other text comes back as it is; date styles are read
+        // the VB6 way (letters in either case, m = month except right after an hour, n = minute, h = 24-hour clock
+        // unless AM/PM is given).
         public static string Format(object Expression, string Style = "", FirstDayOfWeek DayOfWeek = FirstDayOfWeek.Sunday,
             FirstWeekOfYear WeekOfYear = FirstWeekOfYear.Jan1)
         {
             if (Expression is string && Information.IsNumeric(Expression)) Expression = Conversions.ToDouble(Expression);
             else if (Expression is string && Information.IsDate(Expression)) Expression = Conversions.ToDate(Expression);
+            else if (Expression is string) return (string)Expression;
             if (Expression is DateTime && Style != null) Style = DateStyle(Style);
             return Strings.Format(Expression, Style);
         }

@@ -467,7 +467,7 @@ public class RemoteConnectionManager
             // afterwards.
             if (statusCode != 200)
             {
-                iRequest.sendError(statusCode);
+                iRequest.sendError(statusCode, null);
             }
             bool keepConnectionOpen = true;
             while (st.hasMoreTokens())

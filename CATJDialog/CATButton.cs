@@ -1,0 +1,18 @@
+// helper-issue13: part of the maker's dialog framework (com.quavanex.catjdialog), written from its callers (005 041).
+using System.Windows.Forms;
+
+namespace com.quavanex.catjdialog
+{
+	/// <summary>A push button.</summary>
+	public class CATButton : CATDialog
+	{
+		public CATButton(CATDialog iParent, string iName) : base(iParent, iName, new Button { AutoSize = true, Text = iName })
+		{
+		}
+
+		public virtual void setEnable(bool iEnable)
+		{
+			getControl().Enabled = iEnable;
+		}
+	}
+}

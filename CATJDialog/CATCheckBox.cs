@@ -1,0 +1,18 @@
+// helper-issue13: part of the maker's dialog framework (com.quavanex.catjdialog), written from its callers (041).
+using System.Windows.Forms;
+
+namespace com.quavanex.catjdialog
+{
+	/// <summary>A box the user ticks.</summary>
+	public class CATCheckBox : CATDialog
+	{
+		public CATCheckBox(CATDialog iParent, string iName) : base(iParent, iName, new CheckBox { AutoSize = true, Text = iName })
+		{
+		}
+
+		public virtual bool getState()
+		{
+			return ((CheckBox)getControl()).Checked;
+		}
+	}
+}

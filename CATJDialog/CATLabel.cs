@@ -1,0 +1,18 @@
+// helper-issue13: part of the maker's dialog framework (com.quavanex.catjdialog), written from its callers (005 041).
+using System.Windows.Forms;
+
+namespace com.quavanex.catjdialog
+{
+	/// <summary>A text shown in a dialog.</summary>
+	public class CATLabel : CATDialog
+	{
+		public CATLabel(CATDialog iParent, string iName) : base(iParent, iName, new Label { AutoSize = true })
+		{
+		}
+
+		public virtual void setTitle(string iTitle)
+		{
+			getControl().Text = iTitle;
+		}
+	}
+}

@@ -1,0 +1,32 @@
+using com.quavanex.catjsystem.catjsyprofiler;
+using Xunit;
+
+namespace CATJSyProfiler.Tests
+{
+    public class TrackerTests
+    {
+        public class Target
+        {
+            public string echo(string s) { return s; }
+        }
+
+        [Fact]
+        public void SavedClassStatisticsLoadBack()
+        {
+            CATCallTracker tracker = CATCallTracker.newTracker(null, CATCallTracker.STATS_TRACKING);
+            tracker.start();
+            var types = new[] { java.lang.Class.FromType(typeof(string)) };
+            Assert.Equal("a", CATCallTracker.trackCall(null, this, "test", new Target(), "echo", types, new object[] { "a" }));
+            CATCallTracker.trackCall(null, this, "test", new Target(), "echo", types, new object[] { "b" });
+            var output = new java.io.ByteArrayOutputStream();
+            tracker.save(output, "run 1");
+
+            CATCallTracker loaded = CATCallTracker.load(new java.io.ByteArrayInputStream(output.toByteArray()));
+            var stats = loaded.getClassesStats();
+            Assert.True(stats.hasMoreElements());
+            var stat = (CATClassStat)stats.nextElement();
+            Assert.Equal(java.lang.Class.FromType(typeof(Target)).getName(), stat.getClassName());
+            Assert.Equal(2, stat.getCallsCount());
+        }
+    }
+}

@@ -1,0 +1,101 @@
+Imports System.IO
+Imports System.Reflection
+Imports Xunit
+
+''' <summary>
+''' The program started as its users start it (command line, Path_V5_ALB_XMLFILE), in a child process that runs its
+''' own Sub Main (ProgramRun): the start, Project > Exit, and the error paths that end the program with a message.
+''' Each run gets its own HOME (registry store) and its own copy of the sample project.
+''' </summary>
+Public Class StartTests
+
+    Private Class RunResult
+        Public colLines As New List(Of String)
+        Public sHome As String
+        Public sXmlFile As String
+    End Class
+
+    ' sXmlFile Nothing: a copy of samples/AlbSample.xml
+    Private Shared Function Run(ByVal sCommandLine As String, Optional ByVal sXmlFile As String = Nothing) As RunResult
+        Dim oResult As New RunResult
+        oResult.sHome = Path.Combine(Path.GetTempPath(), "albstart_" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(oResult.sHome)
+        Dim sExe As String = Assembly.GetExecutingAssembly().Location
+        If sXmlFile Is Nothing Then
+            sXmlFile = Path.Combine(oResult.sHome, "AlbSample.xml")
+            File.Copy(Path.Combine(Path.GetDirectoryName(sExe), "AlbSample.xml"), sXmlFile)
+        End If
+        oResult.sXmlFile = sXmlFile
+
+        Dim oStart As New ProcessStartInfo("mono", "--debug """ & sExe & """ " & sCommandLine)
+        oStart.UseShellExecute = False
+        oStart.RedirectStandardOutput = True
+        oStart.WorkingDirectory = oResult.sHome
+        oStart.EnvironmentVariables("HOME") = oResult.sHome
+        oStart.EnvironmentVariables("MONO_IOMAP") = "all"
+        oStart.EnvironmentVariables("Path_V5_ALB_XMLFILE") = sXmlFile
+        Using oProcess As Process = Process.Start(oStart)
+            Dim sLine As String = oProcess.StandardOutput.ReadLine()
+            While sLine IsNot Nothing
+                oResult.colLines.Add(sLine)
+                sLine = oProcess.StandardOutput.ReadLine()
+            End While
+            Assert.True(oProcess.WaitForExit(120000), "the program did not end")
+            Assert.Equal(0, oProcess.ExitCode)
+        End Using
+        Return oResult
+    End Function
+
+    <Fact>
+    Public Sub StartShowsTheBalancing2DViewOfTheSample()
+        Dim oRun As RunResult = Run("/BDS:xml")
+        ' no message on the way: the first thing is the main window with the view
+        Assert.Equal("VIEW Balancing [L1]: 1    Station 1|Left|info|Right|info|2    Station 2|Left|info|Right|info", oRun.colLines(0))
+        Assert.Equal("PROCESSLIST 8", oRun.colLines(1))
+    End Sub
+
+    ' Project > Exit: FormClosing asks (its default answer saves), the child windows' places go to the registry, ExitApp ends.
+    <Fact>
+    Public Sub ExitAsksToSaveStoresTheWindowsAndEnds()
+        Dim oRun As RunResult = Run("/BDS:xml")
+        Assert.Equal(3, oRun.colLines.Count)
+        Assert.Equal("MSGBOX Do you want to save the changes in 'L1'?", oRun.colLines(2))
+        Assert.True(File.Exists(Path.Combine(oRun.sHome, "AlbSample01.xml")))
+        Dim sRegistry As String = File.ReadAllText(Path.Combine(oRun.sHome, ".winapi-registry"))
+        Assert.Contains("balancingwindows\frmBalancing2D\storedPosition" & vbTab & "top", sRegistry)
+    End Sub
+
+    <Fact>
+    Public Sub NoSourceParameterEndsWithMessage()
+        Dim oRun As RunResult = Run("")
+        Assert.Equal({"MSGBOX The Program can only be run from within SELVETO Process Engineer."}, oRun.colLines)
+    End Sub
+
+    <Fact>
+    Public Sub UnknownSourceEndsWithMessage()
+        Dim oRun As RunResult = Run("/BDS:database")
+        Assert.Equal({"MSGBOX Program can not be started. BDS Unknown"}, oRun.colLines)
+    End Sub
+
+    ' InitApp reports the exception (gReportErrorEx) and ends through ExitApp
+    <Theory>
+    <InlineData("missing.xml", "", "System.IO.FileNotFoundException: Could not find file")>
+    <InlineData("broken.xml", "<Project><ResourceSection>", "System.InvalidOperationException: There is an error in XML document")>
+    Public Sub MissingOrUnreadableXmlFileEndsWithTheErrorReport(ByVal sName As String, ByVal sContent As String, ByVal sReport As String)
+        Dim sDir As String = Path.Combine(Path.GetTempPath(), "albxml_" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(sDir)
+        Dim sFile As String = Path.Combine(sDir, sName)
+        If sContent <> "" Then File.WriteAllText(sFile, sContent)
+        Dim oRun As RunResult = Run("/BDS:xml", sFile)
+        Dim sLine As String = Assert.Single(oRun.colLines)
+        Assert.StartsWith("MSGBOX " & sReport, sLine)
+    End Sub
+
+    ' the E5 source stays behind its licence check, which the stand-in refuses
+    <Fact>
+    Public Sub E5SourceWithoutLicenceEndsWithMessage()
+        Dim oRun As RunResult = Run("/id:$id$4711")
+        Assert.Equal({"MSGBOX There is no license available for module 'Automatic Line Balancing'.  The program cannot be started!"}, oRun.colLines)
+    End Sub
+
+End Class
