@@ -4,7 +4,7 @@ using com.quavanex.plmsecssojclient.plmsecssojclientinterfaces;
 
 namespace com.quavanex.plmsecssojclient
 {
-    public class SecuritySSOJClientFactory
+    public partial class SecuritySSOJClientFactory
     {
         /// <summary>
         /// Public and mutable, so any caller can replace the active client for the whole process.
@@ -12,12 +12,12 @@ namespace com.quavanex.plmsecssojclient
         public static SecuritySSOIJClient _client = null;
 
         // File where the SSO client information are stored.
-        private static readonly string _ssoClientFileLocation = Path.Combine(BindingsOS.getSystemDir(), BindingsOS.getSystemFileSeparator() + "java" + BindingsOS.getSystemFileSeparator() + "lib" + BindingsOS.getSystemFileSeparator() + "sSOJavaClient.properties");
+        private static readonly string _ssoClientFileLocation = Path.Combine(BindingsOS.getSystemDir(), "java" + BindingsOS.getSystemFileSeparator() + "lib" + BindingsOS.getSystemFileSeparator() + "sSOJavaClient.properties");
         /// <summary>
         /// Starts null and nothing shown assigns it, so getSSOClientProperties returns null until
         /// it is loaded.
         /// </summary>
-        private static java.util.Properties ssoProp = null;
+        private static java.util.Properties ssoProp = loadSSOClientProperties();
 
         /// <summary>
         /// Property key whose value names the client class to use.

@@ -63,6 +63,9 @@ namespace ERGOPLANDOIMPLLib
                     .Where(Database.Objects.ContainsKey).Select(id => Database.Objects[id]));
             foreach (XElement r in e.Elements("right"))
                 Rights[(string)r.Attribute("user")] = (uint)r.Attribute("value");
+            // every server object has a UUID
+            if (!Attributes.ContainsKey("objectuuid"))
+                Attributes["objectuuid"] = Guid.NewGuid().ToString("N");
             XElement g = e.Element("graphic");
             if (g != null)
                 Matrix = g.Value.Split(new[] { ' ', '\t', '\r', '\n' }, StringSplitOptions.RemoveEmptyEntries)
@@ -319,6 +322,8 @@ namespace ERGOPLANDOIMPLLib
             CheckAlive();
             Database.CheckWritable(this);
             DOProjectRootClass child = Database.NewObject(type);
+            // the owner of a new object is the object it was made in
+            child.Attributes["dodefaultimpl"] = this;
             return Link(list, child);
         }
 

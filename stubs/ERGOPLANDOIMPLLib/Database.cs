@@ -190,6 +190,7 @@ namespace ERGOPLANDOIMPLLib
             EnsureLoaded();
             string id = (NextId++).ToString(CultureInfo.InvariantCulture);
             DOProjectRootClass o = DOProjectRootClass.Create(id, table);
+            o.Attributes["objectuuid"] = Guid.NewGuid().ToString("N");
             Objects[id] = o;
             return o;
         }
