@@ -239,7 +239,7 @@ namespace com.quavanex.catjwsnameserver.catjwsservicedirectoryui
 	public class ServiceDirectoryController:CATUserDialog
 	{
 		/// <summary> Trace for WS NameServer Services </summary>
-		public static com.quavanex.catjsystem.CATTrace SERVICE_DIRECTORY_TRACE;
+		public static com.quavanex.catjsystem.CATTrace SERVICE_DIRECTORY_TRACE = com.quavanex.catjsystem.CATTrace.getTrace("WSNameServer");
 		
 		/// <summary> The id of the property used to store the service directory in the CATSession </summary>
 		

@@ -4,7 +4,7 @@ using com.quavanex.catjsystem.catjsysetting;
 using com.quavanex.catjsystem.catjsysso;
 using com.quavanex.catjdialog;
 using com.quavanex.catjwsinfra;
-using com.quavanex.catjwsinfra.utility;
+// using com.quavanex.catjwsinfra.utility; (no file holds this namespace and nothing of it is used)
 namespace com.quavanex.catjwsnameserver.catjwsservicedirectoryui
 {
 
@@ -140,9 +140,9 @@ namespace com.quavanex.catjwsnameserver.catjwsservicedirectoryui
 					//---------------------------
 					// save proxy authentication
 					//---------------------------
-					setting.setString("ServiceDirectoryProxySettings", "ProxyUsername", proxyUsername, 0);
-					setting.setString("ServiceDirectoryProxySettings", "ProxyPassword", proxyPassword, 0);
-					setting.saveRepo("ServiceDirectoryProxySettings");
+					setting.setString("ProxyConfig", "ServiceDirectoryProxyUsr", proxyUsername, 0);
+					setting.setString("ProxyConfig", "ServiceDirectoryProxyPwd", proxyPassword, 0);
+					setting.saveRepo("ProxyConfig");
 				}
 				catch (CATSettingException ex)
 				{

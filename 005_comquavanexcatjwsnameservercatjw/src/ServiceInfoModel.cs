@@ -1,10 +1,10 @@
 using System;
 using System.Collections;
-using com.quavanex.catjsystem.catjsysso.exceptions;
+// using com.quavanex.catjsystem.catjsysso.exceptions; (no file holds this namespace and nothing of it is used)
 using com.quavanex.catjdialog;
 using com.quavanex.catjsystem;
 using com.quavanex.catjwsinfra;
-using com.quavanex.catjwsinfra.utility;
+// using com.quavanex.catjwsinfra.utility; (no file holds this namespace and nothing of it is used)
 using com.quavanex.catjwsinfra.directory;
 
 namespace com.quavanex.catjwsnameserver.catjwsservicedirectoryui

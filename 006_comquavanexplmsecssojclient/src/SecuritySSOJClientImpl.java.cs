@@ -28,7 +28,7 @@ namespace com.quavanex.plmsecssojclient
         public const int OK = 0;
         public const int KO = -1;
 
-        private static CATIMonitor mon;
+        private static CATIMonitor mon = CATMonitorMgr.Get("SecuritySSOJClient");
         /**
         * Constructs a client stub.
         */

@@ -16,7 +16,7 @@ namespace com.quavanex.pprgenericws
 		/// <summary>
 		/// Returns null and leaves oUserEnvironment unset.
 		/// </summary>
-		public virtual Status getUserInformation(UserNamePassword iUserIdentity, ReplicaHolder oUserEnvironment)
+		public virtual Status getUserInformation(UserNamePassword iUserIdentity, com.quavanex.catjwsinfra.catjwsitype.ReplicaHolder oUserEnvironment)
 		{
 			return null;
 		}
@@ -46,30 +46,30 @@ namespace com.quavanex.pprgenericws
 		}
 		
 		
-		public virtual Status getClassDefinition(SessionToken iSessionId, ClassIdentifier iClassId, ReplicaHolder oClassDefinition)
+		public virtual Status getClassDefinition(SessionToken iSessionId, ClassIdentifier iClassId, com.quavanex.catjwsinfra.catjwsitype.ReplicaHolder oClassDefinition)
 		{
 			return null;
 		}
 		
-		public virtual Status getAttributesDefinition(SessionToken iSessionId, ClassIdentifier iType, ClassIdentifier[] iExtensions, ModeClause iModeClause, ReplicaHolder oAttributes)
-		{
-			return null;
-		}
-		
-		
-		public virtual Status getAttributesDefinitions(SessionToken iSessionId, ClassAndExtensions[] iTypes, ModeClause iModeClause, ReplicaHolder oAttributes)
+		public virtual Status getAttributesDefinition(SessionToken iSessionId, ClassIdentifier iType, ClassIdentifier[] iExtensions, ModeClause iModeClause, com.quavanex.catjwsinfra.catjwsitype.ReplicaHolder oAttributes)
 		{
 			return null;
 		}
 		
 		
-		public virtual Status getAttributesDisplayDefinition(SessionToken iSessionId, ClassIdentifier iType, ClassIdentifier[] iExtensions, ModeClause iModeClause, ReplicaHolder oAttrDefs, PPRDisplayDefinitionHolder oDisplayCharacteristics)
+		public virtual Status getAttributesDefinitions(SessionToken iSessionId, ClassAndExtensions[] iTypes, ModeClause iModeClause, com.quavanex.catjwsinfra.catjwsitype.ReplicaHolder oAttributes)
 		{
 			return null;
 		}
 		
 		
-		public virtual Status getAttributesDisplayDefinitions(SessionToken iSessionId, ClassAndExtensions[] iTypes, ModeClause iModeClause, ReplicaHolder oAttrDefs, PPRDisplayDefinitionArrayHolder oDisplayCharacteristics)
+		public virtual Status getAttributesDisplayDefinition(SessionToken iSessionId, ClassIdentifier iType, ClassIdentifier[] iExtensions, ModeClause iModeClause, com.quavanex.catjwsinfra.catjwsitype.ReplicaHolder oAttrDefs, PPRDisplayDefinitionHolder oDisplayCharacteristics)
+		{
+			return null;
+		}
+		
+		
+		public virtual Status getAttributesDisplayDefinitions(SessionToken iSessionId, ClassAndExtensions[] iTypes, ModeClause iModeClause, com.quavanex.catjwsinfra.catjwsitype.ReplicaHolder oAttrDefs, PPRDisplayDefinitionArrayHolder oDisplayCharacteristics)
 		{
 			return null;
 		}
@@ -105,13 +105,13 @@ namespace com.quavanex.pprgenericws
 		}
 		
 		
-		public virtual Status getObject(SessionToken iSessionId, Identifier iObjectIdentifier, SelectClause iSelectClause, ReplicaHolder oResults)
+		public virtual Status getObject(SessionToken iSessionId, Identifier iObjectIdentifier, SelectClause iSelectClause, com.quavanex.catjwsinfra.catjwsitype.ReplicaHolder oResults)
 		{
 			return null;
 		}
 		
 		
-		public virtual Status getObjects(SessionToken iSessionId, Identifier[] iIdentifiers, SelectClause iSelectClause, ReplicaHolder oResults)
+		public virtual Status getObjects(SessionToken iSessionId, Identifier[] iIdentifiers, SelectClause iSelectClause, com.quavanex.catjwsinfra.catjwsitype.ReplicaHolder oResults)
 		{
 			return null;
 		}
@@ -125,7 +125,7 @@ namespace com.quavanex.pprgenericws
 		/// StartRange and EndRange are neither checked nor used here; an override sets their
 		/// meaning.
 		/// </summary>
-		public virtual Status queryObjects(SessionToken iSessionId, SelectExpression iSelectExpression, int StartRange, int EndRange, ReplicaHolder oResults)
+		public virtual Status queryObjects(SessionToken iSessionId, SelectExpression iSelectExpression, int StartRange, int EndRange, com.quavanex.catjwsinfra.catjwsitype.ReplicaHolder oResults)
 		{
 			return null;
 		}
@@ -138,7 +138,7 @@ namespace com.quavanex.pprgenericws
 			return null;
 		}
 		
-		public virtual Status expandObject(SessionToken iSessionId, Identifier iStartObjectIdentifier, System.String iRelationName, DirEnum iDirection, SelectExpression iSelectExpression, int iNumberOfLevels, ReplicaHolder oResults)
+		public virtual Status expandObject(SessionToken iSessionId, Identifier iStartObjectIdentifier, System.String iRelationName, DirEnum iDirection, SelectExpression iSelectExpression, int iNumberOfLevels, com.quavanex.catjwsinfra.catjwsitype.ReplicaHolder oResults)
 		{
 			return null;
 		}
@@ -152,12 +152,12 @@ namespace com.quavanex.pprgenericws
 		/// Unlike the other expand calls, the level count comes before the select expression, so
 		/// callers must pass arguments in this order.
 		/// </summary>
-		public virtual Status expandObjects(SessionToken iSessionId, Identifier[] iStartObjectIdentifiers, System.String iRelationName, DirEnum iDirection, int iNumberOfLevels, SelectExpression iSelectExpression, ReplicaHolder oResults)
+		public virtual Status expandObjects(SessionToken iSessionId, Identifier[] iStartObjectIdentifiers, System.String iRelationName, DirEnum iDirection, int iNumberOfLevels, SelectExpression iSelectExpression, com.quavanex.catjwsinfra.catjwsitype.ReplicaHolder oResults)
 		{
 			return null;
 		}
 		
-		public virtual Status getDocumentStream(SessionToken iSessionId, Identifier iObjectIdentifier, ReplicaHolder oStreamedDocument)
+		public virtual Status getDocumentStream(SessionToken iSessionId, Identifier iObjectIdentifier, com.quavanex.catjwsinfra.catjwsitype.ReplicaHolder oStreamedDocument)
 		{
 			return null;
 		}
@@ -166,7 +166,7 @@ namespace com.quavanex.pprgenericws
 		/// Unlike getDocumentStream, this one also has a MIME holder out-parameter, and it is left
 		/// unset here.
 		/// </summary>
-		public virtual Status getDocumentStream1(SessionToken iSessionId, Identifier iObjectIdentifier, MimeInfoHolder oMimeInfo, ReplicaHolder oStreamedDocument)
+		public virtual Status getDocumentStream1(SessionToken iSessionId, Identifier iObjectIdentifier, MimeInfoHolder oMimeInfo, com.quavanex.catjwsinfra.catjwsitype.ReplicaHolder oStreamedDocument)
 		{
 			return null;
 		}

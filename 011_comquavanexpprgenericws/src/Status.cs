@@ -35,6 +35,17 @@ namespace com.quavanex.pprgenericws
             _Status = iStatus;
         }
 
+		/// <summary>Code and status text.</summary>
+		public Status(int iCode, string iStatus) : this(iStatus)
+		{
+			_Code = iCode;
+		}
+
+		/// <summary>Code given as decimal text, and status text.</summary>
+		public Status(string iCode, string iStatus) : this(int.Parse(iCode), iStatus)
+		{
+		}
+
 		public virtual int getCode()
 		{
 			return _Code;

@@ -70,6 +70,11 @@ namespace com.quavanex.pprgenericws.pprreplica
             return _items.size();
         }
 
+        public virtual Instance getItem(int index)
+        {
+            return (Instance) _items.elementAt(index);
+        }
+
         /// <summary>
         /// Because remove does not shrink the set, every index stays valid and each instance is
         /// marked deleted.

@@ -69,6 +69,14 @@ namespace com.quavanex.pprgenericws.pprreplica
 			// Returns null when the name is not defined.
 			return (AttributeDef) this._itemnames.@get(attributeName);
 		}
+
+		/// <summary>
+		/// Gets the attribute at a position.
+		/// </summary>
+		public virtual AttributeDef getItem(int index) 
+		{
+			return (AttributeDef) this._items.elementAt(index);
+		}
 		
 		
 		/// <summary>

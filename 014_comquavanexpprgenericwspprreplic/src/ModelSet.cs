@@ -42,6 +42,12 @@ virtual public int getCount()
 			return _models.size();
 		}
 
+// The model at position index (the order of add).
+virtual public Model getItem(int index)
+		{
+			return (Model) _models.elementAt(index);
+		}
+
 /// 
 /// <summary><para>
 /// This method return a <see cref="Model"/> of the class having for name the

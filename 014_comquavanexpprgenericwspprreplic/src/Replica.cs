@@ -5,9 +5,7 @@ using java.util;
 using com.quavanex.catjsystem;
 using com.quavanex.pprgenericws.pprreplica.exceptions;
 using com.quavanex.catjsystem.binarystream;
-using com.quavanex.catjsystem.catjsyentity.security;
 using com.quavanex.catjsystem.catjsyhttp;
-using com.quavanex.catjsystem.catjsyhttp.connector;
 using com.quavanex.catjsystem.catjsyxmlparser;
 namespace com.quavanex.pprgenericws.pprreplica
 {

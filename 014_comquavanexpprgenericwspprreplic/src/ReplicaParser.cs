@@ -1121,6 +1121,33 @@ namespace com.quavanex.pprgenericws.pprreplica {
             v.addElement(att);
         }
         
+        /// <summary>
+        /// Sets the type of the attributes waiting (addDeferTypeSetting) for the simple type described by
+        /// iGlobal: "name\tbase[\tvalue]", the base or a mapped type (MapAttributeType) giving the
+        /// attribute type, a numeric value giving the length. Resolved entries leave the waiting list.
+        /// </summary>
+        private void resolveDeferTypeSetting(string iGlobal) {
+            if (iGlobal == null) return;
+            string[] fields = iGlobal.Split('\t');
+            if (fields.Length < 2) return;
+            Hashtable waiting = this._xmlstack.getCurrentXml().getDeferAttributeType();
+            Vector v = (Vector)waiting.get(fields[0]);
+            if (v == null) return;
+            string last = fields[fields.Length - 1];
+            AttributeType type = AttributeType.getAttributeTypeFromXsd(last);
+            if (type == null) type = AttributeType.getAttributeTypeFromXsd(fields[1]);
+            if (type == null) return;
+            int length;
+            bool hasLength = fields.Length > 2 && int.TryParse(last, out length);
+            for (int i = 0; i < v.size(); i++) {
+                AttributeDef att = (AttributeDef)v.elementAt(i);
+                att.setAttributeType(type);
+                if (type == AttributeType.Relationship) att.setAggregationType(AggregationType.Shared);
+                if (hasLength) att.setLength(int.Parse(last));
+            }
+            waiting.remove(fields[0]);
+        }
+        
         [JavaThrownExceptions("1;com/quavanex/catjsystem/catjsyxmlparser/ParserException;")]
         private void processAttribute(string name, string type, string use, string fixed_) {
             ReplicaParser cr;

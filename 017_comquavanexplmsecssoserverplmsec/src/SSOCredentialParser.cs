@@ -227,18 +227,18 @@ namespace com.quavanex.plmsecssoserver.plmsecssosrvimpl
     }
   }
 
-  public class SSOLogServlet : CATServlet
+  public partial class SSOLogServlet : CATServlet
   {
     public SSOLogServlet()
     {
     }
   }
 
-  public class SSOLogWriterImpl : ISSOLogContentWriter {
+  public partial class SSOLogWriterImpl : ISSOLogContentWriter {
     public SSOLogWriterImpl()
     {
     }
-    private static CATIMonitor mon;
+    private static CATIMonitor mon = CATMonitorMgr.Get("SSOLogWriter");
     private File getFile()
     {
       string filename = getFilename();
@@ -260,7 +260,7 @@ namespace com.quavanex.plmsecssoserver.plmsecssosrvimpl
             _credentialPerUser = null;
             _credentialPerUser = new Hashtable();
         }
-        private static CATIMonitor mon;
+        private static CATIMonitor mon = CATMonitorMgr.Get("SSORepository");
         private SSOCredentialParser _currentParser;
 
         private Hashtable _credentialPerUser;

@@ -7,7 +7,7 @@ namespace com.quavanex.plmsecssoserver
 	/// Only the repository name accessor has a body here; the key constants name properties to read
 	/// from the server file.
 	/// </summary>
-	public class SSORepositoryFactory
+	public partial class SSORepositoryFactory
 	{
 		static private Properties ssoProp = null;
 

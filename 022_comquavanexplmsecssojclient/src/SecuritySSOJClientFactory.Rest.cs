@@ -22,7 +22,7 @@ namespace com.quavanex.plmsecssojclient
         /// <summary>The SSO client properties file, or null when there is none.</summary>
         private static java.util.Properties loadSSOClientProperties()
         {
-            if (!File.Exists(_ssoClientFileLocation))
+            if (!System.IO.File.Exists(_ssoClientFileLocation))
                 return null;
             java.util.Properties properties = new java.util.Properties();
             java.io.InputStream input = new java.io.FileInputStream(_ssoClientFileLocation);

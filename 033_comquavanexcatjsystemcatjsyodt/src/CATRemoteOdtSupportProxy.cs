@@ -68,6 +68,7 @@ namespace com.quavanex.catjsystem.catjsyodt
 				}
 				
 				// Leaves the loop with _port still holding the port that was bound.
+				_port = _serverSocket.getLocalPort(); // the port given by the system when the range is 0-0
 				break;
 			}
 			

@@ -8,7 +8,7 @@ namespace com.quavanex.catjsystem.catjsyreplica
 	/// A replica: an XML data set (and, when read from an .xsd file, its schema) kept as a node
 	/// tree, built by <see cref="ReplicaParser"/> and written back by <see cref="marshall"/>.
 	/// </summary>
-	public class Replica : IReplica
+	public partial class Replica : IReplica
 	{
 		private const string XSD = "http://www.w3.org/2001/XMLSchema";
 		private const string XSI = "http://www.w3.org/2001/XMLSchema-instance";

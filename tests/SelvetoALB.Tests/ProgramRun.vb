@@ -45,7 +45,7 @@ Module ProgramRun
             If Not String.IsNullOrEmpty(oNode.Text) Then colNodes.Add(oNode.Text.Trim())
         Next
         Console.WriteLine("VIEW " & oCV_Balancing.oForm.Text & ": " & String.Join("|", colNodes))
-        Console.WriteLine("PROCESSLIST " & oCDAta.colProductVariant(1).collProcessGraph.Count)
+        Console.WriteLine("PROCESSLIST " & oCV_ProcList.oForm.Text & ": " & oCV_ProcList.oForm.lvProcesses.Items.Count)
         ' after this tick: a message box opened inside the tick would stop the timer
         oCApp.frmmain.BeginInvoke(New MethodInvoker(AddressOf oCApp.frmmain.mnuBeenden.PerformClick))
     End Sub

@@ -51,7 +51,7 @@ Public Class StartTests
         Dim oRun As RunResult = Run("/BDS:xml")
         ' no message on the way: the first thing is the main window with the view
         Assert.Equal("VIEW Balancing [L1]: 1    Station 1|Left|info|Right|info|2    Station 2|Left|info|Right|info", oRun.colLines(0))
-        Assert.Equal("PROCESSLIST 8", oRun.colLines(1))
+        Assert.Equal("PROCESSLIST MyOwnCreatedPV - Process List (Unbalanced Processes): 8", oRun.colLines(1))
     End Sub
 
     ' Project > Exit: FormClosing asks (its default answer saves), the child windows' places go to the registry, ExitApp ends.

@@ -1,0 +1,32 @@
+// helper-issue14: display definitions of the PPR generic web service (com.quavanex.pprgenericws.pprvisualdef), written from
+// their callers (011 IPPRGenericServices2 holders, 027 IPDConfigurationManager.fillVisualCharacteristics).
+namespace com.quavanex.pprgenericws.pprvisualdef
+{
+	/// <summary>How one attribute is shown: name, group number, editable, visible, help texts and location.</summary>
+	public class AttVisualDef
+	{
+		private string _name;
+		private int _groupNumber;
+		private bool _isEditable;
+		private bool _isVisible = true;
+		private string[] _helpValues;
+		private AttributeLocation _location;
+
+		public AttVisualDef(string iName, int iGroupNumber, bool iIsEditable)
+		{
+			_name = iName;
+			_groupNumber = iGroupNumber;
+			_isEditable = iIsEditable;
+		}
+
+		public virtual string getName() { return _name; }
+		public virtual int getGroupNumber() { return _groupNumber; }
+		public virtual bool getIsEditable() { return _isEditable; }
+		public virtual bool getIsVisible() { return _isVisible; }
+		public virtual void setIsVisible(bool iIsVisible) { _isVisible = iIsVisible; }
+		public virtual string[] getHelpValues() { return _helpValues; }
+		public virtual void setHelpValues(string[] iHelpValues) { _helpValues = iHelpValues; }
+		public virtual AttributeLocation getLocation() { return _location; }
+		public virtual void setLocation(AttributeLocation iLocation) { _location = iLocation; }
+	}
+}

@@ -1,0 +1,30 @@
+// helper-issue14: display definitions of the PPR generic web service (com.quavanex.pprgenericws.pprvisualdef), written from
+// their callers (011 IPPRGenericServices2 holders, 027 IPDConfigurationManager.fillVisualCharacteristics).
+using com.quavanex.catjwsinfra.catjwsitype;
+namespace com.quavanex.pprgenericws.pprvisualdef
+{
+	/// <summary>Out-parameter holder for a PPRDisplayDefinition[].</summary>
+	public class PPRDisplayDefinitionArrayHolder : Holder
+	{
+		public PPRDisplayDefinition[] value;
+
+		public PPRDisplayDefinitionArrayHolder()
+		{
+		}
+
+		public PPRDisplayDefinitionArrayHolder(PPRDisplayDefinition[] iValue)
+		{
+			value = iValue;
+		}
+
+		public virtual PPRDisplayDefinition[] getValue()
+		{
+			return value;
+		}
+
+		public virtual void setValue(PPRDisplayDefinition[] iValue)
+		{
+			value = iValue;
+		}
+	}
+}
