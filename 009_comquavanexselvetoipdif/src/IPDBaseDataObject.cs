@@ -9,32 +9,11 @@ namespace com.quavanex.selveto.ipdif
 		/// These strings are attribute names for getAttribute and setAttribute. Changing a value
 		/// breaks every caller that passes the old name.
 		/// </summary>
-		public const String ATTACHMENT = "attachment";
-		public const String CONFIGTYPENAME              = "configtypename";
-		public const String ERGOCOMPBASE                = "ergocompbase";
-		public const String DODEFAULTIMPL               = "dodefaultimpl";
-		public const String ERGOCOMPBASE_PARENT         = "ergocompbase_parent";
-		public const String ERGOCOMPORGPLANT            = "ergocomporgplant";
-		public const String ERGOCOMPORGPROCESS          = "ergocomporgprocess";
-		public const String ERGOCOMPORGPRODUCT          = "ergocomporgproduct";
-		public const String ERGOPROJECT                 = "ergoproject";
-		public const String LCAUSERID					 = "lcauserid";
-		public const String MASTER                      = "master";
-		public const String MBOM                        = "mbom";
-		public const String NAME						 = "name";
-		public const String OBJECTUUID                  = "objectuuid";
-		public const String RELATIONSHIP_NODES			 = "relationship_nodes";
-		public const String RELATION                    = "relationship";
-		public const String USERRIGHTS					 = "userrights";
 
 		/// <summary>
 		/// These delete options are bit masks passed to delete. NONE is zero, so it sets no bit,
 		/// and FLAT, DEEP and ALL each use a separate bit.
 		/// </summary>
-		public const int EPDO_DELETE_NONE  = 0x00000000; /* without sons/father     */
-		public const int EPDO_DELETE_FLAT  = 0x00000001; /* with sons               */
-		public const int EPDO_DELETE_DEEP  = 0x00000002; /* with sons/father        */
-		public const int EPDO_DELETE_ALL   = 0x00000004; /* deep and all Usages     */
 
 		/// <returns> 
 		///  returns internal type name
@@ -168,5 +147,31 @@ namespace com.quavanex.selveto.ipdif
 		/// under iNewParent.
 		/// </summary>
 		IPDBaseDataObject Copy(int iCopyOptions, IPDBaseDataObject iNewParent);
+	}
+
+	/// <summary>The constants of IPDBaseDataObject (interface constants do not compile on net48).</summary>
+	public static class IPDBaseDataObject_Fields
+	{
+		public const String ATTACHMENT = "attachment";
+		public const String CONFIGTYPENAME              = "configtypename";
+		public const String ERGOCOMPBASE                = "ergocompbase";
+		public const String DODEFAULTIMPL               = "dodefaultimpl";
+		public const String ERGOCOMPBASE_PARENT         = "ergocompbase_parent";
+		public const String ERGOCOMPORGPLANT            = "ergocomporgplant";
+		public const String ERGOCOMPORGPROCESS          = "ergocomporgprocess";
+		public const String ERGOCOMPORGPRODUCT          = "ergocomporgproduct";
+		public const String ERGOPROJECT                 = "ergoproject";
+		public const String LCAUSERID					 = "lcauserid";
+		public const String MASTER                      = "master";
+		public const String MBOM                        = "mbom";
+		public const String NAME						 = "name";
+		public const String OBJECTUUID                  = "objectuuid";
+		public const String RELATIONSHIP_NODES			 = "relationship_nodes";
+		public const String RELATION                    = "relationship";
+		public const String USERRIGHTS					 = "userrights";
+		public const int EPDO_DELETE_NONE  = 0x00000000; /* without sons/father     */
+		public const int EPDO_DELETE_FLAT  = 0x00000001; /* with sons               */
+		public const int EPDO_DELETE_DEEP  = 0x00000002; /* with sons/father        */
+		public const int EPDO_DELETE_ALL   = 0x00000004; /* deep and all Usages     */
 	}
 }

@@ -23,6 +23,23 @@ namespace com.quavanex.selveto.ipdif
 		/// CaseSensitive (0x08) and WithoutTime (0x10) are flags OR-ed onto them, for example
 		/// SO_Equal | SO_CaseSensitive = 0x09.
 		/// </summary>
+
+		/// <summary>
+		/// The catenation values are bit flags, so brackets can be combined with a logical
+		/// operator. For example, SC_And | SC_OpenBracket = 0x05.
+		/// </summary>
+
+		/// <summary>
+		/// getObjectById has two overloads: one takes a uuid together with its table, and the other
+		/// takes a single oid.
+		/// </summary>
+		IPDBaseDataObject getObjectById(String uuid, String tablename);// throws PPRIPDException;
+		IPDBaseDataObject getObjectById(String oid); // throws PPRIPDException;
+	}
+
+	/// <summary>The constants of IPDQuery (interface constants do not compile on net48).</summary>
+	public static class IPDQuery_Fields
+	{
 		public const int SO_Equal = 0x01;
 		public const int SO_NotEqual = 0x02;
 		public const int SO_LessThan = 0x03;
@@ -31,11 +48,6 @@ namespace com.quavanex.selveto.ipdif
 		public const int SO_GreaterThanOrEqual = 0x06;
 		public const int SO_CaseSensitive = 0x08;
 		public const int SO_WithoutTime = 0x10;
-
-		/// <summary>
-		/// The catenation values are bit flags, so brackets can be combined with a logical
-		/// operator. For example, SC_And | SC_OpenBracket = 0x05.
-		/// </summary>
 		public const int SC_NoCatenation = 0x00;
 		public const int SC_And = 0x01;
 		public const int SC_Or = 0x02;
@@ -43,12 +55,5 @@ namespace com.quavanex.selveto.ipdif
 		public const int SC_CloseBracket = 0x08;
 		public const int SC_ExclusiveOr = 0x10;
 		public const int SC_OnlyInQueryBefore = 0x20;
-
-		/// <summary>
-		/// getObjectById has two overloads: one takes a uuid together with its table, and the other
-		/// takes a single oid.
-		/// </summary>
-		IPDBaseDataObject getObjectById(String uuid, String tablename);// throws PPRIPDException;
-		IPDBaseDataObject getObjectById(String oid); // throws PPRIPDException;
 	}
 }

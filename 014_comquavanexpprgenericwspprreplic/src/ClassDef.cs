@@ -12,7 +12,7 @@ namespace com.quavanex.pprgenericws.pprreplica
 	[JavaInterfaces("1;com/quavanex/catjsystem/binarystream/Streamable;")]
 	public class ClassDef : Streamable
 	{
-		private static CATIMonitor mon;
+		private static CATIMonitor mon = CATMonitorInitializer.getMonitor(typeof(ClassDef));
 		private System.String _name;
 		private System.String _superName;
 		private System.String _superRef;

@@ -391,7 +391,7 @@ namespace com.quavanex.pprgenericws.pprreplica
 		/// Used in the constructor, so it must be ready before the first predefined type below is
 		/// created.
 		/// </summary>
-		private static 	CATIMonitor 	mon;
+		private static 	CATIMonitor 	mon = com.quavanex.catjsystem.catjsymonitor.CATMonitorInitializer.getMonitor(typeof(AttributeType));
 		/// <summary>
 		/// Holds every type in the order it was created, which is the order getAttributeTypes
 		/// returns.

@@ -14,13 +14,13 @@ namespace com.quavanex.pprgenericws.pprreplica
         /// Trace sink for cleanup; cleanup calls it, so it has to be assigned before the cleaner
         /// thread's first pass.
         /// </summary>
-        private static com.quavanex.catjsystem.catjsymonitor.CATIMonitor mon;
+        private static com.quavanex.catjsystem.catjsymonitor.CATIMonitor mon = com.quavanex.catjsystem.catjsymonitor.CATMonitorInitializer.getMonitor(typeof(ReplicaMessageDispatcher));
 
         /// <summary>
         /// Single dispatcher instance; its constructor builds the static tables and starts the
         /// cleaner thread.
         /// </summary>
-        private static ReplicaMessageDispatcher dispatcher;
+        private static ReplicaMessageDispatcher dispatcher = new ReplicaMessageDispatcher();
 
         /// <summary>
         /// Hash bucket heads, indexes in the object tables (-1 when empty).
@@ -54,7 +54,7 @@ namespace com.quavanex.pprgenericws.pprreplica
         /// Guards every table access. It has to be non-null before addListener, removeListener,
         /// notifyEvent or cleanup run, or the lock statement throws.
         /// </summary>
-        private static System.Object synchro;
+        private static System.Object synchro = new System.Object();
 
         private ReplicaMessageDispatcher()
         {

@@ -27,7 +27,7 @@ namespace com.quavanex.pprgenericws.pprreplica {
         public const string NSWSDL = "http://schemas.xmlsoap.org/wsdl/";
         
         [JavaFlags(8)]
-        public static CATIMonitor mon;
+        public static CATIMonitor mon = CATMonitorInitializer.getMonitor(typeof(ReplicaParser));
         
         [JavaFlags(8)]
         public static string _schemaLocation;

@@ -10,9 +10,9 @@ namespace com.quavanex.selveto.ipdifcomimpl {
 		/// <summary>
 		/// Shared across all wrappers and all clients; nothing here assigns them.
 		/// </summary>
-		public static CATTrace _trace;
-		public static CATTrace _datatrace;
-		public static CATTrace _querytrace;
+		public static CATTrace _trace = CATTrace.getTrace("IPDTrace");
+		public static CATTrace _datatrace = CATTrace.getTrace("IPDDataTrace");
+		public static CATTrace _querytrace = CATTrace.getTrace("IPDQueryTrace");
 		
 		//--------------------
 		//-- PRIVATE FIELDS --

@@ -7,7 +7,7 @@ namespace com.quavanex.selveto.ipdutilities
     /// replicas. Several keys have the same text, such as "caption", "groupnumber" and
     /// "pagenumber".
     /// </summary>
-    public static class Constants
+    public class Constants
     {
         public const string ATTRIBUTEKEY_TYPENAME = "typename";
         public const string ATTRIBUTEKEY_ERGOCOMPBASE = "ergocompbase";

@@ -3,7 +3,11 @@ namespace com.quavanex.selveto.ipdutilities
     /// <summary>
     /// Single characters used to build and parse query strings.
     /// </summary>
-    public static class DqlToken
+    public interface DqlToken
+    {
+    }
+
+    public static class DqlToken_Fields
     {
         public const char DQL_ASSIGN = '=';
         public const char DQL_NOT = '!';

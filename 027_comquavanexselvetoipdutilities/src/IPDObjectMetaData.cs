@@ -17,9 +17,9 @@ namespace com.quavanex.selveto.ipdutilities
 	public  class IPDObjectMetaData
 	{
 		
-		private static IPDConfigurationManager _configMng = null;
+		private static IPDConfigurationManager _configMng = IPDPPRServicesUtil.getConfigManager();
         // buffer for type/ergoobjectconfiguration relations
-		private static java.util.Hashtable _mapRelation;
+		private static java.util.Hashtable _mapRelation = new java.util.Hashtable();
 
 		private IPDConnector _connector;
 		private IPDBaseDataObject _bdo;

@@ -12,7 +12,7 @@ namespace com.quavanex.selveto.ipdutilities
 	public partial class IPDPPRServicesReplica //extends Object
 		: Constants
 	{
-		static private com.quavanex.catjsystem.CATTrace _trace;
+		static private com.quavanex.catjsystem.CATTrace _trace = IPDUtilities.getTrace(typeof(IPDPPRServicesReplica));
 		[JavaThrownExceptions( "2;com/quavanex/selveto/pprwebbrowser/exception/PPRIPDException;com/quavanex/selveto/pprwebbrowser/exception/PPRReplicaAttributeNotFoundException;" )]
 		public static void  addBasicObjectInstanceToClassDef(com.quavanex.selveto.ipdif.IPDConnector ipdConnector, com.quavanex.selveto.pprwebbrowser.ipd.IPDReplica ipdReplica, com.quavanex.catjsystem.catjsyreplica.ClassDef aBasicObjectClassDef, com.quavanex.selveto.ipdif.IPDBaseDataObject aBaseDataObject)
 		{

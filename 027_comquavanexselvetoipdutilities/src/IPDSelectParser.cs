@@ -435,6 +435,6 @@ namespace com.quavanex.selveto.ipdutilities
         }
         public virtual IPDTypeCache getTypeCache() { return _typeCache; }
 
-        private static com.quavanex.catjsystem.CATTrace _trace;
+        private static com.quavanex.catjsystem.CATTrace _trace = IPDUtilities.getTrace(typeof(IPDSelectParser));
     }
 }

@@ -21,6 +21,12 @@ namespace com.quavanex.selveto.ipdutilities
       public static double getAttributeDouble(Object anObject) =>
          getAttributeDoubleObject(anObject).doubleValue();
 
+      public static int getAttributeInt(Object anObject) =>
+         java.lang.Integer.parseInt(anObject.ToString().Trim());
+
+      public static long getAttributeLong(Object anObject) =>
+         java.lang.Long.parseLong(anObject.ToString().Trim());
+
       /// <summary>
       /// Commas become dots before parsing, so "3,5" and "3.5" both give 3.5. A value that still
       /// does not parse throws NumberFormatException.

@@ -27,6 +27,7 @@ Public Class CV6_Save
             Next
             vProjectChange.relationSectionChange = vRelationSectionChange
             Serialize(vProjectChange)
+            Return True
         Catch ex As Exception
 
             ' Errors are reported here and are not passed to the caller.

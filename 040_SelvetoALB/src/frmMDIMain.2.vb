@@ -17,7 +17,7 @@ Partial Friend Class frmMDIMain
 
         ' load last window position
         ' redmine #1208
-        Dim sWinPath As String = oCApp.RegKey() & "\balancingwindows\frmMDIMain"
+        Dim sWinPath As String = oCApp.RegKey() & "\balancingwindows\frmMDIMain\storedPosition"
 
 
         Dim sValue As String

@@ -19,7 +19,7 @@ using com.quavanex.selveto.ipdutilities;
 namespace com.quavanex.selveto.ipdwsimpl
 {
     [JavaInterfaces("1;com/quavanex/pprgenericws/IPPRGenericServices2;")]
-    public class IPDGenericServices : com.quavanex.selveto.ipdwsimpl.IPDWebServicesBase, com.quavanex.pprgenericws.IPPRGenericServices2
+    public partial class IPDGenericServices : com.quavanex.selveto.ipdwsimpl.IPDWebServicesBase, com.quavanex.pprgenericws.IPPRGenericServices2
     {
 	    /// <summary>
 	    /// Description of the method getUserInformation.

@@ -1,7 +1,7 @@
 namespace com.quavanex.selveto.ipdwsimpl {
     [com.ms.vjsharp.cor.JavaInterfaces("1;com/quavanex/selveto/ipdutilities/Constants;")]
     public partial class IPDPPRServicesImpl : com.quavanex.selveto.ipdutilities.Constants {
-        private static com.quavanex.catjsystem.CATTrace _trace;
+        private static com.quavanex.catjsystem.CATTrace _trace = com.quavanex.selveto.ipdutilities.IPDUtilities.getTrace(typeof(IPDPPRServicesImpl));
 
         /// <summary>
         /// Finds one object and adds it to the replica in oResults, together with its related

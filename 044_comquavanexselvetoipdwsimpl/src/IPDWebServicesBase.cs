@@ -12,13 +12,13 @@ namespace com.quavanex.selveto.ipdwsimpl
         /// Static, so every service shares these tracing channels.
         /// </summary>
         [JavaFlags(28)]
-        public static readonly CATTrace _trace;
+        public static readonly CATTrace _trace = CATTrace.getTrace(typeof(IPDWebServicesBase));
 
         [JavaFlags(28)]
-        public static readonly CATTrace _datatrace;
+        public static readonly CATTrace _datatrace = CATTrace.getTrace("IPDDataTrace");
 
         [JavaFlags(28)]
-        public static readonly CATTrace _replicatrace;
+        public static readonly CATTrace _replicatrace = CATTrace.getTrace("IPDReplicaTrace");
 
         [JavaThrownExceptions("1;java/lang/CloneNotSupportedException;")]
         [JavaFlags(4227077)]

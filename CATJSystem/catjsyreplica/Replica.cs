@@ -62,6 +62,7 @@ namespace com.quavanex.catjsystem.catjsyreplica
 		/// </summary>
 		public virtual string getName()
 		{
+			if (_modelName != null) return _modelName;
 			Node root = getRootElement();
 			if (root == null) return null;
 			if (!isSchema()) return root.localName;

@@ -46,7 +46,13 @@ namespace EPCONFIGFACTORYCACHELib
         /// <summary>The parent-child definitions of the object's table marked as process/product/resource relations.</summary>
         public IEPParentChildEnum GetPPRRelationsEnumByDO(IEP_BaseDataObject bdo, string config)
         {
-            XElement t = TypeOf(bdo.GetTableName());
+            return GetPPRRelationsEnum(bdo.GetTableName(), config);
+        }
+
+        /// <summary>The parent-child definitions of a type marked as process/product/resource relations.</summary>
+        public IEPParentChildEnum GetPPRRelationsEnum(string type, string config)
+        {
+            XElement t = TypeOf(type);
             return new SchemaEnum(t == null ? new List<XElement>() : t.Elements("parentchild").Where(p => (string)p.Attribute("ppr") == "1").ToList());
         }
 

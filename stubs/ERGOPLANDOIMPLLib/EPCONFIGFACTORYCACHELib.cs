@@ -79,6 +79,7 @@ namespace EPCONFIGFACTORYCACHELib
     {
         IEPParentChildEnum GetPCEnum(IEP_BaseDataObject bdo, string type, object reserved, string browserId, int flags);
         IEPParentChildEnum GetPPRRelationsEnumByDO(IEP_BaseDataObject bdo, string config);
+        IEPParentChildEnum GetPPRRelationsEnum(string type, string config);
         IEP_ConfigurationFactory GetRealConfigFactory();
     }
 }

@@ -52,6 +52,19 @@ namespace EPPOOLINGSERVERLib
         }
     }
 
+    internal static class ClassIds
+    {
+        /// <summary>The class id of a server class: its Guid attribute, else one made from its name (Mono gives
+        /// Guid.Empty to every class without the attribute).</summary>
+        public static Guid ClassId(this Type t)
+        {
+            if (t.GUID != Guid.Empty)
+                return t.GUID;
+            using (var md5 = System.Security.Cryptography.MD5.Create())
+                return new Guid(md5.ComputeHash(System.Text.Encoding.UTF8.GetBytes(t.FullName)));
+        }
+    }
+
     /// <summary>The pooling server; it serves as the IPD server and its lock manager for the connections it opens.</summary>
     public class EPPoolingServerClass : IEPServerConnection, IPDSERVERLib.IEPIPDServer, IPDSERVERLib.IEPIPDServerLockMng
     {
@@ -99,14 +112,14 @@ namespace EPPOOLINGSERVERLib
         public Guid GetServerClassId(string progId)
         {
             return ServerClass(t => t.GetCustomAttributes(typeof(ProgIdAttribute), false).Cast<ProgIdAttribute>()
-                .Any(p => string.Equals(p.Value, progId, StringComparison.OrdinalIgnoreCase)), "'" + progId + "'").GUID;
+                .Any(p => string.Equals(p.Value, progId, StringComparison.OrdinalIgnoreCase)), "'" + progId + "'").ClassId();
         }
 
         public object GetComObjectSlow(int clientId, ref Guid clsid, uint flags, ref IPDSERVERLib.tagComObjectParam param)
         {
             Database.Client(clientId);
             Guid id = clsid;
-            object created = Activator.CreateInstance(ServerClass(t => t.GUID == id, id.ToString("B")), true);
+            object created = Activator.CreateInstance(ServerClass(t => t.ClassId() == id, id.ToString("B")), true);
             DOProjectRootClass root = created as DOProjectRootClass;
             if (root == null)
                 return created;

@@ -129,6 +129,8 @@ namespace ERGOPLANDOIMPLLib
     public interface IEP_SessionDataIOEx
     {
         void WriteData(string key, string valueName, string value);
+        /// <summary>The value stored under key and value name; an empty value name gives all values of the key, comma separated.</summary>
+        string ReadData(string key, string valueName);
     }
 }
 

@@ -9,6 +9,7 @@ using ERGOPLANDOIMPLLib;
 
 namespace EPIPDCLIENTLib
 {
+    [System.Runtime.InteropServices.ProgId("ErgoplanDOImpl.EPSessionDataMng")]
     internal class SessionDataMng : IEP_SessionDataMng, IEP_SessionDataIOEx
     {
         static SessionEntry Find(string objectId, string key, string name, int type)
@@ -68,6 +69,16 @@ namespace EPIPDCLIENTLib
         public void WriteData(string key, string valueName, string value)
         {
             Write("", key, valueName, value, 0);
+        }
+
+        public string ReadData(string key, string valueName)
+        {
+            if (!string.IsNullOrEmpty(valueName))
+            {
+                SessionEntry e = Find("", key, valueName, 0);
+                return e == null ? null : e.Value;
+            }
+            return string.Join(",", Database.Session.Where(e => e.ObjectId == "" && string.Equals(e.Key, key, StringComparison.OrdinalIgnoreCase)).Select(e => e.Value));
         }
     }
 }

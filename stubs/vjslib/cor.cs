@@ -1,4 +1,5 @@
-// Stands in for the J# runtime (vjslib): the com.ms.vjsharp.cor metadata attributes the converted code carries.
+// Stands in for the J# runtime (vjslib): the com.ms.vjsharp.cor metadata attributes the converted code carries,
+// and its JavaException wrapper.
 using System;
 using System.Linq;
 
@@ -22,4 +23,13 @@ namespace com.ms.vjsharp.cor
 	public class JavaInterfacesAttribute : Attribute { public JavaInterfacesAttribute(string names) { } }
 	[AttributeUsage(AttributeTargets.All)]
 	public class InnerAttribute : Attribute { }
+}
+
+namespace com.ms.vjsharp.cor
+{
+	/// <summary>A .NET exception carried through Java code: message and inner exception are the wrapped one's.</summary>
+	public class JavaException : Exception
+	{
+		public JavaException(Exception inner, int flags) : base(inner.Message, inner) { }
+	}
 }

@@ -33,6 +33,7 @@ namespace CATJWSServiceDirectoryUI.Tests
             CATUserDialog top = new CATUserDialog(null, "ServiceDirectory", "ServiceDirectory");
 
             ServiceDirectorySettings saving = NewDialog(top);
+            saving._textFieldPublishUri.setText("http://localhost:8080/jws");
             saving._textFieldProxyUsername.setText("proxyuser");
             saving._textFieldProxyPassword.setText("proxypass");
             saving.onSave(saving, null, null);

@@ -7,7 +7,7 @@ namespace com.quavanex.selveto.pprwebbrowser.util
 	/// </summary>
 	public class LogService
 	{
-		private static com.quavanex.catjsystem.CATTrace _trace;
+		private static com.quavanex.catjsystem.CATTrace _trace = com.quavanex.catjsystem.CATTrace.getTrace(typeof(LogService));
 		public static void  activateTrace()
 		{
 			_trace.activate(true);

@@ -8,11 +8,11 @@ namespace com.quavanex.selveto.pprwebbrowser.util
 	/// </summary>
 	public class WebServiceProfiler
 	{
-		private static com.quavanex.catjsystem.CATTrace _trace;
+		private static com.quavanex.catjsystem.CATTrace _trace = com.quavanex.catjsystem.CATTrace.getTrace(typeof(WebServiceProfiler));
 		
 		[com.ms.vjsharp.cor.JavaFlags(0)]
 		public bool _profiling;
-		private static WebServiceProfiler _instance;
+		private static WebServiceProfiler _instance = new WebServiceProfiler();
 		private System.Collections.Hashtable _wsMeasm;
 		private System.Collections.Hashtable _ipdMeasm;
 		private java.util.Hashtable _methodsummary;
@@ -22,7 +22,7 @@ namespace com.quavanex.selveto.pprwebbrowser.util
 		private System.Collections.Hashtable _activeMethods;
 		private System.IO.FileStream _logMethodStream;
 		private System.IO.FileInfo _logMethodFile;
-		private static readonly System.String _newline;
+		private static readonly System.String _newline = System.Environment.NewLine;
 		/// <summary>
 		/// Size in bytes above which the method log rolls over to a new file.
 		/// </summary>

@@ -1,0 +1,149 @@
+Imports System.IO
+Imports System.Drawing
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports Xunit
+Imports Selveto.ALB
+Imports NPOI.HSSF.UserModel
+
+''' <summary>
+''' The other jobs a user reaches in XML mode, each through the program's own code. A part of
+''' XmlModeTests: they share its loaded project and the module state of modMain.
+''' </summary>
+Partial Public Class XmlModeTests
+
+    ' The registry stand-in keeps its store under HOME: this run gets its own
+    Shared Sub New()
+        Dim sHome As String = Path.Combine(Path.GetTempPath(), "albhome_" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(sHome)
+        Environment.SetEnvironmentVariable("HOME", sHome)
+    End Sub
+
+    ' Runs an Excel export with Environ("temp") set to a new folder and opens the .xls it saved
+    Private Shared Function Export(ByVal oExport As Action, ByVal sName As String) As HSSFWorkbook
+        Dim sTemp As String = Path.Combine(Path.GetTempPath(), "albxls_" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(sTemp)
+        Environment.SetEnvironmentVariable("temp", sTemp)
+        oExport()
+        Using oStream As New FileStream(Path.Combine(sTemp, sName & "_" & Now.ToString("dd.MM.yyyy") & ".xls"), FileMode.Open)
+            Return New HSSFWorkbook(oStream)
+        End Using
+    End Function
+
+    ' Tools > Excel Evaluation > Process list
+    <Fact>
+    Public Sub ProcessListExportListsEachProcessWithItsTime()
+        Load()
+        Dim oSheet = Export(AddressOf gShowProcessList, "Process List").GetSheetAt(0)
+        Assert.Equal("Process 2", oSheet.GetRow(2).GetCell(1).StringCellValue)
+        Assert.Equal(20, oSheet.GetRow(2).GetCell(6).NumericCellValue)
+    End Sub
+
+    ' Tools > Excel Evaluation > Station Assignment
+    <Fact>
+    Public Sub StationAssignmentExportListsTheBalancedProcess()
+        Load()
+        MoveProcess("P3", Workplace(2, 1))
+        Dim oSheet = Export(AddressOf pShowStationAllocation, "Station Assignment").GetSheetAt(0)
+        Dim colNames As New List(Of String)
+        For r As Integer = 2 To oSheet.LastRowNum
+            If oSheet.GetRow(r)?.GetCell(7) IsNot Nothing Then colNames.Add(oSheet.GetRow(r).GetCell(7).ToString())
+        Next
+        Assert.Contains("Process 3", colNames)
+        Assert.DoesNotContain("Process 1", colNames)
+    End Sub
+
+    ' 2D process popup / Delete key "Unbalance"
+    <Fact>
+    Public Sub UnbalancedProcessLeavesItsWorkplace()
+        Load()
+        MoveProcess("P1", Workplace(1, 1))
+        Dim colProcesses As New CD_ProcessColl
+        colProcesses.AddReference(Process("P1"), -1, False)
+        oCBalancing.UnbalanceSelectedProcess(colProcesses)
+        Assert.Null(Process("P1").oWorkplace)
+    End Sub
+
+    ' Edit > Redo after Edit > Undo
+    <Fact>
+    Public Sub RedoRepeatsTheUndoneMove()
+        Load()
+        oGlobalSettings.bUndo = True
+        MoveProcess("P1", Workplace(1, 1))
+        oActionStack.Undo()
+        oActionStack.Redo()
+        Assert.Same(Workplace(1, 1), Process("P1").oWorkplace)
+    End Sub
+
+    ' Project > Save: a saved project is no longer marked changed
+    <Fact>
+    Public Sub SavedProjectIsNoLongerChanged()
+        Load()
+        MoveProcess("P1", Workplace(1, 1))
+        Assert.True(oCDAta.IsDirty)
+        Dim oAction As New CD_Action
+        oAction.SetData(oCDAta, enumAction.A_SAVE_TO_E5)
+        oCViewController.Modify(oAction)
+        Assert.False(oCDAta.IsDirty)
+    End Sub
+
+    ' Drag processes from another view and drop them on the unbalanced process list (DragDropExtender, ActionCommand)
+    <Fact>
+    Public Sub ProcessesDroppedOnTheUnbalancedListAreUnbalanced()
+        Load()
+        MoveProcess("P2", Workplace(2, 2))
+        oCApp.frmmain.Show()
+        oCV_ProcList.Show()
+        oCV_ProcList.oForm.SetProcessPoolmode(enumProcessPoolMode.PPM_UNBALANCED)
+        Dim colProcesses As New CD_ProcessColl
+        colProcesses.AddReference(Process("P2"), -1, False)
+        Dim oDrop As New DragEventArgs(New DataObject(colProcesses), 0, 0, 0, DragDropEffects.Move, DragDropEffects.Move)
+        GetType(Control).GetMethod("OnDragDrop", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(oCV_ProcList.oForm.lvProcesses, {oDrop})
+        Assert.Null(Process("P2").oWorkplace)
+    End Sub
+
+    ' View > Balancing list: each balanced process in the row of its workplace
+    <Fact>
+    Public Sub BalancingListShowsTheBalancedProcess()
+        Load()
+        MoveProcess("P2", Workplace(1, 2))
+        oCApp.frmmain.Show()
+        oCApp.frmmain.mnuListBalancing.Checked = False
+        oCApp.frmmain.mnuListBalancing.PerformClick()
+        Dim colTexts As New List(Of String)
+        For Each oItem As ListViewItem In oCV_ListBalancing.oForm.lvWPList.Items
+            For Each oSub As ListViewItem.ListViewSubItem In oItem.SubItems
+                colTexts.Add(oSub.Text)
+            Next
+        Next
+        Assert.Contains("Process 2", colTexts)
+        Assert.DoesNotContain("Process 1", colTexts)
+    End Sub
+
+    ' Edit > Search: processes found by their description
+    <Fact>
+    Public Sub SearchFindsTheProcessByDescription()
+        Load()
+        oCApp.frmmain.Show()
+        oCViewController.ShowSearchProcessDialog()
+        Dim oDlg As dlgSearchExt = Application.OpenForms.OfType(Of dlgSearchExt)().Last()
+        oDlg.cmbAttribute.SelectedIndex = 1
+        oDlg.searchTxt.Text = "Process 3"
+        oDlg.cmdSearch.PerformClick()
+        Assert.Equal("Process 3", Assert.Single(oDlg.lvResult.Items.Cast(Of ListViewItem)).SubItems(1).Text)
+        Assert.True(Process("P3").bInSearchDialog)
+        oDlg.Close()
+    End Sub
+
+    ' The main window's place: FormClosed stores it (SaveMDIWindowPosition), the next start's Load reads it
+    <Fact>
+    Public Sub MainWindowOpensWhereItWasClosed()
+        Load()
+        Dim oBounds As New Rectangle(40, 30, 700, 500)
+        SaveMDIWindowPosition(New frmMDIMain With {.Bounds = oBounds})
+        Dim oNext As New frmMDIMain
+        GetType(frmMDIMain).GetMethod("MDIfrmMain_Load", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(oNext, {oNext, EventArgs.Empty})
+        Assert.Equal(oBounds, oNext.Bounds)
+    End Sub
+
+End Class
