@@ -621,7 +621,7 @@ ErrorHandler:
 
         ''Delete the Product Variant Column Header
         colm = New ColumnHeader
-        For Each colm In lvWPList.Columns
+        For Each colm In New ArrayList(lvWPList.Columns)
             If IsSomething(colm.Tag) Then
                 If colm.Tag.ToString = "PV" Then
                     lvWPList.Columns.Remove(colm)

@@ -308,7 +308,7 @@ Partial Friend Class frmWorkplaceList
 		'remove the old product variant from the listview 
 		lListViewColum = New System.Windows.Forms.ColumnHeader
 
-		For Each lListViewColum In lvWPList.Columns
+		For Each lListViewColum In New ArrayList(lvWPList.Columns)
 			If IsSomething(lListViewColum.Tag) Then
 				If (lListViewColum.Tag.ToString = "PV") Then
 					lvWPList.Columns.Remove(lListViewColum)

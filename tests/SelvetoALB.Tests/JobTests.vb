@@ -110,15 +110,34 @@ Partial Public Class XmlModeTests
         oCApp.frmmain.Show()
         oCApp.frmmain.mnuListBalancing.Checked = False
         oCApp.frmmain.mnuListBalancing.PerformClick()
+        Dim colTexts As List(Of String) = Texts(oCV_ListBalancing.oForm.lvWPList)
+        Assert.Contains("Process 2", colTexts)
+        Assert.DoesNotContain("Process 1", colTexts)
+    End Sub
+
+    ' 2D station popup "Edit Workplace" (DoStationAction 11): the Workplace view lists that workplace's processes
+    <Fact>
+    Public Sub WorkplaceViewListsTheProcessesOfTheWorkplace()
+        Load()
+        MoveProcess("P1", Workplace(1, 1))
+        MoveProcess("P3", Workplace(2, 1))
+        oCApp.frmmain.Show()
+        Assert.True(oCV_WPList.Show("", "", "", "", ""))
+        oCV_WPList.SetWorkplace(Workplace(1, 1), -1, enumView.V_NOTHING)
+        Dim colTexts As List(Of String) = Texts(oCV_WPList.oForm.lvWPList)
+        Assert.Contains("Process 1", colTexts)
+        Assert.DoesNotContain("Process 3", colTexts)
+    End Sub
+
+    Private Shared Function Texts(ByVal oList As ListView) As List(Of String)
         Dim colTexts As New List(Of String)
-        For Each oItem As ListViewItem In oCV_ListBalancing.oForm.lvWPList.Items
+        For Each oItem As ListViewItem In oList.Items
             For Each oSub As ListViewItem.ListViewSubItem In oItem.SubItems
                 colTexts.Add(oSub.Text)
             Next
         Next
-        Assert.Contains("Process 2", colTexts)
-        Assert.DoesNotContain("Process 1", colTexts)
-    End Sub
+        Return colTexts
+    End Function
 
     ' Edit > Search: processes found by their description
     <Fact>
@@ -132,6 +151,22 @@ Partial Public Class XmlModeTests
         oDlg.cmdSearch.PerformClick()
         Assert.Equal("Process 3", Assert.Single(oDlg.lvResult.Items.Cast(Of ListViewItem)).SubItems(1).Text)
         Assert.True(Process("P3").bInSearchDialog)
+        oDlg.Close()
+    End Sub
+
+    ' Tools > Consistency Check: a successor balanced before its predecessor is listed
+    <Fact>
+    Public Sub ConsistencyCheckListsThePrecedenceViolation()
+        Load()
+        oGlobalSettings.bShowRestrictionViolationDlg = False
+        MoveProcess("P2", Workplace(1, 1))
+        MoveProcess("P1", Workplace(2, 1))
+        oCApp.frmmain.Show()
+        dlgShowConsistencyErrors.ShowConsistencyCheckDlg(True)
+        Dim oDlg As dlgShowConsistencyErrors = Application.OpenForms.OfType(Of dlgShowConsistencyErrors)().Last()
+        Dim oProcess As TreeNode = Assert.Single(oDlg.tvwInconsistencies.Nodes(0).Nodes(0).Nodes.Cast(Of TreeNode))
+        Assert.Equal("[P2] Process 2", oProcess.Text)
+        Assert.StartsWith("Successor process", oProcess.Nodes(0).Text)
         oDlg.Close()
     End Sub
 
