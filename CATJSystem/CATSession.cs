@@ -15,6 +15,7 @@ namespace com.quavanex.catjsystem
 		private readonly string _language;
 		private readonly catjsyenv.CATEnvironment _env;
 		private readonly catjsypo.CATPO _po;
+		private CATMessageCatalog _messageCatalog;
 
 		public CATSession(catjsypo.CATIUser user, string lang, string envName, catjsypo.CATPO po)
 		{
@@ -40,6 +41,16 @@ namespace com.quavanex.catjsystem
 		public virtual string getLanguage() { return _language; }
 
 		public virtual catjsypo.CATPO getPO() { return _po; }
+
+		/// <summary>The texts of the user interface in the session's language, made on first use.</summary>
+		public virtual CATMessageCatalog getMessageCatalog()
+		{
+			lock (this)
+			{
+				if (_messageCatalog == null) _messageCatalog = new CATMessageCatalog(_env, _language);
+				return _messageCatalog;
+			}
+		}
 
 		/// <summary>A volatile property hides a kept one of the same name.</summary>
 		public virtual object getProperty(string name)

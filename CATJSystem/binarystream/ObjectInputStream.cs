@@ -11,6 +11,11 @@ namespace com.quavanex.catjsystem.binarystream
 			_in = new Data(@in);
 		}
 
+		/// <summary>pack as in ObjectOutputStream(out, pack): the format is the same.</summary>
+		public ObjectInputStream(java.io.InputStream @in, bool pack) : this(@in)
+		{
+		}
+
 		public virtual int readInt() => _in.readInt();
 		public virtual sbyte readByte() => _in.readByte();
 		public virtual bool readBoolean() => _in.readBoolean();

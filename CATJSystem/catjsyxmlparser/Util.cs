@@ -36,5 +36,32 @@ namespace com.quavanex.catjsystem.catjsyxmlparser
 		{
 			return (sbyte[])(System.Array)System.Convert.FromBase64String(data);
 		}
+
+		/// <summary>A name made fit for an XML element or attribute name (a space gives "_x0020_"); null gives null.</summary>
+		public static string encodeName(string name)
+		{
+			return name == null ? null : System.Xml.XmlConvert.EncodeLocalName(name);
+		}
+
+		/// <summary>The name encodeName was given.</summary>
+		public static string decodeName(string name)
+		{
+			return name == null ? null : System.Xml.XmlConvert.DecodeName(name);
+		}
+
+		/// <summary>Hexadecimal text of the bytes (xs:hexBinary).</summary>
+		public static string hexa(sbyte[] data)
+		{
+			return System.BitConverter.ToString((byte[])(System.Array)data).Replace("-", "");
+		}
+
+		/// <summary>Bytes of hexadecimal text.</summary>
+		public static sbyte[] hexa(string data)
+		{
+			byte[] bytes = new byte[data.Length / 2];
+			for (int i = 0; i < bytes.Length; i++)
+				bytes[i] = System.Convert.ToByte(data.Substring(2 * i, 2), 16);
+			return (sbyte[])(System.Array)bytes;
+		}
 	}
 }
