@@ -7,7 +7,9 @@ Imports Selveto.ALB
 ''' (modMain.Main) with the child's command line and environment. Every message box the program opens is written to
 ''' the output ("MSGBOX text") and answered with its default button. Once the start has ended in the main window with
 ''' the Balancing 2D view, the view is written out ("VIEW ...", "PROCESSLIST ...") and Project > Exit is clicked.
-''' The program ends the process itself (its End statement).
+''' The program ends the process itself (its End statement). A job before Exit, from the environment:
+''' PROGRAMRUN_MOVES ("P1=S1W1 P2=S1W2") drags each process onto its workplace, PROGRAMRUN_CLICK names a main-window
+''' menu item that is then clicked.
 ''' </summary>
 Module ProgramRun
 
@@ -29,6 +31,11 @@ Module ProgramRun
             If oForm.GetType().Name = "MessageBoxForm" Then
                 Dim sText As String = CStr(oForm.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(oForm))
                 Console.WriteLine("MSGBOX " & sText.Replace(vbCr, " ").Replace(vbLf, " "))
+                If sText.StartsWith("Summarize") AndAlso Environment.GetEnvironmentVariable("GO_NO") = "1" Then
+                    For Each oC As Control In oForm.Controls
+                        If TypeOf oC Is Button AndAlso oC.Text.Replace("&", "") = "No" Then CType(oC, Button).PerformClick() : Return
+                    Next
+                End If
                 oForm.AcceptButton.PerformClick()
                 Return
             End If
@@ -47,7 +54,18 @@ Module ProgramRun
         Console.WriteLine("VIEW " & oCV_Balancing.oForm.Text & ": " & String.Join("|", colNodes))
         Console.WriteLine("PROCESSLIST " & oCV_ProcList.oForm.Text & ": " & oCV_ProcList.oForm.lvProcesses.Items.Count)
         ' after this tick: a message box opened inside the tick would stop the timer
-        oCApp.frmmain.BeginInvoke(New MethodInvoker(AddressOf oCApp.frmmain.mnuBeenden.PerformClick))
+        oCApp.frmmain.BeginInvoke(New MethodInvoker(AddressOf RunJobAndExit))
+    End Sub
+
+    Private Sub RunJobAndExit()
+        For Each sMove As String In (Environment.GetEnvironmentVariable("PROGRAMRUN_MOVES") & "").Split({" "c}, StringSplitOptions.RemoveEmptyEntries)
+            Dim oAction As New CD_Action
+            oAction.SetData(oCBalancing, enumAction.A_PROCESSMOVE, oCDAta.colProductVariant(1).GetProcessFromRealOID(sMove.Split("="c)(0)), oCDAta.oLine.GetWorkplaceFromRealOID(sMove.Split("="c)(1)), -1)
+            oCViewController.Modify(oAction)
+        Next
+        Dim sClick As String = Environment.GetEnvironmentVariable("PROGRAMRUN_CLICK")
+        If sClick <> "" Then CallByName(oCApp.frmmain, sClick, CallType.Get).PerformClick()
+        oCApp.frmmain.mnuBeenden.PerformClick()
     End Sub
 
 End Module

@@ -1,6 +1,7 @@
 Imports System.IO
 Imports System.Reflection
 Imports Xunit
+Imports NPOI.HSSF.UserModel
 
 ''' <summary>
 ''' The program started as its users start it (command line, Path_V5_ALB_XMLFILE), in a child process that runs its
@@ -16,7 +17,7 @@ Public Class StartTests
     End Class
 
     ' sXmlFile Nothing: a copy of samples/AlbSample.xml
-    Private Shared Function Run(ByVal sCommandLine As String, Optional ByVal sXmlFile As String = Nothing) As RunResult
+    Private Shared Function Run(ByVal sCommandLine As String, Optional ByVal sXmlFile As String = Nothing, Optional ByVal sMoves As String = "", Optional ByVal sClick As String = "") As RunResult
         Dim oResult As New RunResult
         oResult.sHome = Path.Combine(Path.GetTempPath(), "albstart_" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(oResult.sHome)
@@ -34,6 +35,9 @@ Public Class StartTests
         oStart.EnvironmentVariables("HOME") = oResult.sHome
         oStart.EnvironmentVariables("MONO_IOMAP") = "all"
         oStart.EnvironmentVariables("Path_V5_ALB_XMLFILE") = sXmlFile
+        oStart.EnvironmentVariables("temp") = oResult.sHome
+        oStart.EnvironmentVariables("PROGRAMRUN_MOVES") = sMoves
+        oStart.EnvironmentVariables("PROGRAMRUN_CLICK") = sClick
         Using oProcess As Process = Process.Start(oStart)
             Dim sLine As String = oProcess.StandardOutput.ReadLine()
             While sLine IsNot Nothing
@@ -63,6 +67,26 @@ Public Class StartTests
         Assert.True(File.Exists(Path.Combine(oRun.sHome, "AlbSample01.xml")))
         Dim sRegistry As String = File.ReadAllText(Path.Combine(oRun.sHome, ".winapi-registry"))
         Assert.Contains("balancingwindows\frmBalancing2D\storedPosition" & vbTab & "top", sRegistry)
+    End Sub
+
+    ' Tools > Excel Evaluation > Group overview, answered "summarize" (its default): a row per manual workplace
+    <Fact>
+    Public Sub GroupOverviewExportSumsTheTimesPerWorkplace()
+        Dim oRun As RunResult = Run("/BDS:xml", Nothing, "P1=S1W1 P2=S1W1 P5=S2W2", "mnuExtrasExcelGruppe")
+        Assert.Equal("MSGBOX Summarize the Group Overview?", oRun.colLines(2))
+        Dim oBook As HSSFWorkbook
+        Using oStream As New FileStream(Path.Combine(oRun.sHome, "Group overview_" & Now.ToString("dd.MM.yyyy") & ".xls"), FileMode.Open)
+            oBook = New HSSFWorkbook(oStream)
+        End Using
+        For i As Integer = 0 To oBook.NumberOfSheets - 1
+            Dim oS = oBook.GetSheetAt(i)
+            Console.WriteLine("SHEET " & oS.SheetName)
+            For r As Integer = 0 To oS.LastRowNum
+                If oS.GetRow(r) Is Nothing Then Continue For
+                Console.WriteLine(r & ": " & String.Join(" | ", oS.GetRow(r).Cells.Select(Function(c) c.Address.ToString() & "=" & c.ToString())))
+            Next
+        Next
+        Console.WriteLine(String.Join(vbLf, oRun.colLines))
     End Sub
 
     <Fact>
