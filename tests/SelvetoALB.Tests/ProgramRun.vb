@@ -31,11 +31,6 @@ Module ProgramRun
             If oForm.GetType().Name = "MessageBoxForm" Then
                 Dim sText As String = CStr(oForm.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(oForm))
                 Console.WriteLine("MSGBOX " & sText.Replace(vbCr, " ").Replace(vbLf, " "))
-                If sText.StartsWith("Summarize") AndAlso Environment.GetEnvironmentVariable("GO_NO") = "1" Then
-                    For Each oC As Control In oForm.Controls
-                        If TypeOf oC Is Button AndAlso oC.Text.Replace("&", "") = "No" Then CType(oC, Button).PerformClick() : Return
-                    Next
-                End If
                 oForm.AcceptButton.PerformClick()
                 Return
             End If

@@ -78,15 +78,13 @@ Public Class StartTests
         Using oStream As New FileStream(Path.Combine(oRun.sHome, "Group overview_" & Now.ToString("dd.MM.yyyy") & ".xls"), FileMode.Open)
             oBook = New HSSFWorkbook(oStream)
         End Using
-        For i As Integer = 0 To oBook.NumberOfSheets - 1
-            Dim oS = oBook.GetSheetAt(i)
-            Console.WriteLine("SHEET " & oS.SheetName)
-            For r As Integer = 0 To oS.LastRowNum
-                If oS.GetRow(r) Is Nothing Then Continue For
-                Console.WriteLine(r & ": " & String.Join(" | ", oS.GetRow(r).Cells.Select(Function(c) c.Address.ToString() & "=" & c.ToString())))
-            Next
-        Next
-        Console.WriteLine(String.Join(vbLf, oRun.colLines))
+        ' the table: a column per workplace, station number over the value-adding time (P1 42 + P2 38, P5 48)
+        Dim oTable = oBook.GetSheet("Table MyOwnCreatedPV")
+        Assert.Equal({"1", "2"}, {oTable.GetRow(0).GetCell(1).ToString(), oTable.GetRow(0).GetCell(2).ToString()})
+        Assert.Equal({80.0, 48.0}, {oTable.GetRow(3).GetCell(1).NumericCellValue, oTable.GetRow(3).GetCell(2).NumericCellValue})
+        ' the chart's data sheet, hidden: a row per workplace
+        Assert.True(oBook.IsSheetHidden(oBook.GetSheetIndex("MyOwnCreatedPV")))
+        Assert.Equal(48.0, oBook.GetSheet("MyOwnCreatedPV").GetRow(1).GetCell(1).NumericCellValue)
     End Sub
 
     <Fact>
