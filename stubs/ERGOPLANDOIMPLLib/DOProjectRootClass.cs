@@ -65,7 +65,7 @@ namespace ERGOPLANDOIMPLLib
                 Rights[(string)r.Attribute("user")] = (uint)r.Attribute("value");
             // every server object has a UUID
             if (!Attributes.ContainsKey("objectuuid"))
-                Attributes["objectuuid"] = Guid.NewGuid().ToString("N");
+                Attributes["objectuuid"] = Guid.NewGuid().ToString();
             XElement g = e.Element("graphic");
             if (g != null)
                 Matrix = g.Value.Split(new[] { ' ', '\t', '\r', '\n' }, StringSplitOptions.RemoveEmptyEntries)

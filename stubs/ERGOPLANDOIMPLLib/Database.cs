@@ -121,8 +121,8 @@ namespace ERGOPLANDOIMPLLib
                 obj.Table = (string)o.Attribute("table");
                 obj.Deleted = false;
                 seen.Add(id);
-                long n;
-                if (long.TryParse(id, NumberStyles.Integer, CultureInfo.InvariantCulture, out n) && n >= NextId)
+                long n = Number(id);
+                if (n >= NextId)
                     NextId = n + 1;
             }
             foreach (XElement o in root.Elements("object"))
@@ -176,21 +176,38 @@ namespace ERGOPLANDOIMPLLib
             root.Save(path);
         }
 
+        /// <summary>The object with the id ("$id$(N)", the server's object pointer form), or with the UUID
+        /// (attribute objectuuid); null if none.</summary>
         public static DOProjectRootClass Find(string id)
         {
             EnsureLoaded();
             DOProjectRootClass o;
             if (id != null && Objects.TryGetValue(id, out o))
                 return o;
+            Guid uuid;
+            if (id != null && Guid.TryParse(id, out uuid))
+                return Objects.Values.FirstOrDefault(x => Guid.TryParse(x.GetString("objectuuid"), out Guid u) && u == uuid);
             return null;
         }
+
+        /// <summary>The number of an id of the form "$id$(N)"; 0 for any other id.</summary>
+        static long Number(string id)
+        {
+            long n;
+            if (id.StartsWith(IdPrefix, StringComparison.Ordinal) && id.EndsWith(")", StringComparison.Ordinal) &&
+                long.TryParse(id.Substring(IdPrefix.Length, id.Length - IdPrefix.Length - 1), NumberStyles.Integer, CultureInfo.InvariantCulture, out n))
+                return n;
+            return 0;
+        }
+
+        public const string IdPrefix = "$id$(";
 
         public static DOProjectRootClass NewObject(string table)
         {
             EnsureLoaded();
-            string id = (NextId++).ToString(CultureInfo.InvariantCulture);
+            string id = IdPrefix + (NextId++).ToString(CultureInfo.InvariantCulture) + ")";
             DOProjectRootClass o = DOProjectRootClass.Create(id, table);
-            o.Attributes["objectuuid"] = Guid.NewGuid().ToString("N");
+            o.Attributes["objectuuid"] = Guid.NewGuid().ToString();
             Objects[id] = o;
             return o;
         }

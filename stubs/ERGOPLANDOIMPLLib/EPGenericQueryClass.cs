@@ -236,8 +236,8 @@ namespace ERGOPLANDOIMPLLib
         public object GetObjectByUUID(string uuid, string table)
         {
             Database.EnsureLoaded();
-            return Database.Objects.Values.FirstOrDefault(o => (table == null || string.Equals(o.Table, table, StringComparison.OrdinalIgnoreCase))
-                && string.Equals(o.GetString("objectuuid"), uuid, StringComparison.OrdinalIgnoreCase));
+            DOProjectRootClass o = Database.Find(uuid);
+            return o != null && (table == null || string.Equals(o.Table, table, StringComparison.OrdinalIgnoreCase)) ? o : null;
         }
     }
 }

@@ -22,9 +22,9 @@ namespace COLoader.Tests
         {
             string dir = COLoaderTests.NewDir(), db = Path.Combine(dir, "plm.xml");
             File.WriteAllText(db, "<plmdatabase nextid=\"10\">"
-                + "<object id=\"1\" table=\"singleuser\"><attribute name=\"name\">admin</attribute><attribute name=\"password\">admin</attribute></object>"
-                + "<object id=\"2\" table=\"singleuser\"><attribute name=\"name\">planner</attribute><attribute name=\"password\">pw7</attribute></object>"
-                + "<object id=\"3\" table=\"projectroot\"/><object id=\"4\" table=\"archivroot\"/></plmdatabase>");
+                + "<object id=\"$id$(1)\" table=\"singleuser\"><attribute name=\"name\">admin</attribute><attribute name=\"password\">admin</attribute></object>"
+                + "<object id=\"$id$(2)\" table=\"singleuser\"><attribute name=\"name\">planner</attribute><attribute name=\"password\">pw7</attribute></object>"
+                + "<object id=\"$id$(3)\" table=\"projectroot\"/><object id=\"$id$(4)\" table=\"archivroot\"/></plmdatabase>");
             Environment.SetEnvironmentVariable("PLM_STUB_DB", db);
             IEPIPDClient client = new EPIPDClientClass();
             client.SetLoginInfo("admin", "admin");
