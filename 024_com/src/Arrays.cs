@@ -302,6 +302,7 @@ namespace com.quavanex.catjwsinfra
 namespace com.quavanex.catjwsinfra
 {
 	using CATIMonitor = com.quavanex.catjsystem.catjsymonitor.CATIMonitor;
+	[System.Serializable]
 	public partial class CATServiceException : Exception, ICATServiceException
 	{
 		private Throwable _cause;

@@ -41,6 +41,21 @@ namespace com.quavanex.catjwsinfra.transport.soap.literal
             context.pushCurrentClass(arrayClass);
         }
         
+        /// <summary>
+        /// The items read become the array of the component class (an int[] for int items); late
+        /// href items are then written into that array.
+        /// </summary>
+        public override void  endElement( System.String uri, System.String localName, IDecodingContext context)
+        {
+            context.popCurrentClass();
+            ArrayContext ac = (ArrayContext) context.popArrayOrStructureContext();
+            ac._finalArray = java.lang.reflect.Array.newInstance(ac.SubElementClass, ac.SubElements.size());
+            for (int i = 0; i < ac.SubElements.size(); i++)
+                if (ac.SubElements.get(i) != null)
+                    java.lang.reflect.Array.set(ac._finalArray, i, ac.SubElements.get(i));
+            context.setCurrentObject(ac._isNull ? null : ac._finalArray);
+        }
+        
         public override void  characters( char[] ch, int start, int length)
         {
         }

@@ -64,6 +64,8 @@ namespace com.quavanex.catjwsinfra.transport.soap.literal
 			code = code.Substring(code.IndexOf(':') + 1);
 			if (_exception == null)
 				_exception = new CATServiceException(CATErrorConstants.INTERNAL, Util.decodeValue(_reason.ToString()), null);
+			// The fault takes the place of the Response the client put in ahead of the reply.
+			_entries.clear();
 			_entries.add(new Fault(_exception, code.Equals("Client") ? Constants.ELEM_FAULT_CODE_SENDER : Constants.ELEM_FAULT_CODE_RECEIVER));
 		}
 
