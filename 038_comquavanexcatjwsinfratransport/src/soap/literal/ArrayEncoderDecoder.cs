@@ -137,25 +137,26 @@ namespace com.quavanex.catjwsinfra.transport.soap.literal
                 IArrayType arrayType = (IArrayType) type;
                 System.String eltName = ((IArrayType) type).getElementName();
                 
-                // convert from primitive arrays to their object equivalents
+                // convert from primitive arrays to their object equivalents (also when a WSDL
+                // names the array type itself, e.g. ArrayOfInt)
                 System.Object[] objArray = null;
                 // Primitive arrays are boxed element by element so all items can go through the
                 // one object loop; e.g. an int array of 3 becomes three Integer objects.
-                if (((IArrayType) type).getName().Equals(IArrayType_Fields.BOOLEANARRAY_QNAME))
+                if (((IArrayType) type).getName().Equals(IArrayType_Fields.BOOLEANARRAY_QNAME) || value is bool[])
                 {
                     bool[] boolArray = (bool[]) value;
                     objArray = new java.lang.Boolean[boolArray.Length];
                     for (int i = 0; i < boolArray.Length; i++)
                         objArray[i] = new java.lang.Boolean(boolArray[i]);
                 }
-                else if (((IArrayType) type).getName().Equals(IArrayType_Fields.SHORTARRAY_QNAME))
+                else if (((IArrayType) type).getName().Equals(IArrayType_Fields.SHORTARRAY_QNAME) || value is short[])
                 {
                     short[] shortArray = (short[]) value;
                     objArray = new java.lang.Short[shortArray.Length];
                     for (int i = 0; i < shortArray.Length; i++)
                         objArray[i] = new java.lang.Short(shortArray[i]);
                 }
-                else if (((IArrayType) type).getName().Equals(IArrayType_Fields.INTARRAY_QNAME))
+                else if (((IArrayType) type).getName().Equals(IArrayType_Fields.INTARRAY_QNAME) || value is int[])
                 {
                     int[] intArray = (int[]) value;
                     objArray = new java.lang.Integer[intArray.Length];
@@ -169,21 +170,21 @@ namespace com.quavanex.catjwsinfra.transport.soap.literal
                     for (int i = 0; i < byteArray.Length; i++)
                         objArray[i] = new java.lang.Byte(byteArray[i]);
                 }
-                else if (((IArrayType) type).getName().Equals(IArrayType_Fields.LONGARRAY_QNAME))
+                else if (((IArrayType) type).getName().Equals(IArrayType_Fields.LONGARRAY_QNAME) || value is long[])
                 {
                     long[] longArray = (long[]) value;
                     objArray = new java.lang.Long[longArray.Length];
                     for (int i = 0; i < longArray.Length; i++)
                         objArray[i] = new java.lang.Long(longArray[i]);
                 }
-                else if (((IArrayType) type).getName().Equals(IArrayType_Fields.FLOATARRAY_QNAME))
+                else if (((IArrayType) type).getName().Equals(IArrayType_Fields.FLOATARRAY_QNAME) || value is float[])
                 {
                     float[] floatArray = (float[]) value;
                     objArray = new java.lang.Float[floatArray.Length];
                     for (int i = 0; i < floatArray.Length; i++)
                         objArray[i] = new java.lang.Float(floatArray[i]);
                 }
-                else if (((IArrayType) type).getName().Equals(IArrayType_Fields.DOUBLEARRAY_QNAME))
+                else if (((IArrayType) type).getName().Equals(IArrayType_Fields.DOUBLEARRAY_QNAME) || value is double[])
                 {
                     double[] doubleArray = (double[]) value;
                     objArray = new java.lang.Double[doubleArray.Length];
