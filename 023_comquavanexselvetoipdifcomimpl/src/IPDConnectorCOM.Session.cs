@@ -71,9 +71,9 @@ namespace com.quavanex.selveto.ipdifcomimpl
 
 		/// <summary>
 		/// Runs the where clause under key STR0 ("WHERE a = STR1 AND ( t.b &gt;= STR2 OR c != STR3 )", from
-		/// IPDSelectParser.preprocessConditions; the literals under their STRn keys) as one search: a
-		/// "table.attribute" name sets the search table, each condition becomes a search attribute and
-		/// AND/OR/XOR/brackets its catenation to the next one.
+		/// IPDSelectParser.preprocessConditions; the literals under their STRn keys) as one search in the
+		/// table under "entity" (the type): a "table.attribute" name sets another search table, each
+		/// condition becomes a search attribute and AND/OR/XOR/brackets its catenation to the next one.
 		/// </summary>
 		public virtual java.util.Enumeration queryObjects(java.util.Hashtable compiledQuery)
 		{
@@ -82,6 +82,8 @@ namespace com.quavanex.selveto.ipdifcomimpl
 				throw new PPRSelectException("No where clause given.");
 			IPDQuery query = getNewQuery();
 			query.resetSearch(0);
+			if (compiledQuery.get("entity") != null)
+				query.setSearchTable((string)compiledQuery.get("entity"));
 			java.util.StringTokenizer st = new java.util.StringTokenizer(clause, " ");
 			int catenation = 0;
 			bool hasCondition = false;

@@ -94,6 +94,9 @@ namespace com.quavanex.selveto.ipdwsimpl {
                 com.quavanex.selveto.ipdif.IPDQuery query;
                 string[] types;
                 int typeIndex;
+                types = parser.extractTypesArray();
+                // The compiled query names the searched type under "entity" (IPDConnector.queryObjects).
+                if (types.Length > 0) conditions.put((object)"entity", (object)types[0]);
                 if (com.ms.vjsharp.lang.StringImpl.length(parser.extractWhereClause()) > 0) results = ipdConnector.queryObjects(conditions); else {
                     query = ipdConnector.getNewQuery();
                     query.resetSearch(0);

@@ -2,7 +2,7 @@
 // attributes, groups, pages and parent-child definitions read from the schema of the database file:
 // <type name=".." base=".."><property id="n">v</property><attribute name="..">..</attribute><group ..>
 // <page ..><parentchild name=".." ppr="1"><pcinfo browser="..">..</pcinfo></parentchild></type>.
-// Every item answers GetProperty(n) from its <property id="n"> children (0 = its name).
+// Every item answers GetProperty(n) from its <property id="n"> children (0 = its name, unset ones empty).
 using System;
 using System.Collections.Generic;
 using System.Globalization;
@@ -82,7 +82,7 @@ namespace EPCONFIGFACTORYCACHELib
         {
             XElement p = item.Elements("property").FirstOrDefault(e => (int?)e.Attribute("id") == id);
             if (p == null)
-                return id == 0 ? (string)item.Attribute("name") : null;
+                return id == 0 ? (string)item.Attribute("name") : ""; // an unset property reads as empty, as the callers test it
             int i;
             return int.TryParse(p.Value, NumberStyles.Integer, CultureInfo.InvariantCulture, out i) ? (object)i : p.Value;
         }

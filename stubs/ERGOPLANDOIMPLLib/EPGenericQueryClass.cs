@@ -232,12 +232,13 @@ namespace ERGOPLANDOIMPLLib
             return o;
         }
 
-        /// <summary>The object of the table whose attribute objectuuid is the given id.</summary>
+        /// <summary>The object of the table (or a table derived from it; every one derives from dodefaultimpl)
+        /// whose attribute objectuuid is the given id.</summary>
         public object GetObjectByUUID(string uuid, string table)
         {
             Database.EnsureLoaded();
             DOProjectRootClass o = Database.Find(uuid);
-            return o != null && (table == null || string.Equals(o.Table, table, StringComparison.OrdinalIgnoreCase)) ? o : null;
+            return o != null && (table == null || string.Equals(table, "dodefaultimpl", StringComparison.OrdinalIgnoreCase) || o.IsDerivedFromClass2(table) != 0) ? o : null;
         }
     }
 }

@@ -149,10 +149,11 @@ namespace EPPOOLINGSERVERLib
             o.UnlockObject((EPIPDCLIENTLib.EPLockMode)lockMode, unlockNow);
         }
 
-        /// <summary>The mode of the lock another client holds on the object, 0 if none.</summary>
+        /// <summary>The mode of the lock the client holds on the object, 0 if none.</summary>
         public int GetLockState(string objectId, string objectType, int clientId)
         {
-            LockEntry e = Database.Conflict(objectId, clientId, 2);
+            DOProjectRootClass o = Database.Find(objectId);
+            LockEntry e = o == null ? null : Database.LocksOf(o.Id).FirstOrDefault(l => l.ClientId == clientId);
             return e == null ? 0 : e.Mode;
         }
     }
