@@ -5,6 +5,8 @@ namespace com.quavanex.catjsystem.binarystream
 	public class ObjectInputStream
 	{
 		private readonly Data _in;
+		// The objects read so far that a REFERENCE may name, in the order they were written.
+		private readonly java.util.ArrayList _read = new java.util.ArrayList();
 
 		public ObjectInputStream(java.io.InputStream @in)
 		{
@@ -78,23 +80,31 @@ namespace com.quavanex.catjsystem.binarystream
 				case ObjectOutputStream.ARRAY:
 					System.Type et = System.Type.GetType(_in.readUTF(), true);
 					System.Array a = System.Array.CreateInstance(et, _in.readInt());
+					_read.add(a);
 					for (int i = 0; i < a.Length; i++) a.SetValue(readObject(), i);
 					return a;
 				case ObjectOutputStream.STREAMABLE:
 					Streamable st = (Streamable)System.Activator.CreateInstance(System.Type.GetType(_in.readUTF(), true), true);
+					_read.add(st);
 					st.readObject(this);
 					return st;
 				case ObjectOutputStream.THROWABLE:
 					System.Type tt = System.Type.GetType(_in.readUTF(), true);
+					int number = _read.size();
+					_read.add(null);
 					string message = (string)readObject();
 					System.Reflection.ConstructorInfo withMessage = tt.GetConstructor(new[] { typeof(string) });
-					return withMessage != null ? withMessage.Invoke(new object[] { message }) : System.Activator.CreateInstance(tt, true);
+					_read.set(number, withMessage != null ? withMessage.Invoke(new object[] { message }) : System.Activator.CreateInstance(tt, true));
+					return _read.get(number);
 				case ObjectOutputStream.FIELDS:
 					System.Type ft = System.Type.GetType(_in.readUTF(), true);
 					object o = System.Activator.CreateInstance(ft, true);
+					_read.add(o);
 					foreach (System.Reflection.FieldInfo f in ObjectOutputStream.fields(ft))
 						f.SetValue(o, readObject());
 					return o;
+				case ObjectOutputStream.REFERENCE:
+					return _read.get(_in.readInt());
 			}
 			throw new java.io.IOException("Unknown binary stream tag " + tag);
 		}

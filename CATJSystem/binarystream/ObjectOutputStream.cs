@@ -5,14 +5,16 @@ namespace com.quavanex.catjsystem.binarystream
 	/// Writes values in the binary format read by <see cref="ObjectInputStream"/>: a tag byte then the
 	/// value, big-endian. writeObject handles null, strings, boxed primitives, arrays, calendars,
 	/// <see cref="Streamable"/> objects, throwables (class and message) and other objects through
-	/// their instance fields. finish() flushes the underlying stream.
+	/// their instance fields; an object of the last four kinds met before is written as a reference to it. finish() flushes the underlying stream.
 	/// </summary>
 	public class ObjectOutputStream
 	{
 		internal const int NULL = 0, STRING = 1, INT = 2, LONG = 3, SHORT = 4, BYTE = 5, BOOLEAN = 6, FLOAT = 7,
-			DOUBLE = 8, CHAR = 9, ARRAY = 10, STREAMABLE = 11, CALENDAR = 12, THROWABLE = 13, FIELDS = 14;
+			DOUBLE = 8, CHAR = 9, ARRAY = 10, STREAMABLE = 11, CALENDAR = 12, THROWABLE = 13, FIELDS = 14, REFERENCE = 15;
 
 		private readonly Data _out;
+		// Arrays, streamables, throwables and field-written objects already written, with their numbers in order of writing.
+		private readonly System.Collections.Generic.Dictionary<object, int> _written = new System.Collections.Generic.Dictionary<object, int>(new Identity());
 
 		public ObjectOutputStream(java.io.OutputStream @out) : this(@out, false)
 		{
@@ -55,6 +57,18 @@ namespace com.quavanex.catjsystem.binarystream
 				case java.lang.Float f2: writeObject(f2.floatValue()); return;
 				case java.lang.Short s2: writeObject(s2.shortValue()); return;
 				case java.lang.Byte b2: writeObject(b2.byteValue()); return;
+			}
+			int number;
+			if (!(o is java.util.Calendar) && _written.TryGetValue(o, out number))
+			{
+				_out.writeByte(REFERENCE);
+				_out.writeInt(number);
+				return;
+			}
+			if (!(o is java.util.Calendar))
+				_written.Add(o, _written.Count);
+			switch (o)
+			{
 				case java.util.Calendar cal:
 					_out.writeByte(CALENDAR);
 					_out.writeLong(cal.getTime().getTime());
@@ -80,6 +94,12 @@ namespace com.quavanex.catjsystem.binarystream
 			_out.writeUTF(o.GetType().AssemblyQualifiedName);
 			foreach (System.Reflection.FieldInfo f in fields(o.GetType()))
 				writeObject(f.GetValue(o));
+		}
+
+		private class Identity : System.Collections.Generic.IEqualityComparer<object>
+		{
+			bool System.Collections.Generic.IEqualityComparer<object>.Equals(object x, object y) => ReferenceEquals(x, y);
+			int System.Collections.Generic.IEqualityComparer<object>.GetHashCode(object o) => System.Runtime.CompilerServices.RuntimeHelpers.GetHashCode(o);
 		}
 
 		/// <summary>Big-endian primitives over the output stream (UTF strings as length-prefixed UTF-8).</summary>

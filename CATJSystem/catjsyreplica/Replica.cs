@@ -93,7 +93,7 @@ namespace com.quavanex.catjsystem.catjsyreplica
 		}
 
 		/// <summary>
-		/// Writes the replica as XML. bFirstline writes the XML declaration first. Without
+		/// Writes the replica as XML: its model when it has one (see Replica.Model.cs), else its node tree. bFirstline writes the XML declaration first. Without
 		/// emitProlog, a root element that only carries the schema location (the wrapper a decoder
 		/// adds) is left out and its content is written. bSchema is accepted for the callers that
 		/// marshall replicas without a run-time view; the tree is written as held.
@@ -102,6 +102,12 @@ namespace com.quavanex.catjsystem.catjsyreplica
 		{
 			if (bFirstline)
 				iWriter.write("<?xml version=\"1.0\" encoding=\"UTF-8\"?>");
+			if (hasModel())
+			{
+				marshallModel(iWriter);
+				iWriter.flush();
+				return;
+			}
 			Node root = getRootElement();
 			java.util.List nodes = _nodes;
 			if (!emitProlog && root != null && attributeByLocal(root, "schemaLocation") != null)

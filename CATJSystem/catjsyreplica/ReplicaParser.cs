@@ -24,6 +24,7 @@ namespace com.quavanex.catjsystem.catjsyreplica
 
 		public virtual void endDocument()
 		{
+			if (_replica != null) _replica.readModel();
 		}
 
 		public virtual void startPrefixMapping(string prefix, string uri)

@@ -12,6 +12,10 @@ namespace com.quavanex.pprgenericws.pprvisualdef
 		private string[] _helpValues;
 		private AttributeLocation _location;
 
+		public AttVisualDef()
+		{
+		}
+
 		public AttVisualDef(string iName, int iGroupNumber, bool iIsEditable)
 		{
 			_name = iName;
@@ -20,8 +24,11 @@ namespace com.quavanex.pprgenericws.pprvisualdef
 		}
 
 		public virtual string getName() { return _name; }
+		public virtual void setName(string iName) { _name = iName; }
 		public virtual int getGroupNumber() { return _groupNumber; }
+		public virtual void setGroupNumber(int iGroupNumber) { _groupNumber = iGroupNumber; }
 		public virtual bool getIsEditable() { return _isEditable; }
+		public virtual void setIsEditable(bool iIsEditable) { _isEditable = iIsEditable; }
 		public virtual bool getIsVisible() { return _isVisible; }
 		public virtual void setIsVisible(bool iIsVisible) { _isVisible = iIsVisible; }
 		public virtual string[] getHelpValues() { return _helpValues; }

@@ -9,6 +9,10 @@ namespace com.quavanex.pprgenericws.pprvisualdef
 		private int _pageIndex;
 		private int _groupIndex;
 
+		public AttributeLocation()
+		{
+		}
+
 		public AttributeLocation(int iIndex, int iPageIndex, int iGroupIndex)
 		{
 			_index = iIndex;
@@ -17,8 +21,10 @@ namespace com.quavanex.pprgenericws.pprvisualdef
 		}
 
 		public virtual int getIndex() { return _index; }
+		public virtual void setIndex(int iIndex) { _index = iIndex; }
 		public virtual int getPageIndex() { return _pageIndex; }
 		public virtual void setPageIndex(int iPageIndex) { _pageIndex = iPageIndex; }
 		public virtual int getGroupIndex() { return _groupIndex; }
+		public virtual void setGroupIndex(int iGroupIndex) { _groupIndex = iGroupIndex; }
 	}
 }

@@ -9,12 +9,17 @@ namespace com.quavanex.pprgenericws.pprvisualdef
 		private string _classIdentifier;
 		private string _name;
 
+		public PPRDisplayDefinition()
+		{
+		}
+
 		public PPRDisplayDefinition(PPRPageDefinition[] iPages)
 		{
 			_pages = iPages;
 		}
 
 		public virtual PPRPageDefinition[] getPages() { return _pages; }
+		public virtual void setPages(PPRPageDefinition[] iPages) { _pages = iPages; }
 		public virtual string getClassIdentifier() { return _classIdentifier; }
 		public virtual void setClassIdentifier(string iClassIdentifier) { _classIdentifier = iClassIdentifier; }
 		public virtual string getName() { return _name; }

@@ -11,6 +11,10 @@ namespace com.quavanex.pprgenericws.pprvisualdef
 		private bool _isExpanded;
 		private AttVisualDef[] _attributes;
 
+		public PPRGroupDefinition()
+		{
+		}
+
 		public PPRGroupDefinition(string iNumber, string iName, bool iIsVisible, bool iIsExpanded, AttVisualDef[] iAttributes)
 		{
 			_number = iNumber;
@@ -21,9 +25,14 @@ namespace com.quavanex.pprgenericws.pprvisualdef
 		}
 
 		public virtual string getNumber() { return _number; }
+		public virtual void setNumber(string iNumber) { _number = iNumber; }
 		public virtual string getName() { return _name; }
+		public virtual void setName(string iName) { _name = iName; }
 		public virtual bool getIsVisible() { return _isVisible; }
+		public virtual void setIsVisible(bool iIsVisible) { _isVisible = iIsVisible; }
 		public virtual bool getIsExpanded() { return _isExpanded; }
+		public virtual void setIsExpanded(bool iIsExpanded) { _isExpanded = iIsExpanded; }
 		public virtual AttVisualDef[] getAttributes() { return _attributes; }
+		public virtual void setAttributes(AttVisualDef[] iAttributes) { _attributes = iAttributes; }
 	}
 }

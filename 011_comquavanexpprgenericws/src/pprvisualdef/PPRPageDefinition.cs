@@ -11,6 +11,10 @@ namespace com.quavanex.pprgenericws.pprvisualdef
 		private bool _isExpanded;
 		private PPRGroupDefinition[] _groups;
 
+		public PPRPageDefinition()
+		{
+		}
+
 		public PPRPageDefinition(string iNumber, string iName, bool iIsVisible, bool iIsExpanded, PPRGroupDefinition[] iGroups)
 		{
 			_number = iNumber;
@@ -21,9 +25,14 @@ namespace com.quavanex.pprgenericws.pprvisualdef
 		}
 
 		public virtual string getNumber() { return _number; }
+		public virtual void setNumber(string iNumber) { _number = iNumber; }
 		public virtual string getName() { return _name; }
+		public virtual void setName(string iName) { _name = iName; }
 		public virtual bool getIsVisible() { return _isVisible; }
+		public virtual void setIsVisible(bool iIsVisible) { _isVisible = iIsVisible; }
 		public virtual bool getIsExpanded() { return _isExpanded; }
+		public virtual void setIsExpanded(bool iIsExpanded) { _isExpanded = iIsExpanded; }
 		public virtual PPRGroupDefinition[] getGroups() { return _groups; }
+		public virtual void setGroups(PPRGroupDefinition[] iGroups) { _groups = iGroups; }
 	}
 }
