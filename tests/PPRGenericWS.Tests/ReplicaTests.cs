@@ -1,0 +1,62 @@
+using com.quavanex.catjsystem.catjsyreplica;
+using Xunit;
+using OldReplica = com.quavanex.pprgenericws.pprreplica.Replica;
+
+namespace PPRGenericWS.Tests
+{
+    /// <summary>A replica filled through its model, as the services fill their results, written out and read back.</summary>
+    public class ReplicaTests
+    {
+        /// <summary>Two parts, the second pointing at the first; the first with a cleared description.</summary>
+        static Replica Parts()
+        {
+            Replica replica = new Replica("QUERY_OBJECTS");
+            ClassDef part = replica.createClassDef("ergocompbase");
+            part.getAttributes().add(new AttributeDef("name", AttributeType.String));
+            part.getAttributes().add(new AttributeDef("count", AttributeType.Integer));
+            part.getAttributes().add(new AttributeDef("parent", AttributeType.Relationship));
+            part.getAttributes().add(new AttributeDef("description", AttributeType.String));
+            Instance first = part.createInstance(), second = part.createInstance();
+            first.setValue(0, "Part <1>");
+            first.setValue(1, new java.lang.Integer(3));
+            first.clearValue(3);
+            second.setValue(0, "Part 2");
+            second.setValue(2, first);
+            return replica;
+        }
+
+        [Fact]
+        public void XmlRoundTripKeepsClassesAndInstances()
+        {
+            java.io.StringWriter xml = new java.io.StringWriter();
+            Parts().marshall(xml, true, false);
+            ReplicaParser parser = new ReplicaParser();
+            com.quavanex.catjsystem.catjsyxmlparser.XmlParserStuff.extract(parser, new java.io.StringReader(xml.ToString()), false, true);
+
+            Replica read = parser.getReplica();
+            Assert.Equal("QUERY_OBJECTS", read.getName());
+            ClassDef part = read.getClasses().getItem(0);
+            Assert.Equal("ergocompbase", part.getName());
+            Assert.Equal(AttributeType.Relationship, part.getAttributes().getItem(2).getAttributeType());
+            Instance first = part.getInstances().getItem(0), second = part.getInstances().getItem(1);
+            Assert.Equal("Part <1>", first.getValue(0));
+            Assert.Equal(3, ((java.lang.Integer)first.getValue(1)).intValue());
+            Assert.True(first.isCleared(3));
+            Assert.False(second.isDefined(1));
+            Assert.Same(first, second.getValue(2));
+        }
+
+        [Fact]
+        public void BinaryRoundTripKeepsInstances()
+        {
+            OldReplica old = com.quavanex.pprgenericws.pprreplica.ReplicaMigration.fromNewToOld(Parts());
+
+            OldReplica read = OldReplica.getReplicaFromBinary(OldReplica.getBinaryFromReplica(old, false), false);
+            Assert.Equal("QUERY_OBJECTS", read.getName());
+            com.quavanex.pprgenericws.pprreplica.InstanceSet parts = read.getModels().getItem("ergocompbase").getInstances();
+            Assert.Equal(2, parts.getCount());
+            Assert.Equal("Part <1>", parts.getItem(0).getValue("name"));
+            Assert.Same(parts.getItem(0), parts.getItem(1).getValue("parent"));
+        }
+    }
+}
