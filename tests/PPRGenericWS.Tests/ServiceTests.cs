@@ -8,6 +8,7 @@ namespace PPRGenericWS.Tests
 {
     /// <summary>The PPR generic services called over SOAP through the servlet, as a host hands them a request,
     /// with the descriptors shipped next to the assemblies and the PLM database stand-in.</summary>
+    [Collection("Web services")]
     public class ServiceTests
     {
         [Fact]

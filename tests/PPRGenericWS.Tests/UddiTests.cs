@@ -1,0 +1,44 @@
+using System;
+using System.IO;
+using com.quavanex.catjsystem;
+using com.quavanex.catjwsinfra.uddi;
+using Xunit;
+
+namespace PPRGenericWS.Tests
+{
+    /// <summary>Publishing the PPR generic services to the UDDI registry (the stand-in's file) and finding them again.</summary>
+    [Collection("Web services")]
+    public class UddiTests
+    {
+        [Fact]
+        public void PublishedServiceIsFoundByAnotherConnection()
+        {
+            string dir = Path.Combine(Path.GetTempPath(), "uddi-" + Guid.NewGuid().ToString("N")), registry = new Uri(Path.Combine(dir, "registry.bin")).AbsoluteUri;
+            Directory.CreateDirectory(dir);
+            File.WriteAllText(Path.Combine(dir, "UDDIRegistry.CATSettings"), "CATUDDIPublisherUsr=publisher\nCATUDDIPublisherPwd="
+                + Convert.ToBase64String(System.Text.Encoding.UTF8.GetBytes("secret")) + "\n");
+            Environment.SetEnvironmentVariable("CATUserSettingPath", dir);
+            Environment.SetEnvironmentVariable("CATUDDIInquiryURL", registry);
+            Environment.SetEnvironmentVariable("CATUDDIPublishURL", registry);
+            Environment.SetEnvironmentVariable("CATInstallPath", AppDomain.CurrentDomain.BaseDirectory);
+            CATSession session = new CATSession(com.quavanex.catjsystem.catjsyenv.CATEnvironment.getEnvironment("PPRGenericWS.Tests"));
+            session.setProperty("HTTP.Server", "http://localhost:8080");
+            session.setProperty("HTTP.ContextPath", "/ws");
+            CATSession.setCurrentSession(session);
+            string itf = "urn:com:quavanex:PPRGenericWS:PPRGenericWSItf:IPPRGenericServices", service = "urn:com:quavanex:SelvetoIPD:IPDWSImpl:IPDGenericServices";
+
+            Connection publisher = new Connection(session);
+            publisher.getPublishProxy().publishAll(false);
+            InterfacePublish.publishPortTypeTModel(publisher, false, "IPPRGenericServices", itf, "http://localhost:8080/ws/IPPRGenericServices.wsdl");
+            InterfacePublish.publishBindingTModel(publisher, false, "IPPRGenericServices", itf, "http://localhost:8080/ws/IPPRGenericServices.wsdl");
+            ServicePublish.publishBusinessService(publisher, false, service, itf);
+
+            Connection reader = new Connection(session);
+            java.util.Vector services = reader.getInquiryProxy().getBusinessServices(reader.getInquiryProxy().getPortTypeTModelKey("IPPRGenericServices"));
+            Assert.Equal(1, services.size());
+            com.quavanex.catjwsinfra.uddi.model.BusinessServiceInfo found = (com.quavanex.catjwsinfra.uddi.model.BusinessServiceInfo)services.elementAt(0);
+            Assert.Equal("IPDGenericServices", found.getServiceName());
+            Assert.Equal("http://localhost:8080/ws/servicerouter?service=urn!com!quavanex!SelvetoIPD!IPDWSImpl!IPDGenericServices", found.getBindingTemplateInfo().getAccessPoint());
+        }
+    }
+}
