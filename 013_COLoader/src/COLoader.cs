@@ -764,7 +764,7 @@ namespace COLoader
 							message = "...done";
 							// Analyze mode only parses and dumps the parsed content. Import is
 							// never called here.
-							bool ok = COImportManager.COImportManager.Instance.Parse(xmlFile, trace);
+							bool ok = parse(xmlFile, trace);
 							if (ok)
 							{
 								COImportManager.COImportManager.Instance.Dump();
@@ -794,6 +794,8 @@ namespace COLoader
 				{
 					COImport.COLogger.Instance.Warning(status);
 				}
+				// as in importXMLFiles: each file's dump lists only its own change orders
+				COImportManager.COImportManager.Instance.ResetCOInfo();
 			}
 			
 			if (nOfErrors == 0)
@@ -807,13 +809,33 @@ namespace COLoader
 		}
 
 		
+		/// <summary>
+		/// parse one file; a file that is not well-formed XML is reported as an error and not imported
+		/// </summary>
+		private bool parse(string xmlFile, bool trace)
+		{
+			try
+			{
+				return COImportManager.COImportManager.Instance.Parse(xmlFile, trace);
+			}
+			catch (System.Xml.XmlException x)
+			{
+				COImport.COLogger.Instance.CriticalError("File '"+xmlFile+"' caused XML exception '"+x.Message+"'");
+				return false;
+			}
+		}
+
 		private bool initializeImportManager(string projectId)
 		{
 			if (!COImportManager.COImportManager.Instance.Initialize())
 				return false;
 
+			// A failed login ends the run with the error exit code.
 			if (!COImportManager.COImportManager.Instance.Connect())
+			{
+				COImport.COLogger.Instance.FatalError("Login to Manufacturing Hub database failed");
 				return false;
+			}
 
 			bool ok = COImportManager.COImportManager.Instance.SetProjectId(projectId, true);
 			return ok;
@@ -865,7 +887,7 @@ namespace COLoader
 							bool ok = COImportManager.COImportManager.Instance.SetXMLFile(xmlFile, true);
 							if (ok)
 							{
-								ok = COImportManager.COImportManager.Instance.Parse(xmlFile, trace);
+								ok = parse(xmlFile, trace);
 								if (ok)
 								{
 									ok = COImportManager.COImportManager.Instance.Import();

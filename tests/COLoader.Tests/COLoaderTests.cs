@@ -143,5 +143,20 @@ namespace COLoader.Tests
             Assert.Equal(0, Run("COLoader.exe", "-co " + Path.Combine(dir, "in", "co*.xml") + " -analyze -nolog", dir, out text));
             Assert.Contains("(1 matches)", text);
         }
+
+        [Fact]
+        public void AnalyzeDirReportsTruncatedFileAndDumpsEachFileOnItsOwn()
+        {
+            string dir = NewDir(), text;
+            File.WriteAllText(Path.Combine(dir, "a.xml"), Export);
+            File.WriteAllText(Path.Combine(dir, "b.xml"), Export.Replace("\"c10", "\"d10"));
+            File.WriteAllText(Path.Combine(dir, "cut.xml"), Export.Substring(0, 900));
+
+            Assert.Equal(1, Run("COLoader.exe", "-dir . -analyze -nolog", dir, out text));
+            Assert.Contains("Critical error: File './cut.xml' caused XML exception '", text);
+            Assert.Contains("d100 Bracket change", text);
+            Assert.Contains("c100 Bracket change", text);
+            Assert.Equal(2, text.Split(new[] { "---- ChangeOrders (2) ----" }, StringSplitOptions.None).Length - 1);
+        }
     }
 }

@@ -162,12 +162,26 @@ namespace COLoader.Tests
             string dir = Seed(), text;
             File.WriteAllText(Path.Combine(dir, "co.xml"), COLoaderTests.Export);
             Login("planner", "wrong");
-            Assert.True(Run("-co co.xml -project P1", dir, out text) == 0, text);
+            Assert.True(Run("-co co.xml -project P1", dir, out text) == 1, text);
             Assert.Contains("Warning: Could not connect to Manufacturing Hub database or login aborted.", text);
             Assert.Empty(Names(project, "mfgchangeorder", "externalid"));
+            Assert.Equal(1, COLoaderTests.Run("PPRLoader.exe", "-co co.xml -project P1", dir, out text));
+            Assert.Contains("Import done with errors (exitcode=1).", text);
 
             Assert.True(Run("-file co.xml -project P1 -test", dir, out text) == 0, text);
             Assert.Equal(2, Names(project, "mfgchangeorder", "externalid").Count);
+        }
+
+        [Fact]
+        public void DirImportReportsTruncatedFileAndImportsTheOthers()
+        {
+            string dir = Seed(), text;
+            File.WriteAllText(Path.Combine(dir, "co.xml"), COLoaderTests.Export);
+            File.WriteAllText(Path.Combine(dir, "cut.xml"), COLoaderTests.Export.Substring(0, 900));
+            Login("planner", "pw7");
+            Assert.True(Run("+dir . -project P1", dir, out text) == 1, text);
+            Assert.Contains("Critical error: File './cut.xml' caused XML exception '", text);
+            Assert.Equal(new[] { "EXT-CO-100", "EXT-CO-101" }, Names(project, "mfgchangeorder", "externalid"));
         }
 
         [Fact]
