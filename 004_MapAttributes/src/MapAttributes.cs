@@ -162,8 +162,12 @@ private static Boolean parse(String file)
 			xmlr = XmlReader.Create(fs, settings);
 		}
 
-		while (xmlr.Read())
+		// Skip already moves to the next node: that node is read as it is, so that a sibling
+		// written without whitespace before it is not stepped over.
+		Boolean skipped = false;
+		while (skipped ? !xmlr.EOF : xmlr.Read())
 		{
+			skipped = false;
 			if (xmlr.NodeType == XmlNodeType.Element)
 			{
 				// get the toplevel package
@@ -181,7 +185,10 @@ private static Boolean parse(String file)
 				{
 					// Skip jumps past the whole _Clink_ instance, including its attributes.
 					if (xmlr.GetAttribute("Name").StartsWith("_Clink_"))
+					{
 						xmlr.Skip();
+						skipped = true;
+					}
 
 					else
 						xmlr.ReadToDescendant("Attribute");
@@ -217,6 +224,7 @@ private static Boolean parse(String file)
 					// Skip moves past the attribute's subtree so nested nodes are not read as
 					// elements.
 					xmlr.Skip();
+					skipped = true;
 				}
 			}
 

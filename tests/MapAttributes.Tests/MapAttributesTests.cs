@@ -40,5 +40,27 @@ namespace MapAttributes.Tests
             Assert.Contains("PART_LIST.Mass", text.Substring(instancePart));
             Assert.DoesNotContain("Could not open instance file", text);
         }
+
+        /// <summary>The listing of a run of the program on model as reference and instance file.</summary>
+        static string List(string model)
+        {
+            string dir = Path.Combine(Path.GetTempPath(), "mapattr-" + Guid.NewGuid().ToString("N"));
+            Directory.CreateDirectory(dir);
+            File.WriteAllText(Path.Combine(dir, "model.v4"), model);
+            File.WriteAllText(Path.Combine(dir, "Instance-model.v4"), model);
+            var start = new System.Diagnostics.ProcessStartInfo("mono", "\"" + Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "MapAttributes.exe") + "\" model.v4")
+            { UseShellExecute = false, RedirectStandardOutput = true, WorkingDirectory = dir };
+            using (var p = System.Diagnostics.Process.Start(start))
+                return p.StandardOutput.ReadToEnd();
+        }
+
+        [Fact]
+        public void ExportWithoutWhitespaceListsAllAttributes()
+        {
+            string listing = List(Model.Replace("\n", "").Replace("  ", "").Replace("> <", "><"));
+            Assert.Equal(List(Model), listing);
+            Assert.Contains("Car.DOCUMENT.Title", listing);
+            Assert.Contains("OTHER.Colour", listing);
+        }
     }
 }
