@@ -138,6 +138,8 @@ namespace com.quavanex.catjsystem.catjsyprofiler
 			if ((_mode & (CALLS_TRACKING | 1)) != 0)
 			{
 				CATThreadNode thrNode = getThreadNode();
+				// Stopping computes this node's inclusive and exclusive times from its children.
+				thrNode.getCurNode().stop();
 				// The current node is the thread node itself when exits outnumber enters; then no
 				// stats are taken.
 				if (thrNode.getCurNode() is CATCallNode)
@@ -151,8 +153,7 @@ namespace com.quavanex.catjsystem.catjsyprofiler
 						if (classStat == null)
 						{
 							classStat = new CATClassStat(callNode.getClassName());
-							// Times come from the node stopped by the inner calls, so a child's
-							// inclusive time is already final here.
+							// The node is stopped above, so its times are final here.
 							classStat.methodCalled(callNode.getMethodName(), callNode.getInclusiveTime(), callNode.getExclusiveTime());
 							_classesTable.put(callNode.getClassName(), classStat);
 						}
@@ -160,8 +161,6 @@ namespace com.quavanex.catjsystem.catjsyprofiler
 							classStat.methodCalled(callNode.getMethodName(), callNode.getInclusiveTime(), callNode.getExclusiveTime());
 					}
 				}
-				// Stopping computes this node's inclusive and exclusive times from its children.
-				thrNode.getCurNode().stop();
 				// In stats-only mode the node is removed from the tree once counted, so the tree
 				// does not grow.
 				if ((_mode & CALLS_TRACKING) != 0)

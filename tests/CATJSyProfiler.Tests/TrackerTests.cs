@@ -7,7 +7,7 @@ namespace CATJSyProfiler.Tests
     {
         public class Target
         {
-            public string echo(string s) { return s; }
+            public string echo(string s) { System.Threading.Thread.Sleep(20); return s; }
         }
 
         [Fact]
@@ -27,6 +27,7 @@ namespace CATJSyProfiler.Tests
             var stat = (CATClassStat)stats.nextElement();
             Assert.Equal(java.lang.Class.FromType(typeof(Target)).getName(), stat.getClassName());
             Assert.Equal(2, stat.getCallsCount());
+            Assert.True(stat.getInclusiveTime() >= 40 && stat.getExclusiveTime() >= 40, stat.getInclusiveTime() + "/" + stat.getExclusiveTime());
         }
     }
 }
