@@ -558,6 +558,7 @@ namespace java.lang
 			current = this;
 			try { run(); }
 			catch (global::System.Threading.ThreadInterruptedException) { }
+			catch (global::System.Threading.ThreadAbortException) { } // the runtime ends a daemon thread at exit
 			catch (global::System.Exception e) { System.err.print("Exception in thread \"" + name + "\" "); com.ms.vjsharp.lang.ThrowableWrapper.wrapThrowable(e).printStackTrace(); }
 		}
 		public virtual void run() { target?.run(); }
