@@ -221,17 +221,17 @@ namespace com.quavanex.catjwsinfra
 			System.String accessPointBase = new java.lang.StringBuffer().append(getServiceDirectoryUri(new java.lang.StringBuffer().append(serverName).append(contextPath).ToString())).append("/servicerouter?service=").ToString();
 			// A descriptor missing from the registry is built from the SSO constants and stored in
 			// the map, so the checks below always have a descriptor to test.
-			com.quavanex.catjwsinfra.ServiceDescriptor ssoServiceDescriptor = (com.quavanex.catjwsinfra.ServiceDescriptor) com.quavanex.catjwsinfra.ServiceDescriptor._idToDescriptorMap.get(SSO_SERVICE_DESCRIPTOR_ID);
+			com.quavanex.catjwsinfra.ServiceDescriptor ssoServiceDescriptor = com.quavanex.catjwsinfra.ServiceDescriptor.getDescriptorById(SSO_SERVICE_DESCRIPTOR_ID);
 			if (ssoServiceDescriptor == null)
 			{
-				ssoServiceDescriptor = new com.quavanex.catjwsinfra.ServiceDescriptor(SSO_SERVICE_DESCRIPTOR_ID, com.quavanex.catjwsinfra.InterfaceDescriptor.getDescriptor(SSO_INTERFACE_DESCRIPTOR_ID), SSO_DESCRIPTOR, SSO_CLASS, com.quavanex.catjwsinfra.ServiceDescriptor.Language.JAVA_LANGUAGE, null, -1, false, null, null);
-				com.quavanex.catjwsinfra.ServiceDescriptor._idToDescriptorMap.put(SSO_INTERFACE_DESCRIPTOR_ID, ssoServiceDescriptor);
+				ssoServiceDescriptor = new com.quavanex.catjwsinfra.ServiceDescriptor(SSO_SERVICE_DESCRIPTOR_ID, com.quavanex.catjwsinfra.InterfaceDescriptor.getDescriptor(SSO_INTERFACE_DESCRIPTOR_ID), SSO_DESCRIPTOR, SSO_CLASS, com.quavanex.catjwsinfra.ServiceDescriptor.Language.JAVA_LANGUAGE, null, -1, false, new java.util.Hashtable(), null);
+				com.quavanex.catjwsinfra.ServiceDescriptor._idToDescriptorMap.put(SSO_SERVICE_DESCRIPTOR_ID, ssoServiceDescriptor);
 			}
-			com.quavanex.catjwsinfra.ServiceDescriptor ssoAdminServiceDescriptor = (com.quavanex.catjwsinfra.ServiceDescriptor) com.quavanex.catjwsinfra.ServiceDescriptor._idToDescriptorMap.get(SSO_ADMIN_SERVICE_DESCRIPTOR_ID);
+			com.quavanex.catjwsinfra.ServiceDescriptor ssoAdminServiceDescriptor = com.quavanex.catjwsinfra.ServiceDescriptor.getDescriptorById(SSO_ADMIN_SERVICE_DESCRIPTOR_ID);
 			if (ssoAdminServiceDescriptor == null)
 			{
-				ssoAdminServiceDescriptor = new com.quavanex.catjwsinfra.ServiceDescriptor(SSO_ADMIN_SERVICE_DESCRIPTOR_ID, com.quavanex.catjwsinfra.InterfaceDescriptor.getDescriptor(SSO_ADMIN_INTERFACE_DESCRIPTOR_ID), SSO_ADMIN_DESCRIPTOR, SSO_CLASS, com.quavanex.catjwsinfra.ServiceDescriptor.Language.JAVA_LANGUAGE, null, -1, false, null, null);
-				com.quavanex.catjwsinfra.ServiceDescriptor._idToDescriptorMap.put(SSO_ADMIN_INTERFACE_DESCRIPTOR_ID, ssoAdminServiceDescriptor);
+				ssoAdminServiceDescriptor = new com.quavanex.catjwsinfra.ServiceDescriptor(SSO_ADMIN_SERVICE_DESCRIPTOR_ID, com.quavanex.catjwsinfra.InterfaceDescriptor.getDescriptor(SSO_ADMIN_INTERFACE_DESCRIPTOR_ID), SSO_ADMIN_DESCRIPTOR, SSO_CLASS, com.quavanex.catjwsinfra.ServiceDescriptor.Language.JAVA_LANGUAGE, null, -1, false, new java.util.Hashtable(), null);
+				com.quavanex.catjwsinfra.ServiceDescriptor._idToDescriptorMap.put(SSO_ADMIN_SERVICE_DESCRIPTOR_ID, ssoAdminServiceDescriptor);
 			}
 			//
 			// check that available implementations can be instantiated
@@ -342,17 +342,17 @@ namespace com.quavanex.catjwsinfra
 				mon.traceText("InternalServerManager.unpublishSSOWebServices");
 			// Descriptors are looked up or built the same way as in publishSSOWebServices, so
 			// withdrawal passes the same load checks.
-			com.quavanex.catjwsinfra.ServiceDescriptor ssoServiceDescriptor = (com.quavanex.catjwsinfra.ServiceDescriptor) com.quavanex.catjwsinfra.ServiceDescriptor._idToDescriptorMap.get(SSO_SERVICE_DESCRIPTOR_ID);
+			com.quavanex.catjwsinfra.ServiceDescriptor ssoServiceDescriptor = com.quavanex.catjwsinfra.ServiceDescriptor.getDescriptorById(SSO_SERVICE_DESCRIPTOR_ID);
 			if (ssoServiceDescriptor == null)
 			{
 				ssoServiceDescriptor = new com.quavanex.catjwsinfra.ServiceDescriptor(SSO_SERVICE_DESCRIPTOR_ID, com.quavanex.catjwsinfra.InterfaceDescriptor.getDescriptor(SSO_INTERFACE_DESCRIPTOR_ID), SSO_DESCRIPTOR, SSO_CLASS, com.quavanex.catjwsinfra.ServiceDescriptor.Language.JAVA_LANGUAGE, null, -1, false, null, null);
-				com.quavanex.catjwsinfra.ServiceDescriptor._idToDescriptorMap.put(SSO_INTERFACE_DESCRIPTOR_ID, ssoServiceDescriptor);
+				com.quavanex.catjwsinfra.ServiceDescriptor._idToDescriptorMap.put(SSO_SERVICE_DESCRIPTOR_ID, ssoServiceDescriptor);
 			}
-			com.quavanex.catjwsinfra.ServiceDescriptor ssoAdminServiceDescriptor = (com.quavanex.catjwsinfra.ServiceDescriptor) com.quavanex.catjwsinfra.ServiceDescriptor._idToDescriptorMap.get(SSO_ADMIN_SERVICE_DESCRIPTOR_ID);
+			com.quavanex.catjwsinfra.ServiceDescriptor ssoAdminServiceDescriptor = com.quavanex.catjwsinfra.ServiceDescriptor.getDescriptorById(SSO_ADMIN_SERVICE_DESCRIPTOR_ID);
 			if (ssoAdminServiceDescriptor == null)
 			{
 				ssoAdminServiceDescriptor = new com.quavanex.catjwsinfra.ServiceDescriptor(SSO_ADMIN_SERVICE_DESCRIPTOR_ID, com.quavanex.catjwsinfra.InterfaceDescriptor.getDescriptor(SSO_ADMIN_INTERFACE_DESCRIPTOR_ID), SSO_ADMIN_DESCRIPTOR, SSO_CLASS, com.quavanex.catjwsinfra.ServiceDescriptor.Language.JAVA_LANGUAGE, null, -1, false, null, null);
-				com.quavanex.catjwsinfra.ServiceDescriptor._idToDescriptorMap.put(SSO_ADMIN_INTERFACE_DESCRIPTOR_ID, ssoAdminServiceDescriptor);
+				com.quavanex.catjwsinfra.ServiceDescriptor._idToDescriptorMap.put(SSO_ADMIN_SERVICE_DESCRIPTOR_ID, ssoAdminServiceDescriptor);
 			}
 			//
 			// check that available implementations can be instantiated

@@ -459,7 +459,17 @@ namespace com.quavanex.plmsecssoserver.plmsecssosrvimpl
         }
         public virtual string[] getAllRegisteredApplication()
         {
-            return new string[0];
+            // The applications that credentials are stored for, of every user.
+            Hashtable applications = new Hashtable();
+            Hashtable credentialPerUser = loadCredentials("Server", SSOCredentialParser.SSO_ADMIN);
+            for (Enumeration users = (credentialPerUser == null ? new Hashtable() : credentialPerUser).elements(); users.hasMoreElements(); )
+                for (Enumeration names = ((Hashtable)users.nextElement()).keys(); names.hasMoreElements(); )
+                    applications.put(names.nextElement(), "");
+            string[] result = new string[applications.size()];
+            int i = 0;
+            for (Enumeration names = applications.keys(); names.hasMoreElements(); )
+                result[i++] = (string)names.nextElement();
+            return result;
         }
         public virtual SSOCredentialDescriptor[] getApplicationDescriptors(string iApplicationName)
         {

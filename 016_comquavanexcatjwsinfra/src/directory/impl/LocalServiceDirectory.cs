@@ -14,7 +14,7 @@ namespace com.quavanex.catjwsinfra.directory.impl
 	{
 		// Static
 		
-		private static java.util.Map serviceId2serviceInfo;
+		private static java.util.Map serviceId2serviceInfo = new java.util.HashMap();
 		/// <summary>
 		/// This flag is static, so lock and unlock act on every instance together.
 		/// </summary>
