@@ -29,10 +29,23 @@ namespace com.quavanex.catjdialog
 			}
 		}
 
-		/// <summary>Puts the control of a child where this element shows its children.</summary>
+		private TableLayoutPanel _layout;
+
+		/// <summary>
+		/// Puts the control of a child where this element shows its children: one under the other, in
+		/// the order they are added. A child that fills (a table, tabs, an inner dialog) gets a share
+		/// of the height left, the others their own height.
+		/// </summary>
 		protected virtual void addControl(Control iChild)
 		{
-			_control.Controls.Add(iChild);
+			if (_layout == null)
+			{
+				_layout = new TableLayoutPanel { ColumnCount = 1, Dock = DockStyle.Fill };
+				_layout.ColumnStyles.Add(new ColumnStyle(SizeType.Percent, 100));
+				_control.Controls.Add(_layout);
+			}
+			_layout.RowStyles.Add(iChild.Dock == DockStyle.Fill ? new RowStyle(SizeType.Percent, 100) : new RowStyle(SizeType.AutoSize));
+			_layout.Controls.Add(iChild, 0, _layout.RowCount++);
 		}
 
 		public virtual CATDialog getParent() { return _parent; }

@@ -6,7 +6,7 @@ namespace com.quavanex.catjdialog
 	/// <summary>A titled frame grouping the elements placed in it.</summary>
 	public class CATWebPartFrame : CATDialog
 	{
-		public CATWebPartFrame(CATDialog iParent, string iName) : base(iParent, iName, new GroupBox { Text = iName, AutoSize = true })
+		public CATWebPartFrame(CATDialog iParent, string iName) : base(iParent, iName, new GroupBox { Text = iName, Dock = DockStyle.Fill })
 		{
 		}
 	}
