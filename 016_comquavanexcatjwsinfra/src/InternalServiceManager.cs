@@ -345,13 +345,13 @@ namespace com.quavanex.catjwsinfra
 			com.quavanex.catjwsinfra.ServiceDescriptor ssoServiceDescriptor = com.quavanex.catjwsinfra.ServiceDescriptor.getDescriptorById(SSO_SERVICE_DESCRIPTOR_ID);
 			if (ssoServiceDescriptor == null)
 			{
-				ssoServiceDescriptor = new com.quavanex.catjwsinfra.ServiceDescriptor(SSO_SERVICE_DESCRIPTOR_ID, com.quavanex.catjwsinfra.InterfaceDescriptor.getDescriptor(SSO_INTERFACE_DESCRIPTOR_ID), SSO_DESCRIPTOR, SSO_CLASS, com.quavanex.catjwsinfra.ServiceDescriptor.Language.JAVA_LANGUAGE, null, -1, false, null, null);
+				ssoServiceDescriptor = new com.quavanex.catjwsinfra.ServiceDescriptor(SSO_SERVICE_DESCRIPTOR_ID, com.quavanex.catjwsinfra.InterfaceDescriptor.getDescriptor(SSO_INTERFACE_DESCRIPTOR_ID), SSO_DESCRIPTOR, SSO_CLASS, com.quavanex.catjwsinfra.ServiceDescriptor.Language.JAVA_LANGUAGE, null, -1, false, new java.util.Hashtable(), null);
 				com.quavanex.catjwsinfra.ServiceDescriptor._idToDescriptorMap.put(SSO_SERVICE_DESCRIPTOR_ID, ssoServiceDescriptor);
 			}
 			com.quavanex.catjwsinfra.ServiceDescriptor ssoAdminServiceDescriptor = com.quavanex.catjwsinfra.ServiceDescriptor.getDescriptorById(SSO_ADMIN_SERVICE_DESCRIPTOR_ID);
 			if (ssoAdminServiceDescriptor == null)
 			{
-				ssoAdminServiceDescriptor = new com.quavanex.catjwsinfra.ServiceDescriptor(SSO_ADMIN_SERVICE_DESCRIPTOR_ID, com.quavanex.catjwsinfra.InterfaceDescriptor.getDescriptor(SSO_ADMIN_INTERFACE_DESCRIPTOR_ID), SSO_ADMIN_DESCRIPTOR, SSO_CLASS, com.quavanex.catjwsinfra.ServiceDescriptor.Language.JAVA_LANGUAGE, null, -1, false, null, null);
+				ssoAdminServiceDescriptor = new com.quavanex.catjwsinfra.ServiceDescriptor(SSO_ADMIN_SERVICE_DESCRIPTOR_ID, com.quavanex.catjwsinfra.InterfaceDescriptor.getDescriptor(SSO_ADMIN_INTERFACE_DESCRIPTOR_ID), SSO_ADMIN_DESCRIPTOR, SSO_CLASS, com.quavanex.catjwsinfra.ServiceDescriptor.Language.JAVA_LANGUAGE, null, -1, false, new java.util.Hashtable(), null);
 				com.quavanex.catjwsinfra.ServiceDescriptor._idToDescriptorMap.put(SSO_ADMIN_SERVICE_DESCRIPTOR_ID, ssoAdminServiceDescriptor);
 			}
 			//
