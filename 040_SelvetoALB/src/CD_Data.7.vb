@@ -133,6 +133,8 @@ Err_:
         Dim sFilterValues As String
 
         sFilterValues = ConvertCurrentFilter2SingleFilters()
+        ' Without active filter settings the string is empty: no fields to read, no filter set.
+        If oCMPASupport.gGetStringItemNo(sFilterValues, "@") < 16 Then Exit Function
 
         ' True as soon as any of the 16 fields is non-empty.
         For i = 1 To 16

@@ -9,17 +9,24 @@ Imports Selveto.ALB
 ''' the Balancing 2D view, the view is written out ("VIEW ...", "PROCESSLIST ...") and Project > Exit is clicked.
 ''' The program ends the process itself (its End statement). A job before Exit, from the environment:
 ''' PROGRAMRUN_MOVES ("P1=S1W1 P2=S1W2") drags each process onto its workplace, PROGRAMRUN_CLICK names a main-window
-''' menu item that is then clicked.
+''' menu item that is then clicked. With PROGRAMRUN_E5JOB the child runs that job of E5ModeTests instead of Sub Main.
 ''' </summary>
 Module ProgramRun
 
     Private m_bExitClicked As Boolean
+    ' the texts of the message boxes answered so far
+    Friend colMessages As New List(Of String)
 
     Sub Main()
         Dim oTimer As New Timer With {.Interval = 200}
         AddHandler oTimer.Tick, AddressOf Watch
         oTimer.Start()
-        modMain.Main()
+        If Environment.GetEnvironmentVariable("PROGRAMRUN_E5JOB") <> "" Then
+            m_bExitClicked = True
+            E5ModeTests.RunJob(Environment.GetEnvironmentVariable("PROGRAMRUN_E5JOB"))
+        Else
+            modMain.Main()
+        End If
     End Sub
 
     Private Sub Watch(ByVal sender As Object, ByVal e As EventArgs)
@@ -31,6 +38,7 @@ Module ProgramRun
             If oForm.GetType().Name = "MessageBoxForm" Then
                 Dim sText As String = CStr(oForm.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(oForm))
                 Console.WriteLine("MSGBOX " & sText.Replace(vbCr, " ").Replace(vbLf, " "))
+                colMessages.Add(sText)
                 oForm.AcceptButton.PerformClick()
                 Return
             End If

@@ -1,0 +1,121 @@
+Imports System.IO
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports Xunit
+Imports Selveto.ALB
+
+''' <summary>
+''' E5 mode on the PLM stand-in's sample database (stubs/ERGOPLANDOIMPLLib/data/e5sample.xml). The licence check of
+''' InitApp stays in force, so each job starts right behind it: a child process (ProgramRun) with the E5 command line
+''' runs what InitApp runs after a successful checkout, then the job, here in the child.
+''' </summary>
+Public Class E5ModeTests
+
+    Private Const CommandLine As String = "/id:$id$(20) /username:admin /userpwd:admin"
+
+    ' Runs the job in a child process on a copy of the sample database, changed first by oEdit; its output lines
+    Private Shared Function Run(ByVal sJob As String, Optional ByVal oEdit As Action(Of XElement) = Nothing) As List(Of String)
+        Dim sHome As String = Path.Combine(Path.GetTempPath(), "albe5_" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(sHome)
+        Dim sExe As String = Assembly.GetExecutingAssembly().Location
+        Dim sDb As String = Path.Combine(sHome, "e5sample.xml")
+        Dim oDb As XElement = XElement.Load(Path.Combine(Path.GetDirectoryName(sExe), "e5sample.xml"))
+        If oEdit IsNot Nothing Then oEdit(oDb)
+        oDb.Save(sDb)
+
+        Dim oStart As New ProcessStartInfo("mono", "--debug """ & sExe & """ " & CommandLine)
+        oStart.UseShellExecute = False
+        oStart.RedirectStandardOutput = True
+        oStart.WorkingDirectory = sHome
+        oStart.EnvironmentVariables("HOME") = sHome
+        oStart.EnvironmentVariables("MONO_IOMAP") = "all"
+        oStart.EnvironmentVariables("PLM_STUB_DB") = sDb
+        oStart.EnvironmentVariables("temp") = sHome
+        oStart.EnvironmentVariables("PROGRAMRUN_E5JOB") = sJob
+        Dim colLines As New List(Of String)
+        Using oProcess As Process = Process.Start(oStart)
+            Dim sLine As String = oProcess.StandardOutput.ReadLine()
+            While sLine IsNot Nothing
+                colLines.Add(sLine)
+                sLine = oProcess.StandardOutput.ReadLine()
+            End While
+            Assert.True(oProcess.WaitForExit(120000), "the program did not end")
+        End Using
+        Assert.True(colLines.Contains("JOB PASSED"), String.Join(vbLf, colLines))
+        Return colLines
+    End Function
+
+    ''' <summary>In the child: the start behind the licence, then the job (a Shared Sub of this class).</summary>
+    Friend Shared Sub RunJob(ByVal sJob As String)
+        Try
+            GetType(E5ModeTests).GetMethod(sJob, BindingFlags.NonPublic Or BindingFlags.Static).Invoke(Nothing, Nothing)
+            Console.WriteLine("JOB PASSED")
+            Console.Out.Flush()
+            Environment.Exit(0)
+        Catch ex As Exception
+            Console.WriteLine("JOB FAILED " & If(ex.InnerException, ex).ToString())
+            Console.Out.Flush()
+            Environment.Exit(1)
+        End Try
+    End Sub
+
+    Private Shared Function Call_(ByVal sName As String) As Object
+        Return GetType(C_App).GetMethod(sName, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(oCApp, Nothing)
+    End Function
+
+    ' C_App.InitApp: the steps before the licence checkout, then those after a successful one
+    Private Shared Sub StartBehindLicence()
+        Call_("InitLanguage")
+        Call_("InitGlobalVars")
+        Call_("AnalyseCmdParameter")
+        oCApp.frmmain.Show()
+        oCApp.frmmain.WindowState = FormWindowState.Maximized
+        oCDataMan.Init(enumBDSSource.BDS_E5Client)
+        oCV_ProcGraph.Init(oGlobalSettings.lNodeHeightProcessGraph, oGlobalSettings.lNodeWidthProcessGraph, oGlobalSettings.bShowAVONummer, oGlobalSettings.bShowAVOName)
+        Assert.True(oCDataMan.oCE5_Client.LoadProjectData(True))
+        Assert.True(CBool(Call_("InitWorkplaceConfiguration")))
+        Assert.True(oCDataMan.ProjectLoad())
+        oCDataMan.DetectCreateResType()
+        oCViewController.ResetSubmitList()
+        If oCDAta.oLine.collStations.Count = 0 Or oCDAta.IsNewBalancing() Then Assert.True(CBool(Call_("InitNewBalancing")))
+        Call_("ShowMDIChildWindows")
+        oCViewController.ResetSubmitList()
+        oCV_Balancing.AdjustViewForZoom(enumBalancing2DZoomModes.ZM_WITH_MATERIAL_AREA)
+    End Sub
+
+    ' The texts of the Balancing 2D view's nodes
+    Private Shared Function ViewTexts() As List(Of String)
+        Dim colTexts As New List(Of String)
+        For Each oNode As Lassalle.Flow.Node In oCV_Balancing.oAddFlowALB.Nodes
+            If Not String.IsNullOrEmpty(oNode.Text) Then colTexts.Add(oNode.Text.Trim())
+        Next
+        Return colTexts
+    End Function
+
+    Private Shared Function ListTexts(ByVal oList As ListView) As List(Of String)
+        Dim colTexts As New List(Of String)
+        For Each oItem As ListViewItem In oList.Items
+            For Each oSub As ListViewItem.ListViewSubItem In oItem.SubItems
+                colTexts.Add(oSub.Text)
+            Next
+        Next
+        Return colTexts
+    End Function
+
+    ' The database's line in the Balancing 2D view, P1 on its workplace; the others in the unbalanced process list
+    Private Shared Sub Load()
+        StartBehindLicence()
+        Assert.Equal({"1    Station 1", "0 - 0.700 min - 1 WP", "info", "0", "info", "2    Station 2", "0", "info", "0", "info", "P1"}, ViewTexts())
+        Dim colUnbalanced As List(Of String) = ListTexts(oCV_ProcList.oForm.lvProcesses)
+        Console.WriteLine(String.Join("|", colUnbalanced))
+        Assert.Equal(3, oCV_ProcList.oForm.lvProcesses.Items.Count)
+        Assert.Contains("Mount doors", colUnbalanced)
+        Assert.DoesNotContain("Weld side frame", colUnbalanced)
+    End Sub
+
+    <Fact>
+    Public Sub LoadShowsTheLineTheProcessesAndTheAssignment()
+        Run("Load")
+    End Sub
+
+End Class
