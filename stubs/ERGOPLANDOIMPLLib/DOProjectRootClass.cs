@@ -175,6 +175,9 @@ namespace ERGOPLANDOIMPLLib
                 child.List(list + "_reverse").Add(relation);
                 return relation;
             }
+            // a child added on the reverse side of a relation list: the relation runs from the child to this object
+            if (list.EndsWith("_reverse", StringComparison.OrdinalIgnoreCase) && IsRelationList(list.Substring(0, list.Length - 8), out table))
+                return child.Link(list.Substring(0, list.Length - 8), this);
             if (List(list).Contains(child))
                 throw Database.Error(Database.E_RELATION_EXISTS, "'" + child.Id + "' is already in list '" + list + "' of '" + Id + "'.");
             List(list).Add(child);

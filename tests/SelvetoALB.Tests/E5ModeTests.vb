@@ -13,15 +13,18 @@ Public Class E5ModeTests
 
     Private Const CommandLine As String = "/id:$id$(20) /username:admin /userpwd:admin"
 
-    ' Runs the job in a child process on a copy of the sample database, changed first by oEdit; its output lines
-    Private Shared Function Run(ByVal sJob As String, Optional ByVal oEdit As Action(Of XElement) = Nothing) As List(Of String)
+    ' Runs the job in a child process on a copy of the sample database, changed first by oEdit (or on the database
+    ' file sDb); its output lines
+    Private Shared Function Run(ByVal sJob As String, Optional ByVal oEdit As Action(Of XElement) = Nothing, Optional ByRef sDb As String = Nothing) As List(Of String)
         Dim sHome As String = Path.Combine(Path.GetTempPath(), "albe5_" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(sHome)
         Dim sExe As String = Assembly.GetExecutingAssembly().Location
-        Dim sDb As String = Path.Combine(sHome, "e5sample.xml")
-        Dim oDb As XElement = XElement.Load(Path.Combine(Path.GetDirectoryName(sExe), "e5sample.xml"))
-        If oEdit IsNot Nothing Then oEdit(oDb)
-        oDb.Save(sDb)
+        If sDb Is Nothing Then
+            sDb = Path.Combine(sHome, "e5sample.xml")
+            Dim oDb As XElement = XElement.Load(Path.Combine(Path.GetDirectoryName(sExe), "e5sample.xml"))
+            If oEdit IsNot Nothing Then oEdit(oDb)
+            oDb.Save(sDb)
+        End If
 
         Dim oStart As New ProcessStartInfo("mono", "--debug """ & sExe & """ " & CommandLine)
         oStart.UseShellExecute = False
@@ -107,7 +110,6 @@ Public Class E5ModeTests
         StartBehindLicence()
         Assert.Equal({"1    Station 1", "0 - 0.700 min - 1 WP", "info", "0", "info", "2    Station 2", "0", "info", "0", "info", "P1"}, ViewTexts())
         Dim colUnbalanced As List(Of String) = ListTexts(oCV_ProcList.oForm.lvProcesses)
-        Console.WriteLine(String.Join("|", colUnbalanced))
         Assert.Equal(3, oCV_ProcList.oForm.lvProcesses.Items.Count)
         Assert.Contains("Mount doors", colUnbalanced)
         Assert.DoesNotContain("Weld side frame", colUnbalanced)
@@ -116,6 +118,37 @@ Public Class E5ModeTests
     <Fact>
     Public Sub LoadShowsTheLineTheProcessesAndTheAssignment()
         Run("Load")
+    End Sub
+
+    Private Const P2 As String = "$id$(0-71#0, 5)"
+    Private Const WorkplaceS2W1 As String = "$id$(48)"
+
+    ' Drag P2 onto workplace 1 of station 2, then Project > Save
+    Private Shared Sub MoveAndSave()
+        StartBehindLicence()
+        Dim oAction As New CD_Action
+        oAction.SetData(oCBalancing, enumAction.A_PROCESSMOVE, oCDAta.colProductVariant(1).GetProcessFromRealOID(P2), oCDAta.oLine.GetWorkplaceFromRealOID(WorkplaceS2W1), -1)
+        oCViewController.Modify(oAction)
+        oAction = New CD_Action
+        oAction.SetData(oCDAta, enumAction.A_SAVE_TO_E5)
+        oCViewController.Modify(oAction)
+        Assert.False(oCDAta.IsDirty)
+    End Sub
+
+    ' The next start shows P2 in station 2
+    Private Shared Sub LoadAfterSave()
+        StartBehindLicence()
+        Assert.Contains("P2", ViewTexts())
+        Assert.Equal(2, oCV_ProcList.oForm.lvProcesses.Items.Count)
+    End Sub
+
+    <Fact>
+    Public Sub MovedProcessIsSavedAndLoadedAgain()
+        Dim sDb As String = Nothing
+        Run("MoveAndSave", Nothing, sDb)
+        Dim oRelation As XElement = XElement.Load(sDb).Elements("object").Single(Function(o) o.Elements("attribute").Any(Function(a) a.Value = "proc_runningon_plant") And o.Elements("attribute").Any(Function(a) a.Value = P2))
+        Assert.Contains(oRelation.Elements("attribute"), Function(a) CStr(a.@name) = "relationobjecttarget" And a.Value = WorkplaceS2W1)
+        Run("LoadAfterSave", Nothing, sDb)
     End Sub
 
 End Class
