@@ -15,7 +15,7 @@ Public Class E5ModeTests
 
     ' Runs the job in a child process on a copy of the sample database, changed first by oEdit (or on the database
     ' file sDb); its output lines
-    Private Shared Function Run(ByVal sJob As String, Optional ByVal oEdit As Action(Of XElement) = Nothing, Optional ByRef sDb As String = Nothing) As List(Of String)
+    Private Shared Function Run(ByVal sJob As String, Optional ByVal oEdit As Action(Of XElement) = Nothing, Optional ByRef sDb As String = Nothing, Optional ByVal sAnswer As String = "") As List(Of String)
         Dim sHome As String = Path.Combine(Path.GetTempPath(), "albe5_" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(sHome)
         Dim sExe As String = Assembly.GetExecutingAssembly().Location
@@ -35,6 +35,7 @@ Public Class E5ModeTests
         oStart.EnvironmentVariables("PLM_STUB_DB") = sDb
         oStart.EnvironmentVariables("temp") = sHome
         oStart.EnvironmentVariables("PROGRAMRUN_E5JOB") = sJob
+        oStart.EnvironmentVariables("PROGRAMRUN_ANSWER") = sAnswer
         Dim colLines As New List(Of String)
         Using oProcess As Process = Process.Start(oStart)
             Dim sLine As String = oProcess.StandardOutput.ReadLine()
@@ -118,6 +119,17 @@ Public Class E5ModeTests
     <Fact>
     Public Sub LoadShowsTheLineTheProcessesAndTheAssignment()
         Run("Load")
+    End Sub
+
+    ' Another client holds the balancing (the manufacturing concept) locked: the load stops with the lock message
+    Private Shared Sub LockedLoad()
+        Assert.ThrowsAny(Of Exception)(Sub() StartBehindLicence())
+        Assert.StartsWith("The object 'Balancing Line 1' was already locked by another user." & vbCrLf & "User: planner2", colMessages(0))
+    End Sub
+
+    <Fact>
+    Public Sub LoadOfALockedBalancingIsRefused()
+        Run("LockedLoad", Sub(oDb) oDb.Add(<lock object="$id$(20)" user="planner2" computer="PC2" date="2026-12-01 08:00:00" mode="2"/>), Nothing, "Abort")
     End Sub
 
     Private Const P2 As String = "$id$(0-71#0, 5)"

@@ -39,7 +39,10 @@ Module ProgramRun
                 Dim sText As String = CStr(oForm.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(oForm))
                 Console.WriteLine("MSGBOX " & sText.Replace(vbCr, " ").Replace(vbLf, " "))
                 colMessages.Add(sText)
-                oForm.AcceptButton.PerformClick()
+                ' PROGRAMRUN_ANSWER names another button to click
+                Dim sAnswer As String = Environment.GetEnvironmentVariable("PROGRAMRUN_ANSWER") & ""
+                Dim oButton As Control = oForm.Controls.OfType(Of Button)().FirstOrDefault(Function(b) b.Text.Replace("&", "") = sAnswer)
+                If oButton Is Nothing Then oForm.AcceptButton.PerformClick() Else CType(oButton, Button).PerformClick()
                 Return
             End If
         Next
