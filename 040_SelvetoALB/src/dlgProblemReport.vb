@@ -152,6 +152,9 @@ Public Class dlgProblemReport
 
     ' The details row has its real height only once the dialog is shown: it is measured and collapsed here.
     Private Sub dlgProblemReport_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
+        ' The form has grown to its content; from here on collapse and expand size it (an auto-sized form
+        ' keeps its filled layout at the grown height under Mono, the buttons below the shrunk form).
+        Me.AutoSize = False
         Me.lCollapseDetails()
     End Sub
 

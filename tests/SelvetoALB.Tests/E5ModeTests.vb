@@ -132,6 +132,32 @@ Public Class E5ModeTests
         Run("LockedLoad", Sub(oDb) oDb.Add(<lock object="$id$(20)" user="planner2" computer="PC2" date="2026-12-01 08:00:00" mode="2"/>), Nothing, "Abort")
     End Sub
 
+    ' A work plan without identifier: InitApp reports the problem in dlgProblemReport; shown, its text and its buttons
+    ' lie inside the form with the details collapsed, and Details shows them
+    Private Shared Sub EmptyIdentifier()
+        Dim oProblem As ProblemException = Assert.ThrowsAny(Of ProblemException)(Sub() StartBehindLicence())
+        Dim colSeen As New List(Of Boolean)
+        Dim oTimer As New Timer With {.Interval = 300}
+        AddHandler oTimer.Tick, Sub()
+                                    Dim oDlg As dlgProblemReport = Application.OpenForms.OfType(Of dlgProblemReport)().FirstOrDefault()
+                                    If oDlg Is Nothing Then Return
+                                    oTimer.Stop()
+                                    Dim Inside = Function(sName As String) oDlg.Controls.Find(sName, True)(0).Visible And oDlg.RectangleToClient(oDlg.Controls.Find(sName, True)(0).RectangleToScreen(oDlg.Controls.Find(sName, True)(0).ClientRectangle)).Bottom <= oDlg.ClientSize.Height
+                                    colSeen.AddRange({Inside("lblMessage"), Inside("ButtonsFlowPanel"), Not Inside("txtDetails")})
+                                    CType(oDlg.Controls.Find("btnDetails", True)(0), Button).PerformClick()
+                                    colSeen.AddRange({Inside("txtDetails"), Inside("ButtonsFlowPanel")})
+                                    CType(oDlg.Controls.Find("btnOk", True)(0), Button).PerformClick()
+                                End Sub
+        oTimer.Start()
+        gReportProblem(oProblem)
+        Assert.Equal({True, True, True, True, True}, colSeen)
+    End Sub
+
+    <Fact>
+    Public Sub WorkPlanWithoutIdentifierShowsTheProblemReport()
+        Run("EmptyIdentifier", Sub(oDb) oDb.Elements("object").Single(Function(o) o.@id = "$id$(31)").Elements("attribute").Single(Function(a) a.@name = "nameshort").Value = "")
+    End Sub
+
     Private Const P2 As String = "$id$(0-71#0, 5)"
     Private Const WorkplaceS2W1 As String = "$id$(48)"
 
