@@ -158,6 +158,34 @@ Public Class E5ModeTests
         Run("EmptyIdentifier", Sub(oDb) oDb.Elements("object").Single(Function(o) o.@id = "$id$(31)").Elements("attribute").Single(Function(a) a.@name = "nameshort").Value = "")
     End Sub
 
+    ' Project > Reload processes after the time of P3 was changed in the database (20 s to 50 s): dlgLoadedProcessses
+    ' lists P3 as updated, and the process list shows the new time
+    Private Shared Sub ReloadChangedTime()
+        StartBehindLicence()
+        oCDataMan.oCE5_Client.oQueryMachine.GetObjectById("$id$(0-72#0, 5)").SetAttribute("time", 50.0)
+        Dim colListed As New List(Of String)
+        Dim oTimer As New Timer With {.Interval = 300}
+        AddHandler oTimer.Tick, Sub()
+                                    Dim oDlg As dlgLoadedProcessses = Application.OpenForms.OfType(Of dlgLoadedProcessses)().FirstOrDefault()
+                                    If oDlg Is Nothing Then Return
+                                    oTimer.Stop()
+                                    colListed.AddRange(ListTexts(CType(oDlg.Controls.Find("lvNewProc", True)(0), ListView)))
+                                    oDlg.cmdOk.PerformClick()
+                                End Sub
+        oTimer.Start()
+        Dim oAction As New CD_Action
+        oAction.SetData(oCDAta, enumAction.A_UPDATE_FROM_E5)
+        oCViewController.Modify(oAction)
+        Assert.Contains("updated", colListed)
+        Assert.Contains("Seal roof", colListed)
+        Assert.Contains("0.83333", ListTexts(oCV_ProcList.oForm.lvProcesses))
+    End Sub
+
+    <Fact>
+    Public Sub ReloadTakesTheChangedProcessTime()
+        Run("ReloadChangedTime")
+    End Sub
+
     Private Const P2 As String = "$id$(0-71#0, 5)"
     Private Const WorkplaceS2W1 As String = "$id$(48)"
 
