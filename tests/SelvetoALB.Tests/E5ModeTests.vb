@@ -186,6 +186,42 @@ Public Class E5ModeTests
         Run("ReloadChangedTime")
     End Sub
 
+    ' Balancing > Product variants > Add: the project's second work plan, chosen in dlgLoadProductVariant, joins
+    ' the balancing with its processes
+    Private Shared Sub AddVariant()
+        StartBehindLicence()
+        Dim colOffered As New List(Of String)
+        Dim oTimer As New Timer With {.Interval = 300}
+        AddHandler oTimer.Tick, Sub()
+                                    ' then the product variant properties: OK
+                                    Dim oProps As Form = Application.OpenForms.OfType(Of Form)().FirstOrDefault(Function(f) f.GetType().Name = "dlgChangeActivePV")
+                                    If oProps IsNot Nothing Then
+                                        oTimer.Stop()
+                                        CType(oProps.Controls.Find("btnOK", True)(0), Button).PerformClick()
+                                    End If
+                                    Dim oDlg As Form = Application.OpenForms.OfType(Of Form)().FirstOrDefault(Function(f) f.GetType().Name = "dlgLoadProductVariant" And f.Visible)
+                                    If oDlg Is Nothing Or colOffered.Count > 0 Then Return
+                                    Dim lvNew As ListView = CType(oDlg.Controls.Find("lvListViewNewPV", True)(0), ListView)
+                                    colOffered.AddRange(ListTexts(lvNew))
+                                    lvNew.Items(0).Selected = True
+                                    lvNew.Items(0).Focused = True
+                                    ' after this tick: the properties dialog it opens needs the timer
+                                    oDlg.BeginInvoke(New MethodInvoker(AddressOf CType(oDlg.Controls.Find("_btnOK_0", True)(0), Button).PerformClick))
+                                End Sub
+        oTimer.Start()
+        Dim oAction As New CD_Action
+        oAction.SetData(oCDAta, enumAction.A_ADDPROCESSGRAPH)
+        oCViewController.Modify(oAction)
+        Assert.Equal({"Work plan PV2"}, colOffered)
+        Assert.Equal(2, oCDAta.colProductVariant.Count)
+        Assert.Equal(2, oCDAta.colProductVariant(2).collProcessGraph.Count)
+    End Sub
+
+    <Fact>
+    Public Sub AddedProductVariantBringsItsProcesses()
+        Run("AddVariant")
+    End Sub
+
     Private Const P2 As String = "$id$(0-71#0, 5)"
     Private Const WorkplaceS2W1 As String = "$id$(48)"
 
