@@ -547,11 +547,13 @@ namespace ERGOPLANDOIMPLLib
                 info.dblMatrix = (double[])Matrix.Clone();
         }
 
-        public void SetAllGraphicAttributes(int level, int count, ref tagEPGraphicInformation info)
+        /// <summary>Writes the matrix; count returns the number of graphic records written (one).</summary>
+        public void SetAllGraphicAttributes(int level, ref int count, ref tagEPGraphicInformation info)
         {
             CheckAlive();
             Database.CheckWritable(this);
             Matrix = info.dblMatrix == null ? null : (double[])info.dblMatrix.Clone();
+            count = 1;
         }
 
         // ---- IEPRelation ----

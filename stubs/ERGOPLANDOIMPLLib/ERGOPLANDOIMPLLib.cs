@@ -101,7 +101,7 @@ namespace ERGOPLANDOIMPLLib
     public interface IEPGraphicData
     {
         void GetAllGraphicAttributesVB(tagConstGraphicInfoLevel level, ref int count, ref tagEPGraphicInformation info);
-        void SetAllGraphicAttributes(int level, int count, ref tagEPGraphicInformation info);
+        void SetAllGraphicAttributes(int level, ref int count, ref tagEPGraphicInformation info);
     }
 
     public interface IEPRelation
