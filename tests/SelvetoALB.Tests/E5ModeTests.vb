@@ -114,6 +114,10 @@ Public Class E5ModeTests
         Assert.Equal(3, oCV_ProcList.oForm.lvProcesses.Items.Count)
         Assert.Contains("Mount doors", colUnbalanced)
         Assert.DoesNotContain("Weld side frame", colUnbalanced)
+        ' the Workplace view of workplace 1 of station 1 lists P1
+        Assert.True(oCV_WPList.Show("", "", "", "", ""))
+        oCV_WPList.SetWorkplace(oCDAta.oLine.GetWorkplaceFromRealOID("$id$(46)"), -1, enumView.V_NOTHING)
+        Assert.Contains("Weld side frame", ListTexts(oCV_WPList.oForm.lvWPList))
     End Sub
 
     <Fact>
