@@ -1,4 +1,5 @@
 Imports System.Drawing
+Imports System.Windows.Forms
 Imports Xunit
 Imports Selveto.ALB
 
@@ -38,6 +39,34 @@ Partial Public Class E5ModeTests
         Dim sDb As String = Nothing
         Run("ReArrangeLeftAndSave", Nothing, sDb)
         Run("LoadAfterReArrange", Nothing, sDb)
+    End Sub
+
+    ' Double-click on the bin (A_EDIT): dlgMaterialPlanning shows P1's material; its space along the line set from
+    ' 0.80 m to 1.60 m doubles the bin in the 2D view
+    Private Shared Sub MaterialPlanning()
+        StartBehindLicence()
+        Dim fWidth As Single = NodeRect("SF-100").Width
+        Dim colShown As New List(Of String)
+        Dim oTimer As New Timer With {.Interval = 300}
+        AddHandler oTimer.Tick, Sub()
+                                    Dim oDlg As Form = Application.OpenForms.OfType(Of Form)().FirstOrDefault(Function(f) f.GetType().Name = "dlgMaterialPlanning" And f.Visible)
+                                    If oDlg Is Nothing Then Return
+                                    oTimer.Stop()
+                                    colShown.AddRange({"lblAVO", "lblTTNR", "lblContainer", "txtFixLength"}.Select(Function(sName) oDlg.Controls.Find(sName, True)(0).Text))
+                                    oDlg.Controls.Find("txtFixLength", True)(0).Text = "1.60"
+                                    CType(oDlg.Controls.Find("cmdOk", True)(0), Button).PerformClick()
+                                End Sub
+        oTimer.Start()
+        Dim oAction As New CD_Action
+        oAction.SetData(oCDAta.GetObjFromOID("$id$(154)"), enumAction.A_EDIT)
+        oCViewController.Modify(oAction)
+        Assert.Equal({"Weld side frame", "SF-100", "Bin SF-100", "0.80"}, colShown)
+        Assert.InRange(NodeRect("SF-100").Width, 2 * fWidth - 2, 2 * fWidth + 2)
+    End Sub
+
+    <Fact>
+    Public Sub MaterialPlanningChangeShowsInThe2DView()
+        Run("MaterialPlanning")
     End Sub
 
 End Class
