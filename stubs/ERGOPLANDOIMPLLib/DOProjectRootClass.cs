@@ -175,6 +175,9 @@ namespace ERGOPLANDOIMPLLib
                 child.List(list + "_reverse").Add(relation);
                 return relation;
             }
+            // a child added on the reverse side of a relation list: the relation runs from the child to this object
+            if (list.EndsWith("_reverse", StringComparison.OrdinalIgnoreCase) && IsRelationList(list.Substring(0, list.Length - 8), out table))
+                return child.Link(list.Substring(0, list.Length - 8), this);
             if (List(list).Contains(child))
                 throw Database.Error(Database.E_RELATION_EXISTS, "'" + child.Id + "' is already in list '" + list + "' of '" + Id + "'.");
             List(list).Add(child);
@@ -544,11 +547,13 @@ namespace ERGOPLANDOIMPLLib
                 info.dblMatrix = (double[])Matrix.Clone();
         }
 
-        public void SetAllGraphicAttributes(int level, int count, ref tagEPGraphicInformation info)
+        /// <summary>Writes the matrix; count returns the number of graphic records written (one).</summary>
+        public void SetAllGraphicAttributes(int level, ref int count, ref tagEPGraphicInformation info)
         {
             CheckAlive();
             Database.CheckWritable(this);
             Matrix = info.dblMatrix == null ? null : (double[])info.dblMatrix.Clone();
+            count = 1;
         }
 
         // ---- IEPRelation ----

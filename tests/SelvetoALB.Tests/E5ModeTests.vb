@@ -1,0 +1,260 @@
+Imports System.IO
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports Xunit
+Imports Selveto.ALB
+
+''' <summary>
+''' E5 mode on the PLM stand-in's sample database (stubs/ERGOPLANDOIMPLLib/data/e5sample.xml). The licence check of
+''' InitApp stays in force, so each job starts right behind it: a child process (ProgramRun) with the E5 command line
+''' runs what InitApp runs after a successful checkout, then the job, here in the child.
+''' </summary>
+Public Class E5ModeTests
+
+    Private Const CommandLine As String = "/id:$id$(20) /username:admin /userpwd:admin"
+
+    ' Runs the job in a child process on a copy of the sample database, changed first by oEdit (or on the database
+    ' file sDb); its output lines
+    Private Shared Function Run(ByVal sJob As String, Optional ByVal oEdit As Action(Of XElement) = Nothing, Optional ByRef sDb As String = Nothing, Optional ByVal sAnswer As String = "") As List(Of String)
+        Dim sHome As String = Path.Combine(Path.GetTempPath(), "albe5_" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(sHome)
+        Dim sExe As String = Assembly.GetExecutingAssembly().Location
+        If sDb Is Nothing Then
+            sDb = Path.Combine(sHome, "e5sample.xml")
+            Dim oDb As XElement = XElement.Load(Path.Combine(Path.GetDirectoryName(sExe), "e5sample.xml"))
+            If oEdit IsNot Nothing Then oEdit(oDb)
+            oDb.Save(sDb)
+        End If
+
+        Dim oStart As New ProcessStartInfo("mono", "--debug """ & sExe & """ " & CommandLine)
+        oStart.UseShellExecute = False
+        oStart.RedirectStandardOutput = True
+        oStart.WorkingDirectory = sHome
+        oStart.EnvironmentVariables("HOME") = sHome
+        oStart.EnvironmentVariables("MONO_IOMAP") = "all"
+        oStart.EnvironmentVariables("PLM_STUB_DB") = sDb
+        oStart.EnvironmentVariables("temp") = sHome
+        oStart.EnvironmentVariables("PROGRAMRUN_E5JOB") = sJob
+        oStart.EnvironmentVariables("PROGRAMRUN_ANSWER") = sAnswer
+        Dim colLines As New List(Of String)
+        Using oProcess As Process = Process.Start(oStart)
+            Dim sLine As String = oProcess.StandardOutput.ReadLine()
+            While sLine IsNot Nothing
+                colLines.Add(sLine)
+                sLine = oProcess.StandardOutput.ReadLine()
+            End While
+            Assert.True(oProcess.WaitForExit(120000), "the program did not end")
+        End Using
+        Assert.True(colLines.Contains("JOB PASSED"), String.Join(vbLf, colLines))
+        Return colLines
+    End Function
+
+    ''' <summary>In the child: the start behind the licence, then the job (a Shared Sub of this class).</summary>
+    Friend Shared Sub RunJob(ByVal sJob As String)
+        Try
+            GetType(E5ModeTests).GetMethod(sJob, BindingFlags.NonPublic Or BindingFlags.Static).Invoke(Nothing, Nothing)
+            Console.WriteLine("JOB PASSED")
+            Console.Out.Flush()
+            Environment.Exit(0)
+        Catch ex As Exception
+            Console.WriteLine("JOB FAILED " & If(ex.InnerException, ex).ToString())
+            Console.Out.Flush()
+            Environment.Exit(1)
+        End Try
+    End Sub
+
+    Private Shared Function Call_(ByVal sName As String) As Object
+        Return GetType(C_App).GetMethod(sName, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(oCApp, Nothing)
+    End Function
+
+    ' C_App.InitApp: the steps before the licence checkout, then those after a successful one
+    Private Shared Sub StartBehindLicence()
+        Call_("InitLanguage")
+        Call_("InitGlobalVars")
+        Call_("AnalyseCmdParameter")
+        oCApp.frmmain.Show()
+        oCApp.frmmain.WindowState = FormWindowState.Maximized
+        oCDataMan.Init(enumBDSSource.BDS_E5Client)
+        oCV_ProcGraph.Init(oGlobalSettings.lNodeHeightProcessGraph, oGlobalSettings.lNodeWidthProcessGraph, oGlobalSettings.bShowAVONummer, oGlobalSettings.bShowAVOName)
+        Assert.True(oCDataMan.oCE5_Client.LoadProjectData(True))
+        Assert.True(CBool(Call_("InitWorkplaceConfiguration")))
+        Assert.True(oCDataMan.ProjectLoad())
+        oCDataMan.DetectCreateResType()
+        oCViewController.ResetSubmitList()
+        If oCDAta.oLine.collStations.Count = 0 Or oCDAta.IsNewBalancing() Then Assert.True(CBool(Call_("InitNewBalancing")))
+        Call_("ShowMDIChildWindows")
+        oCViewController.ResetSubmitList()
+        oCV_Balancing.AdjustViewForZoom(enumBalancing2DZoomModes.ZM_WITH_MATERIAL_AREA)
+    End Sub
+
+    ' The texts of the Balancing 2D view's nodes
+    Private Shared Function ViewTexts() As List(Of String)
+        Dim colTexts As New List(Of String)
+        For Each oNode As Lassalle.Flow.Node In oCV_Balancing.oAddFlowALB.Nodes
+            If Not String.IsNullOrEmpty(oNode.Text) Then colTexts.Add(oNode.Text.Trim())
+        Next
+        Return colTexts
+    End Function
+
+    Private Shared Function ListTexts(ByVal oList As ListView) As List(Of String)
+        Dim colTexts As New List(Of String)
+        For Each oItem As ListViewItem In oList.Items
+            For Each oSub As ListViewItem.ListViewSubItem In oItem.SubItems
+                colTexts.Add(oSub.Text)
+            Next
+        Next
+        Return colTexts
+    End Function
+
+    ' The database's line in the Balancing 2D view, P1 on its workplace; the others in the unbalanced process list
+    Private Shared Sub Load()
+        StartBehindLicence()
+        Assert.Equal({"1    Station 1", "1/1", "1/1", "0 - 0.700 min - 1 WP", "info", "0", "info", "2    Station 2", "1/1", "1/1", "0", "info", "0", "info", "P1", "SF-100"}, ViewTexts())
+        Dim colUnbalanced As List(Of String) = ListTexts(oCV_ProcList.oForm.lvProcesses)
+        Assert.Equal(3, oCV_ProcList.oForm.lvProcesses.Items.Count)
+        Assert.Contains("Mount doors", colUnbalanced)
+        Assert.DoesNotContain("Weld side frame", colUnbalanced)
+        ' the Workplace view of workplace 1 of station 1 lists P1
+        Assert.True(oCV_WPList.Show("", "", "", "", ""))
+        oCV_WPList.SetWorkplace(oCDAta.oLine.GetWorkplaceFromRealOID("$id$(46)"), -1, enumView.V_NOTHING)
+        Assert.Contains("Weld side frame", ListTexts(oCV_WPList.oForm.lvWPList))
+    End Sub
+
+    <Fact>
+    Public Sub LoadShowsTheLineTheProcessesAndTheAssignment()
+        Run("Load")
+    End Sub
+
+    ' Another client holds the balancing (the manufacturing concept) locked: the load stops with the lock message
+    Private Shared Sub LockedLoad()
+        Assert.ThrowsAny(Of Exception)(Sub() StartBehindLicence())
+        Assert.StartsWith("The object 'Balancing Line 1' was already locked by another user." & vbCrLf & "User: planner2", colMessages(0))
+    End Sub
+
+    <Fact>
+    Public Sub LoadOfALockedBalancingIsRefused()
+        Run("LockedLoad", Sub(oDb) oDb.Add(<lock object="$id$(20)" user="planner2" computer="PC2" date="2026-12-01 08:00:00" mode="2"/>), Nothing, "Abort")
+    End Sub
+
+    ' A work plan without identifier: InitApp reports the problem in dlgProblemReport; shown, its text and its buttons
+    ' lie inside the form with the details collapsed, and Details shows them
+    Private Shared Sub EmptyIdentifier()
+        Dim oProblem As ProblemException = Assert.ThrowsAny(Of ProblemException)(Sub() StartBehindLicence())
+        Dim colSeen As New List(Of Boolean)
+        Dim oTimer As New Timer With {.Interval = 300}
+        AddHandler oTimer.Tick, Sub()
+                                    Dim oDlg As dlgProblemReport = Application.OpenForms.OfType(Of dlgProblemReport)().FirstOrDefault()
+                                    If oDlg Is Nothing Then Return
+                                    oTimer.Stop()
+                                    Dim Inside = Function(sName As String) oDlg.Controls.Find(sName, True)(0).Visible And oDlg.RectangleToClient(oDlg.Controls.Find(sName, True)(0).RectangleToScreen(oDlg.Controls.Find(sName, True)(0).ClientRectangle)).Bottom <= oDlg.ClientSize.Height
+                                    colSeen.AddRange({Inside("lblMessage"), Inside("ButtonsFlowPanel"), Not Inside("txtDetails")})
+                                    CType(oDlg.Controls.Find("btnDetails", True)(0), Button).PerformClick()
+                                    colSeen.AddRange({Inside("txtDetails"), Inside("ButtonsFlowPanel")})
+                                    CType(oDlg.Controls.Find("btnOk", True)(0), Button).PerformClick()
+                                End Sub
+        oTimer.Start()
+        gReportProblem(oProblem)
+        Assert.Equal({True, True, True, True, True}, colSeen)
+    End Sub
+
+    <Fact>
+    Public Sub WorkPlanWithoutIdentifierShowsTheProblemReport()
+        Run("EmptyIdentifier", Sub(oDb) oDb.Elements("object").Single(Function(o) o.@id = "$id$(31)").Elements("attribute").Single(Function(a) a.@name = "nameshort").Value = "")
+    End Sub
+
+    ' Project > Reload processes after the time of P3 was changed in the database (20 s to 50 s): dlgLoadedProcessses
+    ' lists P3 as updated, and the process list shows the new time
+    Private Shared Sub ReloadChangedTime()
+        StartBehindLicence()
+        oCDataMan.oCE5_Client.oQueryMachine.GetObjectById("$id$(0-72#0, 5)").SetAttribute("time", 50.0)
+        Dim colListed As New List(Of String)
+        Dim oTimer As New Timer With {.Interval = 300}
+        AddHandler oTimer.Tick, Sub()
+                                    Dim oDlg As dlgLoadedProcessses = Application.OpenForms.OfType(Of dlgLoadedProcessses)().FirstOrDefault()
+                                    If oDlg Is Nothing Then Return
+                                    oTimer.Stop()
+                                    colListed.AddRange(ListTexts(CType(oDlg.Controls.Find("lvNewProc", True)(0), ListView)))
+                                    oDlg.cmdOk.PerformClick()
+                                End Sub
+        oTimer.Start()
+        Dim oAction As New CD_Action
+        oAction.SetData(oCDAta, enumAction.A_UPDATE_FROM_E5)
+        oCViewController.Modify(oAction)
+        Assert.Contains("updated", colListed)
+        Assert.Contains("Seal roof", colListed)
+        Assert.Contains("0.83333", ListTexts(oCV_ProcList.oForm.lvProcesses))
+    End Sub
+
+    <Fact>
+    Public Sub ReloadTakesTheChangedProcessTime()
+        Run("ReloadChangedTime")
+    End Sub
+
+    ' Balancing > Product variants > Add: the project's second work plan, chosen in dlgLoadProductVariant, joins
+    ' the balancing with its processes
+    Private Shared Sub AddVariant()
+        StartBehindLicence()
+        Dim colOffered As New List(Of String)
+        Dim oTimer As New Timer With {.Interval = 300}
+        AddHandler oTimer.Tick, Sub()
+                                    ' then the product variant properties: OK
+                                    Dim oProps As Form = Application.OpenForms.OfType(Of Form)().FirstOrDefault(Function(f) f.GetType().Name = "dlgChangeActivePV")
+                                    If oProps IsNot Nothing Then
+                                        oTimer.Stop()
+                                        CType(oProps.Controls.Find("btnOK", True)(0), Button).PerformClick()
+                                    End If
+                                    Dim oDlg As Form = Application.OpenForms.OfType(Of Form)().FirstOrDefault(Function(f) f.GetType().Name = "dlgLoadProductVariant" And f.Visible)
+                                    If oDlg Is Nothing Or colOffered.Count > 0 Then Return
+                                    Dim lvNew As ListView = CType(oDlg.Controls.Find("lvListViewNewPV", True)(0), ListView)
+                                    colOffered.AddRange(ListTexts(lvNew))
+                                    lvNew.Items(0).Selected = True
+                                    lvNew.Items(0).Focused = True
+                                    ' after this tick: the properties dialog it opens needs the timer
+                                    oDlg.BeginInvoke(New MethodInvoker(AddressOf CType(oDlg.Controls.Find("_btnOK_0", True)(0), Button).PerformClick))
+                                End Sub
+        oTimer.Start()
+        Dim oAction As New CD_Action
+        oAction.SetData(oCDAta, enumAction.A_ADDPROCESSGRAPH)
+        oCViewController.Modify(oAction)
+        Assert.Equal({"Work plan PV2"}, colOffered)
+        Assert.Equal(2, oCDAta.colProductVariant.Count)
+        Assert.Equal(2, oCDAta.colProductVariant(2).collProcessGraph.Count)
+    End Sub
+
+    <Fact>
+    Public Sub AddedProductVariantBringsItsProcesses()
+        Run("AddVariant")
+    End Sub
+
+    Private Const P2 As String = "$id$(0-71#0, 5)"
+    Private Const WorkplaceS2W1 As String = "$id$(48)"
+
+    ' Drag P2 onto workplace 1 of station 2, then Project > Save
+    Private Shared Sub MoveAndSave()
+        StartBehindLicence()
+        Dim oAction As New CD_Action
+        oAction.SetData(oCBalancing, enumAction.A_PROCESSMOVE, oCDAta.colProductVariant(1).GetProcessFromRealOID(P2), oCDAta.oLine.GetWorkplaceFromRealOID(WorkplaceS2W1), -1)
+        oCViewController.Modify(oAction)
+        oAction = New CD_Action
+        oAction.SetData(oCDAta, enumAction.A_SAVE_TO_E5)
+        oCViewController.Modify(oAction)
+        Assert.False(oCDAta.IsDirty)
+    End Sub
+
+    ' The next start shows P2 in station 2
+    Private Shared Sub LoadAfterSave()
+        StartBehindLicence()
+        Assert.Contains("P2", ViewTexts())
+        Assert.Equal(2, oCV_ProcList.oForm.lvProcesses.Items.Count)
+    End Sub
+
+    <Fact>
+    Public Sub MovedProcessIsSavedAndLoadedAgain()
+        Dim sDb As String = Nothing
+        Run("MoveAndSave", Nothing, sDb)
+        Dim oRelation As XElement = XElement.Load(sDb).Elements("object").Single(Function(o) o.Elements("attribute").Any(Function(a) a.Value = "proc_runningon_plant") And o.Elements("attribute").Any(Function(a) a.Value = P2))
+        Assert.Contains(oRelation.Elements("attribute"), Function(a) CStr(a.@name) = "relationobjecttarget" And a.Value = WorkplaceS2W1)
+        Run("LoadAfterSave", Nothing, sDb)
+    End Sub
+
+End Class

@@ -1,0 +1,94 @@
+Imports System.Drawing
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports Xunit
+Imports Selveto.ALB
+
+''' <summary>
+''' Material planning in E5 mode on the sample database (parts and parts bins of P1 and P2, free placement of part
+''' bins). A part of E5ModeTests: the jobs run in its child process, right behind the licence check.
+''' </summary>
+Partial Public Class E5ModeTests
+
+    ' The place of a node of the Balancing 2D view, found by its text or its tag
+    Private Shared Function NodeRect(ByVal sTextOrTag As String) As RectangleF
+        Return oCV_Balancing.oAddFlowALB.Nodes.Cast(Of Lassalle.Flow.Node)().Single(Function(n) n.Text = sTextOrTag Or CStr(n.Tag) = sTextOrTag).Rect
+    End Function
+
+    Private Const LeftAreaS1 As String = "$id$(100)"
+
+    ' Balancing > Re-Arrange Material Area > Left Side: P1's bin SF-100 goes from the outside corner into the left
+    ' material area of station 1; Project > Save writes its place
+    Private Shared Sub ReArrangeLeftAndSave()
+        StartBehindLicence()
+        Assert.True(NodeRect(LeftAreaS1 & "_OTCORNER").Contains(NodeRect("SF-100")))
+        oCApp.frmmain.LeftSideToolStripMenuItem.PerformClick()
+        Assert.True(NodeRect(LeftAreaS1).Contains(NodeRect("SF-100")))
+        Dim oAction As New CD_Action
+        oAction.SetData(oCDAta, enumAction.A_SAVE_TO_E5)
+        oCViewController.Modify(oAction)
+    End Sub
+
+    ' The next start shows the bin in the material area
+    Private Shared Sub LoadAfterReArrange()
+        StartBehindLicence()
+        Assert.True(NodeRect(LeftAreaS1).Contains(NodeRect("SF-100")))
+    End Sub
+
+    <Fact>
+    Public Sub ReArrangedBinIsSavedInTheMaterialArea()
+        Dim sDb As String = Nothing
+        Run("ReArrangeLeftAndSave", Nothing, sDb)
+        Run("LoadAfterReArrange", Nothing, sDb)
+    End Sub
+
+    ' Double-click on the bin (A_EDIT): dlgMaterialPlanning shows P1's material; its space along the line set from
+    ' 0.80 m to 1.60 m doubles the bin in the 2D view
+    Private Shared Sub MaterialPlanning()
+        StartBehindLicence()
+        Dim fWidth As Single = NodeRect("SF-100").Width
+        Dim colShown As New List(Of String)
+        Dim oTimer As New Timer With {.Interval = 300}
+        AddHandler oTimer.Tick, Sub()
+                                    Dim oDlg As Form = Application.OpenForms.OfType(Of Form)().FirstOrDefault(Function(f) f.GetType().Name = "dlgMaterialPlanning" And f.Visible)
+                                    If oDlg Is Nothing Then Return
+                                    oTimer.Stop()
+                                    colShown.AddRange({"lblAVO", "lblTTNR", "lblContainer", "txtFixLength"}.Select(Function(sName) oDlg.Controls.Find(sName, True)(0).Text))
+                                    oDlg.Controls.Find("txtFixLength", True)(0).Text = "1.60"
+                                    CType(oDlg.Controls.Find("cmdOk", True)(0), Button).PerformClick()
+                                End Sub
+        oTimer.Start()
+        Dim oAction As New CD_Action
+        oAction.SetData(oCDAta.GetObjFromOID("$id$(154)"), enumAction.A_EDIT)
+        oCViewController.Modify(oAction)
+        Assert.Equal({"Weld side frame", "SF-100", "Bin SF-100", "0.80"}, colShown)
+        Assert.InRange(NodeRect("SF-100").Width, 2 * fWidth - 2, 2 * fWidth + 2)
+    End Sub
+
+    ' An entry of the 2D view's pop-up menu, clicked with the mouse on the node
+    Private Shared Sub PopUp(ByVal sTag As String, ByVal sItem As String)
+        oCV_Balancing.SetPointedNode(oCV_Balancing.oAddFlowALB.Nodes.Cast(Of Lassalle.Flow.Node)().Single(Function(n) CStr(n.Tag) = sTag))
+        CType(oCV_Balancing.oForm.GetType().GetProperty(sItem, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(oCV_Balancing.oForm), ToolStripMenuItem).PerformClick()
+    End Sub
+
+    ' Material area pop-up: Re-Arrange Material Area places P1's bin in the area, Rotate Partbins turns it, once
+    Private Shared Sub MaterialAreaPopUp()
+        StartBehindLicence()
+        PopUp(LeftAreaS1, "mnuReArrangeMaterialArea")
+        Assert.True(NodeRect(LeftAreaS1).Contains(NodeRect("SF-100")))
+        Dim oBin As RectangleF = NodeRect("SF-100")
+        PopUp(LeftAreaS1, "mnuContainerAreaPopUpRotatePartbins")
+        Assert.Equal({oBin.Height, oBin.Width}, {NodeRect("SF-100").Width, NodeRect("SF-100").Height})
+    End Sub
+
+    <Fact>
+    Public Sub MaterialAreaPopUpCommandsRunOnce()
+        Run("MaterialAreaPopUp")
+    End Sub
+
+    <Fact>
+    Public Sub MaterialPlanningChangeShowsInThe2DView()
+        Run("MaterialPlanning")
+    End Sub
+
+End Class
