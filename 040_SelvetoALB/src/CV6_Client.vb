@@ -467,7 +467,21 @@ L1:
         Return False
     End Function
 
+    ''' <summary>
+    ''' Project > Reload processes: the file is read again as at the start (Connect, whose features
+    ''' are already set up), its processes and relations fill the variants of oNewData, and those
+    ''' the loaded variant does not hold go to collNewProcs.
+    ''' </summary>
     Public Overrides Function UpdateProject(ByRef oNewData As CD_Data, ByRef collNewProcs As CD_ProcessColl) As Boolean
+        m_XMLProject = New V6_XMLSerialization.V6_XMLSerializer().ReadType(Of V6_XMLTypeModel_xp3.Project)(Me.m_filename)
+        Me.EquipMeWithLoadSaveModules(enumPlanningMode.PM_WORKPLANS, m_XMLProject)
+        For Each oPV As CD_ProductVariant In oNewData.colProductVariant
+            If Not m_oLoad.GetAllProcesses(oNewData, oPV) Then Return False
+            For Each oProc As CD_Process In oPV.collProcessGraph
+                If oCDAta.colProductVariant(oPV.sOID).GetProcessFromRealOID(oProc.sOIDReal) Is Nothing Then collNewProcs.AddReferenceWithoutKey(oProc)
+            Next
+            If Not m_oLoad.LoadProcessRelations(oNewData, oPV) Then Return False
+        Next
         Return True
 
     End Function
@@ -562,7 +576,7 @@ L1:
     End Property
 
     Public Overrides Function GetAdditionalProductVariants() As System.Collections.Generic.List(Of CD_ProductVariant)
-        Throw New NotImplementedException("CV6_Client::GetAdditionalProductVariants")
+        Return Me.m_oLoad.GetAdditionalProductVariants()
     End Function
 
     Public Overrides Function GetVialeVersionFromDB() As String

@@ -42,7 +42,13 @@ Friend Class CV6_Load
         m_XMLProject = Nothing
     End Sub
 
+    ''' <summary>
+    ''' Project > Reload processes: every XML process once more, in the variant of oNewData.
+    ''' </summary>
     Public Function GetAllProcesses(ByRef oNewData As CD_Data, oPV As CD_ProductVariant) As Boolean Implements I_Load.GetAllProcesses
+        For Each xmlProcess As V6_XMLTypeModel_xp3.Process In m_XMLProject.processSection.CollectionOfProcesses
+            If Not CreateProcess(xmlProcess, oPV, False) Then Return False
+        Next
         Return True
     End Function
 
@@ -164,31 +170,37 @@ errLabel:
     ''' Processes must already be loaded, because lookup goes by sOIDReal, which
     ''' CreateProcessGetAttributes sets to the XML process ID.
     ''' </summary>
-    Private Sub LoadPrecedenceRelation(oRelation As Process_mustprecede_process)
+    Private Sub LoadPrecedenceRelation(oRelation As Process_mustprecede_process, oData As CD_Data)
         Dim oTempPred As CD_Process
         Dim oTempSucc As CD_Process
         Dim oTempRel As CDR_Process
         Dim sOIDReal As String = oCDataMan.GetTempOID()
         ' The collection is 1-based and relations are resolved against the first product variant
         ' only, so LoadProductVariants must run first.
-        Dim oPV As CD_ProductVariant = oCDAta.colProductVariant(1)
+        Dim oPV As CD_ProductVariant = oData.colProductVariant(1)
 
         oTempPred = oPV.GetProcessFromRealOID(oRelation.IDPred)
         oTempSucc = oPV.GetProcessFromRealOID(oRelation.IDSucc)
+        ' On a reload a relation that the loaded data holds keeps its OID.
+        If Not oData Is oCDAta Then
+            For Each oOldRel As CDR_Process In oCDAta.colProcessRelations
+                If oOldRel.eRelationType = enumRelation.REL_Normalrelation And oOldRel.oIn.sOIDReal = oRelation.IDSucc And oOldRel.oOut.sOIDReal = oRelation.IDPred Then sOIDReal = oOldRel.sOID
+            Next
+        End If
 
         oTempRel = New CDR_Process
         ' Build takes the successor before the predecessor.
         Call oTempRel.Build(sOIDReal, "", oTempSucc, oTempPred, enumRelation.REL_Normalrelation)
 
         ' The key is a freshly requested temp OID, not the XML IDs of the two processes.
-        Call oCDAta.colProcessRelations.Add(oTempRel, sOIDReal, Nothing, Nothing)
+        Call oData.colProcessRelations.Add(oTempRel, sOIDReal, Nothing, Nothing)
     End Sub
 
-    Private Sub LoadPrecedenceRelations()
+    Private Sub LoadPrecedenceRelations(oData As CD_Data)
 
 
         For Each oRelation As Process_mustprecede_process In m_XMLProject.relationSection.CollectionOf_process_mustprecede_process
-            Call LoadPrecedenceRelation(oRelation)
+            Call LoadPrecedenceRelation(oRelation, oData)
         Next
 
     End Sub
@@ -208,13 +220,13 @@ errLabel:
             oCDAta.colAllowedBodyPoints(1).sName = "PGName"
 
         End If
-        LoadPrecedenceRelations()
+        LoadPrecedenceRelations(oCDAta)
         Return True
 
     End Function
 
     Public Function LoadProcessRelations(ByRef oDataObject As CD_Data, ByRef oPV As CD_ProductVariant) As Boolean Implements I_Load.LoadProcessRelations
-
+        LoadPrecedenceRelations(oDataObject)
         Return True
     End Function
 
@@ -367,7 +379,8 @@ errLabel:
     End Property
 
     Public Function GetAdditionalProductVariants() As List(Of CD_ProductVariant) Implements I_Load.GetAdditionalProductVariants
-        Throw New NotImplementedException("CV6_Load::GetAdditionalProductVariants")
+        ' The file holds one product variant, and it is loaded.
+        Return New List(Of CD_ProductVariant)
     End Function
 
 #Region "Private Functions to Load Project Data"

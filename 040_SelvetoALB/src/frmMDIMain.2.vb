@@ -29,13 +29,13 @@ Partial Friend Class frmMDIMain
         sValue = gGetKeyValue(sWinPath, "left",, 0)
         ' Each value is applied only if it is numeric, so a missing or corrupt registry entry
         ' leaves the current value in place. Left and top default to 0; width and height default
-        ' to the primary screen bounds passed through the twips conversion.
+        ' to the primary screen bounds, in pixels as stored.
         If IsNumeric(sValue) Then Me.Left = CInt(sValue)
         sValue = gGetKeyValue(sWinPath, "top",, 0)
         If IsNumeric(sValue) Then Me.Top = CInt(sValue)
-        sValue = gGetKeyValue(sWinPath, "width",, PixelsToTwipsX(Screen.PrimaryScreen.Bounds.Width))
+        sValue = gGetKeyValue(sWinPath, "width",, Screen.PrimaryScreen.Bounds.Width)
         If IsNumeric(sValue) Then Me.Width = CInt(sValue)
-        sValue = gGetKeyValue(sWinPath, "height",, PixelsToTwipsY(Screen.PrimaryScreen.Bounds.Height))
+        sValue = gGetKeyValue(sWinPath, "height",, Screen.PrimaryScreen.Bounds.Height)
         If IsNumeric(sValue) Then Me.Height = CInt(sValue)
         sValue = gGetKeyValue(sWinPath, "State",, 0)
         ' Only the stored values 0 and 2 are used as they are. Any other number falls back to

@@ -66,12 +66,24 @@ Module modS_HelperFunctions
     Public Function gShowDialog(ByVal dlgDialog As System.Windows.Forms.Form) As Boolean
         Dim iValue As System.Windows.Forms.DialogResult
 
+        ' Mono's ShowDialog disables the other windows and enables them again only when the dialog
+        ' closes, not when it ends with Me.Hide(), as most dialogs here do: the windows enabled
+        ' before are enabled again.
+        Dim colEnabled As New List(Of System.Windows.Forms.Form)
+        For Each oForm As System.Windows.Forms.Form In System.Windows.Forms.Application.OpenForms
+            If oForm.Enabled Then colEnabled.Add(oForm)
+        Next
+
         If Not oCApp.frmMain Is Nothing Then
             iValue = dlgDialog.ShowDialog(oCApp.frmMain)
             oCApp.frmMain.BringToFront()
         Else
             iValue = dlgDialog.ShowDialog()
         End If
+
+        For Each oForm As System.Windows.Forms.Form In colEnabled
+            If Not oForm.IsDisposed Then oForm.Enabled = True
+        Next
 
         If iValue = System.Windows.Forms.DialogResult.OK Or iValue = System.Windows.Forms.DialogResult.Yes Then gShowDialog = True
     End Function
