@@ -77,8 +77,10 @@ Friend Class dlgChangeActivePV
             If oCDAta.colProductVariant.Count <= 15 Then
                 'deactivate vscrollbar
                 VScroll1.Visible = False
-                frFrame.Width = TwipsToPixelsX(8100)
-                Me.Width = TwipsToPixelsX(8420)
+                ' Frame and dialog are sized to the controls, which are scaled to the font in use (fixed
+                ' twips cut off the weight column and the buttons when that font is wider or the caption higher).
+                frFrame.Width = Picture1.Right + Picture1.Left
+                Me.ClientSize = New Size(frFrame.Right + frFrame.Left, btnOK.Bottom + frFrame.Top)
                 Me.Height = TwipsToPixelsY(PixelsToTwipsY(Me.Height) + PixelsToTwipsY(txtWeight.Item(counter).Height) + 100)
                 btnOK.Top = TwipsToPixelsY(PixelsToTwipsY(btnOK.Top) + PixelsToTwipsY(txtWeight.Item(counter).Height) + 100)
                 btnCancel.Top = TwipsToPixelsY(PixelsToTwipsY(btnCancel.Top) + PixelsToTwipsY(txtWeight.Item(counter).Height) + 100)
