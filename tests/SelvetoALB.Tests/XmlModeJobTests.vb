@@ -1,0 +1,114 @@
+Imports System.IO
+Imports System.Windows.Forms
+Imports Xunit
+Imports Selveto.ALB
+Imports V6_XMLTypeModel_xp3
+
+''' <summary>
+''' Jobs of the XML mode that run through a dialog: the menu command is clicked, and a timer of the dialog's
+''' message loop works the dialog as a user would.
+''' </summary>
+Partial Public Class XmlModeTests
+
+    ' Clicks the menu item; once the dialog of type T is open, oJob runs on it. Until the click returns, message
+    ' boxes get their Cancel answer (else their default), so that an error ends the click instead of waiting.
+    Private Shared Sub ClickWithDialog(Of T As Form)(ByVal oItem As ToolStripMenuItem, ByVal oJob As Action(Of T))
+        Dim bDone As Boolean
+        Dim oTimer As New Timer With {.Interval = 100}
+        AddHandler oTimer.Tick, Sub()
+                                    For Each oForm As Form In Application.OpenForms.Cast(Of Form)().ToList()
+                                        If oForm.GetType().Name = "MessageBoxForm" Then
+                                            Dim oAnswer As IButtonControl = If(oForm.CancelButton, oForm.AcceptButton)
+                                            oAnswer.PerformClick()
+                                            Return
+                                        End If
+                                    Next
+                                    Dim oDlg As T = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(f) f.Visible)
+                                    If bDone Or oDlg Is Nothing Then Return
+                                    bDone = True
+                                    oJob(oDlg)
+                                End Sub
+        oTimer.Start()
+        oItem.PerformClick()
+        oTimer.Dispose()
+    End Sub
+
+    ' Balancing > Base Data...: the dialog opens on the line's data, and a new takt time is taken over
+    <Fact>
+    Public Sub BaseDataDialogSetsTheTaktTime()
+        Load()
+        oCApp.frmmain.Show()
+        ClickWithDialog(Of dlgProjectSettings)(oCApp.frmmain.mnuBaseDataSet, Sub(d)
+                                                                                 d.nudCycleTime.Value = 45
+                                                                                 d.cmdStarten.PerformClick()
+                                                                             End Sub)
+        Assert.Equal(45.0, oCDAta.oCSettings.oBalancing.oTimePremises.dDefaultTaktTime)
+    End Sub
+
+    ' Tools > Options > Settings... > OK ends the dialog with Me.Hide(): the views take input again
+    <Fact>
+    Public Sub ViewsAreEnabledAfterTheSettingsDialog()
+        Load()
+        oCApp.frmmain.Show()
+        oCV_ProcList.Show()
+        ClickWithDialog(Of dlgGlobalSettings)(oCApp.frmmain.mnuExtrasOptionenEinstellungen, Sub(d) d.cmdOK.PerformClick())
+        Assert.True(oCV_ProcList.oForm.Enabled)
+        Assert.True(oCApp.frmmain.Enabled)
+    End Sub
+
+    ' Project > Reload processes: a changed time and a new process in the file are taken over
+    <Fact>
+    Public Sub ReloadTakesOverTheChangesInTheFile()
+        Dim sFile As String = Load()
+        Dim oSerializer As New V6_XMLSerialization.V6_XMLSerializer
+        Dim oProject As Project = oSerializer.ReadType(Of Project)(sFile)
+        oProject.processSection.CollectionOfProcesses(1).Time = "55"
+        oProject.processSection.CollectionOfProcesses.Add(New V6_XMLTypeModel_xp3.Process With {.ID = "P4", .Name = "Process 4", .Time = "12"})
+        oSerializer.WriteType(Of Project)(oProject, sFile)
+        oCApp.frmmain.Show()
+        ClickWithDialog(Of dlgLoadedProcessses)(oCApp.frmmain.mnuProjectUpdateFromE5, Sub(d) d.cmdOk.PerformClick())
+        Assert.Equal(55.0, Process("P2").dMaxTime)
+        Assert.Equal("Process 4", Process("P4").sName)
+        Assert.Equal(2, oCDAta.colProcessRelations.Count)
+    End Sub
+
+    ' Balancing > Product variants > Add product variant...: the file's one variant is loaded and listed as
+    ' assigned, none is left to add
+    <Fact>
+    Public Sub AddProductVariantOffersNoFurtherVariant()
+        Load()
+        oCApp.frmmain.Show()
+        Dim sLists As String = ""
+        ClickWithDialog(Of dlgLoadProductVariant)(oCApp.frmmain.mnuAddProductVariant, Sub(d)
+                                                                                         sLists = d.lvListViewNewPV.Items.Count & "/" & d.lvListViewAssignedPV.Items.Count
+                                                                                         d.btnQuit(1).PerformClick()
+                                                                                     End Sub)
+        Assert.Equal("0/1", sLists)
+    End Sub
+
+    ' Balancing > Product variants > Properties...: the weight column and the buttons lie inside the dialog
+    <Fact>
+    Public Sub ProductVariantPropertiesShowWeightAndButtons()
+        Load()
+        oCApp.frmmain.Show()
+        Dim bFits As Boolean
+        ClickWithDialog(Of dlgChangeActivePV)(oCApp.frmmain.mnuProcessGraphData, Sub(d)
+                                                                                     bFits = d.frFrame.ClientRectangle.Contains(d.Picture1.Bounds) And d.ClientRectangle.Contains(d.frFrame.Bounds) And d.ClientRectangle.Contains(d.btnCancel.Bounds)
+                                                                                     d.btnCancel.PerformClick()
+                                                                                 End Sub)
+        Assert.True(bFits)
+    End Sub
+
+End Class
+
+Partial Public Class StartTests
+
+    ' A first start (no stored window places) opens the main window on the whole screen, and Exit stores that
+    <Fact>
+    Public Sub FirstStartFillsTheScreen()
+        Dim oRun As RunResult = Run("/BDS:xml")
+        Dim sRegistry As String = File.ReadAllText(Path.Combine(oRun.sHome, ".winapi-registry"))
+        Assert.Contains("frmMDIMain\storedPosition" & vbTab & "width" & vbTab & "1" & vbTab & Screen.PrimaryScreen.Bounds.Width & "%00", sRegistry)
+    End Sub
+
+End Class
