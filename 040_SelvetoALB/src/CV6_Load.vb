@@ -192,7 +192,7 @@ errLabel:
         ' Build takes the successor before the predecessor.
         Call oTempRel.Build(sOIDReal, "", oTempSucc, oTempPred, enumRelation.REL_Normalrelation)
 
-        ' The key is a freshly requested temp OID, not the XML IDs of the two processes.
+        ' The key is a freshly requested temp OID (on a reload the kept one), not the XML IDs of the two processes.
         Call oData.colProcessRelations.Add(oTempRel, sOIDReal, Nothing, Nothing)
     End Sub
 
