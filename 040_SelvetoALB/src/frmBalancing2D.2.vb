@@ -40,8 +40,13 @@ Partial Friend Class frmBalancing2D
         If IsSomething(oCV_Balancing.oPointedNode) Then
             ' oCDWork and oCDStat are only set when a node is pointed at. Otherwise they stay
             ' Nothing when they are passed to the actions below.
-            oCDWork = oCViewController.GetObjectFromOID(CStr(oCV_Balancing.oPointedNode.Tag))
-            oCDStat = oCDWork.oStation
+            ' The station bar's node points at the station itself
+            If oCV_Balancing.oPointedNode.Properties.Item("UserData").Value = enumClassType.CT_WORKSTATIONTITLE Then
+                oCDStat = oCViewController.GetObjectFromOID(CStr(oCV_Balancing.oPointedNode.Tag))
+            Else
+                oCDWork = oCViewController.GetObjectFromOID(CStr(oCV_Balancing.oPointedNode.Tag))
+                oCDStat = oCDWork.oStation
+            End If
         End If
 
         ' Index values without a case here are ignored silently, unlike in DoContainerAreaAction.
