@@ -839,9 +839,10 @@ Friend Class CD_Process
     ''' <summary>
     ''' The relative start is the offset inside the workplace. The absolute start adds the
     ''' workplace's start for this variant: a relative 4.2 in a workplace starting at 30 gives 34.2.
-    ''' An unplaced process returns 0, the same value as a process placed at 0.
+    ''' An unplaced process returns 0, the same value as a process placed at 0. Without an argument the start is
+    ''' absolute, as CD_RelPWList's simulation compares it with the list start.
     ''' </summary>
-    Friend Function GetStartTime(Optional ByRef bAbsolute As Boolean = False) As Double
+    Friend Function GetStartTime(Optional ByRef bAbsolute As Boolean = True) As Double
         If IsSomething(m_oWorkplaceRelation) Then
             If bAbsolute Then
                 Return Math.Round(m_oWorkplaceRelation.dStartTime + oWorkplace.GetStartTime(oProductVariant, Nothing), 5)

@@ -164,7 +164,7 @@ ErrL0:
 
         ' Times are multiplied by 60 and joined with "|". For example, start 1.5 and duration
         ' 0.25 are stored as 90 and 15.
-        sInternalBalancingdataValue = oCMPASupport.gAddStringItem(sInternalBalancingdataValue, "|", gCDblToE5Str(oCDProcess.GetStartTime() * 60))
+        sInternalBalancingdataValue = oCMPASupport.gAddStringItem(sInternalBalancingdataValue, "|", gCDblToE5Str(oCDProcess.GetStartTime(False) * 60))
         sInternalBalancingdataValue = oCMPASupport.gAddStringItem(sInternalBalancingdataValue, "|", gCDblToE5Str(oCDProcess.dTime * 60))
         lStep = 20
         Call Me.Save.lSetAttribute(bdoRelation, oConfig.GetAttName(enumConfiguration.PT_PROC_RUNNINGON_PLANT, "nameshort", "nameshort"), sInternalBalancingdataValue)
