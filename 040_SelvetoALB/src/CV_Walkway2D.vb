@@ -1738,7 +1738,8 @@ nextMR2:            Next
 
         ' The label is updated for the last point too. A node, car and link are created only while
         ' the index is below the point count.
-        If lCurrItemIdx <= lPointCount Then
+        ' The walk back has taken the last points above, so its index is one past the list.
+        If lCurrItemIdx <= lPointCount + 1 Then
             Call setLabelText(lCurrItemIdx, lStepCounter, lPointCount, oWalkway)
         End If
 
@@ -1935,13 +1936,13 @@ ERROR_HANDLER:
         Dim oSize1 As SizeF
 
         Select Case oCDAta.oLine.eBodyDirection
-            Case enumBodyDirection.BD_UP
-                strFileName = "balancing_cart.gif"
-            Case enumBodyDirection.BD_LEFT
-                strFileName = "balancing_cart360.gif"
-            Case enumBodyDirection.BD_DOWN
-                strFileName = "balancing_cart180.gif"
             Case enumBodyDirection.BD_RIGHT
+                strFileName = "balancing_cart.gif"
+            Case enumBodyDirection.BD_UP
+                strFileName = "balancing_cart360.gif"
+            Case enumBodyDirection.BD_LEFT
+                strFileName = "balancing_cart180.gif"
+            Case enumBodyDirection.BD_DOWN
                 strFileName = "balancing_cart90.gif"
         End Select
 

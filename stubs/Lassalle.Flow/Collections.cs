@@ -166,7 +166,8 @@ namespace Lassalle.Flow
         /// <summary>Loads the picture from the file; the file name is its key for IndexOf.</summary>
         public int Add(string fileName)
         {
-            int index = Add(Image.FromFile(fileName));
+            // read through System.IO (Mono's MONO_IOMAP maps the program's backslash paths there, not in GDI+)
+            int index = Add(Image.FromStream(new System.IO.MemoryStream(System.IO.File.ReadAllBytes(fileName))));
             keys[index] = fileName;
             return index;
         }
