@@ -414,7 +414,7 @@ Partial Class CV_Balancing2D
         ' modes not listed here leave Hidden as it was.
         For Each oLink As Link In oNode.InLinks
             Select Case Me.eViewModeALBZeit
-                Case enumViewMode.VM_FIXEDWIDTH
+                Case enumViewMode.VM_MAXTIME
                     If oProcess.oProductVariant.bActive Then
                         oLink.Hidden = False
                     Else
@@ -428,7 +428,7 @@ Partial Class CV_Balancing2D
                     End If
 
                 ' In compare and fixed-length modes these links are always hidden.
-                Case enumViewMode.V_COMPARE
+                Case enumViewMode.VM_TIME
                     oLink.Hidden = True
 
                 Case enumViewMode.VM_FIXEDLENGTH
@@ -445,7 +445,7 @@ Partial Class CV_Balancing2D
 
             Select Case Me.eViewModeALBZeit
 
-                Case enumViewMode.VM_FIXEDWIDTH
+                Case enumViewMode.VM_MAXTIME
                     If oProcess.oProductVariant.bActive Then
                         oLink.Hidden = False
                     Else
@@ -456,7 +456,7 @@ Partial Class CV_Balancing2D
                         End If
                     End If
 
-                Case enumViewMode.V_COMPARE
+                Case enumViewMode.VM_TIME
                     oLink.Hidden = True
 
                 Case enumViewMode.VM_FIXEDLENGTH

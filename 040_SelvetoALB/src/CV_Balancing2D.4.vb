@@ -41,7 +41,7 @@ Partial Friend Class CV_Balancing2D
                 'Setzen der Größe abhängig vom gewählten Modus
                 Select Case eViewModeALBZeit
 
-                    Case enumViewMode.VM_MOVTIME
+                    Case enumViewMode.VM_FIXEDLENGTH
 
                         'Länge: Fixe Breite
                         lLength = oGlobalSettings.dDefaultNodeWidth
@@ -61,7 +61,7 @@ Partial Friend Class CV_Balancing2D
                         lNoPro = oStation.GetSequenceNumber()
                         oPosPROZuschl.Y = lProcessHeight * IIf(gIsGerade(lNoPro), 0.5, -0.5)
 
-                    Case enumViewMode.VM_SEQTIME
+                    Case enumViewMode.VM_TIME
 
                         'Länge: Minimal-taktzeit (Kapselung)
                         lLength = oProcess.dTime * dScaleFactor * oProcess.oProductVariant.dWeight
@@ -83,7 +83,7 @@ Partial Friend Class CV_Balancing2D
                 'Setzen der Größe abhängig vom gewählten Modus 
                 Select Case eViewModeALBZeit
 
-                    Case enumViewMode.VM_MOVTIME
+                    Case enumViewMode.VM_FIXEDLENGTH
 
                         'Länge: Fixe Breite
                         lLength = oGlobalSettings.dDefaultNodeWidth
@@ -102,7 +102,7 @@ Partial Friend Class CV_Balancing2D
                         oPosPRO.X = oStation.pGeometry.X + oProcess.dGetMaxTimeStartTime * dScaleFactor
                         oPosPROZuschl.Y = dPosNY_PV + (lProcessHeight * (oProcess.oProductVariant.GetVisibleSequence - 1) * 1.2) + 0.5 * lProcessHeight
 
-                    Case enumViewMode.VM_SEQTIME
+                    Case enumViewMode.VM_TIME
 
                         'Länge: Minimal-taktzeit (Kapselung)
                         lLength = oProcess.dTime * dScaleFactor

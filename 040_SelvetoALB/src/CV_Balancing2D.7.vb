@@ -164,13 +164,13 @@ lRetry:
 					Else
 						oForm.ShowLinks(oNode, True)
 					End If
-				Case enumViewMode.VM_CUMULATED 
+				Case enumViewMode.VM_TIME 
 					If oProcess.bIsMaxCarProcess Then
 						oForm.ShowLinks(oNode, True)
 					Else
 						oForm.ShowLinks(oNode, True)
 					End If
-				Case enumViewMode.VM_CURRENT 
+				Case enumViewMode.VM_FIXEDLENGTH 
 					oForm.ShowLinks(oNode, True)
 			End Select
 		End If

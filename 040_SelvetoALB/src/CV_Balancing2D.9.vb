@@ -199,9 +199,9 @@ ErrHandler:
 		
 		' Values not listed leave the button captions as they are.
 		Select Case oCV_Balancing.eViewModeALBZeit
-			Case enumViewMode.VM_PROPERWIDTH
+			Case enumViewMode.VM_MAXTIME
                 oCApp.frmmain.cmdAVOBreite.Text = TT("100%")
-			Case enumViewMode.VM_NORMALLENGTH
+			Case enumViewMode.VM_TIME
                 oCApp.frmmain.cmdAVOBreite.Text = TT("Normal")
 			Case enumViewMode.VM_FIXEDLENGTH
                 oCApp.frmmain.cmdAVOBreite.Text = TT("Fixed")

@@ -382,8 +382,6 @@ Partial Friend Class CV_Balancing2D
 
                         Case enumClassType.CT_CONTAINER_AREA
 
-						Case enumClassType.CT_RADIO
-
                             oContainerArea = CType(oObjectType, CD_ContainerArea)
 
                             If oContainerArea.eSide = enumSide.S_RIGHT Then
@@ -764,11 +762,6 @@ Partial Friend Class CV_Balancing2D
 							modMain.oCV_Balancing.SetScrollZoom(-10000, 0, xFactor, 4)
 
 						End If
-
-				' The previous zoom is kept untouched.
-				Case enumBalancing2DZoomModes.SB_OLD_ZOOM
-
-						Exit Sub
 
 					End Select
 

@@ -1212,7 +1212,7 @@ ShowList:
                     ' and 0.5 min at weight 1, the height is 500 and the top is 6395 - 1500 - 500
                     ' = 4395.
                     Select Case eViewModeALBZeit
-                        Case enumViewMode.VM_SEQUENZ
+                        Case enumViewMode.VM_FIXEDLENGTH
 
                             iHeight = CInt(oGlobalSettings.dDefaultNodeWidth)
                             ' Sequence mode ignores times and stacks blocks of the default node
@@ -1254,7 +1254,7 @@ ShowList:
                     End If
 
                     Select Case eViewModeALBZeit
-                        Case enumViewMode.VM_SEQUENZ
+                        Case enumViewMode.VM_FIXEDLENGTH
 
                             iHeight = CInt(oGlobalSettings.dDefaultNodeWidth)
                             oPoint.Y = CInt(m_OffsetY - (((oProcess.oWorkplace.GetSequenceNumber(oProcess)) - 1) * iHeight) - iHeight)

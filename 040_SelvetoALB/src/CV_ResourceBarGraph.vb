@@ -831,7 +831,7 @@ Err_Handler:
         'because it is 100% cycle process.
         pLPoint.X = CInt(m_OffsetX + 60 + iWPindex * m_WorkingUnitWidth + m_WorkingUnitWidth / 2 - iHeight / 2)
         Select Case Me.eViewModeALBZeit
-          Case modMain.enumViewMode.VM_EXACTTIME
+          Case modMain.enumViewMode.VM_FIXEDLENGTH
             iWPOffset = CInt((oGlobalSettings.dDefaultNodeWidth))
           Case modMain.enumViewMode.VM_MAXTIME
             ' In average mode only max-car processes get a height, weighted by the variant's
@@ -863,7 +863,7 @@ Err_Handler:
         End If
 
         Select Case Me.eViewModeALBZeit
-          Case modMain.enumViewMode.VM_EXACTTIME
+          Case modMain.enumViewMode.VM_FIXEDLENGTH
             iWPOffset = CInt((oGlobalSettings.dDefaultNodeWidth))
             pLPoint.Y = CInt(m_OffsetY - ((oProcess.oWorkplace.GetSequenceNumber(oProcess) - 1) * iWPOffset) - iWPOffset)
           Case modMain.enumViewMode.VM_MAXTIME

@@ -124,10 +124,10 @@ Friend Class CV_ViewSupport
                 Or eViewType <> enumView.V_ALB And eViewType <> enumView.V_BARGRAPH Then
                 ' Process modes other than the two listed leave FillColor unchanged.
                 Select Case oCV_Balancing.eProcessModeALBZeit
-                    Case enumProcessMode.PM_ALB_TIME
+                    Case enumProcessMode.PM_HEIGHT
                         .FillColor = ColorTranslator.FromWin32(CInt(oProc.GetHeightColor(eViewType)))
 
-                    Case enumProcessMode.PM_NORMAL
+                    Case enumProcessMode.PM_WORKAREA
                         .FillColor = ColorTranslator.FromWin32(CInt(oProc.GetFillColor(eViewType)))
                 End Select
             Else

@@ -1808,11 +1808,11 @@ ERROR_HANDLER:
         For Each inLink In oNode.InLinks
             ' Links are visible only in edit mode. In every mode they can never be selected.
             Select Case eViewModeALBZeit
-                Case enumViewMode.VM_EDIT
+                Case enumViewMode.VM_FIXEDLENGTH
                     inLink.Hidden = False
                 Case enumViewMode.VM_TIME
                     inLink.Hidden = True
-                Case enumViewMode.VM_REPLAY
+                Case enumViewMode.VM_MAXTIME
                     inLink.Hidden = True
             End Select
             inLink.Selected = False
@@ -1822,11 +1822,11 @@ ERROR_HANDLER:
         Dim outLink As Link
         For Each outLink In oNode.OutLinks
             Select Case eViewModeALBZeit
-                Case enumViewMode.VM_EDIT
+                Case enumViewMode.VM_FIXEDLENGTH
                     outLink.Hidden = False
                 Case enumViewMode.VM_TIME
                     outLink.Hidden = True
-                Case enumViewMode.VM_REPLAY
+                Case enumViewMode.VM_MAXTIME
                     outLink.Hidden = True
             End Select
             outLink.Selected = False
@@ -1854,7 +1854,7 @@ ERROR_HANDLER:
             ' The fill mode is read from oCV_Balancing, not from this view's own
             ' eProcessModeALBZeit.
             Select Case oCV_Balancing.eProcessModeALBZeit
-                Case enumProcessMode.PM_WALKWAY_TIME
+                Case enumProcessMode.PM_HEIGHT
                     .FillColor = ColorTranslator.FromWin32(oProc.GetHeightColor(eViewType))
                 Case enumProcessMode.PM_WORKAREA
                     .FillColor = ColorTranslator.FromWin32(oProc.GetFillColor(eViewType))
@@ -2107,7 +2107,7 @@ ERROR_HANDLER:
         dScaleFactor = CSng(oCDAta.oCSettings.oProject.DefaultStationLength / oProcess.oWorkplace.oStation.dCycleTime(oCDAta.GetActiveModel))
 
         Select Case eViewModeALBZeit
-            Case enumViewMode.VM_EDIT
+            Case enumViewMode.VM_FIXEDLENGTH
                 lWidth = CInt(oGlobalSettings.dDefaultNodeWidth)
                 oPoint.X = oPosWSWP.pGeometry.X + (oProcess.oWorkplace.GetSequenceNumber(oProcess) - 1) * lWidth
                 oPoint.Y = CInt(dOffSet + lHeight * (oProcess.oProductVariant.GetSequence - 1) * 1.2 + 0.5 * lHeight)
@@ -2115,7 +2115,7 @@ ERROR_HANDLER:
                 lWidth = CInt(oProcess.dMaxTime * dScaleFactor)
                 oPoint.X = CInt(oPosWSWP.pGeometry.X + oProcess.dGetMaxTimeStartTime * dScaleFactor)
                 oPoint.Y = CInt(dOffSet + lHeight * (oProcess.oProductVariant.GetSequence - 1) * 1.2 + 0.5 * lHeight)
-            Case enumViewMode.VM_REPLAY
+            Case enumViewMode.VM_MAXTIME
                 ' In replay, a process start is drawn as a bar for its time. Every other point
                 ' becomes a 1x1 marker, shifted down by half the default node height.
                 If Not bTimeVisibled Then

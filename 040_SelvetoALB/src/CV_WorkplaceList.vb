@@ -213,11 +213,11 @@ Friend Class CV_WorkplaceList
 					' The unweighted view also uses weighted sums, and any other mode leaves eMode
 					' at its default.
 					Select Case oCV_Balancing.eViewModeALBZeit
-						Case enumViewMode.VM_UNWEIGHTED
+						Case enumViewMode.VM_FIXEDLENGTH
 							eMode = enumTimeSumType.TST_WEIGHTED
 						Case enumViewMode.VM_TIME
 							eMode = enumTimeSumType.TST_WEIGHTED
-						Case enumViewMode.VM_MAXCAR
+						Case enumViewMode.VM_MAXTIME
 							eMode = enumTimeSumType.TST_MAXCAR
 					End Select
                     .txtIdleTime.Text = m_oWorkplace.GetIdleTime(oProductVariant.sOID, eMode).ToString("0.000")

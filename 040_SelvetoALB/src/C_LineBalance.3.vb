@@ -120,10 +120,10 @@ Partial Friend Class C_LineBalance
         ''' SORT PROCESS LIST DECEND. TO RANKING VALUE '''
         '''**********************************************************
         Select Case oCDAta.oCSettings.oBalancing.eProcSelection
-            Case enumProcessSelection.SR_WEIGHT_COMBINED, enumProcessSelection.SR_WEIGHT_MAX
+            Case enumProcessSelection.SR_WEIGHT_SUM, enumProcessSelection.SR_WEIGHT_MAX
                 ' Weight-based modes sort with True, and the way-time mode sorts with False.
                 colProcSorted = lSortProcesses(oProductVariant.collProcessGraph, True)
-            Case enumProcessSelection.SR_WAY_TIME
+            Case enumProcessSelection.SR_RANDOM
                 colProcSorted = lSortProcesses(oProductVariant.collProcessGraph, False)
             Case Else
         End Select

@@ -172,7 +172,7 @@ Partial Friend Class frmBalancing2D
 
     Private Sub lMoveToOldPosition(ByRef oNode As Node, ByRef eClassType As enumClassType)
         Select Case eClassType
-            Case enumClassType.CT_AUTOID_VEHICLE_OPERATION
+            Case enumClassType.CT_PROCESS
 
                 'A moved AVO
                 If m_pAVO_OID = oNode.Tag Then
@@ -187,10 +187,7 @@ Partial Friend Class frmBalancing2D
             ' These node types need no restore and pass through without action. Any other type
             ' reaches gDebugStop.
             Case enumClassType.CT_STATION
-            Case enumClassType.CT_MATERIAL
-            Case enumClassType.CT_PART_ITEM
-            Case enumClassType.CT_TOOL
-            Case enumClassType.CT_USER
+            Case enumClassType.CT_CONTAINER
             Case enumClassType.CT_WORKPLACE
             Case Else
                 'the item was represented by a node, so it must be one of the upper types

@@ -90,9 +90,9 @@ Partial Friend Class frmBalancing2D
 
             Select Case eNodeType
 
-                Case modMain.enumClassType.CT_BOARD, modMain.enumClassType.CT_LINE, modMain.enumClassType.CT_WORKPLACE
+                Case modMain.enumClassType.CT_WORKSTATIONTITLE, modMain.enumClassType.CT_LINE, modMain.enumClassType.CT_WORKPLACE
                     GoTo lMoveToOldPosition
-                Case modMain.enumClassType.CT_SHELF
+                Case modMain.enumClassType.CT_CONTAINER
 
                     oShelfNode = dTest
                     oContainerMR = oCViewController.GetObjectFromOID(dTest.Tag)
@@ -298,9 +298,9 @@ lMoveToOldPosition:
             End If
             eNodeType = dTest.Properties("UserData").Value
             Select Case eNodeType
-                Case modMain.enumClassType.CT_BOARD, modMain.enumClassType.CT_LINE, modMain.enumClassType.CT_WORKPLACE
+                Case modMain.enumClassType.CT_WORKSTATIONTITLE, modMain.enumClassType.CT_LINE, modMain.enumClassType.CT_WORKPLACE
                     GoTo lMoveToOldPosition
-                Case modMain.enumClassType.CT_SHELF
+                Case modMain.enumClassType.CT_CONTAINER
 
                     oShelfNode = dTest
                     oContainerMR = oCViewController.GetObjectFromOID(dTest.Tag)

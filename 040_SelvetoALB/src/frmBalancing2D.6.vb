@@ -47,7 +47,7 @@ Partial Friend Class frmBalancing2D
         bIsRotated = False
 
         Select Case lClassType
-            Case enumClassType.CT_CONTAINER  'container
+            Case enumClassType.CT_CONTAINER_AREA  'container
                 sOID = CStr(cvPointedNode.Tag)
                 cArea = oCViewController.GetObjectFromOID(sOID)
                 If IsSomething(cArea) Then
@@ -122,7 +122,7 @@ Partial Friend Class frmBalancing2D
                     Me.mnuContainerAreaPopUp.Show(Me, x, y)
                 End If
 
-            Case enumClassType.CT_EMPTY_CONTAINER_AREA  'Empty container area
+            Case enumClassType.CT_LOCKED_AREA  'Empty container area
                 Me.mnuContainerAreaPopUpLockAll.Enabled = False
                 Me.mnuContainerAreaPopUpRelease.Enabled = True
                 Me.mnuContainerAreaPopUpRotatePartbins.Enabled = False
@@ -149,7 +149,7 @@ Partial Friend Class frmBalancing2D
                 Me.mnuContainerAreaPopUp.Show(Me, x, y)
             ' Shelf and container relations share one menu; a relation that is neither leaves the
             ' shelf and graphic entries as they were.
-            Case enumClassType.CT_MATERIALRELATION, enumClassType.CT_MATERIALRELATION  'material
+            Case enumClassType.CT_CONTAINER  'material
                 cmContainers = oCViewController.GetObjectFromOID(CStr(cvPointedNode.Tag))
 
                 If cmContainers.bIsShelf Then
@@ -379,9 +379,6 @@ Partial Friend Class frmBalancing2D
 
                 mnuStationPopUp.Show(Me, x, y)
 
-            ' Shelves, like walkways, get no popup.
-            Case enumClassType.CT_SHELF
-
             Case enumClassType.CT_PROCESS
                 currProc = oCViewController.GetObjectFromOID(CStr(cvPointedNode.Tag))
                 Dim mAreaSide As CD_MaterialRelation
@@ -432,8 +429,6 @@ Partial Friend Class frmBalancing2D
 
                 mnuProcessPopUp.Show(Me, x, y)
 
-            Case enumClassType.CT_WALKWAY
-                Exit Select
             Case Else
                 mnuPopUpStationTools.Enabled = False
 

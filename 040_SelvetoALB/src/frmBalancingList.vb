@@ -260,7 +260,7 @@ ErrorHandler:
                     oCViewController.Modify(act)
 
                     '=== Open the Move To... dialog box ===
-                Case enumAction.A_MOVE_TO
+                Case enumAction.A_PROCESSESMOVE
                     oCV_ListBalancing.ShowMoveToDlg()
                     Me.Focus()
 
@@ -314,7 +314,7 @@ ErrorHandler:
         DoStationAction(enumAction.A_DELETE + 1)
     End Sub
     Private Sub mnuPopUpListALBMoveTo_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuPopUpListALBMoveTo.Click
-        DoStationAction(enumAction.A_MOVE_TO + 1)
+        DoStationAction(enumAction.A_PROCESSESMOVE + 1)
     End Sub
     Private Sub mnuPopUpListALBLockWorkplace_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuPopUpListALBLockArbeitsplatz.Click
         DoStationAction(enumAction.A_LOCK + 1)
@@ -448,7 +448,7 @@ ErrorHandler:
                                 Dim oProcess As CD_Process = oObj
 
                                 '''''Unbalance Process
-                                bMoveTo = False
+                                bMoveTo = True
                                 If Not oProcess Is Nothing Then
                                     bIsStandardProcess = oProcess.bIsStandardProcess
                                 End If
@@ -502,7 +502,7 @@ ErrorHandler:
 
                     'Display Menu With Production Data
                     TranslateContextMenu(Me.mnuListALBPopUp)
-                    ShowPopup(bInsStation, bDelStation, bDriftIns, bDriftIns, bDriftDel, bProcUnbl, bProcHighlight, bTools, e.X, e.Y)
+                    ShowPopup(bInsStation, bDelStation, bMoveTo, bDriftIns, bDriftDel, bProcUnbl, bProcHighlight, bTools, e.X, e.Y)
 
                 Else
 

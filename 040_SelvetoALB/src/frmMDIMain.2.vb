@@ -195,19 +195,19 @@ Partial Friend Class frmMDIMain
 
         ' 2013-05-23 #1231
         Select Case oCV_Balancing.eViewModeALBZeit
-            Case enumViewMode.VM_FIXEDLENGTH
+            Case enumViewMode.VM_NOTHING
                 mnuAnsALBZeit.Enabled = True
-                mnuAnsALBVor.Enabled = True
-                mnuAnsALBMaxZeit.Enabled = True
-            Case enumViewMode.VM_TIME
-                mnuAnsALBZeit.Enabled = True
-                mnuAnsALBVor.Enabled = True
-                mnuAnsALBMaxZeit.Enabled = False
-            Case enumViewMode.VM_SPEEDADJ
-                mnuAnsALBZeit.Enabled = False
                 mnuAnsALBVor.Enabled = True
                 mnuAnsALBMaxZeit.Enabled = True
             Case enumViewMode.VM_MAXTIME
+                mnuAnsALBZeit.Enabled = True
+                mnuAnsALBVor.Enabled = True
+                mnuAnsALBMaxZeit.Enabled = False
+            Case enumViewMode.VM_TIME
+                mnuAnsALBZeit.Enabled = False
+                mnuAnsALBVor.Enabled = True
+                mnuAnsALBMaxZeit.Enabled = True
+            Case enumViewMode.VM_FIXEDLENGTH
                 mnuAnsALBZeit.Enabled = True
                 mnuAnsALBVor.Enabled = False
                 mnuAnsALBMaxZeit.Enabled = True
@@ -215,13 +215,13 @@ Partial Friend Class frmMDIMain
 
         'new on 02-10-2011
         Select Case oCV_Balancing.eProcessModeALBZeit
-            Case enumProcessMode.PM_MIXED
+            Case enumProcessMode.PM_NOTHING
                 mnuAnsALBHeight.Enabled = True
                 mnuAnsAlbWorkArea.Enabled = True
-            Case enumProcessMode.PM_HEIGHT
+            Case enumProcessMode.PM_WORKAREA
                 mnuAnsALBHeight.Enabled = True
                 mnuAnsAlbWorkArea.Enabled = False
-            Case enumProcessMode.PM_WORKAREA
+            Case enumProcessMode.PM_HEIGHT
                 mnuAnsALBHeight.Enabled = False
                 mnuAnsAlbWorkArea.Enabled = True
         End Select

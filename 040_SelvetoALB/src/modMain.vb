@@ -39,10 +39,6 @@ Module modMain
         PM_NOTHING = 0
         PM_WORKAREA
         PM_HEIGHT
-        PM_ALB_TIME
-        PM_NORMAL
-        PM_WALKWAY_TIME
-        PM_MIXED
     End Enum
 
     ''' <summary>
@@ -69,7 +65,6 @@ Module modMain
         ZM_WITHOUT_MATERIAL_AREA
         ZM_WHOLE_WIDTH
         ZM_ALL
-        SB_OLD_ZOOM
     End Enum
 
     Public Enum enumTSAOptions
@@ -158,21 +153,6 @@ Module modMain
         VM_MAXTIME
         VM_TIME
         VM_FIXEDLENGTH
-        VM_EDIT
-        VM_REPLAY
-        VM_FIXEDWIDTH
-        VM_SEQTIME
-        VM_EXACTTIME
-        V_COMPARE
-        VM_SEQUENZ
-        VM_MOVTIME
-        VM_CUMULATED
-        VM_CURRENT
-        VM_MAXCAR
-        VM_NORMALLENGTH
-        VM_PROPERWIDTH
-        VM_SPEEDADJ
-        VM_UNWEIGHTED
     End Enum
 
     ''' <summary>
@@ -338,7 +318,6 @@ Module modMain
         A_ASSIGN_WORKINGUNIT_TO_STATION
         A_DIRECTION_CLICK
         A_REARRANGE_MATAREA
-        A_MOVE_TO
         A_TOOLS_VIEW
         A_MOVE_SUBPROCESS
         ACT_COPY
@@ -389,10 +368,8 @@ Module modMain
         CLASSTYPECONST_WORKAREA
         CT_BARGRAPH
         CT_ANNOTATION
-        CT_SHELF
         CT_QUEUEAREA
         CT_RESOURCE
-        CT_BOARD
         CT_MATERIALFLOW
         CT_AGENTGROUP
         CT_MATERIALCONTROL
@@ -401,15 +378,7 @@ Module modMain
         CT_CONTROL
         CT_CONNECTION
         CT_STORE
-        CT_RADIO
-        CT_TOOL
-        CT_USER
-        CT_WALKWAY
-        CT_MATERIAL
-        CT_PART_ITEM
-        CT_AUTOID_VEHICLE_OPERATION
         CT_STATION_GROUP
-        CT_EMPTY_CONTAINER_AREA
     End Enum
 
     ''' <summary>
@@ -651,8 +620,6 @@ Module modMain
         SR_WEIGHT_SUM
         SR_WEIGHT_MAX
         SR_RANDOM
-        SR_WEIGHT_COMBINED
-        SR_WAY_TIME
     End Enum
 
     Public Enum enumConfiguration
