@@ -125,8 +125,10 @@ Partial Friend Class dlgProjectSettings
         Dim oCfgFact As ERGOPLANDOIMPLLib.EPConfigFactory
         oCfgFact = oCDataMan.oCE5_Client.GetConfigFactory
 
-        oDOProjectRoot = oCDataMan.oCE5_Client.oBDO_Project.GetAttribute("ergoplantypeset")
-        oTypeColl = oDOProjectRoot.GetChildren("ergoplantype")
+        If Not oCDataMan.oCE5_Client.oBDO_Project Is Nothing Then
+            oDOProjectRoot = oCDataMan.oCE5_Client.oBDO_Project.GetAttribute("ergoplantypeset")
+            oTypeColl = oDOProjectRoot.GetChildren("ergoplantype")
+        End If
 
         'Limit due to solver
         If Not oTypeColl Is Nothing Then
