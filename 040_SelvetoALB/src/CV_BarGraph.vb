@@ -2187,14 +2187,14 @@ ShowList:
     ' @Returns: skalierte Koordinate in Pixel
     ' @Args: zu skalierende Koordinate, Datenobjekt
     Private Function lScaleViewYCoordinate(ByVal lCoordinate As Integer, ByRef oObjectType As _CDDataObject) As Integer
-        ' Returns pixels. SB_NONE, SB_WALK and factors up to 1 leave the coordinate unscaled, and
+        ' Returns pixels. SB_NONE and factors up to 1 leave the coordinate unscaled, and
         ' negative results become 0.
         lScaleViewYCoordinate = lCoordinate
 
         Dim lScalePosition As Integer
 
         Select Case eBalancing2DScaleMode
-            Case Is = enumBalancing2DScaleModes.SB_WALK
+            Case Is = enumBalancing2DScaleModes.SB_NONE
 
             Case Is = enumBalancing2DScaleModes.SB_BALANCING2D_WHOLEVIEW
 
@@ -2232,12 +2232,12 @@ ShowList:
                     End If
                 End If
 
-            ' In VARIANCE mode only the listed classes are repositioned. Station groups and other
+            ' In WORKPLACES_ONLY mode only the listed classes are repositioned. Stations and other
             ' classes keep the coordinate.
-            Case Is = enumBalancing2DScaleModes.SB_BALANCING2D_VARIANCE
+            Case Is = enumBalancing2DScaleModes.SB_WORKPLACES_ONLY
                 If dBalancing2DScaleFactor > 1 Then
                     Select Case oObjectType.eClass
-                        Case enumClassType.CT_STATION_GROUP
+                        Case enumClassType.CT_STATION
                         Case enumClassType.CT_CONTAINER_AREA
                             With CType(oObjectType, CD_ContainerArea)
 
@@ -2323,14 +2323,14 @@ ShowList:
         lScaleViewXCoordinate = lCoordinate
 
         Select Case eBalancing2DScaleMode
-            Case Is = enumBalancing2DScaleModes.SB_WALK
+            Case Is = enumBalancing2DScaleModes.SB_NONE
 
             Case Is = enumBalancing2DScaleModes.SB_BALANCING2D_WHOLEVIEW
                 If dBalancing2DScaleFactor > 1 Then
                     lScaleViewXCoordinate = CInt(lCoordinate * dBalancing2DScaleFactor)
                 End If
 
-            Case Is = enumBalancing2DScaleModes.SB_BALANCING2D_VARIANCE
+            Case Is = enumBalancing2DScaleModes.SB_WORKPLACES_ONLY
 
         End Select
         Return CInt(VB6.TwipsToPixelsX(lScaleViewXCoordinate))

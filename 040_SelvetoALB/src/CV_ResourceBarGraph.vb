@@ -528,15 +528,15 @@ Anzeige_Einblenden:
         oStation = oElement.DataObject
 
         Select Case oElement.Hint
-          Case modMain.enumHint.H_COLWORKINGUNIT_CHANGED
+          Case modMain.enumHint.H_UPDATE
             Call m_dictChanges.RemoveObject(oStation)
             For Each oWorkplace In oStation.collWorkPlace
             Next
-          Case modMain.enumHint.H_STATIONSPARALLEL_CHANGED
+          Case modMain.enumHint.H_INSERT
             ' lUpdateAll redraws everything and clears m_dictChanges, so the scan stops.
             Call lUpdateAll()
             Exit For
-          Case modMain.enumHint.H_STATIONNAME_CHANGED
+          Case modMain.enumHint.H_DELETE
             Call lUpdateAll()
             Exit For
 

@@ -1877,9 +1877,8 @@ ERROR_HANDLER:
             End If
 
             Select Case eViewType
-                Case enumView.V_LAYOUT
+                Case enumView.V_WALKWAY2D
                     .Properties.Item("Marked").Value = True
-                Case enumView.V_WEB
             End Select
 
             ' The text set above is cleared and rebuilt from the flags. With both flags on the

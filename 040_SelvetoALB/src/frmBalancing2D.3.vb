@@ -72,7 +72,7 @@ Partial Friend Class frmBalancing2D
 						
 					Case enumClassType.CT_QUEUEAREA
 						
-					Case enumClassType.CT_RESOURCE
+					Case enumClassType.CT_LOCKED_AREA
 						
 					Case Else
 						gReportError("AddFlowALB_DblClick", 9999, "Unbekanntes Knotenobjekt")
@@ -451,7 +451,7 @@ ErrorHandler:
 						
 					Case enumClassType.CT_QUEUEAREA
 						
-					Case enumClassType.CT_RESOURCE
+					Case enumClassType.CT_LOCKED_AREA
 						If oFeature.IsNewLockedArea Then oNode.Selected = False
 						
 				End Select

@@ -54,8 +54,6 @@ Module modMain
         SB_NONE = 0
         SB_WORKPLACES_ONLY
         SB_BALANCING2D_WHOLEVIEW
-        SB_WALK
-        SB_BALANCING2D_VARIANCE
     End Enum
 
     Public Enum enumBalancing2DZoomModes
@@ -110,9 +108,6 @@ Module modMain
         H_UPDATE
         H_DELETE
         H_INSERT
-        H_COLWORKINGUNIT_CHANGED
-        H_STATIONSPARALLEL_CHANGED
-        H_STATIONNAME_CHANGED
     End Enum
 
     Public Enum enumViewModeMixMode
@@ -144,8 +139,6 @@ Module modMain
         V_RES_LIST
         V_WORKPLACETOOLLIST
         V_MULTI_RELATION
-        V_LAYOUT
-        V_WEB
     End Enum
 
     Public Enum enumViewMode
@@ -378,7 +371,6 @@ Module modMain
         CT_CONTROL
         CT_CONNECTION
         CT_STORE
-        CT_STATION_GROUP
     End Enum
 
     ''' <summary>

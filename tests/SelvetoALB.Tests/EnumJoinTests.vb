@@ -12,17 +12,17 @@ Imports Lassalle.Flow
 ''' </summary>
 Partial Public Class XmlModeTests
 
-    ' A load without the 2D view of an earlier load
-    Private Shared Sub LoadAlone()
-        If oCV_Balancing.Visible Then oCV_Balancing.oForm.Hide()
-        Load()
-    End Sub
-
-    ' View > Balancing, as the start opens it on the loaded project
-    Private Shared Sub ShowBalancing()
+    ' View > Balancing, as the start opens it on the loaded project; hidden again after the job, so
+    ' that the next load does not update it
+    Private Shared Sub InBalancingView(ByVal oJob As Action)
         oCApp.frmmain.Show()
         oCV_Balancing = New CV_Balancing2D
         oCV_Balancing.Show("", "", "", "", "")
+        Try
+            oJob()
+        Finally
+            oCV_Balancing.oForm.Hide()
+        End Try
     End Sub
 
     Private Shared Function ProcessNode(ByVal sID As String) As Node
@@ -40,30 +40,32 @@ Partial Public Class XmlModeTests
     ' Balancing > Process Length > Fix, Weighted Time, Max Time: the balanced process keeps a length in each
     <Fact>
     Public Sub BalancedProcessHasALengthInEachProcessLengthMode()
-        LoadAlone()
+        Load()
         MoveProcess("P2", Workplace(1, 1))
-        ShowBalancing()
-        For Each oItem As ToolStripMenuItem In {oCApp.frmmain.mnuAnsALBVor, oCApp.frmmain.mnuAnsALBZeit, oCApp.frmmain.mnuAnsALBMaxZeit}
-            oCApp.frmmain.mnuALB_Click(Nothing, EventArgs.Empty)
-            Assert.True(oItem.Enabled)
-            oItem.PerformClick()
-            Assert.True(ProcessNode("P2").Size.Width > 0)
-        Next
+        InBalancingView(Sub()
+                            For Each oItem As ToolStripMenuItem In {oCApp.frmmain.mnuAnsALBVor, oCApp.frmmain.mnuAnsALBZeit, oCApp.frmmain.mnuAnsALBMaxZeit}
+                                oCApp.frmmain.mnuALB_Click(Nothing, EventArgs.Empty)
+                                Assert.True(oItem.Enabled)
+                                oItem.PerformClick()
+                                Assert.True(ProcessNode("P2").Size.Width > 0)
+                            Next
+                        End Sub)
     End Sub
 
     ' Balancing > Process Color > Height, then Work area
     <Fact>
     Public Sub ProcessColourModesAreChosenFromTheMenu()
-        LoadAlone()
-        ShowBalancing()
-        oCApp.frmmain.mnuALB_Click(Nothing, EventArgs.Empty)
-        Assert.True(oCApp.frmmain.mnuAnsALBHeight.Enabled)
-        oCApp.frmmain.mnuAnsALBHeight.PerformClick()
-        Assert.Equal(enumProcessMode.PM_HEIGHT, oCV_Balancing.eProcessModeALBZeit)
-        oCApp.frmmain.mnuALB_Click(Nothing, EventArgs.Empty)
-        Assert.True(oCApp.frmmain.mnuAnsAlbWorkArea.Enabled)
-        oCApp.frmmain.mnuAnsAlbWorkArea.PerformClick()
-        Assert.Equal(enumProcessMode.PM_WORKAREA, oCV_Balancing.eProcessModeALBZeit)
+        Load()
+        InBalancingView(Sub()
+                            oCApp.frmmain.mnuALB_Click(Nothing, EventArgs.Empty)
+                            Assert.True(oCApp.frmmain.mnuAnsALBHeight.Enabled)
+                            oCApp.frmmain.mnuAnsALBHeight.PerformClick()
+                            Assert.Equal(enumProcessMode.PM_HEIGHT, oCV_Balancing.eProcessModeALBZeit)
+                            oCApp.frmmain.mnuALB_Click(Nothing, EventArgs.Empty)
+                            Assert.True(oCApp.frmmain.mnuAnsAlbWorkArea.Enabled)
+                            oCApp.frmmain.mnuAnsAlbWorkArea.PerformClick()
+                            Assert.Equal(enumProcessMode.PM_WORKAREA, oCV_Balancing.eProcessModeALBZeit)
+                        End Sub)
     End Sub
 
     ' Balancing > Recalculate... with each selection rule of dlgBalancingSettings
@@ -72,7 +74,7 @@ Partial Public Class XmlModeTests
     <InlineData(2)>
     <InlineData(3)>
     Public Sub RecalculateBalancesEveryProcessWithinTaktAndPrecedence(ByVal iRule As Integer)
-        LoadAlone()
+        Load()
         ' SR_WEIGHT_SUM, SR_WEIGHT_MAX, SR_RANDOM
         oCDAta.oCSettings.oBalancing.eProcSelection = CType(iRule, enumProcessSelection)
         Dim tBalance As Type = oCBalancing.GetType()
@@ -92,19 +94,20 @@ Partial Public Class XmlModeTests
     ' Right click on the green container area of the 2D view opens the container area pop-up
     <Fact>
     Public Sub ContainerAreaOpensItsOwnPopup()
-        LoadAlone()
-        ShowBalancing()
-        Dim oArea As CD_ContainerArea = oCDAta.oLine.collStations(1).oContainerArea(enumSide.S_LEFT)
-        RightClick(oCV_Balancing.ScreenObjects.ItemByOID(oArea.sOID).oNode_NET)
-        Assert.True(oCV_Balancing.oForm.mnuContainerAreaPopUp.Visible)
-        Assert.False(oCV_Balancing.oForm.mnuStationPopUp.Visible)
-        oCV_Balancing.oForm.mnuContainerAreaPopUp.Close()
+        Load()
+        InBalancingView(Sub()
+                            Dim oArea As CD_ContainerArea = oCDAta.oLine.collStations(1).oContainerArea(enumSide.S_LEFT)
+                            RightClick(oCV_Balancing.ScreenObjects.ItemByOID(oArea.sOID).oNode_NET)
+                            Assert.True(oCV_Balancing.oForm.mnuContainerAreaPopUp.Visible)
+                            Assert.False(oCV_Balancing.oForm.mnuStationPopUp.Visible)
+                            oCV_Balancing.oForm.mnuContainerAreaPopUp.Close()
+                        End Sub)
     End Sub
 
     ' Balancing list, pop-up on a balanced process: "Move Selected Processes To..." is offered
     <Fact>
     Public Sub BalancingListOffersMoveToForAProcess()
-        LoadAlone()
+        Load()
         MoveProcess("P2", Workplace(1, 2))
         oCApp.frmmain.Show()
         oCApp.frmmain.mnuListBalancing.Checked = False
