@@ -287,7 +287,7 @@ ErrorHandler:
                     oCViewController.Modify(act)
 
                 Case enumAction.A_TOOLS_VIEW
-                    oCV_ListBalancing.ToolsView(oStation.sOID)
+                    oCV_ListBalancing.ToolsView(oWP.oStation.sOID)
 
             End Select
 
@@ -404,7 +404,7 @@ ErrorHandler:
 
                             ' Station-class rows hold workplaces, so the object is taken as a
                             ' CD_Workplace.
-                            Case enumClassType.CT_STATION
+                            Case enumClassType.CT_WORKPLACE
                                 Dim oWP As CD_Workplace = oObj
                                 ' A drift area can be inserted only on an open workplace that has
                                 ' no process.

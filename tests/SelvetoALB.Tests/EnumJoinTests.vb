@@ -104,21 +104,35 @@ Partial Public Class XmlModeTests
                         End Sub)
     End Sub
 
+    ' Right click on a row of the balancing list (frmBalancingList.lvWPList_MouseUp)
+    Private Shared Function RightClickRow(ByVal sOID As String) As frmBalancingList
+        oCApp.frmmain.Show()
+        oCApp.frmmain.mnuListBalancing.Checked = False
+        oCApp.frmmain.mnuListBalancing.PerformClick()
+        Dim oForm As frmBalancingList = oCV_ListBalancing.oForm
+        Dim oRow As ListViewItem = oForm.lvWPList.Items.Cast(Of ListViewItem)().First(Function(i) i.Text = sOID)
+        oRow.Selected = True
+        Dim oArgs As New MouseEventArgs(MouseButtons.Right, 1, oRow.Bounds.X + 5, oRow.Bounds.Y + 2, 0)
+        GetType(frmBalancingList).GetMethod("lvWPList_MouseUp", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(oForm, {oForm.lvWPList, oArgs})
+        oForm.mnuListALBPopUp.Close()
+        Return oForm
+    End Function
+
     ' Balancing list, pop-up on a balanced process: "Move Selected Processes To..." is offered
     <Fact>
     Public Sub BalancingListOffersMoveToForAProcess()
         Load()
         MoveProcess("P2", Workplace(1, 2))
-        oCApp.frmmain.Show()
-        oCApp.frmmain.mnuListBalancing.Checked = False
-        oCApp.frmmain.mnuListBalancing.PerformClick()
-        Dim oForm As frmBalancingList = oCV_ListBalancing.oForm
-        Dim oRow As ListViewItem = oForm.lvWPList.Items.Cast(Of ListViewItem)().First(Function(i) i.Text = Process("P2").sOID)
-        oRow.Selected = True
-        Dim oArgs As New MouseEventArgs(MouseButtons.Right, 1, oRow.Bounds.X + 5, oRow.Bounds.Y + 2, 0)
-        GetType(frmBalancingList).GetMethod("lvWPList_MouseUp", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(oForm, {oForm.lvWPList, oArgs})
-        Assert.True(oForm.mnuPopUpListALBMoveTo.Enabled)
-        oForm.mnuListALBPopUp.Close()
+        Assert.True(RightClickRow(Process("P2").sOID).mnuPopUpListALBMoveTo.Enabled)
+    End Sub
+
+    ' Balancing list, pop-up on an open workplace: Block Workplace and Insert Station are offered
+    <Fact>
+    Public Sub BalancingListOffersTheWorkplaceCommands()
+        Load()
+        Dim oForm As frmBalancingList = RightClickRow(Workplace(2, 1).sOID)
+        Assert.True(oForm.mnuPopUpListALBLockArbeitsplatz.Enabled)
+        Assert.True(oForm.mnuPopUpListAlbInsertStation.Enabled)
     End Sub
 
 End Class
