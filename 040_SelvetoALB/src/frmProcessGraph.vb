@@ -101,9 +101,8 @@ Friend Class frmProcessGraph
        ' Only process nodes trigger an edit. The other known node types are ignored, and any
        ' unknown type is reported with code 9999.
        Select Case iClassType
-           Case Is = enumClassType.CLASSTYPECONST_DATA
+           Case Is = enumClassType.CT_PRODUCTVARIANT
            Case Is = enumClassType.CT_LINE
-           Case Is = enumClassType.CLASSTYPECONST_WORKAREA
            Case Is = enumClassType.CT_STATION
            Case Is = enumClassType.CT_WORKPLACE
            Case Is = enumClassType.CT_PROCESS
