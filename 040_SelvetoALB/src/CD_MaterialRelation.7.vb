@@ -96,7 +96,7 @@ Partial Friend Class CD_MaterialRelation
 				Me.ShowMaterialPlanningDialog(True, True)
 
 #Region "Move To Next"
-			Case modMain.enumAction.ACT_MOVETONEXT
+			Case modMain.enumAction.A_CONTAINER_SWITCH_SIDE
 
 				oMaterialRelation = CType(oAction.oObject, CD_MaterialRelation)
 				' A moved container gets its side fixed, so it keeps the side chosen here. bFixPos

@@ -314,7 +314,6 @@ Module modMain
         A_TOOLS_VIEW
         A_MOVE_SUBPROCESS
         ACT_COPY
-        ACT_MOVETONEXT
     End Enum
 
     Public Enum enumShelfUndoRedo
