@@ -528,15 +528,15 @@ Anzeige_Einblenden:
         oStation = oElement.DataObject
 
         Select Case oElement.Hint
-          Case modMain.enumHint.H_COLWORKINGUNIT_CHANGED
+          Case modMain.enumHint.H_UPDATE
             Call m_dictChanges.RemoveObject(oStation)
             For Each oWorkplace In oStation.collWorkPlace
             Next
-          Case modMain.enumHint.H_STATIONSPARALLEL_CHANGED
+          Case modMain.enumHint.H_INSERT
             ' lUpdateAll redraws everything and clears m_dictChanges, so the scan stops.
             Call lUpdateAll()
             Exit For
-          Case modMain.enumHint.H_STATIONNAME_CHANGED
+          Case modMain.enumHint.H_DELETE
             Call lUpdateAll()
             Exit For
 
@@ -831,7 +831,7 @@ Err_Handler:
         'because it is 100% cycle process.
         pLPoint.X = CInt(m_OffsetX + 60 + iWPindex * m_WorkingUnitWidth + m_WorkingUnitWidth / 2 - iHeight / 2)
         Select Case Me.eViewModeALBZeit
-          Case modMain.enumViewMode.VM_EXACTTIME
+          Case modMain.enumViewMode.VM_FIXEDLENGTH
             iWPOffset = CInt((oGlobalSettings.dDefaultNodeWidth))
           Case modMain.enumViewMode.VM_MAXTIME
             ' In average mode only max-car processes get a height, weighted by the variant's
@@ -863,7 +863,7 @@ Err_Handler:
         End If
 
         Select Case Me.eViewModeALBZeit
-          Case modMain.enumViewMode.VM_EXACTTIME
+          Case modMain.enumViewMode.VM_FIXEDLENGTH
             iWPOffset = CInt((oGlobalSettings.dDefaultNodeWidth))
             pLPoint.Y = CInt(m_OffsetY - ((oProcess.oWorkplace.GetSequenceNumber(oProcess) - 1) * iWPOffset) - iWPOffset)
           Case modMain.enumViewMode.VM_MAXTIME
