@@ -6,6 +6,7 @@ using Xunit;
 
 namespace CATJWSServiceDirectoryUI.Tests
 {
+    [Collection("dialogs")] // one thread at a time: Windows Forms and the current CATSession
     public class LayoutTests
     {
         [Fact]

@@ -6,6 +6,7 @@ using Xunit;
 
 namespace CATJWSServiceDirectoryUI.Tests
 {
+    [Collection("dialogs")]
     public class ServiceDirectorySettingsTests
     {
         private static ServiceDirectorySettings NewDialog(CATDialog parent)
