@@ -476,7 +476,7 @@ Friend Class CD_Workplace
                 LockStatus = enumLockStatus.SS_MANUAL_DRIFT
             Case enumAction.A_SUPPRESS_MULTICYCLE
                 SuppressMulticycle(oAction.lHint <> 0)
-            Case enumAction.A_MOVE_SUBPROCESS
+            Case enumAction.A_PROCESSMOVE
                 gDebugStop()
                 oStation.MoveProcess(oAction.oObject2, oAction.oObject3, Me)
             Case enumAction.A_EDIT

@@ -40,7 +40,7 @@ Friend Class CV_ViewSupport
                 .ArrowDst.Size = Lassalle.Flow.ArrowSize.Normal
                 .ArrowDst.Filled = True
 
-            Case enumRelation.PROC_MASTER_PROC
+            Case enumRelation.REL_SameProcessInVariant
                 ' Not visible process dependencies
                 .DrawWidth = 1
                 .DashStyle = Drawing.Drawing2D.DashStyle.Dot

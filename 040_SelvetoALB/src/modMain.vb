@@ -209,7 +209,6 @@ Module modMain
         REL_SameProcessInVariant = 3
         REL_IsAlternative = 4
         REL_AssemblyRelation = 5
-        PROC_MASTER_PROC
         BUFFER_PROC
         INVENT_PROC
         BS_PROCESS
@@ -312,7 +311,6 @@ Module modMain
         A_DIRECTION_CLICK
         A_REARRANGE_MATAREA
         A_TOOLS_VIEW
-        A_MOVE_SUBPROCESS
         ACT_COPY
     End Enum
 

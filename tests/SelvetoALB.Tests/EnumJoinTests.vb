@@ -135,4 +135,22 @@ Partial Public Class XmlModeTests
         Assert.True(oForm.mnuPopUpListAlbInsertStation.Enabled)
     End Sub
 
+    ' View > Precedence Graph: a link between the same process in two variants is drawn as the dotted red
+    ' relation, not as a precedence arrow
+    <Fact>
+    Public Sub SameProcessInVariantIsDrawnDottedInThePrecedenceGraph()
+        Load()
+        oCDAta.AddProcessRelation("REL_SAME", "", Process("P3"), Process("P1"), enumRelation.REL_SameProcessInVariant)
+        oCApp.frmmain.Show()
+        oCApp.frmmain.mnuAnsVRG.Checked = False
+        oCApp.frmmain.mnuAnsVRG_Click(Nothing, EventArgs.Empty)
+        Try
+            Dim oLink As Link = oCV_ProcGraph.oForm.AddFlowVRG.Items.OfType(Of Link)().Single(Function(l) CStr(l.Tag) = CStr(enumRelation.REL_SameProcessInVariant))
+            Assert.Equal(Drawing2D.DashStyle.Dot, oLink.DashStyle)
+            Assert.Equal(Color.Red, oLink.DrawColor)
+        Finally
+            oCV_ProcGraph.oForm.Close()
+        End Try
+    End Sub
+
 End Class
