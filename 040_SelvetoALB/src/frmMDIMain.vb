@@ -66,7 +66,7 @@ Partial Friend Class frmMDIMain
 
         Dim oPV As New CD_ProductVariant
         Dim ownBrush As New System.Drawing.SolidBrush(e.ForeColor)
-        If oCDAta.colProductVariant.IsItem(cmbModel.Items(e.Index)) Then
+        If oCDAta.colProductVariant.IsItem(CStr(cmbModel.Items(e.Index))) Then
             For Each oPV In oCDAta.colProductVariant
                 If oPV.sOID = cmbModel.Items(e.Index) Then
                     Exit For

@@ -154,3 +154,21 @@ Partial Public Class XmlModeTests
     End Sub
 
 End Class
+
+''' <summary>E5 jobs of the same kind, run in E5ModeTests' child process behind the licence check.</summary>
+Partial Public Class E5ModeTests
+
+    ' Balancing > Product variants > Add, then the main window's model box is drawn with both variants
+    Private Shared Sub ModelBoxWithTwoVariants()
+        AddVariant()
+        Assert.True(oCApp.frmmain.cmbModel.Visible)
+        oCApp.frmmain.cmbModel.Refresh()
+        Assert.Equal(3, oCApp.frmmain.cmbModel.Items.Count)
+    End Sub
+
+    <Fact>
+    Public Sub ModelBoxIsDrawnAfterAProductVariantIsAdded()
+        Run("ModelBoxWithTwoVariants")
+    End Sub
+
+End Class
