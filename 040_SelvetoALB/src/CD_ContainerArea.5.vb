@@ -138,12 +138,12 @@ Partial Friend Class CD_ContainerArea
 			' Bins in a locked area are never removed, whatever the position.
 			If oMatRel.bIsLockedArea = False Then
 				Select Case eContainerPosition
-					Case enumContainerPosition.C_POS_BODY
+					Case enumContainerPosition.CP_FIXED
 						If oMatRel.bFixPos = True And oMatRel.bIsInShelf = False Then
 							collMatRelation.Remove(oMatRel.sOID)
 							oDeleteColl.AddReference(oMatRel, False, False)
 						End If
-					Case enumContainerPosition.C_POS_BODY_END
+					Case enumContainerPosition.CP_FLOATING
 						' When the body direction changes, shelves stay in the area. Otherwise
 						' only floating bins outside shelves are removed.
 						If Not (bChangingBodyDirection = True And oMatRel.bIsShelf = True) Then
@@ -152,7 +152,7 @@ Partial Friend Class CD_ContainerArea
 								oDeleteColl.AddReference(oMatRel, False, False)
 							End If
 						End If
-					Case enumContainerPosition.C_POS_AFTER_BODY
+					Case enumContainerPosition.CP_ALL
 						collMatRelation.Remove(oMatRel.sOID)
 						oDeleteColl.AddReference(oMatRel, False, False)
 				End Select

@@ -473,9 +473,6 @@ Module modMain
         CP_FIXED = 1
         CP_FLOATING = 2
         CP_ALL = 3
-        C_POS_BODY
-        C_POS_BODY_END
-        C_POS_AFTER_BODY
     End Enum
 
 
