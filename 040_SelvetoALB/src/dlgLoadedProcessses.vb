@@ -21,12 +21,13 @@ Friend Class dlgLoadedProcessses
 		If Me.WindowState <> System.Windows.Forms.FormWindowState.Normal Then
 			Me.WindowState = System.Windows.Forms.FormWindowState.Normal
 		End If
+		' The caption first: Resize, raised by the new width, holds the size of the mode read from it.
 		If Me.Width > 281 Then
-			Me.Width = 280
 			btnDetails.Text = TT("Details >>")
+			Me.Width = 280
 		Else
-			Me.Width = 988
 			btnDetails.Text = TT("Details <<")
+			Me.Width = 988
 		End If
 		' Reapplies the size limits and column widths for the new mode.
 		dlgLoadedProcessses_Resize(Me, New System.EventArgs())

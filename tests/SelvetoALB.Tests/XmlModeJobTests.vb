@@ -72,6 +72,21 @@ Partial Public Class XmlModeTests
         Assert.Equal(2, oCDAta.colProcessRelations.Count)
     End Sub
 
+    ' Reload processes > Details >>: the dialog widens to its list of the changed processes
+    <Fact>
+    Public Sub ReloadDetailsShowTheChangedProcesses()
+        Dim sFile As String = Load()
+        File.WriteAllText(sFile, File.ReadAllText(sFile).Replace("<Time>20</Time>", "<Time>55</Time>"))
+        oCApp.frmmain.Show()
+        Dim bShown As Boolean
+        ClickWithDialog(Of dlgLoadedProcessses)(oCApp.frmmain.mnuProjectUpdateFromE5, Sub(d)
+                                                                                          d.btnDetails.PerformClick()
+                                                                                          bShown = d.ClientRectangle.Contains(d.lvNewProc.Bounds)
+                                                                                          d.cmdOk.PerformClick()
+                                                                                      End Sub)
+        Assert.True(bShown)
+    End Sub
+
     ' Balancing > Product variants > Add product variant...: the file's one variant is loaded and listed as
     ' assigned, none is left to add
     <Fact>
