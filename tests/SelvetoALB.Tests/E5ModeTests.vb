@@ -226,6 +226,39 @@ Public Class E5ModeTests
         Run("AddVariant")
     End Sub
 
+    ' A new balancing (a line without stations and balancing version): Yes to automatic balancing, then the new
+    ' balancing's dialogs (workplaces, body direction, Base Data, the balancing parameters) each closed by its OK or
+    ' Run; the balancing ends with every process on a new station
+    Private Shared Sub NewBalancing()
+        Dim colDialogs As New List(Of String)
+        Dim oTimer As New Timer With {.Interval = 300}
+        AddHandler oTimer.Tick, Sub()
+                                    For Each oDlg As Form In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Visible And f.Name.StartsWith("dlg")).ToList()
+                                        Dim oOk As Control = oDlg.Controls.Find("OKButton", True).Concat(oDlg.Controls.Find("cmdStarten", True)).Concat(oDlg.Controls.Find("cmdOk", True)).FirstOrDefault()
+                                        If oOk Is Nothing Then Continue For
+                                        colDialogs.Add(oDlg.Text)
+                                        ' the new line has no takt time yet: the user enters one
+                                        If TypeOf oDlg Is dlgProjectSettings Then CType(oDlg, dlgProjectSettings).nudCycleTime.Value = 1
+                                        CType(oOk, Button).PerformClick()
+                                        Return
+                                    Next
+                                End Sub
+        oTimer.Start()
+        StartBehindLicence()
+        Assert.Equal({"Define number of workplaces", "Body Alignment", "Parameter for Automatic Balancing", "Parameter for Automatic Balancing"}, colDialogs)
+        Assert.Equal(0, oCV_ProcList.oForm.lvProcesses.Items.Count)
+        Assert.Contains("P4", ViewTexts())
+    End Sub
+
+    <Fact>
+    Public Sub NewBalancingRunsToItsEnd()
+        Run("NewBalancing", Sub(oDb)
+                                 Dim oLine As XElement = oDb.Elements("object").Single(Function(o) o.@id = "$id$(11)")
+                                 oLine.Elements("attribute").Single(Function(a) a.@name = "viale_version").Remove()
+                                 oLine.Elements("list").Remove()
+                             End Sub)
+    End Sub
+
     Private Const P2 As String = "$id$(0-71#0, 5)"
     Private Const WorkplaceS2W1 As String = "$id$(48)"
 
