@@ -49,7 +49,7 @@ Friend Partial Class CV_Balancing2D
 				oLockedArea = dicChange.DataObject
 				With oLockedArea
 					Select Case dicChange.Hint
-						Case enumHint.H_INSERT ' Update position
+						Case enumHint.H_UPDATE ' Update position
 
 							' The feature flag selects which locked-area implementation positions
 							' and creates the area.
@@ -61,7 +61,7 @@ Friend Partial Class CV_Balancing2D
 
 							Me.m_dictChanges.RemoveObject(oLockedArea)
 
-						Case enumHint.H_UPDATE ' Update format
+						Case enumHint.H_INSERT ' new locked area: create and format its node
 							If oFeature.IsNewLockedArea Then
 								Call lLockedAreaCreateNew(oLockedArea)
 							Else

@@ -130,6 +130,7 @@ Partial Friend Class frmBalancing2D
 
 
                 If oFeature.IsFeatureSet(enumFeature.F_LOCKED_AREAS) Then
+                    Me.mnuContainerAreaPopUpReleaseAll.Visible = True
                     Me.mnuContainerAreaPopUpReleaseAll.Enabled = True
                     Me.mnuContainerAreaPopUpEditLockedAreas.Enabled = True
                 Else

@@ -91,4 +91,46 @@ Partial Public Class E5ModeTests
         Run("MaterialPlanning")
     End Sub
 
+    ' The tags of the 2D view's locked area nodes
+    Private Shared Function LockedNodes() As List(Of String)
+        Return oCV_Balancing.oAddFlowALB.Nodes.Cast(Of Lassalle.Flow.Node)().Where(Function(n) n.Properties("UserData").Value = enumClassType.CT_LOCKED_AREA).Select(Function(n) CStr(n.Tag)).ToList()
+    End Function
+
+    ' A right click in the middle of the node (frmBalancing2D.lShowALBKontextMenu), then a click on the entry of the
+    ' pop-up it opened
+    Private Shared Sub RightClick(ByVal sTag As String, ByVal sItem As String)
+        Dim oFlow As Lassalle.Flow.AddFlow = oCV_Balancing.oAddFlowALB
+        Dim r As RectangleF = oFlow.Nodes.Cast(Of Lassalle.Flow.Node)().Single(Function(n) CStr(n.Tag) = sTag).Rect
+        Dim x As Integer = CInt((r.X + r.Width / 2) * oFlow.Zoom.X - oFlow.ScrollPosition.X)
+        Dim y As Integer = CInt((r.Y + r.Height / 2) * oFlow.Zoom.Y - oFlow.ScrollPosition.Y)
+        GetType(frmBalancing2D).GetMethod("lShowALBKontextMenu", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(oCV_Balancing.oForm, {x, y})
+        Dim oItem As ToolStripMenuItem = CType(oCV_Balancing.oForm.GetType().GetProperty(sItem, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(oCV_Balancing.oForm), ToolStripMenuItem)
+        Assert.True(oItem.Enabled And oItem.Visible)
+        oItem.Owner.Hide()
+        oItem.PerformClick()
+    End Sub
+
+    Private Const RightAreaS1 As String = "$id$(101)"
+
+    ' Material area pop-up on the empty right material area of station 1: Lock All locks it, Unlock on the locked area
+    ' releases it; Lock All again, then Unlock All
+    Private Shared Sub LockAndRelease()
+        StartBehindLicence()
+        RightClick(RightAreaS1, "mnuContainerAreaPopUpLockAll")
+        Dim sLocked As String = LockedNodes().Single()
+        Assert.StartsWith(RightAreaS1 & "@LOCKED@", sLocked)
+        Assert.True(NodeRect(RightAreaS1).Contains(NodeRect(sLocked)))
+        RightClick(sLocked, "mnuContainerAreaPopUpRelease")
+        Assert.Empty(LockedNodes())
+        RightClick(RightAreaS1, "mnuContainerAreaPopUpLockAll")
+        RightClick(LockedNodes().Single(), "mnuContainerAreaPopUpReleaseAll")
+        Assert.Empty(LockedNodes())
+        Assert.Equal(0, CType(oCDAta.GetObjFromOID(RightAreaS1), CD_ContainerArea).collLockedAreas.Count)
+    End Sub
+
+    <Fact>
+    Public Sub LockAllAndUnlockOfAMaterialArea()
+        Run("LockAndRelease")
+    End Sub
+
 End Class
