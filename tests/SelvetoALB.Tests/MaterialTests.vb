@@ -133,4 +133,46 @@ Partial Public Class E5ModeTests
         Run("LockAndRelease")
     End Sub
 
+    ' Runs oJob on the dialog sForm once it is shown (a modal dialog blocks the caller)
+    Private Shared Sub OnDialog(ByVal sForm As String, ByVal oJob As Action(Of Form))
+        Dim oTimer As New Timer With {.Interval = 300}
+        AddHandler oTimer.Tick, Sub()
+                                    Dim oDlg As Form = Application.OpenForms.OfType(Of Form)().FirstOrDefault(Function(f) f.GetType().Name = sForm And f.Visible)
+                                    If oDlg Is Nothing Then Return
+                                    oTimer.Stop()
+                                    oJob(oDlg)
+                                End Sub
+        oTimer.Start()
+    End Sub
+
+    ' Material area pop-up: Parts bins and Shelves... lists the bin placed in the area; Locked Areas... on the empty
+    ' right area locks its first 2 m
+    Private Shared Sub MaterialAreaDialogs()
+        StartBehindLicence()
+        RightClick(LeftAreaS1, "mnuReArrangeMaterialArea")
+        Dim colRows As New List(Of String)
+        OnDialog("dlgMaterialArea", Sub(oDlg)
+                                        colRows.AddRange(ListTexts(CType(oDlg.Controls.Find("lvContainer", True)(0), ListView)))
+                                        CType(oDlg.Controls.Find("btnOK", True)(0), Button).PerformClick()
+                                    End Sub)
+        RightClick(LeftAreaS1, "mnuContainerAreaPopUpShowContainers")
+        Assert.Equal({"$id$(154)", "SF-100", "Side frame", "Bin SF-100"}, colRows.Take(4))
+        OnDialog("dlgShowLockedAreas", Sub(oDlg)
+                                           Dim oGrid As DataGridView = oDlg.Controls.Find("gvLockedArea", True)(0)
+                                           oGrid.Rows(0).SetValues("0", "0", "2000", "1500", "Locked")
+                                           CType(oDlg.Controls.Find("btnOK", True)(0), Button).PerformClick()
+                                       End Sub)
+        RightClick(RightAreaS1, "mnuContainerAreaPopUpEditLockedAreas")
+        Dim rArea As RectangleF = NodeRect(RightAreaS1)
+        Dim rLocked As RectangleF = NodeRect(LockedNodes().Single())
+        Dim dLength As Double = CType(oCDAta.GetObjFromOID(RightAreaS1), CD_ContainerArea).pGeometry.Length
+        Assert.Equal(rArea.Left, rLocked.Left)
+        Assert.InRange(rLocked.Width, rArea.Width * 2000 / dLength - 1, rArea.Width * 2000 / dLength + 1)
+    End Sub
+
+    <Fact>
+    Public Sub MaterialAreaDialogsShowTheAreasBinsAndLockIt()
+        Run("MaterialAreaDialogs")
+    End Sub
+
 End Class
