@@ -440,7 +440,7 @@ Partial Friend Class frmBalancing2D
         If oNode.Properties("UserData").Value <> enumClassType.CT_CONTAINER Then Exit Sub
         oMatRelation = oCV_Balancing.ScreenObjects.ItemByOID(CStr(oNode.Properties("Key").Value)).oDataObject
         If oMatRelation.oContainerArea Is Nothing Then Exit Sub
-        rArea = oCV_Balancing.ScreenObjects.ItemByOID(oMatRelation.oContainerArea.sOID).oNode.Rect
+        rArea = oCV_Balancing.ScreenObjects.ItemByOID(oMatRelation.oContainerArea.sOID).oNode_NET.Rect
 
         sngX = oNode.Location.X
         m_Snapped = True

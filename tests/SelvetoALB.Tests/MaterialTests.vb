@@ -175,4 +175,53 @@ Partial Public Class E5ModeTests
         Run("MaterialAreaDialogs")
     End Sub
 
+    ' The X server's test extension: a real mouse on the display of the program
+    Private Declare Function XOpenDisplay Lib "libX11.so.6" (ByVal sName As IntPtr) As IntPtr
+    Private Declare Function XFlush Lib "libX11.so.6" (ByVal pDisplay As IntPtr) As Integer
+    Private Declare Function XTestFakeMotionEvent Lib "libXtst.so.6" (ByVal pDisplay As IntPtr, ByVal iScreen As Integer, ByVal x As Integer, ByVal y As Integer, ByVal lDelay As UInteger) As Integer
+    Private Declare Function XTestFakeButtonEvent Lib "libXtst.so.6" (ByVal pDisplay As IntPtr, ByVal iButton As UInteger, ByVal bPress As Boolean, ByVal lDelay As UInteger) As Integer
+
+    ' Drags the node with the left mouse button by dx (in the view's units), in steps, as a user does
+    Private Shared Sub Drag(ByVal sTag As String, ByVal dx As Single)
+        Dim oFlow As Lassalle.Flow.AddFlow = oCV_Balancing.oAddFlowALB
+        oCV_Balancing.oForm.BringToFront()
+        Dim r As RectangleF = NodeRect(sTag)
+        Dim pStart As Point = oFlow.PointToScreen(New Point(CInt((r.X + r.Width / 2) * oFlow.Zoom.X - oFlow.ScrollPosition.X), CInt((r.Y + r.Height / 2) * oFlow.Zoom.Y - oFlow.ScrollPosition.Y)))
+        Dim pDisplay As IntPtr = XOpenDisplay(IntPtr.Zero)
+        Dim oStep As Action(Of Action) = Sub(oEvent)
+                                              oEvent()
+                                              XFlush(pDisplay)
+                                              For i As Integer = 1 To 10
+                                                  Threading.Thread.Sleep(20)
+                                                  Application.DoEvents()
+                                              Next
+                                          End Sub
+        oStep(Sub() XTestFakeMotionEvent(pDisplay, -1, pStart.X, pStart.Y, 0))
+        oStep(Sub() XTestFakeButtonEvent(pDisplay, 1, True, 0))
+        For i As Integer = 1 To 10
+            Dim x As Integer = pStart.X + CInt(dx * oFlow.Zoom.X * i / 10)
+            oStep(Sub() XTestFakeMotionEvent(pDisplay, -1, x, pStart.Y, 0))
+        Next
+        oStep(Sub() XTestFakeButtonEvent(pDisplay, 1, False, 0))
+    End Sub
+
+    ' Material area pop-up > Snap: a bin dragged near the start of its material area (within the snap distance of Base
+    ' Data, 0.5 m in the sample) snaps onto it (frmBalancing2D's AddFlowALB.Paint while the drag repaints the view);
+    ' dragged further in, it stays where dropped
+    Private Shared Sub SnapContainers()
+        StartBehindLicence()
+        RightClick(LeftAreaS1, "mnuReArrangeMaterialArea")
+        RightClick(LeftAreaS1, "mnuSnapContainers")
+        Dim fLeft As Single = NodeRect(LeftAreaS1).Left
+        Drag("SF-100", 100)
+        Assert.InRange(NodeRect("SF-100").Left, fLeft + 95, fLeft + 105)
+        Drag("SF-100", -90)
+        Assert.Equal(fLeft, NodeRect("SF-100").Left)
+    End Sub
+
+    <Fact>
+    Public Sub DraggedBinSnapsOntoTheMaterialArea()
+        Run("SnapContainers")
+    End Sub
+
 End Class
