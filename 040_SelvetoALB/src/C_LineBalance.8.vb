@@ -42,7 +42,7 @@ Partial Friend Class C_LineBalance
                     End If
 
                     'MatRel auf den neuen Punkt setzen
-                    Call oContainerArea.oOutsideCorner.AddMatRel(oMatRel, bShowShelfIsFullHint:=True)
+                    Call oContainerArea.oOutsideCorner.AddMatRel(oMatRel, bShowShelfIsFullHint:=True, bDoNotCareForEnoughFreeSpace:=True)
                 End If
 
             Next

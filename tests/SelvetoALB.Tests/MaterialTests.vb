@@ -224,4 +224,61 @@ Partial Public Class E5ModeTests
         Run("SnapContainers")
     End Sub
 
+    ' The texts of the bins of the 2D view
+    Private Shared Function Bins() As List(Of String)
+        Return oCV_Balancing.oAddFlowALB.Nodes.Cast(Of Lassalle.Flow.Node)().Where(Function(n) n.Properties("UserData").Value = enumClassType.CT_CONTAINER).Select(Function(n) n.Text).ToList()
+    End Function
+
+    ' P1 and P4 use the same part on station 1, each with its bin (planned while duplicated bins were allowed); with
+    ' "no duplicated parts bins for identical parts in a station" on, Balancing > Merge Partbins > station 1, whole
+    ' station leaves one
+    Private Shared Sub MergePartbins()
+        StartBehindLicence()
+        Assert.Equal({"SF-100", "SF-100"}, Bins())
+        oCDAta.oCSettings.oBalancing.eLogisticsPlanning = enumLogisticsPlanning.LP_USE_MASTER_FOR_SAME_PARTS_FOR_SAME_STATION
+        OnDialog("dlgMergePartBins", Sub(oDlg)
+                                         CType(oDlg.Controls.Find("btnMergeConts", True)(0), Button).PerformClick()
+                                         CType(oDlg.Controls.Find("OK_Button", True)(0), Button).PerformClick()
+                                     End Sub)
+        oCApp.frmmain.mnuALB.ShowDropDown()
+        oCApp.frmmain.mnuALBMerge.PerformClick()
+        Assert.Equal({"SF-100"}, Bins())
+    End Sub
+
+    <Fact>
+    Public Sub MergePartbinsMergesTheBinsOfOnePartInAStation()
+        ' P4 (the part of P1) runs on workplace 2 of station 1 as well; duplicated bins allowed (note item 3)
+        Run("MergePartbins", Sub(oDb)
+                                 Dim oP1 As XElement = oDb.Elements("object").Single(Function(o) o.@id = "$id$(80)")
+                                 Dim oP4 As New XElement(oP1)
+                                 oP4.@id = "$id$(176)"
+                                 For Each oAttr As XElement In oP4.Elements("attribute").Where(Function(a) a.Value = "$id$(0-70#0, 5)" Or a.Value = "$id$(46)")
+                                     oAttr.Value = If(oAttr.Value = "$id$(46)", "$id$(47)", "$id$(0-73#0, 5)")
+                                 Next
+                                 oP4.Elements("attribute").Single(Function(a) a.@name = "nameshort").Value = "0|30"
+                                 oDb.Add(oP4)
+                                 Dim oNote As XElement = oDb.Elements("object").Single(Function(o) o.@id = "$id$(20)").Elements("attribute").Single(Function(a) a.@name = "note")
+                                 oNote.Value = oNote.Value.Replace("0|286|3|", "0|286|0|")
+                                 oDb.Elements("object").Single(Function(o) o.@id = "$id$(0-73#0, 5)").Add(<list name="proc_runningon_plant"><child id="$id$(176)"/></list>)
+                                 oDb.Elements("object").Single(Function(o) o.@id = "$id$(47)").Add(<list name="proc_runningon_plant_reverse"><child id="$id$(176)"/></list>)
+                             End Sub)
+    End Sub
+
+    ' P2, not yet balanced, moved onto workplace 2 of station 1: its bin RF-200 comes to the station (outside corner of
+    ' the material area, with free placement of part bins), and Re-Arrange Material Area > Left Side places it
+    Private Shared Sub BinOfAMovedProcess()
+        StartBehindLicence()
+        Dim oAction As New CD_Action
+        oAction.SetData(oCBalancing, enumAction.A_PROCESSMOVE, oCDAta.colProductVariant(1).GetProcessFromRealOID("$id$(0-71#0, 5)"), oCDAta.oLine.GetWorkplaceFromRealOID("$id$(47)"), -1)
+        oCViewController.Modify(oAction)
+        Assert.True(NodeRect(LeftAreaS1 & "_OTCORNER").Contains(NodeRect("RF-200")))
+        oCApp.frmmain.LeftSideToolStripMenuItem.PerformClick()
+        Assert.True(NodeRect(LeftAreaS1).Contains(NodeRect("RF-200")))
+    End Sub
+
+    <Fact>
+    Public Sub BinOfAMovedProcessComesToTheStation()
+        Run("BinOfAMovedProcess")
+    End Sub
+
 End Class
