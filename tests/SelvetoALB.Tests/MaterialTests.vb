@@ -91,4 +91,194 @@ Partial Public Class E5ModeTests
         Run("MaterialPlanning")
     End Sub
 
+    ' The tags of the 2D view's locked area nodes
+    Private Shared Function LockedNodes() As List(Of String)
+        Return oCV_Balancing.oAddFlowALB.Nodes.Cast(Of Lassalle.Flow.Node)().Where(Function(n) n.Properties("UserData").Value = enumClassType.CT_LOCKED_AREA).Select(Function(n) CStr(n.Tag)).ToList()
+    End Function
+
+    ' A right click in the middle of the node (frmBalancing2D.lShowALBKontextMenu), then a click on the entry of the
+    ' pop-up it opened
+    Private Shared Sub RightClick(ByVal sTag As String, ByVal sItem As String)
+        Dim oFlow As Lassalle.Flow.AddFlow = oCV_Balancing.oAddFlowALB
+        Dim r As RectangleF = oFlow.Nodes.Cast(Of Lassalle.Flow.Node)().Single(Function(n) CStr(n.Tag) = sTag).Rect
+        Dim x As Integer = CInt((r.X + r.Width / 2) * oFlow.Zoom.X - oFlow.ScrollPosition.X)
+        Dim y As Integer = CInt((r.Y + r.Height / 2) * oFlow.Zoom.Y - oFlow.ScrollPosition.Y)
+        GetType(frmBalancing2D).GetMethod("lShowALBKontextMenu", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(oCV_Balancing.oForm, {x, y})
+        Dim oItem As ToolStripMenuItem = CType(oCV_Balancing.oForm.GetType().GetProperty(sItem, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(oCV_Balancing.oForm), ToolStripMenuItem)
+        Assert.True(oItem.Enabled And oItem.Visible)
+        oItem.Owner.Hide()
+        oItem.PerformClick()
+    End Sub
+
+    Private Const RightAreaS1 As String = "$id$(101)"
+
+    ' Material area pop-up on the empty right material area of station 1: Lock All locks it, Unlock on the locked area
+    ' releases it; Lock All again, then Unlock All
+    Private Shared Sub LockAndRelease()
+        StartBehindLicence()
+        RightClick(RightAreaS1, "mnuContainerAreaPopUpLockAll")
+        Dim sLocked As String = LockedNodes().Single()
+        Assert.StartsWith(RightAreaS1 & "@LOCKED@", sLocked)
+        Assert.True(NodeRect(RightAreaS1).Contains(NodeRect(sLocked)))
+        RightClick(sLocked, "mnuContainerAreaPopUpRelease")
+        Assert.Empty(LockedNodes())
+        RightClick(RightAreaS1, "mnuContainerAreaPopUpLockAll")
+        RightClick(LockedNodes().Single(), "mnuContainerAreaPopUpReleaseAll")
+        Assert.Empty(LockedNodes())
+        Assert.Equal(0, CType(oCDAta.GetObjFromOID(RightAreaS1), CD_ContainerArea).collLockedAreas.Count)
+    End Sub
+
+    <Fact>
+    Public Sub LockAllAndUnlockOfAMaterialArea()
+        Run("LockAndRelease")
+    End Sub
+
+    ' Runs oJob on the dialog sForm once it is shown (a modal dialog blocks the caller)
+    Private Shared Sub OnDialog(ByVal sForm As String, ByVal oJob As Action(Of Form))
+        Dim oTimer As New Timer With {.Interval = 300}
+        AddHandler oTimer.Tick, Sub()
+                                    Dim oDlg As Form = Application.OpenForms.OfType(Of Form)().FirstOrDefault(Function(f) f.GetType().Name = sForm And f.Visible)
+                                    If oDlg Is Nothing Then Return
+                                    oTimer.Stop()
+                                    oJob(oDlg)
+                                End Sub
+        oTimer.Start()
+    End Sub
+
+    ' Material area pop-up: Parts bins and Shelves... lists the bin placed in the area; Locked Areas... on the empty
+    ' right area locks its first 2 m
+    Private Shared Sub MaterialAreaDialogs()
+        StartBehindLicence()
+        RightClick(LeftAreaS1, "mnuReArrangeMaterialArea")
+        Dim colRows As New List(Of String)
+        OnDialog("dlgMaterialArea", Sub(oDlg)
+                                        colRows.AddRange(ListTexts(CType(oDlg.Controls.Find("lvContainer", True)(0), ListView)))
+                                        CType(oDlg.Controls.Find("btnOK", True)(0), Button).PerformClick()
+                                    End Sub)
+        RightClick(LeftAreaS1, "mnuContainerAreaPopUpShowContainers")
+        Assert.Equal({"$id$(154)", "SF-100", "Side frame", "Bin SF-100"}, colRows.Take(4))
+        OnDialog("dlgShowLockedAreas", Sub(oDlg)
+                                           Dim oGrid As DataGridView = oDlg.Controls.Find("gvLockedArea", True)(0)
+                                           oGrid.Rows(0).SetValues("0", "0", "2000", "1500", "Locked")
+                                           CType(oDlg.Controls.Find("btnOK", True)(0), Button).PerformClick()
+                                       End Sub)
+        RightClick(RightAreaS1, "mnuContainerAreaPopUpEditLockedAreas")
+        Dim rArea As RectangleF = NodeRect(RightAreaS1)
+        Dim rLocked As RectangleF = NodeRect(LockedNodes().Single())
+        Dim dLength As Double = CType(oCDAta.GetObjFromOID(RightAreaS1), CD_ContainerArea).pGeometry.Length
+        Assert.Equal(rArea.Left, rLocked.Left)
+        Assert.InRange(rLocked.Width, rArea.Width * 2000 / dLength - 1, rArea.Width * 2000 / dLength + 1)
+    End Sub
+
+    <Fact>
+    Public Sub MaterialAreaDialogsShowTheAreasBinsAndLockIt()
+        Run("MaterialAreaDialogs")
+    End Sub
+
+    ' The X server's test extension: a real mouse on the display of the program
+    Private Declare Function XOpenDisplay Lib "libX11.so.6" (ByVal sName As IntPtr) As IntPtr
+    Private Declare Function XFlush Lib "libX11.so.6" (ByVal pDisplay As IntPtr) As Integer
+    Private Declare Function XTestFakeMotionEvent Lib "libXtst.so.6" (ByVal pDisplay As IntPtr, ByVal iScreen As Integer, ByVal x As Integer, ByVal y As Integer, ByVal lDelay As UInteger) As Integer
+    Private Declare Function XTestFakeButtonEvent Lib "libXtst.so.6" (ByVal pDisplay As IntPtr, ByVal iButton As UInteger, ByVal bPress As Boolean, ByVal lDelay As UInteger) As Integer
+
+    ' Drags the node with the left mouse button by dx (in the view's units), in steps, as a user does
+    Private Shared Sub Drag(ByVal sTag As String, ByVal dx As Single)
+        Dim oFlow As Lassalle.Flow.AddFlow = oCV_Balancing.oAddFlowALB
+        oCV_Balancing.oForm.BringToFront()
+        Dim r As RectangleF = NodeRect(sTag)
+        Dim pStart As Point = oFlow.PointToScreen(New Point(CInt((r.X + r.Width / 2) * oFlow.Zoom.X - oFlow.ScrollPosition.X), CInt((r.Y + r.Height / 2) * oFlow.Zoom.Y - oFlow.ScrollPosition.Y)))
+        Dim pDisplay As IntPtr = XOpenDisplay(IntPtr.Zero)
+        Dim oStep As Action(Of Action) = Sub(oEvent)
+                                              oEvent()
+                                              XFlush(pDisplay)
+                                              For i As Integer = 1 To 10
+                                                  Threading.Thread.Sleep(20)
+                                                  Application.DoEvents()
+                                              Next
+                                          End Sub
+        oStep(Sub() XTestFakeMotionEvent(pDisplay, -1, pStart.X, pStart.Y, 0))
+        oStep(Sub() XTestFakeButtonEvent(pDisplay, 1, True, 0))
+        For i As Integer = 1 To 10
+            Dim x As Integer = pStart.X + CInt(dx * oFlow.Zoom.X * i / 10)
+            oStep(Sub() XTestFakeMotionEvent(pDisplay, -1, x, pStart.Y, 0))
+        Next
+        oStep(Sub() XTestFakeButtonEvent(pDisplay, 1, False, 0))
+    End Sub
+
+    ' Material area pop-up > Snap: a bin dragged near the start of its material area (within the snap distance of Base
+    ' Data, 0.5 m in the sample) snaps onto it (frmBalancing2D's AddFlowALB.Paint while the drag repaints the view);
+    ' dragged further in, it stays where dropped
+    Private Shared Sub SnapContainers()
+        StartBehindLicence()
+        RightClick(LeftAreaS1, "mnuReArrangeMaterialArea")
+        RightClick(LeftAreaS1, "mnuSnapContainers")
+        Dim fLeft As Single = NodeRect(LeftAreaS1).Left
+        Drag("SF-100", 100)
+        Assert.InRange(NodeRect("SF-100").Left, fLeft + 95, fLeft + 105)
+        Drag("SF-100", -90)
+        Assert.Equal(fLeft, NodeRect("SF-100").Left)
+    End Sub
+
+    <Fact>
+    Public Sub DraggedBinSnapsOntoTheMaterialArea()
+        Run("SnapContainers")
+    End Sub
+
+    ' The texts of the bins of the 2D view
+    Private Shared Function Bins() As List(Of String)
+        Return oCV_Balancing.oAddFlowALB.Nodes.Cast(Of Lassalle.Flow.Node)().Where(Function(n) n.Properties("UserData").Value = enumClassType.CT_CONTAINER).Select(Function(n) n.Text).ToList()
+    End Function
+
+    ' P1 and P4 use the same part on station 1, each with its bin (planned while duplicated bins were allowed); with
+    ' "no duplicated parts bins for identical parts in a station" on, Balancing > Merge Partbins > station 1, whole
+    ' station leaves one
+    Private Shared Sub MergePartbins()
+        StartBehindLicence()
+        Assert.Equal({"SF-100", "SF-100"}, Bins())
+        oCDAta.oCSettings.oBalancing.eLogisticsPlanning = enumLogisticsPlanning.LP_USE_MASTER_FOR_SAME_PARTS_FOR_SAME_STATION
+        OnDialog("dlgMergePartBins", Sub(oDlg)
+                                         CType(oDlg.Controls.Find("btnMergeConts", True)(0), Button).PerformClick()
+                                         CType(oDlg.Controls.Find("OK_Button", True)(0), Button).PerformClick()
+                                     End Sub)
+        oCApp.frmmain.mnuALB.ShowDropDown()
+        oCApp.frmmain.mnuALBMerge.PerformClick()
+        Assert.Equal({"SF-100"}, Bins())
+    End Sub
+
+    <Fact>
+    Public Sub MergePartbinsMergesTheBinsOfOnePartInAStation()
+        ' P4 (the part of P1) runs on workplace 2 of station 1 as well; duplicated bins allowed (note item 3)
+        Run("MergePartbins", Sub(oDb)
+                                 Dim oP1 As XElement = oDb.Elements("object").Single(Function(o) o.@id = "$id$(80)")
+                                 Dim oP4 As New XElement(oP1)
+                                 oP4.@id = "$id$(176)"
+                                 For Each oAttr As XElement In oP4.Elements("attribute").Where(Function(a) a.Value = "$id$(0-70#0, 5)" Or a.Value = "$id$(46)")
+                                     oAttr.Value = If(oAttr.Value = "$id$(46)", "$id$(47)", "$id$(0-73#0, 5)")
+                                 Next
+                                 oP4.Elements("attribute").Single(Function(a) a.@name = "nameshort").Value = "0|30"
+                                 oDb.Add(oP4)
+                                 Dim oNote As XElement = oDb.Elements("object").Single(Function(o) o.@id = "$id$(20)").Elements("attribute").Single(Function(a) a.@name = "note")
+                                 oNote.Value = oNote.Value.Replace("0|286|3|", "0|286|0|")
+                                 oDb.Elements("object").Single(Function(o) o.@id = "$id$(0-73#0, 5)").Add(<list name="proc_runningon_plant"><child id="$id$(176)"/></list>)
+                                 oDb.Elements("object").Single(Function(o) o.@id = "$id$(47)").Add(<list name="proc_runningon_plant_reverse"><child id="$id$(176)"/></list>)
+                             End Sub)
+    End Sub
+
+    ' P2, not yet balanced, moved onto workplace 2 of station 1: its bin RF-200 comes to the station (outside corner of
+    ' the material area, with free placement of part bins), and Re-Arrange Material Area > Left Side places it
+    Private Shared Sub BinOfAMovedProcess()
+        StartBehindLicence()
+        Dim oAction As New CD_Action
+        oAction.SetData(oCBalancing, enumAction.A_PROCESSMOVE, oCDAta.colProductVariant(1).GetProcessFromRealOID("$id$(0-71#0, 5)"), oCDAta.oLine.GetWorkplaceFromRealOID("$id$(47)"), -1)
+        oCViewController.Modify(oAction)
+        Assert.True(NodeRect(LeftAreaS1 & "_OTCORNER").Contains(NodeRect("RF-200")))
+        oCApp.frmmain.LeftSideToolStripMenuItem.PerformClick()
+        Assert.True(NodeRect(LeftAreaS1).Contains(NodeRect("RF-200")))
+    End Sub
+
+    <Fact>
+    Public Sub BinOfAMovedProcessComesToTheStation()
+        Run("BinOfAMovedProcess")
+    End Sub
+
 End Class
