@@ -41,6 +41,8 @@ Public Class E5ModeTests
             Dim sLine As String = oProcess.StandardOutput.ReadLine()
             While sLine IsNot Nothing
                 colLines.Add(sLine)
+                ' a message box that comes back without end ends the run
+                If colLines.Count > 500 Then oProcess.Kill() : Assert.True(False, String.Join(vbLf, colLines.Skip(490)))
                 sLine = oProcess.StandardOutput.ReadLine()
             End While
             Assert.True(oProcess.WaitForExit(120000), "the program did not end")

@@ -42,6 +42,8 @@ Public Class StartTests
             Dim sLine As String = oProcess.StandardOutput.ReadLine()
             While sLine IsNot Nothing
                 oResult.colLines.Add(sLine)
+                ' a message box that comes back without end ends the run
+                If oResult.colLines.Count > 500 Then oProcess.Kill() : Assert.True(False, String.Join(vbLf, oResult.colLines.Skip(490)))
                 sLine = oProcess.StandardOutput.ReadLine()
             End While
             Assert.True(oProcess.WaitForExit(120000), "the program did not end")
