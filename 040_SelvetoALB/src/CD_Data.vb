@@ -115,6 +115,21 @@ Partial Friend Class CD_Data
         End Get
     End Property
 
+    ''' <summary>
+    ''' After a load: are identical work areas used in the workplaces? Then two allowed work areas match, and
+    ''' CD_WorkArea.IsMatching tells them apart by their names.
+    ''' </summary>
+    Friend Sub FindIdenticalWorkAreas()
+        For Each oWA1 As CD_WorkArea In colAllowedWorkAreas
+            For Each oWA2 As CD_WorkArea In colAllowedWorkAreas
+                If Not oWA1 Is oWA2 AndAlso oWA1.IsMatching(oWA2) Then
+                    m_bIdenticalWorkAreasForWorkplaces = True
+                    Return
+                End If
+            Next
+        Next
+    End Sub
+
     'Add-26-04-12: In this variable we store the property of whether the layout should be fixed or not 
     'This is NOT a state variable that can change during the execution of one command.
     Friend Property bFixLayout() As Boolean

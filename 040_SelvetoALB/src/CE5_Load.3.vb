@@ -92,21 +92,7 @@ Partial Friend Class CE5_Load
         Call oCViewController.UpdateMenu("NACH_LADEN")
 
         'Analysiere ob identische Workareas in den Work Places genutzt werden
-        For i As Integer = 1 To oCDAta.colAllowedWorkAreas.Count
-          For lx As Integer = 1 To oCDAta.colAllowedWorkAreas.Count
-            If (i <> lx) Then
-              Dim oWA1 As CD_WorkArea = oCDAta.colAllowedWorkAreas.Item(i)
-              Dim oWA2 As CD_WorkArea = oCDAta.colAllowedWorkAreas.Item(lx)
-              If oWA1.IsMatching(oWA2) Then
-                oCDAta.bIdenticalWorkAreasForWorkplaces = True
-                Exit For
-              End If
-            End If
-          Next
-          If oCDAta.bIdenticalWorkAreasForWorkplaces Then
-            Exit For
-          End If
-        Next
+        oCDAta.FindIdenticalWorkAreas()
 
         Call UpdateProcessGraphCheckSum()
 

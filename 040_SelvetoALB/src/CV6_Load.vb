@@ -326,13 +326,8 @@ errLabel:
             Next oProcess
         Next oPV
 
-        ' Identical work areas (every workplace gets work area 1 in CreateWorkplace) are told apart by their names
-        ' in CD_WorkArea.IsMatching, as CE5_Load.InitAfterLoad finds for the E5 source
-        For Each oWA1 As CD_WorkArea In oCDAta.colAllowedWorkAreas
-            For Each oWA2 As CD_WorkArea In oCDAta.colAllowedWorkAreas
-                If Not oWA1 Is oWA2 AndAlso oWA1.IsMatching(oWA2) Then oCDAta.bIdenticalWorkAreasForWorkplaces = True
-            Next
-        Next
+        ' Identical work areas (every workplace gets work area 1 in CreateWorkplace), as CE5_Load.InitAfterLoad finds
+        oCDAta.FindIdenticalWorkAreas()
 
         Return True
 
