@@ -89,37 +89,18 @@ Public Class E5ModeTests
         oCV_Balancing.AdjustViewForZoom(enumBalancing2DZoomModes.ZM_WITH_MATERIAL_AREA)
     End Sub
 
-    ' The texts of the Balancing 2D view's nodes
-    Private Shared Function ViewTexts() As List(Of String)
-        Dim colTexts As New List(Of String)
-        For Each oNode As Lassalle.Flow.Node In oCV_Balancing.oAddFlowALB.Nodes
-            If Not String.IsNullOrEmpty(oNode.Text) Then colTexts.Add(oNode.Text.Trim())
-        Next
-        Return colTexts
-    End Function
-
-    Private Shared Function ListTexts(ByVal oList As ListView) As List(Of String)
-        Dim colTexts As New List(Of String)
-        For Each oItem As ListViewItem In oList.Items
-            For Each oSub As ListViewItem.ListViewSubItem In oItem.SubItems
-                colTexts.Add(oSub.Text)
-            Next
-        Next
-        Return colTexts
-    End Function
-
     ' The database's line in the Balancing 2D view, P1 on its workplace; the others in the unbalanced process list
     Private Shared Sub Load()
         StartBehindLicence()
         Assert.Equal({"1    Station 1", "1/1", "1/1", "0 - 0.700 min - 1 WP", "info", "0", "info", "2    Station 2", "1/1", "1/1", "0", "info", "0", "info", "P1", "SF-100"}, ViewTexts())
-        Dim colUnbalanced As List(Of String) = ListTexts(oCV_ProcList.oForm.lvProcesses)
+        Dim colUnbalanced As List(Of String) = XmlModeTests.Texts(oCV_ProcList.oForm.lvProcesses)
         Assert.Equal(3, oCV_ProcList.oForm.lvProcesses.Items.Count)
         Assert.Contains("Mount doors", colUnbalanced)
         Assert.DoesNotContain("Weld side frame", colUnbalanced)
         ' the Workplace view of workplace 1 of station 1 lists P1
         Assert.True(oCV_WPList.Show("", "", "", "", ""))
         oCV_WPList.SetWorkplace(oCDAta.oLine.GetWorkplaceFromRealOID("$id$(46)"), -1, enumView.V_NOTHING)
-        Assert.Contains("Weld side frame", ListTexts(oCV_WPList.oForm.lvWPList))
+        Assert.Contains("Weld side frame", XmlModeTests.Texts(oCV_WPList.oForm.lvWPList))
     End Sub
 
     <Fact>
@@ -175,7 +156,7 @@ Public Class E5ModeTests
                                     Dim oDlg As dlgLoadedProcessses = Application.OpenForms.OfType(Of dlgLoadedProcessses)().FirstOrDefault()
                                     If oDlg Is Nothing Then Return
                                     oTimer.Stop()
-                                    colListed.AddRange(ListTexts(CType(oDlg.Controls.Find("lvNewProc", True)(0), ListView)))
+                                    colListed.AddRange(XmlModeTests.Texts(CType(oDlg.Controls.Find("lvNewProc", True)(0), ListView)))
                                     oDlg.cmdOk.PerformClick()
                                 End Sub
         oTimer.Start()
@@ -184,7 +165,7 @@ Public Class E5ModeTests
         oCViewController.Modify(oAction)
         Assert.Contains("updated", colListed)
         Assert.Contains("Seal roof", colListed)
-        Assert.Contains("0.83333", ListTexts(oCV_ProcList.oForm.lvProcesses))
+        Assert.Contains("0.83333", XmlModeTests.Texts(oCV_ProcList.oForm.lvProcesses))
     End Sub
 
     <Fact>
@@ -208,7 +189,7 @@ Public Class E5ModeTests
                                     Dim oDlg As Form = Application.OpenForms.OfType(Of Form)().FirstOrDefault(Function(f) f.GetType().Name = "dlgLoadProductVariant" And f.Visible)
                                     If oDlg Is Nothing Or colOffered.Count > 0 Then Return
                                     Dim lvNew As ListView = CType(oDlg.Controls.Find("lvListViewNewPV", True)(0), ListView)
-                                    colOffered.AddRange(ListTexts(lvNew))
+                                    colOffered.AddRange(XmlModeTests.Texts(lvNew))
                                     lvNew.Items(0).Selected = True
                                     lvNew.Items(0).Focused = True
                                     ' after this tick: the properties dialog it opens needs the timer

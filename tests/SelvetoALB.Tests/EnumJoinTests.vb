@@ -30,7 +30,7 @@ Partial Public Class XmlModeTests
     End Function
 
     ' Right click at the middle of a node of the 2D view (frmBalancing2D.lShowALBKontextMenu)
-    Private Shared Sub RightClick(ByVal oNode As Node)
+    Friend Shared Sub RightClick(ByVal oNode As Node)
         Dim oFlow As AddFlow = oCV_Balancing.oForm.AddFlowALB
         Dim x As Single = (oNode.Location.X + oNode.Size.Width / 2) * oFlow.Zoom.X - oFlow.ScrollPosition.X
         Dim y As Single = (oNode.Location.Y + oNode.Size.Height / 2) * oFlow.Zoom.Y - oFlow.ScrollPosition.Y
@@ -166,19 +166,13 @@ Partial Public Class E5ModeTests
         Assert.Equal(3, oCApp.frmmain.cmbModel.Items.Count)
     End Sub
 
-    ' The place of the 2D view's node with this text or tag
-    Private Shared Function Node2DRect(ByVal sTextOrTag As String) As RectangleF
-        Return oCV_Balancing.oAddFlowALB.Nodes.Cast(Of Node)().Single(Function(n) n.Text = sTextOrTag Or CStr(n.Tag) = sTextOrTag).Rect
-    End Function
-
     ' After Re-Arrange Material Area has put P1's bin SF-100 into the left material area of station 1: double-click
     ' on the body direction picture of the 2D view, Left, OK. P1's workplace now faces the right side; the bins are
     ' taken out of the areas and P1's bin goes to the outside corner of the right material area
     Private Shared Sub BodyDirectionLeft()
         StartBehindLicence()
-        oCV_Balancing.SetPointedNode(oCV_Balancing.oAddFlowALB.Nodes.Cast(Of Node)().Single(Function(n) CStr(n.Tag) = "$id$(100)"))
-        oCV_Balancing.oForm.mnuReArrangeMaterialArea.PerformClick()
-        Assert.True(Node2DRect("$id$(100)").Contains(Node2DRect("SF-100")))
+        PopUp(LeftAreaS1, "mnuReArrangeMaterialArea")
+        Assert.True(NodeRect("$id$(100)").Contains(NodeRect("SF-100")))
         Dim oTimer As New Timer With {.Interval = 300}
         AddHandler oTimer.Tick, Sub()
                                     Dim oDlg As dlgBodyDirection = Application.OpenForms.OfType(Of dlgBodyDirection)().FirstOrDefault(Function(f) f.Visible)
@@ -191,7 +185,7 @@ Partial Public Class E5ModeTests
         Dim oAction As New CD_Action
         oAction.SetData(oCDAta, enumAction.A_BODYDIRECTION, Nothing, Nothing, -1)
         oCViewController.Modify(oAction)
-        Assert.True(Node2DRect("$id$(101)_OTCORNER").Contains(Node2DRect("SF-100")))
+        Assert.True(NodeRect("$id$(101)_OTCORNER").Contains(NodeRect("SF-100")))
     End Sub
 
     <Fact>

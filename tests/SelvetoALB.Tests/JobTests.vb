@@ -129,7 +129,7 @@ Partial Public Class XmlModeTests
         Assert.DoesNotContain("Process 3", colTexts)
     End Sub
 
-    Private Shared Function Texts(ByVal oList As ListView) As List(Of String)
+    Friend Shared Function Texts(ByVal oList As ListView) As List(Of String)
         Dim colTexts As New List(Of String)
         For Each oItem As ListViewItem In oList.Items
             For Each oSub As ListViewItem.ListViewSubItem In oItem.SubItems

@@ -99,11 +99,7 @@ Partial Public Class E5ModeTests
     ' A right click in the middle of the node (frmBalancing2D.lShowALBKontextMenu), then a click on the entry of the
     ' pop-up it opened
     Private Shared Sub RightClick(ByVal sTag As String, ByVal sItem As String)
-        Dim oFlow As Lassalle.Flow.AddFlow = oCV_Balancing.oAddFlowALB
-        Dim r As RectangleF = oFlow.Nodes.Cast(Of Lassalle.Flow.Node)().Single(Function(n) CStr(n.Tag) = sTag).Rect
-        Dim x As Integer = CInt((r.X + r.Width / 2) * oFlow.Zoom.X - oFlow.ScrollPosition.X)
-        Dim y As Integer = CInt((r.Y + r.Height / 2) * oFlow.Zoom.Y - oFlow.ScrollPosition.Y)
-        GetType(frmBalancing2D).GetMethod("lShowALBKontextMenu", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(oCV_Balancing.oForm, {x, y})
+        XmlModeTests.RightClick(oCV_Balancing.oAddFlowALB.Nodes.Cast(Of Lassalle.Flow.Node)().Single(Function(n) CStr(n.Tag) = sTag))
         Dim oItem As ToolStripMenuItem = CType(oCV_Balancing.oForm.GetType().GetProperty(sItem, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(oCV_Balancing.oForm), ToolStripMenuItem)
         Assert.True(oItem.Enabled And oItem.Visible)
         oItem.Owner.Hide()
@@ -152,7 +148,7 @@ Partial Public Class E5ModeTests
         RightClick(LeftAreaS1, "mnuReArrangeMaterialArea")
         Dim colRows As New List(Of String)
         OnDialog("dlgMaterialArea", Sub(oDlg)
-                                        colRows.AddRange(ListTexts(CType(oDlg.Controls.Find("lvContainer", True)(0), ListView)))
+                                        colRows.AddRange(XmlModeTests.Texts(CType(oDlg.Controls.Find("lvContainer", True)(0), ListView)))
                                         CType(oDlg.Controls.Find("btnOK", True)(0), Button).PerformClick()
                                     End Sub)
         RightClick(LeftAreaS1, "mnuContainerAreaPopUpShowContainers")

@@ -53,15 +53,20 @@ Module ProgramRun
         Next
         If Not oCV_Balancing.Visible Then Return
         m_bExitClicked = True
-        Dim colNodes As New List(Of String)
-        For Each oNode As Lassalle.Flow.Node In oCV_Balancing.oAddFlowALB.Nodes
-            If Not String.IsNullOrEmpty(oNode.Text) Then colNodes.Add(oNode.Text.Trim())
-        Next
-        Console.WriteLine("VIEW " & oCV_Balancing.oForm.Text & ": " & String.Join("|", colNodes))
+        Console.WriteLine("VIEW " & oCV_Balancing.oForm.Text & ": " & String.Join("|", ViewTexts()))
         Console.WriteLine("PROCESSLIST " & oCV_ProcList.oForm.Text & ": " & oCV_ProcList.oForm.lvProcesses.Items.Count)
         ' after this tick: a message box opened inside the tick would stop the timer
         oCApp.frmmain.BeginInvoke(New MethodInvoker(AddressOf RunJobAndExit))
     End Sub
+
+    ' The texts of the Balancing 2D view's nodes
+    Friend Function ViewTexts() As List(Of String)
+        Dim colTexts As New List(Of String)
+        For Each oNode As Lassalle.Flow.Node In oCV_Balancing.oAddFlowALB.Nodes
+            If Not String.IsNullOrEmpty(oNode.Text) Then colTexts.Add(oNode.Text.Trim())
+        Next
+        Return colTexts
+    End Function
 
     Private Sub RunJobAndExit()
         For Each sMove As String In (Environment.GetEnvironmentVariable("PROGRAMRUN_MOVES") & "").Split({" "c}, StringSplitOptions.RemoveEmptyEntries)
