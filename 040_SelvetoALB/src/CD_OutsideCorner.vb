@@ -405,7 +405,7 @@ Friend Class CD_OutsideCorner
             For Each _MaterialRelation As CD_MaterialRelation In collMatRelation
                 If _MaterialRelation.bIsShelf Then
                     If Not _MaterialRelation.oShelf Is Nothing Then
-                        If (Not _MaterialRelation.oShelf.IsEmpty) Then
+                        If _MaterialRelation.oShelf.IsEmpty = 0 Then
                             Call RemoveContainer(_MaterialRelation.sOID, False, False)
                             oCViewController.Submit(_MaterialRelation, enumHint.H_DELETE)
                             oCDAta.collShelves.Remove(_MaterialRelation.oShelf.sOID)
@@ -589,7 +589,7 @@ SkipAdjustingContainerPosition:
             For Each _MaterialRelation As CD_MaterialRelation In oContainerArea.collMatRelation
                 If _MaterialRelation.bIsShelf Then
                     If Not _MaterialRelation.oShelf Is Nothing Then
-                        If (Not _MaterialRelation.oShelf.IsEmpty) Then
+                        If _MaterialRelation.oShelf.IsEmpty = 0 Then
                             Call oContainerArea.RemoveContainer(_MaterialRelation.sOID, False, False)
                             oCViewController.Submit(_MaterialRelation, enumHint.H_DELETE)
                             oCDAta.collShelves.Remove(_MaterialRelation.oShelf.sOID)
@@ -842,7 +842,7 @@ SkipAdjustingContainerPosition:
                     ' The shelf's father relation is removed through whichever holder it has,
                     ' checking the container area first. Its view and shelf record are then
                     ' removed too.
-                    If Not oldShelf.IsEmpty And oGlobalSettings.bAutomaticShelfHandling Then
+                    If oldShelf.IsEmpty = 0 And oGlobalSettings.bAutomaticShelfHandling Then
 
                         With oldShelf
                             If IsSomething(.oFatherMatRel) Then

@@ -177,42 +177,52 @@ Partial Public Class E5ModeTests
     Private Declare Function XTestFakeMotionEvent Lib "libXtst.so.6" (ByVal pDisplay As IntPtr, ByVal iScreen As Integer, ByVal x As Integer, ByVal y As Integer, ByVal lDelay As UInteger) As Integer
     Private Declare Function XTestFakeButtonEvent Lib "libXtst.so.6" (ByVal pDisplay As IntPtr, ByVal iButton As UInteger, ByVal bPress As Boolean, ByVal lDelay As UInteger) As Integer
 
-    ' Drags the node with the left mouse button by dx (in the view's units), in steps, as a user does
-    Private Shared Sub Drag(ByVal sTag As String, ByVal dx As Single)
+    Private Shared m_pDisplay As IntPtr
+
+    ' An event of the real mouse, then the time the program takes to handle it
+    Private Shared Sub MouseEvent(ByVal oEvent As Action(Of IntPtr), Optional ByVal iWait As Integer = 10)
+        If m_pDisplay = IntPtr.Zero Then m_pDisplay = XOpenDisplay(IntPtr.Zero)
+        oEvent(m_pDisplay)
+        XFlush(m_pDisplay)
+        For i As Integer = 1 To iWait
+            Threading.Thread.Sleep(20)
+            Application.DoEvents()
+        Next
+    End Sub
+
+    ' The middle of the node on the screen, the pointer moved there
+    Private Shared Function PointAt(ByVal sTag As String) As Point
         Dim oFlow As Lassalle.Flow.AddFlow = oCV_Balancing.oAddFlowALB
         oCV_Balancing.oForm.BringToFront()
         Dim r As RectangleF = NodeRect(sTag)
-        Dim pStart As Point = oFlow.PointToScreen(New Point(CInt((r.X + r.Width / 2) * oFlow.Zoom.X - oFlow.ScrollPosition.X), CInt((r.Y + r.Height / 2) * oFlow.Zoom.Y - oFlow.ScrollPosition.Y)))
-        Dim pDisplay As IntPtr = XOpenDisplay(IntPtr.Zero)
-        Dim oStep As Action(Of Action) = Sub(oEvent)
-                                              oEvent()
-                                              XFlush(pDisplay)
-                                              For i As Integer = 1 To 10
-                                                  Threading.Thread.Sleep(20)
-                                                  Application.DoEvents()
-                                              Next
-                                          End Sub
-        oStep(Sub() XTestFakeMotionEvent(pDisplay, -1, pStart.X, pStart.Y, 0))
-        oStep(Sub() XTestFakeButtonEvent(pDisplay, 1, True, 0))
+        Dim p As Point = oFlow.PointToScreen(New Point(CInt((r.X + r.Width / 2) * oFlow.Zoom.X - oFlow.ScrollPosition.X), CInt((r.Y + r.Height / 2) * oFlow.Zoom.Y - oFlow.ScrollPosition.Y)))
+        MouseEvent(Sub(d) XTestFakeMotionEvent(d, -1, p.X, p.Y, 0))
+        Return p
+    End Function
+
+    ' Drags the node with the left mouse button by dx (in the view's units), in steps, as a user does
+    Private Shared Sub Drag(ByVal sTag As String, ByVal dx As Single)
+        Dim pStart As Point = PointAt(sTag)
+        MouseEvent(Sub(d) XTestFakeButtonEvent(d, 1, True, 0))
         For i As Integer = 1 To 10
-            Dim x As Integer = pStart.X + CInt(dx * oFlow.Zoom.X * i / 10)
-            oStep(Sub() XTestFakeMotionEvent(pDisplay, -1, x, pStart.Y, 0))
+            Dim x As Integer = pStart.X + CInt(dx * oCV_Balancing.oAddFlowALB.Zoom.X * i / 10)
+            MouseEvent(Sub(d) XTestFakeMotionEvent(d, -1, x, pStart.Y, 0))
         Next
-        oStep(Sub() XTestFakeButtonEvent(pDisplay, 1, False, 0))
+        MouseEvent(Sub(d) XTestFakeButtonEvent(d, 1, False, 0))
     End Sub
 
-    ' Material area pop-up > Snap: a bin dragged near the start of its material area (within the snap distance of Base
+    ' Material area pop-up > Snap: a bin dragged near the end of its material area (within the snap distance of Base
     ' Data, 0.5 m in the sample) snaps onto it (frmBalancing2D's AddFlowALB.Paint while the drag repaints the view);
-    ' dragged further in, it stays where dropped
+    ' dragged less far, past the shelf, it stays where dropped
     Private Shared Sub SnapContainers()
         StartBehindLicence()
         RightClick(LeftAreaS1, "mnuReArrangeMaterialArea")
         RightClick(LeftAreaS1, "mnuSnapContainers")
         Dim fLeft As Single = NodeRect(LeftAreaS1).Left
-        Drag("SF-100", 100)
-        Assert.InRange(NodeRect("SF-100").Left, fLeft + 95, fLeft + 105)
-        Drag("SF-100", -90)
-        Assert.Equal(fLeft, NodeRect("SF-100").Left)
+        Drag("SF-100", 250)
+        Assert.InRange(NodeRect("SF-100").Left, fLeft + 245, fLeft + 255)
+        Drag("SF-100", 70)
+        Assert.Equal(NodeRect(LeftAreaS1).Right, NodeRect("SF-100").Right)
     End Sub
 
     <Fact>
@@ -230,7 +240,7 @@ Partial Public Class E5ModeTests
     ' station leaves one
     Private Shared Sub MergePartbins()
         StartBehindLicence()
-        Assert.Equal({"SF-100", "SF-100"}, Bins())
+        Assert.Equal({"SF-100", "SF-100", "Shelf S1"}, Bins())
         oCDAta.oCSettings.oBalancing.eLogisticsPlanning = enumLogisticsPlanning.LP_USE_MASTER_FOR_SAME_PARTS_FOR_SAME_STATION
         OnDialog("dlgMergePartBins", Sub(oDlg)
                                          CType(oDlg.Controls.Find("btnMergeConts", True)(0), Button).PerformClick()
@@ -238,7 +248,7 @@ Partial Public Class E5ModeTests
                                      End Sub)
         oCApp.frmmain.mnuALB.ShowDropDown()
         oCApp.frmmain.mnuALBMerge.PerformClick()
-        Assert.Equal({"SF-100"}, Bins())
+        Assert.Equal({"SF-100", "Shelf S1"}, Bins())
     End Sub
 
     <Fact>
@@ -275,6 +285,36 @@ Partial Public Class E5ModeTests
     <Fact>
     Public Sub BinOfAMovedProcessComesToTheStation()
         Run("BinOfAMovedProcess")
+    End Sub
+
+    ' Double-click on the shelf of the left material area: dlgShelfPlanning shows the shelf, its levels and the bin
+    ' BR-300 of P1 on level 1; a new name shows in the 2D view, and Project > Save writes it
+    Private Shared Sub ShelfPlanning()
+        StartBehindLicence()
+        Dim colShown As New List(Of String)
+        OnDialog("dlgShelfPlanning", Sub(oDlg)
+                                          colShown.AddRange({"txtName", "lblLevels", "LblOuterGeom"}.Select(Function(sName) oDlg.Controls.Find(sName, True)(0).Text))
+                                          colShown.AddRange(XmlModeTests.Texts(CType(oDlg.Controls.Find("lvContainers", True)(0), ListView)))
+                                          oDlg.Controls.Find("txtName", True)(0).Text = "Shelf A"
+                                          CType(oDlg.Controls.Find("cmdOk", True)(0), Button).PerformClick()
+                                      End Sub)
+        PointAt("Shelf S1")
+        For i As Integer = 1 To 4
+            MouseEvent(Sub(d) XTestFakeButtonEvent(d, 1, i Mod 2 = 1, 0), 3)
+        Next
+        Assert.Equal({"Shelf S1", "2", "2000 x 800 x 1800"}, colShown.Take(3))
+        Assert.Equal({"Bin BR-300", "Bracket", "BR-300", "Weld side frame", "1"}, colShown.SkipWhile(Function(s) s <> "Bin BR-300").Take(5))
+        Assert.Contains("Shelf A", ViewTexts())
+        Dim oAction As New CD_Action
+        oAction.SetData(oCDAta, enumAction.A_SAVE_TO_E5)
+        oCViewController.Modify(oAction)
+    End Sub
+
+    <Fact>
+    Public Sub ShelfPlanningShowsTheShelfAndRenamesIt()
+        Dim sDb As String = Nothing
+        Run("ShelfPlanning", Nothing, sDb)
+        Assert.Equal("Shelf A", XElement.Load(sDb).Elements("object").Single(Function(o) o.@id = "$id$(180)").Elements("attribute").Single(Function(a) a.@name = "name").Value)
     End Sub
 
 End Class
