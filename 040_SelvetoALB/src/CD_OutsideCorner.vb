@@ -399,7 +399,7 @@ Friend Class CD_OutsideCorner
         Dim nDefaultLength As Integer = oCDAta.oCSettings.oProject.DefaultStationLength
         '1. set pposition for all materail reln first
         Dim yOffSet As Integer = 0
-        ' With automatic shelf handling, shelf relations whose shelf reports IsEmpty as False are
+        ' With automatic shelf handling, shelf relations whose shelf holds no bins (IsEmpty 0) are
         ' taken out of this corner, removed from the view and dropped from the shelf collection.
         If oGlobalSettings.bAutomaticShelfHandling Then
             For Each _MaterialRelation As CD_MaterialRelation In collMatRelation

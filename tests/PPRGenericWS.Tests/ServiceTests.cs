@@ -11,6 +11,17 @@ namespace PPRGenericWS.Tests
     [Collection("Web services")]
     public class ServiceTests
     {
+        /// <summary>The session of a host at http://localhost:8080/ws, made the current one.</summary>
+        internal static CATSession CurrentSession()
+        {
+            Environment.SetEnvironmentVariable("CATInstallPath", AppDomain.CurrentDomain.BaseDirectory);
+            CATSession session = new CATSession(com.quavanex.catjsystem.catjsyenv.CATEnvironment.getEnvironment("PPRGenericWS.Tests"));
+            session.setProperty("HTTP.Server", "http://localhost:8080");
+            session.setProperty("HTTP.ContextPath", "/ws");
+            CATSession.setCurrentSession(session);
+            return session;
+        }
+
         [Fact]
         public void SessionLoginOverSoapReturnsTheSessionToken()
         {
@@ -18,11 +29,7 @@ namespace PPRGenericWS.Tests
             File.WriteAllText(db, "<plmdatabase nextid=\"10\"><object id=\"$id$(1)\" table=\"singleuser\"><attribute name=\"name\">admin</attribute>"
                 + "<attribute name=\"password\">admin</attribute></object><object id=\"$id$(2)\" table=\"projectroot\"/><object id=\"$id$(3)\" table=\"archivroot\"/></plmdatabase>");
             Environment.SetEnvironmentVariable("PLM_STUB_DB", db);
-            Environment.SetEnvironmentVariable("CATInstallPath", AppDomain.CurrentDomain.BaseDirectory);
-            CATSession session = new CATSession(com.quavanex.catjsystem.catjsyenv.CATEnvironment.getEnvironment("PPRGenericWS.Tests"));
-            session.setProperty("HTTP.Server", "http://localhost:8080");
-            session.setProperty("HTTP.ContextPath", "/ws");
-            CATSession.setCurrentSession(session);
+            CATSession session = CurrentSession();
             string body = "<soap:Envelope xmlns:soap=\"http://www.w3.org/2003/05/soap-envelope\"><soap:Body>"
                 + "<sessionLogin xmlns=\"urn:com:quavanex:PPRGenericWS:PPRGenericWSItf:IPPRGenericServices\">"
                 + "<param0><UserName>admin</UserName><UserPassword>admin</UserPassword></param0></sessionLogin></soap:Body></soap:Envelope>";

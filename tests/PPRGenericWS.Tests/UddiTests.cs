@@ -20,11 +20,7 @@ namespace PPRGenericWS.Tests
             Environment.SetEnvironmentVariable("CATUserSettingPath", dir);
             Environment.SetEnvironmentVariable("CATUDDIInquiryURL", registry);
             Environment.SetEnvironmentVariable("CATUDDIPublishURL", registry);
-            Environment.SetEnvironmentVariable("CATInstallPath", AppDomain.CurrentDomain.BaseDirectory);
-            CATSession session = new CATSession(com.quavanex.catjsystem.catjsyenv.CATEnvironment.getEnvironment("PPRGenericWS.Tests"));
-            session.setProperty("HTTP.Server", "http://localhost:8080");
-            session.setProperty("HTTP.ContextPath", "/ws");
-            CATSession.setCurrentSession(session);
+            CATSession session = ServiceTests.CurrentSession();
             string itf = "urn:com:quavanex:PPRGenericWS:PPRGenericWSItf:IPPRGenericServices", service = "urn:com:quavanex:SelvetoIPD:IPDWSImpl:IPDGenericServices";
 
             Connection publisher = new Connection(session);
