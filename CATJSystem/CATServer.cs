@@ -1,4 +1,4 @@
-// helper-issue10: part of the maker's framework (com.quavanex.catjsystem), written from its callers (024 033, CATServerManager).
+// Part of the maker's framework (com.quavanex.catjsystem), written from its callers (024 033, CATServerManager).
 namespace com.quavanex.catjsystem
 {
 	/// <summary>A server plugin of the framework, made by CATServerManager and set up once for an environment.</summary>

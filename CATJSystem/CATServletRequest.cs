@@ -1,4 +1,4 @@
-// helper-issue10: part of the maker's framework (com.quavanex.catjsystem), written from its callers (008 016 017).
+// Part of the maker's framework (com.quavanex.catjsystem), written from its callers (008 016 017).
 namespace com.quavanex.catjsystem
 {
 	/// <summary>

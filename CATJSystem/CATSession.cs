@@ -1,4 +1,4 @@
-// helper-issue10: part of the maker's framework (com.quavanex.catjsystem), written from its callers (005 006 008 014 016 017 028 031 033 041).
+// Part of the maker's framework (com.quavanex.catjsystem), written from its callers (005 006 008 014 016 017 028 031 033 041).
 namespace com.quavanex.catjsystem
 {
 	/// <summary>

@@ -1,4 +1,4 @@
-// helper-issue12: part of the maker's framework (com.quavanex.catjsystem), written from its callers (038 encoders).
+// Part of the maker's framework (com.quavanex.catjsystem), written from its callers (038 encoders).
 namespace com.quavanex.catjsystem
 {
 	/// <summary>

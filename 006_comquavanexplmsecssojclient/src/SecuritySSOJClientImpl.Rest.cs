@@ -1,4 +1,4 @@
-// helper-issue13: the members of SecuritySSOJClientImpl that the conversion left out, written from their callers in
+// The members of SecuritySSOJClientImpl that the conversion left out, written from their callers in
 // SecuritySSOJClientImpl.java.cs (getLogContentProvider, sendLog, getDefaultInstanceName) and from the interfaces it
 // implements (022 SecuritySSOIJClient, catjsyhttp.ISerializable).
 using com.quavanex.plmsecssobase;

@@ -1,4 +1,4 @@
-// helper-issue13: the member of SecuritySSOClientLogProvider that the conversion left out, written from its callers
+// The member of SecuritySSOClientLogProvider that the conversion left out, written from its callers
 // (onAuthenticationSuccess/onAuthenticationFailure append it last, after the user line).
 namespace com.quavanex.plmsecssobase
 {

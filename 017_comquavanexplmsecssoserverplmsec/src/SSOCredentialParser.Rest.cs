@@ -1,4 +1,4 @@
-// helper-issue13: the members of the classes of SSOCredentialParser.cs that the conversion left out, written from
+// The members of the classes of SSOCredentialParser.cs that the conversion left out, written from
 // their callers in that file (loadCredentials, writeCredentials, saveLogData) and from 018 (CATServlet.request).
 using java.util;
 using java.io;

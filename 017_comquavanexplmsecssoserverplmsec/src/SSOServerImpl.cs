@@ -1,4 +1,4 @@
-// helper-issue13: the SSO server service that 016 (InternalServiceManager: SSO_CLASS and SSO_ADMIN_CLASS, both this
+// The SSO server service that 016 (InternalServiceManager: SSO_CLASS and SSO_ADMIN_CLASS, both this
 // class) and 006 (SecuritySSOJClientImpl.getServer) name by string; no file held it. Written from the interfaces it
 // serves (018 SSOIServer, SSOIServerAdmin): the calls of the current session's user go to the repository that
 // SSORepositoryFactory names (resources/sso/SSOServer.properties), else to the file repository SSORepository.

@@ -1,4 +1,4 @@
-// helper-issue13: the loading code of SSORepositoryFactory that the conversion left out, written from its fields
+// The loading code of SSORepositoryFactory that the conversion left out, written from its fields
 // (ssoProp, the key constants, _ssoClientFileLocation) and from the SSO server (017 SSOServerImpl).
 using com.quavanex.plmsecssoserver.plmsessosrvinterfaces;
 

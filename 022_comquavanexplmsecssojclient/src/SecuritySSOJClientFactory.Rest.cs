@@ -1,4 +1,4 @@
-// helper-issue13: the client loader of SecuritySSOJClientFactory that the conversion left out, written from its
+// The client loader of SecuritySSOJClientFactory that the conversion left out, written from its
 // fields (_client, ssoProp, _ssoClientFileLocation, JCLIENT_CLASSNAME) and from 006 (getSSOClientProperties).
 namespace com.quavanex.plmsecssojclient
 {

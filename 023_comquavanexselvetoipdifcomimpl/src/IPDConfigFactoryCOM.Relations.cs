@@ -1,4 +1,4 @@
-// helper-issue14: the two helpers of IPDConfigFactoryCOM that the conversion left out (getPCEnum2 and
+// The two helpers of IPDConfigFactoryCOM that the conversion left out (getPCEnum2 and
 // getPPRRelationsEnum(string, string) call them), written as their siblings getPCEnumInternal and
 // getPPRRelationsEnumInternal(IPDBaseDataObject, string).
 namespace com.quavanex.selveto.ipdifcomimpl

@@ -1,4 +1,4 @@
-// helper-issue14: the half of IPDConnectorCOM that the conversion left out (the session set-up that assigns every field,
+// The half of IPDConnectorCOM that the conversion left out (the session set-up that assigns every field,
 // getServerClassId, getGlobalData, queryObjects), written from its callers (044 IPDFactory, IPDPPRServicesImpl), the
 // IPDConnector interface and the helpers nextValidElem/numOperator/numCatenation beside it.
 namespace com.quavanex.selveto.ipdifcomimpl

@@ -1,4 +1,4 @@
-// helper-issue14: the connection half of IPDLoginCOM that the conversion left out (findServer calls these three helpers),
+// The connection half of IPDLoginCOM that the conversion left out (findServer calls these three helpers),
 // written from its callers and the pooling server's interfaces.
 using System;
 

@@ -1,4 +1,4 @@
-// helper-issue14: the helper of IPDPPRServicesIPD that the conversion left out (setBdoAttributesFromInstance calls it),
+// The helper of IPDPPRServicesIPD that the conversion left out (setBdoAttributesFromInstance calls it),
 // written from that caller and setBdoAttributes.
 using System;
 using com.quavanex.catjsystem.catjsyreplica;

@@ -1,4 +1,4 @@
-// helper-issue14: the half of IPDPPRServicesReplica that the conversion left out (addObject, addRelatedObject, 044
+// The half of IPDPPRServicesReplica that the conversion left out (addObject, addRelatedObject, 044
 // queryObjectsInternal/expandObjectInternal call getProperties), written from those callers.
 using System;
 using com.quavanex.catjsystem.catjsyreplica;

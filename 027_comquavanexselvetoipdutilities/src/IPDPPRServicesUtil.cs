@@ -1,4 +1,4 @@
-// helper-issue14: the session utility of the IPD web service, written from its callers (044 IPDGenericServices,
+// The session utility of the IPD web service, written from its callers (044 IPDGenericServices,
 // IPDPPRServicesImpl; 027 IPDTypeCache, IPDPPRServicesReplica, IPDObjectMetaData) over the session table of IPDNETUtils.
 namespace com.quavanex.selveto.ipdutilities
 {

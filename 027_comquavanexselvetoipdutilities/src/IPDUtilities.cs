@@ -1,4 +1,4 @@
-// helper-issue14: written from its callers (027 IPDConfigurationManager and the trace fields of 027/044).
+// Written from its callers (027 IPDConfigurationManager and the trace fields of 027/044).
 namespace com.quavanex.selveto.ipdutilities
 {
 	using com.quavanex.catjsystem;

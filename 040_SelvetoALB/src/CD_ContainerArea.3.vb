@@ -46,7 +46,7 @@ Partial Friend Class CD_ContainerArea
                         Next oMRel
                         oCDAta.ProcessMaterials(collMRels, True, True)
                     Case enumLogisticsPlanning.LP_USE_MASTER_FOR_SAME_PARTS_FOR_SAME_MATERIALAREA
-                        ' Each side from S_LEFT through S_LEFT_REAR, in enum order, is processed
+                        ' Each side, S_LEFT and then S_RIGHT, is processed
                         ' separately. The list is cleared after each side so no entries carry
                         ' over.
                         For enSide As enumSide = enumSide.S_LEFT To enumSide.S_RIGHT

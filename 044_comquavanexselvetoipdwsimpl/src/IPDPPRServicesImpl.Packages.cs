@@ -1,4 +1,4 @@
-// helper-issue14: the two helpers of IPDPPRServicesImpl that the conversion left out (IPDGenericServices.getPackagesDefinition
+// The two helpers of IPDPPRServicesImpl that the conversion left out (IPDGenericServices.getPackagesDefinition
 // and expandObjectJob call them), written from their callers and the helpers beside them.
 namespace com.quavanex.selveto.ipdwsimpl {
     public partial class IPDPPRServicesImpl {

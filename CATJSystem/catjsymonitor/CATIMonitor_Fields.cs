@@ -1,4 +1,4 @@
-// helper-issue10: part of the maker's framework (com.quavanex.catjsystem.catjsymonitor), written from its callers (016).
+// Part of the maker's framework (com.quavanex.catjsystem.catjsymonitor), written from its callers (016).
 namespace com.quavanex.catjsystem.catjsymonitor
 {
 	/// <summary>Trace levels passed to CATIMonitor.isTracing.</summary>

@@ -1,4 +1,4 @@
-// helper-issue12: part of the maker's framework, written from its callers in 016.
+// Part of the maker's framework, written from its callers in 016.
 namespace com.quavanex.catjsystem.catjsypersistency
 {
 	/// <summary>
@@ -9,7 +9,7 @@ namespace com.quavanex.catjsystem.catjsypersistency
 	{
 		private static readonly java.util.HashMap _databases = new java.util.HashMap();
 
-		// helper-issue10: connection definitions for databases outside this process (039 CATCheckRuntime)
+		// Connection definitions for databases outside this process (039 CATCheckRuntime)
 		private static readonly java.util.HashMap _instances = new java.util.HashMap();
 
 		/// <summary>Defines how the named database is reached: args = JDBC URL, user, password (further ones unused).</summary>

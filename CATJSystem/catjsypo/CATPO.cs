@@ -1,4 +1,4 @@
-// helper-issue12: part of the maker's framework, written from its callers in 016 (CATServiceSessionTable).
+// Part of the maker's framework, written from its callers in 016 (CATServiceSessionTable).
 namespace com.quavanex.catjsystem.catjsypo
 {
 	/// <summary>

@@ -1,4 +1,4 @@
-// helper-issue12: part of the maker's framework (com.quavanex.catjsystem.catjsyreplica), written from its callers
+// Part of the maker's framework (com.quavanex.catjsystem.catjsyreplica), written from its callers
 // (026 JavaFactory, 038 Replica2EncoderDecoder, 021 ClrConverter).
 using java.io;
 

@@ -1,4 +1,4 @@
-// helper-issue10: part of the maker's framework (com.quavanex.catjsystem.catjsyxmlapp), written from its callers (016 024 028).
+// Part of the maker's framework (com.quavanex.catjsystem.catjsyxmlapp), written from its callers (016 024 028).
 namespace com.quavanex.catjsystem.catjsyxmlapp
 {
 	/// <summary>

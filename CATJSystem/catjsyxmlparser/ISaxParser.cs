@@ -1,4 +1,4 @@
-// helper-issue12: part of the maker's framework (com.quavanex.catjsystem.catjsyxmlparser), written from its callers.
+// Part of the maker's framework (com.quavanex.catjsystem.catjsyxmlparser), written from its callers.
 namespace com.quavanex.catjsystem.catjsyxmlparser
 {
 	/// <summary>SAX-style handler driven by <see cref="XmlParserStuff.extract"/>.</summary>

@@ -1,4 +1,4 @@
-// helper-issue12: part of the maker's framework (com.quavanex.catjsystem.catjsyxmlparser), written from its callers.
+// Part of the maker's framework (com.quavanex.catjsystem.catjsyxmlparser), written from its callers.
 namespace com.quavanex.catjsystem.catjsyxmlparser
 {
 	/// <summary>The attributes of one element, in document order.</summary>

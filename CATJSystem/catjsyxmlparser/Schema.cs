@@ -1,4 +1,4 @@
-// helper-issue14: part of the maker's framework (com.quavanex.catjsystem.catjsyxmlparser), written from its caller
+// Part of the maker's framework (com.quavanex.catjsystem.catjsyxmlparser), written from its caller
 // (014 pprreplica.ReplicaParser, which derives from it and switches on the tokens of schemaTree).
 namespace com.quavanex.catjsystem.catjsyxmlparser
 {

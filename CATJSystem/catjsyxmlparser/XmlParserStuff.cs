@@ -1,4 +1,4 @@
-// helper-issue12: part of the maker's framework (com.quavanex.catjsystem.catjsyxmlparser), written from its callers.
+// Part of the maker's framework (com.quavanex.catjsystem.catjsyxmlparser), written from its callers.
 using System.Xml;
 
 namespace com.quavanex.catjsystem.catjsyxmlparser

@@ -1,4 +1,4 @@
-// helper-issue14: display definitions of the PPR generic web service (com.quavanex.pprgenericws.pprvisualdef), written from
+// Display definitions of the PPR generic web service (com.quavanex.pprgenericws.pprvisualdef), written from
 // their callers (011 IPPRGenericServices2 holders, 027 IPDConfigurationManager.fillVisualCharacteristics).
 namespace com.quavanex.pprgenericws.pprvisualdef
 {

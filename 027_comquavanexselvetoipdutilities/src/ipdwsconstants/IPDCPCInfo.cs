@@ -1,4 +1,4 @@
-// helper-issue14: written from its caller (027 IPDPPRServicesReplica, which makes one replica attribute per property of an
+// Written from its caller (027 IPDPPRServicesReplica, which makes one replica attribute per property of an
 // IEPPCInfo (pcinfo), properties 0..9). As for the class AttributeProperties there, each attribute is named by its property id.
 using AttributeType = com.quavanex.catjsystem.catjsyreplica.AttributeType;
 

@@ -1,4 +1,4 @@
-// helper-issue14: the service interface that IPDPPRServices implements (JavaInterfaces names it), written from that class.
+// The service interface that IPDPPRServices implements (JavaInterfaces names it), written from that class.
 namespace com.quavanex.selveto.ipdwsdef
 {
     [com.ms.vjsharp.cor.JavaInterface]
