@@ -93,6 +93,14 @@ namespace COImport
         }
 
         /// <summary>
+        /// Empties the queue of ids still to be loaded; the cached proxies stay.
+        /// </summary>
+        public void resetUnloadedPartInstanceIds()
+        {
+            m_partInstancesToLoad.Clear();
+        }
+
+        /// <summary>
         /// true lists cached proxies; false lists queued ids, skipping empty ones but still
         /// counting them in the header and the result.
         /// </summary>

@@ -149,7 +149,7 @@ namespace COLoader.Tests
         {
             string dir = NewDir(), text;
             File.WriteAllText(Path.Combine(dir, "a.xml"), Export);
-            File.WriteAllText(Path.Combine(dir, "b.xml"), Export.Replace("\"c10", "\"d10"));
+            File.WriteAllText(Path.Combine(dir, "b.xml"), Export.Replace("\"c10", "\"d10").Replace("3A000", "3B000"));
             File.WriteAllText(Path.Combine(dir, "cut.xml"), Export.Substring(0, 900));
 
             Assert.Equal(1, Run("COLoader.exe", "-dir . -analyze -nolog", dir, out text));
@@ -157,6 +157,7 @@ namespace COLoader.Tests
             Assert.Contains("d100 Bracket change", text);
             Assert.Contains("c100 Bracket change", text);
             Assert.Equal(2, text.Split(new[] { "---- ChangeOrders (2) ----" }, StringSplitOptions.None).Length - 1);
+            Assert.Equal(2, text.Split(new[] { "---- PartInstances (3) ----" }, StringSplitOptions.None).Length - 1);
         }
     }
 }

@@ -1694,6 +1694,7 @@ namespace COImportManager
         public void ResetCOInfo()
         {
             EPChangeOrderCache.Instance.ResetCOCache();
+            EPPartInstanceProxyCache.Instance.resetUnloadedPartInstanceIds();
         }
 
         /// <summary>
