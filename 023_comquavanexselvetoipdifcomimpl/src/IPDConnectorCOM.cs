@@ -236,7 +236,16 @@ namespace com.quavanex.selveto.ipdifcomimpl
                 if (result == null && objectId.StartsWith(PREFIX_POETID) && objectId.LastIndexOf(")") == objectId.Length - 1)
                 {
                     // Query the GlobalPOE_Query find the data object by Poet Object Id (PPRPK-2237)
-                    result = _query.getObjectById(objectId);
+                    try
+                    {
+                        result = _query.getObjectById(objectId);
+                    }
+                    catch (PPRIPDException e)
+                    {
+                        // the server's "no such object" (0x8004082D) leaves the result empty, reported below as not found
+                        if (e.getCode() != unchecked((int)0x8004082D))
+                            throw;
+                    }
                     // Setting optimized records that a specific lookup ran, which turns off the
                     // lcaoid fallback below.
                     optimized = true;

@@ -148,7 +148,8 @@ namespace com.quavanex.selveto.ipdwsimpl
                 status = Constants.STATUS_OK;
                 for (int i = 0; i < instances.Length && (object)status == (object)Constants.STATUS_OK; i++)
                 {
-                    if (!container.hasAttribute(instances[i].getClassDef().getName(), WSArgConstants.ATTRIBUTE_FATHERID))
+                    if (!container.hasAttribute(instances[i].getClassDef().getName(), WSArgConstants.ATTRIBUTE_FATHERID)
+                        || string.IsNullOrEmpty((string)container.getValue(instances[i], WSArgConstants.ATTRIBUTE_FATHERID)))
                         continue;
                     IdentifierHolder identifier = new IdentifierHolder();
                     status = IPDPPRServicesImpl.createObjectInternal(connector, container, instances[i], identifier);

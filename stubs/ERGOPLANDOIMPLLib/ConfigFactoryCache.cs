@@ -23,10 +23,13 @@ namespace EPCONFIGFACTORYCACHELib
             return name != null && Database.Types.TryGetValue(name, out t) ? t : null;
         }
 
+        /// <summary>The schema type of that name; the server refuses a type its schema does not hold.</summary>
         public IEPType GetType(string type, string config)
         {
             XElement t = TypeOf(type);
-            return t == null ? null : new SchemaItem(t);
+            if (t == null)
+                throw Database.Error(Database.E_NOTFOUND, "Type '" + type + "' not found.");
+            return new SchemaItem(t);
         }
 
         public IEPParentChildEnum GetParentChildEnum(string type, string config)

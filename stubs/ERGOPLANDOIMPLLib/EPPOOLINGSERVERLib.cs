@@ -2,6 +2,7 @@
 // pooling server the IPD connector (023) logs in through, with client registration checked against the database's
 // users, server objects by class id, and the lock manager (a lock another client holds is refused).
 using System;
+using System.Collections.Generic;
 using System.Globalization;
 using System.Linq;
 using System.Runtime.InteropServices;
@@ -68,6 +69,8 @@ namespace EPPOOLINGSERVERLib
     /// <summary>The pooling server; it serves as the IPD server and its lock manager for the connections it opens.</summary>
     public class EPPoolingServerClass : IEPServerConnection, IPDSERVERLib.IEPIPDServer, IPDSERVERLib.IEPIPDServerLockMng
     {
+        readonly List<int> clients = new List<int>();
+
         public int IsClientModuleAuthenticationEnabled()
         {
             Database.EnsureLoaded();
@@ -77,7 +80,7 @@ namespace EPPOOLINGSERVERLib
         /// <summary>Ends the connection: the clients registered through it are unregistered.</summary>
         public void Terminate()
         {
-            foreach (int id in Database.Clients.Keys.ToList())
+            foreach (int id in clients.ToList())
                 Unregister(id);
         }
 
@@ -90,6 +93,7 @@ namespace EPPOOLINGSERVERLib
             var c = new ClientSession { Id = Database.NextClientId++, User = u.GetString("name"), Module = info.bstrTransactionName };
             Database.Clients[c.Id] = c;
             Database.ActiveClient = c;
+            clients.Add(c.Id);
             return new ClientRegistrationInfo(c.Id);
         }
 
@@ -98,6 +102,7 @@ namespace EPPOOLINGSERVERLib
             Database.Client(clientId);
             Database.ReleaseLocks(clientId);
             Database.Clients.Remove(clientId);
+            clients.Remove(clientId);
             Database.ActiveClient = null;
         }
 

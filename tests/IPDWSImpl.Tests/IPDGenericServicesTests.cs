@@ -77,6 +77,21 @@ namespace IPDWSImpl.Tests
         }
 
         [Fact]
+        public void LogoutOfOneSessionLeavesTheOtherWorking()
+        {
+            Login();
+            SessionTokenHolder other = new SessionTokenHolder();
+            ws.sessionLogin(new UserNamePassword("admin", "admin"), null, other);
+            Assert.Equal(0, ws.sessionLogout((SessionToken)other.getValue()).getCode());
+            ReplicaHolder projects = new ReplicaHolder(), expanded = new ReplicaHolder();
+            ws.queryObjects(token, new SelectExpression("SELECT name FROM ergoproject"), 0, -1, projects);
+            ws.expandObject(token, Id(P1), "calcmodels", new DirEnum("To"), new SelectExpression("SELECT name FROM crcalcmodel"), 1, expanded);
+            new IPDReplica(expanded.getValue()).setValue(Instances(expanded.getValue(), "crcalcmodel")[0], "name", "Calc model renamed");
+            Assert.Equal(0, ws.updateObjects(token, expanded.getValue()).getCode());
+            Assert.Contains("Calc model renamed", File.ReadAllText(db));
+        }
+
+        [Fact]
         public void QueryFindsProjectsWithAndWithoutWhereClause()
         {
             Login();
@@ -100,6 +115,17 @@ namespace IPDWSImpl.Tests
             Assert.Equal("Calc model 1", Name(result.getValue(), "crcalcmodel", 0));
             CATServiceException unknown = Assert.Throws<CATServiceException>(() => ws.getObject(token, Id("00000000-0000-4000-8000-000000000099"), new SelectClause(""), new ReplicaHolder()));
             Assert.Equal(1318, unknown.getErrorCode());
+        }
+
+        [Fact]
+        public void UnknownTableTypeOrIdComesBackAsTheServiceError()
+        {
+            Login();
+            Assert.Throws<CATServiceException>(() => ws.queryObjects(token, new SelectExpression("SELECT name FROM nosuchtable"), 0, -1, new ReplicaHolder()));
+            ClassIdentifier unknown = new ClassIdentifier("nosuchtype", StringImpl.getBytes("nosuchtype"));
+            Assert.Throws<CATServiceException>(() => ws.getAttributesDefinition(token, unknown, new ClassIdentifier[0], new ModeClause("READ"), new ReplicaHolder()));
+            CATServiceException id = Assert.Throws<CATServiceException>(() => ws.getObject(token, Id("$id$(999)"), new SelectClause(""), new ReplicaHolder()));
+            Assert.Equal(1318, id.getErrorCode());
         }
 
         [Fact]
@@ -144,9 +170,11 @@ namespace IPDWSImpl.Tests
             container.setValue(order, "createobject_fatherrelation", "sb_available");
             container.setValue(order, "createobject_objecttype", "mfgchangeorder");
             container.setValue(order, "name", "Change order 2");
-            IdentifierHolder created = new IdentifierHolder();
-            Assert.Equal(0, ws.createObject(token, data, created).getCode());
+            container.setValue(container.createIPDInstance("mfgchangeorder", "fatherless"), "name", "Change order 3");
+            IdentifierArrayHolder created = new IdentifierArrayHolder();
+            Assert.Equal(0, ws.createObjects(token, data, created).getCode());
             Assert.Contains("Change order 2", File.ReadAllText(db));
+            Assert.DoesNotContain("Change order 3", File.ReadAllText(db));
 
             ReplicaHolder expanded = new ReplicaHolder();
             ws.expandObject(token, Id(P1), "calcmodels", new DirEnum("To"), new SelectExpression("SELECT name FROM crcalcmodel"), 1, expanded);
@@ -154,7 +182,7 @@ namespace IPDWSImpl.Tests
             Assert.Equal(0, ws.updateObjects(token, expanded.getValue()).getCode());
             Assert.Contains("Calc model renamed", File.ReadAllText(db));
 
-            Assert.Equal(0, ws.deleteObject(token, created.getValue()).getCode());
+            Assert.Equal(0, ws.deleteObject(token, Assert.Single(created.getValue())).getCode());
             Assert.DoesNotContain("Change order 2", File.ReadAllText(db));
         }
     }
