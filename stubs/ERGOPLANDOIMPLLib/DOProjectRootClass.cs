@@ -37,6 +37,7 @@ namespace ERGOPLANDOIMPLLib
 
         public void ReadXml(XElement e)
         {
+            string uuid = GetString("objectuuid");
             Attributes.Clear();
             Lists.Clear();
             Rights.Clear();
@@ -63,9 +64,9 @@ namespace ERGOPLANDOIMPLLib
                     .Where(Database.Objects.ContainsKey).Select(id => Database.Objects[id]));
             foreach (XElement r in e.Elements("right"))
                 Rights[(string)r.Attribute("user")] = (uint)r.Attribute("value");
-            // every server object has a UUID
+            // every server object has a UUID, the same as long as the program runs
             if (!Attributes.ContainsKey("objectuuid"))
-                Attributes["objectuuid"] = Guid.NewGuid().ToString();
+                Attributes["objectuuid"] = uuid ?? Guid.NewGuid().ToString();
             XElement g = e.Element("graphic");
             if (g != null)
                 Matrix = g.Value.Split(new[] { ' ', '\t', '\r', '\n' }, StringSplitOptions.RemoveEmptyEntries)

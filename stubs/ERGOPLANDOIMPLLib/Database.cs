@@ -1,5 +1,6 @@
 // Stand-in for the PLM database server itself: a small object database held in memory, loaded from and written
-// back to one plain XML file named by the environment variable PLM_STUB_DB. It keeps the objects, the users
+// back to one plain XML file named by the environment variable PLM_STUB_DB, which other programs share (it takes
+// in what they commit there). It keeps the objects, the users
 // (objects of table "singleuser"), the schema types, the session data, the locks and the registered clients.
 using System;
 using System.Collections.Generic;
@@ -66,6 +67,9 @@ namespace ERGOPLANDOIMPLLib
         public static int NextClientId = 1;
         public static ClientSession ActiveClient;
         static bool loaded;
+        static string stamp;
+        // objects and session entries as this program last read or wrote them (file form), by Items' keys
+        static Dictionary<string, XElement> baseline;
 
         public static COMException Error(int hresult, string text)
         {
@@ -83,10 +87,31 @@ namespace ERGOPLANDOIMPLLib
             }
         }
 
+        /// <summary>Reads the data file the first time, and again where another program has written it since this
+        /// one last read or wrote it (its write time or length differ).</summary>
         public static void EnsureLoaded()
         {
             if (!loaded)
                 Load();
+            else if (Stamp(FilePath) != stamp && Stamp(FilePath) != null)
+                Refresh();
+        }
+
+        static string Stamp(string path)
+        {
+            var f = new FileInfo(path);
+            return f.Exists ? f.LastWriteTimeUtc.Ticks + "/" + f.Length : null;
+        }
+
+        /// <summary>The objects (by id) and session entries (by object, key and value name) of the file form.</summary>
+        static Dictionary<string, XElement> Items(XElement root)
+        {
+            var items = new Dictionary<string, XElement>();
+            foreach (XElement e in root.Elements("object"))
+                items[(string)e.Attribute("id")] = e;
+            foreach (XElement e in root.Elements("session"))
+                items[("|" + (string)e.Attribute("object") + "|" + (string)e.Attribute("key") + "|" + (string)e.Attribute("name")).ToLowerInvariant()] = e;
+            return items;
         }
 
         /// <summary>Reads the data file. Objects already in memory keep their identity and take the stored
@@ -96,7 +121,37 @@ namespace ERGOPLANDOIMPLLib
             string path = FilePath;
             if (!File.Exists(path))
                 throw Error(E_FAIL, "Data file '" + path + "' not found.");
+            stamp = Stamp(path);
+            Read(XElement.Load(path));
+            baseline = Items(Snapshot());
+        }
+
+        /// <summary>Takes in what other programs committed to the data file: the objects and session entries that
+        /// this program left as it last read or wrote them take the file's state; those it changed, made or deleted
+        /// since (its uncommitted changes) stay as they are. Schema, relation lists and others' locks come from the file.</summary>
+        static void Refresh()
+        {
+            string path = FilePath;
+            stamp = Stamp(path);
             XElement root = XElement.Load(path);
+            Dictionary<string, XElement> mine = Items(Snapshot()), theirs = Items(root);
+            var own = new HashSet<string>(mine.Keys.Union(baseline.Keys).Where(k =>
+                !mine.ContainsKey(k) || !baseline.ContainsKey(k) || !XNode.DeepEquals(mine[k], baseline[k])));
+            root.Elements().Where(e => e.Name == "object" || e.Name == "session").Remove();
+            root.Add(theirs.Where(i => !own.Contains(i.Key)).Select(i => i.Value), mine.Where(i => own.Contains(i.Key)).Select(i => i.Value));
+            root.SetAttributeValue("nextid", Math.Max(NextId, (long?)root.Attribute("nextid") ?? 1));
+            Read(root);
+            Dictionary<string, XElement> now = Items(Snapshot());
+            foreach (string k in theirs.Keys.Union(baseline.Keys).Where(k => !own.Contains(k)).ToList())
+                if (now.ContainsKey(k))
+                    baseline[k] = now[k];
+                else
+                    baseline.Remove(k);
+        }
+
+        /// <summary>Takes the database from its file form.</summary>
+        static void Read(XElement root)
+        {
             Types.Clear();
             RelationLists.Clear();
             Session.Clear();
@@ -154,10 +209,21 @@ namespace ERGOPLANDOIMPLLib
             loaded = true;
         }
 
-        /// <summary>Writes the whole database back to the data file (the commit).</summary>
+        /// <summary>Writes the whole database back to the data file (the commit), with what other programs
+        /// committed to it in the meantime.</summary>
         public static void Save()
         {
+            EnsureLoaded();
             string path = FilePath;
+            XElement root = Snapshot();
+            root.Save(path);
+            stamp = Stamp(path);
+            baseline = Items(root);
+        }
+
+        /// <summary>The database in its file form.</summary>
+        static XElement Snapshot()
+        {
             var root = new XElement("plmdatabase", new XAttribute("nextid", NextId));
             if (ModuleAuthentication)
                 root.Add(new XAttribute("moduleauthentication", "1"));
@@ -173,7 +239,7 @@ namespace ERGOPLANDOIMPLLib
                 foreach (LockEntry e in l.Value.Where(e => e.ClientId < 0))
                     root.Add(new XElement("lock", new XAttribute("object", l.Key), new XAttribute("mode", e.Mode),
                         new XAttribute("user", e.User), new XAttribute("computer", e.Computer), new XAttribute("date", e.Date)));
-            root.Save(path);
+            return root;
         }
 
         /// <summary>The object with the id ("$id$(N)", the server's object pointer form), or with the UUID

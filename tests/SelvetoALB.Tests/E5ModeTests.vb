@@ -145,11 +145,14 @@ Public Class E5ModeTests
         Run("EmptyIdentifier", Sub(oDb) oDb.Elements("object").Single(Function(o) o.@id = "$id$(31)").Elements("attribute").Single(Function(a) a.@name = "nameshort").Value = "")
     End Sub
 
-    ' Project > Reload processes after the time of P3 was changed in the database (20 s to 50 s): dlgLoadedProcessses
-    ' lists P3 as updated, and the process list shows the new time
+    ' Project > Reload processes after another client changed the time of P3 in the database file (20 s to 50 s):
+    ' dlgLoadedProcessses lists P3 as updated, and the process list shows the new time
     Private Shared Sub ReloadChangedTime()
         StartBehindLicence()
-        oCDataMan.oCE5_Client.oQueryMachine.GetObjectById("$id$(0-72#0, 5)").SetAttribute("time", 50.0)
+        Dim sDb As String = Environment.GetEnvironmentVariable("PLM_STUB_DB")
+        Dim oDb As XElement = XElement.Load(sDb)
+        oDb.Elements("object").Single(Function(o) o.@id = "$id$(0-72#0, 5)").Elements("attribute").Single(Function(a) a.@name = "time").Value = "50"
+        oDb.Save(sDb)
         Dim colListed As New List(Of String)
         Dim oTimer As New Timer With {.Interval = 300}
         AddHandler oTimer.Tick, Sub()
