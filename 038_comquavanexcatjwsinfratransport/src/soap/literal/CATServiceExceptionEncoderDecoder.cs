@@ -27,6 +27,10 @@ namespace com.quavanex.catjwsinfra.transport.soap.literal {
             // Every element, including nested ones, comes here because startSubElement returns
             // this parser, so currentTag names the element whose text follows.
             currentTag = localName;
+            // Each stringItem is one argument, an empty one too; its text is appended in characters().
+            if (StringImpl.equals(localName, "stringItem")) {
+                list.add("");
+            }
         }
 
         /// @java.throws com.quavanex.catjsystem.catjsyxmlparser.ParserException
@@ -58,7 +62,7 @@ namespace com.quavanex.catjwsinfra.transport.soap.literal {
                 // callbacks would be parsed piecemeal.
                 code = java.lang.Integer.parseInt(str);
             } else if (StringImpl.equals(currentTag, "stringItem")) {
-                list.add(Util.decodeValue(str));
+                list.set(list.size() - 1, (string) list.get(list.size() - 1) + Util.decodeValue(str));
             }
         }
 

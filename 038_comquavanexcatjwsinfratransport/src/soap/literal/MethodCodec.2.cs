@@ -130,8 +130,8 @@ namespace com.quavanex.catjwsinfra.transport.soap.literal
     public partial class ResponseEncoderDecoder
     {
         /// <summary>
-        /// The element "&lt;method&gt;Response" names the method; a Response is added to the body
-        /// entries and filled as the out parameters and the return value arrive.
+        /// The element "&lt;method&gt;Response" names the method; the Response that the caller put in the
+        /// body entries, with the caller's arguments, is filled as the out parameters and the return value arrive.
         /// </summary>
         public override void startElement(string uri, string localName, ParserAttributes attributes, IDecodingContext context)
         {
@@ -144,13 +144,12 @@ namespace com.quavanex.catjwsinfra.transport.soap.literal
             _argTypes = _javaMethod.getParameterTypes();
             _serializedArgTypes = MethodCodecSupport.serializedTypes(_argTypes);
             _parameters = _method.getParameters();
-            _params = new object[_argTypes.Length];
+            _params = ((Response)_entries.get(0)).getParams();
             _paramNameToIndex = new java.util.HashMap();
             for (int i = 0; i < _parameters.size(); i++)
                 _paramNameToIndex.put(((IModelElement)_parameters.get(i)).getName().getLocalPart(), new java.lang.Integer(i));
             if (_method.getReturnParameter() != null)
                 _paramNameToIndex.put(((IModelElement)_method.getReturnParameter()).getName().getLocalPart(), new java.lang.Integer(-1));
-            _entries.add(new Response(_method, _javaMethod, _params, null));
         }
 
         public override void endSubElement(string uri, string localName, IDecodingContext context)
