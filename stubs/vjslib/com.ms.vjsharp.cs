@@ -28,8 +28,9 @@ namespace com.ms.vjsharp.lang
 		public static string createString(sbyte[] bytes) => Encoding.Default.GetString(unsigned(bytes));
 		public static string createString(sbyte[] bytes, string enc) => encoding(enc).GetString(unsigned(bytes));
 		public static string createString(char[] chars) => new string(chars);
-		public static sbyte[] getBytes(string s) => signed(Encoding.Default.GetBytes(s));
-		public static sbyte[] getBytes(string s, string enc) => signed(encoding(enc).GetBytes(s));
+		// A Java byte array, of runtime type sbyte[] (signed() only retypes a byte[]).
+		public static sbyte[] getBytes(string s) => Array.ConvertAll(Encoding.Default.GetBytes(s), b => (sbyte)b);
+		public static sbyte[] getBytes(string s, string enc) => Array.ConvertAll(encoding(enc).GetBytes(s), b => (sbyte)b);
 		public static int length(string s) => s.Length;
 		public static char charAt(string s, int i)
 		{
