@@ -73,6 +73,11 @@ namespace com.quavanex.catjsystem.binarystream
 				case ObjectOutputStream.FLOAT: return _in.readFloat();
 				case ObjectOutputStream.DOUBLE: return _in.readDouble();
 				case ObjectOutputStream.CHAR: return _in.readChar();
+				case ObjectOutputStream.UBYTE: return (byte)_in.readByte();
+				case ObjectOutputStream.USHORT: return (ushort)_in.readShort();
+				case ObjectOutputStream.UINT: return (uint)_in.readInt();
+				case ObjectOutputStream.ULONG: return (ulong)_in.readLong();
+				case ObjectOutputStream.DATETIME: return System.DateTime.FromBinary(_in.readLong());
 				case ObjectOutputStream.CALENDAR:
 					java.util.GregorianCalendar cal = new java.util.GregorianCalendar();
 					cal.setTime(new java.util.Date(_in.readLong()));
@@ -98,7 +103,8 @@ namespace com.quavanex.catjsystem.binarystream
 					return _read.get(number);
 				case ObjectOutputStream.FIELDS:
 					System.Type ft = System.Type.GetType(_in.readUTF(), true);
-					object o = System.Activator.CreateInstance(ft, true);
+					// Every field is read back below, so the object is made without running a constructor.
+					object o = System.Runtime.Serialization.FormatterServices.GetUninitializedObject(ft);
 					_read.add(o);
 					foreach (System.Reflection.FieldInfo f in ObjectOutputStream.fields(ft))
 						f.SetValue(o, readObject());

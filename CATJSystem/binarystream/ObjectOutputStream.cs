@@ -3,14 +3,15 @@ namespace com.quavanex.catjsystem.binarystream
 {
 	/// <summary>
 	/// Writes values in the binary format read by <see cref="ObjectInputStream"/>: a tag byte then the
-	/// value, big-endian. writeObject handles null, strings, boxed primitives, arrays, calendars,
+	/// value, big-endian. writeObject handles null, strings, boxed primitives, DateTime, arrays, calendars,
 	/// <see cref="Streamable"/> objects, throwables (class and message) and other objects through
-	/// their instance fields; an object of the last four kinds met before is written as a reference to it. finish() flushes the underlying stream.
+	/// their instance fields (Java's boxes such as java.lang.Integer too, so they come back as such); an object of the last four kinds met before is written as a reference to it. finish() flushes the underlying stream.
 	/// </summary>
 	public class ObjectOutputStream
 	{
 		internal const int NULL = 0, STRING = 1, INT = 2, LONG = 3, SHORT = 4, BYTE = 5, BOOLEAN = 6, FLOAT = 7,
-			DOUBLE = 8, CHAR = 9, ARRAY = 10, STREAMABLE = 11, CALENDAR = 12, THROWABLE = 13, FIELDS = 14, REFERENCE = 15;
+			DOUBLE = 8, CHAR = 9, ARRAY = 10, STREAMABLE = 11, CALENDAR = 12, THROWABLE = 13, FIELDS = 14, REFERENCE = 15,
+			UBYTE = 16, USHORT = 17, UINT = 18, ULONG = 19, DATETIME = 20;
 
 		private readonly Data _out;
 		// Arrays, streamables, throwables and field-written objects already written, with their numbers in order of writing.
@@ -50,13 +51,11 @@ namespace com.quavanex.catjsystem.binarystream
 				case float f: _out.writeByte(FLOAT); _out.writeFloat(f); return;
 				case double d: _out.writeByte(DOUBLE); _out.writeDouble(d); return;
 				case char c: _out.writeByte(CHAR); _out.writeChar(c); return;
-				case java.lang.Integer i2: writeObject(i2.intValue()); return;
-				case java.lang.Long l2: writeObject(l2.longValue()); return;
-				case java.lang.Boolean z2: writeObject(z2.booleanValue()); return;
-				case java.lang.Double d2: writeObject(d2.doubleValue()); return;
-				case java.lang.Float f2: writeObject(f2.floatValue()); return;
-				case java.lang.Short s2: writeObject(s2.shortValue()); return;
-				case java.lang.Byte b2: writeObject(b2.byteValue()); return;
+				case byte ub: _out.writeByte(UBYTE); _out.writeByte(ub); return;
+				case ushort us: _out.writeByte(USHORT); _out.writeShort((short)us); return;
+				case uint ui: _out.writeByte(UINT); _out.writeInt((int)ui); return;
+				case ulong ul: _out.writeByte(ULONG); _out.writeLong((long)ul); return;
+				case System.DateTime dt: _out.writeByte(DATETIME); _out.writeLong(dt.ToBinary()); return;
 			}
 			int number;
 			if (!(o is java.util.Calendar) && _written.TryGetValue(o, out number))

@@ -8,7 +8,7 @@ namespace com.quavanex.catjsystem.catjsyreplica
 	/// A replica: an XML data set (and, when read from an .xsd file, its schema) kept as a node
 	/// tree, built by <see cref="ReplicaParser"/> and written back by <see cref="marshall"/>.
 	/// </summary>
-	public partial class Replica : IReplica
+	public partial class Replica : IReplica, binarystream.Streamable
 	{
 		private const string XSD = "http://www.w3.org/2001/XMLSchema";
 		private const string XSI = "http://www.w3.org/2001/XMLSchema-instance";
@@ -177,6 +177,20 @@ namespace com.quavanex.catjsystem.catjsyreplica
 			{
 				return null;
 			}
+		}
+
+		/// <summary>On the binary streams a replica travels as the XML that marshall writes, read back as ReplicaParser reads it.</summary>
+		public virtual void writeObject(binarystream.ObjectOutputStream oStream)
+		{
+			oStream.writeString(ToString());
+		}
+
+		public virtual void readObject(binarystream.ObjectInputStream iStream)
+		{
+			ReplicaParser parser = new ReplicaParser();
+			catjsyxmlparser.XmlParserStuff.extract(parser, new StringReader(iStream.readString()), false, true);
+			_nodes.addAll(parser.getReplica().getNodes());
+			readModel();
 		}
 
 		public override string ToString()
