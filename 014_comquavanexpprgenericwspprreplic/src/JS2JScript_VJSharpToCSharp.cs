@@ -404,7 +404,7 @@ namespace com.quavanex.pprgenericws.pprreplica
 		/// <summary>
 		/// One calendar shared by all Date conversions.
 		/// </summary>
-		private	static	java.util.GregorianCalendar			calendar;
+		private	static	java.util.GregorianCalendar			calendar = new java.util.GregorianCalendar();
 
 		/// <summary>
 		/// Constructs a new AttributeType.

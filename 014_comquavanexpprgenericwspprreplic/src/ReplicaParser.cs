@@ -971,7 +971,7 @@ namespace com.quavanex.pprgenericws.pprreplica {
                                 }
                                 if ((schema != null)) {
                                     temporaryRuntimeViewXsd = null;
-                                    if ((this.insertSchema(schema, (Replica)this) == false)) {
+                                    if ((this.insertSchema(getAbsoluteFile(schema).getPath(), (Replica)this) == false)) {
                                         throw new ParserException(new StringBuffer().append("invalid schema file ").append(schema).ToString());
                                     }
                                     ((Replica)(this)).setRuntimeViewXsd(temporaryRuntimeViewXsd);
@@ -1634,7 +1634,7 @@ namespace com.quavanex.pprgenericws.pprreplica {
             if ((found == false)) {
                 int currlen;
                 currlen = this._xmls.Length;
-                if ((this.insertSchema(location, (Replica)this) == false)) {
+                if ((this.insertSchema(getAbsoluteFile(location).getPath(), (Replica)this) == false)) {
                     throw new ParserException(new StringBuffer().append("invalid schema file ").append(location).ToString());
                 }
                 if ((this._xmls.Length > currlen)) {
