@@ -7,23 +7,23 @@ using StringImpl = com.ms.vjsharp.lang.StringImpl;
 
 namespace java.io
 {
-	public class IOException : java.lang.Exception
+	[Serializable] public class IOException : java.lang.Exception
 	{
 		public IOException() { }
 		public IOException(string message) : base(message) { }
 		public IOException(string message, System.Exception cause) : base(message, cause) { }
 	}
-	public class FileNotFoundException : IOException
+	[Serializable] public class FileNotFoundException : IOException
 	{
 		public FileNotFoundException() { }
 		public FileNotFoundException(string message) : base(message) { }
 		public FileNotFoundException(string message, System.Exception cause) : base(message, cause) { }
 	}
-	public class EOFException : IOException
+	[Serializable] public class EOFException : IOException
 	{
 		public EOFException() { }
 	}
-	public class UnsupportedEncodingException : IOException
+	[Serializable] public class UnsupportedEncodingException : IOException
 	{
 		public UnsupportedEncodingException(string message) : base(message) { }
 	}

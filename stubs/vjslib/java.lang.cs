@@ -9,7 +9,8 @@ namespace java.lang
 	public interface Runnable { void run(); }
 	public interface Comparable { int compareTo(object o); }
 
-	public class Throwable : global::System.Exception
+	/// <summary>Java's Throwable. It and the exceptions below are serializable, as in J#, so that they pass a remoting proxy such as the framework's dynamic proxy (Mono lets only exceptions of serializable classes through).</summary>
+	[Serializable] public class Throwable : global::System.Exception
 	{
 		private readonly string msg;
 		/// <summary>The .NET exception this one was made from by ThrowableWrapper.wrapThrowable, if any.</summary>
@@ -30,103 +31,103 @@ namespace java.lang
 		public virtual void printStackTrace(java.io.PrintStream s) => s.println(trace());
 		public virtual void printStackTrace(java.io.PrintWriter s) => s.println(trace());
 	}
-	public class Exception : Throwable
+	[Serializable] public class Exception : Throwable
 	{
 		public Exception() { }
 		public Exception(string message) : base(message) { }
 		public Exception(string message, global::System.Exception cause) : base(message, cause) { }
 	}
-	public class Error : Throwable
+	[Serializable] public class Error : Throwable
 	{
 		public Error() { }
 		public Error(string message) : base(message) { }
 		public Error(string message, global::System.Exception cause) : base(message, cause) { }
 	}
-	public class RuntimeException : Exception
+	[Serializable] public class RuntimeException : Exception
 	{
 		public RuntimeException() { }
 		public RuntimeException(string message) : base(message) { }
 		public RuntimeException(string message, global::System.Exception cause) : base(message, cause) { }
 	}
-	public class NullPointerException : RuntimeException
+	[Serializable] public class NullPointerException : RuntimeException
 	{
 		public NullPointerException(string message, global::System.Exception cause) : base(message, cause) { }
 		public NullPointerException() { }
 		public NullPointerException(string message) : base(message) { }
 	}
-	public class IllegalArgumentException : RuntimeException
+	[Serializable] public class IllegalArgumentException : RuntimeException
 	{
 		public IllegalArgumentException(string message, global::System.Exception cause) : base(message, cause) { }
 		public IllegalArgumentException() { }
 		public IllegalArgumentException(string message) : base(message) { }
 	}
-	public class NumberFormatException : IllegalArgumentException
+	[Serializable] public class NumberFormatException : IllegalArgumentException
 	{
 		public NumberFormatException(string message) : base(message) { }
 	}
-	public class IllegalStateException : RuntimeException
+	[Serializable] public class IllegalStateException : RuntimeException
 	{
 		public IllegalStateException(string message, global::System.Exception cause) : base(message, cause) { }
 		public IllegalStateException() { }
 		public IllegalStateException(string message) : base(message) { }
 	}
-	public class IndexOutOfBoundsException : RuntimeException
+	[Serializable] public class IndexOutOfBoundsException : RuntimeException
 	{
 		public IndexOutOfBoundsException(string message, global::System.Exception cause) : base(message, cause) { }
 		public IndexOutOfBoundsException() { }
 		public IndexOutOfBoundsException(string message) : base(message) { }
 	}
-	public class ArrayIndexOutOfBoundsException : IndexOutOfBoundsException
+	[Serializable] public class ArrayIndexOutOfBoundsException : IndexOutOfBoundsException
 	{
 		public ArrayIndexOutOfBoundsException(string message, global::System.Exception cause) : base(message, cause) { }
 		public ArrayIndexOutOfBoundsException() { }
 		public ArrayIndexOutOfBoundsException(string message) : base(message) { }
 	}
-	public class StringIndexOutOfBoundsException : IndexOutOfBoundsException
+	[Serializable] public class StringIndexOutOfBoundsException : IndexOutOfBoundsException
 	{
 		public StringIndexOutOfBoundsException(int index) : base("String index out of range: " + index) { }
 	}
-	public class NegativeArraySizeException : RuntimeException
+	[Serializable] public class NegativeArraySizeException : RuntimeException
 	{
 		public NegativeArraySizeException() { }
 		public NegativeArraySizeException(string message) : base(message) { }
 	}
-	public class ClassCastException : RuntimeException
+	[Serializable] public class ClassCastException : RuntimeException
 	{
 		public ClassCastException(string message, global::System.Exception cause) : base(message, cause) { }
 		public ClassCastException(string message) : base(message) { }
 	}
-	public class ClassNotFoundException : Exception
+	[Serializable] public class ClassNotFoundException : Exception
 	{
 		public ClassNotFoundException() { }
 		public ClassNotFoundException(string message) : base(message) { }
 	}
-	public class InterruptedException : Exception
+	[Serializable] public class InterruptedException : Exception
 	{
 		public InterruptedException(string message, global::System.Exception cause) : base(message, cause) { }
 		public InterruptedException() { }
 		public InterruptedException(string message) : base(message) { }
 	}
-	public class CloneNotSupportedException : Exception
+	[Serializable] public class CloneNotSupportedException : Exception
 	{
 		public CloneNotSupportedException() { }
 		public CloneNotSupportedException(string message) : base(message) { }
 	}
-	public class InstantiationException : Exception
+	[Serializable] public class InstantiationException : Exception
 	{
 		public InstantiationException(string message) : base(message) { }
 	}
-	public class IllegalAccessException : Exception
+	[Serializable] public class IllegalAccessException : Exception
 	{
 		public IllegalAccessException() { }
 		public IllegalAccessException(string message) : base(message) { }
 	}
-	public class NoSuchMethodException : Exception
+	[Serializable] public class NoSuchMethodException : Exception
 	{
 		public NoSuchMethodException() { }
 		public NoSuchMethodException(string message) : base(message) { }
 	}
-	public class NoSuchFieldException : Exception
+	[Serializable] public class NoSuchFieldException : Exception
 	{
 		public NoSuchFieldException() { }
 		public NoSuchFieldException(string message) : base(message) { }

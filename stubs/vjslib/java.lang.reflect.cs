@@ -5,7 +5,7 @@ using java.lang;
 
 namespace java.lang.reflect
 {
-	public class InvocationTargetException : java.lang.Exception
+	[Serializable] public class InvocationTargetException : java.lang.Exception
 	{
 		private readonly Throwable target;
 		public InvocationTargetException(Throwable target) : base(null, target) { this.target = target; }

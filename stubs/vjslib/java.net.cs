@@ -6,20 +6,20 @@ using java.io;
 
 namespace java.net
 {
-	public class SocketException : IOException
+	[Serializable] public class SocketException : IOException
 	{
 		public SocketException(string message) : base(message) { }
 		public SocketException(string message, System.Exception cause) : base(message, cause) { }
 	}
-	public class BindException : SocketException
+	[Serializable] public class BindException : SocketException
 	{
 		public BindException(string message, System.Exception cause) : base(message, cause) { }
 	}
-	public class UnknownHostException : IOException
+	[Serializable] public class UnknownHostException : IOException
 	{
 		public UnknownHostException(string message) : base(message) { }
 	}
-	public class MalformedURLException : IOException
+	[Serializable] public class MalformedURLException : IOException
 	{
 		public MalformedURLException(string message) : base(message) { }
 	}

@@ -6,7 +6,7 @@ using java.util;
 
 namespace java.text
 {
-	public class ParseException : java.lang.Exception
+	[Serializable] public class ParseException : java.lang.Exception
 	{
 		public ParseException(string message) : base(message) { }
 	}

@@ -43,8 +43,8 @@ namespace java.util
 		Set entrySet();
 		public interface Entry { object getKey(); object getValue(); object setValue(object value); }
 	}
-	public class EmptyStackException : RuntimeException { }
-	public class NoSuchElementException : RuntimeException
+	[Serializable] public class EmptyStackException : RuntimeException { }
+	[Serializable] public class NoSuchElementException : RuntimeException
 	{
 		public NoSuchElementException() { }
 		public NoSuchElementException(string message) : base(message) { }
