@@ -21,7 +21,7 @@ namespace CATJWSInfraTransport.Tests
 
     public class Greeter : IGreeter
     {
-        public string greet(string name, int times) { if (times < 0) throw new CATServiceException(4711, new[] { name }); return string.Concat(System.Linq.Enumerable.Repeat("Hello " + name + ". ", times)); }
+        public string greet(string name, int times) { if (times < 0) throw new CATServiceException(4711, new[] { name }); if (times == 0) throw new java.lang.IllegalStateException("no greeting for " + name); return string.Concat(System.Linq.Enumerable.Repeat("Hello " + name + ". ", times)); }
         public int sum(int[] values) { return System.Linq.Enumerable.Sum(values); }
         public string[] split(string text) { return text.Split(','); }
     }
@@ -102,8 +102,16 @@ namespace CATJWSInfraTransport.Tests
         [Fact]
         public void SoapServiceFaultReachesTheCallerWithItsCode()
         {
-            CATServiceException e = Assert.Throws<CATServiceException>(() => Proxy(new IWsClientTransportDsSoapImpl()).greet("Ann", -1));
+            CATServiceException e = Assert.Throws<CATServiceException>(() => Proxy(new IWsClientTransportDsSoapImpl()).greet("", -1));
             Assert.Equal(4711, e.getErrorCode());
+            Assert.Equal(new[] { "" }, e.getErrorArguments());
+        }
+
+        [Fact]
+        public void OtherServiceErrorReachesTheCallerWithItsMessage()
+        {
+            CATServiceException e = Assert.Throws<CATServiceException>(() => Proxy(new IWsClientTransportDsBinImpl()).greet("Ann", 0));
+            Assert.Contains("no greeting for Ann", e.getMessage());
         }
 
         [Fact]

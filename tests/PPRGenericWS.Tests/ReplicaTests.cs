@@ -56,7 +56,29 @@ namespace PPRGenericWS.Tests
             com.quavanex.pprgenericws.pprreplica.InstanceSet parts = read.getModels().getItem("ergocompbase").getInstances();
             Assert.Equal(2, parts.getCount());
             Assert.Equal("Part <1>", parts.getItem(0).getValue("name"));
+            Assert.IsType<java.lang.Integer>(parts.getItem(0).getValue("count"));
             Assert.Same(parts.getItem(0), parts.getItem(1).getValue("parent"));
+        }
+
+        [Fact]
+        public void ReplicaWithADateWritesItsSchemaAndReadsBack()
+        {
+            Replica replica = new Replica("PLAN");
+            ClassDef step = replica.createClassDef("step");
+            step.getAttributes().add(new AttributeDef("due", AttributeType.Date));
+            java.util.Date due = new java.util.Date(1678786013000L);
+            step.createInstance().setValue(0, due);
+            OldReplica old = com.quavanex.pprgenericws.pprreplica.ReplicaMigration.fromNewToOld(replica);
+            string dir = System.IO.Path.Combine(System.IO.Path.GetTempPath(), "replica-" + System.Guid.NewGuid().ToString("N"));
+            System.IO.Directory.CreateDirectory(dir);
+            System.IO.File.WriteAllText(System.IO.Path.Combine(dir, "PLAN.xsd"), old.getXsd());
+            Assert.Contains("<due>", old.getXml(true));
+
+            OldReplica.setSchemaLocation(dir);
+            OldReplica read = new OldReplica();
+            try { com.quavanex.catjsystem.catjsyxmlparser.XmlParserStuff.extract(read, new java.io.StringReader(old.getXml(false)), false, true); }
+            finally { OldReplica.setSchemaLocation(null); }
+            Assert.Equal(due.getTime(), ((java.util.Date)read.getModels().getItem("step").getInstances().getItem(0).getValue("due")).getTime());
         }
     }
 }
