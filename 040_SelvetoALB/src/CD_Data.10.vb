@@ -308,7 +308,7 @@ Partial Class CD_Data
                 ElseIf (Not oMatRel.oOutsideCorner Is Nothing) And (Not oMatRel.bIsInShelf) Then 'Mit oMatRel.OC...Then wird die geteilte Material (oberer Teil der Neher blau) berücksichtigt.
                     With oMatRel.oOutsideCorner
                         .RemoveContainer(oMatRel.sOID)
-                        .AddMatRel(oMatRel)
+                        .AddMatRel(oMatRel, False, False, True, False, False, True, True)
                         If .eSide = enumSide.S_LEFT Then 'Sonst ist bAreInLeft oder bAreInRight immer true. Entsprechend einiges wird falsch neu berechnet.
                             bAreInLeft = True
                         ElseIf .eSide = enumSide.S_RIGHT Then

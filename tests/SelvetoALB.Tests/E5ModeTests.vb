@@ -174,9 +174,10 @@ Public Class E5ModeTests
     End Sub
 
     ' Balancing > Product variants > Add: the project's second work plan, chosen in dlgLoadProductVariant, joins
-    ' the balancing with its processes
+    ' the balancing with its processes; P1's bin SF-100 stays in the 2D view where it was
     Private Shared Sub AddVariant()
         StartBehindLicence()
+        Dim rBin = NodeRect("SF-100")
         Dim colOffered As New List(Of String)
         Dim oTimer As New Timer With {.Interval = 300}
         AddHandler oTimer.Tick, Sub()
@@ -202,6 +203,7 @@ Public Class E5ModeTests
         Assert.Equal({"Work plan PV2"}, colOffered)
         Assert.Equal(2, oCDAta.colProductVariant.Count)
         Assert.Equal(2, oCDAta.colProductVariant(2).collProcessGraph.Count)
+        Assert.Equal(rBin, NodeRect("SF-100"))
     End Sub
 
     <Fact>
