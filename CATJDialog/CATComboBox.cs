@@ -3,13 +3,18 @@ using System.Windows.Forms;
 
 namespace com.quavanex.catjdialog
 {
-	/// <summary>A drop-down list of texts, one of them selected (index -1: none).</summary>
+	/// <summary>
+	/// A drop-down list of texts, one of them selected (index -1: none); the user choosing one
+	/// sends the notification "Activated".
+	/// </summary>
 	public class CATComboBox : CATDialog
 	{
 		private string[] _items = new string[0];
 
-		public CATComboBox(CATDialog iParent, string iName) : base(iParent, iName, new ComboBox { DropDownStyle = ComboBoxStyle.DropDownList })
+		public CATComboBox(CATDialog iParent, string iName)
+			: base(iParent, iName, new ComboBox { DropDownStyle = ComboBoxStyle.DropDownList, Anchor = AnchorStyles.Left | AnchorStyles.Right })
 		{
+			combo().SelectionChangeCommitted += (sender, e) => sendNotification("Activated", null);
 		}
 
 		private ComboBox combo() { return (ComboBox)getControl(); }

@@ -3,7 +3,7 @@ namespace com.quavanex.catjdialog
 {
 	/// <summary>
 	/// The rows of a table, one per key, and their cells by column. Subclasses give the content;
-	/// refreshContent redraws the tables showing the model.
+	/// refreshContent redraws the tables showing the model (in a callback, once it ends).
 	/// </summary>
 	public class CATKeyTableModel
 	{
@@ -51,7 +51,7 @@ namespace com.quavanex.catjdialog
 
 		public virtual void refreshContent()
 		{
-			for (int i = 0; i < _tables.size(); i++) ((CATTable)_tables.elementAt(i)).refresh();
+			for (int i = 0; i < _tables.size(); i++) ((CATTable)_tables.elementAt(i)).refreshContent();
 		}
 
 		public virtual object MemberwiseClone()

@@ -9,10 +9,5 @@ namespace com.quavanex.catjdialog
 		public CATLabel(CATDialog iParent, string iName) : base(iParent, iName, new Label { AutoSize = true })
 		{
 		}
-
-		public virtual void setTitle(string iTitle)
-		{
-			getControl().Text = iTitle;
-		}
 	}
 }

@@ -3,11 +3,12 @@ using System.Windows.Forms;
 
 namespace com.quavanex.catjdialog
 {
-	/// <summary>Tabs, one per child dialog, each named after its dialog.</summary>
+	/// <summary>Tabs, one per child dialog, each named after its dialog; choosing a tab sends the notification "Activated".</summary>
 	public class CATTabPage : CATDialog
 	{
 		public CATTabPage(CATDialog iParent, string iName) : base(iParent, iName, new TabControl { Dock = DockStyle.Fill })
 		{
+			((TabControl)getControl()).SelectedIndexChanged += (sender, e) => sendNotification("Activated", null);
 		}
 
 		/// <summary>Each child dialog gets a tab of its own name.</summary>

@@ -5,7 +5,8 @@ namespace com.quavanex.catjdialog
 {
 	/// <summary>
 	/// A table showing a CATKeyTableModel, one row per key. A click on a cell makes it the
-	/// selection (row key and column); rows can be marked selected by key.
+	/// selection (row key and column) and sends the notification "CellSelect"; rows can be marked
+	/// selected by key.
 	/// </summary>
 	public class CATTable : CATDialog
 	{
@@ -19,7 +20,10 @@ namespace com.quavanex.catjdialog
 			{
 				ListViewHitTestInfo hit = list().HitTest(e.Location);
 				if (hit.Item != null && hit.SubItem != null)
+				{
 					_selection = new CATCellSelection((string)hit.Item.Tag, hit.Item.SubItems.IndexOf(hit.SubItem));
+					sendNotification("CellSelect", null);
+				}
 			};
 		}
 
@@ -44,6 +48,37 @@ namespace com.quavanex.catjdialog
 		{
 			foreach (ListViewItem item in list().Items)
 				item.Selected = iKeys != null && System.Array.IndexOf(iKeys, item.Tag) >= 0;
+		}
+
+		/// <summary>Tables whose model changed during the callback running; null while none runs.</summary>
+		private static java.util.Vector _pending;
+
+		/// <summary>Runs a callback, then redraws the tables whose model changed in it, so they show all it changed.</summary>
+		internal static void runCallback(System.Action iCallback)
+		{
+			if (_pending != null)
+			{
+				iCallback();
+				return;
+			}
+			_pending = new java.util.Vector();
+			try
+			{
+				iCallback();
+			}
+			finally
+			{
+				java.util.Vector pending = _pending;
+				_pending = null;
+				for (int i = 0; i < pending.size(); i++) ((CATTable)pending.elementAt(i)).refresh();
+			}
+		}
+
+		/// <summary>Redraws the table now, or when the callback running ends.</summary>
+		internal virtual void refreshContent()
+		{
+			if (_pending == null) refresh();
+			else if (!_pending.contains(this)) _pending.addElement(this);
 		}
 
 		/// <summary>Rebuilds columns and rows from the model.</summary>

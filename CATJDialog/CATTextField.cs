@@ -6,7 +6,7 @@ namespace com.quavanex.catjdialog
 	/// <summary>A one-line text the user edits.</summary>
 	public class CATTextField : CATDialog
 	{
-		public CATTextField(CATDialog iParent, string iName) : base(iParent, iName, new TextBox())
+		public CATTextField(CATDialog iParent, string iName) : base(iParent, iName, new TextBox { Anchor = AnchorStyles.Left | AnchorStyles.Right })
 		{
 		}
 

@@ -3,10 +3,10 @@ using System.Windows.Forms;
 
 namespace com.quavanex.catjdialog
 {
-	/// <summary>A titled frame grouping the elements placed in it.</summary>
+	/// <summary>A titled frame grouping the elements placed in it, as high as they are (or filling, when one of them fills).</summary>
 	public class CATWebPartFrame : CATDialog
 	{
-		public CATWebPartFrame(CATDialog iParent, string iName) : base(iParent, iName, new GroupBox { Text = iName, Dock = DockStyle.Fill })
+		public CATWebPartFrame(CATDialog iParent, string iName) : base(iParent, iName, new GroupBox { Text = iName, AutoSize = true, AutoSizeMode = AutoSizeMode.GrowAndShrink, Anchor = AnchorStyles.Left | AnchorStyles.Right })
 		{
 		}
 	}
