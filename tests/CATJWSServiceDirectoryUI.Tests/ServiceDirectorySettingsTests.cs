@@ -1,6 +1,6 @@
-using com.quavanex.catjdialog;
+using System.Windows.Forms;
 using com.quavanex.catjsystem;
-using com.quavanex.catjsystem.catjsyenv;
+using com.quavanex.catjsystem.catjsysetting;
 using com.quavanex.catjwsnameserver.catjwsservicedirectoryui;
 using Xunit;
 
@@ -9,42 +9,27 @@ namespace CATJWSServiceDirectoryUI.Tests
     [Collection("dialogs")]
     public class ServiceDirectorySettingsTests
     {
-        private static ServiceDirectorySettings NewDialog(CATDialog parent)
-        {
-            ServiceDirectorySettings d = new ServiceDirectorySettings(parent, "Settings");
-            d._textFieldPublishUri = new CATTextField(d, "PublishUri");
-            d._textFieldRemoteUsername = new CATTextField(d, "RemoteUsername");
-            d._textFieldRemotePassword = new CATTextField(d, "RemotePassword");
-            d._textFieldTrustStorePassword = new CATTextField(d, "TrustStorePassword");
-            d._textFieldKeyStorePassword = new CATTextField(d, "KeyStorePassword");
-            d._textFieldProxyUsername = new CATTextField(d, "ProxyUsername");
-            d._textFieldProxyPassword = new CATTextField(d, "ProxyPassword");
-            d._labelFeedback = new CATLabel(d, "Feedback");
-            return d;
-        }
-
         [Fact]
         public void SavedProxySettingsAreReadBack()
         {
-            string dir = System.IO.Path.Combine(System.IO.Path.GetTempPath(), System.IO.Path.GetRandomFileName());
-            System.IO.Directory.CreateDirectory(dir);
-            CATEnvironment env = new CATEnvironment(System.IO.Path.Combine(dir, "test.env"));
-            env.setValue("CATUserSettingPath", dir);
-            CATSession.setCurrentSession(new CATSession(env));
-            CATUserDialog top = new CATUserDialog(null, "ServiceDirectory", "ServiceDirectory");
+            CATSession session = LayoutTests.NewSession();
+            ServiceDirectoryController saving = new ServiceDirectoryController(null, "ServiceDirectory");
+            Form form = (Form)saving.getControl();
+            form.Show();
+            TabControl tabs = (TabControl)saving._tabPage.getControl();
+            tabs.SelectedTab = tabs.TabPages["UserDialogSettings"];
+            LayoutTests.Find(saving, "UserDialogSettings", "TextFieldPublishUri").Text = "http://localhost:8080/jws";
+            LayoutTests.Find(saving, "UserDialogSettings", "TextFieldProxyUsername").Text = "proxyuser";
+            LayoutTests.Find(saving, "UserDialogSettings", "TextFieldProxyPassword").Text = "proxypass";
+            ((Button)LayoutTests.Find(saving, "UserDialogSettings", "ButtonSave")).PerformClick();
+            Assert.Equal("Settings saved", LayoutTests.Find(saving, "UserDialogSettings", "LabelFeedback").Text);
+            form.Close();
 
-            ServiceDirectorySettings saving = NewDialog(top);
-            saving._textFieldPublishUri.setText("http://localhost:8080/jws");
-            saving._textFieldProxyUsername.setText("proxyuser");
-            saving._textFieldProxyPassword.setText("proxypass");
-            saving.onSave(saving, null, null);
-
-            ServiceDirectorySettings reading = NewDialog(top);
-            reading.onCreate(reading, null, null);
-            Assert.Equal("proxyuser", reading._textFieldProxyUsername.getText());
-            Assert.Equal("proxypass", reading._textFieldProxyPassword.getText());
+            ServiceDirectoryController reading = new ServiceDirectoryController(null, "ServiceDirectory");
+            Assert.Equal("proxyuser", LayoutTests.Find(reading, "UserDialogSettings", "TextFieldProxyUsername").Text);
+            Assert.Equal("proxypass", LayoutTests.Find(reading, "UserDialogSettings", "TextFieldProxyPassword").Text);
             // the names the directory client's proxy login (016 InternalServiceManager) reads
-            Assert.Equal("proxyuser", new CATSetting(env, true).getString("ProxyConfig", "ServiceDirectoryProxyUsr", null));
+            Assert.Equal("proxyuser", new CATSetting(session.getEnv(), true).getString("ProxyConfig", "ServiceDirectoryProxyUsr", null));
         }
     }
 }
