@@ -110,8 +110,9 @@ Friend Class CV_WorkplaceList
                     lStartTime = oProcess.GetStartTime(True) + oProcess.dTime
 
                     oScreenObject = New CV_ScreenObject
-                    ' The screen object's line is lCount, the same number shown in the Seq column.
-                    oScreenObject.SetData(Nothing, lCount, oProcess.sOID, oProcess, enumView.V_WORKPLACE, enumHint.H_NOTHING)
+                    ' The screen object's line is the row's index in the list, one less than the
+                    ' number shown in the Seq column.
+                    oScreenObject.SetData(Nothing, lCount - 1, oProcess.sOID, oProcess, enumView.V_WORKPLACE, enumHint.H_NOTHING)
                     m_dictScreenObjects.Add(oScreenObject)
                 End If
             Next
@@ -330,9 +331,8 @@ Friend Class CV_WorkplaceList
                 gReportError("CWorkPlacelist::SetSelectedNode", 8888, gFPrint(TT("Process %1 not found in list!"), oScreenObject.oDataObject.sOID), False)
                 lRow = -1
             End If
-            ' Returns 0 when the form is hidden or no row is found, and row numbers below 1 are
-            ' never selected.
-            If lRow >= 1 Then
+            ' Returns 0 when the form is hidden or no row is found.
+            If lRow >= 0 Then
                 ScrollNode(lRow)
                 SetSelectedNode = lRow
             End If

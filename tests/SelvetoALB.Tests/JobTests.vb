@@ -129,6 +129,21 @@ Partial Public Class XmlModeTests
         Assert.DoesNotContain("Process 3", colTexts)
     End Sub
 
+    ' Process list (balanced), a click on P1: the Workplace view selects P1's row
+    <Fact>
+    Public Sub ProcessSelectedInTheListIsSelectedInTheWorkplaceView()
+        Load()
+        MoveProcess("P1", Workplace(1, 1))
+        MoveProcess("P2", Workplace(1, 1))
+        oCApp.frmmain.Show()
+        oCV_ProcList.Show()
+        oCV_ProcList.oForm.SetProcessPoolmode(enumProcessPoolMode.PPM_BALANCED)
+        Assert.True(oCV_WPList.Show("", "", "", "", ""))
+        oCV_WPList.SetWorkplace(Workplace(1, 1), -1, enumView.V_NOTHING)
+        oCV_ProcList.oForm.lvProcesses.Items.Cast(Of ListViewItem).First(Function(i) i.Text = Process("P1").sOID).Selected = True
+        Assert.Equal(Process("P1").sOID, Assert.Single(oCV_WPList.oForm.lvWPList.SelectedItems.Cast(Of ListViewItem)).Text)
+    End Sub
+
     Friend Shared Function Texts(ByVal oList As ListView) As List(Of String)
         Dim colTexts As New List(Of String)
         For Each oItem As ListViewItem In oList.Items
