@@ -322,7 +322,7 @@ Friend Class dlgNewChangeActivePV
 
     End Sub
 
-    Private Sub txtPG_KeyDown(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyEventArgs)
+    Private Sub txtPG_KeyDown(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyEventArgs) Handles txtPG.KeyDown
         Dim KeyCode As Short = eventArgs.KeyCode
         Dim Shift As Short = eventArgs.KeyData \ &H10000
         Dim Index As Short = Me.txtPG.GetIndex(CType(eventSender, TextBox))
@@ -330,7 +330,7 @@ Friend Class dlgNewChangeActivePV
         If KeyCode = System.Windows.Forms.Keys.Delete Then KeyCode = 0
     End Sub
 
-    Private Sub txtPG_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub txtPG_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs) Handles txtPG.KeyPress
         Dim KeyAscii As Short = Asc(eventArgs.KeyChar)
         Dim Index As Short = Me.txtPG.GetIndex(CType(eventSender, TextBox))
 
@@ -416,7 +416,7 @@ Friend Class dlgNewChangeActivePV
         End If
     End Sub
 
-    Private Sub txtWeight_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub txtWeight_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtWeight.Leave
         Dim Index As Short = Me.txtWeight.GetIndex(CType(eventSender, TextBox))
 
         Me.txtWeight(Index).Text = VB6.Format(Me.txtWeight(Index).Text, "0.00")

@@ -648,7 +648,7 @@ Friend Class dlgProcess
         End If
     End Sub
 
-    Private Sub optErgoB_CheckedChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub optErgoB_CheckedChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles optErgoB.CheckedChanged
 
         If eventSender.Checked Then
             m_bProcessDirty = True
@@ -772,7 +772,7 @@ Error_Renamed:
         lUpdateZeit()
     End Sub
 
-    Private Sub txtMaxZeit_TextChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub txtMaxZeit_TextChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtMaxZeit.TextChanged
         lUpdateZeit()
     End Sub
 
@@ -861,7 +861,7 @@ Error_Renamed:
 
     End Sub
 
-    Private Sub lvListMat_ColumnClick(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub lvListMat_ColumnClick(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles lvListMat.ColumnClick
         If Me.lvListMat.Sorting = SortOrder.Ascending Then
             Me.lvListMat.Sorting = SortOrder.Descending
         Else

@@ -37,7 +37,7 @@ Friend Class frmProcessGraph
        End Set
    End Property
 
-   Private Sub AddFlowVRG_MouseMove(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.MouseEventArgs)
+   Private Sub AddFlowVRG_MouseMove(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.MouseEventArgs) Handles AddFlowVRG.MouseMove
        ' Prozedur wird durchlaufen beim Bewegen der Maus im Bereich AddFlowVRG
        Dim sFunctionName As String
        Dim oProcess As CD_Process
@@ -57,7 +57,7 @@ Friend Class frmProcessGraph
        oCApp.frmmain.SetStatusBar(oProcess)
 
    End Sub
-   Private Sub AddFlowVRG_KeyDownEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.MouseEventArgs)
+   Private Sub AddFlowVRG_KeyDownEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyEventArgs) Handles AddFlowVRG.KeyDown
        Dim sFunctionName As String
        sFunctionName = "frmVRG.AddFlowVRG_KeyDown"
    End Sub

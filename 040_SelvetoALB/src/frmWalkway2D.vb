@@ -372,7 +372,7 @@ Friend Class frmWalkway2D
 	End Sub
 	
 	
-	Private Sub addflow_DblClick(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+	Private Sub addflow_DblClick(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles AddFlow.DoubleClick
 		
 		Dim oClassType As enumClassType
 		Dim oAction As New CD_Action
@@ -380,8 +380,9 @@ Friend Class frmWalkway2D
 		Dim sTag As String
 		
 		' A double-click selects the node under the cursor. Its UserData holds the class type, and
-		' its tag is the OID used to find the screen object. Station and machine nodes are
-		' ignored, and other types are reported.
+		' its Key is the OID its screen object is kept under (for a process node the process OID
+		' with a running number). Station and machine nodes are ignored, and other types are
+		' reported.
 		If AddFlow.PointedItem Is Nothing Then
             If IsSomething(AddFlow.SelectedItem) Then
 
@@ -390,7 +391,7 @@ Friend Class frmWalkway2D
             AddFlow.SelectedItem = AddFlow.PointedItem
             oNode = CType(AddFlow.SelectedItem, Lassalle.Flow.Node)
             oClassType = CType(oNode.Properties.Item("UserData").Value, enumClassType)
-            sTag = CStr(AddFlow.PointedItem.tag)
+            sTag = CStr(oNode.Properties.Item("Key").Value)
             oAction.oObject = CType(oCV_Walkway2D.ScreenObjects.ItemByOID(sTag), CV_ScreenObject).oDataObject
             Select Case oClassType
                 Case enumClassType.CT_WORKPLACE
@@ -530,7 +531,7 @@ Friend Class frmWalkway2D
     ''' The tooltip holds the path length. Trim removes every leading and trailing "m", so "12.5m"
     ''' becomes "12.5".
     ''' </summary>
-    Private Sub AddFlow_ClickEvent(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub AddFlow_ClickEvent(ByVal sender As Object, ByVal e As System.EventArgs) Handles AddFlow.Click
         If AddFlow.PointedItem Is Nothing Then
             Dim oObject As Object
             oObject = AddFlow.SelectedItem

@@ -76,6 +76,37 @@ Partial Public Class XmlModeTests
         oCV_Walkway2D.oForm.Close()
     End Sub
 
+    ' Show Walkways, Further Steps, then a double-click on the process: its dialog opens
+    <Fact>
+    Public Sub DoubleClickOnAWalkwayProcessOpensItsDialog()
+        Load()
+        MoveProcess("P1", Workplace(1, 1))
+        CType(GetType(C_Feature).GetField("m_FeatureList", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(oFeature), C_FeatureColl).m_Col.Remove(enumFeature.F_SHOW_MOVING_CAR.ToString())
+        oCApp.frmmain.Show()
+        oCV_Walkway2D.SetWorkplace(Workplace(1, 1), -1)
+        oCV_Walkway2D.Show()
+        oCV_Walkway2D.oForm.cmdStep.PerformClick()
+        Dim oFlow As Lassalle.Flow.AddFlow = oCV_Walkway2D.oForm.AddFlow
+        Dim oNode As Lassalle.Flow.Node = oFlow.Nodes.Cast(Of Lassalle.Flow.Node)().First(Function(n) CStr(n.Tag) = Process("P1").sOID)
+        Dim x As Single = (oNode.Location.X + oNode.Size.Width / 2) * oFlow.Zoom.X - oFlow.ScrollPosition.X
+        Dim y As Single = (oNode.Location.Y + oNode.Size.Height / 2) * oFlow.Zoom.Y - oFlow.ScrollPosition.Y
+        GetType(Control).GetMethod("OnMouseMove", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(oFlow, {New MouseEventArgs(MouseButtons.None, 0, CInt(x), CInt(y), 0)})
+        Dim sOpened As String = ""
+        Dim oTimer As New Timer With {.Interval = 100}
+        AddHandler oTimer.Tick, Sub()
+                                    Dim oDlg As dlgProcess = Application.OpenForms.OfType(Of dlgProcess)().FirstOrDefault(Function(f) f.Visible)
+                                    If oDlg Is Nothing Then Return
+                                    oTimer.Stop()
+                                    sOpened = oDlg.txtName.Text
+                                    oDlg.cmdAbbruch.PerformClick()
+                                End Sub
+        oTimer.Start()
+        GetType(Control).GetMethod("OnDoubleClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(oFlow, {EventArgs.Empty})
+        oTimer.Dispose()
+        oCV_Walkway2D.oForm.Close()
+        Assert.Equal("Process 1", sOpened)
+    End Sub
+
     ' View > Workplace list, Time [min] of a workplace in Station 2: from its start to the end of its last process
     <Fact>
     Public Sub WorkplaceListTimeRunsToTheEndOfTheLastProcess()
