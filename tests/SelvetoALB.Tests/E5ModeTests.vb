@@ -273,4 +273,23 @@ Public Class E5ModeTests
         Run("LoadAfterSave", Nothing, sDb)
     End Sub
 
+    ' View > Precedence Graph, a click on P2: P2 is selected in the graph and in the process list
+    Private Shared Sub ClickGraphNode()
+        StartBehindLicence()
+        oCApp.frmmain.mnuAnsVRG.PerformClick()
+        oCV_ProcList.oForm.SetProcessPoolmode(enumProcessPoolMode.PPM_ALL)
+        Dim oFlow As Lassalle.Flow.AddFlow = oCV_ProcGraph.oForm.AddFlowVRG
+        Dim oNode As Lassalle.Flow.Node = oFlow.Nodes.Cast(Of Lassalle.Flow.Node)().First(Function(n) CStr(n.Tag) = oCDAta.colProductVariant(1).GetProcessFromRealOID(P2).sOID)
+        Dim x As Single = (oNode.Location.X + oNode.Size.Width / 2) * oFlow.Zoom.X - oFlow.ScrollPosition.X
+        Dim y As Single = (oNode.Location.Y + oNode.Size.Height / 2) * oFlow.Zoom.Y - oFlow.ScrollPosition.Y
+        GetType(Control).GetMethod("OnMouseDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(oFlow, {New MouseEventArgs(MouseButtons.Left, 1, CInt(x), CInt(y), 0)})
+        Assert.Same(oNode, oFlow.SelectedItem)
+        Assert.Equal(CStr(oNode.Tag), Assert.Single(oCV_ProcList.oForm.lvProcesses.SelectedItems.Cast(Of ListViewItem)).Text)
+    End Sub
+
+    <Fact>
+    Public Sub ClickOnAGraphNodeSelectsItInTheViews()
+        Run("ClickGraphNode")
+    End Sub
+
 End Class
