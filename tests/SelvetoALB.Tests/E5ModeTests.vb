@@ -29,7 +29,8 @@ Public Class E5ModeTests
         Dim oStart As New ProcessStartInfo("mono", "--debug """ & sExe & """ " & CommandLine)
         oStart.UseShellExecute = False
         oStart.RedirectStandardOutput = True
-        oStart.WorkingDirectory = sHome
+        ' in the repository root, where the README starts the program: the sample's picture folder is named from there
+        oStart.WorkingDirectory = Path.GetFullPath(Path.Combine(Path.GetDirectoryName(sExe), "..", "..", "..", "..", ".."))
         oStart.EnvironmentVariables("HOME") = sHome
         oStart.EnvironmentVariables("MONO_IOMAP") = "all"
         oStart.EnvironmentVariables("PLM_STUB_DB") = sDb
@@ -290,6 +291,20 @@ Public Class E5ModeTests
     <Fact>
     Public Sub ClickOnAGraphNodeSelectsItInTheViews()
         Run("ClickGraphNode")
+    End Sub
+
+    ' Workplace pop-up > Show Walkways, Start: the body pictures lie in the folder of the session data entry bitmaps
+    Private Shared Sub WalkwayStart()
+        StartBehindLicence()
+        oCV_Walkway2D.SetWorkplace(oCDAta.oLine.GetWorkplaceFromRealOID("$id$(46)"), -1)
+        oCV_Walkway2D.Show()
+        oCV_Walkway2D.oForm.cmdStart.PerformClick()
+        Assert.DoesNotContain(colMessages, Function(m) m.Contains("to show the body"))
+    End Sub
+
+    <Fact>
+    Public Sub WalkwayStartFindsTheBodyPictures()
+        Run("WalkwayStart")
     End Sub
 
 End Class
