@@ -29,7 +29,8 @@ Public Class E5ModeTests
         Dim oStart As New ProcessStartInfo("mono", "--debug """ & sExe & """ " & CommandLine)
         oStart.UseShellExecute = False
         oStart.RedirectStandardOutput = True
-        oStart.WorkingDirectory = sHome
+        ' in the repository root, where the README starts the program: the sample's picture folder is named from there
+        oStart.WorkingDirectory = Path.GetFullPath(Path.Combine(Path.GetDirectoryName(sExe), "..", "..", "..", "..", ".."))
         oStart.EnvironmentVariables("HOME") = sHome
         oStart.EnvironmentVariables("MONO_IOMAP") = "all"
         oStart.EnvironmentVariables("PLM_STUB_DB") = sDb
@@ -276,6 +277,39 @@ Public Class E5ModeTests
         Dim oRelation As XElement = XElement.Load(sDb).Elements("object").Single(Function(o) o.Elements("attribute").Any(Function(a) a.Value = "proc_runningon_plant") And o.Elements("attribute").Any(Function(a) a.Value = P2))
         Assert.Contains(oRelation.Elements("attribute"), Function(a) CStr(a.@name) = "relationobjecttarget" And a.Value = WorkplaceS2W1)
         Run("LoadAfterSave", Nothing, sDb)
+    End Sub
+
+    ' View > Precedence Graph, a click on P2: P2 is selected in the graph and in the process list
+    Private Shared Sub ClickGraphNode()
+        StartBehindLicence()
+        oCApp.frmmain.mnuAnsVRG.PerformClick()
+        oCV_ProcList.oForm.SetProcessPoolmode(enumProcessPoolMode.PPM_ALL)
+        Dim oFlow As Lassalle.Flow.AddFlow = oCV_ProcGraph.oForm.AddFlowVRG
+        Dim oNode As Lassalle.Flow.Node = oFlow.Nodes.Cast(Of Lassalle.Flow.Node)().First(Function(n) CStr(n.Tag) = oCDAta.colProductVariant(1).GetProcessFromRealOID(P2).sOID)
+        Dim x As Single = (oNode.Location.X + oNode.Size.Width / 2) * oFlow.Zoom.X - oFlow.ScrollPosition.X
+        Dim y As Single = (oNode.Location.Y + oNode.Size.Height / 2) * oFlow.Zoom.Y - oFlow.ScrollPosition.Y
+        GetType(Control).GetMethod("OnMouseDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(oFlow, {New MouseEventArgs(MouseButtons.Left, 1, CInt(x), CInt(y), 0)})
+        Assert.Same(oNode, oFlow.SelectedItem)
+        Assert.Equal(CStr(oNode.Tag), Assert.Single(oCV_ProcList.oForm.lvProcesses.SelectedItems.Cast(Of ListViewItem)).Text)
+    End Sub
+
+    <Fact>
+    Public Sub ClickOnAGraphNodeSelectsItInTheViews()
+        Run("ClickGraphNode")
+    End Sub
+
+    ' Workplace pop-up > Show Walkways, Start: the body pictures lie in the folder of the session data entry bitmaps
+    Private Shared Sub WalkwayStart()
+        StartBehindLicence()
+        oCV_Walkway2D.SetWorkplace(oCDAta.oLine.GetWorkplaceFromRealOID("$id$(46)"), -1)
+        oCV_Walkway2D.Show()
+        oCV_Walkway2D.oForm.cmdStart.PerformClick()
+        Assert.DoesNotContain(colMessages, Function(m) m.Contains("to show the body"))
+    End Sub
+
+    <Fact>
+    Public Sub WalkwayStartFindsTheBodyPictures()
+        Run("WalkwayStart")
     End Sub
 
 End Class
