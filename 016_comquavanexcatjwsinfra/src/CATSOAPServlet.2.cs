@@ -23,6 +23,8 @@ namespace com.quavanex.catjwsinfra
 			string serviceId = CATWSDLServlet.decodeId(serviceParam).Replace("!", ":");
 			if (mon.isTracing(1))
 				mon.traceText("CATSOAPServlet.requestPost(" + serviceId + ")");
+			// Starting the service manager registers the service directory's descriptor.
+			CATServiceManagerServer manager = (CATServiceManagerServer)CATServiceManager.getInstance();
 			ServiceDescriptor descriptor = ServiceDescriptor.getDescriptorById(serviceId);
 			if (descriptor == null)
 			{
@@ -47,7 +49,7 @@ namespace com.quavanex.catjwsinfra
 				if (_caaTransport == null)
 					_caaTransport = (IWsServerTransport)global::java.lang.Class.forName("com.quavanex.catjwsinfra.transport.soap.IWsServerTransportDsSoapImpl, CATJWSInfraTransport").newInstance();
 			}
-			object service = ((CATServiceManagerServer)CATServiceManager.getInstance()).findService(serviceId, false);
+			object service = manager.findService(serviceId, false);
 			string contentType = iRequest.getContentType();
 			IWsServerTransport transport = (contentType != null && contentType.StartsWith("application/octetstream")) ? _dsTransport : _caaTransport;
 			transport.invoke(new IWsRequestServletImpl(iRequest), service, descriptor);
