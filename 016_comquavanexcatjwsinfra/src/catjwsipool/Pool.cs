@@ -8,11 +8,12 @@ namespace com.quavanex.catjwsinfra.catjwsipool
 		private int _minSize;
 		private com.quavanex.catjwsinfra.catjwsipool.PooledObjectFactory _factory;
 
-		/// <summary> A pool keeping at least <code>minSize</code> unused objects once they have been made. </summary>
+		/// <summary> A pool keeping at least <code>minSize</code> unused objects once they have been made; an unpooled
+		/// service (size -1) keeps none. </summary>
 		public Pool(int minSize, com.quavanex.catjwsinfra.catjwsipool.PooledObjectFactory factory)
 		{
 			_unusedObjects = new java.util.Stack();
-			_minSize = minSize;
+			_minSize = System.Math.Max(minSize, 0);
 			_factory = factory;
 		}
 
