@@ -69,6 +69,29 @@ namespace PPRGenericWS.Tests
         }
 
         [Fact]
+        public void FreshHostAnswersADirectoryQueryFirst()
+        {
+            System.Net.Sockets.TcpListener probe = new System.Net.Sockets.TcpListener(System.Net.IPAddress.Loopback, 0);
+            probe.Start();
+            int port = ((System.Net.IPEndPoint)probe.LocalEndpoint).Port;
+            probe.Stop();
+            var start = new System.Diagnostics.ProcessStartInfo("mono", "\"" + Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "WSHost.exe") + "\" http://127.0.0.1:" + port + "/ws/") { UseShellExecute = false };
+            start.EnvironmentVariables["CATInstallPath"] = AppDomain.CurrentDomain.BaseDirectory;
+            using (var host = System.Diagnostics.Process.Start(start))
+                try
+                {
+                    for (int i = 0; i < 100; i++)
+                        try { new System.Net.Sockets.TcpClient("127.0.0.1", port).Close(); break; } catch (System.Net.Sockets.SocketException) { System.Threading.Thread.Sleep(100); }
+                    var web = new System.Net.WebClient();
+                    web.Headers.Add("Content-Type", "application/soap+xml");
+                    string response = web.UploadString("http://127.0.0.1:" + port + "/ws/servicerouter?service=CATServiceDirectory", "<soap:Envelope xmlns:soap=\"http://www.w3.org/2003/05/soap-envelope\"><soap:Body>"
+                        + "<queryService xmlns=\"CATServiceDirectory\"><param0>urn:com:quavanex:SelvetoIPD:IPDWSImpl:IPDGenericServices</param0></queryService></soap:Body></soap:Envelope>");
+                    Assert.Contains("<AccessPoint>http://127.0.0.1:" + port + "/ws/servicerouter?service=urn!com!quavanex!SelvetoIPD!IPDWSImpl!IPDGenericServices</AccessPoint>", response);
+                }
+                finally { host.Kill(); }
+        }
+
+        [Fact]
         public void SessionLoginOverSoapReturnsTheSessionToken()
         {
             SampleDatabase();
