@@ -823,7 +823,7 @@ ERR1:
         data.Add(enumConfiguration.PT_LINE, m_oPTForLine)
         data.Add(enumConfiguration.PT_STATION, m_oPTforStation)
         data.Add(enumConfiguration.PT_WORKPLACE, m_oPTforWorkplace)
-        data.Add(enumConfiguration.PT_CONTAINER, m_oPTforContainerArea)
+        data.Add(enumConfiguration.PT_CONTAINER_AREA, m_oPTforContainerArea)
         data.Add(enumConfiguration.PT_LOGICAL_PARTSBIN, m_oPTforLogicalPartBin)
         data.Add(enumConfiguration.PT_PROCESS, m_oPTforBehaviorProcess)
         data.Add(enumConfiguration.PT_WORKER, m_oPTforWorker)

@@ -163,7 +163,8 @@ namespace ERGOPLANDOIMPLLib
             string table;
             if (IsRelationList(list, out table))
             {
-                if (List(list).Any(r => r.GetAttribute("relationobject2") == child))
+                // a relation owned by an item (a balancing's) may be there once per owner
+                if (List(list).Any(r => r.GetAttribute("relationobject2") == child && r.GetAttribute("ownerergoitem") == null))
                     throw Database.Error(Database.E_RELATION_EXISTS, "The relation '" + list + "' from '" + Id + "' to '" + child.Id + "' already exists.");
                 DOProjectRootClass relation = Database.NewObject(table);
                 relation.Attributes["relationname"] = list;
@@ -211,6 +212,9 @@ namespace ERGOPLANDOIMPLLib
                 return Id;
             if (string.Equals(name, "tablename", StringComparison.OrdinalIgnoreCase))
                 return Table;
+            // a structure node made as a relation of a nodes list has its target as its component
+            if (string.Equals(name, "ergocompbase", StringComparison.OrdinalIgnoreCase) && GetString("relationname") == "nodes")
+                return GetAttribute("relationobject2");
             return null;
         }
 
@@ -324,7 +328,12 @@ namespace ERGOPLANDOIMPLLib
         {
             CheckAlive();
             Database.CheckWritable(this);
-            DOProjectRootClass child = Database.NewObject(type);
+            // a type that names a plan type makes an object of that plan type, in the table of its other objects
+            DOProjectRootClass planType = Database.Objects.Values.FirstOrDefault(o => !o.Deleted && o.Table == "ergoplantype" && o.GetString("name") == type);
+            DOProjectRootClass child = Database.NewObject(planType == null ? type : Database.Objects.Values
+                .Where(o => !o.Deleted && o.Attributes.ContainsKey("ergoplantype") && o.Attributes["ergoplantype"] == planType).Select(o => o.Table).FirstOrDefault() ?? type);
+            if (planType != null)
+                child.Attributes["ergoplantype"] = planType;
             // the owner of a new object is the object it was made in
             child.Attributes["dodefaultimpl"] = this;
             return Link(list, child);
@@ -367,8 +376,10 @@ namespace ERGOPLANDOIMPLLib
                 RemoveChild(list, c);
         }
 
-        /// <summary>Copies the object (option 8: its children too, copied the same way) into the list of the
-        /// new parent that holds the original in its present parent.</summary>
+        /// <summary>Copies the object (option 8: its children too, copied the same way; else only the children it
+        /// owns, whose dodefaultimpl it is) into the list of the new parent that holds the original in its present
+        /// parent. Where a structure node holds the original (as its ergocompbase), the copy is linked as a child
+        /// and the link returned.</summary>
         public DOProjectRootClass Copy(int options, IEP_BaseDataObject newParent)
         {
             CheckAlive();
@@ -379,8 +390,11 @@ namespace ERGOPLANDOIMPLLib
             DOProjectRootClass copy = CopyOf(this, (options & 8) != 0);
             if (parent != null)
             {
-                string list = Database.Objects.Values.SelectMany(p => p.Lists.Where(l => l.Value.Contains(this)).Select(l => l.Key)).FirstOrDefault() ?? Table;
-                parent.List(list).Add(copy);
+                var held = Database.Objects.Values.SelectMany(p => p.Lists).SelectMany(l => l.Value.Select(c => new { List = l.Key, Entry = c }))
+                    .FirstOrDefault(h => h.Entry == this || h.Entry.Component() == this);
+                if (held != null && held.Entry != this)
+                    return parent.Link(held.List, copy);
+                parent.List(held == null ? Table : held.List).Add(copy);
             }
             return copy;
         }
@@ -389,13 +403,22 @@ namespace ERGOPLANDOIMPLLib
         {
             DOProjectRootClass copy = Database.NewObject(o.Table);
             foreach (KeyValuePair<string, object> a in o.Attributes)
-                copy.Attributes[a.Key] = a.Value;
+                if (a.Key != "objectuuid")
+                    copy.Attributes[a.Key] = a.Value;
             foreach (KeyValuePair<string, List<DOProjectRootClass>> l in o.Lists)
-                copy.List(l.Key).AddRange(deep ? l.Value.Where(c => !c.Deleted).Select(c => CopyOf(c, true)) : l.Value);
+                copy.List(l.Key).AddRange(l.Value.Where(c => !c.Deleted && (deep || c.Attributes.ContainsKey("dodefaultimpl") && c.Attributes["dodefaultimpl"] == o)).Select(c => Owned(CopyOf(c, deep), o, copy)));
             foreach (KeyValuePair<string, uint> r in o.Rights)
                 copy.Rights[r.Key] = r.Value;
             copy.Matrix = o.Matrix == null ? null : (double[])o.Matrix.Clone();
             return copy;
+        }
+
+        // a copied child owned by the original is owned by the copy
+        static DOProjectRootClass Owned(DOProjectRootClass child, DOProjectRootClass original, DOProjectRootClass copy)
+        {
+            if (child.Attributes.ContainsKey("dodefaultimpl") && child.Attributes["dodefaultimpl"] == original)
+                child.Attributes["dodefaultimpl"] = copy;
+            return child;
         }
 
         public void Delete(EPDeleteOptions options = EPDeleteOptions.ceDBDeleteNone)
@@ -428,11 +451,18 @@ namespace ERGOPLANDOIMPLLib
             Database.Locks.Remove(Id);
         }
 
-        /// <summary>The objects that hold this one in one of their child lists.</summary>
+        /// <summary>The objects that hold this one in one of their child lists, itself or in a structure node (whose
+        /// ergocompbase it is).</summary>
         public IEPEnumBaseDataObject FindUsage()
         {
             CheckAlive();
-            return Enum(Database.Objects.Values.Where(p => p.Lists.Values.Any(l => l.Contains(this))));
+            return Enum(Database.Objects.Values.Where(p => p.Lists.Values.Any(l => l.Any(c => c == this || c.Component() == this))));
+        }
+
+        // the component of a structure node (null for another object)
+        object Component()
+        {
+            return Deleted ? null : GetAttribute("ergocompbase");
         }
 
         /// <summary>Server methods of the change-order handling, run on a calc model.</summary>

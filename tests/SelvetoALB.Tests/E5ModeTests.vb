@@ -11,11 +11,11 @@ Imports Selveto.ALB
 ''' </summary>
 Public Class E5ModeTests
 
-    Private Const CommandLine As String = "/id:$id$(20) /username:admin /userpwd:admin"
+    Private Const CommandLine As String = "/id:{0} /username:admin /userpwd:admin"
 
     ' Runs the job in a child process on a copy of the sample database, changed first by oEdit (or on the database
-    ' file sDb); its output lines
-    Private Shared Function Run(ByVal sJob As String, Optional ByVal oEdit As Action(Of XElement) = Nothing, Optional ByRef sDb As String = Nothing, Optional ByVal sAnswer As String = "") As List(Of String)
+    ' file sDb), started on the balancing sId; its output lines
+    Private Shared Function Run(ByVal sJob As String, Optional ByVal oEdit As Action(Of XElement) = Nothing, Optional ByRef sDb As String = Nothing, Optional ByVal sAnswer As String = "", Optional ByVal sId As String = "$id$(20)") As List(Of String)
         Dim sHome As String = Path.Combine(Path.GetTempPath(), "albe5_" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(sHome)
         Dim sExe As String = Assembly.GetExecutingAssembly().Location
@@ -26,7 +26,7 @@ Public Class E5ModeTests
             oDb.Save(sDb)
         End If
 
-        Dim oStart As New ProcessStartInfo("mono", "--debug """ & sExe & """ " & CommandLine)
+        Dim oStart As New ProcessStartInfo("mono", "--debug """ & sExe & """ " & String.Format(CommandLine, sId))
         oStart.UseShellExecute = False
         oStart.RedirectStandardOutput = True
         oStart.WorkingDirectory = sHome
@@ -271,6 +271,43 @@ Public Class E5ModeTests
         Dim oRelation As XElement = XElement.Load(sDb).Elements("object").Single(Function(o) o.Elements("attribute").Any(Function(a) a.Value = "proc_runningon_plant") And o.Elements("attribute").Any(Function(a) a.Value = P2))
         Assert.Contains(oRelation.Elements("attribute"), Function(a) CStr(a.@name) = "relationobjecttarget" And a.Value = WorkplaceS2W1)
         Run("LoadAfterSave", Nothing, sDb)
+    End Sub
+
+    ' Project > Save As: dlgProjectOpen lists the plant's line; a new name and OK save the balancing as a new one
+    Private Shared Sub SaveAs()
+        StartBehindLicence()
+        Dim colLines As New List(Of String)
+        Dim oTimer As New Timer With {.Interval = 300}
+        AddHandler oTimer.Tick, Sub()
+                                    Dim oDlg As dlgProjectOpen = Application.OpenForms.OfType(Of dlgProjectOpen)().FirstOrDefault(Function(f) f.Visible)
+                                    If oDlg Is Nothing Then Return
+                                    oTimer.Stop()
+                                    colLines.AddRange(XmlModeTests.Texts(oDlg.lvListView))
+                                    oDlg.txtName.Text = "Line 2"
+                                    oDlg.cmdClose.PerformClick()
+                                End Sub
+        oTimer.Start()
+        oCApp.frmmain.mnuProjekt_speichern_unter.PerformClick()
+        Assert.Contains("Line 1", colLines)
+        Assert.False(oCDAta.IsDirty)
+        Console.WriteLine("SAVED AS " & oCDataMan.oCE5_Client.sManuConceptOID)
+    End Sub
+
+    ' The start on the new balancing shows the line under its new name, with P1 on its workplace
+    Private Shared Sub LoadSavedAs()
+        StartBehindLicence()
+        Assert.Equal("Line 2", oCDAta.oLine.sName)
+        Assert.Equal(4, oCDAta.oLine.collStations.Cast(Of CD_Station)().Sum(Function(s) s.collWorkPlace.Count))
+        Assert.Contains("P1", ViewTexts())
+        Assert.Equal(3, oCV_ProcList.oForm.lvProcesses.Items.Count)
+    End Sub
+
+    <Fact>
+    Public Sub SavedAsBalancingIsLoaded()
+        Dim sDb As String = Nothing
+        Dim sId As String = Run("SaveAs", Nothing, sDb).Single(Function(l) l.StartsWith("SAVED AS ")).Substring(9)
+        Assert.NotEqual("$id$(20)", sId)
+        Run("LoadSavedAs", Nothing, sDb, "", sId)
     End Sub
 
 End Class
