@@ -74,16 +74,28 @@ Module modS_HelperFunctions
             If oForm.Enabled Then colEnabled.Add(oForm)
         Next
 
+        ' An exception of the dialog's Load reaches the caller, as ShowDialog gives it: Mono hands it to
+        ' Application.ThreadException (without a handler it ends the application), here the dialog is closed.
+        Dim exLoad As Exception = Nothing
+        Dim oLoadError As System.Threading.ThreadExceptionEventHandler = Sub(sender, e)
+                                                                             exLoad = e.Exception
+                                                                             dlgDialog.Close()
+                                                                         End Sub
+        AddHandler System.Windows.Forms.Application.ThreadException, oLoadError
+        AddHandler dlgDialog.Load, Sub(sender, e) RemoveHandler System.Windows.Forms.Application.ThreadException, oLoadError
+
         If Not oCApp.frmMain Is Nothing Then
             iValue = dlgDialog.ShowDialog(oCApp.frmMain)
             oCApp.frmMain.BringToFront()
         Else
             iValue = dlgDialog.ShowDialog()
         End If
+        RemoveHandler System.Windows.Forms.Application.ThreadException, oLoadError
 
         For Each oForm As System.Windows.Forms.Form In colEnabled
             If Not oForm.IsDisposed Then oForm.Enabled = True
         Next
+        If Not exLoad Is Nothing Then System.Runtime.ExceptionServices.ExceptionDispatchInfo.Capture(exLoad).Throw()
 
         If iValue = System.Windows.Forms.DialogResult.OK Or iValue = System.Windows.Forms.DialogResult.Yes Then gShowDialog = True
     End Function
