@@ -92,7 +92,7 @@ Public Class E5ModeTests
     ' The database's line in the Balancing 2D view, P1 on its workplace; the others in the unbalanced process list
     Private Shared Sub Load()
         StartBehindLicence()
-        Assert.Equal({"1    Station 1", "1/1", "1/1", "0 - 0.700 min - 1 WP", "info", "0", "info", "2    Station 2", "1/1", "1/1", "0", "info", "0", "info", "P1", "SF-100", "Shelf S1"}, ViewTexts())
+        Assert.Equal({"1    Station 1", "1/1", "1/1", "Workplace 1.1 - 0.700 min - 1 WP", "info", "Workplace 1.2", "info", "2    Station 2", "1/1", "1/1", "Workplace 2.1", "info", "Workplace 2.2", "info", "P1", "SF-100", "Shelf S1"}, ViewTexts())
         Dim colUnbalanced As List(Of String) = XmlModeTests.Texts(oCV_ProcList.oForm.lvProcesses)
         Assert.Equal(3, oCV_ProcList.oForm.lvProcesses.Items.Count)
         Assert.Contains("Mount doors", colUnbalanced)
