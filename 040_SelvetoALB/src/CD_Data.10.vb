@@ -90,7 +90,6 @@ Partial Class CD_Data
                             Else
                                 oNode.FillColor = Drawing.ColorTranslator.FromWin32(GREEN)
                             End If
-                            Call oCViewController.Submit(oStation.oContainerArea(enumSide.S_LEFT), enumHint.H_UPDATE)
                         End If
                     End If
                 End If
@@ -104,8 +103,6 @@ Partial Class CD_Data
                             Else
                                 oNode.FillColor = Drawing.ColorTranslator.FromWin32(GREEN)
                             End If
-
-                            Call oCViewController.Submit(oStation.oContainerArea(enumSide.S_RIGHT), enumHint.H_UPDATE)
                         End If
                     End If
                 End If

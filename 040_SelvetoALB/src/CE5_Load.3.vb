@@ -310,8 +310,6 @@ Partial Friend Class CE5_Load
       Call lInitAfterLoadABIS_CheckTSAs()
       Call lInitAfterLoad_CheckForUnusedTools()
 
-      Call oCDAta.SetDirty(True)
-
       ' Moved layout objects are reported once, after all positions are final.
       If m_oParent.collMovedMatRelsInLayout.Count > 0 Then
         Call dlgMovedObjectsInLayout.InitDialog()

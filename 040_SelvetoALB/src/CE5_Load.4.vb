@@ -420,11 +420,8 @@ Partial Friend Class CE5_Load
 
         lInitAfterLoad_CheckForUnusedTools()
 
-        ' The project is always marked changed, because the load itself rewrites placement data.
-        oCDAta.SetDirty(True)
-
-        ' Shown only when moved layout objects were collected, and dirty is set again after the
-        ' dialog.
+        ' Shown only when moved layout objects were collected; the balancing then counts as
+        ' changed.
         If m_oParent.collMovedMatRelsInLayout.Count > 0 Then
             dlgMovedObjectsInLayout.InitDialog()
             gShowDialog(dlgMovedObjectsInLayout)
@@ -433,7 +430,9 @@ Partial Friend Class CE5_Load
         End If
 
         ' Merging runs only after positions are final and master links are set. Material-area mode
-        ' merges per side, station mode merges per station.
+        ' merges per side, station mode merges per station. Its outside corners, recalculated for the
+        ' views, leave the balancing as changed as it was.
+        Dim bDirty As Boolean = oCDAta.IsDirty()
         If oCDAta.oCSettings.oBalancing.eLogisticsPlanning = enumLogisticsPlanning.LP_USE_MASTER_FOR_SAME_PARTS_FOR_SAME_MATERIALAREA Then
             For Each oSTA In oCDAta.oLine.collStations
                 oSTA.oContainerArea(enumSide.S_LEFT).MergeContainers(True, False, False)
@@ -444,6 +443,7 @@ Partial Friend Class CE5_Load
                 oSTA.MergeContainers(True, False, False)
             Next
         End If
+        oCDAta.SetDirty(bDirty)
         RepairMultiCycleLimit()
 
         If oCDAta.oCSettings.oBalancing.eLogisticsPlanning = enumLogisticsPlanning.LP_USE_MASTER_FOR_SAME_PROCS AndAlso _

@@ -174,10 +174,12 @@ lTryAgain:
                     End If
 
                     ' Submitting the whole data object with H_UPDATE makes every visible view
-                    ' redraw from the restored state.
+                    ' redraw from the restored state, which keeps its changed flag.
+                    Dim bDirty As Boolean = oCDAta.IsDirty()
                     Call oCViewController.Submit(oCDAta, enumHint.H_UPDATE)
 
                     Update()
+                    oCDAta.SetDirty(bDirty)
 
             End Select
 

@@ -273,6 +273,24 @@ Public Class E5ModeTests
         Run("LoadAfterSave", Nothing, sDb)
     End Sub
 
+    ' Project > Save right after the start: nothing has changed, before or after
+    Private Shared Sub SaveUnchanged()
+        StartBehindLicence()
+        Assert.False(oCDAta.IsDirty)
+        oCApp.frmmain.mnuProjekt_speichern.PerformClick()
+        Assert.False(oCDAta.IsDirty)
+    End Sub
+
+    <Fact>
+    Public Sub SaveRightAfterTheLoadLeavesTheDataAsItWas()
+        Dim sDb As String = Nothing
+        Run("SaveUnchanged", Nothing, sDb)
+        Dim oSaved As XElement = XElement.Load(sDb)
+        For Each oAttribute As XElement In XElement.Load(Path.Combine(Path.GetDirectoryName(Assembly.GetExecutingAssembly().Location), "e5sample.xml")).Elements("object").Elements("attribute")
+            Assert.Equal(oAttribute.ToString(), oSaved.Elements("object").Single(Function(o) o.@id = oAttribute.Parent.@id).Elements("attribute").Single(Function(a) a.@name = oAttribute.@name).ToString())
+        Next
+    End Sub
+
     ' Project > Save As: dlgProjectOpen lists the plant's line; a new name and OK save the balancing as a new one
     Private Shared Sub SaveAs()
         StartBehindLicence()
