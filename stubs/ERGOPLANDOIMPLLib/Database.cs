@@ -50,7 +50,7 @@ namespace ERGOPLANDOIMPLLib
         public const int E_ATTRIBUTE = unchecked((int)0x8004035E);
         public const int E_RIGHTS = unchecked((int)0x80040300);
         public const int E_LOCKED = unchecked((int)0x80040450);
-        public const int E_NOTLOCKED = unchecked((int)0x80040507);
+        public const int E_NOTLOCKED = unchecked((int)0x80040807);
         public const int E_RELATION_EXISTS = unchecked((int)0x8004085E);
         public const int E_LOGIN = unchecked((int)0x80040301);
         public const int E_CLIENT = unchecked((int)0x80040302);

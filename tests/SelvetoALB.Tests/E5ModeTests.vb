@@ -347,6 +347,8 @@ Public Class E5ModeTests
         oCApp.frmmain.mnuProjekt_speichern_unter.PerformClick()
         Assert.Contains("Line 1", colLines)
         Assert.False(oCDAta.IsDirty)
+        ' unlocking what is no longer locked is the server's "not locked", which the program passes over
+        Assert.DoesNotContain(colMessages, Function(m) m.Contains("UnlockObject"))
         Console.WriteLine("SAVED AS " & oCDataMan.oCE5_Client.sManuConceptOID)
     End Sub
 
