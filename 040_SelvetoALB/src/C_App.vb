@@ -710,7 +710,7 @@ ERR_InitApp:
 
 
         '- gesamt Konfiguration sichern
-        If oCDAta.oCSettings.oBalancing.bSaveUserData = True Then
+        If oCDAta.oCSettings.oBalancing.bSaveUserData = True And eBDSourceType = enumBDSSource.BDS_E5Client Then
             oConfig.SettingsSave()
         End If
 

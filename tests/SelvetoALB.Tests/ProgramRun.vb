@@ -9,11 +9,12 @@ Imports Selveto.ALB
 ''' the Balancing 2D view, the view is written out ("VIEW ...", "PROCESSLIST ...") and Project > Exit is clicked.
 ''' The program ends the process itself (its End statement). A job before Exit, from the environment:
 ''' PROGRAMRUN_MOVES ("P1=S1W1 P2=S1W2") drags each process onto its workplace, PROGRAMRUN_CLICK names a main-window
-''' menu item that is then clicked. With PROGRAMRUN_E5JOB the child runs that job of E5ModeTests instead of Sub Main.
+''' menu item that is then clicked ("item>check box": in the dialog it opens, the check box and then OK). With PROGRAMRUN_E5JOB the child runs that job of E5ModeTests instead of Sub Main.
 ''' </summary>
 Module ProgramRun
 
     Private m_bExitClicked As Boolean
+    Private m_bDialogDone As Boolean
     ' the texts of the message boxes answered so far
     Friend colMessages As New List(Of String)
 
@@ -46,6 +47,17 @@ Module ProgramRun
                 Return
             End If
         Next
+        ' PROGRAMRUN_CLICK "item>check box": the check box of the dialog the item opened is clicked, then OK (after this tick)
+        Dim sControl As String = (Environment.GetEnvironmentVariable("PROGRAMRUN_CLICK") & ">").Split(">"c)(1)
+        Dim oDialog As Form = colForms.FirstOrDefault(Function(f) f.Visible And f.Modal)
+        If sControl <> "" And oDialog IsNot Nothing And Not m_bDialogDone Then
+            m_bDialogDone = True
+            oDialog.BeginInvoke(New MethodInvoker(Sub()
+                                                      Dim oBox As CheckBox = CType(oDialog.Controls.Find(sControl, True)(0), CheckBox)
+                                                      oBox.CheckState = If(oBox.Checked, CheckState.Unchecked, CheckState.Checked)
+                                                      oDialog.AcceptButton.PerformClick()
+                                                  End Sub))
+        End If
         ' the start has ended: the message loop of Sub Main runs, and only the main window and its views are open
         If m_bExitClicked OrElse Not Application.MessageLoop Then Return
         For Each oForm As Form In colForms
@@ -75,7 +87,7 @@ Module ProgramRun
             oCViewController.Modify(oAction)
         Next
         Dim sClick As String = Environment.GetEnvironmentVariable("PROGRAMRUN_CLICK")
-        If sClick <> "" Then CallByName(oCApp.frmmain, sClick, CallType.Get).PerformClick()
+        If sClick <> "" Then CallByName(oCApp.frmmain, sClick.Split(">"c)(0), CallType.Get).PerformClick()
         oCApp.frmmain.mnuBeenden.PerformClick()
     End Sub
 

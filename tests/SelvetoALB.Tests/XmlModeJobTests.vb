@@ -126,4 +126,13 @@ Partial Public Class StartTests
         Assert.Contains("frmMDIMain\storedPosition" & vbTab & "width" & vbTab & "1" & vbTab & Screen.PrimaryScreen.Bounds.Width & "%00", sRegistry)
     End Sub
 
+    ' Tools > Options > Settings..., Enable Undo changed, OK; then Project > Exit: the program ends through ExitApp (the
+    ' settings of an XML-mode run have no store)
+    <Fact>
+    Public Sub ExitAfterChangedSettingsEnds()
+        Dim oRun As RunResult = Run("/BDS:xml", Nothing, "", "mnuExtrasOptionenEinstellungen>chkEnableUndo")
+        Assert.StartsWith("MSGBOX   Not all settings will become active immediately.", oRun.colLines(2))
+        Assert.Equal({"MSGBOX Do you want to save the changes in 'L1'?"}, oRun.colLines.Skip(3))
+    End Sub
+
 End Class
