@@ -494,7 +494,8 @@ Partial Friend Class CV_BarGraph
             'Liste ausblenden
             oCV_BarGraph.HideControl()
 
-            If IsSomething(dictChanges) Then
+            ' A chart left empty (too low at its last update) has no nodes to update: it is drawn whole.
+            If IsSomething(dictChanges) And m_AddFlow.Nodes.Count > 0 Then
                 m_dictChanges = dictChanges
             Else 'Abarbeitung der gesamten Liste
                 m_dictChanges = New CV_DataObjectDict
@@ -619,8 +620,10 @@ ShowList:
             For Each oProductVariant In oCDAta.colProductVariant
                 ' Corner data must be complete for all visible variants before the ruler is drawn,
                 ' because the ruler height and scale come from it.
-                If oProductVariant.bVisible Then
-                    lCalcCornerData(oProductVariant, False)
+                If oProductVariant.bVisible AndAlso Not lCalcCornerData(oProductVariant, False) Then
+                    ' Too low for bars and table: the chart stays empty, and the pending changes are done.
+                    m_dictChanges = New CV_DataObjectDict
+                    Return
                 End If
             Next
 

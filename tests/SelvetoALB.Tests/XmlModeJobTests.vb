@@ -45,6 +45,26 @@ Partial Public Class XmlModeTests
         Assert.Equal(45.0, oCDAta.oCSettings.oBalancing.oTimePremises.dDefaultTaktTime)
     End Sub
 
+    ' View > Bar Chart in a window too low for bars and table: Balancing > Base Data..., which redraws the whole chart,
+    ' leaves it empty; tall enough again, the next change draws it
+    <Fact>
+    Public Sub BarChartInALowWindowStaysEmptyUntilTallEnough()
+        Load()
+        oCApp.frmmain.Show()
+        oCApp.frmmain.mnuBarGraph.Checked = False
+        oCApp.frmmain.mnuBarGraph.PerformClick()
+        Try
+            oCV_BarGraph.oForm.Height = 100
+            ClickWithDialog(Of dlgProjectSettings)(oCApp.frmmain.mnuBaseDataSet, Sub(d) d.cmdStarten.PerformClick())
+            Assert.Equal(0, oCV_BarGraph.m_AddFlow.Nodes.Count)
+            oCV_BarGraph.oForm.Height = 500
+            MoveProcess("P1", Workplace(1, 1))
+            Assert.Contains(oCV_BarGraph.m_AddFlow.Nodes.Cast(Of Lassalle.Flow.Node)(), Function(n) n.Text = "P1")
+        Finally
+            oCV_BarGraph.oForm.Close()
+        End Try
+    End Sub
+
     ' Tools > Options > Settings... > OK ends the dialog with Me.Hide(): the views take input again
     <Fact>
     Public Sub ViewsAreEnabledAfterTheSettingsDialog()
