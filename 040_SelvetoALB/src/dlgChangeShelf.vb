@@ -57,6 +57,9 @@ Friend Class dlgChangeShelf
 
         ' Stays 0 unless OK picks a row.
         Me.Tag = 0
+        ' No result of the last showing: under Mono a set result closes the form again when OK hides it, and
+        ' FormClosed clears the choice before the caller reads it.
+        Me.DialogResult = System.Windows.Forms.DialogResult.None
 
         If bNewShelf Then
             Me.Text = TT("New shelf")
@@ -184,9 +187,10 @@ Friend Class dlgChangeShelf
     End Sub
 
     Private Sub btnCancel_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles btnCancel.Click
+        ' FormClosed empties m_collShelves: under Mono the button's DialogResult (the form's CancelButton) closes
+        ' the modal form before this handler runs.
         Me.Tag = 0
         m_oSelectedShelf = Nothing
-        m_collShelves.RemoveAll()
         Me.Hide()
     End Sub
 
