@@ -279,12 +279,13 @@ Friend Class dlgCustomerWorkareas
 		modMain.oCApp.gCenterForm(Me)
 		TW((Me), ToolTip1)
 		
-		modMain.oCDataMan.oCE5_Client.GetSDMDataVB(0, "", "bitmaps", AliasPath)
+		AliasPath = modMain.oCDataMan.oCE5_Client.GetDirectoryPathForPictures()
 		AliasPath = AliasPath & "balancing_car.bmp"
 		
 		' If the file is missing, the designer image stays in place.
 		If System.IO.File.Exists(AliasPath) = True Then
-			Me.imgBodyPoints.Image = System.Drawing.Image.FromFile(AliasPath)
+			' Read through System.IO, which takes the backslash the picture folder ends with
+			Me.imgBodyPoints.Image = System.Drawing.Image.FromStream(New System.IO.MemoryStream(System.IO.File.ReadAllBytes(AliasPath)))
 		Else
 			MsgBox(modS_Language.TT("File does not exist!"))
 		End If
