@@ -64,6 +64,8 @@ Friend Class dlgNumberOfWorkers
 		TW(Me, ToolTip1)
 		
 		Dim lCount As Integer
+		' Load runs again when the form is shown again after Cancel: the list is filled anew.
+		cmbWrkNr.Items.Clear()
 		For lCount = 1 To m_lMaxNumberOfWorkers
 			cmbWrkNr.Items.Add(CStr(lCount))
 		Next lCount
