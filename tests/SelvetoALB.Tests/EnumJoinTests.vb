@@ -68,19 +68,26 @@ Partial Public Class XmlModeTests
                         End Sub)
     End Sub
 
-    ' Balancing > Recalculate... with each selection rule of dlgBalancingSettings
+    ' Balancing > Recalculate... with each selection rule of dlgBalancingSettings (SR_WEIGHT_SUM, SR_WEIGHT_MAX,
+    ' SR_RANDOM); the body direction, Base Data and station management dialogs on the way answered by OK
     <Theory>
     <InlineData(1)>
     <InlineData(2)>
     <InlineData(3)>
     Public Sub RecalculateBalancesEveryProcessWithinTaktAndPrecedence(ByVal iRule As Integer)
         Load()
-        ' SR_WEIGHT_SUM, SR_WEIGHT_MAX, SR_RANDOM
-        oCDAta.oCSettings.oBalancing.eProcSelection = CType(iRule, enumProcessSelection)
-        Dim tBalance As Type = oCBalancing.GetType()
-        Dim oStation As Object = tBalance.GetMethod("lCreateOrSelectActualStation", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(oCBalancing, {True, True})
-        Dim eRet As Object = tBalance.GetMethod("lDoAutomaticBalancing", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(oCBalancing, {oStation, oCDAta.colProductVariant(1)})
-        Assert.Equal(enumReturnValue.RV_TRUE, CType(eRet, enumReturnValue))
+        oCApp.frmmain.Show()
+        Dim oTimer As New Timer With {.Interval = 100}
+        AddHandler oTimer.Tick, Sub()
+                                    Dim oDlg As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.Visible And f.Name.StartsWith("dlg"))
+                                    If oDlg Is Nothing Then Return
+                                    If TypeOf oDlg Is dlgBalancingSettings Then CType(oDlg, dlgBalancingSettings).optRangwertRegel(iRule - 1).Checked = True
+                                    CType(oDlg.Controls.Find("OKButton", True).Concat(oDlg.Controls.Find("cmdStarten", True)).Concat(oDlg.Controls.Find("cmdOk", True)).First(), Button).PerformClick()
+                                End Sub
+        oTimer.Start()
+        oCApp.frmmain.mnuALBNeuBerechnen.PerformClick()
+        oTimer.Dispose()
+        Assert.Equal(CType(iRule, enumProcessSelection), oCDAta.oCSettings.oBalancing.eProcSelection)
         Dim dTakt As Double = oCDAta.oLine.collStations(1).dCycleTime(oCDAta.colProductVariant(1))
         For Each sID As String In {"P1", "P2", "P3"}
             Assert.NotNull(Process(sID).oWorkplace)
@@ -171,7 +178,7 @@ Partial Public Class E5ModeTests
     ' taken out of the areas and P1's bin goes to the outside corner of the right material area
     Private Shared Sub BodyDirectionLeft()
         StartBehindLicence()
-        PopUp(LeftAreaS1, "mnuReArrangeMaterialArea")
+        RightClick(LeftAreaS1, "mnuReArrangeMaterialArea")
         Assert.True(NodeRect("$id$(100)").Contains(NodeRect("SF-100")))
         Dim oTimer As New Timer With {.Interval = 300}
         AddHandler oTimer.Tick, Sub()

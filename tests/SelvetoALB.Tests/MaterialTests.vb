@@ -65,19 +65,13 @@ Partial Public Class E5ModeTests
         Assert.InRange(NodeRect("SF-100").Width, 2 * fWidth - 2, 2 * fWidth + 2)
     End Sub
 
-    ' An entry of the 2D view's pop-up menu, clicked with the mouse on the node
-    Private Shared Sub PopUp(ByVal sTag As String, ByVal sItem As String)
-        oCV_Balancing.SetPointedNode(oCV_Balancing.oAddFlowALB.Nodes.Cast(Of Lassalle.Flow.Node)().Single(Function(n) CStr(n.Tag) = sTag))
-        CType(oCV_Balancing.oForm.GetType().GetProperty(sItem, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(oCV_Balancing.oForm), ToolStripMenuItem).PerformClick()
-    End Sub
-
     ' Material area pop-up: Re-Arrange Material Area places P1's bin in the area, Rotate Partbins turns it, once
     Private Shared Sub MaterialAreaPopUp()
         StartBehindLicence()
-        PopUp(LeftAreaS1, "mnuReArrangeMaterialArea")
+        RightClick(LeftAreaS1, "mnuReArrangeMaterialArea")
         Assert.True(NodeRect(LeftAreaS1).Contains(NodeRect("SF-100")))
         Dim oBin As RectangleF = NodeRect("SF-100")
-        PopUp(LeftAreaS1, "mnuContainerAreaPopUpRotatePartbins")
+        RightClick(LeftAreaS1, "mnuContainerAreaPopUpRotatePartbins")
         Assert.Equal({oBin.Height, oBin.Width}, {NodeRect("SF-100").Width, NodeRect("SF-100").Height})
     End Sub
 

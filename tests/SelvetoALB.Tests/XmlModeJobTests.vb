@@ -71,7 +71,12 @@ Partial Public Class XmlModeTests
         Load()
         oCApp.frmmain.Show()
         oCV_ProcList.Show()
-        ClickWithDialog(Of dlgGlobalSettings)(oCApp.frmmain.mnuExtrasOptionenEinstellungen, Sub(d) d.cmdOK.PerformClick())
+        Dim bOpened As Boolean
+        ClickWithDialog(Of dlgGlobalSettings)(oCApp.frmmain.mnuExtrasOptionenEinstellungen, Sub(d)
+                                                                                                 bOpened = True
+                                                                                                 d.cmdOK.PerformClick()
+                                                                                             End Sub)
+        Assert.True(bOpened)
         Assert.True(oCV_ProcList.oForm.Enabled)
         Assert.True(oCApp.frmmain.Enabled)
     End Sub
