@@ -45,13 +45,38 @@ Partial Public Class XmlModeTests
         Assert.Equal(45.0, oCDAta.oCSettings.oBalancing.oTimePremises.dDefaultTaktTime)
     End Sub
 
+    ' View > Bar Chart in a window too low for bars and table: Balancing > Base Data..., which redraws the whole chart,
+    ' leaves it empty; tall enough again, the next change draws it
+    <Fact>
+    Public Sub BarChartInALowWindowStaysEmptyUntilTallEnough()
+        Load()
+        oCApp.frmmain.Show()
+        oCApp.frmmain.mnuBarGraph.Checked = False
+        oCApp.frmmain.mnuBarGraph.PerformClick()
+        Try
+            oCV_BarGraph.oForm.Height = 100
+            ClickWithDialog(Of dlgProjectSettings)(oCApp.frmmain.mnuBaseDataSet, Sub(d) d.cmdStarten.PerformClick())
+            Assert.Equal(0, oCV_BarGraph.m_AddFlow.Nodes.Count)
+            oCV_BarGraph.oForm.Height = 500
+            MoveProcess("P1", Workplace(1, 1))
+            Assert.Contains(oCV_BarGraph.m_AddFlow.Nodes.Cast(Of Lassalle.Flow.Node)(), Function(n) n.Text = "P1")
+        Finally
+            oCV_BarGraph.oForm.Close()
+        End Try
+    End Sub
+
     ' Tools > Options > Settings... > OK ends the dialog with Me.Hide(): the views take input again
     <Fact>
     Public Sub ViewsAreEnabledAfterTheSettingsDialog()
         Load()
         oCApp.frmmain.Show()
         oCV_ProcList.Show()
-        ClickWithDialog(Of dlgGlobalSettings)(oCApp.frmmain.mnuExtrasOptionenEinstellungen, Sub(d) d.cmdOK.PerformClick())
+        Dim bOpened As Boolean
+        ClickWithDialog(Of dlgGlobalSettings)(oCApp.frmmain.mnuExtrasOptionenEinstellungen, Sub(d)
+                                                                                                 bOpened = True
+                                                                                                 d.cmdOK.PerformClick()
+                                                                                             End Sub)
+        Assert.True(bOpened)
         Assert.True(oCV_ProcList.oForm.Enabled)
         Assert.True(oCApp.frmmain.Enabled)
     End Sub
@@ -124,6 +149,15 @@ Partial Public Class StartTests
         Dim oRun As RunResult = Run("/BDS:xml")
         Dim sRegistry As String = File.ReadAllText(Path.Combine(oRun.sHome, ".winapi-registry"))
         Assert.Contains("frmMDIMain\storedPosition" & vbTab & "width" & vbTab & "1" & vbTab & Screen.PrimaryScreen.Bounds.Width & "%00", sRegistry)
+    End Sub
+
+    ' Tools > Options > Settings..., Enable Undo changed, OK; then Project > Exit: the program ends through ExitApp (the
+    ' settings of an XML-mode run have no store)
+    <Fact>
+    Public Sub ExitAfterChangedSettingsEnds()
+        Dim oRun As RunResult = Run("/BDS:xml", Nothing, "", "mnuExtrasOptionenEinstellungen>chkEnableUndo")
+        Assert.StartsWith("MSGBOX   Not all settings will become active immediately.", oRun.colLines(2))
+        Assert.Equal({"MSGBOX Do you want to save the changes in 'L1'?"}, oRun.colLines.Skip(3))
     End Sub
 
 End Class
