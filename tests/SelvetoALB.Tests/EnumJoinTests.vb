@@ -81,8 +81,11 @@ Partial Public Class XmlModeTests
         AddHandler oTimer.Tick, Sub()
                                     Dim oDlg As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.Visible And f.Name.StartsWith("dlg"))
                                     If oDlg Is Nothing Then Return
+                                    ' the progress window of the balancing has no button: it closes itself
+                                    Dim oOk As Control = oDlg.Controls.Find("OKButton", True).Concat(oDlg.Controls.Find("cmdStarten", True)).Concat(oDlg.Controls.Find("cmdOk", True)).FirstOrDefault()
+                                    If oOk Is Nothing Then Return
                                     If TypeOf oDlg Is dlgBalancingSettings Then CType(oDlg, dlgBalancingSettings).optRangwertRegel(iRule - 1).Checked = True
-                                    CType(oDlg.Controls.Find("OKButton", True).Concat(oDlg.Controls.Find("cmdStarten", True)).Concat(oDlg.Controls.Find("cmdOk", True)).First(), Button).PerformClick()
+                                    CType(oOk, Button).PerformClick()
                                 End Sub
         oTimer.Start()
         oCApp.frmmain.mnuALBNeuBerechnen.PerformClick()
