@@ -75,6 +75,8 @@ Friend Class CE5_ProcessWorkplaceRelation_PMS
         End If
     End Sub
     Private Shared Sub DeleteRelationExtracted(ByVal bdoRelToProc As ERGOPLANDOIMPLLib.DOProjectRoot)
+        ' A relation that no longer exists (lGetRelation gave Nothing) is already gone.
+        If bdoRelToProc Is Nothing Then Return
         Try
             bdoRelToProc.Delete(ERGOPLANDOIMPLLib.EPDeleteOptions.EP_DP_CASCADE)
         Catch e As System.Runtime.InteropServices.COMException
