@@ -13,15 +13,15 @@ Public Class E5ModeTests
 
     Private Const CommandLine As String = "/id:$id$(20) /username:admin /userpwd:admin"
 
-    ' Runs the job in a child process on a copy of the sample database sSample, changed first by oEdit (or on the
-    ' database file sDb); its output lines
-    Private Shared Function Run(ByVal sJob As String, Optional ByVal oEdit As Action(Of XElement) = Nothing, Optional ByRef sDb As String = Nothing, Optional ByVal sAnswer As String = "", Optional ByVal sSample As String = "e5sample.xml") As List(Of String)
+    ' Runs the job in a child process on a copy of the sample database, changed first by oEdit (or on the database
+    ' file sDb); its output lines
+    Private Shared Function Run(ByVal sJob As String, Optional ByVal oEdit As Action(Of XElement) = Nothing, Optional ByRef sDb As String = Nothing, Optional ByVal sAnswer As String = "") As List(Of String)
         Dim sHome As String = Path.Combine(Path.GetTempPath(), "albe5_" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(sHome)
         Dim sExe As String = Assembly.GetExecutingAssembly().Location
         If sDb Is Nothing Then
-            sDb = Path.Combine(sHome, sSample)
-            Dim oDb As XElement = XElement.Load(Path.Combine(Path.GetDirectoryName(sExe), sSample))
+            sDb = Path.Combine(sHome, "e5sample.xml")
+            Dim oDb As XElement = XElement.Load(Path.Combine(Path.GetDirectoryName(sExe), "e5sample.xml"))
             If oEdit IsNot Nothing Then oEdit(oDb)
             oDb.Save(sDb)
         End If

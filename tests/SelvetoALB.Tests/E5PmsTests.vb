@@ -1,4 +1,6 @@
 Imports System.Drawing
+Imports System.IO
+Imports System.Reflection
 Imports System.Windows.Forms
 Imports Xunit
 Imports Selveto.ALB
@@ -10,7 +12,12 @@ Imports Selveto.ALB
 ''' </summary>
 Partial Public Class E5ModeTests
 
-    Private Const PmsSample As String = "e5pms.xml"
+    ' A copy of the PMS sample for a run (the database file that Run's jobs change)
+    Private Shared Function PmsDb() As String
+        Dim sDb As String = Path.Combine(Path.GetTempPath(), "albpms_" & Guid.NewGuid().ToString("N") & ".xml")
+        File.Copy(Path.Combine(Path.GetDirectoryName(Assembly.GetExecutingAssembly().Location), "e5pms.xml"), sDb)
+        Return sDb
+    End Function
 
     ' Each station (parallel ones after their master): its name, then the worker or machine of each workplace with
     ' the processes on it
@@ -44,7 +51,7 @@ Partial Public Class E5ModeTests
 
     <Fact>
     Public Sub PmsLineLoadsWithItsWorkersMachinesAndParallelStation()
-        Run("PmsLoad", Nothing, Nothing, "", PmsSample)
+        Run("PmsLoad", Nothing, PmsDb())
     End Sub
 
     ' View > Resource Bar Chart: a bar for each worker and machine, with the processes it runs
@@ -59,7 +66,7 @@ Partial Public Class E5ModeTests
 
     <Fact>
     Public Sub PmsResourceBarChartShowsTheWorkersAndMachines()
-        Run("PmsResourceBarChart", Nothing, Nothing, "", PmsSample)
+        Run("PmsResourceBarChart", Nothing, PmsDb())
     End Sub
 
     ' Balancing > Worker/Machine Assignment: machine M1 taken off station 1 and its parallel station (Delete), OK
@@ -88,8 +95,8 @@ Partial Public Class E5ModeTests
 
     <Fact>
     Public Sub PmsMachineTakenOffItsStationsIsSavedAndLoadedAgain()
-        Dim sDb As String = Nothing
-        Run("PmsWorkerMachineAssignment", Nothing, sDb, "", PmsSample)
+        Dim sDb As String = PmsDb()
+        Run("PmsWorkerMachineAssignment", Nothing, sDb)
         Run("PmsLoadAfterAssignment", Nothing, sDb)
     End Sub
 
@@ -113,7 +120,7 @@ Partial Public Class E5ModeTests
 
     <Fact>
     Public Sub PmsParallelStationAddsAStationWithTheSameWorker()
-        Run("PmsParallelStation", Nothing, Nothing, "", PmsSample)
+        Run("PmsParallelStation", Nothing, PmsDb())
     End Sub
 
     ' Double-click on station 1 in the Balancing List: dlgNewStation shows it; a new name and the height "high",
@@ -149,8 +156,8 @@ Partial Public Class E5ModeTests
 
     <Fact>
     Public Sub PmsStationDialogChangesAreSavedAndLoadedAgain()
-        Dim sDb As String = Nothing
-        Run("PmsStationDialog", Nothing, sDb, "", PmsSample)
+        Dim sDb As String = PmsDb()
+        Run("PmsStationDialog", Nothing, sDb)
         Run("PmsLoadAfterStationDialog", Nothing, sDb)
     End Sub
 
@@ -175,8 +182,8 @@ Partial Public Class E5ModeTests
 
     <Fact>
     Public Sub PmsProductVariantTaktTimeIsSavedAndLoadedAgain()
-        Dim sDb As String = Nothing
-        Run("PmsProductVariantProperties", Nothing, sDb, "", PmsSample)
+        Dim sDb As String = PmsDb()
+        Run("PmsProductVariantProperties", Nothing, sDb)
         ' station 1 with its parallel station: twice the takt time, in seconds
         Assert.Equal("180", XElement.Load(sDb).Elements("object").Single(Function(o) o.@id = "$id$(42)").Elements("attribute").Single(Function(a) a.@name = "cycletime").Value)
         Run("PmsLoadAfterProductVariantProperties", Nothing, sDb)
@@ -199,8 +206,8 @@ Partial Public Class E5ModeTests
 
     <Fact>
     Public Sub PmsMovedProcessIsSavedAndLoadedAgain()
-        Dim sDb As String = Nothing
-        Run("PmsMoveAndSave", Nothing, sDb, "", PmsSample)
+        Dim sDb As String = PmsDb()
+        Run("PmsMoveAndSave", Nothing, sDb)
         ' one relation to the station and one to the worker, with the same pair id
         Dim colPairs = XElement.Load(sDb).Elements("object").Where(Function(o) o.Elements("attribute").Any(Function(a) a.Value = "proc_runningon_plant") And o.Elements("attribute").Any(Function(a) CStr(a.@name) = "relationobject1" And a.Value = "$id$(0-72#0, 5)")).Select(Function(o) o.Elements("attribute").Single(Function(a) a.@name = "relationobject2").Value & " " & o.Elements("attribute").Single(Function(a) a.@name = "internalbalancingdata").Value.Split("|"c)(4)).ToList()
         Assert.Equal({"$id$(43)", "$id$(52)"}, colPairs.Select(Function(s) s.Split(" "c)(0)).OrderBy(Function(s) s))
