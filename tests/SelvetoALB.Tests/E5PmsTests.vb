@@ -100,27 +100,39 @@ Partial Public Class E5ModeTests
         Run("PmsLoadAfterAssignment", Nothing, sDb)
     End Sub
 
-    ' 2D pop-up of station 2's workplace > Parallel station: 2 stations; the new parallel station 2.2 has the
-    ' workplace of W2, and the station's title counts 2
+    ' 2D pop-up of W1's workplace in station 1 > Parallel station: dlgParallel_Station counts 2 stations; 1 takes the
+    ' parallel station 1.2 away, and the station's title counts no more. Project > Save
     Private Shared Sub PmsParallelStation()
         StartBehindLicence()
         oCApp.frmmain.mnuAnsAlb.PerformClick()
+        Dim sShown As String = Nothing
         OnDialog("dlgParallel_Station", Sub(oDlg)
-                                             oDlg.Controls.Find("noOfParallelStation", True)(0).Text = "2"
+                                             sShown = oDlg.Controls.Find("noOfParallelStation", True)(0).Text
+                                             oDlg.Controls.Find("noOfParallelStation", True)(0).Text = "1"
                                              CType(oDlg.Controls.Find("OK_Button", True)(0), Button).PerformClick()
                                          End Sub)
-        XmlModeTests.RightClick(oCV_Balancing.oAddFlowALB.Nodes.Cast(Of Lassalle.Flow.Node)().Single(Function(n) n.Text = "Werker - Worker W2"))
+        XmlModeTests.RightClick(oCV_Balancing.oAddFlowALB.Nodes.Cast(Of Lassalle.Flow.Node)().Single(Function(n) n.Text = "Werker - 0.700 min - Worker W1"))
         Dim oItem As ToolStripMenuItem = oCV_Balancing.oForm.ToolStripMenuItem1
         Assert.True(oItem.Enabled And oItem.Visible)
         oItem.Owner.Hide()
         oItem.PerformClick()
-        Assert.Equal({"Station 2", "Worker W2", "Station 2.2", "Worker W2"}, PmsLine().Skip(6))
-        Assert.Contains("2    [2]   Station 2", ViewTexts())
+        Assert.Equal("2", sShown)
+        Assert.Equal({"Station 1", "Machine M1 P2", "Worker W1 P1", "Station 2", "Worker W2"}, PmsLine())
+        Assert.Contains("1    Station 1", ViewTexts())
+        SaveFromMenu()
+    End Sub
+
+    ' The next start: station 1 without its parallel station
+    Private Shared Sub PmsLoadAfterParallelStation()
+        StartBehindLicence()
+        Assert.Equal({"Station 1", "Machine M1 P2", "Worker W1 P1", "Station 2", "Worker W2"}, PmsLine())
     End Sub
 
     <Fact>
-    Public Sub PmsParallelStationAddsAStationWithTheSameWorker()
-        Run("PmsParallelStation", Nothing, PmsDb())
+    Public Sub PmsParallelStationCountIsSavedAndLoadedAgain()
+        Dim sDb As String = PmsDb()
+        Run("PmsParallelStation", Nothing, sDb)
+        Run("PmsLoadAfterParallelStation", Nothing, sDb)
     End Sub
 
     ' Double-click on station 1 in the Balancing List: dlgNewStation shows it; a new name and the height "high",
