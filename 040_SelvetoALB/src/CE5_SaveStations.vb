@@ -410,8 +410,8 @@ Friend MustInherit Class CE5_SaveStations
         ' Every station gets the line's default takt time times 60, not a value of its own. For
         ' example, 1.5 is written as 90.
         Save.lSetAttributeEx(bdoStation, sAttrNameTime, oCDAta.oCSettings.oBalancing.oTimePremises.dDefaultTaktTime * 60, enumDataType.TYPE_ANY)
-        ' The edition's own cycle time of the station (PMS: that of the active model, times the
-        ' number of parallel stations; the FAL edition writes none).
+        ' The edition may write the station's own cycle time over it (PMS: that of the active model,
+        ' times the number of parallel stations; the FAL edition keeps the default).
         SaveStationCycleTime(bdoStation, sAttrNameTime, oStation)
         ' The station height is written only when F_CHECK_STATIONHEIGHT is set.
         If oFeature.IsFeatureSet(enumFeature.F_CHECK_STATIONHEIGHT) Then
