@@ -506,14 +506,19 @@ ErrorHandler:
                 For Each oRelPWList As CD_RelPWList In oWorkplace.colRelRWList
                     For Each oPW As CDR_ProcessWorkplace In oRelPWList.colProcessWorkplace
                         oPW.oServerRepresentation.SetAsNotExisting()
-                        For Each oMatRelation As CD_MaterialRelation In oPW.oProcess.oContainerBunch.collMaterialRelation
-                            oMatRelation.SetOIDReal(oCDataMan.GetTempOID())
-                        Next
                     Next
                 Next
             Next
 
         Next oStation
+        ' the material relations of every process, balanced or not
+        For Each oPV As CD_ProductVariant In oCDAta.colProductVariant
+            For Each oProcess As CD_Process In oPV.collProcessGraph
+                For Each oMatRelation As CD_MaterialRelation In oProcess.oContainerBunch.collMaterialRelation
+                    oMatRelation.SetOIDReal(oCDataMan.GetTempOID())
+                Next
+            Next
+        Next
         lStep = 300
         ' Deleted stations belong to the original line. They must not be deleted from the server
         ' when the copy is saved.
