@@ -121,7 +121,10 @@ Partial Friend Class CE5_Load
         End If
 
 
+        ' the unassigned workplaces that fill the PMS stations change no data
+        Dim bDirty As Boolean = oCDAta.IsDirty()
         Call CheckWorkplaceAmount(5)
+        oCDAta.SetDirty(bDirty)
       Else
         ' Only the single-variant path takes the default takt time here.
         oOnlyThisPV.dDefaultCycleTime = oCDAta.oCSettings.oBalancing.oTimePremises.dDefaultTaktTime
