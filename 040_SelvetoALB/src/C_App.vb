@@ -186,7 +186,8 @@ Friend Class C_App
                         Case "frmBarGraph"
                             oCV_BarGraph.Show(sFormState, [sTop], sLeft, sHeight, sWidth)
                         Case "frmResourceBarGraph"
-                            oCV_ResourceBarGraph.Show(sFormState, [sTop], sLeft, sHeight, sWidth)
+                            ' a view of PMS balancings, as its menu item
+                            If oFeature.IsPMS Then oCV_ResourceBarGraph.Show(sFormState, [sTop], sLeft, sHeight, sWidth)
                         Case "frmRessourceList"
                             oCV_RessourceList.Show(sFormState, [sTop], sLeft, sHeight, sWidth)
                         Case "frmWorkplaceToolList"
