@@ -69,46 +69,58 @@ Partial Public Class E5ModeTests
         Run("PmsResourceBarChart", Nothing, PmsDb())
     End Sub
 
-    ' Balancing > Worker/Machine Assignment: machine M1 taken off station 1 and its parallel station (Delete), OK
-    ' (M1 assigned nowhere is deleted); P2 is unbalanced again. Project > Save
+    ' Balancing > Worker/Machine Assignment: worker W2 dragged with the mouse onto station 1 and onto its parallel
+    ' station (the same pattern in both), OK; W2 joins both. Project > Save
     Private Shared Sub PmsWorkerMachineAssignment()
         StartBehindLicence()
         OnDialog("DlgWorkingUnitAssignment", Sub(oDlg)
+                                                  Dim oList As ListView = CType(oDlg.Controls.Find("listViewWorkingUnit", True)(0), ListView)
                                                   Dim oTree As TreeView = CType(oDlg.Controls.Find("treeViewStations", True)(0), TreeView)
-                                                  For Each oMachine As TreeNode In oTree.Nodes.Cast(Of TreeNode)().SelectMany(Function(s) s.Nodes.Cast(Of TreeNode)()).Where(Function(n) n.Text = "Machine M1").ToList()
-                                                      oTree.SelectedNode = oMachine
-                                                      CType(oDlg.Controls.Find("buttonDeleteStation", True)(0), Button).PerformClick()
+                                                  Dim r As Rectangle = oList.Items.Cast(Of ListViewItem)().Single(Function(i) i.Text = "Worker W2").Bounds
+                                                  Dim pFrom As Point = oList.PointToScreen(New Point(r.Left + 20, r.Top + r.Height \ 2))
+                                                  For Each oStation As TreeNode In {oTree.Nodes(0), oTree.Nodes(1)}
+                                                      Dim pTo As Point = oTree.PointToScreen(New Point(oStation.Bounds.Left + 10, oStation.Bounds.Top + oStation.Bounds.Height \ 2))
+                                                      ' queued at once: the drag holds the program in its own loop until the button is up
+                                                      MouseEvent(Sub(d)
+                                                                     XTestFakeMotionEvent(d, -1, pFrom.X, pFrom.Y, 0)
+                                                                     XTestFakeButtonEvent(d, 1, True, 100)
+                                                                     For i As Integer = 1 To 10
+                                                                         XTestFakeMotionEvent(d, -1, pFrom.X + (pTo.X - pFrom.X) * i \ 10, pFrom.Y + (pTo.Y - pFrom.Y) * i \ 10, 50)
+                                                                     Next
+                                                                     XTestFakeButtonEvent(d, 1, False, 300)
+                                                                 End Sub, 100)
                                                   Next
                                                   CType(oDlg.Controls.Find("buttonOK", True)(0), Button).PerformClick()
                                               End Sub)
         oCApp.frmmain.tsmiWorkerMachineAssignment.PerformClick()
-        Assert.Equal({"Station 1", "Worker W1 P1", "Station 1.2", "Worker W1", "Station 2", "Worker W2"}, PmsLine())
+        Assert.Equal(WithW2, PmsLine())
         SaveFromMenu()
     End Sub
 
-    ' The next start: M1 is gone, P2 unbalanced
+    Private Shared ReadOnly WithW2 As String() = {"Station 1", "Machine M1 P2", "Worker W1 P1", "Worker W2", "Station 1.2", "Machine M1", "Worker W1", "Worker W2", "Station 2", "Worker W2"}
+
+    ' The next start: W2 in station 1 and its parallel station
     Private Shared Sub PmsLoadAfterAssignment()
         StartBehindLicence()
-        Assert.Equal({"Station 1", "Worker W1 P1", "Station 1.2", "Worker W1", "Station 2", "Worker W2"}, PmsLine())
-        Assert.Equal(3, oCV_ProcList.oForm.lvProcesses.Items.Count)
+        Assert.Equal(WithW2, PmsLine())
     End Sub
 
     <Fact>
-    Public Sub PmsMachineTakenOffItsStationsIsSavedAndLoadedAgain()
+    Public Sub PmsWorkerAddedToAStationIsSavedAndLoadedAgain()
         Dim sDb As String = PmsDb()
         Run("PmsWorkerMachineAssignment", Nothing, sDb)
         Run("PmsLoadAfterAssignment", Nothing, sDb)
     End Sub
 
-    ' 2D pop-up of W1's workplace in station 1 > Parallel station: dlgParallel_Station counts 2 stations; 1 takes the
-    ' parallel station 1.2 away, and the station's title counts no more. Project > Save
+    ' 2D pop-up of W1's workplace in station 1 > Parallel station: dlgParallel_Station counts 2 stations; 3 adds the
+    ' parallel station 1.3 with the same machine and worker, and the station's title counts 3. Project > Save
     Private Shared Sub PmsParallelStation()
         StartBehindLicence()
         oCApp.frmmain.mnuAnsAlb.PerformClick()
         Dim sShown As String = Nothing
         OnDialog("dlgParallel_Station", Sub(oDlg)
                                              sShown = oDlg.Controls.Find("noOfParallelStation", True)(0).Text
-                                             oDlg.Controls.Find("noOfParallelStation", True)(0).Text = "1"
+                                             oDlg.Controls.Find("noOfParallelStation", True)(0).Text = "3"
                                              CType(oDlg.Controls.Find("OK_Button", True)(0), Button).PerformClick()
                                          End Sub)
         XmlModeTests.RightClick(oCV_Balancing.oAddFlowALB.Nodes.Cast(Of Lassalle.Flow.Node)().Single(Function(n) n.Text = "Werker - 0.700 min - Worker W1"))
@@ -117,15 +129,17 @@ Partial Public Class E5ModeTests
         oItem.Owner.Hide()
         oItem.PerformClick()
         Assert.Equal("2", sShown)
-        Assert.Equal({"Station 1", "Machine M1 P2", "Worker W1 P1", "Station 2", "Worker W2"}, PmsLine())
-        Assert.Contains("1    Station 1", ViewTexts())
+        Assert.Equal(WithStation13, PmsLine())
+        Assert.Contains("1    [3]   Station 1", ViewTexts())
         SaveFromMenu()
     End Sub
 
-    ' The next start: station 1 without its parallel station
+    Private Shared ReadOnly WithStation13 As String() = {"Station 1", "Machine M1 P2", "Worker W1 P1", "Station 1.2", "Machine M1", "Worker W1", "Station 1.3", "Machine M1", "Worker W1", "Station 2", "Worker W2"}
+
+    ' The next start: station 1 with its parallel stations 1.2 and 1.3
     Private Shared Sub PmsLoadAfterParallelStation()
         StartBehindLicence()
-        Assert.Equal({"Station 1", "Machine M1 P2", "Worker W1 P1", "Station 2", "Worker W2"}, PmsLine())
+        Assert.Equal(WithStation13, PmsLine())
     End Sub
 
     <Fact>
