@@ -110,6 +110,8 @@ Partial Friend Class frmBarGraph
         ' sizes, a 240-pixel client area minus the 3-pixel panel leaves 237 pixels, converted
         ' through twips.
         AddFlow_BarGraph.SetBounds(0, 0, Me.ClientRectangle.Width, CInt(TwipsToPixelsY(PixelsToTwipsY(Me.ClientRectangle.Height) - PixelsToTwipsY(picSTALeiste.Height))))
+        ' A chart left empty in a window too low for bars and table is drawn once the window is tall enough
+        If AddFlow_BarGraph.Nodes.Count = 0 Then oCV_BarGraph.UpdateView(Nothing)
     End Sub
     ''' <summary>
     ''' All drawing, moving and sizing is turned off, so the user can only click and double-click

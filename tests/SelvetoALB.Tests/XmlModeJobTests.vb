@@ -46,7 +46,7 @@ Partial Public Class XmlModeTests
     End Sub
 
     ' View > Bar Chart in a window too low for bars and table: Balancing > Base Data..., which redraws the whole chart,
-    ' leaves it empty; tall enough again, the next change draws it
+    ' leaves it empty; made tall enough again, the window draws it
     <Fact>
     Public Sub BarChartInALowWindowStaysEmptyUntilTallEnough()
         Load()
@@ -58,8 +58,7 @@ Partial Public Class XmlModeTests
             ClickWithDialog(Of dlgProjectSettings)(oCApp.frmmain.mnuBaseDataSet, Sub(d) d.cmdStarten.PerformClick())
             Assert.Equal(0, oCV_BarGraph.m_AddFlow.Nodes.Count)
             oCV_BarGraph.oForm.Height = 500
-            MoveProcess("P1", Workplace(1, 1))
-            Assert.Contains(oCV_BarGraph.m_AddFlow.Nodes.Cast(Of Lassalle.Flow.Node)(), Function(n) n.Text = "P1")
+            Assert.NotEqual(0, oCV_BarGraph.m_AddFlow.Nodes.Count)
         Finally
             oCV_BarGraph.oForm.Close()
         End Try
