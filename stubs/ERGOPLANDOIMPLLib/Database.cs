@@ -92,8 +92,12 @@ namespace ERGOPLANDOIMPLLib
         public static void EnsureLoaded()
         {
             if (!loaded)
+            {
                 Load();
-            else if (Stamp(FilePath) != stamp && Stamp(FilePath) != null)
+                return;
+            }
+            string now = Stamp(FilePath);
+            if (now != null && now != stamp)
                 Refresh();
         }
 
