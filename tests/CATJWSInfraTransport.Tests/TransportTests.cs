@@ -1,6 +1,7 @@
 using com.quavanex.catjsystem;
 using com.quavanex.catjsystem.catjsyenv;
 using com.quavanex.catjwsinfra;
+using com.quavanex.catjwsinfra.directory;
 using com.quavanex.catjwsinfra.transport.bin;
 using com.quavanex.catjwsinfra.transport.soap;
 using Xunit;
@@ -40,7 +41,8 @@ namespace CATJWSInfraTransport.Tests
             string fw = System.IO.Path.Combine(dir, "resources", "descriptors", "internal", "route", "fw");
             System.IO.Directory.CreateDirectory(fw);
             System.IO.File.WriteAllText(System.IO.Path.Combine(fw, "Greeter.xmlid"), "<interface><id>urn:com:quavanex:route:fw:Greeter</id><javaInterface>" + typeof(IGreeter).FullName + "</javaInterface></interface>");
-            System.IO.File.WriteAllText(System.IO.Path.Combine(fw, "Greeter.xmlsd"), "<service><id>urn:com:quavanex:route:fw:GreeterService</id><interfaceId>urn:com:quavanex:route:fw:Greeter</interfaceId><implementation>" + typeof(Greeter).FullName + "</implementation><language>java</language></service>");
+            foreach (string name in new[] { "GreeterService", "OtherGreeterService" })
+                System.IO.File.WriteAllText(System.IO.Path.Combine(fw, name + ".xmlsd"), "<service><id>urn:com:quavanex:route:fw:" + name + "</id><interfaceId>urn:com:quavanex:route:fw:Greeter</interfaceId><implementation>" + typeof(Greeter).FullName + "</implementation><language>java</language></service>");
             CATEnvironment env = new CATEnvironment(null);
             env.setValue("CATInstallPath", dir);
             CATServiceUtilities.getInstance().setCurrentEnvironment(env);
@@ -53,6 +55,8 @@ namespace CATJWSInfraTransport.Tests
             new System.Threading.Thread(() =>
             {
                 CATSession session = new CATSession(env);
+                session.setProperty("HTTP.Server", "http://127.0.0.1:" + port);
+                session.setProperty("HTTP.ContextPath", "");
                 CATSession.setCurrentSession(session);
                 while (true)
                 {
@@ -97,6 +101,16 @@ namespace CATJWSInfraTransport.Tests
         public void SoapArrayResultIsAStringArray()
         {
             Assert.Equal(new[] { "a", "b", "c" }, Proxy(new IWsClientTransportDsSoapImpl()).split("a,b,c"));
+        }
+
+        [Fact]
+        public void SoapServiceDirectoryQueryReturnsEveryServiceWithItsInterface()
+        {
+            IServiceDirectory directory = (IServiceDirectory)GenericRemoteProxy.createProxy(new InterfaceDescriptor("CATServiceDirectory", typeof(IServiceDirectory).FullName, null, null, null),
+                Url.Substring(0, Url.IndexOf('=') + 1) + "CATServiceDirectory", new IWsClientTransportDsSoapImpl());
+            ServiceInfo[] services = directory.queryServices(new CategorizationInfo[0]);
+            Assert.Equal(new[] { "urn:com:quavanex:route:fw:GreeterService", "urn:com:quavanex:route:fw:OtherGreeterService" }, System.Linq.Enumerable.OrderBy(System.Linq.Enumerable.Select(services, s => s.getServiceId()), id => id, System.StringComparer.Ordinal));
+            Assert.All(services, s => Assert.Equal("urn:com:quavanex:route:fw:Greeter", s.getInterface().getInterfaceId()));
         }
 
         [Fact]

@@ -226,7 +226,10 @@ namespace com.quavanex.catjwsinfra.transport.soap.literal
             structContext._globalId = context.getIdAttribute(attributes);
             structContext._hrefId = context.getHrefAttribute(attributes);
             context.pushCurrentClass(structContext._returnClass);
-            return context.getDeserializer(structContext._returnClass);
+            // A structure inside a structure gets a codec of its own: the engine tells a codec that a
+            // child ended only when the child has another codec.
+            ISaxParser codec = context.getDeserializer(structContext._returnClass);
+            return codec == this ? new StructureEncoderDecoder() : codec;
         }
 
         public override void endSubElement(string uri, string localName, IDecodingContext context)
