@@ -31,5 +31,30 @@ namespace CATJWSServiceDirectoryUI.Tests
             // the names the directory client's proxy login (016 InternalServiceManager) reads
             Assert.Equal("proxyuser", new CATSetting(session.getEnv(), true).getString("ProxyConfig", "ServiceDirectoryProxyUsr", null));
         }
+
+        [Fact]
+        public void UriThatIsNoUrlIsSavedAsTypedAndEmptyUriRemovesTheSetting()
+        {
+            CATSession session = LayoutTests.NewSession();
+            ServiceDirectoryController top = new ServiceDirectoryController(null, "ServiceDirectory");
+            Form form = (Form)top.getControl();
+            form.Show();
+            TabControl tabs = (TabControl)top._tabPage.getControl();
+            tabs.SelectedTab = tabs.TabPages["UserDialogSettings"];
+            Control uri = LayoutTests.Find(top, "UserDialogSettings", "TextFieldPublishUri");
+            Button save = (Button)LayoutTests.Find(top, "UserDialogSettings", "ButtonSave");
+            string file = session.getEnv().getName();
+
+            uri.Text = "localhost 18611 ws";
+            save.PerformClick();
+            Assert.Equal("Settings saved", LayoutTests.Find(top, "UserDialogSettings", "LabelFeedback").Text);
+            Assert.Contains("CATJWSServiceDirectory=localhost 18611 ws", System.IO.File.ReadAllLines(file));
+
+            uri.Text = "";
+            save.PerformClick();
+            Assert.Equal("Settings saved", LayoutTests.Find(top, "UserDialogSettings", "LabelFeedback").Text);
+            Assert.DoesNotContain("CATJWSServiceDirectory=", System.IO.File.ReadAllText(file));
+            form.Close();
+        }
     }
 }
