@@ -321,6 +321,10 @@ ErrorHandler:
     Friend Function PrepareForSaveAs(ByVal sLineName As String, ByRef bCopyProcessGraph As Boolean, ByRef bSaveAsCanceled As Boolean) As Boolean
         On Error GoTo ErrorHandler
 
+        ' The original balancing stays as it was last saved: what the load wrote to it and did not
+        ' commit (the deleted material relations of its unbalanced processes) is discarded, and the
+        ' save that follows writes everything anew for the copy.
+        m_oParent.Rollback()
 
         oCApp.SetHourglass(True)
 

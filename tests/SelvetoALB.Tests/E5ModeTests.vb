@@ -371,4 +371,29 @@ Public Class E5ModeTests
         Run("LoadSavedAs", Nothing, sDb, "", sId)
     End Sub
 
+    ' The start on the original balancing after its Save As: it keeps the material relations of its unbalanced processes
+    ' (no parts bin counts as new, a question of dlgMsgBox) and counts as unchanged
+    Private Shared Sub LoadOriginal()
+        Dim colTexts As New List(Of String)
+        Dim oTimer As New Timer With {.Interval = 300}
+        AddHandler oTimer.Tick, Sub()
+                                    Dim oDlg As dlgMsgBox = Application.OpenForms.OfType(Of dlgMsgBox)().FirstOrDefault(Function(f) f.Visible)
+                                    If oDlg Is Nothing Then Return
+                                    colTexts.Add(oDlg.MsgLabel.Text)
+                                    oDlg._ButtonField_0.PerformClick()
+                                End Sub
+        oTimer.Start()
+        StartBehindLicence()
+        oTimer.Stop()
+        Assert.Empty(colTexts)
+        Assert.False(oCDAta.IsDirty)
+    End Sub
+
+    <Fact>
+    Public Sub SaveAsLeavesTheOriginal()
+        Dim sDb As String = Nothing
+        Run("SaveAs", Nothing, sDb)
+        Run("LoadOriginal", Nothing, sDb)
+    End Sub
+
 End Class
