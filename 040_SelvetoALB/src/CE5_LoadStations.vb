@@ -701,9 +701,10 @@ errHandler:
                             Dim sciGrContainer As ERGOPLANDOIMPLLib.IEP_BaseDataObject, _
                                 oEnumBDO1 As ERGOPLANDOIMPLLib.IEPEnumBaseDataObject
                             ' The first child of the container supplies the OID of the link from
-                            ' logical parts bin to parts bin, and it is locked as well.
+                            ' logical parts bin to parts bin, and it is locked as well. A dummy bin of a
+                            ' fixed area has no such link (no child, or an empty list).
                             oEnumBDO1 = bdoContainer.GetChildren("nodes")
-                            If Not oEnumBDO1 Is Nothing Then
+                            If Not oEnumBDO1 Is Nothing AndAlso oEnumBDO1.GetCount > 0 Then
                                 sciGrContainer = oEnumBDO1.GetSingleNext()
                                 oContGraphInfo.sOIDLogicalPBtoPB = sciGrContainer.GetAttribute("OID")
                                 Call m_oClient.LockObject(sciGrContainer, CType(4, EPIPDCLIENTLib.EPLockMode), True)

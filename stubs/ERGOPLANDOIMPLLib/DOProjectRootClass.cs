@@ -161,6 +161,9 @@ namespace ERGOPLANDOIMPLLib
         DOProjectRootClass Link(string list, DOProjectRootClass child)
         {
             Database.CheckWritable(this);
+            // a sub-component item is a structure node: it is kept in the nodes list, where its parent lists them
+            if (string.Equals(list, "subcompitem", StringComparison.OrdinalIgnoreCase))
+                list = "nodes";
             string table;
             if (IsRelationList(list, out table))
             {
