@@ -243,6 +243,19 @@ Friend Class CE5_Save
 
         End If
 
+        ' Every save: the graphic of a bin of a fixed area stands where the bin stands (a move or a Re-Arrange
+        ' moves the bin), and a bin in a material area names that area's station.
+        For Each oMatRelation In oCDAta.colMaterialRelations
+            If oMatRelation.eSelectedTab = enumMaterialPlaningTab.MPTAB_FIXEDAREA And (IsSomething(oMatRelation.oContainerArea) Or IsSomething(oMatRelation.oOutsideCorner)) Then
+                For Each oGraphicInfo As CD_GraphicInfo In oMatRelation.collGraphicRelationOIDs
+                    oGraphicInfo.pGeometry.X = oMatRelation.pGeometry.X
+                    oGraphicInfo.pGeometry.Y = oMatRelation.pGeometry.Y
+                Next
+                oMatRelation.pGeometry.CreateRealCoordinates(oMatRelation)
+            End If
+            If IsSomething(oMatRelation.oContainerArea) Then oMatRelation.lStationSequenceNumber = oMatRelation.oContainerArea.oStation.GetSequenceNumber
+        Next
+
         'If you change something here make sure to look at the LoadData() method of CE5_Client
         'as there are loading/saving symmetric methods e.g fileversion.
 

@@ -17,11 +17,11 @@ Partial Public Class E5ModeTests
 
     Private Const LeftAreaS1 As String = "$id$(100)"
 
-    ' Balancing > Re-Arrange Material Area > Left Side: P1's bin SF-100 goes from the outside corner into the left
-    ' material area of station 1; Project > Save writes its place
+    ' P1's bin SF-100 stands in the left material area of station 1, where the database places it; Balancing >
+    ' Re-Arrange Material Area > Left Side keeps it there; Project > Save writes its place
     Private Shared Sub ReArrangeLeftAndSave()
         StartBehindLicence()
-        Assert.True(NodeRect(LeftAreaS1 & "_OTCORNER").Contains(NodeRect("SF-100")))
+        Assert.True(NodeRect(LeftAreaS1).Contains(NodeRect("SF-100")))
         oCApp.frmmain.LeftSideToolStripMenuItem.PerformClick()
         Assert.True(NodeRect(LeftAreaS1).Contains(NodeRect("SF-100")))
         Dim oAction As New CD_Action
@@ -29,17 +29,23 @@ Partial Public Class E5ModeTests
         oCViewController.Modify(oAction)
     End Sub
 
-    ' The next start shows the bin in the material area
+    ' The next start shows the bin in the material area, with nothing moved in the layout; Re-Arrange and Save again
+    ' write the same state over what the start read
     Private Shared Sub LoadAfterReArrange()
         StartBehindLicence()
         Assert.True(NodeRect(LeftAreaS1).Contains(NodeRect("SF-100")))
+        Assert.Equal(0, oCDataMan.oCE5_Client.collMovedMatRelsInLayout.Count)
+        oCApp.frmmain.LeftSideToolStripMenuItem.PerformClick()
+        oCApp.frmmain.mnuProjekt_speichern.PerformClick()
     End Sub
 
     <Fact>
     Public Sub ReArrangedBinIsSavedInTheMaterialArea()
         Dim sDb As String = Nothing
         Run("ReArrangeLeftAndSave", Nothing, sDb)
+        Dim lObjects As Integer = XElement.Load(sDb).Elements("object").Count()
         Run("LoadAfterReArrange", Nothing, sDb)
+        Assert.Equal(lObjects, XElement.Load(sDb).Elements("object").Count())
     End Sub
 
     ' Double-click on the bin (A_EDIT): dlgMaterialPlanning shows P1's material; its space along the line set from
