@@ -174,7 +174,7 @@ Partial Friend Class frmBalancing2D
                         End If
                     End If
 
-                Case modMain.enumClassType.CT_CONTAINER
+                Case modMain.enumClassType.CT_CONTAINER_AREA
                     oContainerMR = Nothing
                     sOID = dTest.Tag
                     oContainerArea = oCViewController.GetObjectFromOID(sOID)
@@ -339,7 +339,7 @@ lMoveToOldPosition:
                         oContainerArea = oContainerMR.oContainerBunch.oProcess.oWorkplace.oStation.oContainerArea(oContainerMR.eSide)
                     End If
 
-                Case modMain.enumClassType.CT_CONTAINER
+                Case modMain.enumClassType.CT_CONTAINER_AREA
                     oContainerMR = Nothing
                     sOID = dTest.Tag
                     oContainerArea = oCViewController.GetObjectFromOID(sOID)
