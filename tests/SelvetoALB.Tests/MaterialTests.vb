@@ -230,6 +230,32 @@ Partial Public Class E5ModeTests
         Run("SnapContainers")
     End Sub
 
+    ' P1's bin SF-100, dragged with the mouse by 100 inside the left material area of station 1 (free placement);
+    ' Project > Save writes its place
+    Private Shared Sub DragBinAndSave()
+        StartBehindLicence()
+        Drag("SF-100", 100)
+        oCApp.frmmain.mnuProjekt_speichern.PerformClick()
+    End Sub
+
+    ' The next start shows the bin where it was dropped; dragged on and saved again, it is written over what the
+    ' start read
+    Private Shared Sub LoadAfterDrag()
+        StartBehindLicence()
+        Assert.InRange(NodeRect("SF-100").Left - NodeRect(LeftAreaS1).Left, 95, 105)
+        Drag("SF-100", 50)
+        oCApp.frmmain.mnuProjekt_speichern.PerformClick()
+    End Sub
+
+    <Fact>
+    Public Sub DraggedBinIsSavedWhereItWasDropped()
+        Dim sDb As String = Nothing
+        Run("DragBinAndSave", Nothing, sDb)
+        Dim lObjects As Integer = XElement.Load(sDb).Elements("object").Count()
+        Run("LoadAfterDrag", Nothing, sDb)
+        Assert.Equal(lObjects, XElement.Load(sDb).Elements("object").Count())
+    End Sub
+
     ' The texts of the bins of the 2D view
     Private Shared Function Bins() As List(Of String)
         Return oCV_Balancing.oAddFlowALB.Nodes.Cast(Of Lassalle.Flow.Node)().Where(Function(n) n.Properties("UserData").Value = enumClassType.CT_CONTAINER).Select(Function(n) n.Text).ToList()
