@@ -2,6 +2,9 @@ Imports System.Reflection
 Imports System.Windows.Forms
 Imports Selveto.ALB
 
+' The child programs and the windows of the tests share one X display, and the drag tests move the X mouse: one test at a time
+<Assembly: Xunit.CollectionBehavior(DisableTestParallelization:=True)>
+
 ''' <summary>
 ''' Entry point of this assembly when StartTests runs it as a child process: it runs the program's own Sub Main
 ''' (modMain.Main) with the child's command line and environment. Every message box the program opens is written to
