@@ -41,10 +41,16 @@ Partial Public Class E5ModeTests
 
     <Fact>
     Public Sub ReArrangedBinIsSavedInTheMaterialArea()
+        RunAndSaveAgain("ReArrangeLeftAndSave", "LoadAfterReArrange")
+    End Sub
+
+    ' Runs the job that saves, then the job that starts again on what it saved and saves once more: that second save
+    ' adds no object to the data file
+    Private Shared Sub RunAndSaveAgain(ByVal sJob As String, ByVal sJobAfter As String)
         Dim sDb As String = Nothing
-        Run("ReArrangeLeftAndSave", Nothing, sDb)
+        Run(sJob, Nothing, sDb)
         Dim lObjects As Integer = XElement.Load(sDb).Elements("object").Count()
-        Run("LoadAfterReArrange", Nothing, sDb)
+        Run(sJobAfter, Nothing, sDb)
         Assert.Equal(lObjects, XElement.Load(sDb).Elements("object").Count())
     End Sub
 
@@ -249,11 +255,7 @@ Partial Public Class E5ModeTests
 
     <Fact>
     Public Sub DraggedBinIsSavedWhereItWasDropped()
-        Dim sDb As String = Nothing
-        Run("DragBinAndSave", Nothing, sDb)
-        Dim lObjects As Integer = XElement.Load(sDb).Elements("object").Count()
-        Run("LoadAfterDrag", Nothing, sDb)
-        Assert.Equal(lObjects, XElement.Load(sDb).Elements("object").Count())
+        RunAndSaveAgain("DragBinAndSave", "LoadAfterDrag")
     End Sub
 
     ' The texts of the bins of the 2D view
