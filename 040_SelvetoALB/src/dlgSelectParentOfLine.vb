@@ -87,6 +87,6 @@ Friend Class dlgSelectParentOfLine
 
     Public Sub SetText(ByRef oPV As CD_ProductVariant)
         Me.Text = modS_Language.TT("Select parent component of work plan")
-        Me.Label1.Text = modS_HelperFunctions.gFPrint(modS_Language.TT("The line %1 has more than one parent component. Please select the parent component of the copied line."), oPV)
+        Me.Label1.Text = modS_HelperFunctions.gFPrint(modS_Language.TT("The line %1 has more than one parent component. Please select the parent component of the copied line."), oPV.sName)
     End Sub
 End Class

@@ -283,6 +283,12 @@ namespace ERGOPLANDOIMPLLib
         public IEPEnumBaseDataObject GetChildren(string list)
         {
             CheckAlive();
+            // the parent components: those that hold this one in a structure node of their nodes list (none: no list)
+            if (string.Equals(list, "parentcomponents", StringComparison.OrdinalIgnoreCase))
+            {
+                List<DOProjectRootClass> parents = Database.Objects.Values.Where(p => p.Lists.TryGetValue("nodes", out List<DOProjectRootClass> n) && n.Any(c => c.Component() == this)).ToList();
+                return parents.Count == 0 ? null : Enum(parents);
+            }
             List<DOProjectRootClass> l;
             return Enum(Lists.TryGetValue(list, out l) ? l : Enumerable.Empty<DOProjectRootClass>());
         }
@@ -380,10 +386,11 @@ namespace ERGOPLANDOIMPLLib
                 RemoveChild(list, c);
         }
 
-        /// <summary>Copies the object (option 8: its children too, copied the same way; else only the children it
-        /// owns, whose dodefaultimpl it is) into the list of the new parent that holds the original in its present
-        /// parent. Where a structure node holds the original (as its ergocompbase), the copy is linked as a child
-        /// and the link returned.</summary>
+        /// <summary>Copies the object with the objects it owns (whose dodefaultimpl it is) in its attributes and child lists
+        /// (option 8: all its children and the components of its structure nodes, copied the same way, but no relation an
+        /// item owns) into the list in which the new parent holds the original, else the one that holds it in its present
+        /// parent. Where a structure node holds the original (as its ergocompbase), the copy is linked as a child and the
+        /// link returned.</summary>
         public DOProjectRootClass Copy(int options, IEP_BaseDataObject newParent)
         {
             CheckAlive();
@@ -394,7 +401,7 @@ namespace ERGOPLANDOIMPLLib
             DOProjectRootClass copy = CopyOf(this, (options & 8) != 0);
             if (parent != null)
             {
-                var held = Database.Objects.Values.SelectMany(p => p.Lists).SelectMany(l => l.Value.Select(c => new { List = l.Key, Entry = c }))
+                var held = new[] { parent }.Concat(Database.Objects.Values).SelectMany(p => p.Lists).SelectMany(l => l.Value.Select(c => new { List = l.Key, Entry = c }))
                     .FirstOrDefault(h => h.Entry == this || h.Entry.Component() == this);
                 if (held != null && held.Entry != this)
                     return parent.Link(held.List, copy);
@@ -403,26 +410,43 @@ namespace ERGOPLANDOIMPLLib
             return copy;
         }
 
+        // the copy; the copies made with it refer to each other where the originals did
         static DOProjectRootClass CopyOf(DOProjectRootClass o, bool deep)
         {
-            DOProjectRootClass copy = Database.NewObject(o.Table);
+            var copies = new Dictionary<DOProjectRootClass, DOProjectRootClass>();
+            DOProjectRootClass copy = CopyOf(o, deep, copies);
+            foreach (DOProjectRootClass c in copies.Values)
+                foreach (KeyValuePair<string, object> a in c.Attributes.ToList())
+                    if (a.Value is DOProjectRootClass && copies.ContainsKey((DOProjectRootClass)a.Value))
+                        c.Attributes[a.Key] = copies[(DOProjectRootClass)a.Value];
+            return copy;
+        }
+
+        // each object once
+        static DOProjectRootClass CopyOf(DOProjectRootClass o, bool deep, Dictionary<DOProjectRootClass, DOProjectRootClass> copies)
+        {
+            DOProjectRootClass copy;
+            if (copies.TryGetValue(o, out copy))
+                return copy;
+            copies[o] = copy = Database.NewObject(o.Table, o.Id);
             foreach (KeyValuePair<string, object> a in o.Attributes)
                 if (a.Key != "objectuuid")
-                    copy.Attributes[a.Key] = a.Value;
+                    copy.Attributes[a.Key] = Owns(o, a.Value) ? CopyOf((DOProjectRootClass)a.Value, deep, copies) : a.Value;
             foreach (KeyValuePair<string, List<DOProjectRootClass>> l in o.Lists)
-                copy.List(l.Key).AddRange(l.Value.Where(c => !c.Deleted && (deep || c.Attributes.ContainsKey("dodefaultimpl") && c.Attributes["dodefaultimpl"] == o)).Select(c => Owned(CopyOf(c, deep), o, copy)));
+                copy.List(l.Key).AddRange(l.Value.Where(c => !c.Deleted && (deep ? c.GetAttribute("ownerergoitem") == null : Owns(o, c))).Select(c => CopyOf(c, deep, copies)));
+            if (deep && o.Component() is DOProjectRootClass)
+                CopyOf((DOProjectRootClass)o.Component(), deep, copies);
             foreach (KeyValuePair<string, uint> r in o.Rights)
                 copy.Rights[r.Key] = r.Value;
             copy.Matrix = o.Matrix == null ? null : (double[])o.Matrix.Clone();
             return copy;
         }
 
-        // a copied child owned by the original is owned by the copy
-        static DOProjectRootClass Owned(DOProjectRootClass child, DOProjectRootClass original, DOProjectRootClass copy)
+        // the object is the owner (dodefaultimpl) of the other
+        static bool Owns(DOProjectRootClass o, object other)
         {
-            if (child.Attributes.ContainsKey("dodefaultimpl") && child.Attributes["dodefaultimpl"] == original)
-                child.Attributes["dodefaultimpl"] = copy;
-            return child;
+            DOProjectRootClass d = other as DOProjectRootClass;
+            return d != null && !d.Deleted && d.Attributes.ContainsKey("dodefaultimpl") && d.Attributes["dodefaultimpl"] == o;
         }
 
         public void Delete(EPDeleteOptions options = EPDeleteOptions.ceDBDeleteNone)

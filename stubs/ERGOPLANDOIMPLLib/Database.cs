@@ -10,6 +10,7 @@ using System.Linq;
 using System.Runtime.InteropServices;
 using System.Security.Cryptography;
 using System.Text;
+using System.Text.RegularExpressions;
 using System.Xml.Linq;
 
 namespace ERGOPLANDOIMPLLib
@@ -272,10 +273,13 @@ namespace ERGOPLANDOIMPLLib
 
         public const string IdPrefix = "$id$(";
 
-        public static DOProjectRootClass NewObject(string table)
+        /// <summary>A new object; one made after an object whose id has the server's long form
+        /// "$id$(base-number#version, class)" takes that form with its own number.</summary>
+        public static DOProjectRootClass NewObject(string table, string like = null)
         {
             EnsureLoaded();
-            string id = IdPrefix + (NextId++).ToString(CultureInfo.InvariantCulture) + ")";
+            string number = (NextId++).ToString(CultureInfo.InvariantCulture);
+            string id = like != null && Regex.IsMatch(like, @"-\d+#") ? Regex.Replace(like, @"-\d+#", "-" + number + "#") : IdPrefix + number + ")";
             DOProjectRootClass o = DOProjectRootClass.Create(id, table);
             o.Attributes["objectuuid"] = Guid.NewGuid().ToString();
             Objects[id] = o;

@@ -334,6 +334,15 @@ Public Class E5ModeTests
 
     ' Project > Save As: dlgProjectOpen lists the plant's line; a new name and OK save the balancing as a new one
     Private Shared Sub SaveAs()
+        SaveAsLine2(False)
+    End Sub
+
+    ' Project > Save As with "Create Copy of Process Graph"
+    Private Shared Sub SaveAsWithCopy()
+        SaveAsLine2(True)
+    End Sub
+
+    Private Shared Sub SaveAsLine2(ByVal bCopyProcessGraph As Boolean)
         StartBehindLicence()
         Dim colLines As New List(Of String)
         Dim oTimer As New Timer With {.Interval = 300}
@@ -343,6 +352,7 @@ Public Class E5ModeTests
                                     oTimer.Stop()
                                     colLines.AddRange(XmlModeTests.Texts(oDlg.lvListView))
                                     oDlg.txtName.Text = "Line 2"
+                                    oDlg.chkCopyProcessgraph.Checked = bCopyProcessGraph
                                     oDlg.cmdClose.PerformClick()
                                 End Sub
         oTimer.Start()
@@ -369,6 +379,24 @@ Public Class E5ModeTests
         Dim sId As String = Run("SaveAs", Nothing, sDb).Single(Function(l) l.StartsWith("SAVED AS ")).Substring(9)
         Assert.NotEqual("$id$(20)", sId)
         Run("LoadSavedAs", Nothing, sDb, "", sId)
+    End Sub
+
+    ' The start on the new balancing of a Save As with a copy of the process graph: the copied work plan with P1 on its
+    ' workplace, its processes copies in their places of the precedence graph
+    Private Shared Sub LoadSavedAsCopy()
+        LoadSavedAs()
+        Assert.Equal("Copy of Work plan PV1", oCDAta.colProductVariant(1).sName)
+        Dim colProcesses As List(Of CD_Process) = oCDAta.colProductVariant(1).collProcessGraph.Cast(Of CD_Process)().ToList()
+        Assert.DoesNotContain(colProcesses, Function(p) p.sOIDReal = P2)
+        Assert.Equal(4, colProcesses.Select(Function(p) p.pProcessGraphPosition.X & "/" & p.pProcessGraphPosition.Y).Distinct().Count())
+    End Sub
+
+    <Fact>
+    Public Sub SaveAsWithACopyOfTheProcessGraphLoadsTheCopyAndLeavesTheOriginal()
+        Dim sDb As String = Nothing
+        Dim sId As String = Run("SaveAsWithCopy", Nothing, sDb).Single(Function(l) l.StartsWith("SAVED AS ")).Substring(9)
+        Run("LoadSavedAsCopy", Nothing, sDb, "", sId)
+        Run("Load", Nothing, sDb)
     End Sub
 
     ' The start on the original balancing after its Save As: it keeps the material relations of its unbalanced processes
