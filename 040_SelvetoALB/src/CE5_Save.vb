@@ -244,7 +244,7 @@ Friend Class CE5_Save
         End If
 
         ' Every save: the graphic of a bin of a fixed area stands where the bin stands (a move or a Re-Arrange
-        ' moves the bin), and a bin in a material area names that area's station.
+        ' moves the bin), and a bin in a material area or an outside corner names that area's station.
         For Each oMatRelation In oCDAta.colMaterialRelations
             If oMatRelation.eSelectedTab = enumMaterialPlaningTab.MPTAB_FIXEDAREA And (IsSomething(oMatRelation.oContainerArea) Or IsSomething(oMatRelation.oOutsideCorner)) Then
                 For Each oGraphicInfo As CD_GraphicInfo In oMatRelation.collGraphicRelationOIDs
@@ -253,7 +253,11 @@ Friend Class CE5_Save
                 Next
                 oMatRelation.pGeometry.CreateRealCoordinates(oMatRelation)
             End If
-            If IsSomething(oMatRelation.oContainerArea) Then oMatRelation.lStationSequenceNumber = oMatRelation.oContainerArea.oStation.GetSequenceNumber
+            If IsSomething(oMatRelation.oContainerArea) Then
+                oMatRelation.lStationSequenceNumber = oMatRelation.oContainerArea.oStation.GetSequenceNumber
+            ElseIf IsSomething(oMatRelation.oOutsideCorner) Then
+                oMatRelation.lStationSequenceNumber = oMatRelation.oOutsideCorner.oContainerArea.oStation.GetSequenceNumber
+            End If
         Next
 
         'If you change something here make sure to look at the LoadData() method of CE5_Client
