@@ -390,7 +390,7 @@ namespace ERGOPLANDOIMPLLib
         /// (option 8: all its children and the components of its structure nodes, copied the same way, but no relation an
         /// item owns) into the list in which the new parent holds the original, else the one that holds it in its present
         /// parent. Where a structure node holds the original (as its ergocompbase), the copy is linked as a child and the
-        /// link returned.</summary>
+        /// link returned; with option 8 and no new parent, a structure node of the copy that no component holds.</summary>
         public DOProjectRootClass Copy(int options, IEP_BaseDataObject newParent)
         {
             CheckAlive();
@@ -406,6 +406,13 @@ namespace ERGOPLANDOIMPLLib
                 if (held != null && held.Entry != this)
                     return parent.Link(held.List, copy);
                 parent.List(held == null ? Table : held.List).Add(copy);
+            }
+            else if ((options & 8) != 0)
+            {
+                // a component copied with its children into no parent stands in a structure node that no component holds
+                DOProjectRootClass node = Database.NewObject("ergocompstructure");
+                node.Attributes["ergocompbase"] = copy;
+                return node;
             }
             return copy;
         }
