@@ -24,6 +24,8 @@ namespace ERGOPLANDOIMPLLib
         public readonly Dictionary<string, List<DOProjectRootClass>> Lists = new Dictionary<string, List<DOProjectRootClass>>(StringComparer.OrdinalIgnoreCase);
         public readonly Dictionary<string, uint> Rights = new Dictionary<string, uint>();
         public double[] Matrix;
+        // the table of the objects of each plan type (by its id) as the data file holds them
+        static readonly Dictionary<string, string> PlanTypeTables = new Dictionary<string, string>();
 
         public static DOProjectRootClass Create(string id, string table)
         {
@@ -59,6 +61,8 @@ namespace ERGOPLANDOIMPLLib
                 if (value != null)
                     Attributes[(string)a.Attribute("name")] = value;
             }
+            if (Attributes.TryGetValue("ergoplantype", out object planType) && planType is DOProjectRootClass)
+                PlanTypeTables[((DOProjectRootClass)planType).Id] = Table;
             foreach (XElement l in e.Elements("list"))
                 List((string)l.Attribute("name")).AddRange(l.Elements("child").Select(c => (string)c.Attribute("id"))
                     .Where(Database.Objects.ContainsKey).Select(id => Database.Objects[id]));
@@ -338,10 +342,12 @@ namespace ERGOPLANDOIMPLLib
         {
             CheckAlive();
             Database.CheckWritable(this);
-            // a type that names a plan type makes an object of that plan type, in the table of its other objects
+            // a type that names a plan type makes an object of that plan type, in the table of its other objects (with none
+            // left, in that of those the data file held)
             DOProjectRootClass planType = Database.Objects.Values.FirstOrDefault(o => !o.Deleted && o.Table == "ergoplantype" && o.GetString("name") == type);
             DOProjectRootClass child = Database.NewObject(planType == null ? type : Database.Objects.Values
-                .Where(o => !o.Deleted && o.Attributes.ContainsKey("ergoplantype") && o.Attributes["ergoplantype"] == planType).Select(o => o.Table).FirstOrDefault() ?? type);
+                .Where(o => !o.Deleted && o.Attributes.ContainsKey("ergoplantype") && o.Attributes["ergoplantype"] == planType).Select(o => o.Table).FirstOrDefault()
+                ?? (PlanTypeTables.TryGetValue(planType.Id, out string table) ? table : type));
             if (planType != null)
                 child.Attributes["ergoplantype"] = planType;
             // the owner of a new object is the object it was made in
