@@ -74,6 +74,16 @@ Module ProgramRun
         oCApp.frmmain.BeginInvoke(New MethodInvoker(AddressOf RunJobAndExit))
     End Sub
 
+    ' In the test: the child's next output line, Nothing at its end. A child that writes nothing for two minutes hangs:
+    ' it is ended and the test fails with its output.
+    Friend Function NextLine(ByVal oProcess As Process, ByVal colLines As List(Of String)) As String
+        Dim oLine As Threading.Tasks.Task(Of String) = oProcess.StandardOutput.ReadLineAsync()
+        If oLine.Wait(120000) Then Return oLine.Result
+        oProcess.Kill()
+        Xunit.Assert.True(False, "the program did not end" & vbLf & String.Join(vbLf, colLines))
+        Return Nothing
+    End Function
+
     ' The texts of the Balancing 2D view's nodes
     Friend Function ViewTexts() As List(Of String)
         Dim colTexts As New List(Of String)
