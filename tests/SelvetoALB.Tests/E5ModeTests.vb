@@ -39,16 +39,7 @@ Public Class E5ModeTests
         oStart.EnvironmentVariables("PROGRAMRUN_ANSWER") = sAnswer
         Dim colLines As New List(Of String)
         Using oProcess As Process = Process.Start(oStart)
-            Dim sLine As String = NextLine(oProcess, colLines)
-            Dim lMessages As Integer
-            While sLine IsNot Nothing
-                colLines.Add(sLine)
-                ' a message box that comes back without end ends the run (Mono's reports of X11 errors are no message)
-                If sLine.StartsWith("MSGBOX") Then lMessages += 1
-                If lMessages > 500 Then oProcess.Kill() : Assert.True(False, String.Join(vbLf, colLines.Skip(490)))
-                sLine = NextLine(oProcess, colLines)
-            End While
-            Assert.True(oProcess.WaitForExit(120000), "the program did not end")
+            ReadToEnd(oProcess, colLines)
         End Using
         Assert.True(colLines.Contains("JOB PASSED"), String.Join(vbLf, colLines))
         Return colLines

@@ -74,15 +74,21 @@ Module ProgramRun
         oCApp.frmmain.BeginInvoke(New MethodInvoker(AddressOf RunJobAndExit))
     End Sub
 
-    ' In the test: the child's next output line, Nothing at its end. A child that writes nothing for two minutes hangs:
-    ' it is ended and the test fails with its output.
-    Friend Function NextLine(ByVal oProcess As Process, ByVal colLines As List(Of String)) As String
-        Dim oLine As Threading.Tasks.Task(Of String) = oProcess.StandardOutput.ReadLineAsync()
-        If oLine.Wait(120000) Then Return oLine.Result
-        oProcess.Kill()
-        Xunit.Assert.True(False, "the program did not end" & vbLf & String.Join(vbLf, colLines))
-        Return Nothing
-    End Function
+    ' In the test: the child's output lines into colLines until its end, then the child's end. A message box that comes
+    ' back without end (Mono's reports of X11 errors are no message), or a child that writes nothing for two minutes,
+    ' ends the child and fails the test with its output.
+    Friend Sub ReadToEnd(ByVal oProcess As Process, ByVal colLines As List(Of String))
+        Dim lMessages As Integer
+        Do
+            Dim oLine As Threading.Tasks.Task(Of String) = oProcess.StandardOutput.ReadLineAsync()
+            If Not oLine.Wait(120000) Then oProcess.Kill() : Xunit.Assert.True(False, "the program did not end" & vbLf & String.Join(vbLf, colLines))
+            If oLine.Result Is Nothing Then Exit Do
+            colLines.Add(oLine.Result)
+            If oLine.Result.StartsWith("MSGBOX") Then lMessages += 1
+            If lMessages > 500 Then oProcess.Kill() : Xunit.Assert.True(False, String.Join(vbLf, colLines.Skip(490)))
+        Loop
+        Xunit.Assert.True(oProcess.WaitForExit(120000), "the program did not end")
+    End Sub
 
     ' The texts of the Balancing 2D view's nodes
     Friend Function ViewTexts() As List(Of String)

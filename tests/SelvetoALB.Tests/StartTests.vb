@@ -39,16 +39,7 @@ Public Class StartTests
         oStart.EnvironmentVariables("PROGRAMRUN_MOVES") = sMoves
         oStart.EnvironmentVariables("PROGRAMRUN_CLICK") = sClick
         Using oProcess As Process = Process.Start(oStart)
-            Dim sLine As String = NextLine(oProcess, oResult.colLines)
-            Dim lMessages As Integer
-            While sLine IsNot Nothing
-                oResult.colLines.Add(sLine)
-                ' a message box that comes back without end ends the run (Mono's reports of X11 errors are no message)
-                If sLine.StartsWith("MSGBOX") Then lMessages += 1
-                If lMessages > 500 Then oProcess.Kill() : Assert.True(False, String.Join(vbLf, oResult.colLines.Skip(490)))
-                sLine = NextLine(oProcess, oResult.colLines)
-            End While
-            Assert.True(oProcess.WaitForExit(120000), "the program did not end")
+            ReadToEnd(oProcess, oResult.colLines)
             Assert.Equal(0, oProcess.ExitCode)
         End Using
         Return oResult
