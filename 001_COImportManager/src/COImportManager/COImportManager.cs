@@ -424,10 +424,10 @@ namespace COImportManager
                 string searchAttrib = searchCriteria.GetValue(nSearchPair * 2).ToString();
                 object searchValue = searchCriteria.GetValue((nSearchPair * 2) + 1);
 
-                // Criteria are added with raw 0 values for the attribute type and the
-                // concatenation, unlike the typed calls in the other Find methods. The project
+                // Criteria are added with a raw 0 value for the attribute type and joined with
+                // And, unlike the typed calls in the other Find methods. The project
                 // restriction is then appended as the final attribute.
-                m_query.SetSearchAttribute(searchAttrib, 0, searchValue, 0);
+                m_query.SetSearchAttribute(searchAttrib, 0, searchValue, (ushort)SearchConcatenation.SC_And);
             }
 
             m_query.SetSearchAttribute(ProjectClassName, 0, m_currentProject, 0);
