@@ -172,9 +172,9 @@ namespace com.quavanex.catjwsnameserver.catjwsservicedirectoryui
 					i++;
 				}
 				
-				// Sorting runs over the whole oKeys array, including slots this call left null
-				// when fewer interfaces remain than oKeys.Length.
-				SortUtility.sort(oKeys);
+				// Sorting runs only over the slots this call filled, so slots left null
+				// when fewer interfaces remain than oKeys.Length stay at the end.
+				System.Array.Sort(oKeys, 0, j);
 				
 				// Strips everything up to the first ';' so each slot holds only the service id.
 				// For example "Calc;svc42" becomes "svc42", which getCell then looks up in the
