@@ -161,7 +161,7 @@ namespace com.quavanex.catjwsnameserver.catjwsservicedirectoryui
                     while (services.hasMoreElements())
                     {
                         ServiceInfo info = (ServiceInfo) services.nextElement();
-                        if (((String) info.getInterface().getInterfaceId()).Equals((System.Object) _interfaceDescIdFilter))
+                        if (info.getInterface() != null && ((String) info.getInterface().getInterfaceId()).Equals((System.Object) _interfaceDescIdFilter))
                             count++;
                     }
                     return (count == 0)?1:count;
@@ -201,7 +201,7 @@ namespace com.quavanex.catjwsnameserver.catjwsservicedirectoryui
                     while (values.hasMoreElements())
                     {
                         ServiceInfo info = (ServiceInfo) values.nextElement();
-                        if (((String) info.getInterface().getInterfaceId()).Equals((System.Object) _interfaceDescIdFilter))
+                        if (info.getInterface() != null && ((String) info.getInterface().getInterfaceId()).Equals((System.Object) _interfaceDescIdFilter))
                         {
                             System.String key = (System.String)info.getServiceId();
                             if (n >= offset && p < oKeys.Length)
