@@ -182,7 +182,7 @@ namespace com.quavanex.plmsecssojclient
                 _ltpaToken = iValue.getCredentialValue();
                 currentSession.setVolatileProperty("SSOToken",_ltpaToken);
             } else {
-                _ltpaToken = null;
+                _ltpaToken = "";
                 currentSession.setVolatileProperty("SSOToken","");
             }
         }
