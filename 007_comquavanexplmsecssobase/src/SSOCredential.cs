@@ -86,19 +86,25 @@ namespace com.quavanex.plmsecssobase
 			java.lang.StringBuffer sb = new java.lang.StringBuffer();
 			
 			
-			// Attribute values are concatenated without escaping, so a quote, ampersand or angle
-			// bracket in a value yields XML that reading back may not parse; a null value is
-			// written as the text "null".
-			sb.append("<SSOCredential name=\"" + getCredentialName() + "\" " + "applicationType=\"" + getCredentialApplicationType() + "\" " + "applicationID=\"" + getCredentialApplicationID() + "\" " + "owner=\"" + getOwner() + "\">");
+			// Attribute values and the credential value are escaped for XML before being
+			// written; a null value is written as the text "null".
+			sb.append("<SSOCredential name=\"" + escapeXml(getCredentialName()) + "\" " + "applicationType=\"" + escapeXml(getCredentialApplicationType()) + "\" " + "applicationID=\"" + escapeXml(getCredentialApplicationID()) + "\" " + "owner=\"" + escapeXml(getOwner()) + "\">");
 			
 			SSOCredentialDescriptor d = getDescriptor();
 			
 			if (d != null)
 				sb.append(getDescriptor().ToString());
-			sb.append(getCredentialValue());
+			sb.append(escapeXml(getCredentialValue()));
 			sb.append("</SSOCredential>");
 			
 			return sb.ToString();
+		}
+
+		private static System.String escapeXml(System.String iValue)
+		{
+			if (iValue == null)
+				return null;
+			return iValue.Replace("&", "&amp;").Replace("<", "&lt;").Replace(">", "&gt;").Replace("\"", "&quot;").Replace("'", "&apos;");
 		}
 
 		/// <summary>
