@@ -118,27 +118,45 @@ namespace com.quavanex.catjsystem.catjsymonitor
 				System.String s = o.GetType().FullName;
 				int l = s.IndexOf('[');
 				int r = s.LastIndexOf(']');
-				// The dimension count is the number of characters spanned by the brackets divided
-				// by two, e.g. "[]" gives 1.
-				int dim = (r + 1 - l) / 2;
+				// The dimension count is the number of '[' and ',' characters in the brackets,
+				// e.g. "[]" gives 1 and "[,]" gives 2.
+				int dim = 0;
+				for (int k = l; k <= r; k++)
+					if (s[k] == '[' || s[k] == ',')
+						dim++;
 
                 java.lang.System.@out.println("array " + s + " " + dim);
 
-				int len = ((System.Array) o).Length;
-				// Drops the last two characters, the final "[]", to name the elements.
-				System.String rawclass = s.Substring(0, (s.Length - 2) - (0));
+				System.Array arr = (System.Array) o;
+				int len = arr.Length;
+				// Drops the last bracket group, e.g. "[]" or "[,]", to name the elements.
+				System.String rawclass = s.Substring(0, s.LastIndexOf('['));
+				int[] idx = new int[arr.Rank];
 				for (int i = 0; i < len; i++)
 				{
-					System.Object element = ((System.Array) o).GetValue(i);
+					int rem = i;
+					for (int d = arr.Rank - 1; d >= 0; d--)
+					{
+						idx[d] = arr.GetLowerBound(d) + rem % arr.GetLength(d);
+						rem /= arr.GetLength(d);
+					}
+					System.Text.StringBuilder index = new System.Text.StringBuilder();
+					for (int d = 0; d < idx.Length; d++)
+					{
+						if (d > 0)
+							index.Append(',');
+						index.Append(idx[d]);
+					}
+					System.Object element = arr.GetValue(idx);
 					if (i > 0)
 						sb.Append('\n');
 					// Null elements, and primitive elements in the last dimension, are written
 					// inline as encoded text instead of being registered.
-					if (element == null || (dim == 1 && element.GetType().IsPrimitive))
+					if (element == null || (dim == arr.Rank && element.GetType().IsPrimitive))
 					{	// last primitive array dimension
 						sb.Append("-1");
 						sb.Append(",").Append("0");
-						sb.Append(",").Append(rawclass).Append('[').Append(i).Append(']');
+						sb.Append(",").Append(rawclass).Append('[').Append(index.ToString()).Append(']');
 						sb.Append(",");
 						if (element == null)
 							sb.Append("unull");
@@ -155,7 +173,7 @@ namespace com.quavanex.catjsystem.catjsymonitor
 						// to expand.
 						sb.Append((dims != 0?registerObject(element):- 1));
 						sb.Append(",").Append("0");
-						sb.Append(",").Append(rawclass).Append('[').Append(i).Append(']');
+						sb.Append(",").Append(rawclass).Append('[').Append(index.ToString()).Append(']');
 						sb.Append(",").Append('u');
 						sb.Append(demangle(element.GetType().FullName, dims));
 						System.String extra = getExtra(element);
