@@ -68,7 +68,7 @@ namespace com.quavanex.catjsystem.catjsymonitor
             bool toggle = true;
             Vector values = new Vector();
             bool inMultiValue = false;
-            java.lang.StringBuffer currentArg = null;
+            java.lang.StringBuffer currentArg = new java.lang.StringBuffer();
             for (int cur = 0; cur < val.Length; cur++)
             {
                 char c = val[cur];
