@@ -194,6 +194,7 @@ namespace com.quavanex.pprgenericws.pprreplica
                 // sub-records. Later changes to the caller's objects do not reach them.
                 if (attrDef.getAggregationType() == AggregationType.Composition)
                 {
+                    instances = (Instance[]) instances.Clone();
                     for (int j = 0; j < instances.Length; j++)
                         instances[j] = instances[j].cloneInstance();
                     if (attrDef.isMultiValuated())
@@ -492,7 +493,7 @@ namespace com.quavanex.pprgenericws.pprreplica
                                 }
                             }
                             else
-                                buffer.Append(instances[j].ToString());
+                                buffer.Append(instances[j].toString(bIdentity));
                         }
                         if (attrDef.isMultiValuated())
                             buffer.Append(')');
