@@ -146,7 +146,10 @@ namespace com.quavanex.pprgenericws.pprreplica
         /*package*/
         public virtual void  commit()
         {
-            java.util.Enumeration elements = ((java.util.Vector) _items.MemberwiseClone()).elements();
+            java.util.Vector copy = new java.util.Vector();
+            for (int i = 0; i < _items.size(); i++)
+                copy.addElement(_items.elementAt(i));
+            java.util.Enumeration elements = copy.elements();
             while (elements.hasMoreElements())
             {
                 Instance instance = (Instance) elements.nextElement();
