@@ -101,7 +101,15 @@ virtual public void add(Model model)
 
 			_models.addElement(model);
 			model.setReplica(_replica);
-			model.verify();
+			try
+			{
+				model.verify();
+			}
+			catch
+			{
+				_models.removeElement(model);
+				throw;
+			}
 			model.addListeners();
 
 			// Any change to the set of classes drops the cached runtime view XSD name.
