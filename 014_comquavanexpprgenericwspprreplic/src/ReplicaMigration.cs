@@ -388,6 +388,7 @@ public class ReplicaMigration
 				ClassDef classDefOldSuper=null;
 				
 				com.quavanex.pprgenericws.pprreplica.ClassDef classDefOldFull=modelSetOld.getItem(i).getClassDef();
+				if (mapOldNew[classDefOldFull]!=null) continue;
 				string lSuperName=classDefOldFull.getSuperName();
 				if (lSuperName!=null && lSuperName.Length>0)
 				{
@@ -618,6 +619,7 @@ public class ReplicaMigration
 	/// </summary>
 	private static com.quavanex.catjsystem.catjsyreplica.Instance getLeaf(com.quavanex.catjsystem.catjsyreplica.Instance iInstanceNew)
 	{
+		if (iInstanceNew==null) return null;
 		com.quavanex.catjsystem.catjsyreplica.Instance instance=null;
 		com.quavanex.catjsystem.catjsyreplica.Instance[] group=iInstanceNew.getRelatedInstances();
 		if (group.Length==0) instance=iInstanceNew;
