@@ -1565,6 +1565,11 @@ namespace com.quavanex.pprgenericws.pprreplica {
                 att = (ReplicaParser.AttributeValues)parent;
                 object value;
                 value = att.getAttributeValue();
+                // Layout whitespace around a composed child instance is not part of the value.
+                if (((value is Instance) 
+                            && (stringContent.Trim().Length == 0))) {
+                    return ;
+                }
                 if ((value == null)) {
                     value = stringContent;
                 }
@@ -1751,7 +1756,7 @@ namespace com.quavanex.pprgenericws.pprreplica {
                 if (bMatch) {
                     continue;
                 }
-                clazz.setXsdNumber((replica._xmls.Length + filenum));
+                clazz.setXsdNumber((replica._xmls.Length + ReplicaParser.countUnmatchedXmls(replica, cache, filenum)));
                 models.append(cachemodels.getItem(i));
             }
             Vector tmpXmlV;
@@ -1786,6 +1791,32 @@ namespace com.quavanex.pprgenericws.pprreplica {
                 }
                 replica._xmls = tmpXmlA;
             }
+        }
+
+        private static int countUnmatchedXmls(Replica replica, Replica cache, int limit) {
+            int count;
+            count = 0;
+            for (int i = 0; i < limit; i++) {
+                bool bFound;
+                bFound = false;
+                string cachefile;
+                cachefile = cache._xmls[i].getFile();
+                if ((cachefile != null)) {
+                    for (int j = 0; j < replica._xmls.Length; j++) {
+                        string curfile;
+                        curfile = replica._xmls[j].getFile();
+                        if (((curfile != null) 
+                                    && curfile.Equals(cachefile))) {
+                            bFound = true;
+                            break;
+                        }
+                    }
+                }
+                if (!bFound) {
+                    count++;
+                }
+            }
+            return count;
         }
 
         public override bool isNamespaceAware() {
