@@ -168,7 +168,7 @@ namespace com.quavanex.catjwsinfra
 			if (targetService.StartsWith("http://"))
 			{
 				int pos = targetService.IndexOf("urn:");
-				serviceId = targetService.Substring(pos);
+				serviceId = (pos >= 0) ? targetService.Substring(pos) : targetService;
 			}
       else
 				serviceId = targetService;
