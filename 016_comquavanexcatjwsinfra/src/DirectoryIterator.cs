@@ -31,7 +31,11 @@ namespace com.quavanex.catjwsinfra
 			// iterator.
 			string[] _contentsString = directory.list();
 
-			// list() can return null on an I/O error, which would throw here.
+			// list() can return null on an I/O error; the directory is then treated as empty.
+			if (_contentsString == null)
+			{
+				_contentsString = new string[0];
+			}
 			_directoryContents = new File[_contentsString.Length];
 			for (int i = 0; i < _contentsString.Length; ++i)
 			{
