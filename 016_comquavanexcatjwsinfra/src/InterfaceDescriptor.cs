@@ -153,6 +153,7 @@ namespace com.quavanex.catjwsinfra
 		/// <summary>
 		/// <b>Role</b>: Browse *.xmlid descriptor and returned a map of id.</summary>
 		/// <returns> a map of id. </returns>
+		[global::System.Runtime.CompilerServices.MethodImpl(global::System.Runtime.CompilerServices.MethodImplOptions.Synchronized)]
 		public static Map readDescriptors()
 		{
 			// Read the deployed descriptors if not yet done
@@ -165,7 +166,7 @@ namespace com.quavanex.catjwsinfra
 				}
 
 				// Create the table
-				_idToDescriptor = new HashMap();
+				Map descriptors = new HashMap();
 
 				// Prefers the session environment and falls back to the service utilities when
 				// there is no current session.
@@ -240,7 +241,7 @@ namespace com.quavanex.catjwsinfra
 								string id = getInterfaceId(xmlidFile);
 
 								// Get the associated service route
-								if (!_idToDescriptor.containsKey (id))
+								if (!descriptors.containsKey (id))
 								{
 								   // May be null when no WSDL exists for this id, which leaves the
 								   // descriptor non-CAA.
@@ -251,7 +252,7 @@ namespace com.quavanex.catjwsinfra
 								   // from the path-derived id are silently skipped.
 								   if (descriptor != null && id.Equals(descriptor.getId()))
 								   {
-									   _idToDescriptor.put(id, descriptor);
+									   descriptors.put(id, descriptor);
 
 									   if (trace.isActivated())
 									   {
@@ -263,6 +264,7 @@ namespace com.quavanex.catjwsinfra
 						}
 					}
 				}
+				_idToDescriptor = descriptors;
 			}
 
 			// A copy is returned so callers cannot change the cache.
