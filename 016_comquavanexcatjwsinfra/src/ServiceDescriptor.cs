@@ -1,5 +1,6 @@
 namespace com.quavanex.catjwsinfra {
     using System;
+    using System.Runtime.CompilerServices;
     using java.io;
     using java.util;
     using com.quavanex.catjsystem;
@@ -127,9 +128,10 @@ namespace com.quavanex.catjwsinfra {
         /// </summary>
         /// <param name="id">Service ID.</param>
         /// <returns>Descriptor associated to the service ID or null if not found.</returns>
+        [MethodImpl(MethodImplOptions.Synchronized)]
         public static ServiceDescriptor getDescriptorById(String id) {
-            // The first lookup triggers the load. Nothing here locks, so two threads that arrive
-            // at once can both see a null map.
+            // The first lookup triggers the load. This method and readDescriptors are synchronised,
+            // so only one thread loads and others wait for the full map.
             if (_idToDescriptorMap == null) {
                 readDescriptors();
             }
@@ -159,6 +161,7 @@ namespace com.quavanex.catjwsinfra {
         /// Loads XML descriptors.
         /// </summary>
         /// <returns>A Map instance containing all loaded descriptors mapped to their IDs.</returns>
+        [MethodImpl(MethodImplOptions.Synchronized)]
         public static Map readDescriptors () {
             // The files are read only once per process, and a later call just returns a copy of
             // the cached map.
@@ -166,8 +169,8 @@ namespace com.quavanex.catjwsinfra {
                 if (trace.isActivated()) {
                     trace.println("ServiceDescriptor.readDescriptors()");
                 }
-                // The map is assigned before it is filled, so a concurrent caller can see it
-                // partly loaded.
+                // The map is assigned before it is filled, so only a direct reader of the field
+                // can see it partly loaded.
                 _idToDescriptorMap = new java.util.HashMap();
                     
                 com.quavanex.catjsystem.catjsyenv.CATEnvironment env = null;
