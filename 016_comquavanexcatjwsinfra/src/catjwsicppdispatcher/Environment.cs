@@ -21,8 +21,8 @@ namespace com.quavanex.catjwsinfra.catjwsicppdispatcher
 		
 		/// <summary>
 		/// The input is a series of length-prefixed tokens, "&lt;digits&gt;;&lt;text&gt;", read
-		/// alternately as key and value. Example: "3;abc2;xy" gives abc=xy. A zero length adds no
-		/// token, and any other character, a short read or an odd token count throws
+		/// alternately as key and value. Example: "3;abc2;xy" gives abc=xy. A zero length adds an
+		/// empty token, and any other character, a short read or an odd token count throws
 		/// IllegalArgumentException.
 		/// </summary>
 		public static java.util.Hashtable convertToMap(System.String encodedVariables)
@@ -55,8 +55,8 @@ namespace com.quavanex.catjwsinfra.catjwsicppdispatcher
 						
 						strLBuff = new java.lang.StringBuffer();
 						
-						// A zero-length token is dropped instead of being stored as an empty
-						// string, which shifts the key/value pairing of the tokens after it.
+						// A zero-length token is stored as an empty string, which keeps the
+						// key/value pairing of the tokens after it.
 						if (length > 0)
 						{
 							char[] chars = new char[length];
@@ -67,6 +67,8 @@ namespace com.quavanex.catjwsinfra.catjwsicppdispatcher
 							tokens.addElement(new System.String(chars));
 							
 						}
+						else
+							tokens.addElement("");
 					}
 					else
 						throw new java.lang.IllegalArgumentException("Invalid environment");
