@@ -38,7 +38,9 @@ namespace com.quavanex.catjwsinfra.catjwsicppdispatcher
 		}
 		public virtual long getMeanServiceTime()
 		{
-			// Divides by zero if called before the first endService has completed.
+			// Returns zero if called before the first endService has completed.
+			if (_nbRequest == 0)
+				return 0;
 			return _totalServiceTime / _nbRequest;
 		}
 		public virtual System.String getName()
@@ -160,12 +162,15 @@ namespace com.quavanex.catjwsinfra.catjwsicppdispatcher
 						{
 							if (_monitor.isTracing(1))
 								_monitor.traceException("Unexpected error", e);
+							_isDead = true;
+							com.quavanex.catjwsinfra.catjwsicppdispatcher.RemoteConnectionManager.getInstance()._pool.deleteRemoteConnection(_ssokey, this);
 						}
 					}
 					
 					// Each alarm fires once, so a live connection registers again every 60
 					// seconds; a dead one stops the cycle.
-					CATAlarmManager.getInstance().create(60000, this);
+					if (!_isDead)
+						CATAlarmManager.getInstance().create(60000, this);
 				}
 			}
 			finally
