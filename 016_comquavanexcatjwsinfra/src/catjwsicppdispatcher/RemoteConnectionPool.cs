@@ -27,6 +27,8 @@ public class RemoteConnectionPool
 
         [EditorBrowsable(EditorBrowsableState.Never)] private RemoteConnectionPool _outer;
 
+        internal SSOKey _waitKey;
+
         public RemoteConnectionWaiting(RemoteConnectionPool owner, int maxTime)
         {
             _outer = owner;
@@ -302,8 +304,9 @@ public class RemoteConnectionPool
                     _trace.println("create a new RemoteConnectionWaiting");
                 }
                 waiting = new RemoteConnectionWaiting(this, maxTime);
-                // Waiters are pushed at index 0, but putRemoteConnection pops from the top, so the
-                // waiter woken is the one that has been queued longest.
+                waiting._waitKey = key;
+                // Waiters are pushed at index 0, but putRemoteConnection searches from the top for
+                // the same key, so the waiter woken is the one for that key queued longest.
                 _waitingQueue.insertElementAt(waiting, 0);
                 if (_trace.isActivated())
                 {
@@ -317,8 +320,10 @@ public class RemoteConnectionPool
                 {
                     _trace.println("the waiting connection has timed out: remove it from the queue");
                 }
-                // This removal runs outside the pool lock.
-                _waitingQueue.removeElement(waiting);
+                lock (this)
+                {
+                    _waitingQueue.removeElement(waiting);
+                }
                 if (_trace.isActivated())
                 {
                     _trace.println(new StringBuffer().append("after remove, waiting queue length").append(_waitingQueue.size()).ToString());
@@ -331,8 +336,8 @@ public class RemoteConnectionPool
     }
 
     /// <summary>
-    /// Marks the connection idle, stores it under its key and wakes one waiter. After close, the
-    /// connection is closed instead of stored.
+    /// Marks the connection idle, stores it under its key and wakes one waiter. After close, or
+    /// when the key already holds another connection, the connection is closed instead of stored.
     /// </summary>
     public virtual void putRemoteConnection(SSOKey key, IRemoteConnection connection)
     {
@@ -348,15 +353,36 @@ public class RemoteConnectionPool
                 connection.close();
                 return;
             }
-            _ssokeyToConnection.put(key, connection);
+            IRemoteConnection stored = (IRemoteConnection)_ssokeyToConnection.get(key);
+            if (stored != null && stored != connection)
+            {
+                connection.close();
+            }
+            else
+            {
+                _ssokeyToConnection.put(key, connection);
+            }
         }
-        try
+        // The search holds the pool lock, under which waiters are queued. Finding no waiter only
+        // means nobody is waiting for this key.
+        RemoteConnectionWaiting waiting = null;
+        lock (this)
         {
-            // This pop runs outside the lock. An empty stack only means nobody is waiting.
-            RemoteConnectionWaiting waiting = (RemoteConnectionWaiting)_waitingQueue.pop();
+            for (int i = _waitingQueue.size() - 1; i >= 0 && waiting == null; i--)
+            {
+                RemoteConnectionWaiting w = (RemoteConnectionWaiting)_waitingQueue.elementAt(i);
+                if (key.Equals(w._waitKey))
+                {
+                    waiting = w;
+                    _waitingQueue.removeElementAt(i);
+                }
+            }
+        }
+        if (waiting != null)
+        {
             waiting.notifyEvent();
         }
-        catch (java.util.EmptyStackException)
+        else
         {
             if (_trace.isActivated())
             {
@@ -397,9 +423,9 @@ public class RemoteConnectionPool
             pe.start();
             string appli = key.getApplication();
             HostMaxParameters hostParam = (HostMaxParameters)_hostParams.get("UNDEFINED_APPLI");
-            // Unlike the worker thread, this does not check for a null application, and the
+            // As in the worker thread, a null application keeps the default, since the
             // Hashtable lookup throws on a null key.
-            if (_hostParams.containsKey(appli))
+            if (appli != null && _hostParams.containsKey(appli))
             {
                 hostParam = (HostMaxParameters)_hostParams.get(appli);
             }
@@ -408,16 +434,19 @@ public class RemoteConnectionPool
         }
         else
         {
-            if (!connection.isFree())
+            lock (this)
             {
-                return null;
+                if (!connection.isFree())
+                {
+                    return null;
+                }
+                if (_trace.isActivated())
+                {
+                    _trace.println(new StringBuffer().append("connection ").append(connection.getName()).append(" is free -> BeginService").ToString());
+                }
+                connection.beginService();
+                return connection;
             }
-            if (_trace.isActivated())
-            {
-                _trace.println(new StringBuffer().append("connection ").append(connection.getName()).append(" is free -> BeginService").ToString());
-            }
-            connection.beginService();
-            return connection;
         }
     }
 
