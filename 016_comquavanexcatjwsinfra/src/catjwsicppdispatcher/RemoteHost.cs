@@ -40,8 +40,7 @@ namespace com.quavanex.catjwsinfra.catjwsicppdispatcher {
         }
 
         /// <summary>
-        /// The output includes the password in plain text, so any trace or log of this string
-        /// exposes it.
+        /// The output masks the password, so a trace or log of this string does not expose it.
         /// </summary>
         public override string ToString() {
             java.lang.StringBuffer str = new java.lang.StringBuffer();
@@ -58,7 +57,7 @@ namespace com.quavanex.catjwsinfra.catjwsicppdispatcher {
             str.append(", user:");
             str.append(_user);
             str.append(", password:");
-            str.append(_password);
+            str.append("****");
             str.append(", max:");
             str.append(_maxInstances);
             str.append(", timeOut:");
