@@ -23,6 +23,7 @@ namespace com.quavanex.catjwsinfra.catjwsicppdispatcher
 		/// </summary>
 		private static Thread _messageLoopThread = null;
 		private static bool _alive = false;
+		private static object _parkLock = new object();
 
 		private int _port;
 		private string _host;
@@ -89,7 +90,11 @@ namespace com.quavanex.catjwsinfra.catjwsicppdispatcher
 				throw new IllegalStateException("No ServerListener running");
 			// Clearing the flag stops the loop only at its next check, so join waits until the
 			// current read or request has finished.
-			_alive = false;
+			lock (_parkLock)
+			{
+				_alive = false;
+				global::com.ms.vjsharp.lang.ObjectImpl.notify(_parkLock);
+			}
 			try
 			{
 				_messageLoopThread.join();
@@ -194,14 +199,15 @@ namespace com.quavanex.catjwsinfra.catjwsicppdispatcher
 					try
 					{
 						// Each request is a single byte: 'R' processes one request, 'Q' parks the
-						// thread on this monitor, and any other byte is ignored.
+						// thread until shutdown, and any other byte is ignored.
 						int x = input.read();
                         if (x == 'R')
                             _engine.processRequest();
                         else if (x == 'Q')
-                            lock(this)
+                            lock(_parkLock)
                             {
-                                global::com.ms.vjsharp.lang.ObjectImpl.wait(this);
+                                while (_alive)
+                                    global::com.ms.vjsharp.lang.ObjectImpl.wait(_parkLock);
                             }
                     }
                     catch (global::System.Exception t )
