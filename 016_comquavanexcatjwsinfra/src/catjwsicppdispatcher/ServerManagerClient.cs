@@ -305,12 +305,19 @@ namespace com.quavanex.catjwsinfra.catjwsicppdispatcher {
 
                 char[] cbuf = new char[len];
 
-                // A single read() may return fewer than len characters. The unfilled slots stay
-                // '\0' and are still appended.
-                reader.read(cbuf);
-                sb.append(cbuf);
+                // A single read() may return fewer than len characters, so reading goes on until
+                // the body is complete or the stream ends.
+                int total = 0;
+                while (total < len) {
+                    int n = reader.read(cbuf, total, len - total);
+                    if (n == -1) {
+                        break;
+                    }
+                    total += n;
+                }
+                sb.append(cbuf, 0, total);
                 if (_monitor.isTracing(CATIMonitor_Fields.M_kGeneralTrace)) {
-                    _monitor.traceText(new string(cbuf));
+                    _monitor.traceText(new string(cbuf, 0, total));
                 }
 
                 if (_monitor.isTracing(CATIMonitor_Fields.M_kGeneralTrace)) {
