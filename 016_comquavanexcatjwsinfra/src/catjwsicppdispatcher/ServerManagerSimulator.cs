@@ -186,6 +186,13 @@ namespace com.quavanex.catjwsinfra.catjwsicppdispatcher
 				{
 				}
 			}
+			try
+			{
+				_serverSocket.close();
+			}
+			catch (global::java.io.IOException ex)
+			{
+			}
 		}
 				
 		private class Launch : global::java.lang.Runnable
