@@ -75,10 +75,9 @@ namespace com.quavanex.catjwsinfra.uddi {
             businessEntity.setNames(names);
             businessEntity.setDescriptions(descs);
             businessEntity.setCategoryBag(categoryBag);
-            // The key is empty, so a new entity is saved rather than the existing key being
-            // updated. An overwrite can therefore leave the old entry in place next to the new
-            // one.
-            businessEntity.setBusinessKey("");
+            // An existing key is reused so that an overwrite updates that entry; otherwise the
+            // key is empty and a new entity is saved.
+            businessEntity.setBusinessKey(businessKey != null ? businessKey : "");
 
             Vector businessEntities = new Vector(1);
             businessEntities.addElement(businessEntity);
