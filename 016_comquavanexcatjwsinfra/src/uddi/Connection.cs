@@ -86,6 +86,9 @@ namespace com.quavanex.catjwsinfra.uddi
 				publisherPwd = StringImpl.createString(CATBase64Utils.decode(publisherPwd));
 			setPublisherUsr(publisherUsr);
 			setPublisherPwd(publisherPwd);
+
+			_inquiry = new Inquiry(this);
+			_publish = new Publish(this);
 		}
 
 		[JavaThrownExceptionsAttribute("1;com/quavanex/catjwsinfra/uddi/UDDIConnectionException;")]
