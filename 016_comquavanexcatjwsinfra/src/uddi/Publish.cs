@@ -243,10 +243,15 @@ namespace com.quavanex.catjwsinfra.uddi
             BusinessPublish.publishBusiness(_connection, overwrite);
             
             /// Publish the CAA Interface/portType descriptors to the UDDI registry
-            this.publishInterfaces(overwrite);
+            bool interfacesPublished = this.publishInterfaces(overwrite);
             
             /// Publish the CAA Service descriptors to the UDDI registry
-            this.publishServices(overwrite);
+            bool servicesPublished = this.publishServices(overwrite);
+            
+            if (!interfacesPublished || !servicesPublished) 
+            {
+                throw new UDDIPublishException("One or more CAA descriptors could not be published to the UDDI registry");
+            }/*end if*/
 		} //End of method: void publishAll(bool)
       [com.ms.vjsharp.cor.JavaThrownExceptions("3;com/quavanex/catjwsinfra/uddi/UDDIInquiryException;com/quavanex/catjwsinfra/uddi/UDDIAuthenticationException;com/quavanex/catjwsinfra/uddi/UDDIPublishException;")]
       public void unpublishAll()
