@@ -121,7 +121,7 @@ namespace com.quavanex.catjwsinfra.uddi
 			IBusinessService businessService 
 				= factory.createBusinessService(serviceName, businessKey, null);
 			// Set businessService specific slots
-			businessService.setServiceKey("");
+			businessService.setServiceKey(serviceKey != null ? serviceKey : "");
 			// This can throw UDDIInquiryException or UDDIPublishException before the try block.
 			// Those errors reach the caller directly instead of being turned into "Unable to
 			// publish businessService".
@@ -141,7 +141,7 @@ namespace com.quavanex.catjwsinfra.uddi
 				// Process the specific response
 				IBusinessService newBusinessService 
 					= (IBusinessService) response.getBusinessServices().elementAt(0);
-				// The key sent was empty and the registry assigns one. The binding must use the
+				// When the key sent was empty the registry assigns one. The binding must use the
 				// key from the reply, not the one found by the earlier lookup.
 				serviceKey 
 					= newBusinessService.getServiceKey();
