@@ -40,8 +40,8 @@ namespace com.quavanex.catjwsinfra.uddi
 			{
 				// The default category tModel already exists
 				TraceUtils.traceInfo(Utils.getTrace(), "Default category tModel already published");
-				// Exists and overwrite behave as in ServicePublish: return without overwrite,
-				// otherwise save a new tModel with an empty key.
+				// Exists and overwrite: return without overwrite,
+				// otherwise save again under the existing tModel key.
 				TraceUtils.traceInfo(Utils.getTrace(), "tModelKey: " + 
 					connection.getInquiryProxy().getDefaultCategoryInfo().getTModelKey());
 				if (!overwrite)
@@ -56,13 +56,14 @@ namespace com.quavanex.catjwsinfra.uddi
 
 			// Modeling UDDI metaobjects
 			UddiFactory factory = connection.getFactory();
-			// The empty tModelKey set below makes the save create a new entry. With overwrite on,
-			// the earlier tModel is not reused.
+			// The tModelKey set below is empty for a new entry. With overwrite on,
+			// the earlier tModel key is reused.
 			ITModel tModel = factory.createTModel("urn:x-quavanex:entity");
 
 			// tModelKey (dummy slot) 
 			// Mandatory slot
-			tModel.setTModelKey("");
+			tModel.setTModelKey(connection.getInquiryProxy().getDefaultCategoryInfo() != null
+				? connection.getInquiryProxy().getDefaultCategoryInfo().getTModelKey() : "");
 
 			// categoryBag
 			// Optional
