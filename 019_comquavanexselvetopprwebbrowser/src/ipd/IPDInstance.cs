@@ -104,7 +104,7 @@ namespace com.quavanex.selveto.pprwebbrowser.ipd
 		}
 		public virtual bool isEqual(System.Object anotherObject)
 		{
-			return this._instance.isEqual(anotherObject);
+			return this._instance.isEqual(this.unwrapIfIPDInstance(anotherObject));
 		}
 		public virtual IPDReplica getIPDReplica()
 		{
