@@ -27,6 +27,8 @@ public class IPDReplica : System.Object
   /// </summary>
   private java.util.Hashtable _allClassDefs;
   private java.util.Hashtable _allClassDefIPDInstances;
+  // IDs of the instances already walked by the current getIPDInstancesInTree call.
+  private java.util.Hashtable _treeVisited;
 
   //------------------------------------------------------------
   // Constructeur
@@ -456,6 +458,7 @@ public class IPDReplica : System.Object
                                                      bool iWithRelationObjects){ 
     // Uses the stored wrappers of "startobjects"; if that class is absent the result is an empty
     // array. Their order follows Hashtable enumeration.
+    _treeVisited = new java.util.Hashtable();
     java.util.Hashtable aInstancesForClassDef = (java.util.Hashtable) _allClassDefIPDInstances.get("startobjects");
     if (aInstancesForClassDef == null){
       return getIPDInstancesInTree(null, iWithStartInstances, iWithChildren, iWithRelationObjects);
@@ -490,6 +493,9 @@ public class IPDReplica : System.Object
     }
 
     if (iWithChildren == true) {
+      for (int i = 0; i < iStartIPDInsts.Length; i++) {
+        _treeVisited.put(getID(iStartIPDInsts[i]), iStartIPDInsts[i]);
+      }
       for (int i = 0; i < iStartIPDInsts.Length; i++){
         AttributeDefList aAttList = iStartIPDInsts[i].getClassDef().getAttributes();
         if (aAttList != null){
@@ -515,7 +521,7 @@ public class IPDReplica : System.Object
                 for (int k = 0; k < aChildren.Length; k++){
                   // AddChildren object
                   if (iWithRelationObjects == true)
-                    aChildrenVect.addElement(aChildren[k]);
+                    addTreeChild(aChildrenVect, aTree, aChildren[k]);
 
                   // If there is a target then add it
                   try{
@@ -525,7 +531,7 @@ public class IPDReplica : System.Object
                       IPDInstance[] aRelationObjectChild = null;
                       aRelationObjectChild = (IPDInstance[]) getValue(aChildren[k], "relationobjecttarget");
                       if ((aRelationObjectChild != null) && (aRelationObjectChild.Length > 0))
-                        aChildrenVect.addElement((IPDInstance) aRelationObjectChild[0]);
+                        addTreeChild(aChildrenVect, aTree, (IPDInstance) aRelationObjectChild[0]);
                     }
                   }catch(PPRReplicaAttributeNotFoundException){
                     // Ignore exception
@@ -542,9 +548,8 @@ public class IPDReplica : System.Object
                 }
 
                 // Children are passed as start instances with children on, so each level adds
-                // itself and walks its own relation_ attributes. There is no visited set: the walk
-                // ends only at instances without relation_ children, so the relations must not
-                // form a cycle.
+                // itself and walks its own relation_ attributes. Instances already walked are put
+                // straight into the tree and not passed again, so cyclic relations end.
                 IPDInstance[] aChildrenChilds = getIPDInstancesInTree(aChildren, true, true, iWithRelationObjects);
                 for (int k =0; k < aChildrenChilds.Length; k++) {
                   // Keyed by ID, so an instance reached twice appears once, and distinct instances
@@ -608,6 +613,18 @@ public class IPDReplica : System.Object
   //------------------------------------------------------------
   public override System.String ToString() {
       return _replica.ToString();
+  }
+
+  //------------------------------------------------------------
+  // addTreeChild
+  //------------------------------------------------------------
+  private void addTreeChild(java.util.Vector iChildrenVect, java.util.Hashtable iTree, IPDInstance iChild) {
+    // An instance already walked goes straight into the tree instead of being walked again.
+    System.String aID = getID(iChild);
+    if (_treeVisited.containsKey(aID))
+      iTree.put(aID, iChild);
+    else
+      iChildrenVect.addElement(iChild);
   }
 }
 }
