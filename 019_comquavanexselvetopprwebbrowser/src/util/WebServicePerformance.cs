@@ -76,6 +76,7 @@ namespace com.quavanex.selveto.pprwebbrowser.util
 			long time = java.lang.System.currentTimeMillis();
 			System.Console.Out.WriteLine(new System.Text.StringBuilder("leave at:").Append(time).ToString());
 			long diffTime = time - this._begintime;
+			this._lastcalltime = diffTime;
 			this.addMeasurement(diffTime, iMethodname, iSucceeded);
 		}
 		public virtual void  addMeasurement(long duration, System.String iMethodname, bool iSucceeded)
