@@ -134,13 +134,15 @@ namespace com.quavanex.catjsystem.catjsyscriptengine
 				if (!readChar('}', BLANK_CHARSET+NEWLINE_CHARSET))
 					error(CATScriptError.RC_SYNTAX_ERROR, "Closing bracket expected");
 			}
+			else if(curChar == '}')
+				error(CATScriptError.RC_SYNTAX_ERROR, "Unexpected char");
 			return true;
 		}
 
 		private bool processInstruction()
 		{
 			skipChars(BLANK_CHARSET+NEWLINE_CHARSET);
-			if(curChar==-1)
+			if(curChar==-1 || curChar=='}')
 				return false;
 			string firstWord = readUntil(BLANK_CHARSET+SEPARATOR_CHARSET+NEWLINE_CHARSET);
 			skipChars(BLANK_CHARSET);
@@ -350,13 +352,14 @@ namespace com.quavanex.catjsystem.catjsyscriptengine
 		 */
 		private string readString()
 		{
-			// No end-of-input check: an unterminated string keeps appending the value of -1 cast
-			// to char.
+			// An unterminated string raises a syntax error at end of input.
 			if(!readChar('"', BLANK_CHARSET))
 				error(CATScriptError.RC_SYNTAX_ERROR, "String must be enclosed by double-quotes");
 			_buffer.setLength(0);
 			java.lang.StringBuffer sb = _buffer;
 			while(curChar != '"') {
+				if(curChar < 0)
+					error(CATScriptError.RC_SYNTAX_ERROR, "Closing double-quote expected");
 				char c = (char)curChar;
 				// accept quotes if escaped
 				if(curChar == CATScriptWriter._specialChar) {
