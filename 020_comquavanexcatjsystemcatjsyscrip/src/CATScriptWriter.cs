@@ -241,9 +241,8 @@ namespace com.quavanex.catjsystem.catjsyscriptengine
 			iStr.CopyTo(0, chars, 0, nChars);
 			java.lang.StringBuffer newStr = new java.lang.StringBuffer(chars.Length);
 			for(int i=0;i<chars.Length;i++) {
-				if(chars[i] == iSpecialChar) {
-					// A special char at the end of the string makes this index run past the array
-					// and throw.
+				if(chars[i] == iSpecialChar && i+1 < chars.Length) {
+					// A special char at the end of the string is kept as it is.
 					i++;
 					bool ok = false;
 					for(int j=0;j<iEncoderTab.Length;j++) {
