@@ -945,6 +945,7 @@ namespace com.quavanex.catjwsinfra.clrbridge
             iDateFormat = iDateFormat + "Z";
             java.util.TimeZone timeZone = java.util.TimeZone.getTimeZone("GMT");
             java.text.SimpleDateFormat simpleDateFormat = new java.text.SimpleDateFormat("yyyy-MM-dd'T'HH:mm:ss'Z'"); //$NON-NLS-1$
+            simpleDateFormat.setTimeZone(timeZone);
             java.util.Date oDateFormat = simpleDateFormat.parse(iDateFormat);
             
             // An existing calendar is updated in place, so anyone holding a reference to it sees
@@ -972,6 +973,7 @@ namespace com.quavanex.catjwsinfra.clrbridge
                 // at 5, day at 8, hour at 11, minute at 14 and second at 17 (2 digits each). The
                 // Substring offsets below depend on this exact layout.
                 java.text.SimpleDateFormat simpleDateFormat = new java.text.SimpleDateFormat("yyyy-MM-dd'T'HH:mm:ss'Z'"); //$NON-NLS-1$
+                simpleDateFormat.setTimeZone(java.util.TimeZone.getTimeZone("GMT"));
                 java.util.Date date = iDate.getTime();
                 string inputFormat = simpleDateFormat.format(date);
                 int year = Convert.ToInt32(inputFormat.Substring(0, 4));
