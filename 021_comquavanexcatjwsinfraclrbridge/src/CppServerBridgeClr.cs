@@ -79,8 +79,8 @@ namespace com.quavanex.catjwsinfra.clrbridge
 													ServiceDescriptor descriptor,
 													Object service )
 		{
-			// The main-thread lock is taken before the transport call and released only when the
-			// call returns normally.
+			// The main-thread lock is taken before the transport call and released when the
+			// call returns or throws.
 			LockMainThread();
 			try
 			{
@@ -95,9 +95,11 @@ namespace com.quavanex.catjwsinfra.clrbridge
 				_trace.println("Internal GenericClrStub error: " + e.ToString());
 			    throw e;
 			}
-            // This unlock runs only after a successful invoke, because a thrown exception leaves
-            // the method before reaching it.
+			finally
+			{
+            // This unlock runs after every invoke, whether it returns or throws.
             UnlockMainThread();
+			}
 		}
 		#endregion
 	}
