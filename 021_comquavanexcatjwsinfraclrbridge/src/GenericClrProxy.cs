@@ -32,13 +32,14 @@ namespace com.quavanex.catjwsinfra.clrbridge
 			_target = target;
 
 
-		    // Every public Java method is indexed by name, so overloaded names make Add throw in
-		    // the constructor.
+		    // Every public Java method is indexed by name; for an overloaded name only the first
+		    // method found is kept.
 		    _methodNameToJavaMethodInfo = new System.Collections.Hashtable();
 		    System.Reflection.MethodInfo[] javaMethodInfos = _javaType.GetMethods();
 		    foreach(System.Reflection.MethodInfo javaMethodInfo in javaMethodInfos)
 		    {
-		        _methodNameToJavaMethodInfo.Add(javaMethodInfo.Name, javaMethodInfo);
+		        if (!_methodNameToJavaMethodInfo.ContainsKey(javaMethodInfo.Name))
+		            _methodNameToJavaMethodInfo.Add(javaMethodInfo.Name, javaMethodInfo);
 		        ClrConverter.createConvertersForMethod(javaMethodInfo);
 		    }
 
@@ -53,7 +54,8 @@ namespace com.quavanex.catjwsinfra.clrbridge
 		            {
 		                if ( _trace.isActivated() )
 		                    _trace.println("Registering method: " + methodInfo);
-		                _methodNameToCsMethodInfo.Add(methodInfo.Name, methodInfo);
+		                if (!_methodNameToCsMethodInfo.ContainsKey(methodInfo.Name))
+		                    _methodNameToCsMethodInfo.Add(methodInfo.Name, methodInfo);
 		            }
 		        }
 		    }
