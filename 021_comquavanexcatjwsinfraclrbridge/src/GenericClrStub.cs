@@ -61,7 +61,7 @@ namespace com.quavanex.catjwsinfra.clrbridge
         MethodInfo[] javaMethodInfos = _javaType.GetMethods();
         foreach(MethodInfo javaMethodInfo in javaMethodInfos)
         {
-            _methodNameToJavaMethodInfo.Add(javaMethodInfo.Name, javaMethodInfo);
+            _methodNameToJavaMethodInfo[javaMethodInfo.Name] = javaMethodInfo;
             ClrConverter.createConvertersForMethod(javaMethodInfo);
         }
 
@@ -69,7 +69,7 @@ namespace com.quavanex.catjwsinfra.clrbridge
         MethodInfo[] csMethodInfos = _comType.GetMethods();
         foreach(MethodInfo csMethodInfo in csMethodInfos)
         {
-            _methodNameToCsMethodInfo.Add(csMethodInfo.Name, csMethodInfo);
+            _methodNameToCsMethodInfo[csMethodInfo.Name] = csMethodInfo;
         }
 
 		}
@@ -138,8 +138,8 @@ namespace com.quavanex.catjwsinfra.clrbridge
 							}
 
 								returned = new ReturnMessage( returnObj,
-								clrArgs,
-								clrArgs!=null?clrArgs.Length:0,
+								cppArgs,
+								cppArgs!=null?cppArgs.Length:0,
 								null,
 								methodMessage );
 						}
