@@ -65,7 +65,7 @@ namespace com.quavanex.catjwsinfra.clrbridge
 		            				FileInfo dllInfo = new FileInfo(dllPath);
 		            				// The key is the file name without ".dll". If a name appears
 		            				// more than once, the first directory listed wins.
-		            				String dllName = dllInfo.Name.Substring(0, dllInfo.Name.LastIndexOf(".dll"));
+		            				String dllName = dllInfo.Name.Substring(0, dllInfo.Name.LastIndexOf(".dll", StringComparison.OrdinalIgnoreCase));
 		            	
 								if(!loadedAssemblies.ContainsKey(dllName))
 								{
