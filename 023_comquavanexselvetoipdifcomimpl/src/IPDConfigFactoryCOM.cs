@@ -306,10 +306,10 @@ namespace com.quavanex.selveto.ipdifcomimpl
 				// The data object must be the COM implementation, because the raw server object is
 				// taken from it. Any other IPDBaseDataObject causes an InvalidCastException.
 				IPDBaseDataObjectCOM theBdo = (IPDBaseDataObjectCOM)bdo;
-				// Of the parameters, only the data object, typeName and browserId are passed on.
-				// The third argument is always null and the last is always 1, so the caller's
-				// filter value is not used.
-				return _factory.GetPCEnum(theBdo.getBdo(),typeName, null,browserId,1);
+				// Of the parameters, the data object, typeName, browserId and filter are passed on.
+				// The third argument is always null, and the caller's filter value is passed as
+				// the last argument.
+				return _factory.GetPCEnum(theBdo.getBdo(),typeName, null,browserId,filter);
 			}
 			catch (System.Runtime.InteropServices.COMException ex)
 			{
