@@ -636,8 +636,10 @@ namespace com.quavanex.selveto.ipdifcomimpl
         {
 			if (isComObject(iObject)) 
 			{
-				// This cast requires a raw IEP_BaseDataObject. An IPDBaseDataObject wrapper also
-				// passes isComObject, but it fails here with an InvalidCastException.
+				// An IPDBaseDataObject wrapper gives its id directly; a raw IEP_BaseDataObject is
+				// wrapped first.
+				if (iObject is com.quavanex.selveto.ipdif.IPDBaseDataObject)
+					return ((com.quavanex.selveto.ipdif.IPDBaseDataObject)iObject).getId();
 				IPDBaseDataObject dataObj = new IPDBaseDataObjectCOM(getClientID(),(EPCONFIGFACTORYCACHELib.IEP_BaseDataObject)iObject);
 				return dataObj.getId();
 			}
