@@ -53,6 +53,8 @@ public partial class IPDLoginCOM:IPDBasicImplCOM, IPDLogin
         // registration below reads.
         findServer();
 
+        try
+        {
 		EPPOOLINGSERVERLib.tagEPClientInfo clientinfo = new EPPOOLINGSERVERLib.tagEPClientInfo();
         clientinfo.bstrComputerName = _infoClient.bstrMachine;
 		clientinfo.bstrUserName = iUser;
@@ -67,6 +69,24 @@ public partial class IPDLoginCOM:IPDBasicImplCOM, IPDLogin
 		// registration info.
 		_regInfo = _ipdServer.register(clientinfo);
 		return getClientId();
+        }
+        catch
+        {
+            try
+            {
+                terminate();
+            }
+            catch (PPRIPDException)
+            {
+            }
+            finally
+            {
+                _serverConnection = null;
+                _regInfo = null;
+                _ipdServer = null;
+            }
+            throw;
+        }
 	}
 
     /// <summary>
