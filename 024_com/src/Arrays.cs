@@ -1110,7 +1110,7 @@ namespace com.quavanex.catjwsinfra
 		{
 			// getParent returns null for a path with no parent, and the File constructor will not
 			// take a null path.
-			File returnedFile = new File(file.getParent());
+			File returnedFile = (file.getParent() != null) ? new File(file.getParent()) : null;
 			return returnedFile;
 		}
 
