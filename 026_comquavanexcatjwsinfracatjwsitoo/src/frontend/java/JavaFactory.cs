@@ -414,7 +414,7 @@ namespace com.quavanex.catjwsinfra.catjwsitools.frontend.java
 								if (setter != null)
 								{
 									parameters = setter.getParameterTypes();
-									if (parameters != null && parameters.Length == 1 || !parameters[0].Equals(methods[i].getReturnType()))
+									if (parameters != null && parameters.Length == 1 && parameters[0].Equals(methods[i].getReturnType()))
 										properties.add(new Pair(this, methods[i], setter));
 								}
 							}
@@ -565,7 +565,7 @@ namespace com.quavanex.catjwsinfra.catjwsitools.frontend.java
 			}
 			
 			// Default V5 directory
-			path += File.separator;
+			path = File.separator;
 			// The second search depends on the MkmkOS_VAR environment value. When it is missing,
 			// only the result of the first pass is returned.
 			CATEnvironment cri = CATServiceUtilities.getInstance().getCurrentEnvironment();
