@@ -50,9 +50,9 @@ namespace com.quavanex.catjwsinfra.catjwsitools.frontend.java
         /// <returns>framework and module names separated by a slash</returns>
         public override string ToString()
         {
-            // A null framework name would fail in the StringBuffer constructor rather than reach
-            // the null check below.
-            global::java.lang.StringBuffer buf = new global::java.lang.StringBuffer(this._frameworkName);
+            // A null framework name is appended as "null", the same way as a null module name.
+            global::java.lang.StringBuffer buf = new global::java.lang.StringBuffer();
+            buf.append(this._frameworkName);
             if (buf != null)
             {
                 buf.append("/");
