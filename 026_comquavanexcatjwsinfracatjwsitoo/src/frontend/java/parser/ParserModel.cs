@@ -74,12 +74,13 @@ namespace com.quavanex.catjwsinfra.catjwsitools.frontend.java.parser
 
 				if (javaFile.exists() && javaFile.canRead())
 				{
+					FileInputStream stream = null;
 					try
 					{
 						if (_trace.isActivated())
 							_trace.println("Parsing " + javaFile);
 						
-						FileInputStream stream = new FileInputStream(javaFile);
+						stream = new FileInputStream(javaFile);
 						
 						parserResult = new ParserResult(javaFile);
 						
@@ -106,6 +107,11 @@ namespace com.quavanex.catjwsinfra.catjwsitools.frontend.java.parser
 						Throwable wrappedThrowable = SupportClass.ThrowableWrapper.wrapThrowable(throwable);
 						wrappedThrowable.printStackTrace();
 						MainUtils.assert_(false);
+					}
+					finally
+					{
+						if (stream != null)
+							stream.close();
 					}
 				}
 			}
