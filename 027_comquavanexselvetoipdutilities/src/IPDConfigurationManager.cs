@@ -18,9 +18,10 @@ namespace com.quavanex.selveto.ipdutilities
 		[JavaThrownExceptions("1;com/quavanex/selveto/pprwebbrowser/exception/PPRIPDException;")]
 		public virtual System.String getIconName(com.quavanex.selveto.ipdif.IPDConnector ipdConnector, System.String typeName)
 		{
-			System.Object iconName = "default_tree_icon.gif";
+			System.Object iconName = "default_tree_icon";
 			com.quavanex.selveto.ipdif.IPDType ipdType = getType(ipdConnector, typeName);
-			iconName = ipdType.getProperty(3);
+			if (ipdType != null)
+				iconName = ipdType.getProperty(3);
 			return iconName.ToString() + ".gif";
 		}
 
@@ -200,14 +201,13 @@ namespace com.quavanex.selveto.ipdutilities
 						attVis.setHelpValues(new System.String[]{helpTitle});
 						attVis.setIsVisible(isVisible);
 						attVis.setLocation(new com.quavanex.pprgenericws.pprvisualdef.AttributeLocation(- 1, pageNumber, gnum));
-						// Definitions are bucketed by the attribute's page number, but the group
-						// loop below looks buckets up by group number, so an attribute shows only
-						// where its page number equals some group's number.
-						java.util.Vector ha_groups = (java.util.Vector) attVisDefHashtable.get(System.Convert.ToString(pageNumber));
+						// Definitions are bucketed by the attribute's group number, which the group
+						// loop below uses to look buckets up.
+						java.util.Vector ha_groups = (java.util.Vector) attVisDefHashtable.get(System.Convert.ToString(gnum));
 						if (ha_groups == null)
 						{
 							ha_groups = new java.util.Vector();
-							attVisDefHashtable.put(System.Convert.ToString(pageNumber), ha_groups);
+							attVisDefHashtable.put(System.Convert.ToString(gnum), ha_groups);
 						}
 						ha_groups.addElement(attVis);
 					}
