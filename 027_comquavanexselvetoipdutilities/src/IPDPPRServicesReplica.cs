@@ -255,7 +255,8 @@ namespace com.quavanex.selveto.ipdutilities
 			if (attrDef.getAttributeType().getName().Equals(com.quavanex.catjsystem.catjsyreplica.AttributeType.Relationship.getName()))
 			{
 				com.quavanex.selveto.pprwebbrowser.ipd.IPDInstance[] sourceInstances = (com.quavanex.selveto.pprwebbrowser.ipd.IPDInstance[]) iContainer.getValue(iSource, iAttribute);
-				addChildrenToInstance(iContainer, ioTarget, sourceInstances, iAttribute);
+				if (sourceInstances != null)
+					addChildrenToInstance(iContainer, ioTarget, sourceInstances, iAttribute);
 			}
 			else
 			{
@@ -419,7 +420,7 @@ namespace com.quavanex.selveto.ipdutilities
 		[JavaThrownExceptions( "1;com/quavanex/selveto/pprwebbrowser/exception/PPRReplicaAttributeNotFoundException;" )]
 		public static void  setStringAttribute(com.quavanex.selveto.pprwebbrowser.ipd.IPDReplica iContainer, com.quavanex.selveto.pprwebbrowser.ipd.IPDInstance anInstance, System.String attributeName, System.String aValue)
 		{
-			if (iContainer.getAttribute(anInstance.getClassDef().getName(), attributeName) == null)
+			if (!iContainer.hasAttribute(anInstance.getClassDef().getName(), attributeName))
 				iContainer.createAttribute(anInstance.getClassDef().getName(), attributeName, com.quavanex.catjsystem.catjsyreplica.AttributeType.String);
 			iContainer.setValue(anInstance, attributeName, aValue);
 		}
