@@ -125,8 +125,8 @@ namespace com.quavanex.selveto.ipdutilities
             while (a >= 0) {
                 String cond = tmp.Substring(0, a);
                 int lpos = cond.IndexOf("=", StringComparison.Ordinal);
-                // The stored value keeps the leading '=', so "a = 5" maps "a" to "= 5".
-                if (lpos >= 0) map.put(cond.Substring(0, lpos).Trim(), cond.Substring(lpos, cond.Length - lpos).Trim());
+                // The stored value drops the leading '=', so "a = 5" maps "a" to "5".
+                if (lpos >= 0) map.put(cond.Substring(0, lpos).Trim(), cond.Substring(lpos + 1, cond.Length - lpos - 1).Trim());
                 // Skips the 5 characters of " AND "; when a equals the length the rest is cleared
                 // and the loop ends at the next check.
                 tmp = a < tmp.Length ? tmp.Substring(a + 5) : "";
@@ -229,10 +229,9 @@ namespace com.quavanex.selveto.ipdutilities
         }
         private String extractAttributesString() {
             String sel = extractSelectClause();
-            if (_selPos < 0) return "";
-            // Skips "select" plus one space, 6 characters; the length assumes the select clause
-            // starts at _selPos 0.
-            String attr = _expression.Substring(_selPos + 6, sel.Length - _selPos - 6);
+            if (_selPos < 0 || sel.Length == 0) return "";
+            // Skips "select" plus one space, 6 characters; the select clause starts at _selPos.
+            String attr = _expression.Substring(_selPos + 6, sel.Length - 6);
             return attr.Trim();
         }
         private String getTableString() {
