@@ -56,10 +56,13 @@ namespace com.quavanex.selveto.ipdutilities
         public virtual String addType(String type)
         {
             String parent = "";
-            if (_classdefs.get(type) == null)
+            if (_inheritance.get(type) == null)
             {
-                ClassDef cldef = IPDPPRServicesReplica.getPropertiesClassDef(_connector, _container, type, this);
-                _classdefs.put(type, cldef);
+                if (_classdefs.get(type) == null)
+                {
+                    ClassDef cldef = IPDPPRServicesReplica.getPropertiesClassDef(_connector, _container, type, this);
+                    _classdefs.put(type, cldef);
+                }
                 parent = IPDPPRServicesUtil.getConfigManager().getBaseclassTypeName(_connector, type);
                 _inheritance.put(type, parent);
             } else parent = (String) _inheritance.get(type);
