@@ -211,7 +211,7 @@ namespace com.quavanex.selveto.ipdutilities
          }
          else if ((com.quavanex.catjsystem.catjsyreplica
             .AttributeType.Boolean == aType))
-            val = new java.lang.Boolean(getAttributeBoolean(ipdval));
+            val = new java.lang.Boolean(!flag && getAttributeBoolean(ipdval));
          else if ((com.quavanex.catjsystem.catjsyreplica
             .AttributeType.Integer == aType))
          {
