@@ -69,7 +69,7 @@ namespace PPRLoaderNameSpace
             // GetValue returns the default "" when the value is missing, but null when the key
             // itself is missing. In that case the comparisons below are false and console output
             // stays on. Only the exact lower-case values "0", "false" and "no" turn it off.
-            string val = (string)Registry.GetValue(registryPath, "writetoconsole", "");
+            string val = Convert.ToString(Registry.GetValue(registryPath, "writetoconsole", ""));
             if ( (val == "0") || (val == "false") || (val == "no") )
             {
                 Loader.WriteToConsole = false;
@@ -417,7 +417,7 @@ namespace PPRLoaderNameSpace
                 {
                     xmlFile = arguments[i + 1];
                     importType = "ENOVIA";
-                    AdditionalToken = "-vpm";
+                    AdditionalToken = "-lca";
 
                 }
                 else if (arguments[i].Equals("-abf") && (i + 1 < arguments.Length))
