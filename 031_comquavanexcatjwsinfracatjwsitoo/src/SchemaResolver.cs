@@ -41,7 +41,7 @@ namespace com.quavanex.catjwsinfra.catjwsitools.frontend.wsdl
                 // directly against the base.
                 if(baseUri.Scheme == "file") 
                 {
-                    string path = new Uri(baseUri, relativeUri).AbsolutePath;
+                    string path = Uri.UnescapeDataString(new Uri(baseUri, relativeUri).AbsolutePath);
                     // The path is turned into backslash form because the lookup splits and
                     // searches on backslashes.
                     string newPath = getFileInConcatenation(path.Replace('/','\\'));
