@@ -137,7 +137,7 @@ namespace com.quavanex.catjwsinfra.catjwsitools.frontend.wsdl
                 ServiceDescription serviceDesc = ServiceDescription.Read(new XmlNodeReader(doc));
 
                 // Relative schema imports and includes are resolved against the input path.
-                Map types = processTypes(serviceDesc, new System.Uri(path));
+                Map types = processTypes(serviceDesc, new System.Uri(new System.Uri(System.Environment.CurrentDirectory + System.IO.Path.DirectorySeparatorChar), path));
 
                 // Replaced for every input, so the final model is built by the factory of the last
                 // input, which only knows that input's types. With an empty inputs array this
