@@ -195,8 +195,8 @@ namespace COImport
 
         public void Info(string logLine)
         {
-            // Info lines are dropped at the default Info level; they print only at Trace or Debug.
-            if (m_traceLevel > TraceLevelType.Trace)
+            // Info lines print at the default Info level and at Trace or Debug.
+            if (m_traceLevel > TraceLevelType.Info)
                 return;
             Log(logLine);
         }
