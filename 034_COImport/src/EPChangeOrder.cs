@@ -58,6 +58,7 @@ namespace COImport
                 Uuid = enoviaId;
 
             setParentChangeOrder(parentCO);
+            Status = st;
         }
 
         /// <summary>
@@ -619,7 +620,10 @@ namespace COImport
 
         public List<EPPartInstanceLink> getPartInstances(EPPartInstanceLink.OperationType op)
         {
-            return m_partInstances;
+            if (m_partInstances == null)
+                return null;
+
+            return m_partInstances.FindAll(delegate(EPPartInstanceLink p) { return p.Operation == op; });
         }
 
         /// <summary>
@@ -872,22 +876,28 @@ namespace COImport
             link(m_calcModel);
 
             // Link object to child part instances
-            foreach (EPPartInstanceLink pil in m_partInstances)
+            if (m_partInstances != null)
             {
-                EPPartInstanceProxy pi = pil.getPartInstance();
-                link(pi, pil.Operation);
+                foreach (EPPartInstanceLink pil in m_partInstances)
+                {
+                    EPPartInstanceProxy pi = pil.getPartInstance();
+                    link(pi, pil.Operation);
+                }
+                // Links are cleared after linking, so a second link() call does not repeat them. The
+                // calc-model relation is not cleared.
+                m_partInstances.Clear();
             }
-            // Links are cleared after linking, so a second link() call does not repeat them. The
-            // calc-model relation is not cleared.
-            m_partInstances.Clear();
 
             // Link child change orders
-            foreach (EPChangeOrderLink col in m_childChangeOrders)
+            if (m_childChangeOrders != null)
             {
-                EPChangeOrder co = col.getChangeOrder();
-                link(co);
+                foreach (EPChangeOrderLink col in m_childChangeOrders)
+                {
+                    EPChangeOrder co = col.getChangeOrder();
+                    link(co);
+                }
+                m_childChangeOrders.Clear();
             }
-            m_childChangeOrders.Clear();
         }
 
         public void link(EPCalcModelProxy cm)
