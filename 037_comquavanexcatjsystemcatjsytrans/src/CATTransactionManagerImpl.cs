@@ -184,11 +184,13 @@ namespace com.quavanex.catjsystem.catjsytransaction
    {
     try
     {
-      // Outside a transaction the listener is silently dropped, and any failure below is
-      // swallowed, so callers never learn registration failed.
+      // Outside a transaction the listener is silently dropped; any failure below is
+      // reported to the caller as a CATTransactionException.
       if (ContextUtil.IsInTransaction)
       {
          System.Guid id=ContextUtil.TransactionId;
+         lock (_wrapperTable)
+         {
          CATTransactionListenerWrapper listener=(CATTransactionListenerWrapper)_wrapperTable[id];
          if (listener == null)
          {
@@ -208,16 +210,21 @@ namespace com.quavanex.catjsystem.catjsytransaction
             _wrapperTable[id]=listener;
          }
          listener.addTransactionListener(iListener);
+         }
       }
     }
     catch (System.Exception ignored)
     {
+      throw new CATTransactionException(ignored.Message);
     }
    }
 
 	public virtual void  unregisterTransactionWrapper(System.Guid iTxID)
    {
-		_wrapperTable.Remove(iTxID);
+		lock (_wrapperTable)
+		{
+			_wrapperTable.Remove(iTxID);
+		}
    }
 
 	/// <java-throws><type name="java.lang.Exception"/></java-throws>
