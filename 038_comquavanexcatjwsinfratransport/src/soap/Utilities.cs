@@ -21,10 +21,11 @@ namespace com.quavanex.catjwsinfra.transport.soap
 		///	Returns the mapping between the objets that represent the interface in WSDL and the "Java" ones.
 		///	@param descriptor The descriptor of the interface.
 		/// </summary>
+		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.Synchronized)]
 		public static Map getJavaToWsdlMethodMap(InterfaceDescriptor descriptor)
 		{
-			// Results are cached per descriptor for the life of the process in a static map that
-			// is not synchronized.
+			// Results are cached per descriptor for the life of the process in a static map; the
+			// method is synchronized.
 			Map jmap = (Map) _javaToWsdlMethodMap.get(descriptor);
 
 			if (jmap == null)
@@ -32,9 +33,7 @@ namespace com.quavanex.catjwsinfra.transport.soap
 				IInterface wsdlInterface = descriptor.getInterface();
 
 				jmap = new HashMap();
-				// The map is cached before it is filled, so if an exception is thrown below, a
-				// partly filled map stays cached and later calls return it without checking again.
-				_javaToWsdlMethodMap.put(descriptor, jmap);
+				// The map is cached only after it has been filled.
 
 				// create a method map
 				Map nameMap = new HashMap();
@@ -67,6 +66,8 @@ namespace com.quavanex.catjwsinfra.transport.soap
 
 					jmap.put(methodArr[i], method);
 				}
+
+				_javaToWsdlMethodMap.put(descriptor, jmap);
 			}
 
 			return jmap;
@@ -76,6 +77,7 @@ namespace com.quavanex.catjwsinfra.transport.soap
 		///	Returns the mapping between the objets that represent the interface in WSDL and the "Java" ones.
 		///	@param descriptor The descriptor of the interface.
 		/// </summary>
+		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.Synchronized)]
 		public static Map getWsdlToJavaMethodMap(InterfaceDescriptor descriptor)
 		{
 			// Same build as the other mapping but inverted; two Java overloads with the same name
@@ -87,7 +89,6 @@ namespace com.quavanex.catjwsinfra.transport.soap
 				IInterface wsdlInterface = descriptor.getInterface();
 
 				jmap = new HashMap();
-				_wsdlToJavaMethodMap.put(descriptor, jmap);
 
 				// create a method map
 				Map nameMap = new HashMap();
@@ -117,6 +118,8 @@ namespace com.quavanex.catjwsinfra.transport.soap
 
 					jmap.put(method, methodArr[i]);
 				}
+
+				_wsdlToJavaMethodMap.put(descriptor, jmap);
 			}
 
 			return jmap;
