@@ -60,6 +60,7 @@ namespace com.quavanex.catjwsinfra.transport.soap.literal
 				_xsdReferencedInWSDL = null;
 			_replicaParser = new ReplicaParser();
 			_replicaParser.startDocument();
+			_theReplicaNamespace = null;
 			if (_xsdReferencedInWSDL != null)
 			{
 				// For a schema "Parts" this gives "urn:com:quavanex:plmdataset:Parts".
