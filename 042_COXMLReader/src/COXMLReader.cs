@@ -87,7 +87,7 @@ namespace COXMLReader
 				encrypted = true;								// remember if encrypted or plain XML
 
 			// Common part is to create a FileStream
-			FileStream fs = new FileStream(xmlFile, FileMode.Open);
+			FileStream fs = new FileStream(xmlFile, FileMode.Open, FileAccess.Read, FileShare.Read);
 			if (fs != null)
 			{
 				// We always use XmlTextReader (after decryption!), so need a dummy settings object
@@ -367,8 +367,8 @@ namespace COXMLReader
 				m_currentName = GetAttribute("Name");
 				m_currentAlias = GetAttribute("Alias");
 				m_currentUuid = GetAttribute("Uuid");
-				// An unrecognised Type still overwrites the name, uuid and alias fields. However,
-				// m_currentInstanceType keeps the previous instance's value, and that value is
+				// An unrecognised Type still overwrites the name, uuid and alias fields. The id is
+				// cleared and m_currentInstanceType is set to Unknown, and that value is
 				// returned.
 				if ( m_currentType == "ChangeOrder")
 				{
@@ -389,6 +389,11 @@ namespace COXMLReader
 					m_currentId = m_currentName;
 					Log("Instance: " + m_currentUuid + " VPMProductSpecification=" + m_currentName);
 					m_currentInstanceType = InstanceType.ProductSpecification;
+				}
+				else
+				{
+					m_currentId = "";
+					m_currentInstanceType = InstanceType.Unknown;
 				}
 				return m_currentInstanceType;
 			}
