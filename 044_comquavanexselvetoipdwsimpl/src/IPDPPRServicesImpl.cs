@@ -142,8 +142,8 @@ namespace com.quavanex.selveto.ipdwsimpl {
                 com.quavanex.pprgenericws.Identifier identifier = new com.quavanex.pprgenericws.Identifier();
                 string childId = child.getId();
                 identifier.setIdentifier(com.ms.vjsharp.lang.StringImpl.getBytes(childId));
-                // The identifier is handed back before the commit. A failed commit is ignored, so
-                // the caller still receives it.
+                // The identifier is handed back before the commit. A failed commit clears it again
+                // and returns STATUS_FAIL.
                 oObjectIdentifier.setValue(identifier);
                 // Failures while copying attributes are ignored, so the object is still created
                 // and committed without them.
@@ -157,6 +157,8 @@ namespace com.quavanex.selveto.ipdwsimpl {
                     try {
                         ipdConnector.commitTransaction();
                     } catch (com.quavanex.selveto.pprwebbrowser.exception.PPRIPDException) {
+                        status = com.quavanex.selveto.ipdutilities.Constants.STATUS_FAIL;
+                        oObjectIdentifier.setValue((com.quavanex.pprgenericws.Identifier)null);
                     }
                 } else ipdConnector.rollbackTransaction();
             }
@@ -477,7 +479,7 @@ namespace com.quavanex.selveto.ipdwsimpl {
             while (identifiers.hasMoreElements()) {
                 com.quavanex.pprgenericws.Identifier identifier = (com.quavanex.pprgenericws.Identifier)identifiers.nextElement();
                 com.quavanex.pprgenericws.Status expandStatus = expandObjectInternal(ipdConnector, identifier, iRelationName, iDirection, selparser, iNumberOfLevels, ioResult);
-                if ((object)status != (object)com.quavanex.selveto.ipdutilities.Constants.STATUS_OK) status = expandStatus;
+                if ((object)expandStatus != (object)com.quavanex.selveto.ipdutilities.Constants.STATUS_OK) status = expandStatus;
             }
             return status;
         }
@@ -826,19 +828,15 @@ namespace com.quavanex.selveto.ipdwsimpl {
         /// </summary>
         private static sbyte[] readFile(string iFilePath) {
             java.io.FileInputStream input = new java.io.FileInputStream(iFilePath);
-            java.lang.StringBuffer content = new java.lang.StringBuffer();
+            java.io.ByteArrayOutputStream content = new java.io.ByteArrayOutputStream();
             sbyte[] buffer = new sbyte[1024];
             int bytesRead = input.read(buffer);
             while (-1 < bytesRead) {
-                for (int index = 0; index < bytesRead; index++) {
-                    sbyte[] single = new sbyte[1];
-                    single[0] = buffer[index];
-                    content.append(com.ms.vjsharp.lang.StringImpl.createString(single));
-                }
+                content.write(buffer, 0, bytesRead);
                 bytesRead = input.read(buffer);
             }
             input.close();
-            return com.ms.vjsharp.lang.StringImpl.getBytes(content.ToString());
+            return content.toByteArray();
         }
 
         /// <summary>
