@@ -73,7 +73,7 @@ namespace PPRXMLFileCheckerNameSpace
                     string desc = "";
                     // Each byte becomes one char, so the description is read as single-byte text;
                     // TrimEnd drops trailing whitespace padding.
-                    for (int i = tea.HeaderLength; i < tea.DescriptionLength; ++i)
+                    for (int i = tea.HeaderLength; i < offset; ++i)
                     {
                         desc = desc + (Char)header[i];
                     }
@@ -444,7 +444,7 @@ namespace PPRXMLFileCheckerNameSpace
                 return description;
             }
 
-            for (int i = tea.HeaderLength; i < tea.DescriptionLength; ++i)
+            for (int i = tea.HeaderLength; i < offset; ++i)
             {
                 description = description + (Char)header[i];
             }
