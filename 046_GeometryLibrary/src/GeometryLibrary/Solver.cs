@@ -317,9 +317,13 @@ namespace GeometryLibrary
 
                 foreach (Vector2D redundantPoint in comp.getRedundantPoints())
                 {
-                    // Remove uses Vector2D.Equals, so it drops the first point within tolerance,
-                    // which may differ from the recorded instance.
-                    listOfPoints.Remove(redundantPoint);
+                    // IndexOf uses Vector2D.Equals, so it finds the first point within tolerance
+                    // after the pivot, which may differ from the recorded instance.
+                    int redundantIdx = listOfPoints.IndexOf(redundantPoint, 1);
+                    if (redundantIdx >= 0)
+                    {
+                        listOfPoints.RemoveAt(redundantIdx);
+                    }
                 }
 
                 // After the reverse, getNextPoint takes from the end of the list, so points come
@@ -424,8 +428,8 @@ namespace GeometryLibrary
                     }
                     else
                     {
-                        // Orders points by their angle around the pivot; collinear pairs compare
-                        // equal and the closer one is marked redundant.
+                        // Orders points by their angle around the pivot; collinear pairs are
+                        // ordered by distance and the closer one is marked redundant.
                         relation = Solver.getOrientationOfPoint(pivot, vectorB, vectorA);
 
                         relation *= -1; //inverse relation sign that it behaves like the compareTo() function of java
@@ -439,10 +443,12 @@ namespace GeometryLibrary
                             if (distA < distB)
                             {
                                 redundantPoints.Add(vectorA);
+                                relation = -1;
                             }
                             else
                             {
                                 redundantPoints.Add(vectorB);
+                                relation = distA > distB ? 1 : 0;
                             }
                         }
                     }
