@@ -34,14 +34,12 @@ namespace GeometryLibrary
         }
 
         /// <summary>
-        /// Truncates to int so that coordinates equal within the tolerance of Equals usually hash
-        /// alike, e.g. (3.2, 5.9) gives 3 ^ 5 = 6.
+        /// Returns a constant, since Equals uses a tolerance and no coordinate-based hash keeps
+        /// every pair of points that Equals treats as equal in the same bucket.
         /// </summary>
         public override int GetHashCode()
         {
-            int a = (int) X;
-            int b = (int) Y;
-            return a ^ b;
+            return 0;
         }
 
         public override bool Equals(Object obj)
