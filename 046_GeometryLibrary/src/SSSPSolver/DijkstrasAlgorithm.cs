@@ -31,6 +31,7 @@ namespace SSSPSolver
             foreach (CheckPoint node in map.GetNodes())
             {
                 node.BestCostSoFar = Double.MaxValue;
+                node.ClosestPredecessor = null;
 
             }
             int nodeCount = map.GetNodeCount();
