@@ -80,7 +80,10 @@ namespace TEACryptoServices
         public int TransformBlock(byte[] inputBuffer, int inputOffset, int inputCount, byte[] outputBuffer, int outputOffset)
         {
             int nOutLen = (inputCount / 8) * 8;
-            decodeBuffer(inputBuffer, outputBuffer, (uint)nOutLen);
+            byte[] tmp = new byte[nOutLen];
+            Buffer.BlockCopy(inputBuffer, inputOffset, tmp, 0, nOutLen);
+            decodeBuffer(tmp, tmp, (uint)nOutLen);
+            Buffer.BlockCopy(tmp, 0, outputBuffer, outputOffset, nOutLen);
             return nOutLen;
         }
         public byte[] TransformFinalBlock(byte[] inputBuffer, int inputOffset, int inputCount)
@@ -88,7 +91,8 @@ namespace TEACryptoServices
             int nOutLen = (inputCount / 8) * 8;
             byte[] outputBuffer = new Byte[inputCount];
             if (inputCount == 0) return outputBuffer;
-            decodeBuffer(inputBuffer, outputBuffer, (uint)nOutLen);
+            Buffer.BlockCopy(inputBuffer, inputOffset, outputBuffer, 0, inputCount);
+            decodeBuffer(outputBuffer, outputBuffer, (uint)nOutLen);
             return outputBuffer;
         }
         public string GetTEAHeader()
