@@ -80,5 +80,31 @@ namespace PPRGenericWS.Tests
             finally { OldReplica.setSchemaLocation(null); }
             Assert.Equal(due.getTime(), ((java.util.Date)read.getModels().getItem("step").getInstances().getItem(0).getValue("due")).getTime());
         }
+
+        [Fact]
+        public void IndentedReplicaWithAComposedInstanceReadsBack()
+        {
+            Replica replica = new Replica("KIT");
+            ClassDef part = replica.createClassDef("part");
+            part.getAttributes().add(new AttributeDef("name", AttributeType.String));
+            ClassDef kit = replica.createClassDef("kit");
+            AttributeDef holds = new AttributeDef("holds", AttributeType.Relationship);
+            holds.setCompositionMode(true);
+            kit.getAttributes().add(holds);
+            Instance wheel = part.createInstance();
+            wheel.setValue(0, "wheel");
+            kit.createInstance().setValue(0, wheel);
+            OldReplica old = com.quavanex.pprgenericws.pprreplica.ReplicaMigration.fromNewToOld(replica);
+            string dir = System.IO.Path.Combine(System.IO.Path.GetTempPath(), "replica-" + System.Guid.NewGuid().ToString("N"));
+            System.IO.Directory.CreateDirectory(dir);
+            System.IO.File.WriteAllText(System.IO.Path.Combine(dir, "KIT.xsd"), old.getXsd());
+
+            OldReplica.setSchemaLocation(dir);
+            OldReplica read = new OldReplica();
+            try { com.quavanex.catjsystem.catjsyxmlparser.XmlParserStuff.extract(read, new java.io.StringReader(old.getXml(false)), false, true); }
+            finally { OldReplica.setSchemaLocation(null); }
+            com.quavanex.pprgenericws.pprreplica.Instance held = (com.quavanex.pprgenericws.pprreplica.Instance)read.getModels().getItem("kit").getInstances().getItem(0).getValue("holds");
+            Assert.Equal("wheel", held.getValue("name"));
+        }
     }
 }
