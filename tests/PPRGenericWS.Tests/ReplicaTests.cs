@@ -106,5 +106,40 @@ namespace PPRGenericWS.Tests
             com.quavanex.pprgenericws.pprreplica.Instance held = (com.quavanex.pprgenericws.pprreplica.Instance)read.getModels().getItem("kit").getInstances().getItem(0).getValue("holds");
             Assert.Equal("wheel", held.getValue("name"));
         }
+
+        [Fact]
+        public void CommitRemovesAdjacentDeletedInstances()
+        {
+            OldReplica old = com.quavanex.pprgenericws.pprreplica.ReplicaMigration.fromNewToOld(Parts());
+            com.quavanex.pprgenericws.pprreplica.Model parts = old.getModels().getItem("ergocompbase");
+            parts.createInstance();
+            parts.getInstances().remove(0);
+            parts.getInstances().remove(1);
+            old.commit();
+            Assert.Equal(1, parts.getInstances().getCount());
+            Assert.False(parts.getInstances().getItem(0).isDeleted());
+        }
+
+        [Fact]
+        public void SubclassListedBeforeItsSuperclassIsMigratedOnce()
+        {
+            OldReplica old = new OldReplica("CHAIN");
+            com.quavanex.pprgenericws.pprreplica.Model[] chain = new com.quavanex.pprgenericws.pprreplica.Model[3];
+            string[] names = { "base", "middle", "leaf" };
+            for (int i = 0; i < 3; i++)
+            {
+                com.quavanex.pprgenericws.pprreplica.ClassDef classDef = new com.quavanex.pprgenericws.pprreplica.ClassDef(names[i]);
+                if (i > 0)
+                    classDef.setSuperName(names[i - 1]);
+                chain[i] = new com.quavanex.pprgenericws.pprreplica.Model(classDef);
+            }
+            for (int i = 2; i >= 0; i--)
+                old.getModels().append(chain[i]);
+            foreach (com.quavanex.pprgenericws.pprreplica.Model model in chain)
+                model.verify();
+
+            Replica migrated = com.quavanex.pprgenericws.pprreplica.ReplicaMigration.fromOldToNew(old);
+            Assert.Equal(3, migrated.getClasses().getCount());
+        }
     }
 }
