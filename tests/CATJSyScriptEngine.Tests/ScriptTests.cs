@@ -37,6 +37,12 @@ namespace CATJSyScriptEngine.Tests
         }
 
         [Fact]
+        public void BlockInBracesRuns()
+        {
+            Assert.Equal("in", Run("{\n  keep(\"in\");\n}\n").Last);
+        }
+
+        [Fact]
         public void UnknownFunctionIsAnError()
         {
             var error = Assert.Throws<CATScriptError>(() => Run("nothere(1);\n"));
