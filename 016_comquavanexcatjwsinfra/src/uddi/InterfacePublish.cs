@@ -102,9 +102,9 @@ namespace com.quavanex.catjwsinfra.uddi
             }
             UddiFactory l_factory = connection.getFactory();
             ITModel l_tModel = l_factory.createTModel(portTypeLocalName);
-            // An empty key asks the registry to create a new tModel. Even with overwrite set, the
-            // existing key is not reused here, so the earlier tModel is not replaced by this save.
-            l_tModel.setTModelKey("");
+            // An empty key asks the registry to create a new tModel. With overwrite set, the
+            // existing key is reused, so the earlier tModel is replaced by this save.
+            l_tModel.setTModelKey(portTypeTModelKey != null ? portTypeTModelKey : "");
             IOverviewDoc overviewDoc = l_factory.createOverviewDoc();
             overviewDoc.setOverviewURL(wsdlInterfDocUrl);
             TraceUtils.traceInfo(Utils.getTrace(), "overviewDoc URL: " + wsdlInterfDocUrl);
@@ -163,7 +163,7 @@ namespace com.quavanex.catjwsinfra.uddi
             }
             UddiFactory l_factory = connection.getFactory();
             ITModel l_tModel = l_factory.createTModel(bindingLocalName);
-            l_tModel.setTModelKey("");
+            l_tModel.setTModelKey(bindingTModelKey != null ? bindingTModelKey : "");
             IOverviewDoc overviewDoc = l_factory.createOverviewDoc();
             TraceUtils.traceInfo(Utils.getTrace(), "overviewDoc URL: " + wsdlInterfDocUrl);
             overviewDoc.setOverviewURL(wsdlInterfDocUrl);
