@@ -49,5 +49,27 @@ namespace CATJWSInfraTransport.Tests
                 java.lang.System.getProperties().remove("CATJWS_SIMULATION_SERVER");
             }
         }
+
+        [Fact]
+        public void ServerManagerReplyInTwoPiecesGivesTheWholeClientId()
+        {
+            System.Net.Sockets.TcpListener manager = new System.Net.Sockets.TcpListener(System.Net.IPAddress.Loopback, 0);
+            manager.Start();
+            System.Threading.Tasks.Task.Run(() =>
+            {
+                using (System.Net.Sockets.TcpClient client = manager.AcceptTcpClient())
+                {
+                    System.IO.StreamReader request = new System.IO.StreamReader(client.GetStream());
+                    while (request.ReadLine().Length > 0) { }
+                    byte[] head = System.Text.Encoding.ASCII.GetBytes("HTTP/1.1 200 OK\r\nContent-Length: 27\r\n\r\n<HTML>clientId=");
+                    client.GetStream().Write(head, 0, head.Length);
+                    System.Threading.Thread.Sleep(300);
+                    byte[] rest = System.Text.Encoding.ASCII.GetBytes("00042</HTML>");
+                    client.GetStream().Write(rest, 0, rest.Length);
+                }
+            });
+            Assert.Equal("00042", new ServerManagerClient("127.0.0.1", ((System.Net.IPEndPoint)manager.LocalEndpoint).Port).authenticate("admin", "admin", false));
+            manager.Stop();
+        }
     }
 }
