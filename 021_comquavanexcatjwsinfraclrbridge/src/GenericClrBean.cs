@@ -48,9 +48,10 @@ namespace com.quavanex.catjwsinfra.clrbridge
 	                if ( (method.Name.StartsWith("get") && (method.GetParameters().Length == 0) && (!method.ReturnType.Equals(typeof(void)))) ||
 	                     (method.Name.StartsWith("set") && (method.GetParameters().Length == 1) && (method.ReturnType.Equals(typeof(void)))) )
 	                {
-	                    // The table is keyed by name, so two matching overloads with the same name
-	                    // make Add throw.
-	                    methodTable.Add(method.Name, method);
+	                    // The table is keyed by name; of two matching overloads with the same name
+	                    // only the first found is kept.
+	                    if (!methodTable.ContainsKey(method.Name))
+	                        methodTable.Add(method.Name, method);
 	                    ClrConverter.createConvertersForMethod(method);
 	                }
 	            }
@@ -76,7 +77,8 @@ namespace com.quavanex.catjwsinfra.clrbridge
 	                        if ( (method.Name.StartsWith("get") && (method.GetParameters().Length == 0) && (!method.ReturnType.Equals(typeof(void)))) ||
 	                            (method.Name.StartsWith("set") && (method.GetParameters().Length == 1) && (method.ReturnType.Equals(typeof(void)))) )
 	                        {
-	                            methodTable.Add(method.Name, method);
+	                            if (!methodTable.ContainsKey(method.Name))
+	                                methodTable.Add(method.Name, method);
 	                            if ( _trace.isActivated() )
 	                                _trace.println("Registering C# method: " + method);
 	                        }
