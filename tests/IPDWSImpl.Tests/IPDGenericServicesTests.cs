@@ -1,5 +1,6 @@
 using System;
 using System.IO;
+using System.Linq;
 using com.ms.vjsharp.lang;
 using com.quavanex.catjsystem;
 using com.quavanex.catjsystem.catjsyenv;
@@ -154,6 +155,20 @@ namespace IPDWSImpl.Tests
             PPRGroupDefinition group = display.getValue().getPages()[0].getGroups()[0];
             Assert.Equal("General", group.getName());
             Assert.Equal(new[] { "name", "nameshort" }, Array.ConvertAll(group.getAttributes(), a => a.getName()));
+        }
+
+        [Fact]
+        public void DisplayDefinitionPutsEachAttributeIntoItsGroup()
+        {
+            File.WriteAllText(db, File.ReadAllText(db).Replace(
+                "<property id=\"11\">1</property><property id=\"16\">1</property><property id=\"17\">ergoproject.nameshort</property></attribute>",
+                "<property id=\"11\">2</property><property id=\"16\">1</property><property id=\"17\">ergoproject.nameshort</property></attribute>"
+                + "<group name=\"More\"><property id=\"2\">2</property><property id=\"5\">1</property></group>"));
+            Login();
+            PPRDisplayDefinitionHolder display = new PPRDisplayDefinitionHolder();
+            ws.getAttributesDisplayDefinition(token, new ClassIdentifier("ergoproject", StringImpl.getBytes("ergoproject")), new ClassIdentifier[0], new ModeClause("MODIFY"), new ReplicaHolder(), display);
+            PPRGroupDefinition[] groups = display.getValue().getPages()[0].getGroups();
+            Assert.Equal(new[] { "General: name", "More: nameshort" }, Array.ConvertAll(groups, g => g.getName() + ": " + string.Join(",", Array.ConvertAll(g.getAttributes(), a => a.getName()))).OrderBy(x => x));
         }
 
         [Fact]
