@@ -34,7 +34,7 @@ namespace COXMLReader
 				FileStream xmlStream;
 				try
 				{
-					xmlStream = new FileStream(xmlFile, FileMode.Open);
+					xmlStream = new FileStream(xmlFile, FileMode.Open, FileAccess.Read, FileShare.Read);
 				}
 				catch
 				{
@@ -283,7 +283,7 @@ namespace COXMLReader
 			FileStream xmlStream;
 			try
 			{
-				xmlStream = new FileStream(xmlFile, FileMode.Open);
+				xmlStream = new FileStream(xmlFile, FileMode.Open, FileAccess.Read, FileShare.Read);
 			}
 			catch
 			{
@@ -332,7 +332,7 @@ namespace COXMLReader
 			FileStream xmlStream;
 			try
 			{
-				xmlStream = new FileStream(xmlFile, FileMode.Open);
+				xmlStream = new FileStream(xmlFile, FileMode.Open, FileAccess.Read, FileShare.Read);
 			}
 			catch
 			{
@@ -421,7 +421,7 @@ namespace COXMLReader
 			FileStream xmlStream;
 			try
 			{
-				xmlStream = new FileStream(xmlFile, FileMode.Open);
+				xmlStream = new FileStream(xmlFile, FileMode.Open, FileAccess.Read, FileShare.Read);
 			}
 			catch
 			{
