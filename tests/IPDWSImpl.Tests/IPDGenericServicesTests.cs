@@ -172,6 +172,23 @@ namespace IPDWSImpl.Tests
         }
 
         [Fact]
+        public void DocumentStreamHoldsTheBytesOfTheFile()
+        {
+            Login();
+            string dir = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName());
+            Directory.CreateDirectory(dir);
+            byte[] bytes = new byte[256];
+            for (int i = 0; i < bytes.Length; i++) bytes[i] = (byte)i;
+            File.WriteAllBytes(Path.Combine(dir, "part.model"), bytes);
+            com.quavanex.selveto.ipdif.IPDConnector connector = IPDPPRServicesUtil.getIPDConnectorCatEx(token);
+            connector.writeGlobalData("graphic_editor", "product_cadpath", dir);
+            connector.findBdoById(P1).setAttribute("cadfile", "part.model");
+            ReplicaHolder document = new ReplicaHolder();
+            ws.getDocumentStream1(token, Id(P1), new MimeInfoHolder(), document);
+            Assert.Equal(bytes, Array.ConvertAll((sbyte[])Instances(document.getValue(), "Stream")[0].getValue("Datas"), b => (byte)b));
+        }
+
+        [Fact]
         public void CreateUpdateAndDeleteAreWrittenToTheDatabaseFile()
         {
             Login();
