@@ -192,6 +192,7 @@ namespace com.quavanex.catjwsnameserver.catjwsservicedirectoryui
                             oKeys[p++] = key;
                         n++;
                     }
+                    System.Array.Sort(oKeys, 0, p);
                 }
                 else
                 {
@@ -209,8 +210,8 @@ namespace com.quavanex.catjwsnameserver.catjwsservicedirectoryui
                             n++;
                         }
                     }
+                    System.Array.Sort(oKeys, 0, p);
                 }
-                SortUtility.sort(oKeys);
             }
         }
         
