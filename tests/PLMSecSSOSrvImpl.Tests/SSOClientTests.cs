@@ -57,5 +57,17 @@ namespace PLMSecSSOSrvImpl.Tests
             Assert.Contains("PDM", export);
             Assert.Contains("site1", export);
         }
+
+        [Fact]
+        public void ExportedPasswordWithXmlCharactersImportsUnchanged()
+        {
+            Session();
+            SSOServerImpl server = new SSOServerImpl();
+            server.setUserCredentials("PDM", "site1", new[] { Credential("password", "p&ss<w>\"rd'") }, true);
+            string export = server.exportUserCredentials(new[] { "alice" });
+            server.unsetUserCredentials("alice", "PDM", "site1");
+            server.importCredentials(export);
+            Assert.Equal("p&ss<w>\"rd'", server.getUserCredentials("PDM", "site1")[0].getCredentialValue());
+        }
     }
 }
