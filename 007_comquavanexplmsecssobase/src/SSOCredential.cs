@@ -100,7 +100,7 @@ namespace com.quavanex.plmsecssobase
 			return sb.ToString();
 		}
 
-		private static System.String escapeXml(System.String iValue)
+		internal static System.String escapeXml(System.String iValue)
 		{
 			if (iValue == null)
 				return null;

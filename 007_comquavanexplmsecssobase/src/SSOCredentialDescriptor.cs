@@ -93,8 +93,8 @@ namespace com.quavanex.plmsecssobase
 			
 			
 			// Written as a self-closing element with the flags as "true" or "false", matching what
-			// SSOCredential.readFromXMLNode parses; other values are not escaped.
-			sb.append("<SSOCredentialDescriptor name=\"" + getName() + "\" " + "type=\"" + getType() + "\" " + "validator=\"" + getValidator() + "\" " + "passwordState=\"" + (getPasswordState() ? "true" : "false") + "\" " + "hiddenState=\"" + (getHiddenState() ? "true" : "false") + "\"/>");
+			// SSOCredential.readFromXMLNode parses; the other values are escaped for XML.
+			sb.append("<SSOCredentialDescriptor name=\"" + SSOCredential.escapeXml(getName()) + "\" " + "type=\"" + SSOCredential.escapeXml(getType()) + "\" " + "validator=\"" + SSOCredential.escapeXml(getValidator()) + "\" " + "passwordState=\"" + (getPasswordState() ? "true" : "false") + "\" " + "hiddenState=\"" + (getHiddenState() ? "true" : "false") + "\"/>");
 			
 			return sb.ToString();
 		}
