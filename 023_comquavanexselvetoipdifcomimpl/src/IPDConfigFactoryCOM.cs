@@ -60,9 +60,9 @@ namespace com.quavanex.selveto.ipdifcomimpl
 				// implement it, an InvalidCastException is thrown here, which is not converted
 				// into a PPRIPDException.
 				IEPConfigFactory factory =(IEPConfigFactory)_factory;
-				// The server result is wrapped without a null check, so this code does not itself
-				// return null when the type is missing.
-				return new IPDTypeCOM(getClientID(), factory.GetType(typeName, configuration));
+				// A type the server does not know gives null.
+				IEPType type = factory.GetType(typeName, configuration);
+				return type == null ? null : new IPDTypeCOM(getClientID(), type);
 			}
 			catch (System.Runtime.InteropServices.COMException ex)
 			{
