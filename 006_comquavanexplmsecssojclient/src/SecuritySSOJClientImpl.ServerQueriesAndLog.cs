@@ -1,5 +1,5 @@
 // The members of SecuritySSOJClientImpl that the conversion left out, written from their callers in
-// SecuritySSOJClientImpl.java.cs (getLogContentProvider, sendLog, getDefaultInstanceName) and from the interfaces it
+// SecuritySSOJClientImpl.cs (getLogContentProvider, sendLog, getDefaultInstanceName) and from the interfaces it
 // implements (022 SecuritySSOIJClient, catjsyhttp.ISerializable).
 using com.quavanex.plmsecssobase;
 using com.quavanex.plmsecssoserver.plmsessosrvinterfaces;
