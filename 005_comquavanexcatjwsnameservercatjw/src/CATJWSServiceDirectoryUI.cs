@@ -31,16 +31,14 @@ namespace com.quavanex.catjwsnameserver.catjwsservicedirectoryui
 		[com.ms.vjsharp.cor.JavaThrownExceptions("1;java/lang/CloneNotSupportedException;")]
 		unsafe public virtual object MemberwiseClone()
 		{
-			object tmp0 = this;
-			com.ms.vjsharp.lang.ObjectImpl.clone(tmp0);
+			com.ms.vjsharp.lang.ObjectImpl.clone(this);
 			return base.MemberwiseClone();
 		}
 		
 		[com.ms.vjsharp.cor.JavaFlags(4227073)]
 		unsafe public override string ToString()
 		{
-			object tmp0 = this;
-			return com.ms.vjsharp.lang.ObjectImpl.jloToString(tmp0);
+			return com.ms.vjsharp.lang.ObjectImpl.jloToString(this);
 		}
 	}
 	
@@ -220,16 +218,14 @@ namespace com.quavanex.catjwsnameserver.catjwsservicedirectoryui
 		[com.ms.vjsharp.cor.JavaThrownExceptions("1;java/lang/CloneNotSupportedException;")]
 		unsafe public override object MemberwiseClone()
 		{
-			object tmp0 = this;
-			com.ms.vjsharp.lang.ObjectImpl.clone(tmp0);
+			com.ms.vjsharp.lang.ObjectImpl.clone(this);
 			return base.MemberwiseClone();
 		}
 		
 		[com.ms.vjsharp.cor.JavaFlags(4227073)]
 		unsafe public override string ToString()
 		{
-			object tmp0 = this;
-			return com.ms.vjsharp.lang.ObjectImpl.jloToString(tmp0);
+			return com.ms.vjsharp.lang.ObjectImpl.jloToString(this);
 		}
 	}
 	
@@ -380,8 +376,7 @@ namespace com.quavanex.catjwsnameserver.catjwsservicedirectoryui
 		[com.ms.vjsharp.cor.JavaFlags(4227077)]
 		unsafe public override object MemberwiseClone()
 		{
-			object tmp0 = this;
-			com.ms.vjsharp.lang.ObjectImpl.clone(tmp0);
+			com.ms.vjsharp.lang.ObjectImpl.clone(this);
 			return base.MemberwiseClone();
 		}
 	}
@@ -650,8 +645,7 @@ namespace com.quavanex.catjwsnameserver.catjwsservicedirectoryui
 		[com.ms.vjsharp.cor.JavaThrownExceptions("1;java/lang/CloneNotSupportedException;")]
 		unsafe public override object MemberwiseClone()
 		{
-			object tmp0 = this;
-			com.ms.vjsharp.lang.ObjectImpl.clone(tmp0);
+			com.ms.vjsharp.lang.ObjectImpl.clone(this);
 			return base.MemberwiseClone();
 		}
 	}
@@ -767,8 +761,7 @@ namespace com.quavanex.catjwsnameserver.catjwsservicedirectoryui
 		[com.ms.vjsharp.cor.JavaFlags(4227077)]
 		unsafe public override object MemberwiseClone()
 		{
-			object tmp0 = this;
-			com.ms.vjsharp.lang.ObjectImpl.clone(tmp0);
+			com.ms.vjsharp.lang.ObjectImpl.clone(this);
 			return base.MemberwiseClone();
 		}
 	}
