@@ -182,9 +182,9 @@ namespace com.quavanex.catjwsnameserver.catjwsservicedirectoryui
 					System.String key = oKeys[index];
 					if (key != null)
 					{
-						int j2 = key.IndexOf(';');
-						if (j2 != - 1)
-							oKeys[index] = key.Substring(j2 + 1);
+						int separator = key.IndexOf(';');
+						if (separator != - 1)
+							oKeys[index] = key.Substring(separator + 1);
 					}
 				}
 			}
@@ -272,8 +272,8 @@ namespace com.quavanex.catjwsnameserver.catjwsservicedirectoryui
 				// The inquiry tab stays visible only when this environment value, trimmed, equals
 				// "true" ignoring case. Any other value, or no environment at all, removes the
 				// tab.
-				System.String value_Renamed = env.getValue("UnlockServiceDirectoryPane", "");
-				if (StringImpl.equalsIgnoreCase(StringImpl.trim(value_Renamed), "true"))
+				System.String unlockValue = env.getValue("UnlockServiceDirectoryPane", "");
+				if (StringImpl.equalsIgnoreCase(StringImpl.trim(unlockValue), "true"))
 					lockPane = false;
 			}
 			
