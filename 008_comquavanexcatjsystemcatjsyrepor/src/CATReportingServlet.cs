@@ -37,11 +37,11 @@ namespace com.quavanex.catjsystem.catjsyreporting {
 		/// can be written after it.
 		/// </summary>
 		private void writeError(CATServletRequest iRequest, string iMessage) {
-			java.io.OutputStream out_Renamed = iRequest.getOutput();
+			java.io.OutputStream output = iRequest.getOutput();
 			sbyte[] messageResponse = com.ms.vjsharp.lang.StringImpl.getBytes(iMessage);
-			out_Renamed.write(messageResponse);
-			out_Renamed.flush();
-			out_Renamed.close();
+			output.write(messageResponse);
+			output.flush();
+			output.close();
 		}
 	}
 }
