@@ -203,28 +203,28 @@ namespace com.quavanex.catjsystem.catjsymonitor
 						if (i > 0)
 							sb.Append('\n');
 						FieldInformation fi = fields[i];
-						System.Object value_ = fi.field.GetValue(o);
-						if (value_ == null || fi.bPrimitive)
+						System.Object value = fi.field.GetValue(o);
+						if (value == null || fi.bPrimitive)
 						{
 							sb.Append("-1");
 							sb.Append(",").Append(fi.completeName);
 							sb.Append(",");
-							if (value_ == null)
+							if (value == null)
 								sb.Append("unull");
 							else
 							{
 								sb.Append('t');
-								sb.Append(encode(value_.ToString()));
+								sb.Append(encode(value.ToString()));
 							}
 						}
 						else
 						{
-							int dims = (!value_.GetType().IsArray ? - 1 : ((System.Array) value_).Length);
-							sb.Append((dims != 0?registerObject(value_):- 1));
+							int dims = (!value.GetType().IsArray ? - 1 : ((System.Array) value).Length);
+							sb.Append((dims != 0?registerObject(value):- 1));
 							sb.Append(",").Append(fi.completeName);
 							sb.Append(",").Append('u'); // not set if primitive/null 
-							sb.Append(demangle(value_.GetType().FullName, dims));
-							System.String extra = getExtra(value_);
+							sb.Append(demangle(value.GetType().FullName, dims));
+							System.String extra = getExtra(value);
 							if (extra != null)
 							{
 								sb.Append(",t");
@@ -321,13 +321,13 @@ namespace com.quavanex.catjsystem.catjsymonitor
             }
 			// parameterValues must be at least as long as parameterTypes, since types[j] is read
 			// for each value.
-			object[] params_ = new object[parameterValues.Length];
-			for (int j = 0; j < params_.Length; j++)
+			object[] arguments = new object[parameterValues.Length];
+			for (int j = 0; j < arguments.Length; j++)
                 if (types[j] == typeof(System.String))
-                    params_[j] = parameterValues[j];
+                    arguments[j] = parameterValues[j];
                 else if (types[j].IsPrimitive)
 				{
-					params_[j] = Convert.ChangeType(parameterValues[j],types[j]);
+					arguments[j] = Convert.ChangeType(parameterValues[j],types[j]);
                 }
 				else
 				{
@@ -336,17 +336,17 @@ namespace com.quavanex.catjsystem.catjsymonitor
 					if (constructor != null)
 					{
 						object[] methodParams = new object[] { parameterValues[j] };
-					    params_[j] = constructor.Invoke(methodParams);
+					    arguments[j] = constructor.Invoke(methodParams);
 					}
 					else
 						throw new java.lang.Exception("cannot instantiate " + types[j].FullName + " from " + parameterValues[j]);
 				}
 
 			MethodInfo[] methods = reference.GetType().GetMethods(BindingFlags.Instance | BindingFlags.Public | BindingFlags.NonPublic | BindingFlags.FlattenHierarchy);
-			for (int i_ = 0; i_ < methods.Length; i_++)
-				if (methods[i_].Name.Equals(methodName))
+			for (int i = 0; i < methods.Length; i++)
+				if (methods[i].Name.Equals(methodName))
 				{
-					ParameterInfo[] infos = methods[i_].GetParameters();
+					ParameterInfo[] infos = methods[i].GetParameters();
                     if (infos.Length == types.Length)
                     {
                         bool ok = true;
@@ -358,7 +358,7 @@ namespace com.quavanex.catjsystem.catjsymonitor
                             }
                         if (ok)
                         {
-                            object output = methods[i_].Invoke(reference, params_);
+                            object output = methods[i].Invoke(reference, arguments);
                             return (output != null ? output.ToString() : null);
                         }
                     }
