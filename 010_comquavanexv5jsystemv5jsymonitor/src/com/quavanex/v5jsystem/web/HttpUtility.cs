@@ -14,16 +14,12 @@ namespace com.quavanex.v5jsystem.web
 		/// </summary>
 		public static System.String URLencode(System.String iInput)
 		{
-			System.String str_Ret;
-			str_Ret = System.Web.HttpUtility.UrlEncode(iInput);
-			return str_Ret;
+			return System.Web.HttpUtility.UrlEncode(iInput);
 		}
 		
 		public static System.String URLdecode(System.String iInput)
 		{
-			System.String str_Ret;
-			str_Ret = System.Web.HttpUtility.UrlDecode(iInput);
-			return str_Ret;
+			return System.Web.HttpUtility.UrlDecode(iInput);
 		}
 		
 		public static System.String getUTF8Alias()
