@@ -61,21 +61,21 @@ namespace com.quavanex.catjwsnameserver.catjwsservicedirectoryui
 					TraceUtils.traceError(ServiceDirectoryController.SERVICE_DIRECTORY_TRACE, "Unable to read Service Directory remote server settings");
 					TraceUtils.traceException(ServiceDirectoryController.SERVICE_DIRECTORY_TRACE, ex);
 				}
-				remotePassword = (remotePassword == null) ? (System.String) null : com.ms.vjsharp.lang.StringImpl.createString(CATBase64Utils.decode(remotePassword));// decode password
-				trustStorePassword = (trustStorePassword == null) ? (System.String) null : com.ms.vjsharp.lang.StringImpl.createString(CATBase64Utils.decode(trustStorePassword));// decode password
-				keyStorePassword = (keyStorePassword == null) ? (System.String) null : com.ms.vjsharp.lang.StringImpl.createString(CATBase64Utils.decode(keyStorePassword));// decode password
-				proxyPassword = (proxyPassword == null) ? (System.String) null : com.ms.vjsharp.lang.StringImpl.createString(CATBase64Utils.decode(proxyPassword));// decode password
+				remotePassword = (remotePassword == null) ? null : com.ms.vjsharp.lang.StringImpl.createString(CATBase64Utils.decode(remotePassword));// decode password
+				trustStorePassword = (trustStorePassword == null) ? null : com.ms.vjsharp.lang.StringImpl.createString(CATBase64Utils.decode(trustStorePassword));// decode password
+				keyStorePassword = (keyStorePassword == null) ? null : com.ms.vjsharp.lang.StringImpl.createString(CATBase64Utils.decode(keyStorePassword));// decode password
+				proxyPassword = (proxyPassword == null) ? null : com.ms.vjsharp.lang.StringImpl.createString(CATBase64Utils.decode(proxyPassword));// decode password
 				
 				//------------------------
 				// update UI fields
 				//------------------------
-				_textFieldPublishUri.setText((serverUri == null)?"":(System.String) serverUri);
-				_textFieldRemoteUsername.setText((remoteUsername == null)?"":(System.String) remoteUsername);
-				_textFieldRemotePassword.setText((remotePassword == null)?"":(System.String) remotePassword);
-				_textFieldTrustStorePassword.setText((trustStorePassword == null)?"":(System.String) trustStorePassword);
-				_textFieldKeyStorePassword.setText((keyStorePassword == null)?"":(System.String) keyStorePassword);
-				_textFieldProxyUsername.setText((proxyUsername == null)?"":(System.String) proxyUsername);
-				_textFieldProxyPassword.setText((proxyPassword == null)?"":(System.String) proxyPassword);
+				_textFieldPublishUri.setText((serverUri == null)?"":serverUri);
+				_textFieldRemoteUsername.setText((remoteUsername == null)?"":remoteUsername);
+				_textFieldRemotePassword.setText((remotePassword == null)?"":remotePassword);
+				_textFieldTrustStorePassword.setText((trustStorePassword == null)?"":trustStorePassword);
+				_textFieldKeyStorePassword.setText((keyStorePassword == null)?"":keyStorePassword);
+				_textFieldProxyUsername.setText((proxyUsername == null)?"":proxyUsername);
+				_textFieldProxyPassword.setText((proxyPassword == null)?"":proxyPassword);
 			}
 			
 			//------------------------
@@ -102,10 +102,10 @@ namespace com.quavanex.catjwsnameserver.catjwsservicedirectoryui
 				System.String proxyUsername = _textFieldProxyUsername.getText();
 				System.String proxyPassword = _textFieldProxyPassword.getText();
 				
-				remotePassword = (remotePassword == null) ? (System.String) null : (System.String) CATBase64Utils.encode(com.ms.vjsharp.lang.StringImpl.getBytes(remotePassword));// encode password
-				trustStorePassword = (trustStorePassword == null) ? (System.String) null : (System.String) CATBase64Utils.encode(com.ms.vjsharp.lang.StringImpl.getBytes(trustStorePassword));// encode password
-				keyStorePassword = (keyStorePassword == null) ? (System.String) null : (System.String) CATBase64Utils.encode(com.ms.vjsharp.lang.StringImpl.getBytes(keyStorePassword));// encode password
-				proxyPassword = (proxyPassword == null) ? (System.String) null : (System.String) CATBase64Utils.encode(com.ms.vjsharp.lang.StringImpl.getBytes(proxyPassword));// encode password
+				remotePassword = (remotePassword == null) ? null : CATBase64Utils.encode(com.ms.vjsharp.lang.StringImpl.getBytes(remotePassword));// encode password
+				trustStorePassword = (trustStorePassword == null) ? null : CATBase64Utils.encode(com.ms.vjsharp.lang.StringImpl.getBytes(trustStorePassword));// encode password
+				keyStorePassword = (keyStorePassword == null) ? null : CATBase64Utils.encode(com.ms.vjsharp.lang.StringImpl.getBytes(keyStorePassword));// encode password
+				proxyPassword = (proxyPassword == null) ? null : CATBase64Utils.encode(com.ms.vjsharp.lang.StringImpl.getBytes(proxyPassword));// encode password
 				
 				try
 				{
@@ -113,7 +113,7 @@ namespace com.quavanex.catjwsnameserver.catjwsservicedirectoryui
 					//---------------------------
 					// save ServiceDirectory URI
 					//---------------------------
-					if (((System.String)serverUri).Trim().Length == 0)
+					if (serverUri.Trim().Length == 0)
 						environment.delVariable("CATJWSServiceDirectory");
 					else
 						environment.setValue("CATJWSServiceDirectory", serverUri);

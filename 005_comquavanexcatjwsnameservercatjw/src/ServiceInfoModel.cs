@@ -132,9 +132,9 @@ namespace com.quavanex.catjwsnameserver.catjwsservicedirectoryui
             switch (iColumn)
             {
                 
-                case 0:  return (catalog == null)?"":(System.String) catalog.get("ServiceDirectoryInquiry", "Implementation.Name");
+                case 0:  return (catalog == null)?"":catalog.get("ServiceDirectoryInquiry", "Implementation.Name");
                 
-                case 1:  return (catalog == null)?"":(System.String) catalog.get("ServiceDirectoryInquiry", "Implementation.InterfaceName");
+                case 1:  return (catalog == null)?"":catalog.get("ServiceDirectoryInquiry", "Implementation.InterfaceName");
 
                 default:  return "";
                 
@@ -161,7 +161,7 @@ namespace com.quavanex.catjwsnameserver.catjwsservicedirectoryui
                     while (services.hasMoreElements())
                     {
                         ServiceInfo info = (ServiceInfo) services.nextElement();
-                        if (info.getInterface() != null && ((String) info.getInterface().getInterfaceId()).Equals((System.Object) _interfaceDescIdFilter))
+                        if (info.getInterface() != null && info.getInterface().getInterfaceId().Equals((System.Object) _interfaceDescIdFilter))
                             count++;
                     }
                     return (count == 0)?1:count;
@@ -202,9 +202,9 @@ namespace com.quavanex.catjwsnameserver.catjwsservicedirectoryui
                     while (values.hasMoreElements())
                     {
                         ServiceInfo info = (ServiceInfo) values.nextElement();
-                        if (info.getInterface() != null && ((String) info.getInterface().getInterfaceId()).Equals((System.Object) _interfaceDescIdFilter))
+                        if (info.getInterface() != null && info.getInterface().getInterfaceId().Equals((System.Object) _interfaceDescIdFilter))
                         {
-                            System.String key = (System.String)info.getServiceId();
+                            System.String key = info.getServiceId();
                             if (n >= offset && p < oKeys.Length)
                                 oKeys[p++] = key;
                             n++;
@@ -247,7 +247,7 @@ namespace com.quavanex.catjwsnameserver.catjwsservicedirectoryui
                     }
                 }
             }
-            return (catalog == null)?"":(System.String) catalog.get("ServiceDirectoryInquiry", "NoData");
+            return (catalog == null)?"":catalog.get("ServiceDirectoryInquiry", "NoData");
         }
     }
 }
