@@ -140,9 +140,9 @@ namespace com.quavanex.plmsecssobase
 			java.util.Vector listCredential = new java.util.Vector();
 			
 			// A root with any other tag returns an empty array rather than null or an error.
-			if (com.ms.vjsharp.lang.StringImpl.equals(((com.quavanex.catjsystem.catjsyxmlapp.CATXmlDefaultNode)root).getTag(), (object)"ArrayOfSSOCredential"))
+			if (com.ms.vjsharp.lang.StringImpl.equals(root.getTag(), "ArrayOfSSOCredential"))
 			{
-				java.util.Enumeration e = ((com.quavanex.catjsystem.catjsyxmlapp.CATXmlDefaultNode)root).getChildren();
+				java.util.Enumeration e = root.getChildren();
 				while (e.hasMoreElements())
 				{
 					com.quavanex.catjsystem.CATXMLNode node = (com.quavanex.catjsystem.CATXMLNode)e.nextElement();
@@ -187,7 +187,7 @@ namespace com.quavanex.plmsecssobase
 		/// </summary>
 		private static SSOCredential readFromXMLNode(com.quavanex.catjsystem.CATXMLNode root)
 		{
-			if (com.ms.vjsharp.lang.StringImpl.equals(((com.quavanex.catjsystem.catjsyxmlapp.CATXmlDefaultNode)root).getTag(), (object)"SSOCredential"))
+			if (com.ms.vjsharp.lang.StringImpl.equals(root.getTag(), "SSOCredential"))
 			{
 				SSOCredential credential = new SSOCredential();
 				
@@ -196,16 +196,16 @@ namespace com.quavanex.plmsecssobase
 				credential.setCredentialApplicationID(root.getAttr("applicationID", ""));
 				credential.setCredentialApplicationType(root.getAttr("applicationType", ""));
 				credential.setCredentialName(root.getAttr("name", ""));
-				credential.setCredentialValue(((com.quavanex.catjsystem.catjsyxmlapp.CATXmlDefaultNode)root).getContent());
+				credential.setCredentialValue(root.getContent());
 				credential.setOwner(root.getAttr("owner", ""));
 				
-				java.util.Enumeration e = ((com.quavanex.catjsystem.catjsyxmlapp.CATXmlDefaultNode)root).getChildren();
+				java.util.Enumeration e = root.getChildren();
 				while (e.hasMoreElements())
 				{
 					com.quavanex.catjsystem.CATXMLNode node = (com.quavanex.catjsystem.CATXMLNode)e.nextElement();
 					// Only descriptor children are read; other children are ignored. If several
 					// are present, the last one wins.
-					if (com.ms.vjsharp.lang.StringImpl.equals(((com.quavanex.catjsystem.catjsyxmlapp.CATXmlDefaultNode)node).getTag(), (object)"SSOCredentialDescriptor"))
+					if (com.ms.vjsharp.lang.StringImpl.equals(node.getTag(), "SSOCredentialDescriptor"))
 					{
 						SSOCredentialDescriptor desc = new SSOCredentialDescriptor();
 						desc.setName(node.getAttr("name", ""));
@@ -214,9 +214,9 @@ namespace com.quavanex.plmsecssobase
 						System.String passwordState = node.getAttr("passwordState", "false");
 						// Only the exact lowercase text "true" sets the flag; anything else, or a
 						// missing attribute, gives false.
-						desc.setPasswordState(com.ms.vjsharp.lang.StringImpl.equals(passwordState, (object)"true"));
+						desc.setPasswordState(com.ms.vjsharp.lang.StringImpl.equals(passwordState, "true"));
 						System.String hiddenState = node.getAttr("hiddenState", "false");
-						desc.setHiddenState(com.ms.vjsharp.lang.StringImpl.equals(hiddenState, (object)"true"));
+						desc.setHiddenState(com.ms.vjsharp.lang.StringImpl.equals(hiddenState, "true"));
 						credential.setDescriptor(desc);
 					}
 				}
