@@ -78,7 +78,7 @@ namespace COImportManager
                 return false;
             }
 
-            m_ipdClient = new EPIPDClientClass() as IEPIPDClient;
+            m_ipdClient = new EPIPDClientClass();
 
             m_ipdClient.SetLoginInfo(username, password);
 
@@ -314,7 +314,7 @@ namespace COImportManager
 
             string keyName = "nameshort";
             string keyValue = projectId;
-            m_query.SetSearchAttribute(keyName, (uint)EP_ATTRIBUTE_TYPE.AT_String, (object)keyValue, (ushort)SearchConcatenation.SC_NoCatenation);
+            m_query.SetSearchAttribute(keyName, (uint)EP_ATTRIBUTE_TYPE.AT_String, keyValue, (ushort)SearchConcatenation.SC_NoCatenation);
 
             IEnumBaseDataObject results = m_query.GetSearchResult();
             if (results == null)
@@ -366,12 +366,12 @@ namespace COImportManager
             {
                 // SC_And on the first attribute joins it with the next one. The last attribute
                 // always uses SC_NoCatenation.
-                m_query.SetSearchAttribute(keyName, (uint)EP_ATTRIBUTE_TYPE.AT_String, (object)keyValue, (ushort)SearchConcatenation.SC_And);
+                m_query.SetSearchAttribute(keyName, (uint)EP_ATTRIBUTE_TYPE.AT_String, keyValue, (ushort)SearchConcatenation.SC_And);
                 m_query.SetSearchAttribute(projectAttr, (uint)EP_ATTRIBUTE_TYPE.AT_DataBase, m_currentProject, (ushort)SearchConcatenation.SC_NoCatenation);
             }
             else
             {
-                m_query.SetSearchAttribute(keyName, (uint)EP_ATTRIBUTE_TYPE.AT_String, (object)keyValue, (ushort)SearchConcatenation.SC_NoCatenation);
+                m_query.SetSearchAttribute(keyName, (uint)EP_ATTRIBUTE_TYPE.AT_String, keyValue, (ushort)SearchConcatenation.SC_NoCatenation);
             }
 
             IEnumBaseDataObject results = m_query.GetSearchResult();
@@ -472,7 +472,7 @@ namespace COImportManager
 
             string keyName = "externalid";
             string keyValue = enoviaId;
-            m_query.SetSearchAttribute(keyName, (uint)EP_ATTRIBUTE_TYPE.AT_String, (object)keyValue, (ushort)SearchConcatenation.SC_And);
+            m_query.SetSearchAttribute(keyName, (uint)EP_ATTRIBUTE_TYPE.AT_String, keyValue, (ushort)SearchConcatenation.SC_And);
             // Requires m_currentProject to be set. Import guarantees this before it calls this
             // method.
             m_query.SetSearchAttribute("dodefaultimpl", (uint)EP_ATTRIBUTE_TYPE.AT_DataBase, m_currentProject, (ushort)SearchConcatenation.SC_NoCatenation);
@@ -529,12 +529,12 @@ namespace COImportManager
                 keyValue2 = "*" + keyValue2.ToLower();
             }
             
-            m_query.SetSearchAttribute(keyName1, (uint)EP_ATTRIBUTE_TYPE.AT_String, (object)keyValue1, (ushort)SearchConcatenation.SC_And);
+            m_query.SetSearchAttribute(keyName1, (uint)EP_ATTRIBUTE_TYPE.AT_String, keyValue1, (ushort)SearchConcatenation.SC_And);
             // The second criterion is added only when a link id is present. Without it, the
             // instance is matched on the first id alone, within the project.
             if (enoviaId2 != "")
             {
-                m_query.SetSearchAttribute(keyName2, (uint)EP_ATTRIBUTE_TYPE.AT_String, (object)keyValue2, (ushort)SearchConcatenation.SC_And);
+                m_query.SetSearchAttribute(keyName2, (uint)EP_ATTRIBUTE_TYPE.AT_String, keyValue2, (ushort)SearchConcatenation.SC_And);
             }
             m_query.SetSearchAttribute(ProjectClassName, (uint)EP_ATTRIBUTE_TYPE.AT_DataBase, m_currentProject, (ushort)SearchConcatenation.SC_NoCatenation);
 
