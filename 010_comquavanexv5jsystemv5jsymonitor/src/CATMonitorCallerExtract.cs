@@ -6,7 +6,7 @@ namespace com.quavanex.catjsystem.catjsymonitor
 	/// </summary>
 	public class CATMonitorCallerExtract : java.io.PrintWriter
 	{
-		public CATMonitorCallerExtract() : base((java.io.Writer) stringWriter)
+		public CATMonitorCallerExtract() : base(stringWriter)
 		{
 		}
 

@@ -39,7 +39,7 @@ namespace com.quavanex.catjsystem.catjsymonitor
                 String[] traces = new String[mngr.monitors.size()];
                 Enumeration enm = mngr.monitors.keys();
                 for (int i = 0; i < traces.Length; i++)
-                    traces[i] = ((Object)(enm.nextElement())).ToString();
+                    traces[i] = enm.nextElement().ToString();
                 return traces;
             }
         }

@@ -28,7 +28,7 @@ namespace com.quavanex.catjsystem.catjsymonitor
 		public CATMonitorObjectStreamer(System.Object o)
 		{
 			baos = new java.io.ByteArrayOutputStream();
-			dos = new java.io.DataOutputStream((java.io.OutputStream) baos);
+			dos = new java.io.DataOutputStream(baos);
 			reference = o;
 		}
 		

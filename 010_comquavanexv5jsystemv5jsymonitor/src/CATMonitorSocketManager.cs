@@ -92,7 +92,7 @@ namespace com.quavanex.catjsystem.catjsymonitor
             // close server socket
             try
             {
-                java.net.ServerSocket co = (java.net.ServerSocket)serverSocket;
+                java.net.ServerSocket co = serverSocket;
                 serverSocket = null;
                 co.close();
             }
@@ -135,7 +135,7 @@ namespace com.quavanex.catjsystem.catjsymonitor
                 {
                     try
                     {
-                        new CATMonitorSocketClient(manager, (java.net.Socket)manager.serverSocket.accept()).start();
+                        new CATMonitorSocketClient(manager, manager.serverSocket.accept()).start();
                     }
                     catch (System.Exception t)
                     {
@@ -169,7 +169,7 @@ namespace com.quavanex.catjsystem.catjsymonitor
             [JavaFlags(0x8002)]
             private CATMonitorSocketManager manager;
             [JavaThrownExceptions("1;java/io/IOException;")]
-            public CATMonitorSocketClient(CATMonitorSocketManager manager, java.net.Socket socket) { this.manager = manager; if (manager == null) ObjectImpl.getClass(manager); this.socket = socket; this.input = (DataInputStream)new DataInputStream((java.io.InputStream)new BufferedInputStream(socket.getInputStream())); this.output = (DataOutputStream)new DataOutputStream((java.io.OutputStream)new BufferedOutputStream(socket.getOutputStream())); manager.connectedClients.addElement(this); CATMonitorManager.addListener(this); }
+            public CATMonitorSocketClient(CATMonitorSocketManager manager, java.net.Socket socket) { this.manager = manager; if (manager == null) ObjectImpl.getClass(manager); this.socket = socket; this.input = new DataInputStream(new BufferedInputStream(socket.getInputStream())); this.output = new DataOutputStream(new BufferedOutputStream(socket.getOutputStream())); manager.connectedClients.addElement(this); CATMonitorManager.addListener(this); }
             // reads the client's commands (one UTF string each) until the connection ends
             public override void run()
             {
