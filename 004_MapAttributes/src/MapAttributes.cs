@@ -126,7 +126,7 @@ private static Boolean parse(String file)
 		TEACryptoServiceProvider teaService = new TEACryptoServiceProvider();
 		teaService.Padding = PaddingMode.Zeros;
 		ICryptoTransform decryptor = teaService.CreateDecryptor();
-		byte[] header = new byte[3];
+		byte[] header = new byte[teaService.HeaderLength];
 		fs.Read(header, 0, teaService.HeaderLength);
 
 		// check for valid header
