@@ -20,7 +20,7 @@ public static int Main(String[] args)
 {
 	// vars
 	String file = "";
-	String in_file = "";
+	String instanceFile = "";
 	// The key prompt is shown only when the tool was started without arguments.
 	Boolean readKey = false;
 
@@ -63,13 +63,13 @@ public static int Main(String[] args)
 	}
 
 	// parse the instance file
-	in_file = getInstanceFile(file, false);
+	instanceFile = getInstanceFile(file, false);
 	// The hyphen form is tried first and the underscore form only if that file cannot be opened.
-	if (!parse(in_file))
+	if (!parse(instanceFile))
 	{
 		// try underscore
-		in_file = getInstanceFile(file, true);
-		if (!parse(in_file))
+		instanceFile = getInstanceFile(file, true);
+		if (!parse(instanceFile))
 			printError("Could not open instance file");
 	}
 
