@@ -416,7 +416,7 @@ namespace COImportManager
                 return null;
             }
 
-            m_query.ResetSearch(0);
+            m_query.ResetSearch((int)SearchConcatenation.SC_NoCatenation);
             m_query.SetSearchTable(searchType);
 
             for (int nSearchPair = 0; nSearchPair < nSearchPairs; nSearchPair++)
@@ -430,7 +430,7 @@ namespace COImportManager
                 m_query.SetSearchAttribute(searchAttrib, 0, searchValue, (ushort)SearchConcatenation.SC_And);
             }
 
-            m_query.SetSearchAttribute(ProjectClassName, 0, m_currentProject, 0);
+            m_query.SetSearchAttribute(ProjectClassName, 0, m_currentProject, (ushort)SearchConcatenation.SC_NoCatenation);
 
             IEnumBaseDataObject results = m_query.GetSearchResult();
             if (results == null)
