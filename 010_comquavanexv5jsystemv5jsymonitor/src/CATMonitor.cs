@@ -242,33 +242,33 @@ namespace com.quavanex.catjsystem.catjsymonitor
 			if (subscriber.size() > 0)
 			{
 				java.lang.StringBuffer buff = new java.lang.StringBuffer(256);
-				buff.append("TRC ");
+				buff.append(CATIMonitorConstants_Fields.TRACEMARKER);
 				
-				if ((traceFormat & 16) != 0)
+				if ((traceFormat & CATIMonitorConstants_Fields.TRACEHOST) != 0)
 				{
 					buff.append(CATMonitor.hostName);
 					buff.append(' ');
 				}
 				
-				if ((traceFormat & 1) != 0)
+				if ((traceFormat & CATIMonitorConstants_Fields.TRACEDATE) != 0)
 				{
 					buff.append(traceDateFormatter.format(new java.util.Date()));
 					buff.append(' ');
 				}
 
-				if ((traceFormat & 2) != 0)
+				if ((traceFormat & CATIMonitorConstants_Fields.TRACETHREAD) != 0)
 				{
 					buff.append(java.lang.Thread.currentThread().getName());
 					buff.append(' ');
 				}
 				
-				if ((traceFormat & 4) != 0)
+				if ((traceFormat & CATIMonitorConstants_Fields.TRACENAME) != 0)
 				{
 					buff.append(traceName);
 					buff.append(' ');
 				}
 				
-				if ((traceFormat & 8) != 0)
+				if ((traceFormat & CATIMonitorConstants_Fields.TRACECALLER) != 0)
 				{
 				// The stack holder and the shared caller extractor are both filled and read inside
 				// this lock, so concurrent traces cannot interleave their depth countdowns.
@@ -283,7 +283,7 @@ namespace com.quavanex.catjsystem.catjsymonitor
 				}
 				
 				// indent
-				int ident = System.Math.Min(indent, 40);
+				int ident = System.Math.Min(indent, CATIMonitorConstants_Fields.MAXINDENT);
 				for (int i = 0; i < ident; i++)
 					buff.append(' ');
 				
