@@ -283,8 +283,8 @@ namespace com.quavanex.catjsystem.catjsymonitor
 				}
 				
 				// indent
-				int ident = System.Math.Min(indent, CATIMonitorConstants_Fields.MAXINDENT);
-				for (int i = 0; i < ident; i++)
+				int indentWidth = System.Math.Min(indent, CATIMonitorConstants_Fields.MAXINDENT);
+				for (int i = 0; i < indentWidth; i++)
 					buff.append(' ');
 				
 				// message?
