@@ -77,8 +77,7 @@ namespace com.quavanex.plmsecssojclient
             SSOIServer ssoServer = getServer();
             if (ssoServer != null) {
                 try {
-                    string v=ssoServer.getAuthenticatedUsername();
-                    return(v);
+                    return(ssoServer.getAuthenticatedUsername());
                 } catch(CATServiceException e) {
                     e.printStackTrace();
                     return "";
@@ -101,8 +100,7 @@ namespace com.quavanex.plmsecssojclient
 
             if (ssoServer != null) {
                 try {
-                    SSOCredential[] creds=ssoServer.getUserCredentials(iApplicationTypeName, iApplicationInstanceName);
-                    return(creds);
+                    return(ssoServer.getUserCredentials(iApplicationTypeName, iApplicationInstanceName));
                 } catch(CATServiceException e) { e.printStackTrace();
                     return(new SSOCredential[0]);
                 }
