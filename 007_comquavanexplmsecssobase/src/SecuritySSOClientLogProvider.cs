@@ -10,18 +10,16 @@ namespace com.quavanex.plmsecssobase
 		
 		public virtual System.String onAuthenticationFailure(System.String iSSOUser)
 		{
-			SecuritySSOClientLogProvider thiz = this;
-			
 			java.lang.StringBuffer sb = new java.lang.StringBuffer();
 			
 			// The timestamp block comes first and starts and ends with a newline, so each entry is
 			// set apart from the one before.
-			sb.append(thiz.getTime());
+			sb.append(getTime());
 			sb.append("Authentication FAILED\n");
 			sb.append("**********************\n");
 			sb.append("Authenticated SSO User: " + iSSOUser + "\n");
 			// The host details are always appended last, after the user line.
-			sb.append(thiz.getHostInformation());
+			sb.append(getHostInformation());
 			
 			return sb.ToString();
 		}
@@ -32,15 +30,13 @@ namespace com.quavanex.plmsecssobase
 		/// </summary>
 		public virtual System.String onAuthenticationSuccess(System.String iSSOUser)
 		{
-			SecuritySSOClientLogProvider thiz = this;
-			
 			java.lang.StringBuffer sb = new java.lang.StringBuffer();
 			
-			sb.append(thiz.getTime());
+			sb.append(getTime());
 			sb.append("Authentication SUCCESS\n");
 			sb.append("*********************\n");
 			sb.append("SSO User trying to authenticate: " + iSSOUser + "\n");
-			sb.append(thiz.getHostInformation());
+			sb.append(getHostInformation());
 			
 			return sb.ToString();
 		}
