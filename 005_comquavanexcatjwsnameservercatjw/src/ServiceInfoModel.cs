@@ -68,7 +68,7 @@ namespace com.quavanex.catjwsnameserver.catjwsservicedirectoryui
                 TraceUtils.traceError(ServiceDirectoryController.SERVICE_DIRECTORY_TRACE, "Service Directory query failed");
                 TraceUtils.traceException(ServiceDirectoryController.SERVICE_DIRECTORY_TRACE, com.ms.vjsharp.lang.ThrowableWrapper.wrapThrowable(throwable));
             }
-            _parent.cacheData("ServiceInfos", serviceList);
+            _parent.cacheData(ServiceDirectoryInquiry.CACHED_DATA_KEY_IMPLEMENTATIONS, serviceList);
             return count;
         }
         
@@ -146,7 +146,7 @@ namespace com.quavanex.catjwsnameserver.catjwsservicedirectoryui
         /// </summary>
         public override int getKeyCount()  
         {
-            java.util.Hashtable serviceList = (java.util.Hashtable)_parent.restoreFromCache("ServiceInfos");
+            java.util.Hashtable serviceList = (java.util.Hashtable)_parent.restoreFromCache(ServiceDirectoryInquiry.CACHED_DATA_KEY_IMPLEMENTATIONS);
             if (serviceList != null)
             {
                 if (_interfaceDescIdFilter == null)
@@ -177,7 +177,7 @@ namespace com.quavanex.catjwsnameserver.catjwsservicedirectoryui
         /// </summary>
         public override void  getKeys(int offset, String[] oKeys)
         {            
-            java.util.Hashtable serviceList = (java.util.Hashtable)_parent.restoreFromCache("ServiceInfos");
+            java.util.Hashtable serviceList = (java.util.Hashtable)_parent.restoreFromCache(ServiceDirectoryInquiry.CACHED_DATA_KEY_IMPLEMENTATIONS);
             if (serviceList != null)
             {
                 if (_interfaceDescIdFilter == null)
@@ -223,7 +223,7 @@ namespace com.quavanex.catjwsnameserver.catjwsservicedirectoryui
         public override System.String getCell(System.String iKey, int iColumn)  
         {
             CATMessageCatalog catalog = ServiceDirectoryController.getMessageCatalog();
-            java.util.Hashtable serviceList = (java.util.Hashtable)_parent.restoreFromCache("ServiceInfos");
+            java.util.Hashtable serviceList = (java.util.Hashtable)_parent.restoreFromCache(ServiceDirectoryInquiry.CACHED_DATA_KEY_IMPLEMENTATIONS);
             if (serviceList != null && iKey != null)
             {
                 ServiceInfo info = (ServiceInfo)serviceList.get(iKey);
