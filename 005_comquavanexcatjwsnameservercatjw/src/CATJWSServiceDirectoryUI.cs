@@ -342,8 +342,7 @@ namespace com.quavanex.catjwsnameserver.catjwsservicedirectoryui
 			}
 			catch (System.Exception e)
 			{
-				System.Exception catw = e;
-				java.lang.Throwable th = ThrowableWrapper.wrapThrowable(catw);
+				java.lang.Throwable th = ThrowableWrapper.wrapThrowable(e);
 				TraceUtils.traceException(ServiceDirectoryController.SERVICE_DIRECTORY_TRACE, th);
 			}
 			
@@ -603,8 +602,7 @@ namespace com.quavanex.catjwsnameserver.catjwsservicedirectoryui
 				}
 				catch (System.Exception e)
 				{
-					System.Exception catw = e;
-					java.lang.Throwable th = ThrowableWrapper.wrapThrowable(catw);
+					java.lang.Throwable th = ThrowableWrapper.wrapThrowable(e);
 					TraceUtils.traceError(ServiceDirectoryController.SERVICE_DIRECTORY_TRACE, "UDDI query failed");
 					TraceUtils.traceException(ServiceDirectoryController.SERVICE_DIRECTORY_TRACE, th);
 				}
@@ -631,8 +629,7 @@ namespace com.quavanex.catjwsnameserver.catjwsservicedirectoryui
 				}
 				catch (System.Exception e)
 				{
-					System.Exception catw = e;
-					java.lang.Throwable th = ThrowableWrapper.wrapThrowable(catw);
+					java.lang.Throwable th = ThrowableWrapper.wrapThrowable(e);
 					TraceUtils.traceError(ServiceDirectoryController.SERVICE_DIRECTORY_TRACE, "UDDI query failed");
 					TraceUtils.traceException(ServiceDirectoryController.SERVICE_DIRECTORY_TRACE, th);
 				}
@@ -723,8 +720,7 @@ namespace com.quavanex.catjwsnameserver.catjwsservicedirectoryui
 			}
 			catch (System.Exception e)
 			{
-				System.Exception catw = e;
-				java.lang.Throwable th = ThrowableWrapper.wrapThrowable(catw);
+				java.lang.Throwable th = ThrowableWrapper.wrapThrowable(e);
 				// On failure no duration is shown, only the failure text.
 				_labelFeedback.setTitle((mc == null)?" ":mc.get(ServiceDirectoryPublish.CATALOG_NAME, "LabelFeedback.Title.PublishFailure"));
 				TraceUtils.traceError(ServiceDirectoryController.SERVICE_DIRECTORY_TRACE, "Publish failed");
@@ -749,8 +745,7 @@ namespace com.quavanex.catjwsnameserver.catjwsservicedirectoryui
 			}
 			catch (System.Exception e)
 			{
-				System.Exception catw = e;
-				java.lang.Throwable th = ThrowableWrapper.wrapThrowable(catw);
+				java.lang.Throwable th = ThrowableWrapper.wrapThrowable(e);
 				_labelFeedback.setTitle((mc == null)?" ":mc.get(ServiceDirectoryPublish.CATALOG_NAME, "LabelFeedback.Title.UnpublishFailure"));
 				TraceUtils.traceError(ServiceDirectoryController.SERVICE_DIRECTORY_TRACE, "Unpublish failed");
 				TraceUtils.traceException(ServiceDirectoryController.SERVICE_DIRECTORY_TRACE, th);
