@@ -14,7 +14,7 @@ namespace com.quavanex.catjwsnameserver.catjwsservicedirectoryui
 //	*********************************************************
 	public class SortUtility
 	{
-		// @, " A standard array sorting algorithm "
+		// A standard array sorting algorithm
 		[com.ms.vjsharp.cor.JavaFlags(25)]
 		public static void sort(string[] stringArray)
 		{
@@ -346,7 +346,7 @@ namespace com.quavanex.catjwsnameserver.catjwsservicedirectoryui
 				TraceUtils.traceException(ServiceDirectoryController.SERVICE_DIRECTORY_TRACE, th);
 			}
 			
-			// @, " //Get the service directory "
+			// Get the service directory
 			IServiceDirectory iService = (IServiceDirectory) session.getProperty(SERVICE_DIRECTORY_PROPERTY);
 			// The proxy is looked up again only when the session already holds one, so a first
 			// call never stores the proxy.
@@ -355,7 +355,7 @@ namespace com.quavanex.catjwsnameserver.catjwsservicedirectoryui
 				try
 				{
 					iService = (IServiceDirectory) CATServiceManager.getInstance().findService("CATServiceDirectory");
-					// @, " //Cache the proxy of the service directory   "
+					// Cache the proxy of the service directory
 					if (iService != null)
 						session.setProperty(SERVICE_DIRECTORY_PROPERTY, iService);
 				}
@@ -708,7 +708,7 @@ namespace com.quavanex.catjwsnameserver.catjwsservicedirectoryui
 				// Wall-clock milliseconds taken from DateTime ticks. A system clock change while
 				// the call runs would skew the reported duration.
 				long startTime = System.DateTime.Now.Ticks / System.TimeSpan.TicksPerMillisecond;
-				// @, " //Publishing JWS services  "
+				// Publishing JWS services
 				InternalServiceManager.publishServices(iDialog.getSession());
 				TraceUtils.traceInfo(ServiceDirectoryController.SERVICE_DIRECTORY_TRACE, "Publishing services...");
 				long endTime = System.DateTime.Now.Ticks / System.TimeSpan.TicksPerMillisecond;
