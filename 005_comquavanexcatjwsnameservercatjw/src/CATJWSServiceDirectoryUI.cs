@@ -553,21 +553,18 @@ namespace com.quavanex.catjwsnameserver.catjwsservicedirectoryui
 		
 		public virtual void  onButtonQueryActivated(CATDialog iDialog, CATNotification iNotification, System.Object iData)
 		{
-			ServiceDirectoryInquiry dialog = this;
-			
 			InterfaceInfoModel iModel = (InterfaceInfoModel) _tableInterfaces.getKeyModel();
 			iModel.refreshContent();
 			
 			ServiceInfoModel sModel = (ServiceInfoModel) _tableImplementations.getKeyModel();
 			sModel.refreshContent();
 			
-			dialog.updateInterfaceList();
-			dialog.updateFeedbackLabel();
+			updateInterfaceList();
+			updateFeedbackLabel();
 		}
 		
 		public virtual void  onComboActivated(CATDialog iDialog, CATNotification iNotification, System.Object iData)
 		{
-			ServiceDirectoryInquiry dialog = this;
 			System.String interfaceName = ((CATComboBox) iDialog).getSelection();
 			TraceUtils.traceInfo(ServiceDirectoryController.SERVICE_DIRECTORY_TRACE, "Selected interface name: " + interfaceName);
 			
@@ -582,12 +579,11 @@ namespace com.quavanex.catjwsnameserver.catjwsservicedirectoryui
 				sModel.setFilter(interfaceName);
 			
 			sModel.refreshContent();
-			dialog.updateFeedbackLabel();
+			updateFeedbackLabel();
 		}
 		
 		public virtual void  onTableInterfacesCellSelect(CATDialog iDialog, CATNotification iNotification, System.Object iData)
 		{
-			ServiceDirectoryInquiry dialog = this;
 			CATCellSelection cs = ((CATTable) iDialog).getSelection();
 			// Only a click in column 2 triggers a refresh. The selection is cleared in all cases,
 			// so the same cell can fire again.
@@ -598,7 +594,7 @@ namespace com.quavanex.catjwsnameserver.catjwsservicedirectoryui
 					TraceUtils.traceInfo(ServiceDirectoryController.SERVICE_DIRECTORY_TRACE, "Unpublishing interface... / Interface ID: " + cs._key);
 					InterfaceInfoModel iModel = (InterfaceInfoModel) _tableInterfaces.getKeyModel();
 					iModel.refreshContent();
-					dialog.updateFeedbackLabel();
+					updateFeedbackLabel();
 				}
 				catch (System.Exception e)
 				{
@@ -613,7 +609,6 @@ namespace com.quavanex.catjwsnameserver.catjwsservicedirectoryui
 		
 		public virtual void  onTableImplementationsCellSelect(CATDialog iDialog, CATNotification iNotification, System.Object iData)
 		{
-			ServiceDirectoryInquiry dialog = this;
 			CATCellSelection cs = ((CATTable) iDialog).getSelection();
 			// Column 3 is the action column here. After the refresh the interface list is rebuilt,
 			// because the set of implementations may have changed.
@@ -624,8 +619,8 @@ namespace com.quavanex.catjwsnameserver.catjwsservicedirectoryui
 					TraceUtils.traceInfo(ServiceDirectoryController.SERVICE_DIRECTORY_TRACE, "Unpublishing implementation... / Implementation ID: " + cs._key);
 					ServiceInfoModel sModel = (ServiceInfoModel) _tableImplementations.getKeyModel();
 					sModel.refreshContent();
-					dialog.updateInterfaceList();
-					dialog.updateFeedbackLabel();
+					updateInterfaceList();
+					updateFeedbackLabel();
 				}
 				catch (System.Exception e)
 				{
