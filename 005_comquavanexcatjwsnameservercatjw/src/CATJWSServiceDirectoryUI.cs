@@ -22,21 +22,21 @@ namespace com.quavanex.catjwsnameserver.catjwsservicedirectoryui
 			// end up at the front.
 			System.Array.Sort(stringArray);
 		}
-		unsafe public SortUtility()
+		public SortUtility()
 		{
 		}
 		
 		
 		[com.ms.vjsharp.cor.JavaFlags(4227077)]
 		[com.ms.vjsharp.cor.JavaThrownExceptions("1;java/lang/CloneNotSupportedException;")]
-		unsafe public virtual object MemberwiseClone()
+		public virtual object MemberwiseClone()
 		{
 			com.ms.vjsharp.lang.ObjectImpl.clone(this);
 			return base.MemberwiseClone();
 		}
 		
 		[com.ms.vjsharp.cor.JavaFlags(4227073)]
-		unsafe public override string ToString()
+		public override string ToString()
 		{
 			return com.ms.vjsharp.lang.ObjectImpl.jloToString(this);
 		}
@@ -54,7 +54,7 @@ namespace com.quavanex.catjwsnameserver.catjwsservicedirectoryui
 		//  Duration in ms of the UDDI query
 		
 		private long _queryDuration;
-		unsafe public InterfaceInfoModel(ServiceDirectoryInquiry parent):base()
+		public InterfaceInfoModel(ServiceDirectoryInquiry parent):base()
 		{
 			
 			// -1 marks "not measured yet". updateFeedbackLabel skips this value when it sums
@@ -63,7 +63,7 @@ namespace com.quavanex.catjwsnameserver.catjwsservicedirectoryui
 			_parent = parent;
 		}
 		
-		unsafe public long getQueryDuration()
+		public long getQueryDuration()
 		{
 			return _queryDuration;
 		}
@@ -71,13 +71,13 @@ namespace com.quavanex.catjwsnameserver.catjwsservicedirectoryui
 		
 		
 		//@overload
-		unsafe public override int getColumnCount()
+		public override int getColumnCount()
 		{
 			return 1;
 		}
 		
 		//@overload
-		unsafe public override int getColumnWidth(int iColumn)
+		public override int getColumnWidth(int iColumn)
 		{
 			if (iColumn == 0)
 				return 50;
@@ -86,13 +86,13 @@ namespace com.quavanex.catjwsnameserver.catjwsservicedirectoryui
 		}
 		
 		//@overload
-		unsafe public override int getColumnAlignment(int iColumn)
+		public override int getColumnAlignment(int iColumn)
 		{
 			return 0;
 		}
 		
 		//@overload
-		unsafe public override string getColumnTitle(int iColumn)
+		public override string getColumnTitle(int iColumn)
 		{
 			if (iColumn == 0)
 			{
@@ -102,7 +102,7 @@ namespace com.quavanex.catjwsnameserver.catjwsservicedirectoryui
 		}
 		
 		//@overload
-		unsafe public override int getKeyCount()
+		public override int getKeyCount()
 		{
 			java.util.Hashtable implementations = (java.util.Hashtable) _parent.restoreFromCache(ServiceDirectoryInquiry.CACHED_DATA_KEY_IMPLEMENTATIONS);
 			java.util.Hashtable interfaces = new java.util.Hashtable();
@@ -133,7 +133,7 @@ namespace com.quavanex.catjwsnameserver.catjwsservicedirectoryui
 		}
 		
 		//@overload
-		unsafe public override void  getKeys(int offset, string[] oKeys)
+		public override void  getKeys(int offset, string[] oKeys)
 		{
 			// Builds its own interfaceId-to-serviceId map instead of the id-to-InterfaceInfo map
 			// of getKeyCount. The keys are the same set, so both methods agree on the row count.
@@ -191,7 +191,7 @@ namespace com.quavanex.catjwsnameserver.catjwsservicedirectoryui
 		}
 		
 		//@overload
-		unsafe public override string getCell(string iKey, int iColumn)
+		public override string getCell(string iKey, int iColumn)
 		{
 			CATMessageCatalog mc = ServiceDirectoryController.getMessageCatalog();
 			java.util.Hashtable implementations = (java.util.Hashtable) _parent.restoreFromCache(ServiceDirectoryInquiry.CACHED_DATA_KEY_IMPLEMENTATIONS);
@@ -216,14 +216,14 @@ namespace com.quavanex.catjwsnameserver.catjwsservicedirectoryui
 		
 		[com.ms.vjsharp.cor.JavaFlags(4227077)]
 		[com.ms.vjsharp.cor.JavaThrownExceptions("1;java/lang/CloneNotSupportedException;")]
-		unsafe public override object MemberwiseClone()
+		public override object MemberwiseClone()
 		{
 			com.ms.vjsharp.lang.ObjectImpl.clone(this);
 			return base.MemberwiseClone();
 		}
 		
 		[com.ms.vjsharp.cor.JavaFlags(4227073)]
-		unsafe public override string ToString()
+		public override string ToString()
 		{
 			return com.ms.vjsharp.lang.ObjectImpl.jloToString(this);
 		}
@@ -373,7 +373,7 @@ namespace com.quavanex.catjwsnameserver.catjwsservicedirectoryui
 		
 		[com.ms.vjsharp.cor.JavaThrownExceptions("1;java/lang/CloneNotSupportedException;")]
 		[com.ms.vjsharp.cor.JavaFlags(4227077)]
-		unsafe public override object MemberwiseClone()
+		public override object MemberwiseClone()
 		{
 			com.ms.vjsharp.lang.ObjectImpl.clone(this);
 			return base.MemberwiseClone();
@@ -635,7 +635,7 @@ namespace com.quavanex.catjwsnameserver.catjwsservicedirectoryui
 		
 		[com.ms.vjsharp.cor.JavaFlags(4227077)]
 		[com.ms.vjsharp.cor.JavaThrownExceptions("1;java/lang/CloneNotSupportedException;")]
-		unsafe public override object MemberwiseClone()
+		public override object MemberwiseClone()
 		{
 			com.ms.vjsharp.lang.ObjectImpl.clone(this);
 			return base.MemberwiseClone();
@@ -749,7 +749,7 @@ namespace com.quavanex.catjwsnameserver.catjwsservicedirectoryui
 		
 		[com.ms.vjsharp.cor.JavaThrownExceptions("1;java/lang/CloneNotSupportedException;")]
 		[com.ms.vjsharp.cor.JavaFlags(4227077)]
-		unsafe public override object MemberwiseClone()
+		public override object MemberwiseClone()
 		{
 			com.ms.vjsharp.lang.ObjectImpl.clone(this);
 			return base.MemberwiseClone();
