@@ -94,8 +94,8 @@ namespace com.quavanex.catjsystem.catjsyscriptengine
 			object target = obj;
 			object[] methodAndArgs = null;
 			if(obj == null) {
-				for(int i = 0; i < _staticFunctionProviders.size() && methodAndArgs == null; i++) {
-					target = _staticFunctionProviders.elementAt(i);
+				for(int i = 0; i < _functionProviders.size() && methodAndArgs == null; i++) {
+					target = _functionProviders.elementAt(i);
 					methodAndArgs = GetMethodAndArgs(target, functionName, args, false);
 				}
 				for(int i = 0; i < _classFunctionProviders.size() && methodAndArgs == null; i++) {

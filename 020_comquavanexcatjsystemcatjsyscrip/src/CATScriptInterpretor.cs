@@ -5,7 +5,7 @@ namespace com.quavanex.catjsystem.catjsyscriptengine
 		// input stream
 		private java.io.InputStream _input;
 		// function provider instances (their public methods are accessible as static functions)
-		private java.util.Vector _staticFunctionProviders;
+		private java.util.Vector _functionProviders;
 		// function provider classes (their public static methods are accessible as functions)
 		private java.util.Vector _classFunctionProviders;
 		// local variables
@@ -46,7 +46,7 @@ namespace com.quavanex.catjsystem.catjsyscriptengine
 			lineNb = 1;
 			colNb = 0;
 			_input = iScriptStream;
-			_staticFunctionProviders = new java.util.Vector();
+			_functionProviders = new java.util.Vector();
 			_classFunctionProviders = new java.util.Vector();
 			_localVariables = new java.util.Hashtable();
 			// The interpreter registers itself as a function provider, so its own public methods
@@ -69,7 +69,7 @@ namespace com.quavanex.catjsystem.catjsyscriptengine
 		 */
 		public virtual void addFunctionsProvider(object iProvider)
 		{
-			_staticFunctionProviders.addElement(iProvider);
+			_functionProviders.addElement(iProvider);
 		}
 
 		/**
