@@ -290,15 +290,15 @@ namespace com.quavanex.pprgenericws.pprreplica
 		[JavaThrownExceptions("1;java/io/IOException;")]
 		public virtual void readObject(ObjectInputStream stream)
 				 {
-				_name = StringPool.addString(((System.String)(Object)stream.readObject()));
-				_superName = StringPool.addString(((System.String)(Object)stream.readObject()));
-				_scopeNames = ((System.String[])(Object)stream.readObject());
-				_attributeList = ((AttributeDefList)(Object)stream.readObject());
-				_isPersistent = ((java.lang.Boolean)(Object)stream.readObject());
-				_isAbstract = ((java.lang.Boolean)(Object)stream.readObject());
-				_isExtensible = ((java.lang.Boolean)(Object)stream.readObject());
-				_CAADerivability = ((System.String)(Object)stream.readObject());
-				System.String tempUuid = ((System.String)(Object)stream.readObject());
+				_name = StringPool.addString(((System.String)stream.readObject()));
+				_superName = StringPool.addString(((System.String)stream.readObject()));
+				_scopeNames = ((System.String[])stream.readObject());
+				_attributeList = ((AttributeDefList)stream.readObject());
+				_isPersistent = ((java.lang.Boolean)stream.readObject());
+				_isAbstract = ((java.lang.Boolean)stream.readObject());
+				_isExtensible = ((java.lang.Boolean)stream.readObject());
+				_CAADerivability = ((System.String)stream.readObject());
+				System.String tempUuid = ((System.String)stream.readObject());
 				_uuid = (tempUuid != null) ? new Uuid(tempUuid, false) : null;
 				// Decoding the -1 written for "no visibility" depends on Visibility.getItem.
 				_visibility = Visibility.getItem(stream.readByte());
@@ -308,7 +308,7 @@ namespace com.quavanex.pprgenericws.pprreplica
 					(type != 0) ? ((type != 1) ? ClassType.Extension : ClassType.Class) : null;
 				_lock = stream.readBoolean();
 				_xsdNumber = stream.readInt();
-				_CAAComment = ((System.String)(Object)stream.readObject());
+				_CAAComment = ((System.String)stream.readObject());
 		}
 		[JavaFlags(0)]
 		public virtual void @lock() {

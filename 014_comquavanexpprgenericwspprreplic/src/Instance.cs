@@ -340,7 +340,7 @@ namespace com.quavanex.pprgenericws.pprreplica
                     iWriter.write(attrName);
                     iWriter.write('>');
                     if (attrType == AttributeType.String)
-                        iWriter.write(Util.encodeValue((System.String) (System.Object) _items[i]));
+                        iWriter.write(Util.encodeValue((System.String) _items[i]));
                     else
                         iWriter.write(attrType.getStringFromObject(_items[i]));
                     iWriter.write("</");
@@ -382,7 +382,7 @@ namespace com.quavanex.pprgenericws.pprreplica
         {
             _set = (InstanceSet) stream.readObject();
             _items = (System.Object[]) stream.readObject();
-            _id = (System.Object) stream.readObject();
+            _id = stream.readObject();
             _state = stream.readByte();
         }
 
@@ -439,7 +439,7 @@ namespace com.quavanex.pprgenericws.pprreplica
             {
                 buffer.Append(' ');
                 if (_id is System.String)
-                    buffer.Append((System.String) (System.Object) _id);
+                    buffer.Append((System.String) _id);
                 else
                     buffer.Append(Util.base64((System.SByte[]) _id));
             }
