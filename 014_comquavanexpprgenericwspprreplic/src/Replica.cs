@@ -122,8 +122,7 @@ public virtual void marshall(Writer iWriter, bool bSchema, bool bFirstline,
 			pointedInstances = null;
 			getPointedInstances();
 			if (bFirstline)
-				iWriter.write("<?xml version=\"1.0\" encoding=\"UTF-8\"?>\n"
-						.Substring(0,  "<?xml version=\"1.0\" encoding=\"UTF-8\"?>\n".Length-1));
+				iWriter.write("<?xml version=\"1.0\" encoding=\"UTF-8\"?>");
 			iWriter.write(((char) 0x3c));
 			iWriter.write(Util.encodeName(_name));
 
