@@ -123,7 +123,7 @@ public virtual void marshall(Writer iWriter, bool bSchema, bool bFirstline,
 			getPointedInstances();
 			if (bFirstline)
 				iWriter.write("<?xml version=\"1.0\" encoding=\"UTF-8\"?>");
-			iWriter.write(((char) 0x3c));
+			iWriter.write('<');
 			iWriter.write(Util.encodeName(_name));
 
 			// With the schema option the schema is inlined inside the root element, and xmlns goes
