@@ -192,12 +192,12 @@ public virtual void verify()
 			_classDef.@lock();
 			if (_classDef.getSuperName() != null)
 			{
-				String lacl = _classDef.getClassName();
+				String lClassName = _classDef.getClassName();
 				// A subclass must be the model registered under its own name in the replica;
 				// another model holding that name is reported as a duplicate.
-				if (_replica.getModels().getItem(lacl) != this)
+				if (_replica.getModels().getItem(lClassName) != this)
 					throw new ClassDefException(
-						"duplicate ClassDef name " + lacl);
+						"duplicate ClassDef name " + lClassName);
 				String superName = _classDef.getSuperName();
 				Model cls = _replica.getModels().getItem(superName);
 				if (cls == null)
@@ -206,10 +206,10 @@ public virtual void verify()
 				ClassDef llSuperClass = ((Model) cls).getClassDef();
 				if (llSuperClass == null)
 					throw new ClassDefException(
-						"superClass undefined for ClassDef " + lacl);
+						"superClass undefined for ClassDef " + lClassName);
 				if (llSuperClass == _classDef)
 					throw new ClassDefException(
-						"ClassDef cannot be extension of itself " + lacl);
+						"ClassDef cannot be extension of itself " + lClassName);
 				// The superclass attributes are copied in here, so the superclass model must
 				// already be in the replica before its subclass is verified.
 				_classDef.getAttributes().addSuperClassAttributes(llSuperClass);

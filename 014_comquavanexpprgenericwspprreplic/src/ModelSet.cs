@@ -95,8 +95,8 @@ virtual public void add(Model model)
 			if (model == null)
 				throw new com.quavanex.pprgenericws.pprreplica.exceptions.ArgumentNullException();
 
-			String lacl = model.getClassDef().getClassName();
-			if (getItem(lacl) != null)
+			String lClassName = model.getClassDef().getClassName();
+			if (getItem(lClassName) != null)
 				return;
 
 			_models.addElement(model);
@@ -154,8 +154,8 @@ virtual public int indexOf(ClassDef cls)
 
 			for (int i = 0; i < _models.size(); i++)
 			{
-				Model lcmd = (Model) _models.elementAt(i);
-				if (lcmd.getClassDef() == cls)
+				Model lModel = (Model) _models.elementAt(i);
+				if (lModel.getClassDef() == cls)
 					return i;
 			}
 			return -1;
@@ -177,8 +177,8 @@ virtual public int indexOf(String className)
 
 			for (int i = 0; i < _models.size(); i++)
 			{
-				Model lcmd = (Model) _models.elementAt(i);
-				if (lcmd.getClassDef().getClassName().Equals(className))
+				Model lModel = (Model) _models.elementAt(i);
+				if (lModel.getClassDef().getClassName().Equals(className))
 					return i;
 			}
 			return -1;
@@ -290,11 +290,11 @@ public virtual void append(Model model)
 			if (model == null)
 				throw new com.quavanex.pprgenericws.pprreplica.exceptions.ArgumentNullException();
 
-			String lacl = model.getClassDef().getClassName();
+			String lClassName = model.getClassDef().getClassName();
 
 			if (mon.isTracing(3))
-				mon.traceText("append Model " + lacl);
-			if (getItem(lacl) != null)
+				mon.traceText("append Model " + lClassName);
+			if (getItem(lClassName) != null)
 				throw new DuplicateNameException();
 
 			_models.addElement(model);

@@ -413,13 +413,13 @@ private void getPointedInstances()
 							{
 								if (llAttr.isMultiValuated())
 								{
-									Instance[] lap =
+									Instance[] llPointedArray =
 										(Instance[]) llInstance.getValue(k);
-									for (int l = 0; l < lap.Length; l++)
+									for (int l = 0; l < llPointedArray.Length; l++)
 										if (!llPointedInstances
-											.contains(lap[l]))
+											.contains(llPointedArray[l]))
 											llPointedInstances.addElement(
-												lap[l]);
+												llPointedArray[l]);
 								}
 								else
 								{
@@ -515,8 +515,8 @@ private void appendSchema(Writer iWriter, bool bExpand)
 			iWriter.write("<xs:choice maxOccurs=\"unbounded\">");
 			for (int i = 0; i < _modelSet.getCount(); i++)
 			{
-				ClassDef lcmd = _modelSet.getItem(i).getClassDef();
-				String lname = Util.encodeName(lcmd.getClassName());
+				ClassDef lClassDef = _modelSet.getItem(i).getClassDef();
+				String lname = Util.encodeName(lClassDef.getClassName());
 
 				iWriter.write("<xs:element name=\"");
 				iWriter.write(lname);
@@ -530,12 +530,12 @@ private void appendSchema(Writer iWriter, bool bExpand)
 
 			for (int i = 0; i < _modelSet.getCount(); i++)
 			{
-				ClassDef lcmd = _modelSet.getItem(i).getClassDef();
-				if (!bExpand && isImportedClassDef(lcmd))
+				ClassDef lClassDef = _modelSet.getItem(i).getClassDef();
+				if (!bExpand && isImportedClassDef(lClassDef))
 				{
 					continue;
 				}
-				lcmd.marshall(iWriter, this);
+				lClassDef.marshall(iWriter, this);
 			}
 
 			Enumeration lEnum = AttributeType.getAttributeTypes();
@@ -601,8 +601,8 @@ public virtual bool needxds()
 		{
 			for (int i = 0; i < _modelSet.getCount(); i++)
 			{
-				ClassDef lcmd = _modelSet.getItem(i).getClassDef();
-				if (lcmd.needxds())
+				ClassDef lClassDef = _modelSet.getItem(i).getClassDef();
+				if (lClassDef.needxds())
 					return true;
 			}
 			return false;
@@ -673,9 +673,9 @@ public virtual ClassDef getClassDef(String uuid)
 		{
 			for (int i = 0; i < _modelSet.getCount(); i++)
 			{
-				ClassDef lcmd = _modelSet.getItem(i).getClassDef();
-				if (lcmd.getUuid().Equals(uuid))
-					return lcmd;
+				ClassDef lClassDef = _modelSet.getItem(i).getClassDef();
+				if (lClassDef.getUuid().Equals(uuid))
+					return lClassDef;
 			}
 			return null;
 		}
