@@ -39,15 +39,11 @@ namespace com.quavanex.selveto.pprwebbrowser.ipd
 		/// </summary>
 		public virtual System.Object getValue(int iIndex)
 		{
-			IPDInstance thisRef = this;
-			System.Object tmp = this._instance.getValue(iIndex);
-			return thisRef.wrapIfInstance(tmp);
+			return this.wrapIfInstance(this._instance.getValue(iIndex));
 		}
 		public virtual System.Object getValue(AttributeDef iAttributeDef)
 		{
-			IPDInstance thisRef = this;
-			System.Object tmp = this._instance.getValue(iAttributeDef);
-			return thisRef.wrapIfInstance(tmp);
+			return this.wrapIfInstance(this._instance.getValue(iAttributeDef));
 		}
 		public virtual bool isDefined(int iIndex)
 		{
@@ -71,17 +67,15 @@ namespace com.quavanex.selveto.pprwebbrowser.ipd
 		/// </summary>
 		public virtual void  setValue(int iIndex, System.Object iValue)
 		{
-			IPDInstance thisRef = this;
-			thisRef._instance.setValue(iIndex, thisRef.unwrapIfIPDInstance(iValue));
+			this._instance.setValue(iIndex, this.unwrapIfIPDInstance(iValue));
 		}
 		public virtual void  setValue(AttributeDef iAttributeDef, System.Object iValue)
 		{
-			IPDInstance thisRef = this;
 			// Null clears the attribute rather than storing null.
 			if (iValue == null)
 				this._instance.clearValue(iAttributeDef);
 			else
-				this._instance.setValue(iAttributeDef, thisRef.unwrapIfIPDInstance(iValue));
+				this._instance.setValue(iAttributeDef, this.unwrapIfIPDInstance(iValue));
 		}
 		/// <summary>
 		/// Returns raw Instance objects, which are not wrapped.
