@@ -61,10 +61,9 @@ namespace com.quavanex.selveto.pprwebbrowser.util
 		}
 		public virtual void  beginMeasurement()
 		{
-			bool isRunning = true;
 			// Nested measurement is not supported; a second begin only warns and then restarts the
 			// clock, so the earlier start time is lost.
-			if (this._running == isRunning)
+			if (this._running)
 				System.Console.Error.WriteLine("Tried to start performance measurement while stopwatch was running.");
 			this._running = true;
 			this._begintime = java.lang.System.currentTimeMillis();

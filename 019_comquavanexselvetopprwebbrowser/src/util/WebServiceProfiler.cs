@@ -33,7 +33,6 @@ namespace com.quavanex.selveto.pprwebbrowser.util
 		}
 		private WebServiceProfiler()
 		{
-			WebServiceProfiler thisRef = this;
 			this._profiling = true;
 			this._wsMeasm = new System.Collections.Hashtable();
 			this._ipdMeasm = new System.Collections.Hashtable();
@@ -50,7 +49,7 @@ namespace com.quavanex.selveto.pprwebbrowser.util
 			}
 			else
 			{
-				thisRef.resetMeasurements();
+				this.resetMeasurements();
 				this._logMethodStream = null;
 				System.String logmethod = java.lang.System.getProperty("profiler.method.logfile", "notdef");
 				if (!String.Equals(logmethod, "notdef"))
@@ -94,13 +93,11 @@ namespace com.quavanex.selveto.pprwebbrowser.util
 		}
 		public virtual ProfilerMeasurement getWSMeasurements(int clientID)
 		{
-			ProfilerMeasurement value = (ProfilerMeasurement) this._wsMeasm[clientID];
-			return value;
+			return (ProfilerMeasurement) this._wsMeasm[clientID];
 		}
 		public virtual ProfilerMeasurement getIPDMeasurements(int clientID)
 		{
-			ProfilerMeasurement value = (ProfilerMeasurement) this._ipdMeasm[clientID];
-			return value;
+			return (ProfilerMeasurement) this._ipdMeasm[clientID];
 		}
 		public virtual java.util.Hashtable getMethodsummary()
 		{
@@ -108,10 +105,8 @@ namespace com.quavanex.selveto.pprwebbrowser.util
 		}
 		public virtual long beginWSMeasurement(int clientID, System.String methodName)
 		{
-			WebServiceProfiler thisRef = this;
 			
 			long id;
-			long tmp1;
 			
 			ProfilerMeasurement pm;
 			// With profiling off, ids are still handed out when tracing is active, so begin and
@@ -120,25 +115,21 @@ namespace com.quavanex.selveto.pprwebbrowser.util
 			{
 				if (_trace.isActivated())
 				{
-					long tmp = this._nextId;
-					this._nextId = tmp + 1;
-					long idp = tmp;
-					this._activeMethods[idp] = (System.Object) methodName;
-					_trace.println(new System.Text.StringBuilder().Append("id=").Append(idp).Append(" beginning of '").Append(methodName).Append("' at ").Append(thisRef.getNow()).ToString());
+					long idp = this._nextId++;
+					this._activeMethods[idp] = methodName;
+					_trace.println(new System.Text.StringBuilder().Append("id=").Append(idp).Append(" beginning of '").Append(methodName).Append("' at ").Append(this.getNow()).ToString());
 					return idp;
 				}
 				return - 1;
 			}
-			tmp1 = this._nextId;
-			this._nextId = tmp1 + 1;
-			id = tmp1;
-			this._activeMethods[id] = (System.Object) methodName;
+			id = this._nextId++;
+			this._activeMethods[id] = methodName;
 			if (this._methodsummary != null)
-				thisRef.startMethod(id, methodName);
+				this.startMethod(id, methodName);
 			if (_trace.isActivated())
-				_trace.println(new System.Text.StringBuilder().Append("id=").Append(id).Append(" beginning of '").Append(methodName).Append("' at ").Append(thisRef.getNow()).ToString());
+				_trace.println(new System.Text.StringBuilder().Append("id=").Append(id).Append(" beginning of '").Append(methodName).Append("' at ").Append(this.getNow()).ToString());
 			if (this._logMethodStream != null)
-				thisRef.logMethodStream(new System.Text.StringBuilder().Append("WSP: S ").Append(id).Append(" F ").Append(methodName).Append(" T ").Append(thisRef.getNow()).ToString());
+				this.logMethodStream(new System.Text.StringBuilder().Append("WSP: S ").Append(id).Append(" F ").Append(methodName).Append(" T ").Append(this.getNow()).ToString());
 			pm = null;
 			// A negative clientID means no client is known yet. The measurement is parked under
 			// the call id until the end call, which can then file it under the real client.
@@ -149,20 +140,19 @@ namespace com.quavanex.selveto.pprwebbrowser.util
 				if (pm == null)
 				{
 					pm = new ProfilerMeasurement();
-					this._wsMeasm[clientID] = (System.Object) pm;
+					this._wsMeasm[clientID] = pm;
 				}
 			}
 			else
 			{
 				pm = new ProfilerMeasurement();
-				this._tempMeasm[id] = (System.Object) pm;
+				this._tempMeasm[id] = pm;
 			}
 			pm.startCall();
 			return id;
 		}
 		public virtual void  endWSMeasurement(int clientID, long id, bool iSucceeded)
 		{
-			WebServiceProfiler thisRef = this;
 			if (!this._profiling)
 			{
 				if (_trace.isActivated())
@@ -172,7 +162,7 @@ namespace com.quavanex.selveto.pprwebbrowser.util
 					System.String successful = "successful";
 					if (!iSucceeded)
 						successful = "unsuccessful";
-					_trace.println(new System.Text.StringBuilder().Append("id=").Append(id).Append(" ").Append(successful).Append(" end of '").Append(methodName).Append("' at ").Append(thisRef.getNow()).ToString());
+					_trace.println(new System.Text.StringBuilder().Append("id=").Append(id).Append(" ").Append(successful).Append(" end of '").Append(methodName).Append("' at ").Append(this.getNow()).ToString());
 				}
 				return ;
 			}
@@ -183,7 +173,7 @@ namespace com.quavanex.selveto.pprwebbrowser.util
 			{
 				this._tempMeasm.Remove(id);
 				if (clientID >= 0)
-					this._wsMeasm[clientID] = (System.Object) pm;
+					this._wsMeasm[clientID] = pm;
 			}
 			else
 			{
@@ -192,17 +182,17 @@ namespace com.quavanex.selveto.pprwebbrowser.util
 				pm = (ProfilerMeasurement) this._wsMeasm[clientID];
 			}
 			if (this._methodsummary != null)
-				thisRef.endMethod(id, iSucceeded);
+				this.endMethod(id, iSucceeded);
 			pm.endCall(iSucceeded);
 			System.String methodname = ((System.String) this._activeMethods[id]);
 			if (this._logMethodStream != null)
-				thisRef.logMethodStream(new System.Text.StringBuilder().Append("WSP: E ").Append(id).Append(" F ").Append(methodname).Append(" T ").Append(thisRef.getNow()).ToString());
+				this.logMethodStream(new System.Text.StringBuilder().Append("WSP: E ").Append(id).Append(" F ").Append(methodname).Append(" T ").Append(this.getNow()).ToString());
 			if (_trace.isActivated())
 			{
 				System.String successful = "successful";
 				if (!iSucceeded)
 					successful = "unsuccessful";
-				_trace.println(new System.Text.StringBuilder().Append("id=").Append(id).Append(" ").Append(successful).Append(" end of '").Append(methodname).Append("' at ").Append(thisRef.getNow()).ToString());
+				_trace.println(new System.Text.StringBuilder().Append("id=").Append(id).Append(" ").Append(successful).Append(" end of '").Append(methodname).Append("' at ").Append(this.getNow()).ToString());
 			}
 			// Removed last, because the method name is still needed for the log line and the trace
 			// above.
@@ -214,19 +204,15 @@ namespace com.quavanex.selveto.pprwebbrowser.util
 		/// </summary>
 		public virtual long beginIPDMeasurement(int clientID, System.String methodName)
 		{
-			WebServiceProfiler thisRef = this;
 			if (!this._profiling)
 			{
 				return - 1;
 			}
-			long id;
-			long tmp = this._nextId;
-			this._nextId = tmp + 1;
-			id = tmp;
+			long id = this._nextId++;
 			if (this._methodsummary != null)
-				thisRef.startMethod(id, methodName);
+				this.startMethod(id, methodName);
 			if (this._logMethodStream != null)
-				thisRef.logMethodStream(new System.Text.StringBuilder().Append("WSP: S ").Append(id).Append(" F ").Append(methodName).Append(" T ").Append(thisRef.getNow()).ToString());
+				this.logMethodStream(new System.Text.StringBuilder().Append("WSP: S ").Append(id).Append(" F ").Append(methodName).Append(" T ").Append(this.getNow()).ToString());
 			ProfilerMeasurement pm = null;
 			if (clientID >= 0)
 			{
@@ -234,20 +220,19 @@ namespace com.quavanex.selveto.pprwebbrowser.util
 				if (pm == null)
 				{
 					pm = new ProfilerMeasurement();
-					this._ipdMeasm[clientID] = (System.Object) pm;
+					this._ipdMeasm[clientID] = pm;
 				}
 			}
 			else
 			{
 				pm = new ProfilerMeasurement();
-				this._tempMeasm[id] = (System.Object) pm;
+				this._tempMeasm[id] = pm;
 			}
 			pm.startCall();
 			return id;
 		}
 		public virtual void  endIPDMeasurement(int clientID, long id, bool iSucceeded)
 		{
-			WebServiceProfiler thisRef = this;
 			if (!this._profiling)
 			{
 				return ;
@@ -257,17 +242,17 @@ namespace com.quavanex.selveto.pprwebbrowser.util
 			{
 				this._tempMeasm.Remove(id);
 				if (clientID >= 0)
-					this._ipdMeasm[clientID] = (System.Object) pm;
+					this._ipdMeasm[clientID] = pm;
 			}
 			else
 			{
 				pm = (ProfilerMeasurement) this._ipdMeasm[clientID];
 			}
 			if (this._methodsummary != null)
-				thisRef.endMethod(id, iSucceeded);
+				this.endMethod(id, iSucceeded);
 			pm.endCall(iSucceeded);
 			if (this._logMethodStream != null)
-				thisRef.logMethodStream(new System.Text.StringBuilder().Append("WSP: E ").Append(id).Append(" T ").Append(thisRef.getNow()).ToString());
+				this.logMethodStream(new System.Text.StringBuilder().Append("WSP: E ").Append(id).Append(" T ").Append(this.getNow()).ToString());
 		}
 		private System.String getNow()
 		{
@@ -288,17 +273,17 @@ namespace com.quavanex.selveto.pprwebbrowser.util
 					{
 						this._logMethodStream.Close();
 						System.String newname = java.lang.System.getProperty("profiler.method.logfile");
-						int index = newname.ToLower().IndexOf((System.String) ".txt", System.StringComparison.Ordinal);
+						int index = newname.ToLower().IndexOf(".txt", System.StringComparison.Ordinal);
 						if (index < 0)
 							newname = new System.Text.StringBuilder().Append(newname).Append(this._nextId).ToString();
 						else
-							newname = new System.Text.StringBuilder().Append(newname.Substring(0, (index) - (0))).Append(this._nextId).Append(".txt").ToString();
+							newname = new System.Text.StringBuilder().Append(newname.Substring(0, index)).Append(this._nextId).Append(".txt").ToString();
 						this._logMethodStream = new System.IO.FileStream(newname, System.IO.FileMode.Append);
 						this._logMethodFile = new System.IO.FileInfo(newname);
 					}
 					byte[] temp_byte;
 					temp_byte = System.Text.Encoding.Default.GetBytes(new System.Text.StringBuilder().Append(line).Append(_newline).ToString());
-					this._logMethodStream.Write((System.Byte[]) temp_byte, 0, (int) temp_byte.Length);
+					this._logMethodStream.Write(temp_byte, 0, temp_byte.Length);
 					this._logMethodStream.Flush();
 				}
 				
@@ -320,7 +305,7 @@ namespace com.quavanex.selveto.pprwebbrowser.util
 				pm = new ProfilerMeasurement();
 				this._methodsummary.put(methodname, pm);
 			}
-			this._id2method[id] = (System.Object) methodname;
+			this._id2method[id] = methodname;
 			pm.startCall();
 		}
 		private void  endMethod(long id, bool succeeded)
