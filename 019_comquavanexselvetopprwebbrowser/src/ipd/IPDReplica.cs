@@ -48,8 +48,7 @@ public class IPDReplica : System.Object
   // getProperty 
   //------------------------------------------------------------
   public virtual System.Object getProperty(System.String iPropertyName, Element iElement){ 
-    System.Object aReturn = null;
-    return aReturn;
+    return null;
   }
 
   //------------------------------------------------------------
@@ -65,8 +64,7 @@ public class IPDReplica : System.Object
   // getClassDef 
   //------------------------------------------------------------
   public virtual ClassDef getClassDef(System.String iClassName){ 
-    ClassDef aClassDef =  (ClassDef) _allClassDefs.get(iClassName);
-    return aClassDef;
+    return (ClassDef) _allClassDefs.get(iClassName);
   }
 
   //------------------------------------------------------------
@@ -375,11 +373,11 @@ public class IPDReplica : System.Object
   public virtual IPDInstance getIPDInstance(System.String iID, System.String iClassDefToExclude) {
          java.util.Enumeration aClassDefs = _allClassDefIPDInstances.keys();
     while (aClassDefs.hasMoreElements()) {
-               System.String aClassDef = (System.String)aClassDefs.nextElement();
+               System.String aClassDefName = (System.String)aClassDefs.nextElement();
       // A null iClassDefToExclude matches no class, so nothing is skipped. Hashtable key order is
       // not fixed, so with one ID under several classes, which match is returned is not fixed.
-      if (aClassDef.Equals(iClassDefToExclude)) continue;
-      java.util.Hashtable aInstances = (java.util.Hashtable)_allClassDefIPDInstances.get(aClassDef);
+      if (aClassDefName.Equals(iClassDefToExclude)) continue;
+      java.util.Hashtable aInstances = (java.util.Hashtable)_allClassDefIPDInstances.get(aClassDefName);
       IPDInstance inst = (IPDInstance)aInstances.get(iID);
       if (inst != null)
         return inst;
@@ -394,10 +392,10 @@ public class IPDReplica : System.Object
     java.util.Vector aVect = new java.util.Vector();
     java.util.Enumeration aClassDefs = _allClassDefIPDInstances.keys();
     while (aClassDefs.hasMoreElements()) {
-               System.String aClassDef = (System.String)aClassDefs.nextElement();
-      if (aClassDef.Equals(iClassDefToExclude)) continue;
+               System.String aClassDefName = (System.String)aClassDefs.nextElement();
+      if (aClassDefName.Equals(iClassDefToExclude)) continue;
       java.util.Hashtable aInstances = 
-        (java.util.Hashtable)_allClassDefIPDInstances.get(aClassDef);
+        (java.util.Hashtable)_allClassDefIPDInstances.get(aClassDefName);
       // At most one hit per class, because within a class the ID is the key.
       IPDInstance aInst = (IPDInstance)aInstances.get(iID);
       if (aInst != null)
@@ -419,10 +417,10 @@ public class IPDReplica : System.Object
     java.util.Vector aVect = new java.util.Vector();
     java.util.Enumeration aClassDefs = _allClassDefIPDInstances.keys();
     while (aClassDefs.hasMoreElements()) {
-      System.String aClassDef = (System.String) aClassDefs.nextElement();
+      System.String aClassDefName = (System.String) aClassDefs.nextElement();
       // iModelToExclude is compared with class names, the keys of _allClassDefIPDInstances.
-      if (aClassDef.Equals(iModelToExclude)) continue;
-      java.util.Hashtable aInstances = (java.util.Hashtable) _allClassDefIPDInstances.get(aClassDef);
+      if (aClassDefName.Equals(iModelToExclude)) continue;
+      java.util.Hashtable aInstances = (java.util.Hashtable) _allClassDefIPDInstances.get(aClassDefName);
       java.util.Enumeration aInstEnum = aInstances.elements();
       while (aInstEnum.hasMoreElements())
          aVect.addElement(aInstEnum.nextElement());
@@ -531,7 +529,7 @@ public class IPDReplica : System.Object
                       IPDInstance[] aRelationObjectChild = null;
                       aRelationObjectChild = (IPDInstance[]) getValue(aChildren[k], "relationobjecttarget");
                       if ((aRelationObjectChild != null) && (aRelationObjectChild.Length > 0))
-                        addTreeChild(aChildrenVect, aTree, (IPDInstance) aRelationObjectChild[0]);
+                        addTreeChild(aChildrenVect, aTree, aRelationObjectChild[0]);
                     }
                   }catch(PPRReplicaAttributeNotFoundException){
                     // Ignore exception
