@@ -62,12 +62,12 @@ namespace com.quavanex.pprgenericws.pprreplica {
             private Instance instance;
             
             [EditorBrowsable(EditorBrowsableState.Never), JavaFlags(32770)]
-            private ReplicaParser p;
+            private ReplicaParser parser;
             
-            public InstanceValues(ReplicaParser b, Instance instance) {
-                this.p = b;
-                if ((b == null)) {
-                    ObjectImpl.getClass(b);
+            public InstanceValues(ReplicaParser parser, Instance instance) {
+                this.parser = parser;
+                if ((parser == null)) {
+                    ObjectImpl.getClass(parser);
                 }
                 this.deferInstanceValues = new Hashtable();
                 this.instance = instance;
@@ -102,12 +102,12 @@ namespace com.quavanex.pprgenericws.pprreplica {
             private object attributeValue;
             
             [EditorBrowsable(EditorBrowsableState.Never), JavaFlags(32770)]
-            private ReplicaParser q;
+            private ReplicaParser parser;
             
-            public AttributeValues(ReplicaParser b, string attributeName) {
-                this.q = b;
-                if ((b == null)) {
-                    ObjectImpl.getClass(b);
+            public AttributeValues(ReplicaParser parser, string attributeName) {
+                this.parser = parser;
+                if ((parser == null)) {
+                    ObjectImpl.getClass(parser);
                 }
                 this.attributeName = attributeName;
             }
@@ -175,7 +175,7 @@ namespace com.quavanex.pprgenericws.pprreplica {
             private bool bSoap;
             
             [EditorBrowsable(EditorBrowsableState.Never), JavaFlags(32770)]
-            private ReplicaParser r;
+            private ReplicaParser parser;
             
             public virtual void init() {
                 this.namespaces = new Hashtable();
@@ -282,7 +282,7 @@ namespace com.quavanex.pprgenericws.pprreplica {
                     if ((i >= 0)) {
                         s = s.Substring(0, i);
                     }
-                    this.r._importedGlobalNames.put(s, globalName);
+                    this.parser._importedGlobalNames.put(s, globalName);
                 }
             }
             
@@ -341,10 +341,10 @@ namespace com.quavanex.pprgenericws.pprreplica {
                 return this.bSoap;
             }
             
-            public Xml(ReplicaParser b) {
-                this.r = b;
-                if ((b == null)) {
-                    ObjectImpl.getClass(b);
+            public Xml(ReplicaParser parser) {
+                this.parser = parser;
+                if ((parser == null)) {
+                    ObjectImpl.getClass(parser);
                 }
             }
             
@@ -365,16 +365,16 @@ namespace com.quavanex.pprgenericws.pprreplica {
         public class XmlStack : ReplicaParser.LightStack {
             
             [EditorBrowsable(EditorBrowsableState.Never), JavaFlags(32770)]
-            private ReplicaParser t;
+            private ReplicaParser parser;
             
             public virtual ReplicaParser.Xml getCurrentXml() {
                 return ((ReplicaParser.Xml)(base.peek()));
             }
             
-            public XmlStack(ReplicaParser b) {
-                this.t = b;
-                if ((b == null)) {
-                    ObjectImpl.getClass(b);
+            public XmlStack(ReplicaParser parser) {
+                this.parser = parser;
+                if ((parser == null)) {
+                    ObjectImpl.getClass(parser);
                 }
             }
         }
@@ -388,12 +388,12 @@ namespace com.quavanex.pprgenericws.pprreplica {
             public sbyte[] _binReplica;
             
             [EditorBrowsable(EditorBrowsableState.Never), JavaFlags(32770)]
-            private ReplicaParser u;
+            private ReplicaParser parser;
             
-            public CacheXsd(ReplicaParser b, long timestamp, sbyte[] binReplica) {
-                this.u = b;
-                if ((b == null)) {
-                    ObjectImpl.getClass(b);
+            public CacheXsd(ReplicaParser parser, long timestamp, sbyte[] binReplica) {
+                this.parser = parser;
+                if ((parser == null)) {
+                    ObjectImpl.getClass(parser);
                 }
                 this._timestamp = timestamp;
                 this._binReplica = binReplica;
