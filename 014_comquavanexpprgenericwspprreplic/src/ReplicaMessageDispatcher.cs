@@ -30,10 +30,10 @@ namespace com.quavanex.pprgenericws.pprreplica
         /// <summary>
         /// Next index in the same hash bucket (-1 at the end of a chain).
         /// </summary>
-        private static int[] objectNumber;
+        private static int[] nextInBucket;
 
         /// <summary>
-        /// Parallel to listeners and objectNumber: slot i of each array describes the same listened
+        /// Parallel to listeners and nextInBucket: slot i of each array describes the same listened
         /// object, and only the first countObject slots are in use.
         /// </summary>
         private static System.WeakReference[] listenedObjects;
@@ -64,9 +64,9 @@ namespace com.quavanex.pprgenericws.pprreplica
             for (int i = 0; i < hash2obj.Length; i++)
                 hash2obj[i] = -1;
 
-            objectNumber = new int[100];
-            for (int i = 0; i < objectNumber.Length; i++)
-                objectNumber[i] = -1;
+            nextInBucket = new int[100];
+            for (int i = 0; i < nextInBucket.Length; i++)
+                nextInBucket[i] = -1;
 
             listenedObjects = new System.WeakReference[100];
             listeners = new System.Collections.ArrayList[100];
@@ -188,9 +188,9 @@ namespace com.quavanex.pprgenericws.pprreplica
                     for (int i = 0; i < hash2obj.Length; i++)
                         hash2obj[i] = -1;
 
-                    objectNumber = new int[newSize];
-                    for (int i = 0; i < objectNumber.Length; i++)
-                        objectNumber[i] = -1;
+                    nextInBucket = new int[newSize];
+                    for (int i = 0; i < nextInBucket.Length; i++)
+                        nextInBucket[i] = -1;
 
                     listenedObjects = new System.WeakReference[newSize];
                     listeners = new System.Collections.ArrayList[newSize];
@@ -229,7 +229,7 @@ namespace com.quavanex.pprgenericws.pprreplica
             // Masking with int.MaxValue clears the sign bit, so the modulo gives a bucket in
             // 0..100 even for a negative identity hash.
             int slot = (int.MaxValue & java.lang.System.identityHashCode(obj)) % hash2obj.Length;
-            for (int i = hash2obj[slot]; i >= 0; i = objectNumber[i])
+            for (int i = hash2obj[slot]; i >= 0; i = nextInBucket[i])
             {
                 // Matches by reference identity. A collected entry has Target null and matches
                 // only a null obj.
@@ -257,18 +257,18 @@ namespace com.quavanex.pprgenericws.pprreplica
                 listeners = new System.Collections.ArrayList[countObject * 2];
                 System.Array.Copy(oldListeners, listeners, countObject);
 
-                int[] oldNumbers = objectNumber;
-                objectNumber = new int[countObject * 2];
-                System.Array.Copy(oldNumbers, objectNumber, countObject);
+                int[] oldNextInBucket = nextInBucket;
+                nextInBucket = new int[countObject * 2];
+                System.Array.Copy(oldNextInBucket, nextInBucket, countObject);
                 for (int i = countObject; i < countObject * 2; i++)
-                    objectNumber[i] = -1;
+                    nextInBucket[i] = -1;
             }
 
             listenedObjects[countObject] = new System.WeakReference(obj);
             listeners[countObject] = new System.Collections.ArrayList(2);
             int slot = (int.MaxValue & java.lang.System.identityHashCode(obj)) % hash2obj.Length;
             // Pushes onto the front of the bucket chain, so lookups find the newest entry first.
-            objectNumber[countObject] = hash2obj[slot];
+            nextInBucket[countObject] = hash2obj[slot];
             hash2obj[slot] = countObject;
             countObject++;
             return listeners[countObject - 1];
