@@ -23,7 +23,7 @@ namespace com.quavanex.pprgenericws
 		/// <summary>
 		/// Leaves the package ID null, so getpkID returns null for classes built this way.
 		/// </summary>
-		public ClassIdentifier(string iClassName, sbyte[] iClassID):this(iClassName, iClassID, (sbyte[]) null)
+		public ClassIdentifier(string iClassName, sbyte[] iClassID):this(iClassName, iClassID, null)
 		{
 		}
 		
