@@ -415,10 +415,10 @@ public class ReplicaMigration
 
 		//Attributes
 		System.Collections.Hashtable mapAttributionNewToOld=new System.Collections.Hashtable();
-		System.Collections.IEnumerator ee = mapOldNew.Keys.GetEnumerator();
-		while (ee.MoveNext())
+		System.Collections.IEnumerator classDefEnum = mapOldNew.Keys.GetEnumerator();
+		while (classDefEnum.MoveNext())
 		{
-			com.quavanex.pprgenericws.pprreplica.ClassDef classDefOld=(com.quavanex.pprgenericws.pprreplica.ClassDef)ee.Current;
+			com.quavanex.pprgenericws.pprreplica.ClassDef classDefOld=(com.quavanex.pprgenericws.pprreplica.ClassDef)classDefEnum.Current;
 			com.quavanex.catjsystem.catjsyreplica.ClassDef classDefNew=(com.quavanex.catjsystem.catjsyreplica.ClassDef)mapOldNew[classDefOld];
 			int lLength = classDefOld.getAttributes().getCount();
 			for (int i=0; i < lLength ; i++)
@@ -500,19 +500,19 @@ public class ReplicaMigration
 
 		//Fourth step of treatment : There may be some orphans
 		System.Collections.ArrayList orphans = new System.Collections.ArrayList();
-		System.Collections.IEnumerator eee = mapInstancesOldToNew.Keys.GetEnumerator();
-		while (eee.MoveNext())
+		System.Collections.IEnumerator instanceEnum = mapInstancesOldToNew.Keys.GetEnumerator();
+		while (instanceEnum.MoveNext())
 		{
-			Instance instance=(Instance)eee.Current;
+			Instance instance=(Instance)instanceEnum.Current;
 			// Instances reached through composition attributes are collected recursively,
 			// including ones already mapped.
 			getOrphanInstances(instance,orphans);
 		}
 		System.Collections.ArrayList toDel = new System.Collections.ArrayList();
-		eee = orphans.GetEnumerator();
-		while (eee.MoveNext())
+		instanceEnum = orphans.GetEnumerator();
+		while (instanceEnum.MoveNext())
 		{
-			Instance instance=(Instance)eee.Current;
+			Instance instance=(Instance)instanceEnum.Current;
 			ArrayList group=new System.Collections.ArrayList();
             com.quavanex.pprgenericws.pprreplica.ClassDef lClassDefOldTemp=instance.getClassDef();
 			while (true)
@@ -543,10 +543,10 @@ public class ReplicaMigration
 		}
 
 		//Fifth step of treatment : Fill instances
-		System.Collections.IEnumerator eeee = mapInstancesNewToOld.Keys.GetEnumerator();
-		while (eeee.MoveNext())
+		System.Collections.IEnumerator newInstanceEnum = mapInstancesNewToOld.Keys.GetEnumerator();
+		while (newInstanceEnum.MoveNext())
 		{
-			com.quavanex.catjsystem.catjsyreplica.Instance instanceNew=(com.quavanex.catjsystem.catjsyreplica.Instance)eeee.Current;
+			com.quavanex.catjsystem.catjsyreplica.Instance instanceNew=(com.quavanex.catjsystem.catjsyreplica.Instance)newInstanceEnum.Current;
 			Instance instanceOld=(Instance)mapInstancesNewToOld[instanceNew];
 			com.quavanex.catjsystem.catjsyreplica.AttributeDefList attributesNew=instanceNew.getClassDef().getAttributes();
 			AttributeDefList attributesOld=instanceOld.getClassDef().getAttributes();
@@ -590,10 +590,10 @@ public class ReplicaMigration
 
 		// This second pass writes every composition value again, now that composition mode is back
 		// on for all attributes.
-		eeee = mapInstancesNewToOld.Keys.GetEnumerator();
-		while (eeee.MoveNext())
+		newInstanceEnum = mapInstancesNewToOld.Keys.GetEnumerator();
+		while (newInstanceEnum.MoveNext())
 		{
-			com.quavanex.catjsystem.catjsyreplica.Instance instanceNew=(com.quavanex.catjsystem.catjsyreplica.Instance)eeee.Current;
+			com.quavanex.catjsystem.catjsyreplica.Instance instanceNew=(com.quavanex.catjsystem.catjsyreplica.Instance)newInstanceEnum.Current;
 			com.quavanex.catjsystem.catjsyreplica.AttributeDefList attributesNew=instanceNew.getClassDef().getAttributes();
 			int lLengthAttributesNew = attributesNew.getCount();
 			for (int i=0;i<lLengthAttributesNew;i++) 
@@ -603,10 +603,10 @@ public class ReplicaMigration
 
 		// The orphan roots are removed only after all values are set, so the references written
 		// above already point at them.
-		eee = toDel.GetEnumerator();
-		while (eee.MoveNext())
+		instanceEnum = toDel.GetEnumerator();
+		while (instanceEnum.MoveNext())
 		{
-			com.quavanex.catjsystem.catjsyreplica.Instance instance=(com.quavanex.catjsystem.catjsyreplica.Instance)eee.Current;
+			com.quavanex.catjsystem.catjsyreplica.Instance instance=(com.quavanex.catjsystem.catjsyreplica.Instance)instanceEnum.Current;
 			com.quavanex.catjsystem.catjsyreplica.InstanceSet instances=instance.getClassDef().getInstances();
 			instances.remove(instance);
 		}
