@@ -380,8 +380,8 @@ public class ReplicaMigration
 		//Second step of treatment : create other classDef by recurrence.
 		while (true)
 		{
-			// Sum1 is the number of class definitions still unmapped before this pass.
-			int Sum1 = modelSetOld.getCount()-mapOldNew.Count;
+			// unmappedBefore is the number of class definitions still unmapped before this pass.
+			int unmappedBefore = modelSetOld.getCount()-mapOldNew.Count;
 			for (int i=0;i<modelSetOld.getCount();i++) 
 			{
 				com.quavanex.catjsystem.catjsyreplica.ClassDef classDefNew=null;
@@ -407,10 +407,10 @@ public class ReplicaMigration
 				}
 			}
 
-			int Sum2=modelSetOld.getCount()-mapOldNew.Count;
-			if (Sum2==0) break;
+			int unmappedAfter=modelSetOld.getCount()-mapOldNew.Count;
+			if (unmappedAfter==0) break;
 			// If a pass maps nothing new, the remaining classes can never be resolved.
-			if (Sum2==Sum1) throw new java.lang.RuntimeException("Inconsistent replica");
+			if (unmappedAfter==unmappedBefore) throw new java.lang.RuntimeException("Inconsistent replica");
 		}
 
 		//Attributes
