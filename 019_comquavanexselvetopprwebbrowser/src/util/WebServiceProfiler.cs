@@ -281,9 +281,9 @@ namespace com.quavanex.selveto.pprwebbrowser.util
 						this._logMethodStream = new System.IO.FileStream(newname, System.IO.FileMode.Append);
 						this._logMethodFile = new System.IO.FileInfo(newname);
 					}
-					byte[] temp_byte;
-					temp_byte = System.Text.Encoding.Default.GetBytes(new System.Text.StringBuilder().Append(line).Append(_newline).ToString());
-					this._logMethodStream.Write(temp_byte, 0, temp_byte.Length);
+					byte[] lineBytes;
+					lineBytes = System.Text.Encoding.Default.GetBytes(new System.Text.StringBuilder().Append(line).Append(_newline).ToString());
+					this._logMethodStream.Write(lineBytes, 0, lineBytes.Length);
 					this._logMethodStream.Flush();
 				}
 				
