@@ -33,14 +33,14 @@ namespace com.quavanex.catjwsinfra.uddi
 			_factory = UddiFactory.getInstance();
 			_proxy = _factory.createProxy();
 
-			String innquiryUrl = env.getValue( "CATUDDIInquiryURL", null );
-			String pppublishUrl = env.getValue( "CATUDDIPublishURL", null );
-			if (innquiryUrl == null)
+			String inquiryUrl = env.getValue( "CATUDDIInquiryURL", null );
+			String publishUrl = env.getValue( "CATUDDIPublishURL", null );
+			if (inquiryUrl == null)
 				throw new UDDIConnectionException("UDDI inquiry URL is null");
-			if (pppublishUrl == null)
+			if (publishUrl == null)
 				throw new UDDIConnectionException("UDDI publish URL is null");
-			setInquiryUrl(innquiryUrl);
-			setPublishUrl(pppublishUrl);
+			setInquiryUrl(inquiryUrl);
+			setPublishUrl(publishUrl);
 
 			try
 			{
