@@ -45,10 +45,8 @@ namespace com.quavanex.catjwsinfra.uddi
                 } 
                 catch (System.Exception exception) 
                 {
-                    System.Exception _Exception_;
-                    _Exception_ = exception;
                     java.lang.Throwable th;
-                    th=ThrowableWrapper.wrapThrowable(_Exception_);
+                    th=ThrowableWrapper.wrapThrowable(exception);
                     TraceUtils.traceException(Utils.getTrace(), th);
                     // The original exception is only traced. The new exception carries just the
                     // category name, so the trace is the only place the cause is kept.
@@ -117,12 +115,10 @@ namespace com.quavanex.catjwsinfra.uddi
                                 allPublished = false;
                             } /*end if-else*/
                         } /*end try*/
-                        catch (System.Exception exception22) 
+                        catch (System.Exception exception) 
                         {
-                            System.Exception _Exception_;
-                            _Exception_ = exception22;
                             java.lang.Throwable t;
-                            t=ThrowableWrapper.wrapThrowable(_Exception_);
+                            t=ThrowableWrapper.wrapThrowable(exception);
                             TraceUtils.traceInfo(Utils.getTrace(), "Unable to publish the following CAA interface descriptor file: " + interfaceName + ".xmlid");
                             TraceUtils.traceException(Utils.getTrace(), t);
                             // Any exception from the lookup or the publish calls is swallowed
@@ -197,12 +193,10 @@ namespace com.quavanex.catjwsinfra.uddi
                                     allPublished = false;
                                 } /*end if-else*/
                             } /*end try*/
-                            catch (System.Exception exception23) 
+                            catch (System.Exception exception) 
                             {
-                                System.Exception _Exception_;
-                                _Exception_ = exception23;
                                 java.lang.Throwable t;
-                                t=ThrowableWrapper.wrapThrowable(_Exception_);
+                                t=ThrowableWrapper.wrapThrowable(exception);
                                 TraceUtils.traceError(Utils.getTrace(), "Unable to publish the following CAA service descriptor file: " + serviceName + ".xmlsd");
                                 TraceUtils.traceException(Utils.getTrace(), t);
                                 // A failure is traced and recorded in the return flag, and the

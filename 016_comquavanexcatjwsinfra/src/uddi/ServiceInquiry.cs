@@ -63,10 +63,8 @@ namespace com.quavanex.catjwsinfra.uddi
             }
             catch (System.Exception exception) 
             {
-                System.Exception _Exception_;
-                _Exception_ = exception;
                 java.lang.Throwable th;
-                th=ThrowableWrapper.wrapThrowable(_Exception_);
+                th=ThrowableWrapper.wrapThrowable(exception);
                 TraceUtils.traceException(Utils.getTrace(), th);
                 throw new UDDIInquiryException("Unable to fetch business service information for name: " + serviceName);
             }/*end try-catch*/
@@ -117,10 +115,8 @@ namespace com.quavanex.catjwsinfra.uddi
             }
             catch (System.Exception exception) 
             {
-                System.Exception _Exception_;
-                _Exception_ = exception;
                 java.lang.Throwable th;
-                th=ThrowableWrapper.wrapThrowable(_Exception_);
+                th=ThrowableWrapper.wrapThrowable(exception);
                 TraceUtils.traceException(Utils.getTrace(), th);
                 // The cause is kept only in the trace. The exception message does not name it.
                 throw new UDDIInquiryException("Unable to fetch businessServices information");
@@ -157,10 +153,8 @@ namespace com.quavanex.catjwsinfra.uddi
                 }
                 catch (System.Exception exception) 
                 {
-                    System.Exception _Exception_;
-                    _Exception_ = exception;
                     java.lang.Throwable th;
-                    th=ThrowableWrapper.wrapThrowable(_Exception_);
+                    th=ThrowableWrapper.wrapThrowable(exception);
                     TraceUtils.traceException(Utils.getTrace(), th);
                     throw new UDDIInquiryException("Unable to fetch businessServices information");
                 }/*end try-catch*/
@@ -199,10 +193,8 @@ namespace com.quavanex.catjwsinfra.uddi
             }
             catch (System.Exception exception) 
             {
-                System.Exception _Exception_;
-                _Exception_ = exception;
                 java.lang.Throwable th;
-                th=ThrowableWrapper.wrapThrowable(_Exception_);
+                th=ThrowableWrapper.wrapThrowable(exception);
                 TraceUtils.traceException(Utils.getTrace(), th);
                 throw new UDDIInquiryException("Unable to fetch bindingTemplate information for serviceKey: " + serviceKey);
             }/*end try-catch*/
