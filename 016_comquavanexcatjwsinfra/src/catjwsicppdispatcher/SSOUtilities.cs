@@ -70,10 +70,10 @@ namespace com.quavanex.catjwsinfra.catjwsicppdispatcher
 				{
 					// Any reflection or cast failure is caught below, so callers get null instead
 					// of an exception.
-					credentials = (object[])SSOUtilities._getAllCredentialsForApplication.invoke((object)SSOUtilities._ssoClient, new object[2]
+					credentials = (object[])SSOUtilities._getAllCredentialsForApplication.invoke(SSOUtilities._ssoClient, new object[2]
 					{
-						(object) application,
-						(object) instance
+						application,
+						instance
 					});
 				}
 				catch (System.Exception ex)
@@ -82,7 +82,7 @@ namespace com.quavanex.catjwsinfra.catjwsicppdispatcher
 					if (SSOUtilities._monitor.isTracing(1))
 					{
 						StringWriter stringWriter = new StringWriter();
-						PrintWriter pw = new PrintWriter((Writer)stringWriter);
+						PrintWriter pw = new PrintWriter(stringWriter);
 						throwable.printStackTrace(pw);
 						SSOUtilities._monitor.traceText(new StringBuffer().append("SSOUtilities getCredentialsForApplication error: ").append(stringWriter.getBuffer().ToString()).ToString());
 					}
@@ -93,7 +93,7 @@ namespace com.quavanex.catjwsinfra.catjwsicppdispatcher
 
 		public static string getAuthenticationCredential()
 		{
-			string decodedStr = null;
+			string encodedValue = null;
 			// The guard tests the bulk-lookup method, not the two methods invoked below; a null
 			// there surfaces as an exception and is traced.
 			if (SSOUtilities._getAllCredentialsForApplication != null)
@@ -101,9 +101,9 @@ namespace com.quavanex.catjwsinfra.catjwsicppdispatcher
 				try
 				{
 					object credential = SSOUtilities._getAuthenticationCredential.invoke(SSOUtilities._ssoClient, new object[0]);
-					string str = (string)SSOUtilities._getCredentialValue.invoke(credential, new object[0]);
-					if (str != null)
-						decodedStr = CATBase64Utils.encode(global::com.ms.vjsharp.lang.StringImpl.getBytes(str, "UTF-8"));
+					string value = (string)SSOUtilities._getCredentialValue.invoke(credential, new object[0]);
+					if (value != null)
+						encodedValue = CATBase64Utils.encode(global::com.ms.vjsharp.lang.StringImpl.getBytes(value, "UTF-8"));
 				}
 				catch (System.Exception ex)
 				{
@@ -111,19 +111,19 @@ namespace com.quavanex.catjwsinfra.catjwsicppdispatcher
 					if (SSOUtilities._monitor.isTracing(1))
 					{
 						StringWriter stringWriter = new StringWriter();
-						PrintWriter pw = new PrintWriter((Writer)stringWriter);
+						PrintWriter pw = new PrintWriter(stringWriter);
 						throwable.printStackTrace(pw);
 						SSOUtilities._monitor.traceText(new StringBuffer().append("SSOUtilities getAuthenticationCredential error: ").append(stringWriter.getBuffer().ToString()).ToString());
 					}
 				}
 			}
-			return decodedStr;
+			return encodedValue;
 		}
 
 		public static void setAuthenticationCredential(string rawValue)
 		{
 			object credential;
-			string str;
+			string value;
 
 			try
 			{
@@ -131,14 +131,14 @@ namespace com.quavanex.catjwsinfra.catjwsicppdispatcher
 				credential = SSOUtilities._credentialClass.newInstance();
 				SSOUtilities._setCredentialName.invoke(credential, new object[1]
 				{
-					(object) "SSOCredential"
+					"SSOCredential"
 				});
 				// Reverses getAuthenticationCredential: Base64 text back to UTF-8 bytes, then to a
 				// string.
-				str = global::com.ms.vjsharp.lang.StringImpl.createString(CATBase64Utils.decode(rawValue), "UTF-8");
+				value = global::com.ms.vjsharp.lang.StringImpl.createString(CATBase64Utils.decode(rawValue), "UTF-8");
 				SSOUtilities._setCredentialValue.invoke(credential, new object[1]
 				{
-					(object) str
+					value
 				});
 				// The value is masked as "***" so the secret never reaches the trace.
 				if (SSOUtilities._monitor.isTracing(1))
@@ -146,7 +146,7 @@ namespace com.quavanex.catjwsinfra.catjwsicppdispatcher
 				// Stored only after name and value are set; any earlier failure skips the store.
 				SSOUtilities._setAuthenticationCredential.invoke(SSOUtilities._ssoClient, new object[1]
 				{
-					(object) credential
+					credential
 				});
 			}
 			catch (System.Exception ex)
@@ -155,7 +155,7 @@ namespace com.quavanex.catjwsinfra.catjwsicppdispatcher
 				if (SSOUtilities._monitor.isTracing(1))
 				{
 					StringWriter stringWriter = new StringWriter();
-					PrintWriter pw = new PrintWriter((Writer)stringWriter);
+					PrintWriter pw = new PrintWriter(stringWriter);
 					throwable.printStackTrace(pw);
 					SSOUtilities._monitor.traceText(new StringBuffer().append("SSOUtilities getValue error: ").append(stringWriter.getBuffer().ToString()).ToString());
 				}
@@ -168,8 +168,8 @@ namespace com.quavanex.catjwsinfra.catjwsicppdispatcher
 		/// </summary>
 		public static string getValue(object[] credentials, string nameToGet)
 		{
-			string str = null;
-			for (int index = 0; index < credentials.Length && str == null; ++index)
+			string value = null;
+			for (int index = 0; index < credentials.Length && value == null; ++index)
 			{
 				try
 				{
@@ -177,7 +177,7 @@ namespace com.quavanex.catjwsinfra.catjwsicppdispatcher
 					// continues.
 					if (((string)SSOUtilities._getCredentialName.invoke(credentials[index], new object[0])).Equals(nameToGet))
 					{
-						str = (string)SSOUtilities._getCredentialValue.invoke(credentials[index], new object[0]);
+						value = (string)SSOUtilities._getCredentialValue.invoke(credentials[index], new object[0]);
 						break;
 					}
 				}
@@ -187,13 +187,13 @@ namespace com.quavanex.catjwsinfra.catjwsicppdispatcher
 					if (SSOUtilities._monitor.isTracing(1))
 					{
 						StringWriter stringWriter = new StringWriter();
-						PrintWriter pw = new PrintWriter((Writer)stringWriter);
+						PrintWriter pw = new PrintWriter(stringWriter);
 						throwable.printStackTrace(pw);
 						SSOUtilities._monitor.traceText(new StringBuffer().append("SSOUtilities getValue error: ").append(stringWriter.getBuffer().ToString()).ToString());
 					}
 				}
 			}
-			return str;
+			return value;
 		}
 
 		public static System.String getDefaultInstanceName()
@@ -207,21 +207,21 @@ namespace com.quavanex.catjwsinfra.catjwsicppdispatcher
 		/// </summary>
 		public static System.String getInstanceName(object[] credentials)
 		{
-			System.String str1 = null;
+			System.String applicationId = null;
 			for (int index = 0; index < credentials.Length; ++index)
 			{
 				try
 				{
-					System.String str2 = (System.String)SSOUtilities._getCredentialApplicationID.invoke((object)credentials[index], new object[0]);
+					System.String credentialApplicationId = (System.String)SSOUtilities._getCredentialApplicationID.invoke(credentials[index], new object[0]);
 					// Empty or null IDs never become the reference, so a later non-empty ID
 					// replaces them instead of causing a mismatch.
-					if (str1 != null && str1.Length > 0)
+					if (applicationId != null && applicationId.Length > 0)
 					{
-						if (!str1.Equals((object)str2))
-							return (System.String)null;
+						if (!applicationId.Equals(credentialApplicationId))
+							return null;
 					}
 					else
-						str1 = str2;
+						applicationId = credentialApplicationId;
 				}
 				catch (System.Exception ex)
 				{
@@ -229,13 +229,13 @@ namespace com.quavanex.catjwsinfra.catjwsicppdispatcher
 					if (SSOUtilities._monitor.isTracing(1))
 					{
 						StringWriter stringWriter = new StringWriter();
-						PrintWriter pw = new PrintWriter((Writer)stringWriter);
+						PrintWriter pw = new PrintWriter(stringWriter);
 						throwable.printStackTrace(pw);
 						SSOUtilities._monitor.traceText(new StringBuffer().append("SSOUtilities getCredentialsForApplication error: ").append(stringWriter.getBuffer().ToString()).ToString());
 					}
 				}
 			}
-			return str1;
+			return applicationId;
 		}
 
 		public SSOUtilities()
