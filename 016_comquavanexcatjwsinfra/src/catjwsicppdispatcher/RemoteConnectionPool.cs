@@ -231,11 +231,11 @@ public class RemoteConnectionPool
         return init(factory, java.net.InetAddress.getLocalHost().getHostName(), poolSize);
     }
 
-    public virtual bool init(IRemoteConnectionFactory factory, string lastVal, int poolSize)
+    public virtual bool init(IRemoteConnectionFactory factory, string hostName, int poolSize)
     {
         if (_trace.isActivated())
         {
-            _trace.println(new StringBuffer().append(" Remoteconnectionpool Init + lastval = ").append(lastVal).ToString());
+            _trace.println(new StringBuffer().append(" Remoteconnectionpool Init + lastval = ").append(hostName).ToString());
         }
         _factory = factory;
         _poolSize = poolSize;
@@ -244,7 +244,7 @@ public class RemoteConnectionPool
         {
             return false;
         }
-        _hostName = lastVal;
+        _hostName = hostName;
         _port = _mngr.getPort();
         return true;
     }
