@@ -32,7 +32,7 @@ namespace com.quavanex.catjwsinfra.catjwsicppdispatcher
 
 		InputStream getInputStream();
 
-		OutputStream getOuputStream();
+		OutputStream getOutputStream();
 
 		void close();
 

@@ -122,7 +122,7 @@ namespace com.quavanex.catjwsinfra.catjwsicppdispatcher
 		{
 			return _input;
 		}
-		public virtual java.io.OutputStream getOuputStream()
+		public virtual java.io.OutputStream getOutputStream()
 		{
 			return _output;
 		}

@@ -401,7 +401,7 @@ public class RemoteConnectionManager
             {
                 _trace.println("getting the output Stream");
             }
-            java.io.OutputStream request = connection.getOuputStream();
+            java.io.OutputStream request = connection.getOutputStream();
             // The byte 82 is ASCII 'R'; it must go before the header line.
             request.write(82);
             StringBuffer buffer = new StringBuffer();
