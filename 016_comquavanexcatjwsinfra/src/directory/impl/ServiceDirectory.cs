@@ -236,7 +236,7 @@ namespace com.quavanex.catjwsinfra.directory.impl
 				httpHeaders.put("Content-Type", "text/plain");
 				// The text "&ping=true" is added to the access point as it stands, so the access
 				// point should already contain a query string.
-				aHttpConnection.transport(new java.lang.StringBuffer().append(iAccesspoint).append("&ping=true").ToString(), httpHeaders, new AnonymousClassISerializable(this), new AnonymousClassIDeserializable(this));
+				aHttpConnection.transport(new java.lang.StringBuffer().append(iAccesspoint).append("&ping=true").ToString(), httpHeaders, new PingRequestSerializer(this), new PingAnswerDeserializer(this));
 			}
 			catch (TransportException e)
 			{
@@ -258,7 +258,7 @@ namespace com.quavanex.catjwsinfra.directory.impl
 			return this.alive;
 		}
 		
-		private class AnonymousClassISerializable : ISerializable
+		private class PingRequestSerializer : ISerializable
 		{
 			/// <summary>
 			/// Nothing is written to the request body.
@@ -280,13 +280,13 @@ namespace com.quavanex.catjwsinfra.directory.impl
 
 			}
 			
-			public AnonymousClassISerializable(ServiceDirectory enclosingInstance)
+			public PingRequestSerializer(ServiceDirectory enclosingInstance)
 			{
 				this._enclosingInstance = enclosingInstance;
 			}
 		}
 		
-		private class AnonymousClassIDeserializable : IDeserializable
+		private class PingAnswerDeserializer : IDeserializable
 		{
 			private ServiceDirectory _enclosingInstance;
 
@@ -299,7 +299,7 @@ namespace com.quavanex.catjwsinfra.directory.impl
 
 			}
 			
-			public AnonymousClassIDeserializable(ServiceDirectory enclosingInstance)
+			public PingAnswerDeserializer(ServiceDirectory enclosingInstance)
 			{
 				this._enclosingInstance = enclosingInstance;
 			}
