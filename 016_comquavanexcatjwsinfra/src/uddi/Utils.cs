@@ -188,7 +188,7 @@ namespace com.quavanex.catjwsinfra.uddi
 			keyedReference.setKeyName("WSDL entity type");
 			keyedReference.setKeyValue(keyValue);
 			// This fixed tModelKey is kept as is. Only keyValue varies.
-			keyedReference.setTModelKey("uuid:6e090afa-33e5-36eb-81b7-1ca18373f457");
+			keyedReference.setTModelKey(Constants.WSDL_ENTITY_TYPE_TMODELKEY);
 			return keyedReference;
 		}
 
@@ -211,7 +211,7 @@ namespace com.quavanex.catjwsinfra.uddi
 			IKeyedReference keyedReference = factory.createKeyedReference();
 			keyedReference.setKeyName("XML namespace");
 			keyedReference.setKeyValue(portTypeNamespace);
-			keyedReference.setTModelKey("uuid:d01987d1-ab2e-3013-9be2-2a66eb99d824");
+			keyedReference.setTModelKey(Constants.XML_NAMESPACE_TMODELKEY);
 			return keyedReference;
 		}
 
@@ -234,7 +234,7 @@ namespace com.quavanex.catjwsinfra.uddi
 			IKeyedReference keyedReference = factory.createKeyedReference();
 			keyedReference.setKeyName("WSDL portType reference");
 			keyedReference.setKeyValue(portTypeTModelKey);
-			keyedReference.setTModelKey("uuid:082b0851-25d8-303c-b332-f24a6d53e38e");
+			keyedReference.setTModelKey(Constants.WSDL_PORTTYPE_REFERENCE_TMODELKEY);
 			return keyedReference;
 		}
 
@@ -267,7 +267,7 @@ namespace com.quavanex.catjwsinfra.uddi
 			IKeyedReference keyedReference = factory.createKeyedReference();
 			keyedReference.setKeyName("types");
 			keyedReference.setKeyValue(keyValue);
-			keyedReference.setTModelKey("uuid:c1acf26d-9672-4404-9d70-39b756e62ab4");
+			keyedReference.setTModelKey(Constants.UDDI_TYPES_TMODELKEY);
 			return keyedReference;
 		}
 
@@ -283,8 +283,8 @@ namespace com.quavanex.catjwsinfra.uddi
 			UddiFactory factory = connection.getFactory();
 			IKeyedReference keyedReference = factory.createKeyedReference();
 			keyedReference.setKeyName("protocol");
-			keyedReference.setKeyValue("uuid:aa254698-93de-3870-8df3-a5c075d64a0e");
-			keyedReference.setTModelKey("uuid:4dc74177-7806-34d9-aecd-33c57dc3a865");
+			keyedReference.setKeyValue(Constants.SOAP_PROTOCOL_TMODELKEY);
+			keyedReference.setTModelKey(Constants.PROTOCOL_CATEGORIZATION_TMODELKEY);
 			return keyedReference;
 		}
 
@@ -300,8 +300,8 @@ namespace com.quavanex.catjwsinfra.uddi
 			UddiFactory factory = connection.getFactory();
 			IKeyedReference keyedReference = factory.createKeyedReference();
 			keyedReference.setKeyName("transport");
-			keyedReference.setKeyValue("uuid:68de9e80-ad09-469d-8a37-088422bfbc36");
-			keyedReference.setTModelKey("uuid:e5c43936-86e4-37bf-8196-1d04b35c0099");
+			keyedReference.setKeyValue(Constants.HTTP_TRANSPORT_TMODELKEY);
+			keyedReference.setTModelKey(Constants.TRANSPORT_CATEGORIZATION_TMODELKEY);
 			return keyedReference;
 		}
 
@@ -326,7 +326,7 @@ namespace com.quavanex.catjwsinfra.uddi
 					= CATWSDLServlet.getWsdlImplementationDocumentUrl(serviceId);
 				keyedReference.setKeyName("urn:x-quavanex:service:wsdl");
 				keyedReference.setKeyValue(wsdlImplementationDocumentUrl);
-				keyedReference.setTModelKey("uuid:A035A07C-F362-44dd-8F95-E2B134BF43B4");
+				keyedReference.setTModelKey(Constants.UDDI_ORG_GENERAL_KEYWORDS_TMODELKEY);
 				return keyedReference;
 			}
 			catch (Exception e)
@@ -357,7 +357,7 @@ namespace com.quavanex.catjwsinfra.uddi
 			IKeyedReference keyedReference = factory.createKeyedReference();
 			keyedReference.setKeyName("XML local name");
 			keyedReference.setKeyValue(localName);
-			keyedReference.setTModelKey("uuid:2ec65201-9109-3919-9bec-c9dbefcaccf6");
+			keyedReference.setTModelKey(Constants.XML_LOCAL_NAME_TMODELKEY);
 			return keyedReference;
 		}
 
