@@ -232,18 +232,18 @@ namespace com.quavanex.catjwsinfra.catjwsicppdispatcher
 		
 					// Both streams are drained on separate daemon threads so a full pipe cannot
 					// block the child.
-					ServerManagerSimulator.Echo serr = new ServerManagerSimulator.Echo("SRVOUT >>> ", process.StandardOutput);
-					global::java.lang.Thread terr = new global::java.lang.Thread(serr);
-					terr.setDaemon(true);
-					terr.setName(id + "output");
-					terr.start();
+					ServerManagerSimulator.Echo outputEcho = new ServerManagerSimulator.Echo("SRVOUT >>> ", process.StandardOutput);
+					global::java.lang.Thread outputThread = new global::java.lang.Thread(outputEcho);
+					outputThread.setDaemon(true);
+					outputThread.setName(id + "output");
+					outputThread.start();
 					
-					ServerManagerSimulator.Echo sout = new ServerManagerSimulator.Echo("SRVERR >>> ", process.StandardError);
+					ServerManagerSimulator.Echo errorEcho = new ServerManagerSimulator.Echo("SRVERR >>> ", process.StandardError);
 
-					global::java.lang.Thread tout = new global::java.lang.Thread(sout);
-					tout.setDaemon(true);
-					tout.setName(id + "output");
-					tout.start();				
+					global::java.lang.Thread errorThread = new global::java.lang.Thread(errorEcho);
+					errorThread.setDaemon(true);
+					errorThread.setName(id + "output");
+					errorThread.start();				
 					
 					// The process is registered only after it starts, and Add throws on a
 					// duplicate id, which then goes to the catch below.
