@@ -126,11 +126,11 @@ namespace com.quavanex.catjwsinfra.catjwsicppdispatcher
 			public bool bHeaders;
 			private CppSoapEngine _engine;
 			
-			public IWsRequestSocketImpl(CppSoapEngine enclosingInstance, java.io.InputStream in_Renamed, java.io.OutputStream out_Renamed)
+			public IWsRequestSocketImpl(CppSoapEngine enclosingInstance, java.io.InputStream inputStream, java.io.OutputStream outputStream)
 			{
 				_engine = enclosingInstance;
-				input = in_Renamed;
-				output = out_Renamed;
+				input = inputStream;
+				output = outputStream;
 			}
 			public virtual int getContentLength()
 			{
