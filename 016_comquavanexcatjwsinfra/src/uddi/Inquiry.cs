@@ -371,11 +371,11 @@ public sealed class Inquiry {
             com.quavanex.catjwsinfra.uddi.model.BusinessServiceInfo businessServiceInfo = new com.quavanex.catjwsinfra.uddi.model.BusinessServiceInfo();
             businessServiceInfo.setServiceKey(businessService.getServiceKey());
             // Service name
-            java.util.Vector businesServiceNames = businessService.getNames();
+            java.util.Vector businessServiceNames = businessService.getNames();
             // A service with no names gets a null name. Otherwise only the first name is used.
-            string businesServicesName = businesServiceNames.size() <= 0 ? null :
-                                        ((com.quavanex.uddiitf.IName)businesServiceNames.elementAt(0)).getText();
-            businessServiceInfo.setServiceName(businesServicesName);
+            string businessServiceName = businessServiceNames.size() <= 0 ? null :
+                                        ((com.quavanex.uddiitf.IName)businessServiceNames.elementAt(0)).getText();
+            businessServiceInfo.setServiceName(businessServiceName);
             // WSDL implementation data
             java.util.Vector categories = businessService.getCategoryBag();
             for (int j=0; j<categories.size(); j++) {
