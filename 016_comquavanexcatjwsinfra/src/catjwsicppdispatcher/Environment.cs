@@ -35,7 +35,7 @@ namespace com.quavanex.catjwsinfra.catjwsicppdispatcher
 			{
 				java.util.Vector tokens = new java.util.Vector();
 				
-				java.lang.StringBuffer strLBuff = new java.lang.StringBuffer();
+				java.lang.StringBuffer lengthDigits = new java.lang.StringBuffer();
 				
 				while (true)
 				{
@@ -47,13 +47,13 @@ namespace com.quavanex.catjwsinfra.catjwsicppdispatcher
 					}
 					
 					if (java.lang.Character.isDigit((char) (c)))
-						strLBuff.append((char) (c));
+						lengthDigits.append((char) (c));
 					else if (c == ';')
 					{
 						
-						int length = java.lang.Integer.parseInt(strLBuff.ToString());
+						int length = java.lang.Integer.parseInt(lengthDigits.ToString());
 						
-						strLBuff = new java.lang.StringBuffer();
+						lengthDigits = new java.lang.StringBuffer();
 						
 						// A zero-length token is stored as an empty string, which keeps the
 						// key/value pairing of the tokens after it.
