@@ -220,8 +220,8 @@ public class RemoteConnectionManager
             java.io.File configFile = getServerManagerConfig();
             try
             {
-                java.io.FileReader imp = new java.io.FileReader(configFile);
-                XmlElement root = (XmlElement)XmlElement.xmlApplication.readXmlStream(imp);
+                java.io.FileReader configReader = new java.io.FileReader(configFile);
+                XmlElement root = (XmlElement)XmlElement.xmlApplication.readXmlStream(configReader);
                 _servers = Servers.fromXML(root);
                 if (_trace.isActivated())
                 {
