@@ -274,13 +274,13 @@ namespace com.quavanex.catjwsinfra
 				categorization.setValue(value);
 				result[count++] = categorization;
 			}
-			com.quavanex.catjwsinfra.directory.InterfaceInfo iinfoSso = new com.quavanex.catjwsinfra.directory.InterfaceInfo();
-			iinfoSso.setInterfaceId(ssoAdminServiceDescriptor.getInterfaceDescriptor().getId());
+			com.quavanex.catjwsinfra.directory.InterfaceInfo interfaceInfoSso = new com.quavanex.catjwsinfra.directory.InterfaceInfo();
+			interfaceInfoSso.setInterfaceId(ssoAdminServiceDescriptor.getInterfaceDescriptor().getId());
 			com.quavanex.catjwsinfra.directory.ServiceInfo serviceInfoSso = new com.quavanex.catjwsinfra.directory.ServiceInfo();
 			serviceInfoSso.setAccessPoint(new java.lang.StringBuffer().append(accessPointBase).append(com.ms.vjsharp.lang.StringImpl.replace(ssoAdminServiceDescriptor.getId(), ':', '!')).ToString());
 			serviceInfoSso.setCategorization(result);
 			serviceInfoSso.setDescription(ssoAdminServiceDescriptor.getDescription());
-			serviceInfoSso.setInterface(iinfoSso);
+			serviceInfoSso.setInterface(interfaceInfoSso);
 			serviceInfoSso.setServiceId(ssoAdminServiceDescriptor.getId());
 			// Both SSO entries go to the directory in a single addServices call.
 			com.quavanex.catjwsinfra.directory.ServiceInfo[] serviceInfos = new com.quavanex.catjwsinfra.directory.ServiceInfo[]{serviceInfo, serviceInfoSso};
