@@ -194,7 +194,7 @@ namespace com.quavanex.catjwsinfra
 
 				   if( wsdlDir.exists() && wsdlDir.isDirectory() && wsdlDir.canRead())
 				   {
-					 // Browse the WGDL
+					 // Browse the WSDL
 					 DirectoryIterator itWsdl = new DirectoryIterator(wsdlDir);
 
 					 while (itWsdl.hasNextFile())
