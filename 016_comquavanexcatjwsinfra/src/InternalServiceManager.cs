@@ -62,7 +62,7 @@ namespace com.quavanex.catjwsinfra
 			// When the setting is absent, this server acts as the master directory. When it is
 			// present, it holds the base URL of the directory that the test below compares against
 			// this server.
-			System.String serviceDirectoryUri = iSession.getEnv().getValue("CATJWSServiceDirectory", (System.String) null);
+			System.String serviceDirectoryUri = iSession.getEnv().getValue("CATJWSServiceDirectory", null);
 			if (serviceDirectoryUri == null)
 			{
 				if (mon.isTracing(1))
@@ -487,7 +487,7 @@ namespace com.quavanex.catjwsinfra
 			catch (java.net.UnknownHostException unknownHost)
 			{
 				if (mon.isTracing(1))
-					mon.traceException("InternalServiceManager", (java.lang.Throwable) unknownHost);
+					mon.traceException("InternalServiceManager", unknownHost);
 			}
 			catch (System.Exception e)
 			{
@@ -602,7 +602,7 @@ namespace com.quavanex.catjwsinfra
 						catch (com.quavanex.catjsystem.catjsysetting.CATSettingException settingException)
 						{
 							if (com.quavanex.catjwsinfra.InternalServiceManager.mon.isTracing(1))
-								com.quavanex.catjwsinfra.InternalServiceManager.mon.traceException("InternalServerManager.login", (java.lang.Throwable) settingException);
+								com.quavanex.catjwsinfra.InternalServiceManager.mon.traceException("InternalServerManager.login", settingException);
 						}
 					}
 				}
@@ -666,7 +666,7 @@ namespace com.quavanex.catjwsinfra
 						catch (com.quavanex.catjsystem.catjsysetting.CATSettingException settingException)
 						{
 							if (com.quavanex.catjwsinfra.InternalServiceManager.mon.isTracing(1))
-								com.quavanex.catjwsinfra.InternalServiceManager.mon.traceException("InternalServerManager.login", (java.lang.Throwable) settingException);
+								com.quavanex.catjwsinfra.InternalServiceManager.mon.traceException("InternalServerManager.login", settingException);
 						}
 					}
 				}

@@ -151,7 +151,7 @@ namespace com.quavanex.catjwsinfra.catjwsicppdispatcher {
                         if (index != -1) {
                             string key = var.Substring(0, (index) - (0));
                             string val = var.Substring(index + 1);
-                            map.put((object)key, (object)val);
+                            map.put(key, val);
                         }
                     }
                 }
@@ -190,11 +190,11 @@ namespace com.quavanex.catjwsinfra.catjwsicppdispatcher {
                 if (_monitor.isTracing(CATIMonitor_Fields.M_kGeneralTrace)) {
                     java.io.StringWriter sw = new java.io.StringWriter();
                     java.io.PrintWriter pw = new java.io.PrintWriter(sw);
-                    ((java.lang.Throwable)exception).printStackTrace(pw);
+                    exception.printStackTrace(pw);
                     _monitor.traceText("SSOUtilities initialization error: " + sw.ToString());
                 }
             }
-            throw new ServerManagerException("i/o error:" + ((java.lang.Throwable)exception).getMessage());
+            throw new ServerManagerException("i/o error:" + exception.getMessage());
         }
 
         /// <summary>
@@ -377,7 +377,7 @@ namespace com.quavanex.catjwsinfra.catjwsicppdispatcher {
                 }
             }
             catch (java.net.MalformedURLException ex) {
-                ((java.lang.Throwable)ex).printStackTrace();
+                ex.printStackTrace();
             }
             catch (java.io.IOException ex) {
                 _handleCommunicationError(ex);

@@ -35,7 +35,7 @@ namespace com.quavanex.catjwsinfra.catjwsicppdispatcher {
                 }
                 catch (java.lang.InterruptedException ex) {
                     if (_monitor.isTracing(CATIMonitor_Fields.M_kGeneralTrace)) {
-                        _monitor.traceException("Error caught after starting the Server Manager process", (java.lang.Throwable)ex);
+                        _monitor.traceException("Error caught after starting the Server Manager process", ex);
                     }
                 }
             }
@@ -68,7 +68,7 @@ namespace com.quavanex.catjwsinfra.catjwsicppdispatcher {
                     }
                 }
                 catch (java.io.IOException ex) {
-                    ((java.lang.Throwable)ex).printStackTrace();
+                    ex.printStackTrace();
                 }
 
                 java.lang.System.@out.println("End server trace");

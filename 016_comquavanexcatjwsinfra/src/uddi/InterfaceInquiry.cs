@@ -80,7 +80,7 @@ namespace com.quavanex.catjwsinfra.uddi
                 // Assigning l_t only forces the wrap to a Throwable for tracing. The original
                 // cause is not chained into the new exception, so only the trace keeps it.
                 Throwable l_t;
-                TraceUtils.traceException(Utils.getTrace(), l_t = (Throwable) ThrowableWrapper.wrapThrowable(l_e));
+                TraceUtils.traceException(Utils.getTrace(), l_t = ThrowableWrapper.wrapThrowable(l_e));
                 throw new UDDIInquiryException("Unable to fetch portType tModel information for name: " + portTypeLocalName);
             }
             // No match returns null rather than throwing, so callers must treat null as "not
@@ -114,7 +114,7 @@ namespace com.quavanex.catjwsinfra.uddi
             catch (System.Exception l_e)
             {
                 Throwable l_t;
-                TraceUtils.traceException(Utils.getTrace(), l_t = (Throwable) ThrowableWrapper.wrapThrowable(l_e));
+                TraceUtils.traceException(Utils.getTrace(), l_t = ThrowableWrapper.wrapThrowable(l_e));
                 throw new UDDIInquiryException("Unable to fetch binding tModel information for name: " + bindingLocalName);
             }
             ITModelInfo tModelInfo = null;
@@ -145,7 +145,7 @@ namespace com.quavanex.catjwsinfra.uddi
             catch (System.Exception l_e)
             {
                 Throwable l_t;
-                TraceUtils.traceException(Utils.getTrace(), l_t = (Throwable) ThrowableWrapper.wrapThrowable(l_e));
+                TraceUtils.traceException(Utils.getTrace(), l_t = ThrowableWrapper.wrapThrowable(l_e));
                 throw new UDDIInquiryException("Unable to fetch portType tModels information");
             }
             // An empty registry gives an empty Vector, never null.
@@ -166,7 +166,7 @@ namespace com.quavanex.catjwsinfra.uddi
             catch (System.Exception l_e)
             {
                 Throwable l_t;
-                TraceUtils.traceException(Utils.getTrace(), l_t = (Throwable) ThrowableWrapper.wrapThrowable(l_e));
+                TraceUtils.traceException(Utils.getTrace(), l_t = ThrowableWrapper.wrapThrowable(l_e));
                 throw new UDDIInquiryException("Unable to fetch binding tModels information");
             }
             return tModels;
@@ -189,7 +189,7 @@ namespace com.quavanex.catjwsinfra.uddi
             catch (System.Exception l_e)
             {
                 Throwable l_t;
-                TraceUtils.traceException(Utils.getTrace(), l_t = (Throwable) ThrowableWrapper.wrapThrowable(l_e));
+                TraceUtils.traceException(Utils.getTrace(), l_t = ThrowableWrapper.wrapThrowable(l_e));
                 throw new UDDIInquiryException("Unable to fetch portType tModel information for tModelKey: " + portTypeTModelKey);
             }
             // An unknown key gives null. Two tModels for one key is reported as a duplicate.
@@ -223,7 +223,7 @@ namespace com.quavanex.catjwsinfra.uddi
             catch (System.Exception l_e)
             {
                 Throwable l_t;
-                TraceUtils.traceException(Utils.getTrace(), l_t = (Throwable) ThrowableWrapper.wrapThrowable(l_e));
+                TraceUtils.traceException(Utils.getTrace(), l_t = ThrowableWrapper.wrapThrowable(l_e));
                 throw new UDDIInquiryException("Unable to fetch binding tModel information for portType tModelKey: " + portTypeTModelKey);
             }
             ITModel tModel = null;
@@ -253,7 +253,7 @@ namespace com.quavanex.catjwsinfra.uddi
                 catch (System.Exception l_e)
                 {
                     Throwable l_t;
-                    TraceUtils.traceException(Utils.getTrace(), l_t = (Throwable) ThrowableWrapper.wrapThrowable(l_e));
+                    TraceUtils.traceException(Utils.getTrace(), l_t = ThrowableWrapper.wrapThrowable(l_e));
                     throw new UDDIInquiryException("Unable to fetch binding tModel information for binding tModelKey: " + bindingTModelKey);
                 }
             }
@@ -292,7 +292,7 @@ namespace com.quavanex.catjwsinfra.uddi
                 catch (System.Exception l_e)
                 {
                     Throwable l_t;
-                    TraceUtils.traceException(Utils.getTrace(), l_t = (Throwable) ThrowableWrapper.wrapThrowable(l_e));
+                    TraceUtils.traceException(Utils.getTrace(), l_t = ThrowableWrapper.wrapThrowable(l_e));
                     throw new UDDIInquiryException("Unable to fetch portType tModels information");
                 }
             }
@@ -322,7 +322,7 @@ namespace com.quavanex.catjwsinfra.uddi
                 catch (UddiException l_e)
                 {
                     Throwable l_t;
-                    TraceUtils.traceException(Utils.getTrace(), l_t = (Throwable) ThrowableWrapper.wrapThrowable(l_e));
+                    TraceUtils.traceException(Utils.getTrace(), l_t = ThrowableWrapper.wrapThrowable(l_e));
                     throw new UDDIInquiryException("Unable to fetch binding tModels information");
                 }
             }

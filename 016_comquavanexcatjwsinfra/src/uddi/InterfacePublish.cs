@@ -126,7 +126,7 @@ namespace com.quavanex.catjwsinfra.uddi
             catch (System.Exception l_e)
             {
                 Throwable l_t;
-                TraceUtils.traceException(Utils.getTrace(), l_t = (Throwable) ThrowableWrapper.wrapThrowable(l_e));
+                TraceUtils.traceException(Utils.getTrace(), l_t = ThrowableWrapper.wrapThrowable(l_e));
                 // Authentication and save failures alike end up as UDDIPublishException. Only the
                 // trace keeps the cause.
                 throw new UDDIPublishException("Unable to publish portType tModel");
@@ -185,7 +185,7 @@ namespace com.quavanex.catjwsinfra.uddi
             catch (System.Exception l_e)
             {
                 Throwable l_t;
-                TraceUtils.traceException(Utils.getTrace(), l_t = (Throwable) ThrowableWrapper.wrapThrowable(l_e));
+                TraceUtils.traceException(Utils.getTrace(), l_t = ThrowableWrapper.wrapThrowable(l_e));
                 throw new UDDIPublishException("Unable to publish binding tModel");
             }
         }
@@ -215,7 +215,7 @@ namespace com.quavanex.catjwsinfra.uddi
                 catch (System.Exception l_e)
                 {
                     Throwable l_t;
-                    TraceUtils.traceException(Utils.getTrace(), l_t = (Throwable) ThrowableWrapper.wrapThrowable(l_e));
+                    TraceUtils.traceException(Utils.getTrace(), l_t = ThrowableWrapper.wrapThrowable(l_e));
                     throw new UDDIPublishException("Unable to unpublish portType tModels");
                 }
             }
@@ -248,7 +248,7 @@ namespace com.quavanex.catjwsinfra.uddi
                 catch (System.Exception l_e)
                 {
                     Throwable l_t;
-                    TraceUtils.traceException(Utils.getTrace(), l_t = (Throwable) ThrowableWrapper.wrapThrowable(l_e));
+                    TraceUtils.traceException(Utils.getTrace(), l_t = ThrowableWrapper.wrapThrowable(l_e));
                     throw new UDDIPublishException("Unable to unpublish binding tModels");
                 }
             }
@@ -276,7 +276,7 @@ namespace com.quavanex.catjwsinfra.uddi
             catch (System.Exception l_e)
             {
                 Throwable l_t;
-                TraceUtils.traceException(Utils.getTrace(), l_t = (Throwable) ThrowableWrapper.wrapThrowable(l_e));
+                TraceUtils.traceException(Utils.getTrace(), l_t = ThrowableWrapper.wrapThrowable(l_e));
                 throw new UDDIPublishException("Unable to unpublish portType tModel");
             }
         }
@@ -299,7 +299,7 @@ namespace com.quavanex.catjwsinfra.uddi
             catch (System.Exception l_e)
             {
                 Throwable l_t;
-                TraceUtils.traceException(Utils.getTrace(), l_t = (Throwable) ThrowableWrapper.wrapThrowable(l_e));
+                TraceUtils.traceException(Utils.getTrace(), l_t = ThrowableWrapper.wrapThrowable(l_e));
                 throw new UDDIPublishException("Unable to unpublish binding tModel");
             }
         }
