@@ -49,15 +49,15 @@ namespace com.quavanex.catjwsinfra.catjwsicppdispatcher {
         /// the result ignore field order.
         /// </summary>
         public override int GetHashCode() {
-            int _c5, _c4, _c3, _c2, _c1;
+            int applicationHash, instanceHash, userHash, passwordHash, sessionIdHash;
 
-            _c5 = (_application == null ? 0 : _application.GetHashCode());
-            _c4 = (_instance == null ? 0 : _instance.GetHashCode());
-            _c3 = (_user == null ? 0 : _user.GetHashCode());
-            _c2 = (_password == null ? 0 : _password.GetHashCode());
-            _c1 = (_sessionId == null ? 0 : _sessionId.GetHashCode());
+            applicationHash = (_application == null ? 0 : _application.GetHashCode());
+            instanceHash = (_instance == null ? 0 : _instance.GetHashCode());
+            userHash = (_user == null ? 0 : _user.GetHashCode());
+            passwordHash = (_password == null ? 0 : _password.GetHashCode());
+            sessionIdHash = (_sessionId == null ? 0 : _sessionId.GetHashCode());
 
-            return (_c5 ^ _c4 ^ _c3 ^ _c2 ^ _c1);
+            return (applicationHash ^ instanceHash ^ userHash ^ passwordHash ^ sessionIdHash);
         }
 
         /// <summary>
