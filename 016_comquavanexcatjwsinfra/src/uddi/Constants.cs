@@ -17,7 +17,7 @@ namespace com.quavanex.catjwsinfra.uddi
 		public const String UDDI_TYPES_TMODEL_NAME = "uddi-org:types";
 		public const String UDDI_TYPES_TMODELKEY = "uuid:c1acf26d-9672-4404-9d70-39b756e62ab4";
 		public const String UDDI_TYPES_KEYNAME = "types";
-		public const String UDDI_TYPES_KEYVALUE_CATEGORYIZATION = "categorization";
+		public const String UDDI_TYPES_KEYVALUE_CATEGORIZATION = "categorization";
 		public const String UDDI_TYPES_KEYVALUE_UNCHECKED = "unchecked";
 		public const String UDDI_TYPES_KEYVALUE_WSDLSPEC = "wsdlSpec";
 
