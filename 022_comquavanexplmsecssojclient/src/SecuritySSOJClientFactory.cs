@@ -14,8 +14,7 @@ namespace com.quavanex.plmsecssojclient
         // File where the SSO client information are stored.
         private static readonly string _ssoClientFileLocation = Path.Combine(BindingsOS.getSystemDir(), "java" + BindingsOS.getSystemFileSeparator() + "lib" + BindingsOS.getSystemFileSeparator() + "sSOJavaClient.properties");
         /// <summary>
-        /// Starts null and nothing shown assigns it, so getSSOClientProperties returns null until
-        /// it is loaded.
+        /// Read once from the properties file; null when there is none.
         /// </summary>
         private static java.util.Properties ssoProp = loadSSOClientProperties();
 
