@@ -1,5 +1,5 @@
-// The client loader of SecuritySSOJClientFactory that the conversion left out, written from its
-// fields (_client, ssoProp, _ssoClientFileLocation, JCLIENT_CLASSNAME) and from 006 (getSSOClientProperties).
+// The client loader of SecuritySSOJClientFactory: the client named in the SSO client properties file, and the
+// loading of that file.
 namespace com.quavanex.plmsecssojclient
 {
     public partial class SecuritySSOJClientFactory
