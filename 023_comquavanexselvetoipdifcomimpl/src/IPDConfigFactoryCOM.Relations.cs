@@ -1,6 +1,5 @@
-// The two helpers of IPDConfigFactoryCOM that the conversion left out (getPCEnum2 and
-// getPPRRelationsEnum(string, string) call them), written as their siblings getPCEnumInternal and
-// getPPRRelationsEnumInternal(IPDBaseDataObject, string).
+// The two helpers of IPDConfigFactoryCOM that getPCEnum2 and getPPRRelationsEnum(string, string) call, made as
+// their siblings getPCEnumInternal and getPPRRelationsEnumInternal(IPDBaseDataObject, string).
 namespace com.quavanex.selveto.ipdifcomimpl
 {
 	using EPCONFIGFACTORYCACHELib;

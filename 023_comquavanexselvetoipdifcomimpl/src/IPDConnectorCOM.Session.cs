@@ -1,6 +1,5 @@
-// The half of IPDConnectorCOM that the conversion left out (the session set-up that assigns every field,
-// getServerClassId, getGlobalData, queryObjects), written from its callers (044 IPDFactory, IPDPPRServicesImpl), the
-// IPDConnector interface and the helpers nextValidElem/numOperator/numCatenation beside it.
+// The session half of IPDConnectorCOM: the session set-up that assigns every field, getServerClassId, getGlobalData
+// and queryObjects.
 namespace com.quavanex.selveto.ipdifcomimpl
 {
 	using System;

@@ -1,5 +1,4 @@
-// The connection half of IPDLoginCOM that the conversion left out (findServer calls these three helpers),
-// written from its callers and the pooling server's interfaces.
+// The connection half of IPDLoginCOM: the three helpers that findServer calls.
 using System;
 
 namespace com.quavanex.selveto.ipdifcomimpl
