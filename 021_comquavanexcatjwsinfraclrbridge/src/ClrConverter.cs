@@ -134,7 +134,7 @@ namespace com.quavanex.catjwsinfra.clrbridge
             System.Type stringArrayHolderRef    = Type.GetType("com.quavanex.catjwsinfra.catjwsitype.StringArrayHolder&,CATJWSIType");
             System.Type jCalArrayHolderRef      = Type.GetType("com.quavanex.catjwsinfra.catjwsitype.GregorianCalendarArrayHolder&,CATJWSIType");
 
-            // Mapping Java -> Clr, ConvertToJavaType/ConvertToJavaHolder    
+            // Mapping Clr -> Java, ConvertToJavaType/ConvertToJavaHolder    
             _javaTypeToConvertToMethod = new Hashtable();
             _javaTypeToConvertToMethod.Add(jCalType, classType.GetMethod("ConvertToJavaType", new Type[] { dateType, jCalRefType}));
             _javaTypeToConvertToMethod.Add(replicaClass, classType.GetMethod("ConvertToJavaType", new Type[] { itfType, rClassRefType}));
