@@ -41,9 +41,7 @@ namespace com.quavanex.catjwsinfra.clrbridge
 	
 		    	// C'est un objet Java. il convient de le transformer en qqch compréhensible par C#
 		    	// caster le résultat en l'interface de proxy attendue
-				ICATJWSComInterface proxyClr = ClrConverter.ConvertToClrProxy(proxy);
-
-				return proxyClr;
+				return ClrConverter.ConvertToClrProxy(proxy);
 			}
 			catch(Exception exp)
 			{
@@ -57,8 +55,7 @@ namespace com.quavanex.catjwsinfra.clrbridge
 		public ICategorizedServiceClr[] findServices(string[] categoryKeys, string[] categoryValues)
 		{
 		    // assume parameters arrays are same lengths
-            bool valid = (categoryKeys.Length == categoryValues.Length);
-            if(!valid) 
+            if(categoryKeys.Length != categoryValues.Length) 
             {
             	// Unequal key and value counts would misalign pairs, so they are rejected.
             	throw new CATServiceException();

@@ -26,8 +26,7 @@ namespace com.quavanex.catjwsinfra.clrbridge
         public ICATJWSComInterface getProxy()
         {
         	// use the current converter installed by the process
-        	object obj = _service.getProxy();
-        	return ClrConverter.ConvertToClrProxy(obj);
+        	return ClrConverter.ConvertToClrProxy(_service.getProxy());
         }
         
         public string[] getCategoryNames()

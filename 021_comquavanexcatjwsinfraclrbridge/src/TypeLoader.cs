@@ -12,9 +12,7 @@ namespace com.quavanex.catjwsinfra.clrbridge
 		{
 			// The name is resolved as a Java class name through vjslib and then mapped to its CLR
 			// type.
-			java.lang.Class jClass = java.lang.Class.forName(typeName);
-			Type type = jClass.ToType();
-			return type;
+			return java.lang.Class.forName(typeName).ToType();
 		}
 	}
 }
