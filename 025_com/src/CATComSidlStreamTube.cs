@@ -73,24 +73,12 @@ namespace com
                         }
                         try
                         {
-                            int num2 = 1;
-                            if (num2 < 0)
-                            {
-                                throw new java.lang.NegativeArraySizeException();
-                            }
-                            object[] array = new object[num2];
-                            array[0] = iConnectionParameters;
-                            num2 = 1;
-                            if (num2 < 0)
-                            {
-                                throw new java.lang.NegativeArraySizeException();
-                            }
-                            java.lang.Class[] array2 = new java.lang.Class[num2];
-                            array2[0] = java.lang.Class.FromType(typeof(java.util.Hashtable));
+                            object[] arguments = new object[] { iConnectionParameters };
+                            java.lang.Class[] parameterTypes = new java.lang.Class[] { java.lang.Class.FromType(typeof(java.util.Hashtable)) };
                             // The transport must declare a constructor taking exactly one
                             // Hashtable; getDeclaredConstructor also finds non-public ones.
-                            java.lang.reflect.Constructor constructor = transmitterClass.getDeclaredConstructor(array2);
-                            object obj = constructor.newInstance(array);
+                            java.lang.reflect.Constructor constructor = transmitterClass.getDeclaredConstructor(parameterTypes);
+                            object obj = constructor.newInstance(arguments);
                             // The cast fails if the loaded class does not implement
                             // CATIComSidlStreamTube, and that failure is caught below.
                             this._RealTransmitter = (CATIComSidlStreamTube)obj;

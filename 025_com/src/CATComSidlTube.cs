@@ -58,25 +58,12 @@ namespace com
                         }
                         try
                         {
-                            int num = 1;
-                            if (num < 0)
-                            {
-                                throw new java.lang.NegativeArraySizeException();
-                            }
-                            object[] arguments = new object[num];
-                            arguments[0] = iConnectionParameters;
-                            num = 1;
-                            if (num < 0)
-                            {
-                                throw new java.lang.NegativeArraySizeException();
-                            }
-                            java.lang.Class[] parameterTypes = new java.lang.Class[num];
-                            parameterTypes[0] = java.lang.Class.FromType(typeof(java.util.Hashtable));
+                            object[] arguments = new object[] { iConnectionParameters };
+                            java.lang.Class[] parameterTypes = new java.lang.Class[] { java.lang.Class.FromType(typeof(java.util.Hashtable)) };
                             // getConstructor only finds a public constructor taking one Hashtable,
                             // so a non-public one causes CANTCREATETUBE.
                             java.lang.reflect.Constructor constructor = transmitterClass.getConstructor(parameterTypes);
-                            object obj = constructor.newInstance(arguments);
-                            this._RealTransmitter = (CATIComSidlTube)obj;
+                            this._RealTransmitter = (CATIComSidlTube)constructor.newInstance(arguments);
                         }
                         catch (System.Exception t)
                         {
