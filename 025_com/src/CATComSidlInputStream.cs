@@ -43,9 +43,7 @@ namespace com
                     {
                         // The long holds the raw IEEE 754 bit pattern written by WriteDouble, so
                         // NaN payloads and signed zero come back unchanged.
-                        long num = this.ReadLong();
-                        double num2 = java.lang.Double.longBitsToDouble(num);
-                        return num2;
+                        return java.lang.Double.longBitsToDouble(this.ReadLong());
                     }
 
                     [JavaFlags(17), JavaThrownExceptions("1;com/quavanex/v5jsystem/sidltube/CATComSidlTubeException;")]

@@ -33,12 +33,7 @@ namespace com
 
                     public CATComSidlTubeException(string component, string msgId)
                     {
-                        int num = 4;
-                        if (num < 0)
-                        {
-                            throw new java.lang.NegativeArraySizeException();
-                        }
-                        this._TabNbParams = new int[num];
+                        this._TabNbParams = new int[4];
                         this._TabNbParams[0] = 0;
                         this._TabNbParams[1] = 0;
                         this._TabNbParams[2] = 0;
@@ -76,14 +71,14 @@ namespace com
                         }
                         // Parameters are stored flat, type by type. For example, with counts
                         // {2,3,0,0}, type 2 parameter 1 sits at index 2+1-1 = 2.
-                        int num = 0;
+                        int index = 0;
                         for (int i = 0; i < typeOfParam - 1; i++)
                         {
-                            num += this._TabNbParams[i];
+                            index += this._TabNbParams[i];
                         }
-                        num = num + numParam - 1;
+                        index = index + numParam - 1;
                         // Throws if no parameter was ever set, because the array is still null.
-                        return this._Parameters[num];
+                        return this._Parameters[index];
                     }
 
                     /// <summary>
@@ -105,16 +100,16 @@ namespace com
                         // throws here before the arguments are checked.
                         if (this._Parameters == null)
                         {
-                            int num3 = 0;
-                            num3 += this._TabNbParams[0];
-                            num3 += this._TabNbParams[1];
-                            num3 += this._TabNbParams[2];
-                            num3 += this._TabNbParams[3];
-                            if (num3 < 0)
+                            int count = 0;
+                            count += this._TabNbParams[0];
+                            count += this._TabNbParams[1];
+                            count += this._TabNbParams[2];
+                            count += this._TabNbParams[3];
+                            if (count < 0)
                             {
                                 throw new java.lang.NegativeArraySizeException();
                             }
-                            this._Parameters = new string[num3];
+                            this._Parameters = new string[count];
                         }
                         if (typeOfParam < 1 || typeOfParam > 4)
                         {
@@ -128,13 +123,13 @@ namespace com
                         {
                             throw new java.lang.ArrayIndexOutOfBoundsException();
                         }
-                        int num6 = 0;
+                        int index = 0;
                         for (int i = 0; i < typeOfParam - 1; i++)
                         {
-                            num6 += this._TabNbParams[i];
+                            index += this._TabNbParams[i];
                         }
-                        num6 = num6 + numParam - 1;
-                        this._Parameters[num6] = s;
+                        index = index + numParam - 1;
+                        this._Parameters[index] = s;
                     }
 
                     [JavaFlags(4227077), JavaThrownExceptions("1;java/lang/CloneNotSupportedException;")]
