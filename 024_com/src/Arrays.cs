@@ -1221,7 +1221,7 @@ namespace com.quavanex.catjwsinfra
 					// Matching goes by URI value, so if two prefixes map to the same URI,
 					// whichever the hashtable enumerates first is returned, and that order is not
 					// fixed.
-					if (((object)ns.get(prefix)).Equals((object)nameSpaceURI))
+					if (ns.get(prefix).Equals(nameSpaceURI))
 						return prefix;
 				}
 			}
