@@ -18,27 +18,27 @@ namespace com.quavanex.selveto.ipdifcomimpl {
 		}
 		
 		/// <exception cref="com.quavanex.selveto.pprwebbrowser.exception.PPRIPDException">such</exception>
-		public virtual Vector toVector(IEnumBaseDataObject enum1)
+		public virtual Vector toVector(IEnumBaseDataObject bdos)
 		{
 			Vector v = new Vector();
 			// A null enumeration gives an empty Vector rather than an error.
-			if (enum1 != null) {
+			if (bdos != null) {
 				// GetSingleNext returning null ends the loop; a COM failure midway throws
 				// PPRIPDException and the partial Vector is discarded.
-				for (IEP_BaseDataObject bdo = getNextBdo(enum1); bdo != null; bdo = getNextBdo(enum1))
+				for (IEP_BaseDataObject bdo = getNextBdo(bdos); bdo != null; bdo = getNextBdo(bdos))
 					v.addElement(new IPDBaseDataObjectCOM(getClientID(), bdo));
 			}
 			return v;
 		}
 		/// <exception cref="com.quavanex.selveto.pprwebbrowser.exception.PPRIPDException">such</exception>
-		public virtual IEP_BaseDataObject getNextBdo(IEnumBaseDataObject enum1)
+		public virtual IEP_BaseDataObject getNextBdo(IEnumBaseDataObject bdos)
 		{
 			// Each element fetch is profiled separately, so a list of n objects logs n plus one
 			// measurements.
 			System.Int64 handle = com.quavanex.selveto.pprwebbrowser.util.WebServiceProfiler.getInstance().beginIPDMeasurement(getClientID(), "IEnumBaseDataObject.GetSingleNext");
 			bool ok = true;
 			try {
-				return enum1.GetSingleNext();
+				return bdos.GetSingleNext();
 			}
 			catch (System.Runtime.InteropServices.COMException exp) {
 				ok = false;

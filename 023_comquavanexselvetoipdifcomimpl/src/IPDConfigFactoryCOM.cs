@@ -86,11 +86,11 @@ namespace com.quavanex.selveto.ipdifcomimpl
 		/// 	Created 04.01.99  </remarks>
 		public virtual java.util.Enumeration getPPRRelationsEnum(IPDBaseDataObject parent, string configuration)
 		{
-			IEPParentChildEnum enum1 = getPPRRelationsEnumInternal(parent, configuration); 
+			IEPParentChildEnum relations = getPPRRelationsEnumInternal(parent, configuration); 
 			
 			// The enumeration is read to the end into a Vector before returning. Every element
 			// costs one timed GetSingleNext call, so ten relations mean ten profiler entries.
-			return toVector(enum1).elements();
+			return toVector(relations).elements();
 		}
 
 		//-----------------------------------------------------------------------
@@ -101,9 +101,9 @@ namespace com.quavanex.selveto.ipdifcomimpl
 		/// 	Created 04.01.99  </remarks>
 		public virtual java.util.Enumeration getPPRRelationsEnum(string typeName, string configuration)
 		{
-			IEPParentChildEnum enum1 = getPPRRelationsEnumInternal(typeName, configuration);
+			IEPParentChildEnum relations = getPPRRelationsEnumInternal(typeName, configuration);
 			
-			return toVector(enum1).elements();
+			return toVector(relations).elements();
 		}
 
 		//-----------------------------------------------------------------------
@@ -114,9 +114,9 @@ namespace com.quavanex.selveto.ipdifcomimpl
 		/// 	Created 04.01.99  </remarks>
 		public virtual java.util.Enumeration getParentChildEnum(string typeName, string configuration)
 		{
-			IEPParentChildEnum enum1 = getParentChildEnumInternal(typeName, configuration);
+			IEPParentChildEnum relations = getParentChildEnumInternal(typeName, configuration);
 
-			return toVector(enum1).elements();
+			return toVector(relations).elements();
 		}
 
 		//-----------------------------------------------------------------------
@@ -127,9 +127,9 @@ namespace com.quavanex.selveto.ipdifcomimpl
 		/// 	Created 04.01.99  </remarks>
 		public virtual java.util.Enumeration getPCEnum(IPDBaseDataObject bdo, string typeName, string browserId, int filter)
 		{
-			IEPParentChildEnum enum1 = getPCEnumInternal(bdo,typeName,browserId,filter);
+			IEPParentChildEnum relations = getPCEnumInternal(bdo,typeName,browserId,filter);
 
-			return toVector(enum1).elements();
+			return toVector(relations).elements();
 		}
 
 		//-----------------------------------------------------------------------
@@ -140,9 +140,9 @@ namespace com.quavanex.selveto.ipdifcomimpl
 		/// 	Created 04.01.99  </remarks>
 		public virtual java.util.Enumeration getPCEnum2(IPDBaseDataObject bdo, string typeName, string browserId, int filter)
 		{
-			IEPParentChildEnum enum1 = getPCEnum2Internal(bdo,typeName,browserId,filter);
+			IEPParentChildEnum relations = getPCEnum2Internal(bdo,typeName,browserId,filter);
 
-			return toVector(enum1).elements();
+			return toVector(relations).elements();
 		}
 		//-----------------------------------------------------------------------
 		/// 	<summary> * This method is called by the PlanTypeEnum method to generate a enumeration
@@ -160,9 +160,9 @@ namespace com.quavanex.selveto.ipdifcomimpl
 			// caller unchanged.
 			IEP_ConfigurationFactory configFactory = _factory.GetRealConfigFactory();
 
-			IEPTypeEnum enum1 = configFactory.GetPlanTypeEnum(iConfig);
+			IEPTypeEnum planTypes = configFactory.GetPlanTypeEnum(iConfig);
 
-			return toVector(enum1).elements();
+			return toVector(planTypes).elements();
 		}
 
 		/// 	<summary> * Returns a Vector-Object filled with IEPong-objects with
@@ -172,20 +172,20 @@ namespace com.quavanex.selveto.ipdifcomimpl
 		/// 	</seealso>
 		/// 	<remarks>
 		/// 	Created 04.01.99  </remarks>
-		private java.util.Vector toVector(IEPParentChildEnum enum1)
+		private java.util.Vector toVector(IEPParentChildEnum relations)
 		{
 			// A null enumeration gives an empty Vector, never null, so callers can always call
 			// elements().
 			java.util.Vector vector = new java.util.Vector();
-			if (enum1 != null)
+			if (relations != null)
 			{
-				IEPParentChild obj = this.getNextParentChild(enum1);
+				IEPParentChild relation = this.getNextParentChild(relations);
 				// A null element from the server marks the end of the enumeration. Each element is
 				// wrapped with this client's ID.
-				while (obj != null)
+				while (relation != null)
 				{
-					vector.addElement(new IPDParentChildCOM(getClientID(), obj));
-					obj = this.getNextParentChild(enum1);
+					vector.addElement(new IPDParentChildCOM(getClientID(), relation));
+					relation = this.getNextParentChild(relations);
 				}//while()
 			}
 			return vector;
@@ -196,18 +196,18 @@ namespace com.quavanex.selveto.ipdifcomimpl
 		/// 	  *  </summary>
 		/// 	<remarks>
 		/// 	Created 04.01.99  </remarks>
-		private java.util.Vector toVector(IEPTypeEnum iEnum)
+		private java.util.Vector toVector(IEPTypeEnum types)
 		{
 			// A null enumeration gives an empty Vector. Since getNextType returns null straight
 			// away, the result here is always empty.
 			java.util.Vector vector = new java.util.Vector();
-			if (iEnum != null)
+			if (types != null)
 			{
-				IEPType obj = this.getNextType(iEnum);
-				while (obj != null)
+				IEPType type = this.getNextType(types);
+				while (type != null)
 				{
-					vector.addElement(new IPDTypeCOM(getClientID(), obj));
-					obj = this.getNextType(iEnum);
+					vector.addElement(new IPDTypeCOM(getClientID(), type));
+					type = this.getNextType(types);
 				}//while()
 			}
 			return vector;
@@ -220,7 +220,7 @@ namespace com.quavanex.selveto.ipdifcomimpl
 		/// 	</seealso>
 		/// 	<remarks>
 		/// 	Created 04.01.99  </remarks>
-		private IEPParentChild getNextParentChild(IEPParentChildEnum enum1)
+		private IEPParentChild getNextParentChild(IEPParentChildEnum relations)
 		{
             // Each GetSingleNext call is measured on its own, so the profiler records one entry
             // per element.
@@ -232,7 +232,7 @@ namespace com.quavanex.selveto.ipdifcomimpl
 			{
 				// Returns null once the enumeration is used up; toVector uses that null as its
 				// stop signal.
-				return enum1.GetSingleNext();
+				return relations.GetSingleNext();
 			}
 			catch (System.Runtime.InteropServices.COMException ex)
 			{
@@ -254,7 +254,7 @@ namespace com.quavanex.selveto.ipdifcomimpl
 		/// 	</seealso>
 		/// 	<remarks>
 		/// 	Created 04.01.99  </remarks>
-		private IEPType getNextType(IEPTypeEnum enum1)
+		private IEPType getNextType(IEPTypeEnum types)
 		{
             long queryStartTime = com.quavanex.selveto.pprwebbrowser.util.WebServiceProfiler.getInstance().beginIPDMeasurement(getClientID(), "IEPTypeEnum.GetSingleNext");
 

@@ -326,13 +326,13 @@ namespace com.quavanex.selveto.ipdifcomimpl
                 // Searches for every relationship node that points at the child; the source of
                 // each node is a parent.
                 query.setSearchAttribute("relationobjecttarget", 1, iChild, 0);
-                java.util.Enumeration enum1 = query.getSearchResult();
+                java.util.Enumeration nodes = query.getSearchResult();
 
-                if (enum1.hasMoreElements())
+                if (nodes.hasMoreElements())
                 {
-                    while (enum1.hasMoreElements())
+                    while (nodes.hasMoreElements())
                     {
-                        IPDBaseDataObject bdo = (IPDBaseDataObject)enum1.nextElement();
+                        IPDBaseDataObject bdo = (IPDBaseDataObject)nodes.nextElement();
                         bdo = (IPDBaseDataObject)bdo.getAttribute("relationobjectsource");
                         // Nodes that have no source are skipped, so the result can have fewer
                         // entries than the search found.
@@ -383,17 +383,17 @@ namespace com.quavanex.selveto.ipdifcomimpl
             query.resetSearch(0);
             query.setSearchTable("singleuser");
             query.setSearchAttribute("nameshort", 1, iIPDUsername, 0);
-            java.util.Enumeration enum1 = query.getSearchResult();
+            java.util.Enumeration users = query.getSearchResult();
             // Exactly one user has to match. No match and more than one match both throw, so the
             // caller never gets an ambiguous user ID.
-            if (enum1.hasMoreElements())
+            if (users.hasMoreElements())
             {
-                while (enum1.hasMoreElements())
+                while (users.hasMoreElements())
                 {
-                    result = (com.quavanex.selveto.ipdif.IPDBaseDataObject) enum1.nextElement();
+                    result = (com.quavanex.selveto.ipdif.IPDBaseDataObject) users.nextElement();
                     // At the first element, further elements mean the match is ambiguous, so the
                     // loop either ends or throws on its first pass.
-                    if (!enum1.hasMoreElements())
+                    if (!users.hasMoreElements())
                         username = (string)result.getAttribute("lcauserid");
                     else
                         throw new PPRIPDObjectNotFoundException("Multiple user objects found. User name was "+iIPDUsername);

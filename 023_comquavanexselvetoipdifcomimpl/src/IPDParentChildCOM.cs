@@ -103,25 +103,25 @@ public class IPDParentChildCOM:IPDBasicImplCOM, IPDParentChild
 	/// A null enumerator yields an empty Vector. Iteration stops at the first null entry the
 	/// enumerator returns.
 	/// </summary>
-	private java.util.Vector toVector(EPCONFIGFACTORYCACHELib.IEPPCInfoEnum enum1)
+	private java.util.Vector toVector(EPCONFIGFACTORYCACHELib.IEPPCInfoEnum pcInfos)
 	{
-		java.util.Vector dataObjectID = new java.util.Vector();
-		if (enum1 != null)
+		java.util.Vector result = new java.util.Vector();
+		if (pcInfos != null)
 		{
-            for (EPCONFIGFACTORYCACHELib.IEPPCInfo pcinfo = getNextPCInfo(enum1); pcinfo != null; pcinfo = getNextPCInfo(enum1))
-				dataObjectID.addElement(new IPDPCInfoCOM(getClientID(), pcinfo));
+            for (EPCONFIGFACTORYCACHELib.IEPPCInfo pcinfo = getNextPCInfo(pcInfos); pcinfo != null; pcinfo = getNextPCInfo(pcInfos))
+				result.addElement(new IPDPCInfoCOM(getClientID(), pcinfo));
 		}
-		return dataObjectID;
+		return result;
 	}
 
 
-	private EPCONFIGFACTORYCACHELib.IEPPCInfo getNextPCInfo(EPCONFIGFACTORYCACHELib.IEPPCInfoEnum enum1)
+	private EPCONFIGFACTORYCACHELib.IEPPCInfo getNextPCInfo(EPCONFIGFACTORYCACHELib.IEPPCInfoEnum pcInfos)
 	{
         long durationSpan = WebServiceProfiler.getInstance().beginIPDMeasurement(getClientID(), "IEPPCInfo.GetSingleNext");
         bool succeeded = true;
         try
         {
-            return enum1.GetSingleNext();
+            return pcInfos.GetSingleNext();
         }
         catch (System.Runtime.InteropServices.COMException e)
         {

@@ -67,17 +67,17 @@ namespace com.quavanex.selveto.ipdifcomimpl
         /// GetSingleNext. Each GetSingleNext is timed separately, so n attributes produce n + 1
         /// measurements.
         /// </summary>
-        private java.util.Vector toVector(IEPAttributeEnum enum1)
+        private java.util.Vector toVector(IEPAttributeEnum attributes)
 		{
             java.util.Vector result = new java.util.Vector();
-            if (!(enum1 == null))
+            if (!(attributes == null))
             {
-                IEPAttribute ddas = getNextAttribute(enum1);
-                while (!(ddas == null))
+                IEPAttribute attribute = getNextAttribute(attributes);
+                while (!(attribute == null))
                 {
                     // Each COM attribute is wrapped so callers only see the ipdif types.
-                    result.addElement(new IPDAttributeCOM(this.getClientID(), ddas));
-                    ddas = getNextAttribute(enum1);
+                    result.addElement(new IPDAttributeCOM(this.getClientID(), attribute));
+                    attribute = getNextAttribute(attributes);
                 }
 			}
             return result;
@@ -102,13 +102,13 @@ namespace com.quavanex.selveto.ipdifcomimpl
 		    }
 		}
 
-        private IEPAttribute getNextAttribute(IEPAttributeEnum enum1)
+        private IEPAttribute getNextAttribute(IEPAttributeEnum attributes)
 		{
             long begin = WebServiceProfiler.getInstance().beginIPDMeasurement(this.getClientID(), "IEPAttributeEnum.GetSingleNext");
             Boolean successfull = true;
 		    try
 		    {
-                return enum1.GetSingleNext();
+                return attributes.GetSingleNext();
 		    }
 		    catch (COMException ex)
 		    {
@@ -125,16 +125,16 @@ namespace com.quavanex.selveto.ipdifcomimpl
         /// Same rules as the attribute overload: null gives an empty vector, and reading stops at
         /// the first null group.
         /// </summary>
-        private java.util.Vector toVector(IEPGroupEnum enum1)
+        private java.util.Vector toVector(IEPGroupEnum groups)
 		{
             java.util.Vector result = new java.util.Vector();
-            if (!(enum1 == null))
+            if (!(groups == null))
             {
-                IEPGroup group = getNextGroup(enum1);
+                IEPGroup group = getNextGroup(groups);
                 while (!(group == null))
                 {
                     result.addElement(new IPDGroupCOM(this.getClientID(), group));
-                    group = getNextGroup(enum1);
+                    group = getNextGroup(groups);
                 }
 			}
             return result;
@@ -159,13 +159,13 @@ namespace com.quavanex.selveto.ipdifcomimpl
 		    }
 		}
 
-        private IEPGroup getNextGroup(IEPGroupEnum enum1)
+        private IEPGroup getNextGroup(IEPGroupEnum groups)
 		{
             long begin = WebServiceProfiler.getInstance().beginIPDMeasurement(this.getClientID(), "IEPGroupEnum.GetSingleNext");
             Boolean successfull = true;
 		    try
 		    {
-		        return enum1.GetSingleNext();
+		        return groups.GetSingleNext();
 		    }
 		    catch (COMException ex)
 		    {
@@ -182,16 +182,16 @@ namespace com.quavanex.selveto.ipdifcomimpl
         /// Same rules as the attribute overload: null gives an empty vector, and reading stops at
         /// the first null page.
         /// </summary>
-        private java.util.Vector toVector(IEPPageEnum enum1)
+        private java.util.Vector toVector(IEPPageEnum pages)
 		{
             java.util.Vector result = new java.util.Vector();
-            if (!(enum1 == null))
+            if (!(pages == null))
             {
-                IEPPage page = getNextPage(enum1);
+                IEPPage page = getNextPage(pages);
                 while (!(page == null))
                 {
                     result.addElement(new IPDPageCOM(this.getClientID(), page));
-                    page = getNextPage(enum1);
+                    page = getNextPage(pages);
                 }
 			}
             return result;
@@ -216,13 +216,13 @@ namespace com.quavanex.selveto.ipdifcomimpl
 		    }
 		}
 
-        private IEPPage getNextPage(IEPPageEnum enum1)
+        private IEPPage getNextPage(IEPPageEnum pages)
 		{
             long begin = WebServiceProfiler.getInstance().beginIPDMeasurement(this.getClientID(), "IEPPageEnum.GetSingleNext");
             Boolean successfull = true;
 		    try
 		    {
-		        return enum1.GetSingleNext();
+		        return pages.GetSingleNext();
 		    }
 		    catch (COMException ex)
 		    {
