@@ -533,17 +533,17 @@ namespace com.quavanex.catjwsinfra.catjwsitools.frontend.java
 					String general = new File(local).getParent();
 					if(general != null)
 					{
-						File sss = new File( general );
-						if(! privates.contains( sss )){
-							privates.add( sss );
+						File generalDir = new File( general );
+						if(! privates.contains( generalDir )){
+							privates.add( generalDir );
 						}
 						
-						String oo = new File(general).getParent();
-						if(oo != null)
+						String generalParent = new File(general).getParent();
+						if(generalParent != null)
 						{
-							File ood = new File( oo );
-							if(! locals.contains( ood )){
-								locals.add( ood );
+							File generalParentDir = new File( generalParent );
+							if(! locals.contains( generalParentDir )){
+								locals.add( generalParentDir );
 							}
 						}
 					}
