@@ -97,8 +97,8 @@ namespace com.quavanex.catjwsinfra.catjwsitools.frontend.java
 				    global::java.lang.reflect.Constructor c = cloader.getConstructor(new global::java.lang.Class[] {global::java.lang.Class.FromType(typeof(global::java.net.URL))});
                     // The array has exactly size() elements, so toArray fills it and returns it
                     // typed as URL[], which the URLClassLoader constructor expects.
-                    Object tmp4 = this._urls.toArray(new global::java.net.URL[this._urls.size()]);
-				    loader = (global::java.lang.ClassLoader) c.newInstance(new Object[]{tmp4});
+                    Object urlArray = this._urls.toArray(new global::java.net.URL[this._urls.size()]);
+				    loader = (global::java.lang.ClassLoader) c.newInstance(new Object[]{urlArray});
 			    }
 			    catch (System.Exception ex)
 			    {
@@ -118,10 +118,10 @@ namespace com.quavanex.catjwsinfra.catjwsitools.frontend.java
                     global::java.lang.Class klass = (loader == null) ? global::java.lang.Class.forName(inputs[i]) : loader.loadClass(inputs[i]);
                     if (klass.isInterface())
                     {
-                        IInterface i1 = this.processInterface(klass);
+                        IInterface itf = this.processInterface(klass);
                         // Keyed by class name, so an interface listed twice in the inputs ends up
                         // once in the model.
-                        nameToInterfaceMap.put(klass.getName(), i1);
+                        nameToInterfaceMap.put(klass.getName(), itf);
                     }
                     else
                     {
@@ -419,10 +419,10 @@ namespace com.quavanex.catjwsinfra.catjwsitools.frontend.java
                 }
             }
 
-            IInterface i1 = this._factory.createInterface(qname, description, otherComments, mlist, level);
-            i1.addExtension("java.type", new JavaType(name, "null", i1, iid));
-            i1.addExtension("java.v5location", new V5LocationInfo(fwName, moduleName, i1));
-            return i1;
+            IInterface itf = this._factory.createInterface(qname, description, otherComments, mlist, level);
+            itf.addExtension("java.type", new JavaType(name, "null", itf, iid));
+            itf.addExtension("java.v5location", new V5LocationInfo(fwName, moduleName, itf));
+            return itf;
         }
   
         /// <summary>
