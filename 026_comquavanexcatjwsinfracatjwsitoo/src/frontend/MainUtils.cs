@@ -53,7 +53,7 @@ namespace com.quavanex.catjwsinfra.catjwsitools.frontend
 		public static QName typeNameToQName(string typeName)
 		{
 			int lastDotIndex = StringImpl.lastIndexOf(typeName, '.');
-			return lastDotIndex == - 1 ? new QName(typeName) : new QName(StringImpl.substring(typeName, 0, lastDotIndex - 0), StringImpl.substring(typeName, lastDotIndex + 1));
+			return lastDotIndex == - 1 ? new QName(typeName) : new QName(StringImpl.substring(typeName, 0, lastDotIndex), StringImpl.substring(typeName, lastDotIndex + 1));
 		}
 		/// <summary>
 		/// Inverse of typeNameToQName: an empty namespace yields the bare local part, otherwise
@@ -87,7 +87,7 @@ namespace com.quavanex.catjwsinfra.catjwsitools.frontend
 		{
 			if (StringImpl.length(name) > 0)
 			{
-				if (Character.isJavaIdentifierStart(StringImpl.charAt((string) name, 0)))
+				if (Character.isJavaIdentifierStart(StringImpl.charAt(name, 0)))
 				{
 					for (int i = 1; i < StringImpl.length(name); ++i)
 					{

@@ -470,7 +470,7 @@ namespace com.quavanex.catjwsinfra.catjwsitools.frontend.java
                     if (prevtoken.EndsWith(".mj") && (i > 1))
                     {
                         result[0] = (string) tokens.get(i-2);
-                        result[1] = prevtoken.Substring(0, ((prevtoken).LastIndexOf(".mj")) - (0));
+                        result[1] = prevtoken.Substring(0, prevtoken.LastIndexOf(".mj"));
                         break;
                     }
 
