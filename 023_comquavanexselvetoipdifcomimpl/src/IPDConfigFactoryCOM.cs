@@ -66,11 +66,10 @@ namespace com.quavanex.selveto.ipdifcomimpl
 			}
 			catch (System.Runtime.InteropServices.COMException ex)
 			{
-				COMException comException = ex;
 				queryExecutionSuccessful = false;
 				// The COM error is wrapped so callers deal only with PPRIPDException and not with
 				// interop types.
-				throw new PPRIPDException(comException);
+				throw new PPRIPDException(ex);
 			}
 			finally
 			{
@@ -236,9 +235,8 @@ namespace com.quavanex.selveto.ipdifcomimpl
 			}
 			catch (System.Runtime.InteropServices.COMException ex)
 			{
-				COMException comException = ex;
 				queryExecutionSuccessful = false;
-			   throw new PPRIPDException(comException);
+			   throw new PPRIPDException(ex);
 			}
 			finally
 			{
@@ -268,9 +266,8 @@ namespace com.quavanex.selveto.ipdifcomimpl
 			}
 			catch (System.Runtime.InteropServices.COMException ex)
 			{
-				COMException comException = ex;
 				queryExecutionSuccessful = false;
-				throw new PPRIPDException(comException);
+				throw new PPRIPDException(ex);
 			}
 			finally
 			{
@@ -313,9 +310,8 @@ namespace com.quavanex.selveto.ipdifcomimpl
 			}
 			catch (System.Runtime.InteropServices.COMException ex)
 			{
-				COMException comException = ex;
 				queryExecutionSuccessful = false;
-				throw new PPRIPDException(comException);
+				throw new PPRIPDException(ex);
 			}
 			finally
 			{
@@ -351,9 +347,8 @@ namespace com.quavanex.selveto.ipdifcomimpl
 			}
 			catch (System.Runtime.InteropServices.COMException ex)
 			{
-				COMException comException = ex;
 				queryExecutionSuccessful = false;
-				throw new PPRIPDException(comException);
+				throw new PPRIPDException(ex);
 			}
 			finally
 			{
@@ -390,9 +385,8 @@ namespace com.quavanex.selveto.ipdifcomimpl
 			}
 			catch (System.Runtime.InteropServices.COMException ex)
 			{
-				COMException comException = ex;
 				queryExecutionSuccessful = false;
-				throw new PPRIPDException(comException);
+				throw new PPRIPDException(ex);
 			}
 			finally
 			{

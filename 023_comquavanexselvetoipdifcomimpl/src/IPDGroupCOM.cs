@@ -62,11 +62,10 @@ namespace com.quavanex.selveto.ipdifcomimpl
 			}
 			catch (System.Runtime.InteropServices.COMException ex)
 			{
-				COMException comException = ex;
 				queryExecutionSuccessful = false;
 				// COM errors are wrapped in PPRIPDException, so callers handle only that exception
 				// type.
-				throw new PPRIPDException(comException);
+				throw new PPRIPDException(ex);
 			}
 			finally
 			{

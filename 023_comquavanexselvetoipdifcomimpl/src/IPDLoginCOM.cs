@@ -63,8 +63,7 @@ public partial class IPDLoginCOM:IPDBasicImplCOM, IPDLogin
 		clientinfo.bstrTransactionName = "Default Transaction";
         // The process id was stored as a decimal string by findServer, so parsing it back into an
         // unsigned value cannot fail for the current process.
-        uint num = uint.Parse(_infoClient.bstrProcessId);
-		clientinfo.ulProcessID = num;
+		clientinfo.ulProcessID = uint.Parse(_infoClient.bstrProcessId);
 		// Registration must succeed before getClientId, which reads the id from the returned
 		// registration info.
 		_regInfo = _ipdServer.register(clientinfo);
