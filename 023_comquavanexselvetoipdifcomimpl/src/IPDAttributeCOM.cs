@@ -4,7 +4,6 @@ using COMException = System.Runtime.InteropServices.COMException;
 using IEPAttribute = EPCONFIGFACTORYCACHELib.IEPAttribute;
 using IAttributeDictionary = EPCONFIGFACTORYCACHELib.IAttributeDictionary;
 using PPRIPDException = com.quavanex.selveto.pprwebbrowser.exception.PPRIPDException;
-using ManageWebServiceProfiler = com.quavanex.selveto.pprwebbrowser.util.WebServiceProfiler;
 namespace com.quavanex.selveto.ipdifcomimpl {
 	
 	/// <summary>

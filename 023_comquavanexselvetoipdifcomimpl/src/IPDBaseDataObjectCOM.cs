@@ -2,7 +2,6 @@ using System;
 using IEP_BaseDataObject = EPCONFIGFACTORYCACHELib.IEP_BaseDataObject;
 using COMException = System.Runtime.InteropServices.COMException;
 using IPDBaseDataObject = com.quavanex.selveto.ipdif.IPDBaseDataObject;
-using ManageWebServiceProfiler = com.quavanex.selveto.pprwebbrowser.util.WebServiceProfiler;
 using PPRIPDException = com.quavanex.selveto.pprwebbrowser.exception.PPRIPDException;
 using java.util;
 using Vector = java.util.Vector;
@@ -184,9 +183,8 @@ namespace com.quavanex.selveto.ipdifcomimpl {
 		{
 			// The enumeration is drained into a Vector at once, so each child costs one profiled
 			// GetSingleNext call plus the GetChildren call.
-			IPDBaseDataObjectCOM aThis = this;
 			IPDBdoEnumCOM children = new IPDBdoEnumCOM(getClientID());
-			return children.toVector(aThis.getChildrenInternal(type)).elements();
+			return children.toVector(getChildrenInternal(type)).elements();
 		}
 		/// <exception cref="com.quavanex.selveto.pprwebbrowser.exception.PPRIPDException">such</exception>
 		public virtual IPDBaseDataObject newChild(System.String childlistname, System.String type)
@@ -226,9 +224,8 @@ namespace com.quavanex.selveto.ipdifcomimpl {
 		/// <exception cref="com.quavanex.selveto.pprwebbrowser.exception.PPRIPDException">such</exception>
 		public virtual java.util.Enumeration findUsage()
 		{
-			IPDBaseDataObjectCOM aThis = this;
 			IPDBdoEnumCOM children = new IPDBdoEnumCOM(getClientID());
-			return children.toVector(aThis.findUsageInternal()).elements();
+			return children.toVector(findUsageInternal()).elements();
 		}
 		/// <exception cref="com.quavanex.selveto.pprwebbrowser.exception.PPRIPDException">such</exception>
 		public virtual System.Array getAttributes(System.Array attrnames)
@@ -269,7 +266,6 @@ namespace com.quavanex.selveto.ipdifcomimpl {
 		{
 			// Expects a two-dimensional array whose column 1 holds values; wrapped objects and
 			// floating-point values are rewritten in place before the COM call.
-			IPDBaseDataObjectCOM aThis = this;
 			//convert ipd args
 			for (int i = 0; i < assocs.GetLength(0); i++) {
 				// val is read once before any rewrite, so the two checks below test the caller's
@@ -280,9 +276,9 @@ namespace com.quavanex.selveto.ipdifcomimpl {
 				// Floats and doubles are sent as strings, e.g. a Double 2.5 becomes "2.5", and the
 				// caller's array keeps that string afterwards.
 				if ((val is java.lang.Float) || (val is java.lang.Double))
-					assocs.SetValue(((System.Object) val).ToString(), i, 1);
+					assocs.SetValue(val.ToString(), i, 1);
 			}
-			return aThis.setAttributesInternal(assocs);
+			return setAttributesInternal(assocs);
 		}
 		/// <exception cref="com.quavanex.selveto.pprwebbrowser.exception.PPRIPDException">such</exception>
 		public virtual System.Int32 isDerivedFromClass2(System.String xdotable)

@@ -2,7 +2,6 @@ using System;
 using IEnumBaseDataObject = EPCONFIGFACTORYCACHELib.IEnumBaseDataObject;
 using IEP_BaseDataObject = EPCONFIGFACTORYCACHELib.IEP_BaseDataObject;
 using COMException = System.Runtime.InteropServices.COMException;
-using ManageWebServiceProfiler = com.quavanex.selveto.pprwebbrowser.util.WebServiceProfiler;
 using PPRIPDException = com.quavanex.selveto.pprwebbrowser.exception.PPRIPDException;
 using java.util;
 using Vector = java.util.Vector;

@@ -450,11 +450,10 @@ namespace com.quavanex.selveto.ipdifcomimpl
         public virtual java.util.Enumeration findBdoEnumByVpmInstanceId(IPDQuery query, string vpmId)
         {
 			// Removes the leading "+" and lower-cases the rest, so "+AbC" is searched as "abc".
-			// The variable name does not match the case used.
-			string upper1 = vpmId.Substring("+".Length).ToLower();
+			string instanceId = vpmId.Substring("+".Length).ToLower();
 			query.resetSearch(0);
 			query.setSearchTable("ergocompbase");
-			query.setSearchAttribute("vpm_instanceid1", 9, upper1, 0);
+			query.setSearchAttribute("vpm_instanceid1", 9, instanceId, 0);
 			return query.getSearchResult();
         }
 

@@ -19,32 +19,32 @@ public class IPDLockInfoCOM:IPDBasicImplCOM, IPDLockInfo
 	/// Holds the lock record passed in; every getter reads it directly, so a null record makes each
 	/// getter throw.
 	/// </summary>
-	private IPDSERVERLib.EPLockInfo _li;
+	private IPDSERVERLib.EPLockInfo _lockInfo;
 	
-	public IPDLockInfoCOM(System.Int32 clientID, IPDSERVERLib.EPLockInfo li):base(clientID)
+	public IPDLockInfoCOM(System.Int32 clientID, IPDSERVERLib.EPLockInfo lockInfo):base(clientID)
 	{
-		_li = li;
+		_lockInfo = lockInfo;
 	}
 	#region IPDLockInfo Members
 
 	public virtual string getComputerName()
 	{
-		return _li.bstrComputerName;
+		return _lockInfo.bstrComputerName;
 	}
 
 	public virtual string getLockDate()
 	{
-		return _li.bstrLockDate;
+		return _lockInfo.bstrLockDate;
 	}
 
 	public virtual string getObjectId()
 	{
-		return _li.bstrObjectId;
+		return _lockInfo.bstrObjectId;
 	}
 
 	public virtual string getUserName()
 	{
-		return _li.bstrUserName;
+		return _lockInfo.bstrUserName;
 	}
 
 	/// <summary>
@@ -53,22 +53,22 @@ public class IPDLockInfoCOM:IPDBasicImplCOM, IPDLockInfo
 	/// </summary>
 	public virtual java.lang.Long getClientId()
 	{
-		 return new java.lang.Long((long)_li.lClientId);
+		 return new java.lang.Long((long)_lockInfo.lClientId);
 	}
 
 	public virtual java.lang.Long getLockMode()
 	{
-		 return new java.lang.Long((long)_li.lLockMode);
+		 return new java.lang.Long((long)_lockInfo.lLockMode);
 	}
 
 	public virtual java.lang.Long getNumberOfLocks()
 	{
-		 return new java.lang.Long((long)_li.lNumOfLocks);
+		 return new java.lang.Long((long)_lockInfo.lNumOfLocks);
 	}
 
 	public virtual java.lang.Long getProcessId()
 	{
-        return new java.lang.Long((long)_li.lProcessID);
+        return new java.lang.Long((long)_lockInfo.lProcessID);
 	}
 
 	#endregion

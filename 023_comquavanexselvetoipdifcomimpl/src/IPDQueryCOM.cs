@@ -169,15 +169,15 @@ public class IPDQueryCOM:IPDBasicImplCOM, IPDQuery
 
 	public virtual void  setSearchAttribute(System.String attrname, int searchop, object searchcrit, int searchcatenation)
 	{
-        System.String sop = java.lang.Integer.toString(searchop);
-		System.String scat = java.lang.Integer.toString(searchcatenation);
+        System.String opName = java.lang.Integer.toString(searchop);
+		System.String catenationName = java.lang.Integer.toString(searchcatenation);
 		// Only codes below 11 are translated; larger values are logged as their number. A negative
 		// code would index out of range here.
 		if (searchop < ops.Length)
-			sop = ops[searchop];
+			opName = ops[searchop];
 		if (searchcatenation < cats.Length)
-			scat = cats[searchcatenation];
-		_qTrace.println("Query.setSearchAttribute(\"" + attrname + "\",\"" + sop + "\",\"" + searchcrit + "\",\"" + scat + "\")");
+			catenationName = cats[searchcatenation];
+		_qTrace.println("Query.setSearchAttribute(\"" + attrname + "\",\"" + opName + "\",\"" + searchcrit + "\",\"" + catenationName + "\")");
         long durationSpan = WebServiceProfiler.getInstance().beginIPDMeasurement(getClientID(), "IEP_Query.SetSearchAttribute");
         bool succeeded = true;
         try
@@ -201,10 +201,10 @@ public class IPDQueryCOM:IPDBasicImplCOM, IPDQuery
 
 	public virtual void  setSearchCatenation(int searchcatenation)
 	{
-        System.String scat = java.lang.Integer.toString(searchcatenation);
+        System.String catenationName = java.lang.Integer.toString(searchcatenation);
 		if (searchcatenation < cats.Length)
-			scat = cats[searchcatenation];
-		_qTrace.println("Query.setSearchCatenation(\"" + scat + "\")");
+			catenationName = cats[searchcatenation];
+		_qTrace.println("Query.setSearchCatenation(\"" + catenationName + "\")");
         long durationSpan = WebServiceProfiler.getInstance().beginIPDMeasurement(getClientID(), "IEP_Query.SetSearchCatenation");
         bool succeeded = true;
         try
