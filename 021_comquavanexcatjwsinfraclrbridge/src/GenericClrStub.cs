@@ -97,10 +97,10 @@ namespace com.quavanex.catjwsinfra.clrbridge
 					else
 					{
 						// Commune with java
-						Object[] cppArgs;
-						cppArgs = methodMessage.Args;
+						Object[] javaArgs;
+						javaArgs = methodMessage.Args;
 
-						Object[] clrArgs = new Object[cppArgs.Length];
+						Object[] clrArgs = new Object[javaArgs.Length];
 
 						MethodInfo javaMethodInfo = (MethodInfo)_methodNameToJavaMethodInfo[methodMessage.MethodName];
 						MethodInfo csMethodInfo = (MethodInfo)_methodNameToCsMethodInfo[methodMessage.MethodName];
@@ -108,11 +108,11 @@ namespace com.quavanex.catjwsinfra.clrbridge
 						ParameterInfo[] csParameters = csMethodInfo.GetParameters();
 						// Incoming Java arguments are converted to C# types before the stub is
 						// invoked, the reverse of the direction GenericClrProxy uses.
-						for (int i=0; i < cppArgs.Length; ++i)
+						for (int i=0; i < javaArgs.Length; ++i)
 						{
 							Type javaType = javaParameters[i].ParameterType;
 							Type csType = csParameters[i].ParameterType;
-							ClrConverter.buildFromJava( cppArgs[i], javaType, ref clrArgs[i], csType);
+							ClrConverter.buildFromJava( javaArgs[i], javaType, ref clrArgs[i], csType);
 						}
 
 						// so, everything ok ?
@@ -123,11 +123,11 @@ namespace com.quavanex.catjwsinfra.clrbridge
 							Object result = csMethodInfo.Invoke(_target,clrArgs);
 
 							// Back to the calling program
-							for (int i=0; i < cppArgs.Length; ++i)
+							for (int i=0; i < javaArgs.Length; ++i)
 							{
 								Type javaType = javaParameters[i].ParameterType;
 								Type csType = csParameters[i].ParameterType;
-								ClrConverter.convertToJava(clrArgs[i], csType, ref cppArgs[i], javaType);
+								ClrConverter.convertToJava(clrArgs[i], csType, ref javaArgs[i], javaType);
 							}
 
 							// Return value, if any.
@@ -138,8 +138,8 @@ namespace com.quavanex.catjwsinfra.clrbridge
 							}
 
 								returned = new ReturnMessage( returnObj,
-								cppArgs,
-								cppArgs!=null?cppArgs.Length:0,
+								javaArgs,
+								javaArgs!=null?javaArgs.Length:0,
 								null,
 								methodMessage );
 						}
