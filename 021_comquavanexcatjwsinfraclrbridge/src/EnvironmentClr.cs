@@ -32,9 +32,8 @@ namespace com.quavanex.catjwsinfra.clrbridge
 	            		Environment.setup();
 
 
-				CATTrace trace = CATTrace.getTrace("CppDispatcher");
-				if ( trace.isActivated() )
-					trace.println("EnvironmentClr.setup("+clrVmOptions+")");	
+				if ( _trace.isActivated() )
+					_trace.println("EnvironmentClr.setup("+clrVmOptions+")");	
 
 				CppEnvironment.setClrVmOptions( clrVmOptions );
 			}catch(Exception e)
@@ -110,7 +109,5 @@ namespace com.quavanex.catjwsinfra.clrbridge
 		    output[2] = _args;
 		    return output;
 		}
-
-	    System.Collections.Hashtable loadedAssemblies = new System.Collections.Hashtable();
 	}
 }
