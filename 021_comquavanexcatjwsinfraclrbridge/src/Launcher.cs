@@ -80,11 +80,11 @@ namespace com.quavanex.catjwsinfra.clrbridge
 			
 			// The handlers are added on every call, so calling this more than once registers them
 			// again.
-			AppDomain.CurrentDomain.AssemblyResolve += new ResolveEventHandler(globalHandler);
-			AppDomain.CurrentDomain.AssemblyLoad += new AssemblyLoadEventHandler(globalHandler2);
+			AppDomain.CurrentDomain.AssemblyResolve += new ResolveEventHandler(onAssemblyResolve);
+			AppDomain.CurrentDomain.AssemblyLoad += new AssemblyLoadEventHandler(onAssemblyLoad);
 	    	}
 
-	    	private Assembly globalHandler(System.Object sender, ResolveEventArgs e)
+	    	private Assembly onAssemblyResolve(System.Object sender, ResolveEventArgs e)
 	    	{
 			Console.Out.WriteLine("ODT AssemblyResolve "+e.Name);
 			String assemblyName=e.Name;
@@ -96,7 +96,7 @@ namespace com.quavanex.catjwsinfra.clrbridge
 			return (Assembly)loadedAssemblies[assemblyName];
 	    	}
 
-	    	private void globalHandler2(System.Object sender, AssemblyLoadEventArgs e)
+	    	private void onAssemblyLoad(System.Object sender, AssemblyLoadEventArgs e)
 	    	{
 			Console.Out.WriteLine("ODT AssemblyLoad "+e.LoadedAssembly.GetName());
 	    	}
