@@ -80,9 +80,9 @@ namespace com.quavanex.catjwsinfra.catjwsitools.frontend.java
 
 			// now add the [ prefix
 			int n = (s.Length - p) / 2;
-			char[] ss = new char[n];
-			for (int i=0; i<ss.Length; i++ )
-				ss[i]='[';
+			char[] brackets = new char[n];
+			for (int i=0; i<brackets.Length; i++ )
+				brackets[i]='[';
 
 			// Retrieve the array type
 			String asType = s.Substring(0, p);
@@ -93,7 +93,7 @@ namespace com.quavanex.catjwsinfra.catjwsitools.frontend.java
 			if (bNative)
 				asType = (String)_nativeTypes.get(asType);
 			StringBuffer buf = new StringBuffer();
-			buf.append(new String(ss));
+			buf.append(new String(brackets));
 			if(!bNative) buf.append("L");
 			buf.append(asType);
 			if(!bNative) buf.append(";");
@@ -346,15 +346,15 @@ namespace com.quavanex.catjwsinfra.catjwsitools.frontend.java
 							buf.append("Array");
 						buf.append("Type");
 						String moduleName = "framework";
-						ParserResult pr = null;
+						ParserResult elementResult = null;
 						if(_javaParser != null)
 						{
 							// The module, and with it the XSD namespace, comes from the element
 							// class's source location. Without a parser the "framework" module is
 							// used.
-							pr = _javaParser.parseClass(indarr.getName());
-							String[] jloc = JavaFrontend.getV5Location(pr.getFile());
-							moduleName = jloc[0];
+							elementResult = _javaParser.parseClass(indarr.getName());
+							String[] location = JavaFrontend.getV5Location(elementResult.getFile());
+							moduleName = location[0];
 						}
 						QName typeArrayName = new QName(Namespaces.getXsdNamespace(moduleName), buf.ToString());
 						ArrayType arrayType = new ArrayType(typeArrayName, dims, "Item");
@@ -430,17 +430,17 @@ namespace com.quavanex.catjwsinfra.catjwsitools.frontend.java
 						global::java.util.List otherComments = null;
 						int caaLevel = -1;
 						GUID iid = null;
-						ParserResult bpr = null;
+						ParserResult beanResult = null;
 						if(_javaParser != null)
 						{
 							// Module name, location info, description, CAA level and interface id
 							// all come from the parsed source and its class comment. Without a
 							// parser they stay at the defaults above.
-							bpr = _javaParser.parseClass(MainUtils.QNametoTypeName(typeName));
-							String[] jloc = JavaFrontend.getV5Location(bpr.getFile());
-							moduleName = jloc[0];
-							info = jloc[1];
-							String classComment = bpr.getComment(klass.getName());
+							beanResult = _javaParser.parseClass(MainUtils.QNametoTypeName(typeName));
+							String[] location = JavaFrontend.getV5Location(beanResult.getFile());
+							moduleName = location[0];
+							info = location[1];
+							String classComment = beanResult.getComment(klass.getName());
 							if(classComment != null)
 							{
 								CommentResult comment = _commentParser.parseComment(classComment);
@@ -475,9 +475,9 @@ namespace com.quavanex.catjwsinfra.catjwsitools.frontend.java
 							String fieldComment = null;
 							global::java.util.List fieldOtherComments = null;
 							QName qname = null;
-							if(bpr != null)
+							if(beanResult != null)
 							{
-								String str = bpr.getComment(klass.getName() + "._" + k);
+								String str = beanResult.getComment(klass.getName() + "._" + k);
 								if(str != null)
 								{
 									CommentResult comment = _commentParser.parseComment(str);
@@ -493,8 +493,8 @@ namespace com.quavanex.catjwsinfra.catjwsitools.frontend.java
 								qname = getExternalName(prop.getter.getReturnType());
 							// Field types are resolved through createType, so each one is cached
 							// too and may itself be a bean, array, holder or data-set type.
-							IType ft = createType(qname);
-						    IField ivalue = createField(new QName(k), fieldComment, fieldOtherComments, ft);
+							IType fieldType = createType(qname);
+						    IField ivalue = createField(new QName(k), fieldComment, fieldOtherComments, fieldType);
 							fields.add(ivalue);
 						}
 

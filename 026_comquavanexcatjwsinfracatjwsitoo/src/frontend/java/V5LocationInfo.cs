@@ -88,11 +88,9 @@ namespace com.quavanex.catjwsinfra.catjwsitools.frontend.java
         /// <returns>the copy of this extension</returns>
         public new virtual object MemberwiseClone()
         {
-            System.Object tempObject;
             com.ms.vjsharp.lang.ObjectImpl.clone(this);
             // This is a shallow copy, so the copy still refers to the same model element.
-            tempObject = base.MemberwiseClone();
-            return tempObject;
+            return base.MemberwiseClone();
         }
     } //class
 } //namespace
