@@ -131,9 +131,9 @@ public class FrontendSpec
     {
         global::java.lang.StringBuffer buffer;
         
-        global::java.util.Iterator iter;
+        global::java.util.Iterator validOptionIter;
         
-        global::java.util.Iterator iter1;
+        global::java.util.Iterator optionIter;
         
         buffer = new global::java.lang.StringBuffer();
         buffer.append("<FrontendSpec");
@@ -141,17 +141,17 @@ public class FrontendSpec
         buffer.append("\n  classname = " + _className);
         buffer.append("\n  description = " + _description);
         buffer.append("\n  validOptions = ");
-        iter = _validOptions.entrySet().iterator();
-        while (iter.hasNext())
+        validOptionIter = _validOptions.entrySet().iterator();
+        while (validOptionIter.hasNext())
         {
-            global::java.util.Map.Entry entry = (global::java.util.Map.Entry)iter.next();
+            global::java.util.Map.Entry entry = (global::java.util.Map.Entry)validOptionIter.next();
             buffer.append("\n    " + entry.getKey() + " = " + entry.getValue());
         }
         buffer.append("\n  options = ");
-        iter1 = _options.entrySet().iterator();
-        while (iter1.hasNext())
+        optionIter = _options.entrySet().iterator();
+        while (optionIter.hasNext())
         {
-            global::java.util.Map.Entry entry = (global::java.util.Map.Entry)iter1.next();
+            global::java.util.Map.Entry entry = (global::java.util.Map.Entry)optionIter.next();
             buffer.append("\n    " + entry.getKey() + " = " + entry.getValue());
         }
         buffer.append(">");
