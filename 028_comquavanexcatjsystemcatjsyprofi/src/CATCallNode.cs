@@ -36,9 +36,8 @@ namespace com.quavanex.catjsystem.catjsyprofiler
 		}
 		public virtual System.String getShortCaller()
 		{
-			// 46 is the character '.', so "a.b.C" gives "C"; a name with no dot has lastIndexOf -1
-			// and is returned whole.
-			return com.ms.vjsharp.lang.StringImpl.substring(_caller, com.ms.vjsharp.lang.StringImpl.lastIndexOf(_caller, 46) + 1);
+			// "a.b.C" gives "C"; a name with no dot has lastIndexOf -1 and is returned whole.
+			return com.ms.vjsharp.lang.StringImpl.substring(_caller, com.ms.vjsharp.lang.StringImpl.lastIndexOf(_caller, '.') + 1);
 		}
 		public virtual System.String getCallerMethod()
 		{
@@ -47,7 +46,7 @@ namespace com.quavanex.catjsystem.catjsyprofiler
 		public virtual System.String getShortClassName()
 		{
 			// Same rule as getShortCaller, applied to the called class name.
-			return com.ms.vjsharp.lang.StringImpl.substring(getName(), com.ms.vjsharp.lang.StringImpl.lastIndexOf(getName(), 46) + 1);
+			return com.ms.vjsharp.lang.StringImpl.substring(getName(), com.ms.vjsharp.lang.StringImpl.lastIndexOf(getName(), '.') + 1);
 		}
 		public virtual System.String getClassName()
 		{

@@ -50,9 +50,8 @@ namespace com.quavanex.catjsystem.catjsyprofiler
 			_active = false;
 			_session = iSession;
 			_mode = iMode;
-			// The literal 1 equals STATS_TRACKING, so the call tree is built for stats alone too;
-			// stats need the per-call times it produces.
-			if ((_mode & (CALLS_TRACKING | 1)) != 0)
+			// The call tree is built for stats alone too; stats need the per-call times it produces.
+			if ((_mode & (CALLS_TRACKING | STATS_TRACKING)) != 0)
 			{
 				_callsNode = new CATPerfoNode(null, "Root");
 				_threadToNode = new java.util.Hashtable();
@@ -88,7 +87,7 @@ namespace com.quavanex.catjsystem.catjsyprofiler
 		public virtual System.Boolean isTrackingCalls()
 		{
 			// True for stats-only mode as well, since stats are gathered from the call nodes.
-			return isTracking(CALLS_TRACKING | 1);
+			return isTracking(CALLS_TRACKING | STATS_TRACKING);
 		}
 		[JavaThrownExceptions("1;java/lang/Throwable;")]
 		public static System.Object trackCall(CATSession iSession, System.Object iCaller, System.String iCallerMethod, System.Object iTarget, System.String iMethodName, java.lang.Class[] iTypes, System.Object[] iArgs)
@@ -117,11 +116,11 @@ namespace com.quavanex.catjsystem.catjsyprofiler
 				}
 			}
 			else
-				return ((java.lang.reflect.Method) method).invoke(iTarget, iArgs);
+				return method.invoke(iTarget, iArgs);
 		}
 		public virtual void enterCall(System.Object iCaller, System.String iCallerMethod, System.Object iTarget, System.String iMethodName)
 		{
-			if ((_mode & (CALLS_TRACKING | 1)) != 0)
+			if ((_mode & (CALLS_TRACKING | STATS_TRACKING)) != 0)
 			{
 				CATThreadNode thrNode = getThreadNode();
 				CATCallNode callNode = new CATCallNode(thrNode.getCurNode(), iCaller != null ? com.ms.vjsharp.lang.ObjectImpl.getClass(iCaller).getName() : null, iCallerMethod, iTarget != null ? com.ms.vjsharp.lang.ObjectImpl.getClass(iTarget).getName() : null, iMethodName);
@@ -135,7 +134,7 @@ namespace com.quavanex.catjsystem.catjsyprofiler
 		}
 		public virtual void exitCall(java.lang.Throwable iThrow)
 		{
-			if ((_mode & (CALLS_TRACKING | 1)) != 0)
+			if ((_mode & (CALLS_TRACKING | STATS_TRACKING)) != 0)
 			{
 				CATThreadNode thrNode = getThreadNode();
 				// Stopping computes this node's inclusive and exclusive times from its children.
@@ -240,7 +239,7 @@ namespace com.quavanex.catjsystem.catjsyprofiler
 			CATThreadNode node = (CATThreadNode) _threadToNode.get(curThread);
 			if (node == null)
 			{
-				node = new CATThreadNode(_callsNode, ((java.lang.Thread) curThread).getName());
+				node = new CATThreadNode(_callsNode, curThread.getName());
 				_threadToNode.put(curThread, node);
 				_callsNode.addChild(node);
 			}

@@ -101,12 +101,12 @@ namespace com.quavanex.catjsystem.catjsyprofiler
 			node.setAttr("ExclTime", new java.lang.StringBuffer().append("").append(_exclTime).ToString());
 			node.setAttr("Created", new java.lang.StringBuffer().append("").append(_countCreated).ToString());
 			node.setAttr("Destroyed", new java.lang.StringBuffer().append("").append(_countDestroyed).ToString());
-			java.util.Enumeration methodEnnum = getMethodsStats();
-			if (methodEnnum != null)
+			java.util.Enumeration methodEnum = getMethodsStats();
+			if (methodEnum != null)
 			{
-				for (; methodEnnum.hasMoreElements(); )
+				for (; methodEnum.hasMoreElements(); )
 				{
-					CATMethodStat method = (CATMethodStat) methodEnnum.nextElement();
+					CATMethodStat method = (CATMethodStat) methodEnum.nextElement();
 					node.addNode(method.toXML());
 				}
 			}
