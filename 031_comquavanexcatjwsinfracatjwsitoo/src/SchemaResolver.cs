@@ -66,10 +66,10 @@ namespace com.quavanex.catjwsinfra.catjwsitools.frontend.wsdl
 	    /// </summary>
 	    public static string getFileInConcatenation(string path)
 		{
-			string value_Renamed = null;
+			string foundPath = null;
 			if (System.IO.File.Exists(path))
 			{
-				value_Renamed = path;
+				foundPath = path;
 			}
 			else
 			{
@@ -116,18 +116,18 @@ namespace com.quavanex.catjwsinfra.catjwsitools.frontend.wsdl
 						string classpath = (new global::java.lang.StringBuffer().append((string)classpathList.get(i)).append("\\").append(newPath).ToString());
 						if (System.IO.File.Exists(classpath))
 						{
-							value_Renamed = classpath;
+							foundPath = classpath;
 							break;
 						}
 					}
 				}
 			}
 
-			if (value_Renamed == null)
+			if (foundPath == null)
 			{
 				throw new global::java.lang.IllegalStateException(new StringBuffer().append("Unable to find file ").append(path).ToString());
 			}
-			return value_Renamed;
+			return foundPath;
 		}
 		
 		[JavaThrownExceptions("1;java/lang/CloneNotSupportedException;")]

@@ -294,7 +294,7 @@ namespace com.quavanex.catjwsinfra.catjwsitools.frontend.wsdl
 	    [JavaThrownExceptions("1;com/quavanex/catjwsinfra/catjwsitools/frontend/FrontendException;")]
 	    public virtual global::java.util.List processDocumentLiteralWrappedPart(javax.xml.@namespace.QName elementName)
 	    {
-	        List params_Renamed = new ArrayList();
+	        List parameters = new ArrayList();
 	        if (_types.get(elementName) is XmlSchemaElement)
 	        {
 	            XmlSchemaElement element = (XmlSchemaElement) _types.get(elementName);
@@ -314,14 +314,14 @@ namespace com.quavanex.catjwsinfra.catjwsitools.frontend.wsdl
                                 System.String paramName = elem.Name;
                                 javax.xml.@namespace.QName paramType = WSDLFrontend.XmlQualifiedNameToQName(elem.SchemaTypeName);
                                 System.String description = toDescription(elem);
-                                params_Renamed.add(new ParameterDescription(paramName, paramType, description));
+                                parameters.add(new ParameterDescription(paramName, paramType, description));
                             }
 		                }
 		            }
 	            } else
 	                throw new FrontendException(new StringBuffer().append("WSDLFrontend error: Invalid definition for WSDL part: ").append(elementName).ToString());
 	        }
-	        return params_Renamed;
+	        return parameters;
         }
 	    
         [JavaFlags(0)]

@@ -58,9 +58,9 @@ namespace com.quavanex.catjsystem.catjsyodt
                     int ind = line.IndexOf('=');
                     if (ind >= 0)
                     {
-                        String key = line.Substring(0, (ind) - (0));
-                        String value_Renamed = line.Substring(ind + 1);
-                        odtEnvProps.put(key, value_Renamed);
+                        String key = line.Substring(0, ind);
+                        String value = line.Substring(ind + 1);
+                        odtEnvProps.put(key, value);
                     }
                 }
             }
