@@ -36,7 +36,6 @@ namespace com.quavanex.catjsystem.catjsytransaction
         /// </summary>
         public virtual void Aborted(IntPtr pboidReason,int fRetaining,IntPtr pNewUOW,int hr)
         {
-         CATTransactionListenerWrapper localCATTransactionListenerWrapper=this;
          java.lang.System.@out.println("Transaction abort");
          if (_listeners != null)
          {
@@ -45,7 +44,7 @@ namespace com.quavanex.catjsystem.catjsytransaction
          }
          // Unadvise and drop the table entry so a finished transaction's wrapper is not reused and
          // can be collected.
-         localCATTransactionListenerWrapper.unregisterComponent();
+         unregisterComponent();
       }
 	
         /// <summary>
@@ -53,14 +52,13 @@ namespace com.quavanex.catjsystem.catjsytransaction
         /// </summary>
         public virtual void Committed(int fRetaining,IntPtr pNewUOW,int hr)
         {
-	 CATTransactionListenerWrapper localCATTransactionListenerWrapper=this;
          java.lang.System.@out.println("Transaction commit");
          if (_listeners != null)
          {
             for (int i=0;i < _listeners.size(); ++i)
                ((CATTransactionListener) _listeners.elementAt(i)).afterCompletion(CATTransactionStatus.TX_COMMITTED);
          }
-         localCATTransactionListenerWrapper.unregisterComponent();
+         unregisterComponent();
       }
 
         /// <summary>

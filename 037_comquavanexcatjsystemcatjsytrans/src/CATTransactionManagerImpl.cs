@@ -195,17 +195,17 @@ namespace com.quavanex.catjsystem.catjsytransaction
          if (listener == null)
          {
             ITransaction t=(ITransaction)ContextUtil.Transaction;
-            UCOMIConnectionPointContainer ContainerToLook = (UCOMIConnectionPointContainer) t;
-            UCOMIConnectionPoint MyConnectionPoint=null;
+            UCOMIConnectionPointContainer container = (UCOMIConnectionPointContainer) t;
+            UCOMIConnectionPoint connectionPoint=null;
             // This IID matches the Guid on ITransactionOutcomeEvents, so the connection point
             // found is the outcome-event one.
-            Guid MyIID = new Guid("3A6AD9E2-23B9-11cf-AD60-00AA00A74CCD");				
-            ContainerToLook.FindConnectionPoint(ref MyIID,out MyConnectionPoint);
+            Guid outcomeEventsIid = new Guid("3A6AD9E2-23B9-11cf-AD60-00AA00A74CCD");				
+            container.FindConnectionPoint(ref outcomeEventsIid,out connectionPoint);
             listener = new CATTransactionListenerWrapper(id);
-            int AdviseCookie=0;
-            MyConnectionPoint.Advise(listener,out AdviseCookie);
+            int adviseCookie=0;
+            connectionPoint.Advise(listener,out adviseCookie);
             // The cookie must be kept so Unadvise can detach this sink once the outcome arrives.
-            listener.receiveUCOMConnectionPointInfo(MyConnectionPoint,AdviseCookie);
+            listener.receiveUCOMConnectionPointInfo(connectionPoint,adviseCookie);
             // Stored after Advise succeeds, so a failed Advise leaves no entry behind.
             _wrapperTable[id]=listener;
          }
@@ -213,9 +213,9 @@ namespace com.quavanex.catjsystem.catjsytransaction
          }
       }
     }
-    catch (System.Exception ignored)
+    catch (System.Exception e)
     {
-      throw new CATTransactionException(ignored.Message);
+      throw new CATTransactionException(e.Message);
     }
    }
 
