@@ -126,8 +126,7 @@ namespace COImport
         {
             get { return m_debugCategories; }
             set { 
-                  string taste = value;
-                  m_debugCategories = taste.ToLower();
+                  m_debugCategories = value.ToLower();
                 }
         }
 
