@@ -349,22 +349,21 @@ namespace PPRLoaderNameSpace
         private string getCommandLine( string[] arguments )
         {
             // get install directory of this loader
-            Process proc = Process.GetCurrentProcess();
             // The install directory is the executable's full path minus its module name and the
             // separating backslash. For example, "C:\tools\PPRLoader.exe" (22 chars) minus
             // "PPRLoader.exe" (13 chars) plus one gives 22 - 14 = 8, so "C:\tools". If the path
             // does not end with the module name, "." is used instead.
             // The entry assembly's path (under Mono MainModule is the runtime, not this program).
-            string test = System.Reflection.Assembly.GetEntryAssembly().Location;
-            string fileName = System.IO.Path.GetFileName(test);
+            string exePath = System.Reflection.Assembly.GetEntryAssembly().Location;
+            string fileName = System.IO.Path.GetFileName(exePath);
 
-            int len = test.Length;
+            int len = exePath.Length;
             int nlen = fileName.Length;
             int dirlen = len - (nlen+1);
 
-            if( test.EndsWith(fileName) == true )
+            if( exePath.EndsWith(fileName) == true )
             {
-                installDir = test.Substring(0, dirlen);
+                installDir = exePath.Substring(0, dirlen);
             }
             else 
             {
