@@ -16,14 +16,8 @@ namespace com.quavanex.selveto.ipdutilities
 		[JavaThrownExceptions("2;com/quavanex/selveto/pprwebbrowser/exception/PPRIPDAttributeNotFoundException;com/quavanex/selveto/pprwebbrowser/exception/PPRIPDException;")]
 		public static IPDArray getAttributesIPDArray(IPDBaseDataObject ipdObject, System.String[] iAttrNames)
 		{
-			
 			// The string array is passed on as a System.Array for the object to read.
-			System.Object attrArray = iAttrNames  ;
-			System.Array ret = null;
-			ret =ipdObject.getAttributes((System.Array) attrArray);
-			
-			IPDArray arrayObj = new IPDArray(ret);
-			return arrayObj;
+			return new IPDArray(ipdObject.getAttributes(iAttrNames));
 		}
 
 		/// <summary>
@@ -31,8 +25,7 @@ namespace com.quavanex.selveto.ipdutilities
 		/// </summary>
 		public static java.util.Hashtable getSessionTable()
 		{
-			java.util.Hashtable hashtable = (java.util.Hashtable) CATSession.getCurrentSession().getProperty(SESSIONDATAKEY_SESSIONTABLE);
-			return hashtable;
+			return (java.util.Hashtable) CATSession.getCurrentSession().getProperty(SESSIONDATAKEY_SESSIONTABLE);
 		}
 
 		/// <summary>
@@ -55,9 +48,7 @@ namespace com.quavanex.selveto.ipdutilities
 		{
 			if (isInternalComObject(iObject))
 			{
-				
-				IPDBaseDataObject ipdObject = ((IPDBaseDataObject) iObject)  ;
-				return ipdObject.getId();
+				return ((IPDBaseDataObject) iObject).getId();
 			}
 			// Returns an empty string, not null, for objects that are not IPDBaseDataObject.
 			return "";

@@ -40,8 +40,7 @@ namespace com.quavanex.selveto.ipdutilities
 			catch (System.Exception ex)
 			{
 				// Copy failures are rethrown as a JavaException.
-				JavaException ije = new JavaException(ex, 1);
-				throw ije;
+				throw new JavaException(ex, 1);
 			}
 			// With an empty input setVal stays null, and null is passed to setAttributes.
 			return new IPDArray(ipdObject.setAttributes((System.Array) setVal));
