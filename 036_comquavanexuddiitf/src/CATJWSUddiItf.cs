@@ -66,8 +66,7 @@ namespace com.quavanex.uddiitf
 				{
                     // The .NET exception is wrapped as a java.lang.Throwable so it can be reported
                     // through the Java stack-trace printer.
-                    java.lang.Throwable throwable, wrapped;
-                    throwable = wrapped = com.ms.vjsharp.lang.ThrowableWrapper.wrapThrowable(e);
+                    java.lang.Throwable throwable = com.ms.vjsharp.lang.ThrowableWrapper.wrapThrowable(e);
 
 					// The failure is only printed, not rethrown. Callers must check the result for
 					// null.
