@@ -43,10 +43,10 @@ namespace com.quavanex.catjsystem.catjsyodt
 			System.String[] files = CATUtilities.searchFileNames(catInstallPath, SUBDIR, EXTENSION);
 			for (int i = 0; i < files.Length; i++)
 			{
-				CATOdtInitDef iDef = new CATOdtInitDef(this, files[i], iEnv);
+				CATOdtInitDef def = new CATOdtInitDef(this, files[i], iEnv);
 				// Services are keyed by the names searchFileNames returns; if two names are the
 				// same, the later definition replaces the earlier one.
-				_odtInitServices.put(files[i], iDef);
+				_odtInitServices.put(files[i], def);
 			}
 		}
 		
@@ -136,20 +136,20 @@ namespace com.quavanex.catjsystem.catjsyodt
 				// The file is found again from the bare service name as SUBDIR/name.XMLOdtInit, so
 				// the names stored by the manager must be given without the directory or the
 				// extension.
-				java.io.File iFile = CATUtilities.searchFile(iEnv.getValue("CATInstallPath", null), SUBDIR + "/" + iName + EXTENSION);
-				if (iFile == null)
+				java.io.File descriptionFile = CATUtilities.searchFile(iEnv.getValue("CATInstallPath", null), SUBDIR + "/" + iName + EXTENSION);
+				if (descriptionFile == null)
 				{
-					// iFile is null on this path, so the message always ends in "null" and not the
-					// name that was searched for.
-					java.lang.System.@out.println("Could not find ODT Init description file : " + iFile);
+					// descriptionFile is null on this path, so the message always ends in "null" and
+					// not the name that was searched for.
+					java.lang.System.@out.println("Could not find ODT Init description file : " + descriptionFile);
 					_loaded = true;
 					return ;
 				}
 				
-				CATXMLNode node = CATXMLNode.createNode(iFile);
+				CATXMLNode node = CATXMLNode.createNode(descriptionFile);
 				if (node == null)
 				{
-					java.lang.System.@out.println("Failed to parse ODT Init description file : " + iFile);
+					java.lang.System.@out.println("Failed to parse ODT Init description file : " + descriptionFile);
 					_loaded = true;
 					return ;
 				}
@@ -157,7 +157,7 @@ namespace com.quavanex.catjsystem.catjsyodt
 				_className = node.getAttr("Class", null);
 				if (_className == null)
 				{
-					java.lang.System.@out.println("Invalid ODT Init description file : " + iFile);
+					java.lang.System.@out.println("Invalid ODT Init description file : " + descriptionFile);
 					_loaded = true;
 				}
 			}

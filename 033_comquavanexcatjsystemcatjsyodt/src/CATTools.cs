@@ -77,9 +77,9 @@ namespace com.quavanex.catjsystem.catjsyodt
 		
 		private const System.String prefix = "# ";
 		private const int intMargin = 1;
-		private const char vertCar = '|';
-		private const char lineCar = '-';
-		private const char crossCar = '+';
+		private const char vertChar = '|';
+		private const char lineChar = '-';
+		private const char crossChar = '+';
 		public static void  printFramed(System.String iMessage, bool withTop, bool withRight)
 		{
 			System.String text = iMessage == null ? "null" : iMessage;
@@ -107,14 +107,14 @@ namespace com.quavanex.catjsystem.catjsyodt
 		private static void  printFramedLine(System.String iLine, int len, bool withRight)
 		{
 			java.lang.System.@out.print(prefix);
-			java.lang.System.@out.print(vertCar);
+			java.lang.System.@out.print(vertChar);
 			printRepeat(' ', intMargin);
 			if (withRight)
 			{
 				java.lang.System.@out.print(iLine);
 				// Pads each line to the widest one plus the one-space right margin.
 				printRepeat(' ', len - iLine.Length + intMargin);
-				java.lang.System.@out.println(vertCar);
+				java.lang.System.@out.println(vertChar);
 			}
 			else
 				java.lang.System.@out.println(iLine);
@@ -129,11 +129,11 @@ namespace com.quavanex.catjsystem.catjsyodt
 		private static void  printLine(int len)
 		{
 			java.lang.System.@out.print(prefix);
-			java.lang.System.@out.print(crossCar);
+			java.lang.System.@out.print(crossChar);
 			// The border spans the text width plus both margins, matching a framed line between
 			// the bars.
-			printRepeat(lineCar, len + 2 * intMargin);
-			java.lang.System.@out.println(crossCar);
+			printRepeat(lineChar, len + 2 * intMargin);
+			java.lang.System.@out.println(crossChar);
 		}
 		
 		public static System.String getStack(java.lang.Throwable iThrow)
