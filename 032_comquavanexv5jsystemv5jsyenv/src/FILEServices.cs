@@ -60,10 +60,8 @@ public abstract class FILEServices
             global::System.DateTime vWriteDate = _UnixEpoch.AddSeconds(iLastModifTime);
             vFile.LastWriteTimeUtc = vWriteDate;
         }
-        catch(global::System.Exception iEx)
+        catch(global::System.Exception vExc)
         {
-            global::System.Exception vExc = iEx;
-            
             java.lang.System.err.println(vExc.StackTrace);
             java.lang.System.@out.println(vExc.StackTrace);
             
