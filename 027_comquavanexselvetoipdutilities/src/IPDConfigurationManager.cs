@@ -155,7 +155,6 @@ namespace com.quavanex.selveto.ipdutilities
 		[JavaThrownExceptions("1;com/quavanex/selveto/pprwebbrowser/exception/PPRIPDException;")]
 		public virtual void fillVisualCharacteristics(com.quavanex.selveto.ipdif.IPDConnector ipdConnector, System.String typeName, System.String mode, com.quavanex.pprgenericws.pprvisualdef.PPRDisplayDefinitionHolder oDisplayCharacteristics)
 		{
-			bool bTrue = true;
 			if (StringImpl.equals(mode, "RelationTabs"))
 			{
 				// Relation tabs get no display definition, so oDisplayCharacteristics is left
@@ -184,7 +183,7 @@ namespace com.quavanex.selveto.ipdutilities
 						continue;
 					}
 					System.String attName = Utilities.getAttributeString(attr.getProperty(0));
-					if (Utilities.isAttributeNameValid(attName) != bTrue)
+					if (!Utilities.isAttributeNameValid(attName))
 					{
 						continue;
 					}
@@ -255,7 +254,7 @@ namespace com.quavanex.selveto.ipdutilities
 					com.quavanex.selveto.ipdif.IPDPage page = (com.quavanex.selveto.ipdif.IPDPage) pageEnum.nextElement();
 					bool isVisible = Utilities.getAttributeBoolean(page.getProperty(5));
 					// Hidden pages, and pages without groups, are left out of the result.
-					if (isVisible == bTrue)
+					if (isVisible)
 					{
 						System.String pageNumberValue = Utilities.getAttributeString(page.getProperty(7));
 						System.String pageNameValue = Utilities.getAttributeString(page.getProperty(0));

@@ -386,7 +386,6 @@ namespace com.quavanex.selveto.ipdutilities
 		{
 			// Only attribute names that Utilities.isAttributeNameValid accepts get a definition,
 			// and only when their type maps. Other attributes are left out without any error.
-			bool res = true;
 			if (iTypecache != null)
 			{
 				// When the cache holds a class def for this type, it is returned. Otherwise a new
@@ -405,7 +404,7 @@ namespace com.quavanex.selveto.ipdutilities
 			{
 				com.quavanex.selveto.ipdif.IPDAttribute definition = (com.quavanex.selveto.ipdif.IPDAttribute) attrList.nextElement();
 				System.String attrName =(System.String) definition.getProperty(0);
-				if (Utilities.isAttributeNameValid(attrName) == res)
+				if (Utilities.isAttributeNameValid(attrName))
 				{
 					object type = definition.getProperty(3);
 
