@@ -50,9 +50,7 @@ namespace com.quavanex.selveto.ipdutilities
       {
          if (anObject is DateTime)
          {
-            DateTime dateTime = (DateTime) anObject;
-            java.util.Date date = getJavaDate(dateTime);
-            return date;
+            return getJavaDate((DateTime) anObject);
          }
          else
             return new java.util.Date(0L);
@@ -66,12 +64,11 @@ namespace com.quavanex.selveto.ipdutilities
       /// </summary>
       public static java.util.Date getJavaDate(DateTime iSharpDate)
       {
-         java.util.Date javaDate = new java.util.Date(
+         return new java.util.Date(
             iSharpDate.Year - 1900,
             iSharpDate.Month - 1,
             iSharpDate.Day, iSharpDate.Hour,
             iSharpDate.Minute, iSharpDate.Second);
-         return javaDate;
       }
 
 
@@ -81,12 +78,11 @@ namespace com.quavanex.selveto.ipdutilities
       /// </summary>
       public static DateTime getSharpDate(java.util.Date iJavaDate)
       {
-         DateTime sharpDate = new DateTime(
+         return new DateTime(
             iJavaDate.getYear() + 1900,
             iJavaDate.getMonth() + 1, iJavaDate.getDate(),
             iJavaDate.getHours(), iJavaDate.getMinutes(),
             iJavaDate.getSeconds());
-         return sharpDate;
       }
 
 
@@ -126,21 +122,21 @@ namespace com.quavanex.selveto.ipdutilities
                   attributeName, "param")) ||
                (com.ms.vjsharp.lang.StringImpl.equals(
                   attributeName,
-                  (object) "calctime_auto_update")) ||
+                  "calctime_auto_update")) ||
                (com.ms.vjsharp.lang.StringImpl.equals(
-                  attributeName, (object) "recalc")) ||
+                  attributeName, "recalc")) ||
                (com.ms.vjsharp.lang.StringImpl.equals(
-                  attributeName, (object) "freqrecalc")) ||
+                  attributeName, "freqrecalc")) ||
                (com.ms.vjsharp.lang.StringImpl.equals(
-                  attributeName, (object) "freqrecalccmpl")) ||
+                  attributeName, "freqrecalccmpl")) ||
                (com.ms.vjsharp.lang.StringImpl.equals(
-                  attributeName, (object) "crparser")) ||
+                  attributeName, "crparser")) ||
                (com.ms.vjsharp.lang.StringImpl.equals(
-                  attributeName, (object) "variantfilter")) ||
+                  attributeName, "variantfilter")) ||
                (com.ms.vjsharp.lang.StringImpl.equals(
-                  attributeName, (object) "sortindex")) ||
+                  attributeName, "sortindex")) ||
                (com.ms.vjsharp.lang.StringImpl.equals(
-                  attributeName, (object) "rightvalue"))) ?
+                  attributeName, "rightvalue"))) ?
                (false) :
                (true));
       }
@@ -155,27 +151,27 @@ namespace com.quavanex.selveto.ipdutilities
          getTypeMapping(Object ipdAttributeDataType)
       {
          if (com.ms.vjsharp.lang.StringImpl.equals(
-            ipdAttributeDataType.ToString(), (object) "0"))
+            ipdAttributeDataType.ToString(), "0"))
             return com.quavanex.catjsystem.catjsyreplica
                .AttributeType.String;
          else if (com.ms.vjsharp.lang.StringImpl.equals(
-            ipdAttributeDataType.ToString(), (object) "1"))
+            ipdAttributeDataType.ToString(), "1"))
             return com.quavanex.catjsystem.catjsyreplica
                .AttributeType.Double;
          else if (com.ms.vjsharp.lang.StringImpl.equals(
-            ipdAttributeDataType.ToString(), (object) "2"))
+            ipdAttributeDataType.ToString(), "2"))
             return com.quavanex.catjsystem.catjsyreplica
                .AttributeType.Integer;
          else if (com.ms.vjsharp.lang.StringImpl.equals(
-            ipdAttributeDataType.ToString(), (object) "3"))
+            ipdAttributeDataType.ToString(), "3"))
             return com.quavanex.catjsystem.catjsyreplica
                .AttributeType.Boolean;
          else if (com.ms.vjsharp.lang.StringImpl.equals(
-            ipdAttributeDataType.ToString(), (object) "16"))
+            ipdAttributeDataType.ToString(), "16"))
             return com.quavanex.catjsystem.catjsyreplica
                .AttributeType.Date;
          else if (com.ms.vjsharp.lang.StringImpl.equals(
-            ipdAttributeDataType.ToString(), (object) "17"))
+            ipdAttributeDataType.ToString(), "17"))
             return com.quavanex.catjsystem.catjsyreplica
                .AttributeType.Binary;
          else
@@ -194,7 +190,7 @@ namespace com.quavanex.selveto.ipdutilities
          Object val = null;
          // Null and empty text are treated alike; whitespace is not counted as empty here, so "  "
          // reaches the parsers.
-         bool flag = ((ipdval == null) ||
+         bool isEmpty = ((ipdval == null) ||
             (com.ms.vjsharp.lang.StringImpl.length(ipdval.ToString()) ==
                0));
          com.quavanex.catjsystem.catjsyreplica.AttributeType
@@ -204,20 +200,20 @@ namespace com.quavanex.selveto.ipdutilities
          {
             // An empty value stays empty here, while a blank but non-empty one becomes "." through
             // getAttributeString.
-            if ((flag))
+            if ((isEmpty))
                val = com.ms.vjsharp.lang.StringImpl.createString();
             else
                val = getAttributeString(ipdval);
          }
          else if ((com.quavanex.catjsystem.catjsyreplica
             .AttributeType.Boolean == aType))
-            val = new java.lang.Boolean(!flag && getAttributeBoolean(ipdval));
+            val = new java.lang.Boolean(!isEmpty && getAttributeBoolean(ipdval));
          else if ((com.quavanex.catjsystem.catjsyreplica
             .AttributeType.Integer == aType))
          {
             // Unlike the double branch, commas are not replaced here, and a value such as "2.0"
             // throws NumberFormatException.
-            if ((flag))
+            if ((isEmpty))
                val = new java.lang.Integer(0);
             else
                val = java.lang.Integer.valueOf(ipdval.ToString());
@@ -225,7 +221,7 @@ namespace com.quavanex.selveto.ipdutilities
          else if ((com.quavanex.catjsystem.catjsyreplica
             .AttributeType.Double == aType))
          {
-            if ((flag))
+            if ((isEmpty))
                val = new java.lang.Double(0.0);
             else
                val = java.lang.Double.valueOf(
@@ -235,7 +231,7 @@ namespace com.quavanex.selveto.ipdutilities
          else if ((com.quavanex.catjsystem.catjsyreplica
             .AttributeType.Date == aType))
          {
-            if ((flag))
+            if ((isEmpty))
                val = new java.util.Date(0L);
             else
                val = getAttributeDate(ipdval);
