@@ -51,15 +51,15 @@ namespace com.quavanex.selveto.ipdutilities
 		//@throws PPRIPDException
 		public static IPDBaseDataObject getTargetObject(IPDBaseDataObject ipdObject, IPDConnector ipdConnector)
 		{
-			IPDBaseDataObject replica = ipdObject;
-			string TYPE = ipdObject.getTypeName();
+			IPDBaseDataObject target = ipdObject;
+			string type = ipdObject.getTypeName();
 			// Only relationship_nodes objects are followed to their target; every other type is
 			// returned unchanged.
-			if (StringImpl.equals(TYPE, "relationship_nodes"))
+			if (StringImpl.equals(type, "relationship_nodes"))
 			{
-				replica = (IPDBaseDataObject) ipdObject.getAttribute("relationobjecttarget");
+				target = (IPDBaseDataObject) ipdObject.getAttribute("relationobjecttarget");
 			}
-			return replica;
+			return target;
 		}
 		
 		
@@ -75,13 +75,12 @@ namespace com.quavanex.selveto.ipdutilities
 		public static string getTargetTypeName(IPDBaseDataObject ipdObject, IPDConnector ipdConnector)
 		{
 			string type = ipdObject.getTypeName();
-			IPDBaseDataObject referencedObject = (IPDBaseDataObject)getTargetObject(ipdObject, ipdConnector);
+			IPDBaseDataObject referencedObject = getTargetObject(ipdObject, ipdConnector);
 			// Reference comparison: the type gets a "|target" suffix only for relations, for
 			// example "relationship_nodes|part".
 			if (ipdObject != referencedObject)
 			{
-				string str = referencedObject.getTypeName();
-				type = type + "|" + str; //$NON-NLS-1$
+				type = type + "|" + referencedObject.getTypeName(); //$NON-NLS-1$
 			}
 			return type;
 		}
@@ -156,10 +155,10 @@ namespace com.quavanex.selveto.ipdutilities
 			IPDBaseDataObject scntxChild = childOmd.getBdo();
 			if (scntxParent == null || grandParent.isRelation() || scntxChild == null || childOmd.isRelation())
 				throw new PPRReplicaException("Parent is null or relation or child is null or relation."); //$NON-NLS-1$
-			string str = omd.getType();
+			string linkType = omd.getType();
 			// The relation is created under the parent object with the replica class name as link
 			// type, before its own attributes are set.
-			IPDBaseDataObject relation = scntxParent.addChild(str, scntxChild);
+			IPDBaseDataObject relation = scntxParent.addChild(linkType, scntxChild);
 			setBdoAttributesFromInstance(ipdConnector, omd.getInstance(), relation);
 			// Attribute errors above throw before this, so a failed relation stays without a bdo
 			// in the metadata.
@@ -220,9 +219,9 @@ namespace com.quavanex.selveto.ipdutilities
 		public static string getBitmap(IPDConnector ipdConnector, IPDBaseDataObject obj)
 		{
 			string bitmapName = ""; //$NON-NLS-1$
-			string systemElement = obj.getTypeName();
+			string typeName = obj.getTypeName();
 			
-			if (StringImpl.equals(systemElement , "archivroot") || StringImpl.equals(systemElement , "projectroot") || StringImpl.equals(systemElement , "systemelementsroot"))
+			if (StringImpl.equals(typeName , "archivroot") || StringImpl.equals(typeName , "projectroot") || StringImpl.equals(typeName , "systemelementsroot"))
 			{
 				// return a default bitmap
 			}
@@ -251,10 +250,10 @@ namespace com.quavanex.selveto.ipdutilities
 		{
 			// The default bitmap is kept when reading the type property fails with a COM error.
 			string result = "folder_15bit.bmp"; //$NON-NLS-1$
-			IPDType systemElement = ipdConnector.getConfigFactory().getType(typename, ""); //$NON-NLS-1$
+			IPDType type = ipdConnector.getConfigFactory().getType(typename, ""); //$NON-NLS-1$
 			try
 			{
-				result = (string)systemElement.getProperty(3);
+				result = (string)type.getProperty(3);
 			}
 			catch (PPRIPDCOMException e)
 			{
