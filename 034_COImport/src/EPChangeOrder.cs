@@ -934,7 +934,7 @@ namespace COImport
                             // A message ending in this code is not logged as an error. The
                             // part-instance and child-order overloads below trace that case as
                             // "already linked", so repeating a link run is harmless there.
-                            if (!e.Message.EndsWith("0x8004085E"))
+                            if (!e.Message.EndsWith(COLogger.ComErrors.E_SIMPLE_RELATIONSHIP_ALREADY_EXISTS))
                             {
                                 string s = "Exception '" + e.Message + "' occured during execution of AddChild(\"" + statusRel + "\", [CO] "
                                      + ENOVIAId + ") on calc model '" + cm.ExternalId + "'.";
@@ -976,7 +976,7 @@ namespace COImport
                         {
                             // Same code as in the calc-model link: treated as an existing relation
                             // and traced, not reported as critical.
-                            if (!e.Message.EndsWith("0x8004085E"))
+                            if (!e.Message.EndsWith(COLogger.ComErrors.E_SIMPLE_RELATIONSHIP_ALREADY_EXISTS))
                             {
                                 string s = "Exception '" + e.Message + "' occured during execution of AddChild(\"" + opRelType + "\", [PI] "
                                      + pi.InstanceId + ") on change order '" + ENOVIAId + "'.";
@@ -1020,7 +1020,7 @@ namespace COImport
                     {
                         // Same code as above: the child is treated as already linked and only a
                         // trace is written.
-                        if (!e.Message.EndsWith("0x8004085E"))
+                        if (!e.Message.EndsWith(COLogger.ComErrors.E_SIMPLE_RELATIONSHIP_ALREADY_EXISTS))
                         {
                             string s = "Exception '" + e.Message + "' occured during execution of AddChild(\"" + r + "\", [CO] "
                                  + co.ExternalId + ") on change order '" + ExternalId + "'.";
