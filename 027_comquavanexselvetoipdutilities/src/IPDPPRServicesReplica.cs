@@ -462,8 +462,8 @@ namespace com.quavanex.selveto.ipdutilities
 			int pos = (iClassName.IndexOf((System.String) " _ "));
 			while (pos >= 0)
 			{
-				parsedClassDefHT.put(counter.ToString(), iClassName.Substring(0, (pos) - (0)));
-				iClassName = iClassName.Substring(pos + " _ ".Length, (iClassName.Length) - (pos + " _ ".Length));
+				parsedClassDefHT.put(counter.ToString(), iClassName.Substring(0, pos));
+				iClassName = iClassName.Substring(pos + " _ ".Length, iClassName.Length - (pos + " _ ".Length));
 				pos = (iClassName.IndexOf((System.String) " _ "));
 				counter = counter + 1;
 			}

@@ -260,7 +260,7 @@ namespace com.quavanex.selveto.ipdutilities
         /// </summary>
         private void handleSelectItem(String expr)
         {
-            StringTokenizer tokenizer = new StringTokenizer(expr, '.'.ToString());
+            StringTokenizer tokenizer = new StringTokenizer(expr, ".");
             int ntokens = tokenizer.countTokens();
             // More than one dot or an empty item is a parse error.
             if (1 > ntokens || 2 < ntokens) throw new PPRSelectException("Parse Error (SELECT): '" + expr + "'.");
@@ -364,15 +364,15 @@ namespace com.quavanex.selveto.ipdutilities
                 end = extractString(stmt, start); // could be an empty string
                 if (start > end) break;           // no more strings to handle
                 if (flagStr) {
-                    resultTable.put("STR" + nStr++, stmt.Substring(start, (end) - (start)));
+                    resultTable.put("STR" + nStr++, stmt.Substring(start, end - start));
                     stmtBuffer.Append("STR" + (nStr - 1));
-                } else stmtBuffer.Append(addPart(stmt.Substring(start, (end) - (start))));
+                } else stmtBuffer.Append(addPart(stmt.Substring(start, end - start)));
 
                 start = end + 1; // after the quote, so next part after that
                 flagStr = !flagStr;
             }
             // add the rest to the hashtable
-            stmtBuffer.Append(addPart(stmt.Substring(start, (stmt.Length) - (start))));
+            stmtBuffer.Append(addPart(stmt.Substring(start, stmt.Length - start)));
             // STR0 holds the masked clause with operators spaced out by addPart.
             resultTable.put("STR0", stmtBuffer.ToString().Trim());
             return resultTable;
