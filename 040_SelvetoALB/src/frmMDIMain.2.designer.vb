@@ -1,5 +1,0 @@
-Partial Friend Class frmMDIMain
-	Inherits System.Windows.Forms.Form
-#Region "Windows Form Designer generated code "
-#End Region
-End Class

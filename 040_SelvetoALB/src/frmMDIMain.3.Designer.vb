@@ -1,4 +1,0 @@
-Partial Class frmMDIMain
-    Inherits System.Windows.Forms.Form
-
-End Class
