@@ -88,7 +88,6 @@ Partial Friend Class CD_ContainerArea
     Public Function MergeContainers(Optional ByRef bCalcAndUpdateOC As Boolean = True, _
                 Optional ByVal bAddToShelf As Boolean = True, _
                 Optional ByVal bAddToShelfOCrnrOnly As Boolean = False)
-        '/^ Implemented for CR 304, 305,306 of container labels
         'This function has to merge the containers of this containe area and to remove all labels
 
         Dim bUpdate As Boolean = False

@@ -114,7 +114,7 @@ Partial Friend Class CD_MaterialRelation
 
 				' A container with no station cannot be moved. The flags above have already been
 				' changed when RV_UNDO is returned.
-				If oStationPrevious Is Nothing Then ' issue 1150
+				If oStationPrevious Is Nothing Then
 					CD_MaterialRelation_Modify = modMain.enumReturnValue.RV_UNDO
 					Exit Function
 				End If

@@ -192,7 +192,7 @@ Friend Class CD_Shelf
 
         ' If every level was non-empty and too full, the loop ends at 0; level 1 is used, and the
         ' room check below then reports SRV_FULL.
-        If lPosvar2 = 0 Then lPosvar2 = 1 'Defect 43: reinitiate lpost if lPosvar2 = 0 because then the first shelflevel is valid
+        If lPosvar2 = 0 Then lPosvar2 = 1 'reinitiate lpost if lPosvar2 = 0 because then the first shelflevel is valid
         lLevelToInsert = lPosvar2
 
         ' lPosvar was reset to 0 after the last failed level, so the end of the row on the chosen
@@ -355,7 +355,7 @@ Friend Class CD_Shelf
             lPosvar = 0
         End While
 
-        If lPosvar2 = 0 Then lPosvar2 = 1 'Defect 43: reinitiate lpost if lPosvar2 = 0 because then the first shelflevel is valid
+        If lPosvar2 = 0 Then lPosvar2 = 1 'reinitiate lpost if lPosvar2 = 0 because then the first shelflevel is valid
         lLevelToInsert = lPosvar2
 
         lPosvar2 = m_collShelfLevels.Item(lLevelToInsert).lGetMatRelCollCount
@@ -627,7 +627,7 @@ Friend Class CD_Shelf
         Dim stmp As String
 
         ' Only a debug stop; empty OIDs are still stored.
-        If Len(sOID) = 0 Or Len(sOIDReal) = 0 Then stmp = "" : gDebugStop(stmp) 'Defect 2031
+        If Len(sOID) = 0 Or Len(sOIDReal) = 0 Then stmp = "" : gDebugStop(stmp)
 
         mvarsOIDReal = sOIDReal
         mvarsOID = sOID

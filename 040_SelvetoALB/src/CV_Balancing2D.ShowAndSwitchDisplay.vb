@@ -461,7 +461,6 @@ ErrHandler:
 									End If
 									
 								ElseIf Not oMatRel.oOutsideCorner Is Nothing Then 
-									'Quick Hack fuer CR2407, 23.10.2008
 									Dim lMaxWPNum As Integer
 									Dim lOriginalWidth As Integer
 									Dim lPreviousWidth As Double

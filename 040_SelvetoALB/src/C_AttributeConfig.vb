@@ -210,7 +210,7 @@ Friend Class C_AttributeConfig
 						sValue = CStr(pAttrValue.Get("value"))
 						If Not CBool(pAttrValue.Get("ishidden")) Then
 
-							'Eindeutige Daten (Keine doppelten Einträge erlauben)(Bug 2310822)
+							'Eindeutige Daten (Keine doppelten Einträge erlauben)
 							If Not m_oCollValues.IsItem(sValue) Then
 								' Hidden values are left out. A repeated value keeps its first
 								' display text.
