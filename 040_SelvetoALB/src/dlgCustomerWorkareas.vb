@@ -1,19 +1,18 @@
 Option Strict Off
 Option Explicit On
 
-Imports orp = Selveto.ALB
 Imports E5PdcExport = EPIPDCLIENTLib
 Imports E5Xsystems = CSObjectCacheLib
 
 Friend Class dlgCustomerWorkareas
 	Inherits System.Windows.Forms.Form
 	
-	Private m_colWorkAreaBackup As orp.CD_WorkAreaColl 'This collection is needed if user presses cancel after back button
+	Private m_colWorkAreaBackup As CD_WorkAreaColl 'This collection is needed if user presses cancel after back button
 	Private m_ActualWorkArea As Integer
 	Private m_WorkAreaNumber As Integer
 	
 	
-	Public Sub Init(ByVal lNumberOfWorkareas As Integer, ByRef colAllowedWorkAreas As orp.CD_WorkAreaColl)
+	Public Sub Init(ByVal lNumberOfWorkareas As Integer, ByRef colAllowedWorkAreas As CD_WorkAreaColl)
 		m_WorkAreaNumber = lNumberOfWorkareas
 		' Keeps the work areas present at Init, so Cancel can put them back after cmdOK_Click has
 		' emptied the model collection.
@@ -41,9 +40,9 @@ Friend Class dlgCustomerWorkareas
 	
 	Private Function IsEachBPUsed() As Boolean
 	'Returns True if every body point is used
-		Dim oBP As orp.CD_BodyPoint
-		Dim oTestBP As orp.CD_BodyPoint
-		Dim oWorkArea As orp.CD_WorkArea
+		Dim oBP As CD_BodyPoint
+		Dim oTestBP As CD_BodyPoint
+		Dim oWorkArea As CD_WorkArea
 		Dim i As Integer
 		Dim bBPFound As Boolean
 		
@@ -86,7 +85,7 @@ Friend Class dlgCustomerWorkareas
 		'on each place where a BP ie defined
 		
 		'declaration section
-		Dim oBodyPoint As orp.CD_BodyPoint
+		Dim oBodyPoint As CD_BodyPoint
 		Dim chkBox As System.Windows.Forms.CheckBox
 		Dim i As Integer
 		Dim iImgHeight As Integer
@@ -182,8 +181,8 @@ Friend Class dlgCustomerWorkareas
 	Private Sub cmdOK_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdOk.Click
 		Dim bPUsed As Boolean
 		Dim i As Integer
-		Dim oBodyPoint As orp.CD_BodyPoint
-		Dim oWorkArea As orp.CD_WorkArea
+		Dim oBodyPoint As CD_BodyPoint
+		Dim oWorkArea As CD_WorkArea
 		Dim sTemp As String
 		Dim sBPNames As String
 		Dim sUsedItem As String
@@ -300,17 +299,17 @@ ErrHandler:
 		Resume ExitHere
 	End Sub
 	
-	Private Sub CopyWorkAreaColl(ByRef colAllowedWorkAreas As orp.CD_WorkAreaColl)
-		Dim oWorkArea As orp.CD_WorkArea
+	Private Sub CopyWorkAreaColl(ByRef colAllowedWorkAreas As CD_WorkAreaColl)
+		Dim oWorkArea As CD_WorkArea
 		
-		m_colWorkAreaBackup = New orp.CD_WorkAreaColl
+		m_colWorkAreaBackup = New CD_WorkAreaColl
 		For	Each oWorkArea In colAllowedWorkAreas
 			m_colWorkAreaBackup.AddReference(oWorkArea)
 		Next 
 	End Sub
 	
 	Private Sub RestoreWorkAreaCol()
-		Dim oWorkArea As orp.CD_WorkArea
+		Dim oWorkArea As CD_WorkArea
 		
 		modMain.oCDAta.colAllowedWorkAreas.RemoveAll()
 		For	Each oWorkArea In m_colWorkAreaBackup
@@ -320,9 +319,9 @@ ErrHandler:
 	
 	Private Sub SetMissingBPCheckBoxes()
 	'sets the checkboxes of the missing BPs
-		Dim oBodyPoint As orp.CD_BodyPoint
-		Dim oTestBodyPoint As orp.CD_BodyPoint
-		Dim oWorkArea As orp.CD_WorkArea
+		Dim oBodyPoint As CD_BodyPoint
+		Dim oTestBodyPoint As CD_BodyPoint
+		Dim oWorkArea As CD_WorkArea
 		Dim bFound As Boolean
 		Dim i As Short
 		
