@@ -8,9 +8,8 @@ Imports System.Drawing.Drawing2D
 Imports VB6 = Microsoft.VisualBasic.Compatibility.VB6
 
 ''' <summary>
-''' The class works on the global oCDAta. VB names are case-insensitive, so oCDData and oCDAta
-''' are the same variable. Here it holds the client, a connection flag, a data backup and ID
-''' counters.
+''' The class works on the global oCDAta. Here it holds the client, a connection flag, a data
+''' backup and ID counters.
 ''' </summary>
 Friend Class CE5_DataManager
 	' global data manager for working with the e5-client and e5data
