@@ -235,7 +235,7 @@ Partial Friend Class CE5_Load
                         sUseComponentAvail = oCMPASupport.gGetStringItem(Merkmale, "|", iArrayLen - 2)
 
                         ' Only the value "1" marks the container as present.
-                        If sUseComponentAvail = CStr(1) Then
+                        If sUseComponentAvail = "1" Then
                             oMatRelation.bContainerIsInOC = True
                             oMatRelation.bContainerIsVisibleInOC =
                                 CBool(oCMPASupport.gGetStringItem(Merkmale, "|", iArrayLen - 1))
@@ -248,7 +248,7 @@ Partial Friend Class CE5_Load
                     If iArrayLen >= 33 Then
                         sUseComponentAvail = oCMPASupport.gGetStringItem(Merkmale, "|", iArrayLen - 2)
 
-                        If sUseComponentAvail = CStr(1) Then
+                        If sUseComponentAvail = "1" Then
                             oMatRelation.bContainerIsInOC = True
                             oMatRelation.bContainerIsVisibleInOC =
                                 CBool(oCMPASupport.gGetStringItem(Merkmale, "|", iArrayLen - 1))

@@ -896,17 +896,17 @@ NEXT_OLDMATRELATION:
             sMatAtt = oCMPASupport.gAddStringItem(sMatAtt, "|", CStr(oMatRelation.lBeschickung))
         Else
             'Beholterzahl auf einer Hierarchie
-            sMatAtt = oCMPASupport.gAddStringItem(sMatAtt, "|", CStr(0))
+            sMatAtt = oCMPASupport.gAddStringItem(sMatAtt, "|", "0")
             'Staplung
-            sMatAtt = oCMPASupport.gAddStringItem(sMatAtt, "|", CStr(0))
+            sMatAtt = oCMPASupport.gAddStringItem(sMatAtt, "|", "0")
             'Hinterherstellen
-            sMatAtt = oCMPASupport.gAddStringItem(sMatAtt, "|", CStr(0))
+            sMatAtt = oCMPASupport.gAddStringItem(sMatAtt, "|", "0")
             'Anzahl entlang eines Bandes
-            sMatAtt = oCMPASupport.gAddStringItem(sMatAtt, "|", CStr(0))
+            sMatAtt = oCMPASupport.gAddStringItem(sMatAtt, "|", "0")
             'Rotation
-            sMatAtt = oCMPASupport.gAddStringItem(sMatAtt, "|", CStr(0))
+            sMatAtt = oCMPASupport.gAddStringItem(sMatAtt, "|", "0")
             'Sicherheitsabstand
-            sMatAtt = oCMPASupport.gAddStringItem(sMatAtt, "|", CStr(0))
+            sMatAtt = oCMPASupport.gAddStringItem(sMatAtt, "|", "0")
             'Feste Breite
             sMatAtt = oCMPASupport.gAddStringItem(sMatAtt, "|", CStr(oMatRelation.dFixWidth))
             'Feste Länge
@@ -917,7 +917,7 @@ NEXT_OLDMATRELATION:
             sMatAtt = oCMPASupport.gAddStringItem(sMatAtt, "|", CStr(CShort(oMatRelation.bPlanned)))
 
             'Anzahl wieviele werden beschickt wenn auf einer Hierarchie
-            sMatAtt = oCMPASupport.gAddStringItem(sMatAtt, "|", CStr(0))
+            sMatAtt = oCMPASupport.gAddStringItem(sMatAtt, "|", "0")
         End If
 
         sMatAtt = oCMPASupport.gAddStringItem(sMatAtt, "|", CStr(oMatRelation.eSide))
@@ -926,8 +926,8 @@ NEXT_OLDMATRELATION:
         If oFeature.IsAdvMatPlan Then
             ' With advanced planning, a relation in an outside corner stores 0 for X and Y.
             If Not (oMatRelation.oOutsideCorner Is Nothing) Then
-                sMatAtt = oCMPASupport.gAddStringItem(sMatAtt, "|", CStr(0))
-                sMatAtt = oCMPASupport.gAddStringItem(sMatAtt, "|", CStr(0))
+                sMatAtt = oCMPASupport.gAddStringItem(sMatAtt, "|", "0")
+                sMatAtt = oCMPASupport.gAddStringItem(sMatAtt, "|", "0")
             ElseIf Not (oMatRelation.oContainerArea Is Nothing) Then
                 sMatAtt = oCMPASupport.gAddStringItem(sMatAtt, "|", CStr(oMatRelation.pGeometry.X))
                 sMatAtt = oCMPASupport.gAddStringItem(sMatAtt, "|", CStr(oMatRelation.pGeometry.Y))
@@ -959,8 +959,8 @@ NEXT_OLDMATRELATION:
             sMatAtt = oCMPASupport.gAddStringItem(sMatAtt, "|", CStr(oMatRelation.oMaterial.oContainer.pGeometry.Length))
             sMatAtt = oCMPASupport.gAddStringItem(sMatAtt, "|", CStr(oMatRelation.oMaterial.oContainer.pGeometry.Width))
         Else
-            sMatAtt = oCMPASupport.gAddStringItem(sMatAtt, "|", CStr(0))
-            sMatAtt = oCMPASupport.gAddStringItem(sMatAtt, "|", CStr(0))
+            sMatAtt = oCMPASupport.gAddStringItem(sMatAtt, "|", "0")
+            sMatAtt = oCMPASupport.gAddStringItem(sMatAtt, "|", "0")
         End If
 
         ' data for material planning
@@ -990,7 +990,7 @@ NEXT_OLDMATRELATION:
 
         If oFeature.IsAdvMatPlan Then
             If Not (oMatRelation.oOutsideCorner Is Nothing) Then
-                sMatAtt = oCMPASupport.gAddStringItem(sMatAtt, "|", CStr(1))
+                sMatAtt = oCMPASupport.gAddStringItem(sMatAtt, "|", "1")
                 ' These three fields are appended only for outside corners, and CInt(True) gives
                 ' -1.
                 sMatAtt = oCMPASupport.gAddStringItem(sMatAtt, "|", CStr(CInt(oMatRelation.bContainerIsVisibleInOC)))
@@ -1906,17 +1906,17 @@ lExitOK:
         Dim sMatAtt As String = Nothing
         ' This is a positional format with 11 leading fields, the same count as the relation note.
         ' Fields must not be added, removed or moved without matching the reader.
-        sMatAtt = oCMPASupport.gAddStringItem(sMatAtt, "|", CStr(0))
+        sMatAtt = oCMPASupport.gAddStringItem(sMatAtt, "|", "0")
         'Staplung
-        sMatAtt = oCMPASupport.gAddStringItem(sMatAtt, "|", CStr(0))
+        sMatAtt = oCMPASupport.gAddStringItem(sMatAtt, "|", "0")
         'Hinterherstellen
-        sMatAtt = oCMPASupport.gAddStringItem(sMatAtt, "|", CStr(0))
+        sMatAtt = oCMPASupport.gAddStringItem(sMatAtt, "|", "0")
         'Anzahl entlang eines Bandes
-        sMatAtt = oCMPASupport.gAddStringItem(sMatAtt, "|", CStr(0))
+        sMatAtt = oCMPASupport.gAddStringItem(sMatAtt, "|", "0")
         'Anzahl wieviel werden beschickt
-        sMatAtt = oCMPASupport.gAddStringItem(sMatAtt, "|", CStr(0))
+        sMatAtt = oCMPASupport.gAddStringItem(sMatAtt, "|", "0")
         'Rotation
-        sMatAtt = oCMPASupport.gAddStringItem(sMatAtt, "|", CStr(0))
+        sMatAtt = oCMPASupport.gAddStringItem(sMatAtt, "|", "0")
         'Feste Breite und Länge
         sMatAtt = oCMPASupport.gAddStringItem(sMatAtt, "|", CStr(oShelf.oFatherMatRel.dFixWidth))
         sMatAtt = oCMPASupport.gAddStringItem(sMatAtt, "|", CStr(oShelf.oFatherMatRel.dFixLength))
@@ -1924,7 +1924,7 @@ lExitOK:
         sMatAtt = oCMPASupport.gAddStringItem(sMatAtt, "|", CStr(CShort(oShelf.oFatherMatRel.bFix)))
         'Geplant
         sMatAtt = oCMPASupport.gAddStringItem(sMatAtt, "|", CStr(CShort(oShelf.oFatherMatRel.bPlanned)))
-        sMatAtt = oCMPASupport.gAddStringItem(sMatAtt, "|", CStr(0))
+        sMatAtt = oCMPASupport.gAddStringItem(sMatAtt, "|", "0")
         sMatAtt = oCMPASupport.gAddStringItem(sMatAtt, "|", CStr(oShelf.oFatherMatRel.eSide))
 
         ' The station sequence number is refreshed from the current station before it is stored.
@@ -1932,8 +1932,8 @@ lExitOK:
         sMatAtt = oCMPASupport.gAddStringItem(sMatAtt, "|", CStr(oShelf.oFatherMatRel.lStationSequenceNumber))
         If oFeature.IsAdvMatPlan Then
             If Not (oShelf.oFatherMatRel.oOutsideCorner Is Nothing) Then
-                sMatAtt = oCMPASupport.gAddStringItem(sMatAtt, "|", CStr(0))
-                sMatAtt = oCMPASupport.gAddStringItem(sMatAtt, "|", CStr(0))
+                sMatAtt = oCMPASupport.gAddStringItem(sMatAtt, "|", "0")
+                sMatAtt = oCMPASupport.gAddStringItem(sMatAtt, "|", "0")
             ElseIf Not (oShelf.oFatherMatRel.oContainerArea Is Nothing) Then
                 sMatAtt = oCMPASupport.gAddStringItem(sMatAtt, "|", CStr(oShelf.oFatherMatRel.pGeometry.X))
                 sMatAtt = oCMPASupport.gAddStringItem(sMatAtt, "|", CStr(oShelf.oFatherMatRel.pGeometry.Y))
@@ -1951,7 +1951,7 @@ lExitOK:
 
         If oFeature.IsAdvMatPlan Then
             If Not (oShelf.oFatherMatRel.oOutsideCorner Is Nothing) Then
-                sMatAtt = oCMPASupport.gAddStringItem(sMatAtt, "|", CStr(1))
+                sMatAtt = oCMPASupport.gAddStringItem(sMatAtt, "|", "1")
                 sMatAtt = oCMPASupport.gAddStringItem(sMatAtt, "|", CStr(CInt(oShelf.oFatherMatRel.bContainerIsVisibleInOC)))
                 sMatAtt = oCMPASupport.gAddStringItem(sMatAtt, "|", oShelf.oFatherMatRel.oOutsideCorner.GetPageCount(oShelf.oFatherMatRel))
             End If

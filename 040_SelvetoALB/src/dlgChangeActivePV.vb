@@ -324,7 +324,7 @@ Friend Class dlgChangeActivePV
             If txtWeight.Item(CShort(i - 1)).Text = "" Then
 
                 ' Setting Text here raises this handler again; an empty box counts as 0.
-                txtWeight.Item(CShort(i - 1)).Text = CStr(0)
+                txtWeight.Item(CShort(i - 1)).Text = "0"
             End If
 
             If Not IsNumeric(txtWeight.Item(CShort(i - 1)).Text) Then

@@ -228,7 +228,7 @@ Partial Friend Class dlgMaterialPlanning
                 If m_oMatRelation.HasContainer() Then
                     .lblContainerCount.Text = CStr(m_oMatRelation.oMaterial.oContainer.lPartsQuantity)
                 Else
-                    .lblContainerCount.Text = CStr(0)
+                    .lblContainerCount.Text = "0"
                 End If
 
                 .lblLength.Text = CStr(oContainer.pGeometry.Length)
@@ -327,7 +327,7 @@ Partial Friend Class dlgMaterialPlanning
             If (m_oMatRelation.lStaple > 0) And (m_oMatRelation.lStaple <= 10) Then
                 Me.cmbStapel.Text = CStr(m_oMatRelation.lStaple)
             Else
-                Me.cmbStapel.Text = CStr(1)
+                Me.cmbStapel.Text = "1"
             End If
 
             If (m_oMatRelation.lBehind <= 0) Or (m_oMatRelation.lBehind > 10) Then

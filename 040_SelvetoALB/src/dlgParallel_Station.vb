@@ -47,7 +47,7 @@ Public Class dlgParallel_Station
         If m_station.NumberOfParallelStations <> 0 Then
             Me.noOfParallelStation.Text = CStr(m_station.NumberOfParallelStations)
         Else
-            Me.noOfParallelStation.Text = CStr(1)
+            Me.noOfParallelStation.Text = "1"
         End If
 
         Call TW(Me, Me.ToolTip1)

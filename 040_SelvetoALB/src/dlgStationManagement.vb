@@ -106,7 +106,7 @@ Private Sub CreateControls()
             .Tag = oStation.oContainerArea(enumSide.S_LEFT).sOID
             ' Item 0 is always "0" and the last item is the full area length. Lengths show in
             ' metres rounded to 3 decimals, so 2500 shows as 2.5.
-            .Items.Add(CStr(0))
+            .Items.Add("0")
             ' A middle item is added only for a single lock that is shorter than the whole area.
             ' With more locks, index 1 is the full length, but LoadData disables such combos.
             If oStation.oContainerArea(enumSide.S_LEFT).collLockedAreas.Count = 1 Then
@@ -142,7 +142,7 @@ Private Sub CreateControls()
             .Width = VB6.TwipsToPixelsX(800)
             .Visible = True
             .Tag = oStation.oContainerArea(enumSide.S_RIGHT).sOID
-            .Items.Add(CStr(0))
+            .Items.Add("0")
             If oStation.oContainerArea(enumSide.S_RIGHT).collLockedAreas.Count = 1 Then
                 If oStation.oContainerArea(enumSide.S_RIGHT).collLockedAreas.Item(1).GetLength <> oStation.oContainerArea(enumSide.S_RIGHT).pGeometry.Length Then
                     .Items.Add(CStr(System.Math.Round(oStation.oContainerArea(enumSide.S_RIGHT).collLockedAreas.Item(1).GetLength / 1000, 3)))

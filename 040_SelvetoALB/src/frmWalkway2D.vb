@@ -302,7 +302,7 @@ Friend Class frmWalkway2D
         InitAddFLow()
         If collWalkwayPoints.Count > 0 Then
             lCount = collWalkwayPoints.CountProcesses(0)
-            lblProcStepNum.Text = CStr((CStr(0) + " / ") & CStr(lCount))
+            lblProcStepNum.Text = CStr(("0" + " / ") & CStr(lCount))
             ToolTip1.SetToolTip(lblProcStepNum, gFPrint(TT("Step 0 of %1"), lCount))
             m_lStepCounter = 0
             lCount = collWalkwayPoints.CountProcesses(0)
