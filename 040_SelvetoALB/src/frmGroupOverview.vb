@@ -46,20 +46,20 @@ Partial Friend Class frmGroupOverview
 			.ActiveChart.SeriesCollection(i).Select()
 			
 			'Balken neu einfärben
-			.Selection.Border.Weight = 2
+			.Selection.Border.Weight = xlThin
 			.Selection.Border.LineStyle = - 4105 'xlAutomatic
 			.Selection.Shadow = False
 			.Selection.invertifnegative = False
 			.Selection.Interior.ColorIndex = Farbe1
-			.Selection.Interior.Pattern = 1 'xlSolid
+			.Selection.Interior.Pattern = xlSolid
 			
 			.ActiveChart.SeriesCollection(i + 1).Select()
-			.Selection.Border.Weight = 2
+			.Selection.Border.Weight = xlThin
 			.Selection.Border.LineStyle = - 4105 'xlAutomatic
 			.Selection.Shadow = False
 			.Selection.invertifnegative = False
 			.Selection.Interior.ColorIndex = Farbe2
-			.Selection.Interior.Pattern = 1 'xlSolid
+			.Selection.Interior.Pattern = xlSolid
 		End With
 		
 		
@@ -120,19 +120,19 @@ Partial Friend Class frmGroupOverview
             ' The major unit equals the default cycle time. For example, cycle time 60 and MaxKap
             ' 1.2 give max 72, axis top 79.2, major unit 60 and minor unit 6.
             .ActiveChart.Axes(2S).MajorUnit = max / MaxKap
-            .ActiveChart.Axes(2S).Crosses = -4105S 'xlAutomatic
+            .ActiveChart.Axes(2S).Crosses = xlAutomatic
             .ActiveChart.Axes(2S).ReversePlotOrder = False
             .ActiveChart.Axes(2S).ScaleType = -4132 'xlLinear
 
             .ActiveChart.Axes(2S).MinorGridlines.Select()
             .Selection.Border.ColorIndex = 1
-            .Selection.Border.Weight = 2
-            .Selection.Border.LineStyle = 1S
+            .Selection.Border.Weight = xlThin
+            .Selection.Border.LineStyle = xlContinuous
 
             .ActiveChart.Axes(2S).MajorGridlines.Select()
             .Selection.Border.ColorIndex = 3
             .Selection.Border.Weight = 4
-            .Selection.Border.LineStyle = 1S
+            .Selection.Border.LineStyle = xlContinuous
 
             .ActiveChart.Axes(2S).Select()
             .Selection.TickLabels.NumberFormat = "0.000"
@@ -153,12 +153,12 @@ Partial Friend Class frmGroupOverview
             ' vertical and horizontal lines.
             For i As Short = 7 To 12
                 .Selection.Borders(i).LineStyle = 0
-                .Selection.Borders(i).Weight = 2
+                .Selection.Borders(i).Weight = xlThin
             Next
 
             .Range(sZelle).Select()
             With .Selection
-                .HorizontalAlignment = -4108S ' xlCenter
+                .HorizontalAlignment = xlCenter
                 .verticalAlignment = 1
                 .WrapText = False
                 .Orientation = 0
@@ -174,33 +174,33 @@ Partial Friend Class frmGroupOverview
             .Selection.Font.Bold = True
             .Selection.Font.ColorIndex = 2
             .Selection.Interior.ColorIndex = 16
-            .Selection.Interior.Pattern = 1S 'xlSolid
-            .Selection.Interior.PatternColorIndex = -4105S 'xlAutomatic
+            .Selection.Interior.Pattern = xlSolid
+            .Selection.Interior.PatternColorIndex = xlAutomatic
 
             .cells(2, 1).Select()
             .Selection.Interior.ColorIndex = 6
-            .Selection.Interior.Pattern = 1S 'xlSolid
-            .Selection.Interior.PatternColorIndex = -4105S 'xlAutomatic
+            .Selection.Interior.Pattern = xlSolid
+            .Selection.Interior.PatternColorIndex = xlAutomatic
 
             .cells(3, 1).Select()
             With .Selection.Interior
                 .ColorIndex = 6
-                .Pattern = 1S 'xlSolid
-                .PatternColorIndex = -4105S 'xlAutomatic
+                .Pattern = xlSolid
+                .PatternColorIndex = xlAutomatic
             End With
 
             .cells(4, 1).Select()
             With .Selection.Interior
                 .ColorIndex = 3
-                .Pattern = 1S 'xlSolid
-                .PatternColorIndex = -4105S 'xlAutomatic
+                .Pattern = xlSolid
+                .PatternColorIndex = xlAutomatic
             End With
 
             .cells(5, 1).Select()
             With .Selection.Interior
                 .ColorIndex = 41
-                .Pattern = 1S
-                .PatternColorIndex = -4105S
+                .Pattern = xlSolid
+                .PatternColorIndex = xlAutomatic
             End With
         End With
 	End Sub

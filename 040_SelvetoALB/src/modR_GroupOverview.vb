@@ -326,19 +326,19 @@ CatchIt:    'Fehlerbehandlung
                     lSetStyle(oExcelApp, i, 42, 27)
                 Next i
                 .ActiveChart.SeriesCollection(4 * lAnzAVOs + 1).Select()
-                .Selection.Border.Weight = 2S
-                .Selection.Border.LineStyle = -4105S
+                .Selection.Border.Weight = xlThin
+                .Selection.Border.LineStyle = xlAutomatic
                 .Selection.Shadow = False
                 .Selection.invertifnegative = False
                 .Selection.Interior.ColorIndex = 10S
-                .Selection.Interior.Pattern = 1S
+                .Selection.Interior.Pattern = xlSolid
                 .ActiveChart.SeriesCollection(4 * lAnzAVOs + 1).Select()
-                .Selection.Border.Weight = 2S
-                .Selection.Border.LineStyle = -4105S
+                .Selection.Border.Weight = xlThin
+                .Selection.Border.LineStyle = xlAutomatic
                 .Selection.Shadow = False
                 .Selection.invertifnegative = False
                 .Selection.Interior.ColorIndex = 10S
-                .Selection.Interior.Pattern = 1S
+                .Selection.Interior.Pattern = xlSolid
 
                 For i = 1 To CShort(.ActiveChart.SeriesCollection.Count)
                     .ActiveChart.SeriesCollection(i).ApplyDataLabels(Type:=2, AutoText:=True, LegendKey:=False)
@@ -352,8 +352,8 @@ CatchIt:    'Fehlerbehandlung
                     ' the table rows, so keep them matched.
                     For i = 1 To 4
                         .ActiveChart.SeriesCollection(i).Select()
-                        .Selection.Border.Weight = 2
-                        .Selection.Border.LineStyle = -4105
+                        .Selection.Border.Weight = xlThin
+                        .Selection.Border.LineStyle = xlAutomatic
                         .Selection.Shadow = False
                         .Selection.invertifnegative = False
                         Select Case i - 1
@@ -745,10 +745,10 @@ ErrGroupOverview:
 
             For SpaltenNr = 7 To 12
                 .Selection.Borders(SpaltenNr).LineStyle = 0
-                .Selection.Borders(SpaltenNr).Weight = 2
+                .Selection.Borders(SpaltenNr).Weight = xlThin
             Next SpaltenNr
             With .Selection
-                .HorizontalAlignment = -4108S
+                .HorizontalAlignment = xlCenter
                 .verticalAlignment = 1
                 .WrapText = False
                 .Orientation = 0
@@ -761,26 +761,26 @@ ErrGroupOverview:
             .Selection.Font.Bold = True
             .Selection.Font.ColorIndex = 2S
             .Selection.Interior.ColorIndex = 16S
-            .Selection.Interior.Pattern = 1S
-            .Selection.Interior.PatternColorIndex = -4105S
+            .Selection.Interior.Pattern = xlSolid
+            .Selection.Interior.PatternColorIndex = xlAutomatic
             .cells(2, 1).Select()
             With .Selection.Interior
                 .ColorIndex = 10S
-                .Pattern = 1S
-                .PatternColorIndex = -4105S
+                .Pattern = xlSolid
+                .PatternColorIndex = xlAutomatic
             End With
             .cells(3, 1).Select()
             With .Selection.Interior
                 .ColorIndex = 27S
-                .Pattern = 1S
-                .PatternColorIndex = -4105S
+                .Pattern = xlSolid
+                .PatternColorIndex = xlAutomatic
             End With
 
             .cells(4, 1).Select()
             With .Selection.Interior
                 .ColorIndex = 32S
-                .Pattern = 1S
-                .PatternColorIndex = -4105S
+                .Pattern = xlSolid
+                .PatternColorIndex = xlAutomatic
             End With
 
             ' In the combined table, every column whose cell in rows 2 to 4 holds no value is
@@ -814,19 +814,19 @@ ErrGroupOverview:
             .ActiveChart.Axes(2S).MaximumScale = xlMaxKap * 1.1
             .ActiveChart.Axes(2S).MinorUnit = xlMaxKap / MaxKap / 10
             .ActiveChart.Axes(2S).MajorUnit = xlMaxKap / MaxKap
-            .ActiveChart.Axes(2S).Crosses = -4105S
+            .ActiveChart.Axes(2S).Crosses = xlAutomatic
             .ActiveChart.Axes(2S).ReversePlotOrder = False
             .ActiveChart.Axes(2S).ScaleType = -4132
 
             .ActiveChart.Axes(2S).MinorGridlines.Select()
             .Selection.Border.ColorIndex = 1
-            .Selection.Border.Weight = 2
-            .Selection.Border.LineStyle = 1S
+            .Selection.Border.Weight = xlThin
+            .Selection.Border.LineStyle = xlContinuous
             ' Major gridlines, one per cycle time, are drawn heavier than the minor ones.
             .ActiveChart.Axes(2S).MajorGridlines.Select()
             .Selection.Border.ColorIndex = 3
             .Selection.Border.Weight = 4
-            .Selection.Border.LineStyle = 1S
+            .Selection.Border.LineStyle = xlContinuous
             .ActiveChart.Axes(2S).Select()
             .Selection.TickLabels.NumberFormat = ThreeDecimalDigitsFormat
         End With
@@ -842,19 +842,19 @@ ErrGroupOverview:
         With (oExcelApp)
             'Blue for Used, Yellow for Unused
             .ActiveChart.SeriesCollection(i).Select()
-            .Selection.Border.Weight = 2
-            .Selection.Border.LineStyle = -4105
+            .Selection.Border.Weight = xlThin
+            .Selection.Border.LineStyle = xlAutomatic
             .Selection.Shadow = False
             .Selection.invertifnegative = False
             .Selection.Interior.ColorIndex = iFarbe1
-            .Selection.Interior.Pattern = 1
+            .Selection.Interior.Pattern = xlSolid
             .ActiveChart.SeriesCollection(i + 1).Select()
-            .Selection.Border.Weight = 2
-            .Selection.Border.LineStyle = -4105
+            .Selection.Border.Weight = xlThin
+            .Selection.Border.LineStyle = xlAutomatic
             .Selection.Shadow = False
             .Selection.invertifnegative = False
             .Selection.Interior.ColorIndex = iFarbe2
-            .Selection.Interior.Pattern = 1
+            .Selection.Interior.Pattern = xlSolid
 
         End With
 

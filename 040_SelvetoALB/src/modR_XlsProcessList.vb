@@ -404,11 +404,11 @@ L0:
       ' oXLSheet. This works only because the sheet being filled was added and activated just
       ' before this sub was called.
       .Range(strMaterial).Select()
-      .Selection.Interior.Pattern = 1S
+      .Selection.Interior.Pattern = xlSolid
       strMaterial = "2:" & iRowNeuSpalte + 2
       .Rows(strMaterial).Select()
       .Selection.rows.AutoFit
-      .Selection.verticalAlignment = -4108S
+      .Selection.verticalAlignment = xlCenter
       strMaterial = "A1:" & "K" & iRowNeuSpalte + 2
       .Range(strMaterial).Activate()
       Call Borders()
@@ -426,11 +426,11 @@ L0:
       ' Border indices 5 and 6 are the diagonals. They are reset to no line on every pass, so only
       ' edge and inner lines remain.
       For i As Short = 1 To 12
-        .Selection.Borders(i).LineStyle = 1S
-        .Selection.Borders(i).Weight = 2S
-        .Selection.Borders(i).ColorIndex = -4105S
-        .Selection.Borders(5S).LineStyle = -4142S
-        .Selection.Borders(6S).LineStyle = -4142S
+        .Selection.Borders(i).LineStyle = xlContinuous
+        .Selection.Borders(i).Weight = xlThin
+        .Selection.Borders(i).ColorIndex = xlAutomatic
+        .Selection.Borders(xlDiagonalDown).LineStyle = xlNone
+        .Selection.Borders(xlDiagonalUp).LineStyle = xlNone
       Next
     End With
   End Sub
@@ -440,15 +440,15 @@ L0:
 
     With oExcelApp
       ' Standardformatierung
-      .Columns("A:K").HorizontalAlignment = -4108S ' xlCenter
-      .Columns("B:B").HorizontalAlignment = -4131S ' xlLeft
-      .Columns("I:J").HorizontalAlignment = -4131S ' xlLeft
+      .Columns("A:K").HorizontalAlignment = xlCenter
+      .Columns("B:B").HorizontalAlignment = xlLeft
+      .Columns("I:J").HorizontalAlignment = xlLeft
 
       ' Spaltenbreiten
       .Columns("A:K").Columns.AutoFit ' Spalten buffen
 
       ' Spalte "Kapazitäten"
-      .Columns("A:J").verticalAlignment = -4108S ' xlCenter
+      .Columns("A:J").verticalAlignment = xlCenter
       ' These fixed widths override the AutoFit above. The hyphens in the header texts give wrap
       ' points in these narrow columns.
       .Columns("D:D").ColumnWidth = 7.9
@@ -512,8 +512,8 @@ L0:
     With oExcelApp
       .Range(sText).Select()
       .Selection.Interior.ColorIndex = iFarbe
-      .Selection.Interior.Pattern = 1S
-      .Selection.Interior.PatternColorIndex = -4105S
+      .Selection.Interior.Pattern = xlSolid
+      .Selection.Interior.PatternColorIndex = xlAutomatic
     End With
   End Sub
 

@@ -368,9 +368,9 @@ ErrHandler: ' Error-handling routine.
 			oExcelApp.Selection.MergeCells = True
 			'    'noch Formatierungen harcoded einstellen
 			'UPGRADE_WARNING: Couldn't resolve default property of object oExcelApp.Selection.HorizontalAlignment. Click for more: 'FD1C8D9A-AE30-45C9-98AA-DD17ED1DB358'
-			oExcelApp.Selection.HorizontalAlignment = -4108
+			oExcelApp.Selection.HorizontalAlignment = xlCenter
 			'UPGRADE_WARNING: Couldn't resolve default property of object oExcelApp.Selection.verticalAlignment. Click for more: 'FD1C8D9A-AE30-45C9-98AA-DD17ED1DB358'
-			oExcelApp.Selection.verticalAlignment = -4160
+			oExcelApp.Selection.verticalAlignment = xlTop
 			oExcelApp.Range("J1:K1").Select()
 			'UPGRADE_WARNING: Couldn't resolve default property of object oExcelApp.Selection.MergeCells. Click for more: 'FD1C8D9A-AE30-45C9-98AA-DD17ED1DB358'
 			oExcelApp.Selection.MergeCells = True
@@ -404,18 +404,18 @@ ErrHandler: ' Error-handling routine.
 			'UPGRADE_WARNING: Couldn't resolve default property of object oExcelApp.Selection.MergeCells. Click for more: 'FD1C8D9A-AE30-45C9-98AA-DD17ED1DB358'
 			oExcelApp.Selection.MergeCells = True
 			'UPGRADE_WARNING: Couldn't resolve default property of object oExcelApp.Selection.HorizontalAlignment. Click for more: 'FD1C8D9A-AE30-45C9-98AA-DD17ED1DB358'
-			oExcelApp.Selection.HorizontalAlignment = -4108
+			oExcelApp.Selection.HorizontalAlignment = xlCenter
 			'UPGRADE_WARNING: Couldn't resolve default property of object oExcelApp.Selection.verticalAlignment. Click for more: 'FD1C8D9A-AE30-45C9-98AA-DD17ED1DB358'
-			oExcelApp.Selection.verticalAlignment = -4160
+			oExcelApp.Selection.verticalAlignment = xlTop
 			'UPGRADE_WARNING: Couldn't resolve default property of object oExcelApp.Cells().Value. Click for more: 'FD1C8D9A-AE30-45C9-98AA-DD17ED1DB358'
 			oExcelApp.Cells(1, 16).Value = TT("Part")
 			oExcelApp.Range("R1:T1").Select()
 			'UPGRADE_WARNING: Couldn't resolve default property of object oExcelApp.Selection.MergeCells. Click for more: 'FD1C8D9A-AE30-45C9-98AA-DD17ED1DB358'
 			oExcelApp.Selection.MergeCells = True
 			'UPGRADE_WARNING: Couldn't resolve default property of object oExcelApp.Selection.HorizontalAlignment. Click for more: 'FD1C8D9A-AE30-45C9-98AA-DD17ED1DB358'
-			oExcelApp.Selection.HorizontalAlignment = -4108
+			oExcelApp.Selection.HorizontalAlignment = xlCenter
 			'UPGRADE_WARNING: Couldn't resolve default property of object oExcelApp.Selection.verticalAlignment. Click for more: 'FD1C8D9A-AE30-45C9-98AA-DD17ED1DB358'
-			oExcelApp.Selection.verticalAlignment = -4160
+			oExcelApp.Selection.verticalAlignment = xlTop
 			'UPGRADE_WARNING: Couldn't resolve default property of object oExcelApp.Cells().Value. Click for more: 'FD1C8D9A-AE30-45C9-98AA-DD17ED1DB358'
 			oExcelApp.Cells(1, 18).Value = TT("Parts bin")
 			' BTN-15169:end
@@ -424,16 +424,16 @@ ErrHandler: ' Error-handling routine.
 			'UPGRADE_WARNING: Couldn't resolve default property of object oExcelApp.Selection.MergeCells. Click for more: 'FD1C8D9A-AE30-45C9-98AA-DD17ED1DB358'
 			oExcelApp.Selection.MergeCells = True
 			'UPGRADE_WARNING: Couldn't resolve default property of object oExcelApp.Selection.HorizontalAlignment. Click for more: 'FD1C8D9A-AE30-45C9-98AA-DD17ED1DB358'
-			oExcelApp.Selection.HorizontalAlignment = -4108
+			oExcelApp.Selection.HorizontalAlignment = xlCenter
 			'UPGRADE_WARNING: Couldn't resolve default property of object oExcelApp.Selection.verticalAlignment. Click for more: 'FD1C8D9A-AE30-45C9-98AA-DD17ED1DB358'
-			oExcelApp.Selection.verticalAlignment = -4160
+			oExcelApp.Selection.verticalAlignment = xlTop
 			oExcelApp.Range("P1:R1").Select()
 			'UPGRADE_WARNING: Couldn't resolve default property of object oExcelApp.Selection.MergeCells. Click for more: 'FD1C8D9A-AE30-45C9-98AA-DD17ED1DB358'
 			oExcelApp.Selection.MergeCells = True
 			'UPGRADE_WARNING: Couldn't resolve default property of object oExcelApp.Selection.HorizontalAlignment. Click for more: 'FD1C8D9A-AE30-45C9-98AA-DD17ED1DB358'
-			oExcelApp.Selection.HorizontalAlignment = -4108
+			oExcelApp.Selection.HorizontalAlignment = xlCenter
 			'UPGRADE_WARNING: Couldn't resolve default property of object oExcelApp.Selection.verticalAlignment. Click for more: 'FD1C8D9A-AE30-45C9-98AA-DD17ED1DB358'
-			oExcelApp.Selection.verticalAlignment = -4160
+			oExcelApp.Selection.verticalAlignment = xlTop
 			' BTN-15314:begin
 			'UPGRADE_WARNING: Couldn't resolve default property of object oExcelApp.Cells().Value. Click for more: 'FD1C8D9A-AE30-45C9-98AA-DD17ED1DB358'
 			oExcelApp.Cells(1, 10).Value = TT("Average process duration")
@@ -497,9 +497,9 @@ ErrHandler: ' Error-handling routine.
 			' BTN-15169:begin
 			oExcelApp.Range("P2:T2").Select()
 			'UPGRADE_WARNING: Couldn't resolve default property of object oExcelApp.Selection.HorizontalAlignment. Click for more: 'FD1C8D9A-AE30-45C9-98AA-DD17ED1DB358'
-			oExcelApp.Selection.HorizontalAlignment = -4108
+			oExcelApp.Selection.HorizontalAlignment = xlCenter
 			'UPGRADE_WARNING: Couldn't resolve default property of object oExcelApp.Selection.verticalAlignment. Click for more: 'FD1C8D9A-AE30-45C9-98AA-DD17ED1DB358'
-			oExcelApp.Selection.verticalAlignment = -4160
+			oExcelApp.Selection.verticalAlignment = xlTop
 			'UPGRADE_WARNING: Couldn't resolve default property of object oExcelApp.Cells().Value. Click for more: 'FD1C8D9A-AE30-45C9-98AA-DD17ED1DB358'
 			oExcelApp.Cells(2, 16).Value = TT("No.")
 			'UPGRADE_WARNING: Couldn't resolve default property of object oExcelApp.Cells().Value. Click for more: 'FD1C8D9A-AE30-45C9-98AA-DD17ED1DB358'
@@ -522,9 +522,9 @@ ErrHandler: ' Error-handling routine.
 			' BTN-15169:begin
 			oExcelApp.Range("N2:R2").Select()
 			'UPGRADE_WARNING: Couldn't resolve default property of object oExcelApp.Selection.HorizontalAlignment. Click for more: 'FD1C8D9A-AE30-45C9-98AA-DD17ED1DB358'
-			oExcelApp.Selection.HorizontalAlignment = -4108
+			oExcelApp.Selection.HorizontalAlignment = xlCenter
 			'UPGRADE_WARNING: Couldn't resolve default property of object oExcelApp.Selection.verticalAlignment. Click for more: 'FD1C8D9A-AE30-45C9-98AA-DD17ED1DB358'
-			oExcelApp.Selection.verticalAlignment = -4160
+			oExcelApp.Selection.verticalAlignment = xlTop
 			'UPGRADE_WARNING: Couldn't resolve default property of object oExcelApp.Cells().Value. Click for more: 'FD1C8D9A-AE30-45C9-98AA-DD17ED1DB358'
 			oExcelApp.Cells(2, 14).Value = TT("No.")
 			'UPGRADE_WARNING: Couldn't resolve default property of object oExcelApp.Cells().Value. Click for more: 'FD1C8D9A-AE30-45C9-98AA-DD17ED1DB358'
@@ -545,9 +545,9 @@ ErrHandler: ' Error-handling routine.
 	''' </summary>
 	Private Sub FormatSpaltenZeilen(Optional ByRef bAllPV As Boolean = False)
 		'UPGRADE_WARNING: Couldn't resolve default property of object oExcelApp.Columns().HorizontalAlignment. Click for more: 'FD1C8D9A-AE30-45C9-98AA-DD17ED1DB358'
-		oExcelApp.Columns("A:G").HorizontalAlignment = -4108
+		oExcelApp.Columns("A:G").HorizontalAlignment = xlCenter
 		'UPGRADE_WARNING: Couldn't resolve default property of object oExcelApp.Columns().HorizontalAlignment. Click for more: 'FD1C8D9A-AE30-45C9-98AA-DD17ED1DB358'
-		oExcelApp.Columns("I:M").HorizontalAlignment = -4108
+		oExcelApp.Columns("I:M").HorizontalAlignment = xlCenter
 		
 		'UPGRADE_WARNING: Couldn't resolve default property of object oExcelApp.Columns().Font.size. Click for more: 'FD1C8D9A-AE30-45C9-98AA-DD17ED1DB358'
 		oExcelApp.Columns("A:M").Font.size = 8
@@ -557,17 +557,17 @@ ErrHandler: ' Error-handling routine.
 			'UPGRADE_WARNING: Couldn't resolve default property of object xlBook1.Sheets().Activate. Click for more: 'FD1C8D9A-AE30-45C9-98AA-DD17ED1DB358'
 			xlBook1.Sheets(TT("All together")).Activate()
 			'UPGRADE_WARNING: Couldn't resolve default property of object oExcelApp.Columns().HorizontalAlignment. Click for more: 'FD1C8D9A-AE30-45C9-98AA-DD17ED1DB358'
-			oExcelApp.Columns("G:J").HorizontalAlignment = -4108
+			oExcelApp.Columns("G:J").HorizontalAlignment = xlCenter
 			'UPGRADE_WARNING: Couldn't resolve default property of object oExcelApp.Columns().HorizontalAlignment. Click for more: 'FD1C8D9A-AE30-45C9-98AA-DD17ED1DB358'
-			oExcelApp.Columns("H:J").HorizontalAlignment = -4131
+			oExcelApp.Columns("H:J").HorizontalAlignment = xlLeft
 			'BTN-17258
 			'UPGRADE_WARNING: Couldn't resolve default property of object oExcelApp.Columns().HorizontalAlignment. Click for more: 'FD1C8D9A-AE30-45C9-98AA-DD17ED1DB358'
-			oExcelApp.Columns("O:O").HorizontalAlignment = -4108
+			oExcelApp.Columns("O:O").HorizontalAlignment = xlCenter
 			'UPGRADE_WARNING: Couldn't resolve default property of object oExcelApp.Columns().verticalAlignment. Click for more: 'FD1C8D9A-AE30-45C9-98AA-DD17ED1DB358'
-			oExcelApp.Columns("G:T").verticalAlignment = -4160
+			oExcelApp.Columns("G:T").verticalAlignment = xlTop
 		Else
 			'UPGRADE_WARNING: Couldn't resolve default property of object oExcelApp.Columns().verticalAlignment. Click for more: 'FD1C8D9A-AE30-45C9-98AA-DD17ED1DB358'
-			oExcelApp.Columns("G:T").verticalAlignment = -4160
+			oExcelApp.Columns("G:T").verticalAlignment = xlTop
 		End If
 		
 		'UPGRADE_WARNING: Couldn't resolve default property of object oExcelApp.Rows.Font.size. Click for more: 'FD1C8D9A-AE30-45C9-98AA-DD17ED1DB358'
@@ -921,7 +921,7 @@ ErrHandler: ' Error-handling routine.
 				'UPGRADE_WARNING: Couldn't resolve default property of object oXLSheet.cells().Value. Click for more: 'FD1C8D9A-AE30-45C9-98AA-DD17ED1DB358'
 				oXLSheet.cells(iZeile, 14).Value = IIf(oProcess.bMaxCar, "x", "")
 				'UPGRADE_WARNING: Couldn't resolve default property of object oXLSheet.cells().HorizontalAlignment. Click for more: 'FD1C8D9A-AE30-45C9-98AA-DD17ED1DB358'
-				oXLSheet.cells(iZeile, 14).HorizontalAlignment = -4108
+				oXLSheet.cells(iZeile, 14).HorizontalAlignment = xlCenter
 				'UPGRADE_WARNING: Couldn't resolve default property of object oXLSheet.cells.Font. Click for more: 'FD1C8D9A-AE30-45C9-98AA-DD17ED1DB358'
 				oXLSheet.cells(iZeile, 14).Font.Bold = True
 				'UPGRADE_WARNING: Couldn't resolve default property of object oXLSheet.cells().Value. Click for more: 'FD1C8D9A-AE30-45C9-98AA-DD17ED1DB358'
@@ -936,7 +936,7 @@ ErrHandler: ' Error-handling routine.
 				'UPGRADE_WARNING: Couldn't resolve default property of object oXLSheet.cells().Value. Click for more: 'FD1C8D9A-AE30-45C9-98AA-DD17ED1DB358'
 				oXLSheet.cells(iZeile, 16).Value = strParts
 				'UPGRADE_WARNING: Couldn't resolve default property of object oXLSheet.cells().HorizontalAlignment. Click for more: 'FD1C8D9A-AE30-45C9-98AA-DD17ED1DB358'
-				oXLSheet.cells(iZeile, 16).HorizontalAlignment = -4131
+				oXLSheet.cells(iZeile, 16).HorizontalAlignment = xlLeft
 				'UPGRADE_WARNING: Couldn't resolve default property of object oXLSheet.cells().Value. Click for more: 'FD1C8D9A-AE30-45C9-98AA-DD17ED1DB358'
 				oXLSheet.cells(iZeile, 17).Value = strDescription
 				'UPGRADE_WARNING: Couldn't resolve default property of object oXLSheet.cells().Value. Click for more: 'FD1C8D9A-AE30-45C9-98AA-DD17ED1DB358'
@@ -944,7 +944,7 @@ ErrHandler: ' Error-handling routine.
 				'UPGRADE_WARNING: Couldn't resolve default property of object oXLSheet.cells().Value. Click for more: 'FD1C8D9A-AE30-45C9-98AA-DD17ED1DB358'
 				oXLSheet.cells(iZeile, 19).Value = strFixedSurface
 				'UPGRADE_WARNING: Couldn't resolve default property of object oXLSheet.cells().HorizontalAlignment. Click for more: 'FD1C8D9A-AE30-45C9-98AA-DD17ED1DB358'
-				oXLSheet.cells(iZeile, 19).HorizontalAlignment = -4108
+				oXLSheet.cells(iZeile, 19).HorizontalAlignment = xlCenter
 				'UPGRADE_WARNING: Couldn't resolve default property of object oXLSheet.cells().Value. Click for more: 'FD1C8D9A-AE30-45C9-98AA-DD17ED1DB358'
 				oXLSheet.cells(iZeile, 20).Value = strSide
 				' BTN-15169:end
@@ -967,7 +967,7 @@ ErrHandler: ' Error-handling routine.
 				'UPGRADE_WARNING: Couldn't resolve default property of object oXLSheet.cells().Value. Click for more: 'FD1C8D9A-AE30-45C9-98AA-DD17ED1DB358'
 				oXLSheet.cells(iZeile, 12).Value = IIf(oProcess.bMaxCar, "x", "")
 				'UPGRADE_WARNING: Couldn't resolve default property of object oXLSheet.cells().HorizontalAlignment. Click for more: 'FD1C8D9A-AE30-45C9-98AA-DD17ED1DB358'
-				oXLSheet.cells(iZeile, 12).HorizontalAlignment = -4108
+				oXLSheet.cells(iZeile, 12).HorizontalAlignment = xlCenter
 				'UPGRADE_WARNING: Couldn't resolve default property of object oXLSheet.cells.Font. Click for more: 'FD1C8D9A-AE30-45C9-98AA-DD17ED1DB358'
 				oXLSheet.cells(iZeile, 12).Font.Bold = True
 				'UPGRADE_WARNING: Couldn't resolve default property of object oXLSheet.cells().Value. Click for more: 'FD1C8D9A-AE30-45C9-98AA-DD17ED1DB358'
@@ -978,7 +978,7 @@ ErrHandler: ' Error-handling routine.
 				'UPGRADE_WARNING: Couldn't resolve default property of object oXLSheet.cells().Value. Click for more: 'FD1C8D9A-AE30-45C9-98AA-DD17ED1DB358'
 				oXLSheet.cells(iZeile, 14).Value = strParts
 				'UPGRADE_WARNING: Couldn't resolve default property of object oXLSheet.cells().HorizontalAlignment. Click for more: 'FD1C8D9A-AE30-45C9-98AA-DD17ED1DB358'
-				oXLSheet.cells(iZeile, 14).HorizontalAlignment = -4131
+				oXLSheet.cells(iZeile, 14).HorizontalAlignment = xlLeft
 				'UPGRADE_WARNING: Couldn't resolve default property of object oXLSheet.cells().Value. Click for more: 'FD1C8D9A-AE30-45C9-98AA-DD17ED1DB358'
 				oXLSheet.cells(iZeile, 15).Value = strDescription
 				'UPGRADE_WARNING: Couldn't resolve default property of object oXLSheet.cells().Value. Click for more: 'FD1C8D9A-AE30-45C9-98AA-DD17ED1DB358'
@@ -986,7 +986,7 @@ ErrHandler: ' Error-handling routine.
 				'UPGRADE_WARNING: Couldn't resolve default property of object oXLSheet.cells().Value. Click for more: 'FD1C8D9A-AE30-45C9-98AA-DD17ED1DB358'
 				oXLSheet.cells(iZeile, 17).Value = strFixedSurface
 				'UPGRADE_WARNING: Couldn't resolve default property of object oXLSheet.cells().HorizontalAlignment. Click for more: 'FD1C8D9A-AE30-45C9-98AA-DD17ED1DB358'
-				oXLSheet.cells(iZeile, 17).HorizontalAlignment = -4108
+				oXLSheet.cells(iZeile, 17).HorizontalAlignment = xlCenter
 				'UPGRADE_WARNING: Couldn't resolve default property of object oXLSheet.cells().Value. Click for more: 'FD1C8D9A-AE30-45C9-98AA-DD17ED1DB358'
 				oXLSheet.cells(iZeile, 18).Value = strSide
 			End If
