@@ -1995,7 +1995,7 @@ lExitOK:
             ' Left-side shelves keep the identity rotation, and right-side shelves are turned 180
             ' degrees about Z. The rounding makes sin(pi) exactly 0 and cos(pi) exactly -1, so the
             ' right side gives the matrix terms -1, 0, 0, -1.
-            dAngle = 3.14159265358979
+            dAngle = Pi
         End If
 
         InitEPGraphicInformationMatrix(aaEPGrpc)   ' call this after declarations

@@ -1646,7 +1646,7 @@ Err_:
                 If oGraphicInfo.oMatRelation.eSide = enumSide.S_LEFT Or oGraphicInfo.oMatRelation.bIsInShelf Then
                     l_dAngleInRad = 0.0#
                 Else
-                    l_dAngleInRad = 3.14159265358979
+                    l_dAngleInRad = Pi
                 End If
 
                 ' A quarter turn is added only for rotated bins that are not fixed. For example, a
@@ -2056,7 +2056,7 @@ Err_:
             If oGraphicInfo.oMatRelation.eSide = enumSide.S_LEFT And Not oGraphicInfo.oMatRelation.bIsInShelf Then
                 l_dAngleInRad = 0.0#
             Else
-                l_dAngleInRad = 3.14159265358979
+                l_dAngleInRad = Pi
             End If
 
             If oGraphicInfo.oMatRelation.bRotated Then
