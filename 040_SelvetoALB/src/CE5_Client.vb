@@ -862,7 +862,7 @@ ERR1:
                 'remove startconfig types for processes
                 If data.ContainsKey(enumConfiguration.PT_PROCESS) Then
                     data.Remove(enumConfiguration.PT_PROCESS)
-                    If oCDAta.oCSettings.lVialeVersion = 301 Then
+                    If oCDAta.oCSettings.lVialeVersion = VIALEVERSION301 Then
                         sError = TT("Problems with behavior processes:") & _
                             vbCrLf & TT("The type for behavior processes is not configured correctly!")
                         Return False
@@ -871,7 +871,7 @@ ERR1:
                 'remove startconfig types for homebases
                 If data.ContainsKey(enumConfiguration.PT_WORKER) Then
                     data.Remove(enumConfiguration.PT_WORKER)
-                    If oCDAta.oCSettings.lVialeVersion = 301 Then
+                    If oCDAta.oCSettings.lVialeVersion = VIALEVERSION301 Then
                         sError = TT("Problems with workers:") & _
                             vbCrLf & TT("The type for workers is not configured correctly!")
                         Return False
@@ -882,7 +882,7 @@ ERR1:
                     'remove startconfig for machine
                     If data.ContainsKey(enumConfiguration.PT_MACHINE) Then
                         data.Remove(enumConfiguration.PT_MACHINE)
-                        If oCDAta.oCSettings.lVialeVersion = 301 Then
+                        If oCDAta.oCSettings.lVialeVersion = VIALEVERSION301 Then
                             sError = TT("Problems with machine:") & _
                                 vbCrLf & TT("The type for machine is not configured correctly!")
                             Return False
@@ -1037,7 +1037,7 @@ ERR1:
 
                     ' TSA nodes are unlocked only for Viale version 301. That result is not
                     ' checked.
-                    If oCDAta.oCSettings.lVialeVersion = 301 Then
+                    If oCDAta.oCSettings.lVialeVersion = VIALEVERSION301 Then
                         If Not oCDataMan.IsTempID(oProc.oTSA.sOIDReal) Then
                             oTSANode = m_oQueryMachine.GetObjectById(oProc.oTSA.sOIDReal)
                             UnlockObject(oTSANode, LM_WRITE)
@@ -1073,7 +1073,7 @@ ERR1:
 
                         ' Workers are unlocked only for Viale version 301. Their results are
                         ' not checked.
-                        If oCDAta.oCSettings.lVialeVersion = 301 Then
+                        If oCDAta.oCSettings.lVialeVersion = VIALEVERSION301 Then
                             For Each oBu As CD_WorkingUnit In oWp.collWorkers
                                 If Not oCDataMan.IsTempID(oBu.sOIDReal()) Then
                                     oEzTollChildNode = m_oQueryMachine.GetObjectById(oBu.sOIDReal())

@@ -310,7 +310,7 @@ Friend Class CE5_DataManager
                        ' becomes 301, and 301 stays 301.
                        If oFeature.IsPMS Then
                            oCDAta.oCSettings.lVialeVersion = 310
-                       ElseIf oCDAta.oCSettings.lVialeVersion <> 301 And oGlobalSettings.eTsaOption <> enumTSAOptions.TSA_SaveTSAs Then
+                       ElseIf oCDAta.oCSettings.lVialeVersion <> VIALEVERSION301 And oGlobalSettings.eTsaOption <> enumTSAOptions.TSA_SaveTSAs Then
                            oCDAta.oCSettings.lVialeVersion = 300
                        Else
                            oCDAta.oCSettings.lVialeVersion = 301

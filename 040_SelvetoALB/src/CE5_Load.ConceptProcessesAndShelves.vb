@@ -351,7 +351,7 @@ err_exit:
         On Error GoTo err_exit
 
         ' Versions below 200 use the old loader.
-        If oCDaTa.oCSettings.lVialeVersion < 200 Then
+        If oCDaTa.oCSettings.lVialeVersion < VIALEVERSION200 Then
             LoadShelves = Me.LoadShelvesForOldALBVersion
             Return True
         End If

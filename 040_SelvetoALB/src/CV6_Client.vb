@@ -208,7 +208,7 @@ Friend Class CV6_Client
             Dim xmlI As New V6_XMLSerialization.V6_XMLSerializer
             xmlProject = xmlI.ReadType(Of V6_XMLTypeModel_xp3.Project)(Me.m_filename)
             ' This is set only after the file was read without an exception.
-            oCDAta.oCSettings.lVialeVersion = 200
+            oCDAta.oCSettings.lVialeVersion = VIALEVERSION200
 
         Catch oEx As Exception
             ' The exception reaches SetUpAndInitialize and from there the caller of GetClient.
