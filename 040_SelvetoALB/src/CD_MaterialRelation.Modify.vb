@@ -715,7 +715,7 @@ Partial Friend Class CD_MaterialRelation
 
 				' If the container does not fit, a message is shown and RV_UNDO is returned. The
 				' shelf has already been added to the area by then.
-				If CType(oMaterialRelation, CD_MaterialRelation).bPutIntoShelf(oShelf, False) <> modMain.enumShelfReturnValue.SRV_OK Then
+				If oMaterialRelation.bPutIntoShelf(oShelf, False) <> modMain.enumShelfReturnValue.SRV_OK Then
 					msgRet = MsgBox(modS_Language.TT("The container does not fit in the new shelf"), , Nothing)
 					CD_MaterialRelation_Modify = modMain.enumReturnValue.RV_UNDO
 				Else
@@ -749,7 +749,7 @@ Partial Friend Class CD_MaterialRelation
 					oShelf = oMaterialRelation.oOutsideCorner.AddShelf(oShelf)
 				End If
 
-				If CType(oMaterialRelation, CD_MaterialRelation).bPutIntoShelf(oShelf, False) <> modMain.enumShelfReturnValue.SRV_OK Then
+				If oMaterialRelation.bPutIntoShelf(oShelf, False) <> modMain.enumShelfReturnValue.SRV_OK Then
 					msgRet = MsgBox(modS_Language.TT("The container does not fit in the new shelf"), , Nothing)
 					CD_MaterialRelation_Modify = modMain.enumReturnValue.RV_UNDO
 				Else

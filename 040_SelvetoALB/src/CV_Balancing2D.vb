@@ -159,7 +159,7 @@ Partial Friend Class CV_Balancing2D
 
 				lScrollY = oKnoten.Location.Y
 
-				If CSng(lScrollY) > oKnoten.Location.Y Then
+				If lScrollY > oKnoten.Location.Y Then
 					lScrollY = 0
 				End If
 

@@ -246,7 +246,7 @@ Friend Class dlgMsgBox
             If sButtons(tmpCounter) <> "" Then
                 ' Buttons sit 240 twips below the label, shifted down by the checkbox height when
                 ' a checkbox is shown.
-                ButtonField(CType(tmpCounter, Short)).Top = TwipsToPixelsY(PixelsToTwipsY(MsgLabel.Height) + 240 + IIf(Trim(sCheckButton) <> "", PixelsToTwipsY(chkButtonField.Height), 0))
+                ButtonField(tmpCounter).Top = TwipsToPixelsY(PixelsToTwipsY(MsgLabel.Height) + 240 + IIf(Trim(sCheckButton) <> "", PixelsToTwipsY(chkButtonField.Height), 0))
             End If
         Next tmpCounter
 		
