@@ -246,9 +246,7 @@ todo:
     Public ReadOnly Property ThreeDecimalDigitsFormat()
 
         Get
-            Dim ThreeDecimales As String
-            ThreeDecimales = String.Format("0{0:s}000", System.Globalization.NumberFormatInfo.CurrentInfo.NumberDecimalSeparator)
-            Return ThreeDecimales
+            Return String.Format("0{0:s}000", System.Globalization.NumberFormatInfo.CurrentInfo.NumberDecimalSeparator)
         End Get
     End Property
 
@@ -258,9 +256,7 @@ todo:
     Public ReadOnly Property TwoDecimalsPercentageFormat()
 
         Get
-            Dim TwoDecimalPercentage As String
-            TwoDecimalPercentage = String.Format("0{0:s}00%", System.Globalization.NumberFormatInfo.CurrentInfo.NumberDecimalSeparator)
-            Return TwoDecimalPercentage
+            Return String.Format("0{0:s}00%", System.Globalization.NumberFormatInfo.CurrentInfo.NumberDecimalSeparator)
         End Get
     End Property
 
