@@ -31,7 +31,7 @@ Friend Class CDR_ToolStation
         
     End Sub
     ''' <summary>
-    ''' Stores bSetValue here, but always marks oCData dirty with True, even when this flag is
+    ''' Stores bSetValue here, but always marks oCDAta dirty with True, even when this flag is
     ''' cleared.
     ''' </summary>
     Public Sub SetDirty(Optional ByRef bSetValue As Boolean = True)
@@ -42,7 +42,7 @@ Friend Class CDR_ToolStation
     End Sub
     ''' <summary>
     ''' Copies OID, tool, used flag and sequence number only. The clone's station is Nothing and its
-    ''' sOIDReal is empty. Setting bUsed on it marks oCData dirty.
+    ''' sOIDReal is empty. Setting bUsed on it marks oCDAta dirty.
     ''' </summary>
     Friend Function Clone() As CDR_ToolStation
 
@@ -89,7 +89,7 @@ Friend Class CDR_ToolStation
 	
 	
     ''' <summary>
-    ''' The setter marks the record and oCData dirty even when the value does not change.
+    ''' The setter marks the record and oCDAta dirty even when the value does not change.
     ''' </summary>
     Friend Property bUsed() As Boolean
         Get

@@ -619,7 +619,7 @@ Friend Class CD_Line
         ' A nested call made while a delete is in progress does nothing and returns False.
         If Not m_bJustDeleting Then
             Dim oNextStation As CD_Station
-            Dim oCData As _CDDataObject
+            Dim oCDAta As _CDDataObject
             Dim lResult As Object
             Dim oWP As CD_Workplace
             Dim oCollRel As CD_RelPWList
@@ -685,9 +685,9 @@ Friend Class CD_Line
                     lUpdatePositionOfStationAndFollowingStations(oNextStation)
                 End If
 
-                oCData = oStation
-                oCViewController.Submit(oCData, enumHint.H_DELETE)
-                oStation = oCData
+                oCDAta = oStation
+                oCViewController.Submit(oCDAta, enumHint.H_DELETE)
+                oStation = oCDAta
                 ' oStation is passed ByRef, so the caller's variable is Nothing after a delete.
                 oStation = Nothing
             Else

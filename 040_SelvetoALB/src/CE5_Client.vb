@@ -2522,7 +2522,7 @@ ERR1:
     ''' with the e5 standard process library
     ''' </summary>
     ''' <remarks>
-    ''' due to side effects of this code with open ocdata.collalltemplates, this thing can't be done in the foreground.
+    ''' due to side effects of this code with open oCDAta.collalltemplates, this thing can't be done in the foreground.
     ''' So, it is used as background thread
     ''' </remarks>
     Private Sub LoadE5StandardProcessLibrary()

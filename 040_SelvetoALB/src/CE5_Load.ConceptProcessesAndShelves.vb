@@ -26,40 +26,40 @@ Partial Friend Class CE5_Load
 
         '=== Den Namen aendern, falls das Balancing ueberbenannt wurde (< V581) ===
         '=== Creationdate ==============
-        oCDaTa.oCSettings.oBalancing.sName = Me.m_oParent.oBDO_ManuConcept.GetAttribute("name")
+        oCDAta.oCSettings.oBalancing.sName = Me.m_oParent.oBDO_ManuConcept.GetAttribute("name")
         ' A missing or malformed creation date leaves the current value unchanged.
         If IsDate(Me.m_oParent.oBDO_ManuConcept.GetAttribute("creationdate")) Then
-            oCDaTa.oCSettings.oBalancing.vCreationDate = Me.m_oParent.oBDO_ManuConcept.GetAttribute("creationdate")
+            oCDAta.oCSettings.oBalancing.vCreationDate = Me.m_oParent.oBDO_ManuConcept.GetAttribute("creationdate")
         End If
-        oCDaTa.oCSettings.oBalancing.vModificationDate = Me.m_oParent.oBDO_ManuConcept.GetAttribute("modificationdate")
+        oCDAta.oCSettings.oBalancing.vModificationDate = Me.m_oParent.oBDO_ManuConcept.GetAttribute("modificationdate")
 
         lStep = 3
         ' A new balancing keeps its own default takt time. The stored value is divided by 60,
         ' e.g. 120 gives 2.
-        If oCDaTa.IsNewBalancing = False Then
-            oCDaTa.oCSettings.oBalancing.oTimePremises.dDefaultTaktTime = GetAttrib(Me.m_oParent.oBDO_ManuConcept, "cycletime", 2, enumDataType.TYPE_ANY) / 60
+        If oCDAta.IsNewBalancing = False Then
+            oCDAta.oCSettings.oBalancing.oTimePremises.dDefaultTaktTime = GetAttrib(Me.m_oParent.oBDO_ManuConcept, "cycletime", 2, enumDataType.TYPE_ANY) / 60
         End If
-        oCDaTa.oCSettings.oBalancing.oTimePremises.dWayTime = GetAttrib(Me.m_oParent.oBDO_ManuConcept, "waytime", 0.1, enumDataType.TYPE_ANY) / 60
-        oCDaTa.oCSettings.oBalancing.oTimePremises.dWayTimeReduced = GetAttrib(Me.m_oParent.oBDO_ManuConcept, "waytimereduced", 0.08, enumDataType.TYPE_ANY) / 60
+        oCDAta.oCSettings.oBalancing.oTimePremises.dWayTime = GetAttrib(Me.m_oParent.oBDO_ManuConcept, "waytime", 0.1, enumDataType.TYPE_ANY) / 60
+        oCDAta.oCSettings.oBalancing.oTimePremises.dWayTimeReduced = GetAttrib(Me.m_oParent.oBDO_ManuConcept, "waytimereduced", 0.08, enumDataType.TYPE_ANY) / 60
 
         lStep = 4
-        oCDaTa.oCSettings.oBalancing.lMultiCycleMaximum = GetAttrib(Me.m_oParent.oBDO_ManuConcept, "maxcapacity", 1, enumDataType.TYPE_ANY)
-        oCDaTa.oCSettings.oBalancing.eProcSelection = GetAttrib(Me.m_oParent.oBDO_ManuConcept, "processselectionuserule", enumProcessSelection.SR_WEIGHT_SUM, enumDataType.TYPE_ANY)
+        oCDAta.oCSettings.oBalancing.lMultiCycleMaximum = GetAttrib(Me.m_oParent.oBDO_ManuConcept, "maxcapacity", 1, enumDataType.TYPE_ANY)
+        oCDAta.oCSettings.oBalancing.eProcSelection = GetAttrib(Me.m_oParent.oBDO_ManuConcept, "processselectionuserule", enumProcessSelection.SR_WEIGHT_SUM, enumDataType.TYPE_ANY)
         ' A stored undefined rule is treated like a missing one and falls back to the weight
         ' sum.
-        If oCDaTa.oCSettings.oBalancing.eProcSelection = enumProcessSelection.SR_UNDEFINED Then
-            oCDaTa.oCSettings.oBalancing.eProcSelection = enumProcessSelection.SR_WEIGHT_SUM
+        If oCDAta.oCSettings.oBalancing.eProcSelection = enumProcessSelection.SR_UNDEFINED Then
+            oCDAta.oCSettings.oBalancing.eProcSelection = enumProcessSelection.SR_WEIGHT_SUM
         End If
-        oCDaTa.oCSettings.oBalancing.eWPSelection = GetAttrib(Me.m_oParent.oBDO_ManuConcept, "stationselectionuserule", EnumWPSelection.WPS_USE_MINLOAD, enumDataType.TYPE_ANY)
-        If oCDaTa.oCSettings.oBalancing.eWPSelection = EnumWPSelection.WPS_UNDEFINED Then
-            oCDaTa.oCSettings.oBalancing.eWPSelection = EnumWPSelection.WPS_USE_MINLOAD
+        oCDAta.oCSettings.oBalancing.eWPSelection = GetAttrib(Me.m_oParent.oBDO_ManuConcept, "stationselectionuserule", EnumWPSelection.WPS_USE_MINLOAD, enumDataType.TYPE_ANY)
+        If oCDAta.oCSettings.oBalancing.eWPSelection = EnumWPSelection.WPS_UNDEFINED Then
+            oCDAta.oCSettings.oBalancing.eWPSelection = EnumWPSelection.WPS_USE_MINLOAD
         End If
 
         lStep = 5
         'Get and break label 
         sNumberOffset = GetAttrib(Me.m_oParent.oBDO_ManuConcept, "note", 1, enumDataType.TYPE_STRING)
         If Len(sNumberOffset) > 0 Then
-            oCDaTa.oCSettings.oBalancing.lNumberOffset = oCMPASupport.gGetStringItem(sNumberOffset, "|", 1)
+            oCDAta.oCSettings.oBalancing.lNumberOffset = oCMPASupport.gGetStringItem(sNumberOffset, "|", 1)
             If (oCMPASupport.gGetStringItemNo(sNumberOffset, "|") > 1) Then
                 ' The checksum is rounded to a whole number, e.g. "123.6" gives 124. It is
                 ' also passed on to the product variant loader.
@@ -71,62 +71,62 @@ Partial Friend Class CE5_Load
             ' A note with fewer than three fields resets logistics planning to LP_NONE rather
             ' than keeping the current value.
             If (oCMPASupport.gGetStringItemNo(sNumberOffset, "|") > 2) Then
-                oCDaTa.oCSettings.oBalancing.eLogisticsPlanning = oCMPASupport.gGetStringItem(sNumberOffset, "|", 3)
+                oCDAta.oCSettings.oBalancing.eLogisticsPlanning = oCMPASupport.gGetStringItem(sNumberOffset, "|", 3)
             Else
-                oCDaTa.oCSettings.oBalancing.eLogisticsPlanning = enumLogisticsPlanning.LP_NONE
+                oCDAta.oCSettings.oBalancing.eLogisticsPlanning = enumLogisticsPlanning.LP_NONE
             End If
             If (oCMPASupport.gGetStringItemNo(sNumberOffset, "|") > 3) Then
                 ' The stored value uses "." as the decimal point. It is swapped for the
                 ' current culture's separator before the implicit conversion, so on a system
                 ' using "," the text "1.2" becomes "1,2" and reads as 1.2.
-                oCDaTa.oCSettings.oWalkways.dWalkSpeed = Replace(oCMPASupport.gGetStringItem(sNumberOffset, "|", 4), ".", Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator)
-                oCDaTa.oCSettings.oWalkways.lBodyInStationLength = oCMPASupport.gGetStringItem(sNumberOffset, "|", 5)
-                oCDaTa.oCSettings.oWalkways.lBodyLength = oCMPASupport.gGetStringItem(sNumberOffset, "|", 6)
-                oCDaTa.oCSettings.oWalkways.lBodyWidth = oCMPASupport.gGetStringItem(sNumberOffset, "|", 7)
+                oCDAta.oCSettings.oWalkways.dWalkSpeed = Replace(oCMPASupport.gGetStringItem(sNumberOffset, "|", 4), ".", Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator)
+                oCDAta.oCSettings.oWalkways.lBodyInStationLength = oCMPASupport.gGetStringItem(sNumberOffset, "|", 5)
+                oCDAta.oCSettings.oWalkways.lBodyLength = oCMPASupport.gGetStringItem(sNumberOffset, "|", 6)
+                oCDAta.oCSettings.oWalkways.lBodyWidth = oCMPASupport.gGetStringItem(sNumberOffset, "|", 7)
 
             End If
             ' walkspeed, body in station length, body width
             If (oCMPASupport.gGetStringItemNo(sNumberOffset, "|") > 3) Then
 
-                oCDaTa.oCSettings.oWalkways.dWalkSpeed = Replace(oCMPASupport.gGetStringItem(sNumberOffset, "|", 4), ".", Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator)
-                oCDaTa.oCSettings.oWalkways.lBodyInStationLength = oCMPASupport.gGetStringItem(sNumberOffset, "|", 5)
-                oCDaTa.oCSettings.oWalkways.lBodyLength = oCMPASupport.gGetStringItem(sNumberOffset, "|", 6)
-                oCDaTa.oCSettings.oWalkways.lBodyWidth = oCMPASupport.gGetStringItem(sNumberOffset, "|", 7)
+                oCDAta.oCSettings.oWalkways.dWalkSpeed = Replace(oCMPASupport.gGetStringItem(sNumberOffset, "|", 4), ".", Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator)
+                oCDAta.oCSettings.oWalkways.lBodyInStationLength = oCMPASupport.gGetStringItem(sNumberOffset, "|", 5)
+                oCDAta.oCSettings.oWalkways.lBodyLength = oCMPASupport.gGetStringItem(sNumberOffset, "|", 6)
+                oCDAta.oCSettings.oWalkways.lBodyWidth = oCMPASupport.gGetStringItem(sNumberOffset, "|", 7)
 
             End If
             ' Layout options are read only when the note has more than seven fields.
             If (oCMPASupport.gGetStringItemNo(sNumberOffset, "|") > 7) Then
                 ' chkFreePlacement.Value
-                oCDaTa.oCSettings.oBalancing.m_chkFreePlacement = oCMPASupport.gGetStringItem(sNumberOffset, "|", 8)
+                oCDAta.oCSettings.oBalancing.m_chkFreePlacement = oCMPASupport.gGetStringItem(sNumberOffset, "|", 8)
                 ' txtRows.text
-                oCDaTa.oCSettings.oBalancing.m_NoOfRows = oCMPASupport.gGetStringItem(sNumberOffset, "|", 9)
-                oCDaTa.oCSettings.oBalancing.m_WalkWy = Replace(oCMPASupport.gGetStringItem(sNumberOffset, "|", 10), ".", Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator)
-                oCDaTa.oCSettings.oBalancing.m_SnapDist = Replace(oCMPASupport.gGetStringItem(sNumberOffset, "|", 11), ".", Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator)
-                oCDaTa.oCSettings.oBalancing.m_Snap = oCMPASupport.gGetStringItem(sNumberOffset, "|", 12)
-                oCDaTa.oCSettings.oBalancing.m_MarkMatArea = oCMPASupport.gGetStringItem(sNumberOffset, "|", 13)
+                oCDAta.oCSettings.oBalancing.m_NoOfRows = oCMPASupport.gGetStringItem(sNumberOffset, "|", 9)
+                oCDAta.oCSettings.oBalancing.m_WalkWy = Replace(oCMPASupport.gGetStringItem(sNumberOffset, "|", 10), ".", Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator)
+                oCDAta.oCSettings.oBalancing.m_SnapDist = Replace(oCMPASupport.gGetStringItem(sNumberOffset, "|", 11), ".", Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator)
+                oCDAta.oCSettings.oBalancing.m_Snap = oCMPASupport.gGetStringItem(sNumberOffset, "|", 12)
+                oCDAta.oCSettings.oBalancing.m_MarkMatArea = oCMPASupport.gGetStringItem(sNumberOffset, "|", 13)
                 ' The colour is stored as a single ARGB integer.
-                oCDaTa.oCSettings.oBalancing.m_color = Drawing.Color.FromArgb(oCMPASupport.gGetStringItem(sNumberOffset, "|", 14))
+                oCDAta.oCSettings.oBalancing.m_color = Drawing.Color.FromArgb(oCMPASupport.gGetStringItem(sNumberOffset, "|", 14))
             End If
         Else
             ' Without a note the number offset is 0.
-            oCDaTa.oCSettings.oBalancing.lNumberOffset = 0 ' bei dieser Balancing-Version noch keinen Grund gefunden!!
+            oCDAta.oCSettings.oBalancing.lNumberOffset = 0 ' bei dieser Balancing-Version noch keinen Grund gefunden!!
         End If
 
         lStep = 6
-        oCDaTa.oCSettings.oProject.DefaultStationLength = GetAttrib(Me.m_oParent.oBDO_ManuConcept, "stationlength", 6000, enumDataType.TYPE_ANY)
+        oCDAta.oCSettings.oProject.DefaultStationLength = GetAttrib(Me.m_oParent.oBDO_ManuConcept, "stationlength", 6000, enumDataType.TYPE_ANY)
         ' A missing attribute gives 6000, but a stored zero is replaced by 8000.
-        If oCDaTa.oCSettings.oProject.DefaultStationLength = 0 Then
-            oCDaTa.oCSettings.oProject.DefaultStationLength = 8000
+        If oCDAta.oCSettings.oProject.DefaultStationLength = 0 Then
+            oCDAta.oCSettings.oProject.DefaultStationLength = 8000
         End If
 
-        oCDaTa.oCSettings.oProject.DefaultStationWidth = GetAttrib(Me.m_oParent.oBDO_ManuConcept, "stationwidth", 7000, enumDataType.TYPE_ANY)
-        If oCDaTa.oCSettings.oProject.DefaultStationWidth = 0 Then
-            oCDaTa.oCSettings.oProject.DefaultStationWidth = 7000
+        oCDAta.oCSettings.oProject.DefaultStationWidth = GetAttrib(Me.m_oParent.oBDO_ManuConcept, "stationwidth", 7000, enumDataType.TYPE_ANY)
+        If oCDAta.oCSettings.oProject.DefaultStationWidth = 0 Then
+            oCDAta.oCSettings.oProject.DefaultStationWidth = 7000
         End If
 
-        oCDaTa.oCSettings.oProject.DefaultMatAreaWidth = GetAttrib(Me.m_oParent.oBDO_ManuConcept, "materialareawidth", 1500, enumDataType.TYPE_ANY)
-        If oCDaTa.oCSettings.oProject.DefaultMatAreaWidth = 0 Then
-            oCDaTa.oCSettings.oProject.DefaultMatAreaWidth = 1500
+        oCDAta.oCSettings.oProject.DefaultMatAreaWidth = GetAttrib(Me.m_oParent.oBDO_ManuConcept, "materialareawidth", 1500, enumDataType.TYPE_ANY)
+        If oCDAta.oCSettings.oProject.DefaultMatAreaWidth = 0 Then
+            oCDAta.oCSettings.oProject.DefaultMatAreaWidth = 1500
         End If
 
         lStep = 7
@@ -152,7 +152,7 @@ err_exit:
 
             Dim sMess As String
             Dim colInvalid As New List(Of CD_ProductVariant)
-            For Each oProductVariant As CD_ProductVariant In oCDaTa.colProductVariant
+            For Each oProductVariant As CD_ProductVariant In oCDAta.colProductVariant
                 Dim colRelations As List(Of CE5_Relation) = Me.m_LoadProductVariant.GetRelationsToProcesses(oProductVariant)
                 For Each oRelation As CE5_Relation In colRelations
                     ' A single failing process aborts the whole load. Variants handled earlier
@@ -172,14 +172,14 @@ err_exit:
                 sMess = TT("The following product variants have no processes:")
                 For Each oProdVariant As CD_ProductVariant In colInvalid
                     sMess &= String.Format("{0} - '{1}'", vbNewLine, oProdVariant.sName)
-                    oCDaTa.colProductVariant.Remove(oProdVariant.sOID)
+                    oCDAta.colProductVariant.Remove(oProdVariant.sOID)
                 Next
-                If oCDaTa.bFilterIsSet Then
+                If oCDAta.bFilterIsSet Then
                     sMess &= vbNewLine & TT("Hint: Filter are set, that maybe the reason that no processes are loaded.")
                 End If
                 ' When every variant was removed, the data manager is terminated and End stops
                 ' the process at once, so Return True is never reached.
-                If oCDaTa.colProductVariant.Count = 0 Then
+                If oCDAta.colProductVariant.Count = 0 Then
                     sMess &= vbNewLine & TT("ALB could not be started.")
                     MsgBox(sMess, MsgBoxStyle.Critical)
                     oCDataMan.Term()
@@ -206,14 +206,14 @@ err_exit:
         Dim sError As String
 
         Dim colProductVariants As Dictionary(Of String, CD_ProductVariant)
-        colProductVariants = Me.m_LoadProductVariant.GetProductVariants(oCDaTa.IsNewBalancing)
+        colProductVariants = Me.m_LoadProductVariant.GetProductVariants(oCDAta.IsNewBalancing)
 
         For Each oProductVariant As CD_ProductVariant In colProductVariants.Values
-            oCDaTa.colProductVariant.AddReference(oProductVariant)
+            oCDAta.colProductVariant.AddReference(oProductVariant)
         Next
 
         ' With no variants the application is exited before the sort.
-        If oCDaTa.colProductVariant.Count = 0 Then
+        If oCDAta.colProductVariant.Count = 0 Then
             sError = TT("Balancing contains no product variants.")
             sError &= vbNewLine & TT("ALB could not be started.")
             MsgBox(sError, MsgBoxStyle.Critical)
@@ -221,7 +221,7 @@ err_exit:
             Return False
         End If
         ' Sorting happens once, after all variants are added.
-        oCDaTa.colProductVariant.ReSortProductVarByWeight()
+        oCDAta.colProductVariant.ReSortProductVarByWeight()
 
         Return True
     End Function
@@ -320,8 +320,8 @@ err_exit:
                         oShelf.sTemplateOID = oShelf.sOID
                         ' Templates with an OID already present are skipped, and the first one
                         ' loaded is kept.
-                        If Not oCDaTa.collShelfTemplates.IsItem(oShelf.sOID) Then
-                            oCDaTa.collShelfTemplates.AddReference(oShelf)
+                        If Not oCDAta.collShelfTemplates.IsItem(oShelf.sOID) Then
+                            oCDAta.collShelfTemplates.AddReference(oShelf)
                         End If
                     End If
                 End If
@@ -351,13 +351,13 @@ err_exit:
         On Error GoTo err_exit
 
         ' Versions below 200 use the old loader.
-        If oCDaTa.oCSettings.lVialeVersion < VIALEVERSION200 Then
+        If oCDAta.oCSettings.lVialeVersion < VIALEVERSION200 Then
             LoadShelves = Me.LoadShelvesForOldALBVersion
             Return True
         End If
         ' Left and right container areas are loaded separately. A side without a container
         ' area is skipped.
-        For Each oStation In oCDaTa.oLine.collStations
+        For Each oStation In oCDAta.oLine.collStations
 
             If IsSomething(oStation.oContainerArea(enumSide.S_LEFT)) Then
                 oBDO_ContainerArea = Me.m_oParent.oQueryMachine.GetObjectById(oStation.oContainerArea(enumSide.S_LEFT).sOIDReal)

@@ -26,7 +26,7 @@ Partial Class CV_Balancing2D
         ' The allowance is a percentage of the parent's height. With a parent height of 100 and an
         ' allowance of 20, the limit is 120, so a container of height 121 counts as huge. Width is
         ' never compared.
-        If oCANode.Size.Height + (oCData.lHugeContAllowance / 100 * oCANode.Size.Height) < oNode.Size.Height Then
+        If oCANode.Size.Height + (oCDAta.lHugeContAllowance / 100 * oCANode.Size.Height) < oNode.Size.Height Then
             If bDoNotShowHugeContMessage = False And bSuppressMess = False Then
                 Dim messTxt As String = TT("Huge container encountered.") & vbNewLine & TT("This container will be removed from its parent container area or outside corner.")
                 dlgMsgBox.ShowDialog_Renamed(messTxt, TT("Huge containers encountered"), enumMsgBoxIcon.MBI_EXCLAMATION, TT("Do not show this message anymore"), "OK", "", "", "", "")
@@ -38,7 +38,7 @@ Partial Class CV_Balancing2D
             oMatRelation.bContainerIsVisibleInOC = False
             oMatRelation.bContainerIsVisible = False
             If Not String.IsNullOrEmpty(oMatRelation.sContAreaOID) Then
-                Dim oContArea As CD_ContainerArea = oCData.GetObjFromOID(oMatRelation.sContAreaOID)
+                Dim oContArea As CD_ContainerArea = oCDAta.GetObjFromOID(oMatRelation.sContAreaOID)
                 If IsSomething(oContArea) Then oContArea.collDupMatRelation.Remove(oMatRelation.sOID)
             End If
 

@@ -323,7 +323,7 @@ Friend Class frmWalkway2D
         Dim sFile1 As String = "balancing_cart.gif"
         ' The cart image matches the line's body direction. If the file is missing, nothing is
         ' added to the diagram images.
-        Select Case oCData.oLine.eBodyDirection
+        Select Case oCDAta.oLine.eBodyDirection
             Case enumBodyDirection.BD_RIGHT
                 sFile1 = "balancing_cart.gif"
             Case enumBodyDirection.BD_UP
