@@ -125,7 +125,7 @@ Partial Friend Class frmGroupOverview
             .ActiveChart.Axes(2S).ScaleType = -4132 'xlLinear
 
             .ActiveChart.Axes(2S).MinorGridlines.Select()
-            .Selection.Border.ColorIndex = 1
+            .Selection.Border.ColorIndex = XLS_SCHWARZ
             .Selection.Border.Weight = xlThin
             .Selection.Border.LineStyle = xlContinuous
 
@@ -172,8 +172,8 @@ Partial Friend Class frmGroupOverview
             .rows("1:1").Select()
 
             .Selection.Font.Bold = True
-            .Selection.Font.ColorIndex = 2
-            .Selection.Interior.ColorIndex = 16
+            .Selection.Font.ColorIndex = XLS_WEISS
+            .Selection.Interior.ColorIndex = XLS_MITTELGRAU
             .Selection.Interior.Pattern = xlSolid
             .Selection.Interior.PatternColorIndex = xlAutomatic
 

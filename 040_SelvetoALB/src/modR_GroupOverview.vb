@@ -330,14 +330,14 @@ CatchIt:    'Fehlerbehandlung
                 .Selection.Border.LineStyle = xlAutomatic
                 .Selection.Shadow = False
                 .Selection.invertifnegative = False
-                .Selection.Interior.ColorIndex = 10S
+                .Selection.Interior.ColorIndex = XLS_GRUEN
                 .Selection.Interior.Pattern = xlSolid
                 .ActiveChart.SeriesCollection(4 * lAnzAVOs + 1).Select()
                 .Selection.Border.Weight = xlThin
                 .Selection.Border.LineStyle = xlAutomatic
                 .Selection.Shadow = False
                 .Selection.invertifnegative = False
-                .Selection.Interior.ColorIndex = 10S
+                .Selection.Interior.ColorIndex = XLS_GRUEN
                 .Selection.Interior.Pattern = xlSolid
 
                 For i = 1 To CShort(.ActiveChart.SeriesCollection.Count)
@@ -358,13 +358,13 @@ CatchIt:    'Fehlerbehandlung
                         .Selection.invertifnegative = False
                         Select Case i - 1
                             Case 0
-                                .Selection.Interior.ColorIndex = 32S
+                                .Selection.Interior.ColorIndex = XLS_BLAU
                             Case 1
-                                .Selection.Interior.ColorIndex = 42S
+                                .Selection.Interior.ColorIndex = XLS_TUERKIS
                             Case 2
-                                .Selection.Interior.ColorIndex = 27S
+                                .Selection.Interior.ColorIndex = XLS_GELB
                             Case 3
-                                .Selection.Interior.ColorIndex = 10S
+                                .Selection.Interior.ColorIndex = XLS_GRUEN
                             Case Else
                                 MsgBox("falscher Fall in Form::Load Case i !")
                         End Select
@@ -759,26 +759,26 @@ ErrGroupOverview:
             .Columns("A:A").ColumnWidth = 11.29
             .rows("1:1").Select()
             .Selection.Font.Bold = True
-            .Selection.Font.ColorIndex = 2S
-            .Selection.Interior.ColorIndex = 16S
+            .Selection.Font.ColorIndex = XLS_WEISS
+            .Selection.Interior.ColorIndex = XLS_MITTELGRAU
             .Selection.Interior.Pattern = xlSolid
             .Selection.Interior.PatternColorIndex = xlAutomatic
             .cells(2, 1).Select()
             With .Selection.Interior
-                .ColorIndex = 10S
+                .ColorIndex = XLS_GRUEN
                 .Pattern = xlSolid
                 .PatternColorIndex = xlAutomatic
             End With
             .cells(3, 1).Select()
             With .Selection.Interior
-                .ColorIndex = 27S
+                .ColorIndex = XLS_GELB
                 .Pattern = xlSolid
                 .PatternColorIndex = xlAutomatic
             End With
 
             .cells(4, 1).Select()
             With .Selection.Interior
-                .ColorIndex = 32S
+                .ColorIndex = XLS_BLAU
                 .Pattern = xlSolid
                 .PatternColorIndex = xlAutomatic
             End With
@@ -819,7 +819,7 @@ ErrGroupOverview:
             .ActiveChart.Axes(2S).ScaleType = -4132
 
             .ActiveChart.Axes(2S).MinorGridlines.Select()
-            .Selection.Border.ColorIndex = 1
+            .Selection.Border.ColorIndex = XLS_SCHWARZ
             .Selection.Border.Weight = xlThin
             .Selection.Border.LineStyle = xlContinuous
             ' Major gridlines, one per cycle time, are drawn heavier than the minor ones.
