@@ -45,7 +45,7 @@ Partial Friend Class frmWorkplaceToolList
 	'''''''''''''''''''''''''''''''''''''''''''''''''
 
 	Private Sub frmWorkplaceToolList_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
-		Call TW(CType(Me, System.Windows.Forms.Form), Me.ToolTip1)
+		Call TW(Me, Me.ToolTip1)
 
 		Me.Icon = oCApp.frmmain.Icon
 
