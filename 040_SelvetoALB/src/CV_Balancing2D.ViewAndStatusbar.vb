@@ -442,7 +442,7 @@ ErrHandler:
                 oCDAta.GetDataForALBStatusBar(lAnzAP, dBasicTime, lWork, lVA, lOFI, lOBU, lOBW)
 
             Case enumViewMultMode.VMM_SHOWALLMODE
-                With CType(oCDAta.colProductVariant, CD_ProductVariantColl)
+                With oCDAta.colProductVariant
                     ' In merged mode the active model's figures are requested once for each active
                     ' variant that has a process graph.
                     For i = 1 To .Count
