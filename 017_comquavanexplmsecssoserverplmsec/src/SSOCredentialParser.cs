@@ -3,7 +3,6 @@ using java.util;
 using java.io;
 using com.quavanex.plmsecssobase;
 using com.quavanex.catjsystem;
-using com.quavanex.catjsystem.catjsyxmlapp;
 using com.quavanex.catjsystem.catjsymonitor;
 using com.quavanex.plmsecssoserver.plmsessosrvinterfaces;
 
@@ -67,7 +66,7 @@ namespace com.quavanex.plmsecssoserver.plmsecssosrvimpl
     /// </summary>
     private void getChildForNode(CATXMLNode node, string iUser)
     {
-      string tag = (((CATXmlDefaultNode)(node))).getTag();
+      string tag = node.getTag();
       if (tag.Equals(USER))
       {
         _currentUsername = node.getAttr(NAME, "");
@@ -96,14 +95,13 @@ namespace com.quavanex.plmsecssoserver.plmsecssosrvimpl
       }
       else if (tag.Equals(CREDENTIAL))
       {
-        SSOCredential crendential = new SSOCredential();
+        SSOCredential credential = new SSOCredential();
         string name = node.getAttr(NAME, "");
-        crendential.setCredentialName(name);
-        crendential.setCredentialApplicationID(_currentApplicationID);
-        crendential.setCredentialApplicationType(_currentApplicationType);
-        crendential.setOwner(_currentUsername);
-        string value_Renamed = (((CATXmlDefaultNode)(node))).getContent();
-        crendential.setCredentialValue(value_Renamed);
+        credential.setCredentialName(name);
+        credential.setCredentialApplicationID(_currentApplicationID);
+        credential.setCredentialApplicationType(_currentApplicationType);
+        credential.setOwner(_currentUsername);
+        credential.setCredentialValue(node.getContent());
         SSOCredentialSetParser credentialSetParser = (SSOCredentialSetParser)_credentialSetParser.get(_currentDescriptorFile);
         // A parser is cached per descriptor path only when the file was found. Otherwise the
         // search repeats for every credential of that type, and the empty parser's getDescriptor
@@ -121,10 +119,10 @@ namespace com.quavanex.plmsecssoserver.plmsecssosrvimpl
           java.lang.System.@out.println("Warning : " + _currentDescriptorFile + " not found in the runtime !!!!");
         }
         SSOCredentialDescriptor descriptor = credentialSetParser.getDescriptor(name);
-        crendential.setDescriptor(descriptor);
-        _credentials.addElement(crendential);
+        credential.setDescriptor(descriptor);
+        _credentials.addElement(credential);
       }
-      Enumeration children = (((CATXmlDefaultNode)(node))).getChildren();
+      Enumeration children = node.getChildren();
       while (children.hasMoreElements())
       {
         CATXMLNode child = (CATXMLNode)children.nextElement();
@@ -177,7 +175,7 @@ namespace com.quavanex.plmsecssoserver.plmsecssosrvimpl
     }
     private void getChildForNode(CATXMLNode node)
     {
-      string tag = (((CATXmlDefaultNode)(node))).getTag();
+      string tag = node.getTag();
       if (tag.Equals(CREDENTIAL_SET))
       {
         _currentApplicationType = node.getAttr(APPLICATION_TYPE, "");         
@@ -212,7 +210,7 @@ namespace com.quavanex.plmsecssoserver.plmsecssosrvimpl
         // earlier one.
         _descriptors.put(name, descriptor);
       }
-      Enumeration children = (((CATXmlDefaultNode)(node))).getChildren();
+      Enumeration children = node.getChildren();
       while (children.hasMoreElements())
       {
         CATXMLNode child = (CATXMLNode)children.nextElement();
@@ -241,15 +239,13 @@ namespace com.quavanex.plmsecssoserver.plmsecssosrvimpl
     private static CATIMonitor mon = CATMonitorMgr.Get("SSOLogWriter");
     private File getFile()
     {
-      string filename = getFilename();
-      return new File(filename);
+      return new File(getFilename());
     }
     private string getFilename()
     {
-      string userRepository = java.lang.System.getProperty("java.io.tmpdir");
       // No separator is inserted, so the trace file lands inside the temporary directory only when
       // the property value ends with one.
-      return userRepository + "SSOLog.trace";
+      return java.lang.System.getProperty("java.io.tmpdir") + "SSOLog.trace";
     }
   }
 
@@ -257,7 +253,6 @@ namespace com.quavanex.plmsecssoserver.plmsecssosrvimpl
     {
         public SSORepository()
         {
-            _credentialPerUser = null;
             _credentialPerUser = new Hashtable();
         }
         private static CATIMonitor mon = CATMonitorMgr.Get("SSORepository");
@@ -289,7 +284,7 @@ namespace com.quavanex.plmsecssoserver.plmsecssosrvimpl
         {
             // The returned table is unused. The load only has to run before _currentParser is
             // read.
-            Hashtable ht = this.loadCredentials("Server", iUser);
+            this.loadCredentials("Server", iUser);
             return _currentParser.getDefaultInstanceNameForApplication(iUser,iApplicationName);
         }
         public virtual void setDefaultInstanceName(string iUser, string iApplicationName, string iInstanceName)
@@ -310,36 +305,36 @@ namespace com.quavanex.plmsecssoserver.plmsecssosrvimpl
             // default set, the result is an empty array.
             if (iInstanceName == null)
             iInstanceName = "";
-            Hashtable h=null;
-            bool s= iInstanceName.Equals("");
+            Hashtable credentialPerName=null;
+            bool useDefaultInstance= iInstanceName.Equals("");
   
-            Hashtable credentialPerInstance = loadCredentials("server", iUser);
-            if (s) iInstanceName=_currentParser.getDefaultInstanceNameForApplication(iUser,iApplication);
+            Hashtable credentialPerApplication = loadCredentials("server", iUser);
+            if (useDefaultInstance) iInstanceName=_currentParser.getDefaultInstanceNameForApplication(iUser,iApplication);
             
             if (iInstanceName != null )
             {
-                if (credentialPerInstance != null)
+                if (credentialPerApplication != null)
                 {
                     // A table loaded for a single user is keyed by application at the top level,
                     // not by user as in an SSO_ADMIN load.
-                    Hashtable credentialPerApplication = (Hashtable)credentialPerInstance.get(iApplication);
-                    if (credentialPerApplication != null)
-                    h =(Hashtable)credentialPerApplication.get(iInstanceName);
-                    else h = new Hashtable();
+                    Hashtable credentialPerInstance = (Hashtable)credentialPerApplication.get(iApplication);
+                    if (credentialPerInstance != null)
+                    credentialPerName =(Hashtable)credentialPerInstance.get(iInstanceName);
+                    else credentialPerName = new Hashtable();
                 
                 }
-                else h = new Hashtable();   
+                else credentialPerName = new Hashtable();   
                 
-                if (h == null) return new SSOCredential[0];
+                if (credentialPerName == null) return new SSOCredential[0];
                 else
                 {
-                    int size = h.size();
+                    int size = credentialPerName.size();
                     if(size < 1) return new SSOCredential[0];
                     // Order follows hashtable enumeration, not file order.
                     SSOCredential[] result = new SSOCredential[size];
-                    Enumeration credentialNames = h.keys();
+                    Enumeration credentialNames = credentialPerName.keys();
                     for (int i = 0; credentialNames.hasMoreElements() ; i++)
-                    result[i] = (SSOCredential) h.get((string)credentialNames.nextElement());
+                    result[i] = (SSOCredential) credentialPerName.get(credentialNames.nextElement());
                         
                     return result;
                 }
@@ -367,30 +362,30 @@ namespace com.quavanex.plmsecssoserver.plmsecssosrvimpl
             // Loading as SSO_ADMIN gives every user's data, keyed by user, then application, then
             // instance, then credential name. That whole table is written back, so loading only
             // iUser here would leave the other users out of what is written.
-            Hashtable credentialPerInstance = loadCredentials("Server", SSOCredentialParser.SSO_ADMIN);
-            if (credentialPerInstance == null)
+            Hashtable credentialPerUser = loadCredentials("Server", SSOCredentialParser.SSO_ADMIN);
+            if (credentialPerUser == null)
             {
-                credentialPerInstance = new Hashtable();
+                credentialPerUser = new Hashtable();
             }
-            Hashtable credentialPerApplication = (Hashtable)credentialPerInstance.get(iUser);
+            Hashtable credentialPerApplication = (Hashtable)credentialPerUser.get(iUser);
             if (credentialPerApplication == null)
             {
                    credentialPerApplication = new Hashtable();
-                credentialPerInstance.put(iUser, credentialPerApplication);
+                credentialPerUser.put(iUser, credentialPerApplication);
             }
-            Hashtable hd= (Hashtable)credentialPerApplication.get(iApplication);
-              if ( hd==null)
+            Hashtable credentialPerInstance= (Hashtable)credentialPerApplication.get(iApplication);
+              if ( credentialPerInstance==null)
               {
-                 hd=new Hashtable();
-                 credentialPerApplication.put(iApplication,hd);
+                 credentialPerInstance=new Hashtable();
+                 credentialPerApplication.put(iApplication,credentialPerInstance);
                }              
 
             // iInstanceName must not be null, because java.util.Hashtable rejects null keys.
-            Hashtable h = (Hashtable)hd.get(iInstanceName);
-            if (h == null)
+            Hashtable credentialPerName = (Hashtable)credentialPerInstance.get(iInstanceName);
+            if (credentialPerName == null)
             {
-                h = new Hashtable();
-                      hd.put(iInstanceName, h);
+                credentialPerName = new Hashtable();
+                      credentialPerInstance.put(iInstanceName, credentialPerName);
             }
             
             // Given values merge into the instance: a credential with the same name is replaced
@@ -399,35 +394,35 @@ namespace com.quavanex.plmsecssoserver.plmsecssosrvimpl
             if (iValues != null)
             {
                 for(int i = 0 ; i < iValues.Length ; i ++)
-                    h.put(iValues[i].getCredentialName(), iValues[i]);
+                    credentialPerName.put(iValues[i].getCredentialName(), iValues[i]);
                 }
               else
-                  hd.remove(iInstanceName);
+                  credentialPerInstance.remove(iInstanceName);
               
-            writeCredentials(credentialPerInstance);
+            writeCredentials(credentialPerUser);
             return 0;        
         }
         public virtual string[] getUserApplicationInstances(string iUser, string iApplicationName)
         {
             if (mon.isTracing(1))
                 mon.traceText("Getting registered Instances for Application : " + iApplicationName);
-            Hashtable htSession = new Hashtable();
-            Hashtable credentialPerInstance = this.loadCredentials("Server", iUser);
-            if (credentialPerInstance !=null )
+            Hashtable instanceNames = new Hashtable();
+            Hashtable credentialPerApplication = this.loadCredentials("Server", iUser);
+            if (credentialPerApplication !=null )
             {
                 // Instance names are the keys of the application's table. An unknown application
                 // gives an empty array, and the order follows hashtable enumeration.
-                Hashtable h = (Hashtable)credentialPerInstance.get(iApplicationName);
-                if(h != null)
+                Hashtable credentialPerInstance = (Hashtable)credentialPerApplication.get(iApplicationName);
+                if(credentialPerInstance != null)
                 {
-                    Enumeration it = h.keys();
+                    Enumeration it = credentialPerInstance.keys();
                     while(it.hasMoreElements())
-                        htSession.put(it.nextElement(), "");
+                        instanceNames.put(it.nextElement(), "");
                 }
                 int i=0;
-                int j = htSession.size();
+                int j = instanceNames.size();
                 string[] result = new string[j];
-                Enumeration names = htSession.keys();
+                Enumeration names = instanceNames.keys();
                 while (names.hasMoreElements()){
                 result[i] = (string)names.nextElement();
                 if (mon.isTracing(1))
@@ -440,18 +435,17 @@ namespace com.quavanex.plmsecssoserver.plmsecssosrvimpl
         }
         private File getFile()
         {
-            string filename = getFilename();
-            return new File(filename);
+            return new File(getFilename());
         }
         private string getFilename()
         {
             String userRepository = File.separator + "resources" + File.separator + "credentials" + File.separator + "SSOServer.credentials";
-            CATSession iSession = CATSession.getCurrentSession();
-            string iInstallPath = (iSession.getEnv()).getValue("CATInstallPath", "");
+            CATSession session = CATSession.getCurrentSession();
+            string installPath = session.getEnv().getValue("CATInstallPath", "");
             // Only the first entry of CATInstallPath is used. For example, "/opt/a:/opt/b" gives
             // "/opt/a/resources/credentials/SSOServer.credentials". An empty value makes nextToken
             // throw NoSuchElementException.
-            StringTokenizer st = new StringTokenizer(iInstallPath, File.pathSeparator);
+            StringTokenizer st = new StringTokenizer(installPath, File.pathSeparator);
             string aPath = st.nextToken();
 
             userRepository = aPath+userRepository ;
@@ -483,9 +477,9 @@ namespace com.quavanex.plmsecssoserver.plmsecssosrvimpl
         {
             // Returns 0 when the user has an entry for the application and 1 otherwise, including
             // when nothing was loaded.
-            Hashtable credentialPerInstance = this.loadCredentials("", iUser);
-            if (null != credentialPerInstance) {
-                object application = credentialPerInstance.get(iApplication);
+            Hashtable credentialPerApplication = this.loadCredentials("", iUser);
+            if (null != credentialPerApplication) {
+                object application = credentialPerApplication.get(iApplication);
                 return (null == application ? 1 : 0);
             } else {
                 return 1;
@@ -518,16 +512,16 @@ namespace com.quavanex.plmsecssoserver.plmsecssosrvimpl
                 while (users.hasMoreElements()) {
                     allUsers.addElement(users.nextElement());
                 }
-                string[] tmp = new string[allUsers.size()];
+                string[] result = new string[allUsers.size()];
                 for (int i=0;i<allUsers.size();i++) {
-                    tmp[i] =(string) allUsers.elementAt(i);
+                    result[i] =(string) allUsers.elementAt(i);
                 }
-                return tmp;
+                return result;
             } else {
                 // With nothing loaded, the result holds one empty name rather than being empty.
-                string[] tmp = new string[1];
-                tmp[0] = "";
-                return tmp; 
+                string[] result = new string[1];
+                result[0] = "";
+                return result; 
             }
         }
     }
