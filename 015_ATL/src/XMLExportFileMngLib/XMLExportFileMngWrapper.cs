@@ -18,11 +18,7 @@ namespace XMLExportFileMngLib
 		{
 			if (m_pUtilities != null) 
 			{
-				DLLDirectories.XMLExportFileUtilities* pUtilities = m_pUtilities;
-				if (pUtilities != null)
-				{
-					Module1.doFree(pUtilities, 1u);
-				}
+				Module1.doFree(m_pUtilities, 1u);
 			}
 			// Nulling the pointer makes a repeated free or Dispose a no-op and makes the query
 			// methods return false afterwards.
