@@ -5,6 +5,7 @@ using java.util;
 using java.io;
 using com.quavanex.plmsecssobase;
 using com.quavanex.catjsystem;
+using com.quavanex.catjsystem.catjsymonitor;
 
 namespace com.quavanex.plmsecssoserver.plmsecssosrvimpl
 {
@@ -62,7 +63,7 @@ namespace com.quavanex.plmsecssoserver.plmsecssosrvimpl
     /// <summary>Appends the text to the SSO log file.</summary>
     public virtual void saveLogData(string iData)
     {
-      if (mon.isTracing(1))
+      if (mon.isTracing(CATIMonitor_Fields.M_kGeneralTrace))
         mon.traceText("Saving SSO log data in " + getFilename());
       lock (typeof(SSOLogWriterImpl))
       {

@@ -299,7 +299,7 @@ namespace com.quavanex.plmsecssoserver.plmsecssosrvimpl
         public virtual SSOCredential[] getUserCredentials(string iUser, string iApplication, string iInstanceName)
         {
           
-           if (mon.isTracing(1))
+           if (mon.isTracing(CATIMonitor_Fields.M_kGeneralTrace))
               mon.traceText("Asking for Classic Credentials");
             // A null or empty instance name means the application's default instance. With no
             // default set, the result is an empty array.
@@ -345,7 +345,7 @@ namespace com.quavanex.plmsecssoserver.plmsecssosrvimpl
             
         public virtual int setUserCredentials(string iUser, string iApplication, string iInstanceName, SSOCredential[] iValues)
         {
-            if (mon.isTracing(1))
+            if (mon.isTracing(CATIMonitor_Fields.M_kGeneralTrace))
             {   
                 if (iValues != null)
                 {
@@ -404,7 +404,7 @@ namespace com.quavanex.plmsecssoserver.plmsecssosrvimpl
         }
         public virtual string[] getUserApplicationInstances(string iUser, string iApplicationName)
         {
-            if (mon.isTracing(1))
+            if (mon.isTracing(CATIMonitor_Fields.M_kGeneralTrace))
                 mon.traceText("Getting registered Instances for Application : " + iApplicationName);
             Hashtable instanceNames = new Hashtable();
             Hashtable credentialPerApplication = this.loadCredentials("Server", iUser);
@@ -425,7 +425,7 @@ namespace com.quavanex.plmsecssoserver.plmsecssosrvimpl
                 Enumeration names = instanceNames.keys();
                 while (names.hasMoreElements()){
                 result[i] = (string)names.nextElement();
-                if (mon.isTracing(1))
+                if (mon.isTracing(CATIMonitor_Fields.M_kGeneralTrace))
                 mon.traceText("" + result[i]);
                 i++;}
                 return result;
