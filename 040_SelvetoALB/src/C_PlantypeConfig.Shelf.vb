@@ -17,7 +17,7 @@ Partial Friend Class C_PlantypeConfig
     ' Modification history:
     '
     ' Date        Reason
-    ' 30-Jun-2004 IR-240764 resources deletion/unload
+    ' 30-Jun-2004 resources deletion/unload
     '********************************************************************************************
     Private Sub SetDataShelf(ByVal oSessMan As IEP_SessionDataMng, ByVal bdoServerSideProjectBDO As ERGOPLANDOIMPLLib.DOProjectRoot)
         ' Appends to m_collAttributes without clearing it first, so the collection holds whatever
@@ -70,7 +70,6 @@ Partial Friend Class C_PlantypeConfig
                     oSessMan.GetObjectDataVB(bdoServerSideProjectBDO, "Balancing/configuration/ALB/Shelf/Attributes/Attribute9", "Attribute", SESSIONDATATYPE.SESSIONDATATYPE_Value), "floorheight", _
                     "", False, False, False, enumDataType.TYPE_STRING, -1, 0, enumPageMode.PG_USERDEFINED, 0, "")
                     
-                'IR-579830 [DMU DOU 510] Project variables cannot be used in plantype attribute values [FEATURE]
                 If oFeature.IsFeatureSet(enumFeature.F_SHELFLEVEL_ATTRIBUTES) Then
                     ' Only read when the shelf level feature is set. With it off, the collection
                     ' holds just the nine base keys, and Attribute10 to Attribute27 are never read
@@ -206,7 +205,6 @@ Partial Friend Class C_PlantypeConfig
                     "floorheight", _
                     "", "", False, False, False, enumDataType.TYPE_STRING, -1, 0, enumPageMode.PG_USERDEFINED, 0, "")
                     
-                'IR-579830 [DMU DOU 510] Project variables cannot be used in plantype attribute values [FEATURE]
                 If oFeature.IsFeatureSet(enumFeature.F_SHELFLEVEL_ATTRIBUTES) Then
                     ' Six levels per kind, matching Attribute10 to Attribute27 in the stored
                     ' branch.

@@ -31,7 +31,6 @@ Friend Class frmStatistik
         TW(Me, ToolTip1)
         Me.Icon = oCApp.frmmain.Icon
 
-        '--- the following set of codes was modified for Merge6 Issue ID - 49598
         ' -- Start from here
 
         Me.Width = 506
