@@ -58,7 +58,7 @@ namespace com.quavanex.plmsecssojclient
                 try {
                     return (ISSOLogContentProvider) java.lang.Class.forName(classname.Trim()).newInstance();
                 } catch(System.Exception e) {
-                    if (mon.isTracing(1))
+                    if (mon.isTracing(com.quavanex.catjsystem.catjsymonitor.CATIMonitor_Fields.M_kGeneralTrace))
                         mon.traceText("SSO log content provider " + classname + " not loaded: " + e.Message);
                 }
             }
@@ -74,7 +74,7 @@ namespace com.quavanex.plmsecssojclient
             try {
                 new com.quavanex.catjsystem.catjsyhttp.HttpConnection().transport(CATWSDLServlet.getRootUri() + "SSOLogServlet", null, this, this);
             } catch(System.Exception e) {
-                if (mon.isTracing(1))
+                if (mon.isTracing(com.quavanex.catjsystem.catjsymonitor.CATIMonitor_Fields.M_kGeneralTrace))
                     mon.traceText("SSO log not sent: " + e.Message);
             }
         }

@@ -21,7 +21,7 @@ namespace com.quavanex.catjsystem.catjsyreporting {
 				processor = (CATIReportingProcessor) System.Activator.CreateInstance(java.lang.Class.ToType(java.lang.Class.forName(className)), new object[] { iSession, parameters });
 			}
 			catch (System.Exception e) {
-				if (_trace.isTracing(1))
+				if (_trace.isTracing(com.quavanex.catjsystem.catjsymonitor.CATIMonitor_Fields.M_kGeneralTrace))
 					_trace.traceException("CATReportingServlet.request", com.ms.vjsharp.lang.ThrowableWrapper.wrapThrowable(e));
 				iRequest.sendError(404, "No report processor " + className);
 				writeError(iRequest, "No report processor " + className);

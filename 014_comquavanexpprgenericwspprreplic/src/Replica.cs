@@ -278,7 +278,7 @@ public static void setFeature(String featureName, bool b)
 			{
 				if (bFastParser != b)
 				{
-					if (mon.isTracing(1))
+					if (mon.isTracing(com.quavanex.catjsystem.catjsymonitor.CATIMonitor_Fields.M_kGeneralTrace))
 						mon.traceText((
 							b
 								? "Activating"
@@ -290,7 +290,7 @@ public static void setFeature(String featureName, bool b)
 			{
 				if (bXsdCache != b)
 				{
-					if (mon.isTracing(1))
+					if (mon.isTracing(com.quavanex.catjsystem.catjsymonitor.CATIMonitor_Fields.M_kGeneralTrace))
 						mon.traceText((
 							b
 								? "Activating"
@@ -302,7 +302,7 @@ public static void setFeature(String featureName, bool b)
 			{
 				if (bValidateXml != b)
 				{
-					if (mon.isTracing(1))
+					if (mon.isTracing(com.quavanex.catjsystem.catjsymonitor.CATIMonitor_Fields.M_kGeneralTrace))
 						mon.traceText((
 							b
 								? "Activating"
@@ -311,7 +311,7 @@ public static void setFeature(String featureName, bool b)
 				}
 			}
 			else
-				if (mon.isTracing(1))
+				if (mon.isTracing(com.quavanex.catjsystem.catjsymonitor.CATIMonitor_Fields.M_kGeneralTrace))
 					mon.traceText("Unknown feature " + featureName);
 		}
 

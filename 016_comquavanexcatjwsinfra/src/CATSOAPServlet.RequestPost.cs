@@ -21,7 +21,7 @@ namespace com.quavanex.catjwsinfra
 				return;
 			}
 			string serviceId = CATWSDLServlet.decodeId(serviceParam).Replace("!", ":");
-			if (mon.isTracing(1))
+			if (mon.isTracing(com.quavanex.catjsystem.catjsymonitor.CATIMonitor_Fields.M_kGeneralTrace))
 				mon.traceText("CATSOAPServlet.requestPost(" + serviceId + ")");
 			// Starting the service manager registers the service directory's descriptor.
 			CATServiceManagerServer manager = (CATServiceManagerServer)CATServiceManager.getInstance();

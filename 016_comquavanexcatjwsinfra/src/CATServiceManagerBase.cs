@@ -24,7 +24,7 @@ namespace com.quavanex.catjwsinfra
     [JavaFlags(4)]
     public virtual IServiceDirectory getServiceDirectory()
     {
-      if (mon.isTracing(1))
+      if (mon.isTracing(com.quavanex.catjsystem.catjsymonitor.CATIMonitor_Fields.M_kGeneralTrace))
       {
         mon.traceText("CATServiceManagerBase.getServiceDirectory()");
       }
@@ -67,7 +67,7 @@ namespace com.quavanex.catjwsinfra
             _currentServiceDirectoryUri = env.getValue("CATJWSServiceDirectory", null);
         }
 
-        if (mon.isTracing(1) && (_currentServiceDirectoryUri == null))
+        if (mon.isTracing(com.quavanex.catjsystem.catjsymonitor.CATIMonitor_Fields.M_kGeneralTrace) && (_currentServiceDirectoryUri == null))
           mon.traceText("CATJWSServiceDirectory variable not defined");
 
         // Create buffer for queries
@@ -104,7 +104,7 @@ namespace com.quavanex.catjwsinfra
       }
       catch (CATServiceException ex)
       {
-        if (mon.isTracing(1))
+        if (mon.isTracing(com.quavanex.catjsystem.catjsymonitor.CATIMonitor_Fields.M_kGeneralTrace))
           mon.traceException("", ex);
       }
 
@@ -145,7 +145,7 @@ namespace com.quavanex.catjwsinfra
         ServiceInfo info = (directory != null) ? directory.queryService(serviceId) : null;
         if (info == null)
         {
-          if (mon.isTracing(1))
+          if (mon.isTracing(com.quavanex.catjsystem.catjsymonitor.CATIMonitor_Fields.M_kGeneralTrace))
             mon.traceText("Service " + serviceId + " unknown to the service directory");
           return (null);
         }
@@ -191,7 +191,7 @@ namespace com.quavanex.catjwsinfra
       }
       catch (System.Exception ex)
       {
-        if (mon.isTracing(1))
+        if (mon.isTracing(com.quavanex.catjsystem.catjsymonitor.CATIMonitor_Fields.M_kGeneralTrace))
           mon.traceException("No transport " + className, ThrowableWrapper.wrapThrowable(ex));
         return (null);
       }

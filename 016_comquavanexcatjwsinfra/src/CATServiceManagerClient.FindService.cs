@@ -12,7 +12,7 @@ namespace com.quavanex.catjwsinfra
 		/// </summary>
 		public override Object findService(String targetService)
 		{
-			if (mon.isTracing(1))
+			if (mon.isTracing(com.quavanex.catjsystem.catjsymonitor.CATIMonitor_Fields.M_kGeneralTrace))
 				mon.traceText("CATServiceManagerClient.findService(" + targetService + ")");
 			Object proxy = _serviceIdToProxy.get(targetService);
 			if (proxy == null)

@@ -20,7 +20,7 @@ namespace com.quavanex.catjwsinfra
     [JavaFlags(4)]
     public CATServiceManagerClient()
     {
-      if (mon.isTracing(1))
+      if (mon.isTracing(com.quavanex.catjsystem.catjsymonitor.CATIMonitor_Fields.M_kGeneralTrace))
       {
         mon.traceText("CATServiceManagerClient()");
       }
@@ -38,7 +38,7 @@ namespace com.quavanex.catjwsinfra
     [JavaFlags(4)]
     public override IServiceDirectory getServiceDirectory()
     {
-      if (mon.isTracing(1))
+      if (mon.isTracing(com.quavanex.catjsystem.catjsymonitor.CATIMonitor_Fields.M_kGeneralTrace))
       {
         mon.traceText("CATServiceManagerClient.getServiceDirectory()");
         mon.traceText("Target service directory URI: " + _currentServiceDirectoryUri);
@@ -50,7 +50,7 @@ namespace com.quavanex.catjwsinfra
 
       if (iProxy != null)
       {
-        if (mon.isTracing(1))
+        if (mon.isTracing(com.quavanex.catjsystem.catjsymonitor.CATIMonitor_Fields.M_kGeneralTrace))
         {
           mon.traceText("Using cached service directory proxy");
         }
@@ -58,7 +58,7 @@ namespace com.quavanex.catjwsinfra
       }
       else
       {
-        if (mon.isTracing(1))
+        if (mon.isTracing(com.quavanex.catjsystem.catjsymonitor.CATIMonitor_Fields.M_kGeneralTrace))
         {
           mon.traceText("Creating service directory proxy");
         }
@@ -74,7 +74,7 @@ namespace com.quavanex.catjwsinfra
         }
         catch (ConfigurationException ex)
         {
-          if (mon.isTracing(1))
+          if (mon.isTracing(com.quavanex.catjsystem.catjsymonitor.CATIMonitor_Fields.M_kGeneralTrace))
           {
             mon.traceException("Failed to create service directory proxy", ex);
           }

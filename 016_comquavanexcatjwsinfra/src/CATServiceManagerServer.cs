@@ -42,7 +42,7 @@ namespace com.quavanex.catjwsinfra
       catch (System.Exception ex)
       {
         java.lang.Throwable ex2 = ThrowableWrapper.wrapThrowable(ex);
-        if (mon.isTracing(1))
+        if (mon.isTracing(com.quavanex.catjsystem.catjsymonitor.CATIMonitor_Fields.M_kGeneralTrace))
           mon.traceException("error init", ex2);
       }
     }
@@ -64,7 +64,7 @@ namespace com.quavanex.catjwsinfra
     /// </summary>
     public virtual Object findService(String targetService, bool bCheck)
     {
-      if (mon.isTracing(1))
+      if (mon.isTracing(com.quavanex.catjsystem.catjsymonitor.CATIMonitor_Fields.M_kGeneralTrace))
       {
         mon.traceText("CATServiceManagerServer.findService(" + targetService + ")");
         mon.traceText("Service asked through " + CATSession.getCurrentSession().getProperty("HTTP.Server"));
@@ -75,7 +75,7 @@ namespace com.quavanex.catjwsinfra
 
       if (local != null)
       {
-        if (mon.isTracing(1))
+        if (mon.isTracing(com.quavanex.catjsystem.catjsymonitor.CATIMonitor_Fields.M_kGeneralTrace))
         {
           mon.traceText("Using cached proxy");
         }
@@ -84,7 +84,7 @@ namespace com.quavanex.catjwsinfra
       {
         String serviceId = getServiceId(targetService);
 
-        if (mon.isTracing(1))
+        if (mon.isTracing(com.quavanex.catjsystem.catjsymonitor.CATIMonitor_Fields.M_kGeneralTrace))
           mon.traceText("Service identifier: " + serviceId);
 
         // Find the service descriptor up through model HOP
@@ -92,13 +92,13 @@ namespace com.quavanex.catjwsinfra
         // Does X run in-process in this JVM ?
         bool runsHere = runsInThisServer(targetService, descriptor);
 
-        if (mon.isTracing(1))
+        if (mon.isTracing(com.quavanex.catjsystem.catjsymonitor.CATIMonitor_Fields.M_kGeneralTrace))
           mon.traceText("Service runs in this server: " + runsHere);
 
         // If language java and the service may run here, use the local pool
         if ((descriptor != null) && descriptor.getLanguage().Equals((ServiceDescriptor.Language.JAVA_LANGUAGE)) && (!bCheck || runsHere))
         {
-            if (mon.isTracing(1))
+            if (mon.isTracing(com.quavanex.catjsystem.catjsymonitor.CATIMonitor_Fields.M_kGeneralTrace))
               mon.traceText("Service is running locally");
 
             CATTransactionId currentTxId = null;
@@ -119,7 +119,7 @@ namespace com.quavanex.catjwsinfra
             // returned to its pool only when the transaction ends.
             if (currentTxId != null)
             {
-              if (mon.isTracing(1))
+              if (mon.isTracing(com.quavanex.catjsystem.catjsymonitor.CATIMonitor_Fields.M_kGeneralTrace))
                 mon.traceText("Service is asked within a transaction scope");
 
               java.util.Map services = (java.util.Map)_txToServices.get(currentTxId);
@@ -146,7 +146,7 @@ namespace com.quavanex.catjwsinfra
             }
             else
             {
-              if (mon.isTracing(1))
+              if (mon.isTracing(com.quavanex.catjsystem.catjsymonitor.CATIMonitor_Fields.M_kGeneralTrace))
                 mon.traceText("Service is asked outside a transaction scope");
             }
 
@@ -175,7 +175,7 @@ namespace com.quavanex.catjwsinfra
         }
         else
         {
-          if (mon.isTracing(1))
+          if (mon.isTracing(com.quavanex.catjsystem.catjsymonitor.CATIMonitor_Fields.M_kGeneralTrace))
             mon.traceText("Service is remotely defined");
 
           // Else service could be not-so-trivially found, or local-only or whatever...
@@ -222,7 +222,7 @@ namespace com.quavanex.catjwsinfra
 
       public virtual void afterCompletion(int status)
       {
-        if (mon.isTracing(1))
+        if (mon.isTracing(com.quavanex.catjsystem.catjsymonitor.CATIMonitor_Fields.M_kGeneralTrace))
           mon.traceText("Transaction finished, return services to pools");
 
         // Runs whatever the transaction outcome; every instance taken during it goes back to the
@@ -289,7 +289,7 @@ namespace com.quavanex.catjwsinfra
 		}
 	  bool runsInThisServer(String targetService, ServiceDescriptor descriptor)
 		{
-			if (mon.isTracing(1))
+			if (mon.isTracing(com.quavanex.catjsystem.catjsymonitor.CATIMonitor_Fields.M_kGeneralTrace))
 				mon.traceText("CATServiceManagerServer.runsInThisServer()");
 
 			// Get current service directory URI
@@ -297,7 +297,7 @@ namespace com.quavanex.catjwsinfra
 			{
 				String directoryUri = CATSession.getCurrentSession().getEnv().getValue("CATJWSServiceDirectory", null);
 			
-				if (mon.isTracing(1))
+				if (mon.isTracing(com.quavanex.catjsystem.catjsymonitor.CATIMonitor_Fields.M_kGeneralTrace))
 				{
 					mon.traceText("ServiceDirectory.CATENVIRONMENT_SD_URI: " + directoryUri);
 				}
@@ -319,7 +319,7 @@ namespace com.quavanex.catjwsinfra
 			// Retreives value from cache
 			java.lang.Boolean cachedRunsInThisServer = _runsInThisServerCache.get(descriptor);
 
-			if (mon.isTracing(1))
+			if (mon.isTracing(com.quavanex.catjsystem.catjsymonitor.CATIMonitor_Fields.M_kGeneralTrace))
         mon.traceText("Reading cache returns: " + cachedRunsInThisServer);
 			// Only a cached true short-cuts; a cached false is recomputed every time.
 			if (cachedRunsInThisServer != null && cachedRunsInThisServer.booleanValue())
@@ -354,7 +354,7 @@ namespace com.quavanex.catjwsinfra
 
 					if (serviceInfo != null)
 					{
-						if (mon.isTracing(1))
+						if (mon.isTracing(com.quavanex.catjsystem.catjsymonitor.CATIMonitor_Fields.M_kGeneralTrace))
 		  				mon.traceText("Service endpoint URI value read from Service Directory");
 
 						serviceURL = new java.net.URL(serviceInfo.getAccessPoint());
@@ -362,7 +362,7 @@ namespace com.quavanex.catjwsinfra
 					else if ("CATServiceDirectory".Equals(descriptor.getId()))
 					{
 						// If current URI equals the Service Directory URI this means that SD local access is used.
-						if (mon.isTracing(1))
+						if (mon.isTracing(com.quavanex.catjsystem.catjsymonitor.CATIMonitor_Fields.M_kGeneralTrace))
 		  				mon.traceText("Invoking Service Directory locally");
 
 						return (true);
@@ -374,7 +374,7 @@ namespace com.quavanex.catjwsinfra
 				String contextPath = (String)iSession.getProperty("HTTP.ContextPath");
 				java.net.URL currentURL = new java.net.URL(httpServer + contextPath + "/servicerouter?service=" + descriptor.getId().Replace(":", "!"));
 
-				if (mon.isTracing(1))
+				if (mon.isTracing(com.quavanex.catjsystem.catjsymonitor.CATIMonitor_Fields.M_kGeneralTrace))
 				{
 					mon.traceText("Current URI: " + currentURL.toExternalForm());
 					mon.traceText("Service endpoint URI: " + ((serviceURL != null) ? serviceURL.toExternalForm() : "null"));
@@ -386,7 +386,7 @@ namespace com.quavanex.catjwsinfra
 				}
 
 				// Checks whether this URL is a reference to this computer.
-				if (mon.isTracing(1))
+				if (mon.isTracing(com.quavanex.catjsystem.catjsymonitor.CATIMonitor_Fields.M_kGeneralTrace))
 				{
 					if (!serviceURL.getProtocol().Equals(currentURL.getProtocol()))
 						mon.traceText("Different protocol");
@@ -414,7 +414,7 @@ namespace com.quavanex.catjwsinfra
 		urlString = urlString.Substring(0 , index);
 
 					bool isHostAlias = CATServletManager.isHostAlias(urlString);
-					if (mon.isTracing(1))
+					if (mon.isTracing(com.quavanex.catjsystem.catjsymonitor.CATIMonitor_Fields.M_kGeneralTrace))
 						mon.traceText("CATServletManager.isHostAlias(" + urlString + ") returns: " + isHostAlias);
 
 					if (!isHostAlias)
@@ -424,7 +424,7 @@ namespace com.quavanex.catjwsinfra
 			catch (System.Exception ex)
 			{
 				java.lang.Throwable ex2 = ThrowableWrapper.wrapThrowable(ex);
-				if (mon.isTracing(1))
+				if (mon.isTracing(com.quavanex.catjsystem.catjsymonitor.CATIMonitor_Fields.M_kGeneralTrace))
 					mon.traceException("Unexpected error", ex2);
 			}
 

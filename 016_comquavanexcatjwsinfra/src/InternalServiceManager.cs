@@ -29,7 +29,7 @@ namespace com.quavanex.catjwsinfra
 			// on classLock also guards _initDone, so the directory is set up once for the process.
 			lock (classLock)
 			{
-				if (mon.isTracing(1))
+				if (mon.isTracing(com.quavanex.catjsystem.catjsymonitor.CATIMonitor_Fields.M_kGeneralTrace))
 					mon.traceText("InternalServiceManager.initializeServiceDirectory");
 				if (!_initDone)
 				{
@@ -52,7 +52,7 @@ namespace com.quavanex.catjwsinfra
 			"ATServiceException;")]
 		public static void setServiceDirectory(com.quavanex.catjsystem.CATSession iSession)
 		{
-			if (mon.isTracing(1))
+			if (mon.isTracing(com.quavanex.catjsystem.catjsymonitor.CATIMonitor_Fields.M_kGeneralTrace))
 				mon.traceText("InternalServiceManager.setServiceDirectory");
 			// The flag is also set here, so calling this method directly makes a later
 			// initializeServiceDirectory do nothing.
@@ -65,7 +65,7 @@ namespace com.quavanex.catjwsinfra
 			System.String serviceDirectoryUri = iSession.getEnv().getValue("CATJWSServiceDirectory", null);
 			if (serviceDirectoryUri == null)
 			{
-				if (mon.isTracing(1))
+				if (mon.isTracing(com.quavanex.catjsystem.catjsymonitor.CATIMonitor_Fields.M_kGeneralTrace))
 					mon.traceText(("CATJWSServiceDirectory is not set, using LocalServiceDirectory"));
 				//
 				// this server instance is running as the master service directory
@@ -86,7 +86,7 @@ namespace com.quavanex.catjwsinfra
 				// so the remote proxy branch below runs.
 				if (com.ms.vjsharp.lang.StringImpl.equals(serviceDirectoryUri, (System.Object) getServiceDirectoryUri(new java.lang.StringBuffer().append(serverName).append(contextPath).ToString())) || com.ms.vjsharp.lang.StringImpl.endsWith(serviceDirectoryUri, contextPath) && com.quavanex.catjsystem.CATServletManager.isHostAlias(com.ms.vjsharp.lang.StringImpl.substring(serviceDirectoryUri, 0, com.ms.vjsharp.lang.StringImpl.length(serviceDirectoryUri) - com.ms.vjsharp.lang.StringImpl.length(contextPath))))
 				{
-					if (mon.isTracing(1))
+					if (mon.isTracing(com.quavanex.catjsystem.catjsymonitor.CATIMonitor_Fields.M_kGeneralTrace))
 						mon.traceText(new java.lang.StringBuffer().append("CATJWSServiceDirectory").append(" is set,(").append(serviceDirectoryUri).append(") and is hosted here, using ServiceDirectory").ToString());
 					serviceDirectory = new com.quavanex.catjwsinfra.directory.impl.ServiceDirectory();
 				}
@@ -96,7 +96,7 @@ namespace com.quavanex.catjwsinfra
 			//
 			if (serviceDirectory == null)
 			{
-				if (mon.isTracing(1))
+				if (mon.isTracing(com.quavanex.catjsystem.catjsymonitor.CATIMonitor_Fields.M_kGeneralTrace))
 					mon.traceText(new java.lang.StringBuffer().append("CATJWSServiceDirectory").append(" is set,(").append(serviceDirectoryUri).append(") and is hosted elsewhere, using RemoteProxy").ToString());
 				//
 				// create the "proxy" through the generic remote proxy
@@ -136,13 +136,13 @@ namespace com.quavanex.catjwsinfra
 		[com.ms.vjsharp.cor.JavaThrownExceptions("1;com/quavanex/catjwsinfra/CATServiceException;")]
 		public static void publishServices(com.quavanex.catjsystem.CATSession iSession)
 		{
-			if (mon.isTracing(1))
+			if (mon.isTracing(com.quavanex.catjsystem.catjsymonitor.CATIMonitor_Fields.M_kGeneralTrace))
 				mon.traceText("InternalServerManager.publishServices");
 			System.String serverName = (System.String) iSession.getProperty("HTTP.Server");
-			if (mon.isTracing(1))
+			if (mon.isTracing(com.quavanex.catjsystem.catjsymonitor.CATIMonitor_Fields.M_kGeneralTrace))
 				mon.traceText(new java.lang.StringBuffer().append("HTTP.Server: ").append(serverName).ToString());
 			System.String contextPath = (System.String) iSession.getProperty("HTTP.ContextPath");
-			if (mon.isTracing(1))
+			if (mon.isTracing(com.quavanex.catjsystem.catjsymonitor.CATIMonitor_Fields.M_kGeneralTrace))
 				mon.traceText(new java.lang.StringBuffer().append("HTTP.ContextPath").append(contextPath).ToString());
 			System.String accessPointBase = new java.lang.StringBuffer().append(getServiceDirectoryUri(new java.lang.StringBuffer().append(serverName).append(contextPath).ToString())).append("/servicerouter?service=").ToString();
 			java.util.List list = new java.util.ArrayList();
@@ -203,7 +203,7 @@ namespace com.quavanex.catjwsinfra
 				list.toArray((System.Object[]) services);
 				addServices(iSession, services);
 			}
-			else if (mon.isTracing(1))
+			else if (mon.isTracing(com.quavanex.catjsystem.catjsymonitor.CATIMonitor_Fields.M_kGeneralTrace))
 				mon.traceText("Nothing to publish");
 		}
 		/// <summary> This method publishes the Java SSO web services.
@@ -214,7 +214,7 @@ namespace com.quavanex.catjwsinfra
 		[com.ms.vjsharp.cor.JavaThrownExceptions("1;com/quavanex/catjwsinfra/CATServiceException;")]
 		public static void publishSSOWebServices(com.quavanex.catjsystem.CATSession iSession)
 		{
-			if (mon.isTracing(1))
+			if (mon.isTracing(com.quavanex.catjsystem.catjsymonitor.CATIMonitor_Fields.M_kGeneralTrace))
 				mon.traceText("InternalServerManager.publishSSOWebServices");
 			System.String serverName = (System.String) iSession.getProperty("HTTP.Server");
 			System.String contextPath = (System.String) iSession.getProperty("HTTP.ContextPath");
@@ -294,7 +294,7 @@ namespace com.quavanex.catjwsinfra
 		[com.ms.vjsharp.cor.JavaThrownExceptions("1;com/quavanex/catjwsinfra/CATServiceException;")]
 		public static void unpublishServices(com.quavanex.catjsystem.CATSession iSession)
 		{
-			if (mon.isTracing(1))
+			if (mon.isTracing(com.quavanex.catjsystem.catjsymonitor.CATIMonitor_Fields.M_kGeneralTrace))
 				mon.traceText("InternalServerManager.unpublishServices");
 			java.util.List serviceIds = new java.util.ArrayList();
 			java.util.Map descriptors = com.quavanex.catjwsinfra.ServiceDescriptor.readDescriptors();
@@ -327,7 +327,7 @@ namespace com.quavanex.catjwsinfra
 				serviceIds.toArray((System.Object[]) services);
 				removeServices(iSession, services);
 			}
-			else if (mon.isTracing(1))
+			else if (mon.isTracing(com.quavanex.catjsystem.catjsymonitor.CATIMonitor_Fields.M_kGeneralTrace))
 				mon.traceText("Nothing to unpublish");
 		}
 		/// <summary> This method unpublishes the Java SSO web services.
@@ -338,7 +338,7 @@ namespace com.quavanex.catjwsinfra
 		[com.ms.vjsharp.cor.JavaThrownExceptions("1;com/quavanex/catjwsinfra/CATServiceException;")]
 		public static void unpublishSSOWebServices(com.quavanex.catjsystem.CATSession iSession)
 		{
-			if (mon.isTracing(1))
+			if (mon.isTracing(com.quavanex.catjsystem.catjsymonitor.CATIMonitor_Fields.M_kGeneralTrace))
 				mon.traceText("InternalServerManager.unpublishSSOWebServices");
 			// Descriptors are looked up or built the same way as in publishSSOWebServices, so
 			// withdrawal passes the same load checks.
@@ -436,7 +436,7 @@ namespace com.quavanex.catjwsinfra
 				}
 				catch (System.Exception)
 				{
-					if (mon.isTracing(1))
+					if (mon.isTracing(com.quavanex.catjsystem.catjsymonitor.CATIMonitor_Fields.M_kGeneralTrace))
 						mon.traceText(new java.lang.StringBuffer().append("Implementation of ").append(descriptor.getId()).append(" cannot be instantiated; skipped").ToString());
 					okToPublish = false;
 				}
@@ -486,13 +486,13 @@ namespace com.quavanex.catjwsinfra
 			}
 			catch (java.net.UnknownHostException unknownHost)
 			{
-				if (mon.isTracing(1))
+				if (mon.isTracing(com.quavanex.catjsystem.catjsymonitor.CATIMonitor_Fields.M_kGeneralTrace))
 					mon.traceException("InternalServiceManager", unknownHost);
 			}
 			catch (System.Exception e)
 			{
 				java.lang.Throwable throwable = com.ms.vjsharp.lang.ThrowableWrapper.wrapThrowable(e);
-				if (mon.isTracing(1))
+				if (mon.isTracing(com.quavanex.catjsystem.catjsymonitor.CATIMonitor_Fields.M_kGeneralTrace))
 					mon.traceException("InternalServiceManager", throwable);
 			}
 			//
@@ -557,7 +557,7 @@ namespace com.quavanex.catjwsinfra
 			{
 				// Null means no header is supplied for this challenge.
 				System.String[] result = null;
-				if (com.quavanex.catjwsinfra.InternalServiceManager.mon.isTracing(1))
+				if (com.quavanex.catjwsinfra.InternalServiceManager.mon.isTracing(com.quavanex.catjsystem.catjsymonitor.CATIMonitor_Fields.M_kGeneralTrace))
 				{
 					com.quavanex.catjwsinfra.InternalServiceManager.mon.traceEntry("InternalServerManager.login", new System.Object[] { header });
 				}
@@ -601,12 +601,12 @@ namespace com.quavanex.catjwsinfra
 						}
 						catch (com.quavanex.catjsystem.catjsysetting.CATSettingException settingException)
 						{
-							if (com.quavanex.catjwsinfra.InternalServiceManager.mon.isTracing(1))
+							if (com.quavanex.catjwsinfra.InternalServiceManager.mon.isTracing(com.quavanex.catjsystem.catjsymonitor.CATIMonitor_Fields.M_kGeneralTrace))
 								com.quavanex.catjwsinfra.InternalServiceManager.mon.traceException("InternalServerManager.login", settingException);
 						}
 					}
 				}
-				if (com.quavanex.catjwsinfra.InternalServiceManager.mon.isTracing(1))
+				if (com.quavanex.catjwsinfra.InternalServiceManager.mon.isTracing(com.quavanex.catjsystem.catjsymonitor.CATIMonitor_Fields.M_kGeneralTrace))
 					com.quavanex.catjwsinfra.InternalServiceManager.mon.traceExit("InternalServerManager.login", (System.Object) (result != null?"Authorization: Basic ****":null));
 				return result;
 			}
@@ -622,7 +622,7 @@ namespace com.quavanex.catjwsinfra
 			public virtual System.String[] proxyLogin(System.String header)
 			{
 				System.String[] result = null;
-				if (com.quavanex.catjwsinfra.InternalServiceManager.mon.isTracing(1))
+				if (com.quavanex.catjwsinfra.InternalServiceManager.mon.isTracing(com.quavanex.catjsystem.catjsymonitor.CATIMonitor_Fields.M_kGeneralTrace))
 				{
 					com.quavanex.catjwsinfra.InternalServiceManager.mon.traceEntry("InternalServerManager.proxyLogin", new System.Object[] { header });
 				}
@@ -665,12 +665,12 @@ namespace com.quavanex.catjwsinfra
 						}
 						catch (com.quavanex.catjsystem.catjsysetting.CATSettingException settingException)
 						{
-							if (com.quavanex.catjwsinfra.InternalServiceManager.mon.isTracing(1))
+							if (com.quavanex.catjwsinfra.InternalServiceManager.mon.isTracing(com.quavanex.catjsystem.catjsymonitor.CATIMonitor_Fields.M_kGeneralTrace))
 								com.quavanex.catjwsinfra.InternalServiceManager.mon.traceException("InternalServerManager.login", settingException);
 						}
 					}
 				}
-				if (com.quavanex.catjwsinfra.InternalServiceManager.mon.isTracing(1))
+				if (com.quavanex.catjwsinfra.InternalServiceManager.mon.isTracing(com.quavanex.catjsystem.catjsymonitor.CATIMonitor_Fields.M_kGeneralTrace))
 					com.quavanex.catjwsinfra.InternalServiceManager.mon.traceExit("InternalServerManager.proxyLogin", (System.Object) (result != null?"Proxy-Authorization: Basic ****":null));
 				return result;
 			}

@@ -21,7 +21,7 @@ namespace com.quavanex.catjwsinfra {
         /// </exception>
         public virtual void addServices(ServiceInfo[] services) {
             // The trace is written at level 1 before the call is delegated.
-            if (mon.isTracing(1)) mon.traceText("ServiceDirectoryRedirector.addServices");
+            if (mon.isTracing(CATIMonitor_Fields.M_kGeneralTrace)) mon.traceText("ServiceDirectoryRedirector.addServices");
             // The target is fetched from the manager on every call, never cached, so a replacement
             // directory is picked up at once.
             ((CATServiceManagerBase)CATServiceManager.getInstance()).getServiceDirectory().addServices(services);
@@ -37,7 +37,7 @@ namespace com.quavanex.catjwsinfra {
         /// Thrown when a runtime exception occurrs.
         /// </exception>
         public virtual ServiceInfo queryService(String serviceId) {
-            if (mon.isTracing(1)) mon.traceText("ServiceDirectoryRedirector.queryService");
+            if (mon.isTracing(CATIMonitor_Fields.M_kGeneralTrace)) mon.traceText("ServiceDirectoryRedirector.queryService");
             // A missing service gives back the manager directory's own null result unchanged.
             return ((CATServiceManagerBase)CATServiceManager.getInstance()).getServiceDirectory().queryService(serviceId);
         }
@@ -53,7 +53,7 @@ namespace com.quavanex.catjwsinfra {
         /// Thrown when a runtime exception occurrs.
         /// </exception>
         public virtual ServiceInfo[] queryServices(CategorizationInfo[] categorizations) {
-            if (mon.isTracing(1)) mon.traceText("ServiceDirectoryRedirector.queryServices");
+            if (mon.isTracing(CATIMonitor_Fields.M_kGeneralTrace)) mon.traceText("ServiceDirectoryRedirector.queryServices");
             // Exceptions from the manager's directory pass through with nothing caught here.
             return ((CATServiceManagerBase)CATServiceManager.getInstance()).getServiceDirectory().queryServices(categorizations);
         }
@@ -66,7 +66,7 @@ namespace com.quavanex.catjwsinfra {
         /// Thrown when a runtime exception occurrs.
         /// </exception>
         public virtual void removeServices(String[] serviceIds) {
-            if (mon.isTracing(1)) mon.traceText("ServiceDirectoryRedirector.removeServices");
+            if (mon.isTracing(CATIMonitor_Fields.M_kGeneralTrace)) mon.traceText("ServiceDirectoryRedirector.removeServices");
             // The ids are forwarded as given, so checking for unknown or duplicate ids is left to
             // the target directory.
             ((CATServiceManagerBase)CATServiceManager.getInstance()).getServiceDirectory().removeServices(serviceIds);

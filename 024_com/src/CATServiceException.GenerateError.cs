@@ -18,7 +18,7 @@ namespace com.quavanex.catjwsinfra
 			for (int i = 0; iArgs != null && i < iArgs.Length; i++)
 				text.append(" /p" + (i + 1));
 			_errorMessage = formatMessage(text.ToString(), iArgs);
-			if (_monitor != null && _monitor.isTracing(1))
+			if (_monitor != null && _monitor.isTracing(com.quavanex.catjsystem.catjsymonitor.CATIMonitor_Fields.M_kGeneralTrace))
 				_monitor.traceText("CATServiceException: " + _errorMessage);
 		}
 	}

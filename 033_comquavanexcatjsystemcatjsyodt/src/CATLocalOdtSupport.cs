@@ -74,7 +74,7 @@ namespace com.quavanex.catjsystem.catjsyodt
 			CATIMonitor mon = CATMonitorManager.get(iTraceName);
 			// Tracing is switched on only when level 1 is not already active, so repeated calls do
 			// nothing more.
-			if (mon.isTracing(1) == false)
+			if (mon.isTracing(CATIMonitor_Fields.M_kGeneralTrace) == false)
 			{
 				CATMonitorManager.activateTrace(iTraceName, true);
 			}

@@ -25,7 +25,7 @@ namespace com.quavanex.catjwsinfra.catjwsicppdispatcher
 		{
 			_beginServiceTime = java.lang.System.currentTimeMillis();
 			_endServiceTime = 0;
-			if (_monitor.isTracing(1))
+			if (_monitor.isTracing(CATIMonitor_Fields.M_kGeneralTrace))
 				_monitor.traceText("RemoteConnection.beginService " + _curname + " " + _beginServiceTime);
 		}
 		public virtual void  endService()
@@ -33,7 +33,7 @@ namespace com.quavanex.catjwsinfra.catjwsicppdispatcher
 			_endServiceTime = java.lang.System.currentTimeMillis();
 			_nbRequest++;
 			_totalServiceTime += _endServiceTime - _beginServiceTime;
-			if (_monitor.isTracing(1))
+			if (_monitor.isTracing(CATIMonitor_Fields.M_kGeneralTrace))
 				_monitor.traceText("RemoteConnection.endService " + _curname + " numberOfRequest " + _nbRequest + " totalserviceTime " + _totalServiceTime);
 		}
 		public virtual long getMeanServiceTime()
@@ -62,7 +62,7 @@ namespace com.quavanex.catjwsinfra.catjwsicppdispatcher
 		public virtual void  setSocket(java.net.Socket socket)
 		{
 			_socket = socket;
-			if (_monitor.isTracing(1))
+			if (_monitor.isTracing(CATIMonitor_Fields.M_kGeneralTrace))
 				_monitor.traceText("Waking up remote connection...");
 			// Wakes a thread waiting on this connection for its socket to be assigned.
 			System.Threading.Monitor.Pulse(this);
@@ -84,7 +84,7 @@ namespace com.quavanex.catjwsinfra.catjwsicppdispatcher
 				if (_socket == null)
 				{
 					mngr.removeWaitingConnection(this);
-					if (_monitor.isTracing(1))
+					if (_monitor.isTracing(CATIMonitor_Fields.M_kGeneralTrace))
 						_monitor.traceText("RemoteConnection.init: no connection from " + _host);
 					return false;
 				}
@@ -113,7 +113,7 @@ namespace com.quavanex.catjwsinfra.catjwsicppdispatcher
 			}
 			catch (System.Exception e)
 			{
-				if (_monitor.isTracing(1))
+				if (_monitor.isTracing(CATIMonitor_Fields.M_kGeneralTrace))
 					_monitor.traceException("RemoteConnection close", com.ms.vjsharp.lang.ThrowableWrapper.wrapThrowable(e));
 			}
 		}
@@ -142,7 +142,7 @@ namespace com.quavanex.catjwsinfra.catjwsicppdispatcher
 				if (_socket == null)
 				{
 					System.Threading.Monitor.Pulse(this);
-					if (_monitor.isTracing(1))
+					if (_monitor.isTracing(CATIMonitor_Fields.M_kGeneralTrace))
 						_monitor.traceText("RemoteConnection.init TimeOut");
 				}
 				else if (!_isDead)
@@ -151,7 +151,7 @@ namespace com.quavanex.catjwsinfra.catjwsicppdispatcher
 					{
 						try
 						{
-							if (_monitor.isTracing(1))
+							if (_monitor.isTracing(CATIMonitor_Fields.M_kGeneralTrace))
 								_monitor.traceText("RemoteConnection : renew connection");
 							// While idle, a single byte 84 is written as a keep-alive so that a
 							// dead peer surfaces as an IOException.
@@ -160,7 +160,7 @@ namespace com.quavanex.catjwsinfra.catjwsicppdispatcher
 						}
 						catch (java.io.IOException e)
 						{
-							if (_monitor.isTracing(1))
+							if (_monitor.isTracing(CATIMonitor_Fields.M_kGeneralTrace))
 								_monitor.traceException("Unexpected error", e);
 							_isDead = true;
 							com.quavanex.catjwsinfra.catjwsicppdispatcher.RemoteConnectionManager.getInstance()._pool.deleteRemoteConnection(_ssokey, this);
@@ -185,7 +185,7 @@ namespace com.quavanex.catjwsinfra.catjwsicppdispatcher
 		}
 		public virtual void  close(com.quavanex.catjsystem.CATSession iSession)
 		{
-			if (_monitor.isTracing(1))
+			if (_monitor.isTracing(CATIMonitor_Fields.M_kGeneralTrace))
 				_monitor.traceText("RemoteConnection close");
 			com.quavanex.catjwsinfra.catjwsicppdispatcher.RemoteConnectionManager.getInstance()._pool.deleteRemoteConnection(_ssokey, this);
 		}
@@ -195,7 +195,7 @@ namespace com.quavanex.catjwsinfra.catjwsicppdispatcher
 			// timer are registered only once.
 			if (_ssokey == null)
 			{
-				if (_monitor.isTracing(1))
+				if (_monitor.isTracing(CATIMonitor_Fields.M_kGeneralTrace))
 					_monitor.traceText("RemoteConnection setSSOKey");
 				_ssokey = ssokey;
 				_session = CATSession.getCurrentSession();

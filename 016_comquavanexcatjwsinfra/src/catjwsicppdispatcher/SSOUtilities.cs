@@ -52,7 +52,7 @@ namespace com.quavanex.catjwsinfra.catjwsicppdispatcher
 			}
 			catch (System.Exception e)
 			{
-				if (_monitor.isTracing(1))
+				if (_monitor.isTracing(CATIMonitor_Fields.M_kGeneralTrace))
 				{
 					StringWriter stringWriter = new StringWriter();
 					global::com.ms.vjsharp.lang.ThrowableWrapper.wrapThrowable(e).printStackTrace(new PrintWriter(stringWriter));
@@ -79,7 +79,7 @@ namespace com.quavanex.catjwsinfra.catjwsicppdispatcher
 				catch (System.Exception ex)
 				{
 					Throwable throwable = global::com.ms.vjsharp.lang.ThrowableWrapper.wrapThrowable(ex);
-					if (SSOUtilities._monitor.isTracing(1))
+					if (SSOUtilities._monitor.isTracing(CATIMonitor_Fields.M_kGeneralTrace))
 					{
 						StringWriter stringWriter = new StringWriter();
 						PrintWriter pw = new PrintWriter(stringWriter);
@@ -108,7 +108,7 @@ namespace com.quavanex.catjwsinfra.catjwsicppdispatcher
 				catch (System.Exception ex)
 				{
 					Throwable throwable = global::com.ms.vjsharp.lang.ThrowableWrapper.wrapThrowable(ex);
-					if (SSOUtilities._monitor.isTracing(1))
+					if (SSOUtilities._monitor.isTracing(CATIMonitor_Fields.M_kGeneralTrace))
 					{
 						StringWriter stringWriter = new StringWriter();
 						PrintWriter pw = new PrintWriter(stringWriter);
@@ -141,7 +141,7 @@ namespace com.quavanex.catjwsinfra.catjwsicppdispatcher
 					value
 				});
 				// The value is masked as "***" so the secret never reaches the trace.
-				if (SSOUtilities._monitor.isTracing(1))
+				if (SSOUtilities._monitor.isTracing(CATIMonitor_Fields.M_kGeneralTrace))
 				  SSOUtilities._monitor.traceText(new StringBuffer().append("setAuthenticationCredential(SSOCredential, ").append("***").append(")").ToString());
 				// Stored only after name and value are set; any earlier failure skips the store.
 				SSOUtilities._setAuthenticationCredential.invoke(SSOUtilities._ssoClient, new object[1]
@@ -152,7 +152,7 @@ namespace com.quavanex.catjwsinfra.catjwsicppdispatcher
 			catch (System.Exception ex)
 			{
 				Throwable throwable = global::com.ms.vjsharp.lang.ThrowableWrapper.wrapThrowable(ex);
-				if (SSOUtilities._monitor.isTracing(1))
+				if (SSOUtilities._monitor.isTracing(CATIMonitor_Fields.M_kGeneralTrace))
 				{
 					StringWriter stringWriter = new StringWriter();
 					PrintWriter pw = new PrintWriter(stringWriter);
@@ -184,7 +184,7 @@ namespace com.quavanex.catjwsinfra.catjwsicppdispatcher
 				catch (System.Exception ex)
 				{
 					Throwable throwable = global::com.ms.vjsharp.lang.ThrowableWrapper.wrapThrowable(ex);
-					if (SSOUtilities._monitor.isTracing(1))
+					if (SSOUtilities._monitor.isTracing(CATIMonitor_Fields.M_kGeneralTrace))
 					{
 						StringWriter stringWriter = new StringWriter();
 						PrintWriter pw = new PrintWriter(stringWriter);
@@ -226,7 +226,7 @@ namespace com.quavanex.catjwsinfra.catjwsicppdispatcher
 				catch (System.Exception ex)
 				{
 					Throwable throwable = global::com.ms.vjsharp.lang.ThrowableWrapper.wrapThrowable(ex);
-					if (SSOUtilities._monitor.isTracing(1))
+					if (SSOUtilities._monitor.isTracing(CATIMonitor_Fields.M_kGeneralTrace))
 					{
 						StringWriter stringWriter = new StringWriter();
 						PrintWriter pw = new PrintWriter(stringWriter);

@@ -14,7 +14,7 @@ namespace com.quavanex.catjwsinfra.directory.impl
 		/// <summary> Registers the services, replacing any earlier registration of the same ids. </summary>
 		public virtual void addServices(ServiceInfo[] services)
 		{
-			if (mon.isTracing(1))
+			if (mon.isTracing(com.quavanex.catjsystem.catjsymonitor.CATIMonitor_Fields.M_kGeneralTrace))
 				mon.traceText("addServices " + dump(services));
 			check(services);
 			if (services == null || services.Length == 0)
@@ -40,7 +40,7 @@ namespace com.quavanex.catjwsinfra.directory.impl
 		/// </summary>
 		public virtual ServiceInfo[] queryServices(CategorizationInfo[] categorizations)
 		{
-			if (mon.isTracing(1))
+			if (mon.isTracing(com.quavanex.catjsystem.catjsymonitor.CATIMonitor_Fields.M_kGeneralTrace))
 				mon.traceText("queryServices " + dump(categorizations));
 			CATConnection connection = getConnection();
 			java.util.Vector rows = connection.select(_serviceTable, null, null);
@@ -60,7 +60,7 @@ namespace com.quavanex.catjwsinfra.directory.impl
 			releaseConnection(connection);
 			ServiceInfo[] services = new ServiceInfo[result.size()];
 			result.copyInto(services);
-			if (mon.isTracing(1))
+			if (mon.isTracing(com.quavanex.catjsystem.catjsymonitor.CATIMonitor_Fields.M_kGeneralTrace))
 				mon.traceText("queryServices return " + dump(services));
 			return services;
 		}

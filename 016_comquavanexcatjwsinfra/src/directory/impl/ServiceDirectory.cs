@@ -65,12 +65,12 @@ namespace com.quavanex.catjwsinfra.directory.impl
 		{
 			// The trace level 1 check is done first so the dump string is built only when tracing
 			// is on.
-			if (mon.isTracing(1))
+			if (mon.isTracing(com.quavanex.catjsystem.catjsymonitor.CATIMonitor_Fields.M_kGeneralTrace))
 				mon.traceText("queryService " + serviceName);
 			System.String[] fieldNames = new System.String[]{SERVICE};
 			System.String[] fieldValues = new System.String[]{serviceName};
 			ServiceInfo service = getServiceInfo(fieldNames, fieldValues);
-			if (mon.isTracing(1))
+			if (mon.isTracing(com.quavanex.catjsystem.catjsymonitor.CATIMonitor_Fields.M_kGeneralTrace))
 				mon.traceText("queryService return " + dump(new ServiceInfo[]{service}));
 			return service;
 		}
@@ -82,7 +82,7 @@ namespace com.quavanex.catjwsinfra.directory.impl
 		/// <throws>  com.quavanex.catjwsinfra.CATServiceException </throws>
 		public virtual void  removeServices(System.String[] serviceIds)
 		{
-			if (mon.isTracing(1))
+			if (mon.isTracing(com.quavanex.catjsystem.catjsymonitor.CATIMonitor_Fields.M_kGeneralTrace))
 				mon.traceText("removeServices " + dump(serviceIds));
 			// A null or empty list returns before a database connection is opened.
 			if (serviceIds == null || serviceIds.Length == 0)
@@ -252,7 +252,7 @@ namespace com.quavanex.catjwsinfra.directory.impl
 			{
 				// Any other failure leaves alive false and is traced only.
 				java.lang.Throwable e = com.ms.vjsharp.lang.ThrowableWrapper.wrapThrowable(t);
-				if (mon.isTracing(1))
+				if (mon.isTracing(com.quavanex.catjsystem.catjsymonitor.CATIMonitor_Fields.M_kGeneralTrace))
 					mon.traceException("Error caught while pinging service", e);
 			}
 			return this.alive;
@@ -322,7 +322,7 @@ namespace com.quavanex.catjwsinfra.directory.impl
 				}
 				catch (java.io.IOException e)
 				{
-					if (ServiceDirectory.mon.isTracing(1))
+					if (ServiceDirectory.mon.isTracing(com.quavanex.catjsystem.catjsymonitor.CATIMonitor_Fields.M_kGeneralTrace))
 						ServiceDirectory.mon.traceException("Error caught while pinging service", e);
 				}
 			}
