@@ -2,8 +2,8 @@ using com.quavanex.catjsystem.catjsymonitor;
 using com.quavanex.catjsystem.catjsyenv;
 using com.ms.vjsharp.lang;
 
-// The members the conversion left out of the ODT starters and their helpers, written from their
-// callers in this folder (CATOdtStarter.main, CATOdtInitManager.initOdt, CATPureCoverage,
+// Members of the ODT starters and their helpers that their callers in this folder use
+// (CATOdtStarter.main, CATOdtInitManager.initOdt, CATPureCoverage,
 // CATRemoteOdtSupportProxy's request threads and constants).
 namespace com.quavanex.catjsystem.catjsyodt
 {
