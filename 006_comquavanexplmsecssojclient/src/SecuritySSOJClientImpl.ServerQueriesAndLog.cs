@@ -1,6 +1,6 @@
-// The members of SecuritySSOJClientImpl that the conversion left out, written from their callers in
-// SecuritySSOJClientImpl.cs (getLogContentProvider, sendLog, getDefaultInstanceName) and from the interfaces it
-// implements (022 SecuritySSOIJClient, catjsyhttp.ISerializable).
+// The members of SecuritySSOJClientImpl that its callers in SecuritySSOJClientImpl.cs use (getLogContentProvider,
+// sendLog, getDefaultInstanceName), and those of the interfaces it implements (022 SecuritySSOIJClient,
+// catjsyhttp.ISerializable).
 using com.quavanex.plmsecssobase;
 using com.quavanex.plmsecssoserver.plmsessosrvinterfaces;
 using com.quavanex.catjwsinfra;

@@ -1,5 +1,5 @@
-// The member of SecuritySSOClientLogProvider that the conversion left out, written from its callers
-// (onAuthenticationSuccess/onAuthenticationFailure append it last, after the user line).
+// The member of SecuritySSOClientLogProvider that its callers use (onAuthenticationSuccess/onAuthenticationFailure
+// append it last, after the user line).
 namespace com.quavanex.plmsecssobase
 {
 	public partial class SecuritySSOClientLogProvider

@@ -4,7 +4,7 @@ using java.util;
 
 namespace com.quavanex.catjsystem.catjsymonitor
 {
-	// the member the conversion left out of CATMonitorManager, written from executeCommand and sendMonitorInfos
+	// the member of CATMonitorManager that executeCommand and sendMonitorInfos use
 	public partial class CATMonitorManager
 	{
 		// "SET " + groups of "name trace level counting debugging", the layout sendMonitorInfos writes

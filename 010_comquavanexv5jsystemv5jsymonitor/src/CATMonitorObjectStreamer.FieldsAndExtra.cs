@@ -3,7 +3,7 @@ using System.Reflection;
 
 namespace com.quavanex.catjsystem.catjsymonitor
 {
-	// the members the conversion left out of CATMonitorObjectStreamer, written from stream/streamObject
+	// the members of CATMonitorObjectStreamer that stream/streamObject use
 	public partial class CATMonitorObjectStreamer
 	{
 		// a short text shown beside an expandable value: the value itself for strings and boxed values

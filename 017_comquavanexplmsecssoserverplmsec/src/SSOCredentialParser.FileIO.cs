@@ -1,6 +1,6 @@
 // The reading and writing of the credential, credential set and SSO log files: the members of the
-// classes of SSOCredentialParser.cs that the conversion left out, written from their callers
-// in that file (loadCredentials, writeCredentials, saveLogData) and from 018 (CATServlet.request).
+// classes of SSOCredentialParser.cs that their callers in that file use (loadCredentials, writeCredentials,
+// saveLogData), and 018 (CATServlet.request).
 using java.util;
 using java.io;
 using com.quavanex.plmsecssobase;

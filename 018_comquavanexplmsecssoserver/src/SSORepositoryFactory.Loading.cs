@@ -1,5 +1,5 @@
-// The loading code of SSORepositoryFactory that the conversion left out, written from its fields
-// (ssoProp, the key constants, _ssoClientFileLocation) and from the SSO server (017 SSOServerImpl).
+// The loading code of SSORepositoryFactory: it fills its fields (ssoProp, the key constants,
+// _ssoClientFileLocation) for the SSO server (017 SSOServerImpl).
 using com.quavanex.plmsecssoserver.plmsessosrvinterfaces;
 
 namespace com.quavanex.plmsecssoserver

@@ -1,7 +1,7 @@
 namespace com.quavanex.catjsystem.catjsyscriptengine
 {
-	// The members the conversion left out of CATScriptInterpretor, written from their callers in
-	// CATScriptInterpretor.cs and from CATScriptWriter, which writes what this reads.
+	// The members of CATScriptInterpretor that their callers in CATScriptInterpretor.cs use; they read
+	// what CATScriptWriter writes.
 	public partial class CATScriptInterpretor
 	{
 		// the script's characters, decoded with the default charset CATScriptWriter writes in

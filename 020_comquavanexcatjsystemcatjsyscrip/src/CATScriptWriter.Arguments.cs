@@ -1,7 +1,7 @@
 namespace com.quavanex.catjsystem.catjsyscriptengine
 {
-	// The member the conversion left out of CATScriptWriter, written from serializeFunction and
-	// from what CATScriptInterpretor reads back.
+	// The member of CATScriptWriter that serializeFunction uses; it writes what CATScriptInterpretor
+	// reads back.
 	public partial class CATScriptWriter
 	{
 		/**

@@ -1,5 +1,5 @@
-// The helper of IPDPPRServicesIPD that the conversion left out (setBdoAttributesFromInstance calls it),
-// written from that caller and setBdoAttributes.
+// The helper of IPDPPRServicesIPD that setBdoAttributesFromInstance calls, beside
+// setBdoAttributes.
 using System;
 using com.quavanex.catjsystem.catjsyreplica;
 using com.quavanex.selveto.ipdif;

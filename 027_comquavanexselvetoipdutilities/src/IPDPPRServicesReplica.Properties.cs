@@ -1,5 +1,5 @@
-// The half of IPDPPRServicesReplica that the conversion left out (addObject, addRelatedObject, 044
-// queryObjectsInternal/expandObjectInternal call getProperties), written from those callers.
+// The half of IPDPPRServicesReplica that addObject, addRelatedObject and 044
+// queryObjectsInternal/expandObjectInternal call (getProperties).
 using System;
 using com.quavanex.catjsystem.catjsyreplica;
 using com.quavanex.selveto.ipdif;

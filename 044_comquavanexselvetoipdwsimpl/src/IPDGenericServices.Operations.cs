@@ -1,5 +1,5 @@
-// The 16 operations of IPPRGenericServices2 that the conversion left out of IPDGenericServices, written
-// as the operations beside them (connector from the session, profiler measurement, PPR exceptions sent as
+// The 16 operations of IPPRGenericServices2 in IPDGenericServices, in the form of
+// the operations beside them (connector from the session, profiler measurement, PPR exceptions sent as
 // CATServiceException) over the helpers of IPDPPRServicesImpl and 027.
 using System;
 

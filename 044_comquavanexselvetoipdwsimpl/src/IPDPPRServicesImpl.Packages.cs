@@ -1,5 +1,5 @@
-// The two helpers of IPDPPRServicesImpl that the conversion left out (IPDGenericServices.getPackagesDefinition
-// and expandObjectJob call them), written from their callers and the helpers beside them.
+// The two helpers of IPDPPRServicesImpl that IPDGenericServices.getPackagesDefinition
+// and expandObjectJob call.
 namespace com.quavanex.selveto.ipdwsimpl {
     public partial class IPDPPRServicesImpl {
         /// <summary>
