@@ -146,7 +146,7 @@ namespace com.quavanex.selveto.ipdwsimpl
                 IPDInstance[] instances = container.getAllIPDInstances("");
                 java.util.Vector created = new java.util.Vector();
                 status = Constants.STATUS_OK;
-                for (int i = 0; i < instances.Length && (object)status == (object)Constants.STATUS_OK; i++)
+                for (int i = 0; i < instances.Length && status == Constants.STATUS_OK; i++)
                 {
                     if (!container.hasAttribute(instances[i].getClassDef().getName(), WSArgConstants.ATTRIBUTE_FATHERID)
                         || string.IsNullOrEmpty((string)container.getValue(instances[i], WSArgConstants.ATTRIBUTE_FATHERID)))

@@ -36,7 +36,7 @@ namespace com.quavanex.selveto.ipdwsimpl {
         /// without such a condition every object is kept.
         /// </summary>
         public static java.util.Enumeration filterForProject(java.util.Enumeration iObjects, com.quavanex.selveto.ipdutilities.IPDSelectParser selparser) {
-            string condition = selparser == null ? null : (string)selparser.extractSimpleProperties().get((object)"ergoproject");
+            string condition = selparser == null ? null : (string)selparser.extractSimpleProperties().get("ergoproject");
             if (condition == null) return iObjects;
             string projectId = condition.TrimStart('=').Trim().Trim('\'');
             java.util.Vector kept = new java.util.Vector();

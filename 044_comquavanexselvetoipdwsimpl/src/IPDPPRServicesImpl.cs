@@ -13,12 +13,12 @@ namespace com.quavanex.selveto.ipdwsimpl {
             com.quavanex.pprgenericws.Status status = com.quavanex.selveto.ipdutilities.Constants.STATUS_OK;
             // An existing replica is reused, so that calls made in a row from getObjectsInternal
             // add to one result.
-            if ((object)oResults.getValue() == null) oResults.setValue(new com.quavanex.catjsystem.catjsyreplica.Replica(""));
+            if (oResults.getValue() == null) oResults.setValue(new com.quavanex.catjsystem.catjsyreplica.Replica(""));
             com.quavanex.selveto.pprwebbrowser.ipd.IPDReplica replica = new com.quavanex.selveto.pprwebbrowser.ipd.IPDReplica(oResults.getValue());
             java.util.Vector objects = new java.util.Vector();
             try {
                 com.quavanex.selveto.ipdif.IPDBaseDataObject found = ipdConnector.findBdoById(iObjectIdentifier);
-                objects.addElement((object)found);
+                objects.addElement(found);
             } catch (com.quavanex.selveto.pprwebbrowser.exception.PPRIPDObjectNotFoundException) {
                 string identifier = com.ms.vjsharp.lang.StringImpl.createString(iObjectIdentifier.getIdentifier());
                 java.util.StringTokenizer tokens = new java.util.StringTokenizer(identifier, "@");
@@ -28,7 +28,7 @@ namespace com.quavanex.selveto.ipdwsimpl {
                 if (2 < tokens.countTokens()) com.quavanex.selveto.ipdutilities.IPDPPRServicesReplica.addFolder(ipdConnector, identifier, selparser, replica); else if (1 < tokens.countTokens()) {
                     string objectId = (string)tokens.nextElement();
                     com.quavanex.selveto.ipdif.IPDBaseDataObject owner = ipdConnector.findBdoById(objectId);
-                    objects.addElement((object)owner);
+                    objects.addElement(owner);
                 } else {
                     java.util.Enumeration vpmObjects = null;
                     if (com.ms.vjsharp.lang.StringImpl.startsWith(identifier, "+")) vpmObjects = ipdConnector.findBdoEnumByVpmInstanceId(ipdConnector.getQuery(), identifier); else vpmObjects = ipdConnector.findBdoEnumByVpmId(ipdConnector.getQuery(), identifier);
@@ -37,7 +37,7 @@ namespace com.quavanex.selveto.ipdwsimpl {
                         // to the caller.
                         throw;
                     }
-                    while (vpmObjects.hasMoreElements()) objects.addElement((object)vpmObjects.nextElement());
+                    while (vpmObjects.hasMoreElements()) objects.addElement(vpmObjects.nextElement());
                 }
             }
             java.util.Enumeration elements = objects.elements();
@@ -58,7 +58,7 @@ namespace com.quavanex.selveto.ipdwsimpl {
             for (int index = 0; index < iIdentifiers.Length; index++) {
                 status = getObjectInternal(ipdConnector, iIdentifiers[index], selparser, oResults);
                 // Status values are compared by reference against the shared constant.
-                if ((object)status != (object)com.quavanex.selveto.ipdutilities.Constants.STATUS_OK) {
+                if (status != com.quavanex.selveto.ipdutilities.Constants.STATUS_OK) {
                     oResults.setValue((com.quavanex.catjsystem.catjsyreplica.Replica)null);
                     break;
                 }
@@ -76,12 +76,12 @@ namespace com.quavanex.selveto.ipdwsimpl {
             string selectValue = iSelectExpression.getValue();
             oResults.setValue(new com.quavanex.catjsystem.catjsyreplica.Replica("QUERY_OBJECTS"));
             com.quavanex.selveto.pprwebbrowser.ipd.IPDReplica replica = new com.quavanex.selveto.pprwebbrowser.ipd.IPDReplica(oResults.getValue());
-            if (com.ms.vjsharp.lang.StringImpl.equals(selectValue, (object)"GET_PROJECT_LIST")) {
+            if (com.ms.vjsharp.lang.StringImpl.equals(selectValue, "GET_PROJECT_LIST")) {
                 com.quavanex.catjsystem.catjsyreplica.ClassDef listClassDef = com.quavanex.selveto.ipdutilities.IPDPPRServicesReplica.getBasicObjectClassDef(replica, "GET_PROJECT_LIST");
                 com.quavanex.selveto.ipdif.IPDBaseDataObject projectRoot = ipdConnector.getProjectRoot();
                 com.quavanex.selveto.ipdutilities.IPDPPRServicesReplica.getChildrenAsBasicObjects(ipdConnector, replica, projectRoot, listClassDef, ipdTypeCache);
                 status = com.quavanex.selveto.ipdutilities.Constants.STATUS_OK;
-            } else if (com.ms.vjsharp.lang.StringImpl.equals(selectValue, (object)"GET_PROJECT_ROOT")) {
+            } else if (com.ms.vjsharp.lang.StringImpl.equals(selectValue, "GET_PROJECT_ROOT")) {
                 com.quavanex.catjsystem.catjsyreplica.ClassDef rootClassDef = com.quavanex.selveto.ipdutilities.IPDPPRServicesReplica.getBasicObjectClassDef(replica, "GET_PROJECT_ROOT");
                 com.quavanex.selveto.ipdif.IPDBaseDataObject projectRoot = ipdConnector.getProjectRoot();
                 com.quavanex.selveto.ipdutilities.IPDPPRServicesReplica.getProperties(ipdConnector, replica, projectRoot, rootClassDef);
@@ -89,14 +89,14 @@ namespace com.quavanex.selveto.ipdwsimpl {
             } else {
                 com.quavanex.selveto.ipdutilities.IPDSelectParser parser = new com.quavanex.selveto.ipdutilities.IPDSelectParser(ipdConnector, ipdTypeCache, iSelectExpression);
                 java.util.Hashtable conditions = parser.preprocessConditions();
-                _trace.println(new java.lang.StringBuffer().append("Preprocessed query: ").append(conditions.get((object)"STR0")).ToString());
+                _trace.println(new java.lang.StringBuffer().append("Preprocessed query: ").append(conditions.get("STR0")).ToString());
                 java.util.Enumeration results = null;
                 com.quavanex.selveto.ipdif.IPDQuery query;
                 string[] types;
                 int typeIndex;
                 types = parser.extractTypesArray();
                 // The compiled query names the searched type under "entity" (IPDConnector.queryObjects).
-                if (types.Length > 0) conditions.put((object)"entity", (object)types[0]);
+                if (types.Length > 0) conditions.put("entity", types[0]);
                 if (com.ms.vjsharp.lang.StringImpl.length(parser.extractWhereClause()) > 0) results = ipdConnector.queryObjects(conditions); else {
                     query = ipdConnector.getNewQuery();
                     query.resetSearch(0);
@@ -111,7 +111,7 @@ namespace com.quavanex.selveto.ipdwsimpl {
                 status = com.quavanex.selveto.ipdutilities.Constants.STATUS_OK;
                 while (results.hasMoreElements()) {
                     com.quavanex.selveto.ipdif.IPDBaseDataObject bdo = (com.quavanex.selveto.ipdif.IPDBaseDataObject)results.nextElement();
-                    if ((object)bdo != null) com.quavanex.selveto.ipdutilities.IPDPPRServicesReplica.addObject(ipdConnector, bdo, parser, resultReplica);
+                    if (bdo != null) com.quavanex.selveto.ipdutilities.IPDPPRServicesReplica.addObject(ipdConnector, bdo, parser, resultReplica);
                 }
             }
             return status;
@@ -180,12 +180,12 @@ namespace com.quavanex.selveto.ipdwsimpl {
                 while (relations.hasMoreElements()) {
                     string relation = relations.nextElement().ToString();
                     string relationAttribute = new java.lang.StringBuffer().append("relation_").append(relation).ToString();
-                    if (com.ms.vjsharp.lang.StringImpl.equals(iDirection.getDirection(), (object)"From")) {
+                    if (com.ms.vjsharp.lang.StringImpl.equals(iDirection.getDirection(), "From")) {
                         relation = inverseRelation(relation);
                         relationAttribute = new java.lang.StringBuffer().append("backrelation_").append(relation).ToString();
                         // Returning here ends the whole call. Any relations after one with no
                         // inverse are skipped, not only the current one.
-                        if ((object)relation == null || com.ms.vjsharp.lang.StringImpl.length(relation) == 0) return status;
+                        if (relation == null || com.ms.vjsharp.lang.StringImpl.length(relation) == 0) return status;
                     }
                     java.util.Vector children = new java.util.Vector();
                     java.util.Vector childInstances = new java.util.Vector();
@@ -200,7 +200,7 @@ namespace com.quavanex.selveto.ipdwsimpl {
                         for (int index = 0; index < childObjects.size(); index++) {
                             com.quavanex.selveto.pprwebbrowser.ipd.IPDInstance childInstance = (com.quavanex.selveto.pprwebbrowser.ipd.IPDInstance)childInstances.elementAt(index);
                             com.quavanex.selveto.ipdif.IPDBaseDataObject childObject = (com.quavanex.selveto.ipdif.IPDBaseDataObject)childObjects.elementAt(index);
-                            if ((object)childObject != null && (object)childInstance != null) expandObjectRecursive(ipdConnector, childInstance, childObject, iRelationName, iDirection, selparser, iRemainingLevels, ioResult);
+                            if (childObject != null && childInstance != null) expandObjectRecursive(ipdConnector, childInstance, childObject, iRelationName, iDirection, selparser, iRemainingLevels, ioResult);
                         }
                     }
                 }
@@ -219,14 +219,14 @@ namespace com.quavanex.selveto.ipdwsimpl {
             // If the same object is already in the result and this relation attribute is already
             // filled, the value is copied instead of expanded again. This keeps an object that is
             // reached twice from being queried and added twice.
-            if ((object)existing != null && ioResult.hasAttribute(((com.quavanex.catjsystem.catjsyreplica.Element)existing.getClassDef()).getName(), iRelattribute) && (object)ioResult.getValue(existing, iRelattribute) != null) {
+            if (existing != null && ioResult.hasAttribute(((com.quavanex.catjsystem.catjsyreplica.Element)existing.getClassDef()).getName(), iRelattribute) && ioResult.getValue(existing, iRelattribute) != null) {
                 com.quavanex.selveto.ipdutilities.IPDPPRServicesReplica.copyValue(ioResult, existing, iStartObjectInstance, iRelattribute);
                 return status;
             } else {
-                if (com.ms.vjsharp.lang.StringImpl.equals(iRelation, (object)"parent-child")) {
+                if (com.ms.vjsharp.lang.StringImpl.equals(iRelation, "parent-child")) {
                     string viewName = "";
                     java.util.Vector childListNames = null;
-                    if ((object)iStartObjectBDO != null) {
+                    if (iStartObjectBDO != null) {
                         // A start id of the form "object@view" carries the view name in its second
                         // token. A plain id leaves viewName empty.
                         java.util.StringTokenizer idTokens = new java.util.StringTokenizer(ioResult.getID(iStartObjectInstance), "@");
@@ -254,11 +254,11 @@ namespace com.quavanex.selveto.ipdwsimpl {
                         // are added as folder instances.
                         if (com.ms.vjsharp.lang.StringImpl.indexOf(childListName, "@") >= 0) {
                             com.quavanex.selveto.pprwebbrowser.ipd.IPDInstance folder = com.quavanex.selveto.ipdutilities.IPDPPRServicesReplica.addFolder(ipdConnector, childListName, selparser, ioResult);
-                            oAllChildren.addElement((object)folder);
+                            oAllChildren.addElement(folder);
                         } else {
                             // For an "archivroot" object, the "worksystemcomponent" list is read
                             // from the "systemelementsroot" children instead.
-                            if (com.ms.vjsharp.lang.StringImpl.equals(childListName, (object)"worksystemcomponent") && com.ms.vjsharp.lang.StringImpl.equals(iStartObjectBDO.getTypeName(), (object)"archivroot")) childListName = "systemelementsroot";
+                            if (com.ms.vjsharp.lang.StringImpl.equals(childListName, "worksystemcomponent") && com.ms.vjsharp.lang.StringImpl.equals(iStartObjectBDO.getTypeName(), "archivroot")) childListName = "systemelementsroot";
                             java.util.Enumeration childObjects = iStartObjectBDO.getChildren(childListName);
                             while (childObjects.hasMoreElements()) {
                                 string childViewName = viewName;
@@ -267,27 +267,27 @@ namespace com.quavanex.selveto.ipdwsimpl {
                                 // Children of these classes are shown in their own explorer view.
                                 // The view name is appended to their id so that a later expansion
                                 // of that child finds it in the first token after "@".
-                                if (com.ms.vjsharp.lang.StringImpl.equals(((com.quavanex.catjsystem.catjsyreplica.Element)childInstance.getClassDef()).getName(), (object)"ergoplantypeset")) childViewName = "ergoexplorer-pts"; else if (com.ms.vjsharp.lang.StringImpl.equals(((com.quavanex.catjsystem.catjsyreplica.Element)childInstance.getClassDef()).getName(), (object)"systemelementsroot")) childViewName = "ergoexplorer-library"; else if (com.ms.vjsharp.lang.StringImpl.equals(((com.quavanex.catjsystem.catjsyreplica.Element)childInstance.getClassDef()).getName(), (object)"ergoplantypeset_wsc")) childViewName = "ergoexplorer-wscpts"; else if (com.ms.vjsharp.lang.StringImpl.equals(((com.quavanex.catjsystem.catjsyreplica.Element)childInstance.getClassDef()).getName(), (object)"ergoplantypewsc")) childViewName = "ergoexplorer-library";
+                                if (com.ms.vjsharp.lang.StringImpl.equals(((com.quavanex.catjsystem.catjsyreplica.Element)childInstance.getClassDef()).getName(), "ergoplantypeset")) childViewName = "ergoexplorer-pts"; else if (com.ms.vjsharp.lang.StringImpl.equals(((com.quavanex.catjsystem.catjsyreplica.Element)childInstance.getClassDef()).getName(), "systemelementsroot")) childViewName = "ergoexplorer-library"; else if (com.ms.vjsharp.lang.StringImpl.equals(((com.quavanex.catjsystem.catjsyreplica.Element)childInstance.getClassDef()).getName(), "ergoplantypeset_wsc")) childViewName = "ergoexplorer-wscpts"; else if (com.ms.vjsharp.lang.StringImpl.equals(((com.quavanex.catjsystem.catjsyreplica.Element)childInstance.getClassDef()).getName(), "ergoplantypewsc")) childViewName = "ergoexplorer-library";
                                 com.quavanex.selveto.ipdutilities.IPDPPRServicesReplica.addRelatedObject(ipdConnector, childObject, childInstance, iDirection, selparser, ioResult, oAllChildrenObjInsts, oAllChildrenObjBDOs);
-                                oAllChildren.addElement((object)childInstance);
+                                oAllChildren.addElement(childInstance);
                                 // The suffix is added only when a view is known and the id does
                                 // not already contain "@". This keeps an id from getting two view
                                 // suffixes.
-                                if (!com.ms.vjsharp.lang.StringImpl.equals(childViewName, (object)"") && com.ms.vjsharp.lang.StringImpl.indexOf(ioResult.getID(childInstance), "@") < 0) ioResult.setID(childInstance, new java.lang.StringBuffer().append(ioResult.getID(childInstance)).append("@").append(childViewName).ToString());
+                                if (!com.ms.vjsharp.lang.StringImpl.equals(childViewName, "") && com.ms.vjsharp.lang.StringImpl.indexOf(ioResult.getID(childInstance), "@") < 0) ioResult.setID(childInstance, new java.lang.StringBuffer().append(ioResult.getID(childInstance)).append("@").append(childViewName).ToString());
                             }
                         }
                     }
-                } else if (com.ms.vjsharp.lang.StringImpl.equals(iRelation, (object)"child-parent")) {
+                } else if (com.ms.vjsharp.lang.StringImpl.equals(iRelation, "child-parent")) {
                     java.util.Vector parents = ipdConnector.findParents(iStartObjectBDO);
                     java.util.Enumeration parentEnum = parents.elements();
                     while (parentEnum.hasMoreElements()) {
                         com.quavanex.selveto.ipdif.IPDBaseDataObject parent = (com.quavanex.selveto.ipdif.IPDBaseDataObject)parentEnum.nextElement();
                         com.quavanex.selveto.pprwebbrowser.ipd.IPDInstance parentInstance = com.quavanex.selveto.ipdutilities.IPDPPRServicesReplica.addObject(ipdConnector, parent, selparser, ioResult);
-                        oAllChildren.addElement((object)parentInstance);
-                        oAllChildrenObjInsts.addElement((object)parentInstance);
-                        oAllChildrenObjBDOs.addElement((object)parent);
+                        oAllChildren.addElement(parentInstance);
+                        oAllChildrenObjInsts.addElement(parentInstance);
+                        oAllChildrenObjBDOs.addElement(parent);
                     }
-                } else if (com.ms.vjsharp.lang.StringImpl.equals(iRelation, (object)"impactedprocesses")) {
+                } else if (com.ms.vjsharp.lang.StringImpl.equals(iRelation, "impactedprocesses")) {
                     java.util.Enumeration usages = iStartObjectBDO.findUsage();
                     usages = filterForProject(usages, selparser);
                     while (usages.hasMoreElements()) {
@@ -298,16 +298,16 @@ namespace com.quavanex.selveto.ipdwsimpl {
                             // added again. Only a newly added instance has its owner value
                             // translated to the LCA user name.
                             com.quavanex.selveto.pprwebbrowser.ipd.IPDInstance processInstance = ioResult.getIPDInstance(processId, "startobjects");
-                            if ((object)processInstance == null) {
+                            if (processInstance == null) {
                                 processInstance = com.quavanex.selveto.ipdutilities.IPDPPRServicesReplica.addObject(ipdConnector, process, selparser, ioResult);
                                 adaptUserToLCA(ipdConnector, ioResult, processInstance, "owner");
                             }
-                            oAllChildren.addElement((object)processInstance);
-                            oAllChildrenObjInsts.addElement((object)processInstance);
-                            oAllChildrenObjBDOs.addElement((object)process);
+                            oAllChildren.addElement(processInstance);
+                            oAllChildrenObjInsts.addElement(processInstance);
+                            oAllChildrenObjBDOs.addElement(process);
                         }
                     }
-                } else if (com.ms.vjsharp.lang.StringImpl.equals(iRelation, (object)"impactedmboms")) {
+                } else if (com.ms.vjsharp.lang.StringImpl.equals(iRelation, "impactedmboms")) {
                     java.util.Vector parents = ipdConnector.findParents(iStartObjectBDO);
                     java.util.Enumeration parentEnum = parents.elements();
                     parentEnum = filterForProject(parentEnum, selparser);
@@ -317,20 +317,20 @@ namespace com.quavanex.selveto.ipdwsimpl {
                         if (com.quavanex.selveto.ipdutilities.Utilities.getAttributeBoolean(mbomFlag)) {
                             string parentId = parent.getId();
                             com.quavanex.selveto.pprwebbrowser.ipd.IPDInstance parentInstance = ioResult.getIPDInstance(parentId, "startobjects");
-                            if ((object)parentInstance == null) {
+                            if (parentInstance == null) {
                                 parentInstance = com.quavanex.selveto.ipdutilities.IPDPPRServicesReplica.addObject(ipdConnector, parent, selparser, ioResult);
                                 adaptUserToLCA(ipdConnector, ioResult, parentInstance, "owner");
                             }
-                            oAllChildren.addElement((object)parentInstance);
-                            oAllChildrenObjInsts.addElement((object)parentInstance);
-                            oAllChildrenObjBDOs.addElement((object)parent);
+                            oAllChildren.addElement(parentInstance);
+                            oAllChildrenObjInsts.addElement(parentInstance);
+                            oAllChildrenObjBDOs.addElement(parent);
                         }
                     }
-                } else if (com.ms.vjsharp.lang.StringImpl.equals(iRelation, (object)"changeorderbegin") || com.ms.vjsharp.lang.StringImpl.equals(iRelation, (object)"changeorderend")) {
+                } else if (com.ms.vjsharp.lang.StringImpl.equals(iRelation, "changeorderbegin") || com.ms.vjsharp.lang.StringImpl.equals(iRelation, "changeorderend")) {
                     com.quavanex.selveto.ipdif.IPDQuery query = ipdConnector.getNewQuery();
                     query.resetSearch(0);
                     query.setSearchTable("ergocompprocessdefault");
-                    if (com.ms.vjsharp.lang.StringImpl.equals(iRelation, (object)"changeorderbegin")) query.setSearchAttribute("changeorderbegin", 1, (object)iStartObjectBDO, 0); else query.setSearchAttribute("changeorderend", 1, (object)iStartObjectBDO, 0);
+                    if (com.ms.vjsharp.lang.StringImpl.equals(iRelation, "changeorderbegin")) query.setSearchAttribute("changeorderbegin", 1, iStartObjectBDO, 0); else query.setSearchAttribute("changeorderend", 1, iStartObjectBDO, 0);
                     java.util.Enumeration processes = query.getSearchResult();
                     processes = filterForProject(processes, selparser);
                     // Only the first matching process is used, even if the query returns more.
@@ -338,15 +338,15 @@ namespace com.quavanex.selveto.ipdwsimpl {
                         com.quavanex.selveto.ipdif.IPDBaseDataObject process = (com.quavanex.selveto.ipdif.IPDBaseDataObject)processes.nextElement();
                         string processId = process.getId();
                         com.quavanex.selveto.pprwebbrowser.ipd.IPDInstance processInstance = ioResult.getIPDInstance(processId, "startobjects");
-                        if ((object)processInstance == null) {
+                        if (processInstance == null) {
                             processInstance = com.quavanex.selveto.ipdutilities.IPDPPRServicesReplica.addObject(ipdConnector, process, selparser, ioResult);
                             adaptUserToLCA(ipdConnector, ioResult, processInstance, "owner");
                         }
-                        oAllChildren.addElement((object)processInstance);
-                        oAllChildrenObjInsts.addElement((object)processInstance);
-                        oAllChildrenObjBDOs.addElement((object)process);
+                        oAllChildren.addElement(processInstance);
+                        oAllChildrenObjInsts.addElement(processInstance);
+                        oAllChildrenObjBDOs.addElement(process);
                     }
-                } else if (com.ms.vjsharp.lang.StringImpl.equals(iRelation, (object)"impactedactionproxies")) {
+                } else if (com.ms.vjsharp.lang.StringImpl.equals(iRelation, "impactedactionproxies")) {
                     string internalId = iStartObjectBDO.getInternalId();
                     com.quavanex.selveto.ipdif.IPDQuery consumedQuery = ipdConnector.getNewQuery();
                     consumedQuery.resetSearch(0);
@@ -357,9 +357,9 @@ namespace com.quavanex.selveto.ipdwsimpl {
                     com.quavanex.selveto.ipdif.IPDQuery relationshipQuery = ipdConnector.getNewQuery();
                     relationshipQuery.resetSearch(0);
                     relationshipQuery.setSearchTable("relationship");
-                    relationshipQuery.setSearchAttribute("relationobjectsource", 1, (object)internalId, 0);
+                    relationshipQuery.setSearchAttribute("relationobjectsource", 1, internalId, 0);
                     relationshipQuery.setSearchCatenation(2);
-                    relationshipQuery.setSearchAttribute("relationobjecttarget", 1, (object)internalId, 0);
+                    relationshipQuery.setSearchAttribute("relationobjecttarget", 1, internalId, 0);
                     consumedQuery.setSubQuery("relationobjecttarget", 1, relationshipQuery, 0);
                     java.util.Enumeration consumedRelations = consumedQuery.getSearchResult();
                     consumedRelations = filterForProject(consumedRelations, selparser);
@@ -374,10 +374,10 @@ namespace com.quavanex.selveto.ipdwsimpl {
                         com.quavanex.selveto.ipdif.IPDBaseDataObject actionProxy = (com.quavanex.selveto.ipdif.IPDBaseDataObject)modStatement.getAttribute(attributeName);
                         string actionProxyId = actionProxy.getId();
                         com.quavanex.selveto.pprwebbrowser.ipd.IPDInstance actionProxyInstance = ioResult.getIPDInstance(actionProxyId, "startobjects");
-                        if ((object)actionProxyInstance == null) actionProxyInstance = com.quavanex.selveto.ipdutilities.IPDPPRServicesReplica.addObject(ipdConnector, actionProxy, selparser, ioResult);
-                        oAllChildren.addElement((object)actionProxyInstance);
+                        if (actionProxyInstance == null) actionProxyInstance = com.quavanex.selveto.ipdutilities.IPDPPRServicesReplica.addObject(ipdConnector, actionProxy, selparser, ioResult);
+                        oAllChildren.addElement(actionProxyInstance);
                     }
-                } else if (com.ms.vjsharp.lang.StringImpl.equals(iRelation, (object)"consumedrelations") || com.ms.vjsharp.lang.StringImpl.equals(iRelation, (object)"consumedobjects")) {
+                } else if (com.ms.vjsharp.lang.StringImpl.equals(iRelation, "consumedrelations") || com.ms.vjsharp.lang.StringImpl.equals(iRelation, "consumedobjects")) {
                     // This branch attaches its results to the start instance itself, under
                     // "relation_modstatement", "consumedobjects" and "consumedrelations". It adds
                     // nothing to oAllChildren, so the caller attaches nothing more and does not
@@ -388,7 +388,7 @@ namespace com.quavanex.selveto.ipdwsimpl {
                         com.quavanex.selveto.ipdif.IPDBaseDataObject modStatement = (com.quavanex.selveto.ipdif.IPDBaseDataObject)modStatements.nextElement();
                         com.quavanex.selveto.pprwebbrowser.ipd.IPDInstance modStatementInstance = com.quavanex.selveto.ipdutilities.IPDPPRServicesReplica.addObject(ipdConnector, modStatement, selparser, ioResult);
                         java.util.Vector modStatementInstances = new java.util.Vector();
-                        modStatementInstances.addElement((object)modStatementInstance);
+                        modStatementInstances.addElement(modStatementInstance);
                         com.quavanex.selveto.ipdutilities.IPDPPRServicesReplica.addChildrenToInstance(ioResult, iStartObjectInstance, modStatementInstances, new java.lang.StringBuffer().append("relation_").append("modstatement").ToString());
                         java.util.Vector affectedInstances = new java.util.Vector();
                         java.util.Vector consumedObjects = new java.util.Vector();
@@ -396,7 +396,7 @@ namespace com.quavanex.selveto.ipdwsimpl {
                         while (affectedObjects.hasMoreElements()) {
                             com.quavanex.selveto.ipdif.IPDBaseDataObject affectedObject = (com.quavanex.selveto.ipdif.IPDBaseDataObject)affectedObjects.nextElement();
                             com.quavanex.selveto.pprwebbrowser.ipd.IPDInstance affectedInstance = com.quavanex.selveto.ipdutilities.IPDPPRServicesReplica.addObject(ipdConnector, affectedObject, selparser, ioResult);
-                            affectedInstances.addElement((object)affectedInstance);
+                            affectedInstances.addElement(affectedInstance);
                             com.quavanex.selveto.ipdutilities.IPDPPRServicesReplica.addRelatedObject(ipdConnector, affectedObject, affectedInstance, new com.quavanex.pprgenericws.DirEnum("To"), selparser, ioResult, consumedObjects, (java.util.Vector)null);
                         }
                         string affectedAttribute;
@@ -410,7 +410,7 @@ namespace com.quavanex.selveto.ipdwsimpl {
                         while (consumedRelationObjects.hasMoreElements()) {
                             com.quavanex.selveto.ipdif.IPDBaseDataObject consumedRelation = (com.quavanex.selveto.ipdif.IPDBaseDataObject)consumedRelationObjects.nextElement();
                             com.quavanex.selveto.pprwebbrowser.ipd.IPDInstance consumedRelationInstance = com.quavanex.selveto.ipdutilities.IPDPPRServicesReplica.addObject(ipdConnector, consumedRelation, selparser, ioResult);
-                            relationInstances.addElement((object)consumedRelationInstance);
+                            relationInstances.addElement(consumedRelationInstance);
                             com.quavanex.selveto.ipdutilities.IPDPPRServicesReplica.addRelatedObject(ipdConnector, consumedRelation, consumedRelationInstance, new com.quavanex.pprgenericws.DirEnum("To"), selparser, ioResult, consumedRelations, (java.util.Vector)null);
                             string attributeName = "relationobjecttarget";
                             com.quavanex.selveto.ipdif.IPDBaseDataObject relationship = (com.quavanex.selveto.ipdif.IPDBaseDataObject)consumedRelation.getAttribute(attributeName);
@@ -426,7 +426,7 @@ namespace com.quavanex.selveto.ipdwsimpl {
                             if (source.isDerivedFromClass2("XDOErgoCompProductDefault") != 0 || source.isDerivedFromClass2("XDOErgoCompOrgProduct") != 0) addRelated = true; else {
                                 relatedId = source.getId();
                                 sourceInstance = ioResult.getIPDInstance(relatedId, "startobjects");
-                                if ((object)sourceInstance != null) addRelated = true;
+                                if (sourceInstance != null) addRelated = true;
                             }
                             if (addRelated) com.quavanex.selveto.ipdutilities.IPDPPRServicesReplica.addRelatedObject(ipdConnector, relationship, relationshipInstance, new com.quavanex.pprgenericws.DirEnum("From"), selparser, ioResult, (java.util.Vector)null, (java.util.Vector)null);
                             addRelated = false;
@@ -435,7 +435,7 @@ namespace com.quavanex.selveto.ipdwsimpl {
                             if (target.isDerivedFromClass2("XDOErgoCompProductDefault") != 0 || target.isDerivedFromClass2("XDOErgoCompOrgProduct") != 0) addRelated = true; else {
                                 relatedId = target.getId();
                                 com.quavanex.selveto.pprwebbrowser.ipd.IPDInstance targetInstance = ioResult.getIPDInstance(relatedId, "startobjects");
-                                if ((object)targetInstance != null) addRelated = true;
+                                if (targetInstance != null) addRelated = true;
                             }
                             if (addRelated) com.quavanex.selveto.ipdutilities.IPDPPRServicesReplica.addRelatedObject(ipdConnector, relationship, relationshipInstance, new com.quavanex.pprgenericws.DirEnum("To"), selparser, ioResult, (java.util.Vector)null, (java.util.Vector)null);
                         }
@@ -454,7 +454,7 @@ namespace com.quavanex.selveto.ipdwsimpl {
                         com.quavanex.selveto.ipdif.IPDBaseDataObject child = (com.quavanex.selveto.ipdif.IPDBaseDataObject)children.nextElement();
                         com.quavanex.selveto.pprwebbrowser.ipd.IPDInstance childInstance = com.quavanex.selveto.ipdutilities.IPDPPRServicesReplica.addObject(ipdConnector, child, selparser, ioResult);
                         com.quavanex.selveto.ipdutilities.IPDPPRServicesReplica.addRelatedObject(ipdConnector, child, childInstance, iDirection, selparser, ioResult, oAllChildrenObjInsts, oAllChildrenObjBDOs);
-                        oAllChildren.addElement((object)childInstance);
+                        oAllChildren.addElement(childInstance);
                     }
                 }
                 return status;
@@ -473,13 +473,13 @@ namespace com.quavanex.selveto.ipdwsimpl {
             string key;
             for (index = 0; index < iStartObjectIdentifiers.Length; index++) {
                 key = com.ms.vjsharp.lang.StringImpl.createString(iStartObjectIdentifiers[index].getIdentifier());
-                uniqueIdentifiers.put((object)key, (object)iStartObjectIdentifiers[index]);
+                uniqueIdentifiers.put(key, iStartObjectIdentifiers[index]);
             }
             java.util.Enumeration identifiers = uniqueIdentifiers.elements();
             while (identifiers.hasMoreElements()) {
                 com.quavanex.pprgenericws.Identifier identifier = (com.quavanex.pprgenericws.Identifier)identifiers.nextElement();
                 com.quavanex.pprgenericws.Status expandStatus = expandObjectInternal(ipdConnector, identifier, iRelationName, iDirection, selparser, iNumberOfLevels, ioResult);
-                if ((object)expandStatus != (object)com.quavanex.selveto.ipdutilities.Constants.STATUS_OK) status = expandStatus;
+                if (expandStatus != com.quavanex.selveto.ipdutilities.Constants.STATUS_OK) status = expandStatus;
             }
             return status;
         }
@@ -494,34 +494,34 @@ namespace com.quavanex.selveto.ipdwsimpl {
             string viewName = "";
             com.quavanex.pprgenericws.Status status = com.quavanex.selveto.ipdutilities.Constants.STATUS_FAIL;
             com.quavanex.catjsystem.catjsyreplica.ClassDef startClassDef = ioResult.getClassDef("startobjects");
-            if ((object)startClassDef == null) startClassDef = ioResult.createClassDef("startobjects");
+            if (startClassDef == null) startClassDef = ioResult.createClassDef("startobjects");
             java.util.Vector startObjects = new java.util.Vector();
             try {
-                startObjects.addElement((object)ipdConnector.findBdoById(iStartObjectIdentifier));
+                startObjects.addElement(ipdConnector.findBdoById(iStartObjectIdentifier));
             } catch (com.quavanex.selveto.pprwebbrowser.exception.PPRIPDObjectNotFoundException) {
                 if (com.ms.vjsharp.lang.StringImpl.indexOf(iRelationName, "changeorderbegin") >= 0 || com.ms.vjsharp.lang.StringImpl.indexOf(iRelationName, "changeorderend") >= 0) {
                     com.quavanex.selveto.ipdif.IPDBaseDataObject actionObject = ipdConnector.findBdoByActionId(com.ms.vjsharp.lang.StringImpl.createString(iStartObjectIdentifier.getIdentifier()));
-                    if ((object)actionObject == null) {
+                    if (actionObject == null) {
                         // When no action object is found, the original not-found exception is
                         // rethrown.
                         throw;
                     }
-                    startObjects.addElement((object)actionObject);
+                    startObjects.addElement(actionObject);
                 } else if (com.ms.vjsharp.lang.StringImpl.indexOf(iRelationName, "impactedprocesses") >= 0 || com.ms.vjsharp.lang.StringImpl.indexOf(iRelationName, "impactedmboms") >= 0) {
                     string vpmId = com.ms.vjsharp.lang.StringImpl.createString(iStartObjectIdentifier.getIdentifier());
                     java.util.Enumeration vpmObjects = null;
                     if (com.ms.vjsharp.lang.StringImpl.startsWith(vpmId, "+")) vpmObjects = ipdConnector.findBdoEnumByVpmInstanceId(ipdConnector.getQuery(), vpmId); else vpmObjects = ipdConnector.findBdoEnumByVpmId(ipdConnector.getQuery(), vpmId);
-                    while (vpmObjects.hasMoreElements()) startObjects.addElement((object)vpmObjects.nextElement());
+                    while (vpmObjects.hasMoreElements()) startObjects.addElement(vpmObjects.nextElement());
                 } else {
                     string identifier = com.ms.vjsharp.lang.StringImpl.createString(iStartObjectIdentifier.getIdentifier());
                     if (com.ms.vjsharp.lang.StringImpl.indexOf(identifier, "@") >= 0) {
                         java.util.StringTokenizer tokens = new java.util.StringTokenizer(identifier, "@");
                         // More than two tokens marks a folder. A null start object tells
                         // expandObjectJob to resolve the folder owner from the id.
-                        if (2 < tokens.countTokens()) startObjects.addElement((object)null); else {
+                        if (2 < tokens.countTokens()) startObjects.addElement(null); else {
                             string objectId = (string)tokens.nextElement();
                             viewName = (string)tokens.nextElement();
-                            startObjects.addElement((object)ipdConnector.findBdoById(objectId));
+                            startObjects.addElement(ipdConnector.findBdoById(objectId));
                         }
                     }
                 }
@@ -530,14 +530,14 @@ namespace com.quavanex.selveto.ipdwsimpl {
             while (elements.hasMoreElements()) {
                 com.quavanex.selveto.ipdif.IPDBaseDataObject startObject = (com.quavanex.selveto.ipdif.IPDBaseDataObject)elements.nextElement();
                 com.quavanex.selveto.pprwebbrowser.ipd.IPDInstance startInstance = null;
-                if ((object)startObject != null) startInstance = com.quavanex.selveto.ipdutilities.IPDPPRServicesReplica.getProperties(ipdConnector, ioResult, startObject, startClassDef); else startInstance = ioResult.createIPDInstance(((com.quavanex.catjsystem.catjsyreplica.Element)startClassDef).getName(), com.ms.vjsharp.lang.StringImpl.createString(iStartObjectIdentifier.getIdentifier()));
+                if (startObject != null) startInstance = com.quavanex.selveto.ipdutilities.IPDPPRServicesReplica.getProperties(ipdConnector, ioResult, startObject, startClassDef); else startInstance = ioResult.createIPDInstance(((com.quavanex.catjsystem.catjsyreplica.Element)startClassDef).getName(), com.ms.vjsharp.lang.StringImpl.createString(iStartObjectIdentifier.getIdentifier()));
                 // The instance gets exactly the identifier the client sent, so the client can
                 // match it even for folder and VPM ids.
                 ioResult.setID(startInstance, com.ms.vjsharp.lang.StringImpl.createString(iStartObjectIdentifier.getIdentifier()));
                 // "FromTo" runs both directions. The returned status is the one from the last
                 // expansion that ran.
-                if (com.ms.vjsharp.lang.StringImpl.equals(iDirection.getDirection(), (object)"To") || com.ms.vjsharp.lang.StringImpl.equals(iDirection.getDirection(), (object)"FromTo")) status = expandObjectRecursive(ipdConnector, startInstance, startObject, iRelationName, new com.quavanex.pprgenericws.DirEnum("To"), selparser, iNumberOfLevels, ioResult);
-                if (com.ms.vjsharp.lang.StringImpl.equals(iDirection.getDirection(), (object)"From") || com.ms.vjsharp.lang.StringImpl.equals(iDirection.getDirection(), (object)"FromTo")) status = expandObjectRecursive(ipdConnector, startInstance, startObject, iRelationName, new com.quavanex.pprgenericws.DirEnum("From"), selparser, iNumberOfLevels, ioResult);
+                if (com.ms.vjsharp.lang.StringImpl.equals(iDirection.getDirection(), "To") || com.ms.vjsharp.lang.StringImpl.equals(iDirection.getDirection(), "FromTo")) status = expandObjectRecursive(ipdConnector, startInstance, startObject, iRelationName, new com.quavanex.pprgenericws.DirEnum("To"), selparser, iNumberOfLevels, ioResult);
+                if (com.ms.vjsharp.lang.StringImpl.equals(iDirection.getDirection(), "From") || com.ms.vjsharp.lang.StringImpl.equals(iDirection.getDirection(), "FromTo")) status = expandObjectRecursive(ipdConnector, startInstance, startObject, iRelationName, new com.quavanex.pprgenericws.DirEnum("From"), selparser, iNumberOfLevels, ioResult);
             }
             return status;
         }
@@ -547,7 +547,7 @@ namespace com.quavanex.selveto.ipdwsimpl {
         /// attribute.
         /// </summary>
         public static void adaptUserToLCA(com.quavanex.selveto.ipdif.IPDConnector ipdConnector, com.quavanex.selveto.pprwebbrowser.ipd.IPDReplica ioContainer, com.quavanex.selveto.pprwebbrowser.ipd.IPDInstance ioInst, string iAttribute) {
-            if (ioContainer.hasAttribute(((com.quavanex.catjsystem.catjsyreplica.Element)ioInst.getClassDef()).getName(), iAttribute)) ioContainer.setValue(ioInst, iAttribute, (object)ipdConnector.getLcaUserName((string)ioContainer.getValue(ioInst, iAttribute)));
+            if (ioContainer.hasAttribute(((com.quavanex.catjsystem.catjsyreplica.Element)ioInst.getClassDef()).getName(), iAttribute)) ioContainer.setValue(ioInst, iAttribute, ipdConnector.getLcaUserName((string)ioContainer.getValue(ioInst, iAttribute)));
         }
 
         /// <summary>
@@ -578,7 +578,7 @@ namespace com.quavanex.selveto.ipdwsimpl {
                     // This releases every mode bit in the low six that was not requested. For
                     // example, lockMode 5 gives 63 & ~5 = 58.
                     unlockMode &= lockMode ^ -1;
-                    lockData.addElement((object)new com.quavanex.selveto.ipdif.IPDLockData(objectId, lockMode, unlockMode));
+                    lockData.addElement(new com.quavanex.selveto.ipdif.IPDLockData(objectId, lockMode, unlockMode));
                 }
                 failedLocks = connector.updateObjectLocks(lockData, currentLocks);
             }
@@ -596,14 +596,14 @@ namespace com.quavanex.selveto.ipdwsimpl {
             while (currentLockEnum.hasMoreElements()) {
                 com.quavanex.selveto.ipdif.IPDLockInfo lockInfo = (com.quavanex.selveto.ipdif.IPDLockInfo)currentLockEnum.nextElement();
                 com.quavanex.selveto.pprwebbrowser.ipd.IPDInstance lockInstance = ioResult.createIPDInstance("EPLockInfo", lockInfo.getObjectId());
-                ioResult.setValue(lockInstance, "bstrComputerName", (object)lockInfo.getComputerName());
-                ioResult.setValue(lockInstance, "bstrLockDate", (object)lockInfo.getLockDate());
-                ioResult.setValue(lockInstance, "bstrObjectId", (object)lockInfo.getObjectId());
-                ioResult.setValue(lockInstance, "bstrUserName", (object)lockInfo.getUserName());
-                ioResult.setValue(lockInstance, "lClientId", (object)lockInfo.getClientId());
-                ioResult.setValue(lockInstance, "lLockMode", (object)lockInfo.getLockMode());
-                ioResult.setValue(lockInstance, "lNumOfLocks", (object)lockInfo.getNumberOfLocks());
-                ioResult.setValue(lockInstance, "lProcessID", (object)lockInfo.getProcessId());
+                ioResult.setValue(lockInstance, "bstrComputerName", lockInfo.getComputerName());
+                ioResult.setValue(lockInstance, "bstrLockDate", lockInfo.getLockDate());
+                ioResult.setValue(lockInstance, "bstrObjectId", lockInfo.getObjectId());
+                ioResult.setValue(lockInstance, "bstrUserName", lockInfo.getUserName());
+                ioResult.setValue(lockInstance, "lClientId", lockInfo.getClientId());
+                ioResult.setValue(lockInstance, "lLockMode", lockInfo.getLockMode());
+                ioResult.setValue(lockInstance, "lNumOfLocks", lockInfo.getNumberOfLocks());
+                ioResult.setValue(lockInstance, "lProcessID", lockInfo.getProcessId());
             }
             java.util.Enumeration failedLockEnum = failedLocks.elements();
             while (failedLockEnum.hasMoreElements()) {
@@ -621,7 +621,7 @@ namespace com.quavanex.selveto.ipdwsimpl {
         /// </summary>
         public static string inverseRelation(string iRelationName) {
             string inverse = "";
-            if (com.ms.vjsharp.lang.StringImpl.equals(com.ms.vjsharp.lang.StringImpl.toLowerCase(iRelationName), (object)"parent-child") || com.ms.vjsharp.lang.StringImpl.equals(com.ms.vjsharp.lang.StringImpl.toLowerCase(iRelationName), (object)"nodes")) inverse = "child-parent"; else if (com.ms.vjsharp.lang.StringImpl.equals(com.ms.vjsharp.lang.StringImpl.toLowerCase(iRelationName), (object)"changeorderbegin") || com.ms.vjsharp.lang.StringImpl.equals(com.ms.vjsharp.lang.StringImpl.toLowerCase(iRelationName), (object)"changeorderend")) inverse = iRelationName;
+            if (com.ms.vjsharp.lang.StringImpl.equals(com.ms.vjsharp.lang.StringImpl.toLowerCase(iRelationName), "parent-child") || com.ms.vjsharp.lang.StringImpl.equals(com.ms.vjsharp.lang.StringImpl.toLowerCase(iRelationName), "nodes")) inverse = "child-parent"; else if (com.ms.vjsharp.lang.StringImpl.equals(com.ms.vjsharp.lang.StringImpl.toLowerCase(iRelationName), "changeorderbegin") || com.ms.vjsharp.lang.StringImpl.equals(com.ms.vjsharp.lang.StringImpl.toLowerCase(iRelationName), "changeorderend")) inverse = iRelationName;
             return inverse;
         }
 
@@ -631,7 +631,7 @@ namespace com.quavanex.selveto.ipdwsimpl {
         /// adds the default instance.
         /// </summary>
         public static void getAttributesDefinitionInternal(com.quavanex.selveto.ipdif.IPDConnector ipdConnector, com.quavanex.selveto.ipdutilities.IPDTypeCache ipdTypeCache, com.quavanex.pprgenericws.ClassIdentifier iType, com.quavanex.pprgenericws.ClassIdentifier[] iExtensions, com.quavanex.pprgenericws.ModeClause iModeClause, com.quavanex.selveto.pprwebbrowser.ipd.IPDReplica oResult) {
-            if ((object)iModeClause.getClause() != null && com.ms.vjsharp.lang.StringImpl.equals(iModeClause.getClause(), (object)"RELATIONNAMES")) {
+            if (iModeClause.getClause() != null && com.ms.vjsharp.lang.StringImpl.equals(iModeClause.getClause(), "RELATIONNAMES")) {
                 java.util.Vector childListNames = com.quavanex.selveto.ipdutilities.IPDPPRServicesUtil.getConfigManager().getChildListNamesOfType(ipdConnector, com.ms.vjsharp.lang.StringImpl.createString(iType.getID()), (short)0);
                 com.quavanex.catjsystem.catjsyreplica.ClassDef typeClassDef = oResult.createClassDef(com.ms.vjsharp.lang.StringImpl.createString(iType.getID()));
                 java.util.Enumeration names = childListNames.elements();
@@ -639,11 +639,11 @@ namespace com.quavanex.selveto.ipdwsimpl {
                     string name = (string)names.nextElement();
                     oResult.createAttribute(((com.quavanex.catjsystem.catjsyreplica.Element)typeClassDef).getName(), new java.lang.StringBuffer().append("relation_").append(name).ToString(), com.quavanex.catjsystem.catjsyreplica.AttributeType.String);
                 }
-            } else if ((object)iModeClause.getClause() != null && com.ms.vjsharp.lang.StringImpl.equals(iModeClause.getClause(), (object)"RELATIONS")) com.quavanex.selveto.ipdutilities.IPDPPRServicesReplica.createRelationStructure(ipdConnector, com.ms.vjsharp.lang.StringImpl.createString(iType.getID()), oResult); else {
+            } else if (iModeClause.getClause() != null && com.ms.vjsharp.lang.StringImpl.equals(iModeClause.getClause(), "RELATIONS")) com.quavanex.selveto.ipdutilities.IPDPPRServicesReplica.createRelationStructure(ipdConnector, com.ms.vjsharp.lang.StringImpl.createString(iType.getID()), oResult); else {
                 string typeName = com.ms.vjsharp.lang.StringImpl.createString(iType.getID());
                 java.lang.StringBuffer typeNames = new java.lang.StringBuffer(typeName);
                 // Extension types are joined with "|" using each identifier's string form.
-                for (int index = 0; index < iExtensions.Length; index++) typeNames.append(new java.lang.StringBuffer().append("|").append((object)iExtensions[index]).ToString());
+                for (int index = 0; index < iExtensions.Length; index++) typeNames.append(new java.lang.StringBuffer().append("|").append(iExtensions[index]).ToString());
                 try {
                     com.quavanex.selveto.ipdutilities.IPDSelectParser parser = new com.quavanex.selveto.ipdutilities.IPDSelectParser(ipdConnector, ipdTypeCache, new com.quavanex.pprgenericws.SelectExpression("SELECT *"));
                     com.quavanex.catjsystem.catjsyreplica.ClassDef propertiesClassDef = com.quavanex.selveto.ipdutilities.IPDPPRServicesReplica.getPropertiesClassDef(ipdConnector, typeNames.ToString(), parser, oResult);
@@ -675,9 +675,9 @@ namespace com.quavanex.selveto.ipdwsimpl {
         /// nothing.
         /// </summary>
         public static void addAttributeProperties(com.quavanex.selveto.ipdif.IPDConnector connector, string typeNames, com.quavanex.pprgenericws.ModeClause mode, com.quavanex.selveto.pprwebbrowser.ipd.IPDReplica replica, bool noGui) {
-            if (!com.ms.vjsharp.lang.StringImpl.equals(mode.getClause(), (object)"RELATIONS") && !com.ms.vjsharp.lang.StringImpl.equals(mode.getClause(), (object)"RELATIONNAMES")) {
+            if (!com.ms.vjsharp.lang.StringImpl.equals(mode.getClause(), "RELATIONS") && !com.ms.vjsharp.lang.StringImpl.equals(mode.getClause(), "RELATIONNAMES")) {
                 com.quavanex.catjsystem.catjsyreplica.ClassDef attrPropClassDef = replica.getClassDef("AttributeProperties");
-                if ((object)attrPropClassDef == null) attrPropClassDef = com.quavanex.selveto.ipdutilities.IPDPPRServicesReplica.getAttrPropClassDef(replica, noGui);
+                if (attrPropClassDef == null) attrPropClassDef = com.quavanex.selveto.ipdutilities.IPDPPRServicesReplica.getAttrPropClassDef(replica, noGui);
                 java.util.StringTokenizer types = new java.util.StringTokenizer(typeNames, "|");
                 while (types.hasMoreTokens()) {
                     string typeName = types.nextToken();
@@ -686,9 +686,9 @@ namespace com.quavanex.selveto.ipdwsimpl {
                     while (attributes.hasMoreElements()) {
                         com.quavanex.selveto.ipdif.IPDAttribute attribute = (com.quavanex.selveto.ipdif.IPDAttribute)attributes.nextElement();
                         bool include = true;
-                        if (com.ms.vjsharp.lang.StringImpl.equals(mode.getClause(), (object)"CREATE") || com.ms.vjsharp.lang.StringImpl.equals(mode.getClause(), (object)"MODIFY")) {
-                            if (com.quavanex.selveto.ipdutilities.Utilities.getAttributeBoolean((object)attribute.getProperty(28))) include = false;
-                        } else if (com.ms.vjsharp.lang.StringImpl.equals(mode.getClause(), (object)"QUERY") || com.ms.vjsharp.lang.StringImpl.equals(mode.getClause(), (object)"EASY QUERY")) if (!com.quavanex.selveto.ipdutilities.Utilities.getAttributeBoolean((object)attribute.getProperty(9))) include = false;
+                        if (com.ms.vjsharp.lang.StringImpl.equals(mode.getClause(), "CREATE") || com.ms.vjsharp.lang.StringImpl.equals(mode.getClause(), "MODIFY")) {
+                            if (com.quavanex.selveto.ipdutilities.Utilities.getAttributeBoolean(attribute.getProperty(28))) include = false;
+                        } else if (com.ms.vjsharp.lang.StringImpl.equals(mode.getClause(), "QUERY") || com.ms.vjsharp.lang.StringImpl.equals(mode.getClause(), "EASY QUERY")) if (!com.quavanex.selveto.ipdutilities.Utilities.getAttributeBoolean(attribute.getProperty(9))) include = false;
                         if (include) {
                             com.quavanex.selveto.pprwebbrowser.ipd.IPDInstance attrPropInstance = replica.createIPDInstance(((com.quavanex.catjsystem.catjsyreplica.Element)attrPropClassDef).getName(), attribute.getProperty(17).ToString());
                             com.quavanex.selveto.ipdutilities.IPDPPRServicesReplica.fillAttrPropInstance(replica, attribute, attrPropInstance);
@@ -709,16 +709,16 @@ namespace com.quavanex.selveto.ipdwsimpl {
             java.util.Enumeration attributes = type.getAttributeEnum();
             while (attributes.hasMoreElements()) {
                 com.quavanex.selveto.ipdif.IPDAttribute attribute = (com.quavanex.selveto.ipdif.IPDAttribute)attributes.nextElement();
-                if (com.ms.vjsharp.lang.StringImpl.equals(mode.getClause(), (object)"CREATE") || com.ms.vjsharp.lang.StringImpl.equals(mode.getClause(), (object)"MODIFY")) {
-                    if (com.quavanex.selveto.ipdutilities.Utilities.getAttributeBoolean((object)attribute.getProperty(28))) {
+                if (com.ms.vjsharp.lang.StringImpl.equals(mode.getClause(), "CREATE") || com.ms.vjsharp.lang.StringImpl.equals(mode.getClause(), "MODIFY")) {
+                    if (com.quavanex.selveto.ipdutilities.Utilities.getAttributeBoolean(attribute.getProperty(28))) {
                         try {
-                            ioContainer.removeAttribute(((com.quavanex.catjsystem.catjsyreplica.Element)classdef).getName(), com.quavanex.selveto.ipdutilities.Utilities.getAttributeString((object)attribute.getProperty(0)));
+                            ioContainer.removeAttribute(((com.quavanex.catjsystem.catjsyreplica.Element)classdef).getName(), com.quavanex.selveto.ipdutilities.Utilities.getAttributeString(attribute.getProperty(0)));
                         } catch (com.quavanex.selveto.pprwebbrowser.exception.PPRReplicaAttributeNotFoundException) {
                         }
                     }
-                } else if (com.ms.vjsharp.lang.StringImpl.equals(mode.getClause(), (object)"QUERY") || com.ms.vjsharp.lang.StringImpl.equals(mode.getClause(), (object)"EASY QUERY")) if (!com.quavanex.selveto.ipdutilities.Utilities.getAttributeBoolean((object)attribute.getProperty(9))) {
+                } else if (com.ms.vjsharp.lang.StringImpl.equals(mode.getClause(), "QUERY") || com.ms.vjsharp.lang.StringImpl.equals(mode.getClause(), "EASY QUERY")) if (!com.quavanex.selveto.ipdutilities.Utilities.getAttributeBoolean(attribute.getProperty(9))) {
                     try {
-                        ioContainer.removeAttribute(((com.quavanex.catjsystem.catjsyreplica.Element)classdef).getName(), com.quavanex.selveto.ipdutilities.Utilities.getAttributeString((object)attribute.getProperty(0)));
+                        ioContainer.removeAttribute(((com.quavanex.catjsystem.catjsyreplica.Element)classdef).getName(), com.quavanex.selveto.ipdutilities.Utilities.getAttributeString(attribute.getProperty(0)));
                     } catch (com.quavanex.selveto.pprwebbrowser.exception.PPRReplicaAttributeNotFoundException) {
                     }
                 }
@@ -735,10 +735,10 @@ namespace com.quavanex.selveto.ipdwsimpl {
             java.util.Enumeration attributes = type.getAttributeEnum();
             while (attributes.hasMoreElements()) {
                 com.quavanex.selveto.ipdif.IPDAttribute attribute = (com.quavanex.selveto.ipdif.IPDAttribute)attributes.nextElement();
-                string attributeName = com.quavanex.selveto.ipdutilities.Utilities.getAttributeString((object)attribute.getProperty(0));
+                string attributeName = com.quavanex.selveto.ipdutilities.Utilities.getAttributeString(attribute.getProperty(0));
                 if (ioContainer.hasAttribute(((com.quavanex.catjsystem.catjsyreplica.Element)classdef).getName(), attributeName)) {
                     com.quavanex.catjsystem.catjsyreplica.AttributeDef attributeDef = ioContainer.getAttribute(((com.quavanex.catjsystem.catjsyreplica.Element)classdef).getName(), attributeName);
-                    ioContainer.setValue(defaults, attributeName, (object)com.quavanex.selveto.ipdutilities.Utilities.instVal(attributeDef, (object)attribute.getProperty(4)));
+                    ioContainer.setValue(defaults, attributeName, com.quavanex.selveto.ipdutilities.Utilities.instVal(attributeDef, attribute.getProperty(4)));
                 }
             }
         }
@@ -758,7 +758,7 @@ namespace com.quavanex.selveto.ipdwsimpl {
                         query.resetSearch(0);
                         query.setSearchTable("ergoplantype");
                         com.quavanex.selveto.ipdif.IPDBaseDataObject project = ipdConnector.findBdoById(com.ms.vjsharp.lang.StringImpl.createString(iPackages[index].getID()));
-                        query.setSearchAttribute("ergoproject", 1, (object)project, 0);
+                        query.setSearchAttribute("ergoproject", 1, project, 0);
                         java.util.Enumeration plantypes = query.getSearchResult();
                         addClassIDs(ipdConnector, plantypes, com.ms.vjsharp.lang.StringImpl.createString(iPackages[index].getID()), true, classIDs);
                     }
@@ -776,7 +776,7 @@ namespace com.quavanex.selveto.ipdwsimpl {
             java.util.Enumeration keys = classIDs.keys();
             while (keys.hasMoreElements()) {
                 com.quavanex.pprgenericws.ClassIdentifier[] types = oTypes.getValue();
-                types[position++] = (com.quavanex.pprgenericws.ClassIdentifier)classIDs.get((object)(string)keys.nextElement());
+                types[position++] = (com.quavanex.pprgenericws.ClassIdentifier)classIDs.get((string)keys.nextElement());
             }
             return com.quavanex.selveto.ipdutilities.Constants.STATUS_OK;
         }
@@ -796,7 +796,7 @@ namespace com.quavanex.selveto.ipdwsimpl {
             string filePath = "";
             string extension = "";
             try {
-                filePath = com.quavanex.selveto.ipdutilities.Utilities.getAttributeString((object)bdo.getAttribute("cadfile"));
+                filePath = com.quavanex.selveto.ipdutilities.Utilities.getAttributeString(bdo.getAttribute("cadfile"));
                 int dotIndex = com.ms.vjsharp.lang.StringImpl.lastIndexOf(filePath, ".");
                 // For example, "part.model" gives the extension "model", sent as "MODEL". With no
                 // dot, lastIndexOf returns -1, so the whole name becomes the extension. A trailing
@@ -804,13 +804,13 @@ namespace com.quavanex.selveto.ipdwsimpl {
                 if (dotIndex + 1 < com.ms.vjsharp.lang.StringImpl.length(filePath)) extension = com.ms.vjsharp.lang.StringImpl.substring(filePath, dotIndex + 1);
                 filePath = new java.lang.StringBuffer().append(ipdConnector.getGlobalData("graphic_editor", "product_cadpath")).append("/").append(filePath).ToString();
             } catch (com.quavanex.selveto.pprwebbrowser.exception.PPRIPDException) {
-                filePath = com.quavanex.selveto.ipdutilities.Utilities.getAttributeString((object)bdo.getAttribute("graphicname"));
+                filePath = com.quavanex.selveto.ipdutilities.Utilities.getAttributeString(bdo.getAttribute("graphicname"));
                 int spaceIndex = com.ms.vjsharp.lang.StringImpl.indexOf(filePath, " ");
                 if (spaceIndex < 0) filePath = ""; else {
                     // The character just before the first space gives the kind. For example, "xP
                     // body" becomes "body.PRIMITIVE". A name with no space gives an empty path.
                     string graphicKind = com.ms.vjsharp.lang.StringImpl.substring(filePath, spaceIndex - 1, spaceIndex);
-                    if (com.ms.vjsharp.lang.StringImpl.equals(graphicKind, (object)"P")) extension = "PRIMITIVE"; else if (com.ms.vjsharp.lang.StringImpl.equals(graphicKind, (object)"O")) extension = "OBJEKT";
+                    if (com.ms.vjsharp.lang.StringImpl.equals(graphicKind, "P")) extension = "PRIMITIVE"; else if (com.ms.vjsharp.lang.StringImpl.equals(graphicKind, "O")) extension = "OBJEKT";
                     filePath = new java.lang.StringBuffer().append(com.ms.vjsharp.lang.StringImpl.substring(filePath, spaceIndex + 1)).append(".").append(extension).ToString();
                     filePath = new java.lang.StringBuffer().append(ipdConnector.getGlobalData("Selveto\\ErgoPlan\\Graphic", "xbofgraph_koerper")).append("/").append(filePath).ToString();
                 }
@@ -818,7 +818,7 @@ namespace com.quavanex.selveto.ipdwsimpl {
                 oMime.setValue(new com.quavanex.pprgenericws.MimeInfo(com.ms.vjsharp.lang.StringImpl.toUpperCase(extension)));
                 sbyte[] data = readFile(filePath);
                 com.quavanex.selveto.pprwebbrowser.ipd.IPDInstance streamInstance = replica.createIPDInstance("Stream", com.ms.vjsharp.lang.StringImpl.createString(iObjectIdentifier.getIdentifier()));
-                replica.setValue(streamInstance, "Datas", (object)data);
+                replica.setValue(streamInstance, "Datas", data);
             }
             return com.quavanex.selveto.ipdutilities.Constants.STATUS_OK;
         }
@@ -848,14 +848,14 @@ namespace com.quavanex.selveto.ipdwsimpl {
         public static void addClassIDs(com.quavanex.selveto.ipdif.IPDConnector ipdConnector, java.util.Enumeration iPlantypes, string iPackageName, bool iWithPlantypes, java.util.Hashtable oClassIDs) {
             while (iPlantypes.hasMoreElements()) {
                 com.quavanex.selveto.ipdif.IPDBaseDataObject plantype = (com.quavanex.selveto.ipdif.IPDBaseDataObject)iPlantypes.nextElement();
-                string typeName = com.quavanex.selveto.ipdutilities.Utilities.getAttributeString((object)plantype.getAttribute("configtypename"));
+                string typeName = com.quavanex.selveto.ipdutilities.Utilities.getAttributeString(plantype.getAttribute("configtypename"));
                 com.quavanex.selveto.ipdif.IPDType type = ipdConnector.getConfigFactory().getType(typeName, "");
-                while ((object)type != null && !oClassIDs.containsKey((object)typeName)) {
+                while (type != null && !oClassIDs.containsKey(typeName)) {
                     com.quavanex.pprgenericws.ClassIdentifier classId;
-                    if (!com.quavanex.selveto.ipdutilities.Utilities.getAttributeBoolean((object)type.getProperty(12)) || iWithPlantypes) {
+                    if (!com.quavanex.selveto.ipdutilities.Utilities.getAttributeBoolean(type.getProperty(12)) || iWithPlantypes) {
                         classId = new com.quavanex.pprgenericws.ClassIdentifier((string)type.getProperty(5), com.ms.vjsharp.lang.StringImpl.getBytes((string)type.getProperty(21)), com.ms.vjsharp.lang.StringImpl.getBytes(""));
                         classId.setpkID(com.ms.vjsharp.lang.StringImpl.getBytes(iPackageName));
-                        oClassIDs.put((object)(string)type.getProperty(21), (object)classId);
+                        oClassIDs.put((string)type.getProperty(21), classId);
                     }
                     string parentTypeName = (string)type.getProperty(2);
                     if (com.ms.vjsharp.lang.StringImpl.length(parentTypeName) > 0) {
@@ -873,7 +873,7 @@ namespace com.quavanex.selveto.ipdwsimpl {
         public static com.quavanex.pprgenericws.Status deleteObjectInternal(com.quavanex.selveto.ipdif.IPDConnector ipdConnector, com.quavanex.pprgenericws.Identifier iObjectID, int iMode) {
             string objectId = com.ms.vjsharp.lang.StringImpl.createString(iObjectID.getIdentifier());
             com.quavanex.selveto.ipdif.IPDBaseDataObject bdo = ipdConnector.findBdoById(objectId);
-            if ((object)bdo != null) {
+            if (bdo != null) {
                 bdo.delete(iMode);
                 return com.quavanex.selveto.ipdutilities.Constants.STATUS_OK;
             } else throw new com.quavanex.selveto.pprwebbrowser.exception.PPRIPDObjectNotFoundException(objectId);
@@ -889,22 +889,22 @@ namespace com.quavanex.selveto.ipdwsimpl {
             java.util.Enumeration keys = iOMDs.keys();
             while (keys.hasMoreElements()) {
                 string key = (string)keys.nextElement();
-                com.quavanex.selveto.ipdutilities.IPDObjectMetaData metaData = (com.quavanex.selveto.ipdutilities.IPDObjectMetaData)iOMDs.get((object)key);
+                com.quavanex.selveto.ipdutilities.IPDObjectMetaData metaData = (com.quavanex.selveto.ipdutilities.IPDObjectMetaData)iOMDs.get(key);
                 string typeName = metaData.getType();
                 // "startobjects" is only the replica class, so the real type is read from the
                 // object.
-                if (com.ms.vjsharp.lang.StringImpl.equals(typeName, (object)"startobjects")) {
+                if (com.ms.vjsharp.lang.StringImpl.equals(typeName, "startobjects")) {
                     try {
                         typeName = metaData.getBdo().getTypeName();
                     } catch (com.quavanex.selveto.pprwebbrowser.exception.PPRIPDException ex) {
                         com.quavanex.selveto.ipdutilities.IPDPPRServicesUtil.logException((java.lang.Exception)ex);
                     }
                 }
-                if ((object)metaData.getBdo() != null && com.ms.vjsharp.lang.StringImpl.equals(typeName, (object)"actionproxy")) {
+                if (metaData.getBdo() != null && com.ms.vjsharp.lang.StringImpl.equals(typeName, "actionproxy")) {
                     bool hasRelations = false;
                     bool hasRelatedInstances = false;
                     com.quavanex.catjsystem.catjsyreplica.AttributeDefList attributes = metaData.getInstance().getClassDef().getAttributes();
-                    if ((object)attributes != null) {
+                    if (attributes != null) {
                         for (int attributeIndex = 0; attributeIndex < attributes.getCount(); attributeIndex++) {
                             com.quavanex.catjsystem.catjsyreplica.AttributeDef attribute = attributes.getItem(attributeIndex);
                             if ((object)com.quavanex.catjsystem.catjsyreplica.AttributeType.Relationship.getName() == (object)attribute.getAttributeType().getName()) {
@@ -940,7 +940,7 @@ namespace com.quavanex.selveto.ipdwsimpl {
                     java.util.Vector modStatements = new java.util.Vector();
                     while (modStatementEnum.hasMoreElements()) {
                         com.quavanex.selveto.ipdif.IPDBaseDataObject found = (com.quavanex.selveto.ipdif.IPDBaseDataObject)modStatementEnum.nextElement();
-                        modStatements.addElement((object)found);
+                        modStatements.addElement(found);
                     }
                     // Children are walked backwards because a matched child is removed by index.
                     // Matched statements are removed and the loop breaks, so each statement is
@@ -953,8 +953,8 @@ namespace com.quavanex.selveto.ipdwsimpl {
                                 com.quavanex.selveto.ipdif.IPDBaseDataObject modStatement = (com.quavanex.selveto.ipdif.IPDBaseDataObject)modStatements.elementAt(modIndex);
                                 try {
                                     string modExternalId = (string)modStatement.getAttribute("externalid");
-                                    if (com.ms.vjsharp.lang.StringImpl.equals(externalId, (object)modExternalId)) {
-                                        com.quavanex.selveto.ipdutilities.IPDObjectMetaData childMetaData = (com.quavanex.selveto.ipdutilities.IPDObjectMetaData)iOMDs.get((object)child.getID());
+                                    if (com.ms.vjsharp.lang.StringImpl.equals(externalId, modExternalId)) {
+                                        com.quavanex.selveto.ipdutilities.IPDObjectMetaData childMetaData = (com.quavanex.selveto.ipdutilities.IPDObjectMetaData)iOMDs.get(child.getID());
                                         childMetaData.setBdo(modStatement);
                                         modStatements.removeElementAt(modIndex);
                                         children.removeElementAt(childIndex);
@@ -1003,8 +1003,8 @@ namespace com.quavanex.selveto.ipdwsimpl {
             java.util.Enumeration keys = iOMDs.keys();
             while (keys.hasMoreElements()) {
                 string key = (string)keys.nextElement();
-                com.quavanex.selveto.ipdutilities.IPDObjectMetaData metaData = (com.quavanex.selveto.ipdutilities.IPDObjectMetaData)iOMDs.get((object)key);
-                if ((object)metaData.getBdo() != null) if (com.ms.vjsharp.lang.StringImpl.equals(metaData.getType(), (object)"startobjects") || com.ms.vjsharp.lang.StringImpl.equals(metaData.getType(), (object)"actionproxy")) {
+                com.quavanex.selveto.ipdutilities.IPDObjectMetaData metaData = (com.quavanex.selveto.ipdutilities.IPDObjectMetaData)iOMDs.get(key);
+                if (metaData.getBdo() != null) if (com.ms.vjsharp.lang.StringImpl.equals(metaData.getType(), "startobjects") || com.ms.vjsharp.lang.StringImpl.equals(metaData.getType(), "actionproxy")) {
                     java.util.Vector children = null;
                     try {
                         children = metaData.getChildren();
@@ -1016,7 +1016,7 @@ namespace com.quavanex.selveto.ipdwsimpl {
                     bool removeAll = false;
                     for (int index = 0; index < children.size(); index++) {
                         com.quavanex.selveto.pprwebbrowser.ipd.IPDInstance child = (com.quavanex.selveto.pprwebbrowser.ipd.IPDInstance)children.elementAt(index);
-                        if (com.ms.vjsharp.lang.StringImpl.equals(((com.quavanex.catjsystem.catjsyreplica.Element)child.getClassDef()).getName(), (object)"modstatement")) {
+                        if (com.ms.vjsharp.lang.StringImpl.equals(((com.quavanex.catjsystem.catjsyreplica.Element)child.getClassDef()).getName(), "modstatement")) {
                             removeAll = true;
                             break;
                         }
