@@ -36,7 +36,7 @@ namespace com.quavanex.catjwsinfra.transport.soap
         /// </summary>
         private Map _registeredObjects = null;
 
-        private Map _nonRefererencableClasses = null;
+        private Map _nonReferencableClasses = null;
         
         public virtual void  serialize( Envelope iEnvelope, java.io.OutputStream stream)
         {
@@ -95,8 +95,6 @@ namespace com.quavanex.catjwsinfra.transport.soap
                 }
                 catch (java.lang.ClassNotFoundException)
                 {
-                    // The trace field is never assigned here, so this line needs it set before a
-                    // missing class is hit.
                     if (_trace.isActivated())
                         _trace.println("com.quavanex.pprgenericws.pprreplica.Replica is deprecated");
                 }
@@ -219,31 +217,31 @@ namespace com.quavanex.catjwsinfra.transport.soap
         /// </summary>
         public virtual bool isReferencable( java.lang.Class iClass)
         {
-            if (this._nonRefererencableClasses == null)
+            if (this._nonReferencableClasses == null)
             {
-                _nonRefererencableClasses = new HashMap();
-                _nonRefererencableClasses.put(java.lang.Byte.TYPE, java.lang.Boolean.TRUE);
-                _nonRefererencableClasses.put(java.lang.Class.FromType(typeof(java.lang.Byte)), java.lang.Boolean.TRUE);
-                _nonRefererencableClasses.put(java.lang.Boolean.TYPE, java.lang.Boolean.TRUE);
-                _nonRefererencableClasses.put(java.lang.Class.FromType(typeof(java.lang.Boolean)), java.lang.Boolean.TRUE);
-                _nonRefererencableClasses.put(java.lang.Short.TYPE, java.lang.Boolean.TRUE);
-                _nonRefererencableClasses.put(java.lang.Class.FromType(typeof(java.lang.Short)), java.lang.Boolean.TRUE);
-                _nonRefererencableClasses.put(java.lang.Integer.TYPE, java.lang.Boolean.TRUE);
-                _nonRefererencableClasses.put(java.lang.Class.FromType(typeof(java.lang.Integer)), java.lang.Boolean.TRUE);
-                _nonRefererencableClasses.put(java.lang.Long.TYPE, java.lang.Boolean.TRUE);
-                _nonRefererencableClasses.put(java.lang.Class.FromType(typeof(java.lang.Long)), java.lang.Boolean.TRUE);
-                _nonRefererencableClasses.put(java.lang.Float.TYPE, java.lang.Boolean.TRUE);
-                _nonRefererencableClasses.put(java.lang.Class.FromType(typeof(java.lang.Float)), java.lang.Boolean.TRUE);
-                _nonRefererencableClasses.put(java.lang.Double.TYPE, java.lang.Boolean.TRUE);
-                _nonRefererencableClasses.put(java.lang.Class.FromType(typeof(java.lang.Double)), java.lang.Boolean.TRUE);
-                _nonRefererencableClasses.put(java.lang.Class.FromType(typeof(System.String)), java.lang.Boolean.TRUE);
-                _nonRefererencableClasses.put(java.lang.Class.FromType(typeof(sbyte[])), java.lang.Boolean.TRUE);
-                _nonRefererencableClasses.put(java.lang.Class.FromType(typeof(GregorianCalendar)), java.lang.Boolean.TRUE);
+                _nonReferencableClasses = new HashMap();
+                _nonReferencableClasses.put(java.lang.Byte.TYPE, java.lang.Boolean.TRUE);
+                _nonReferencableClasses.put(java.lang.Class.FromType(typeof(java.lang.Byte)), java.lang.Boolean.TRUE);
+                _nonReferencableClasses.put(java.lang.Boolean.TYPE, java.lang.Boolean.TRUE);
+                _nonReferencableClasses.put(java.lang.Class.FromType(typeof(java.lang.Boolean)), java.lang.Boolean.TRUE);
+                _nonReferencableClasses.put(java.lang.Short.TYPE, java.lang.Boolean.TRUE);
+                _nonReferencableClasses.put(java.lang.Class.FromType(typeof(java.lang.Short)), java.lang.Boolean.TRUE);
+                _nonReferencableClasses.put(java.lang.Integer.TYPE, java.lang.Boolean.TRUE);
+                _nonReferencableClasses.put(java.lang.Class.FromType(typeof(java.lang.Integer)), java.lang.Boolean.TRUE);
+                _nonReferencableClasses.put(java.lang.Long.TYPE, java.lang.Boolean.TRUE);
+                _nonReferencableClasses.put(java.lang.Class.FromType(typeof(java.lang.Long)), java.lang.Boolean.TRUE);
+                _nonReferencableClasses.put(java.lang.Float.TYPE, java.lang.Boolean.TRUE);
+                _nonReferencableClasses.put(java.lang.Class.FromType(typeof(java.lang.Float)), java.lang.Boolean.TRUE);
+                _nonReferencableClasses.put(java.lang.Double.TYPE, java.lang.Boolean.TRUE);
+                _nonReferencableClasses.put(java.lang.Class.FromType(typeof(java.lang.Double)), java.lang.Boolean.TRUE);
+                _nonReferencableClasses.put(java.lang.Class.FromType(typeof(System.String)), java.lang.Boolean.TRUE);
+                _nonReferencableClasses.put(java.lang.Class.FromType(typeof(sbyte[])), java.lang.Boolean.TRUE);
+                _nonReferencableClasses.put(java.lang.Class.FromType(typeof(GregorianCalendar)), java.lang.Boolean.TRUE);
             }
             
             // Any class absent from the table is referencable, including arrays other than byte
             // arrays.
-            return _nonRefererencableClasses.get(iClass) == null;
+            return _nonReferencableClasses.get(iClass) == null;
         }
 		#endregion
     }
