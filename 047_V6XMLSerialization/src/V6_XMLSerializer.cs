@@ -19,8 +19,7 @@ namespace V6_XMLSerialization
 
         public T ReadType<T>(string filename)
         {
-            T t = DoXMLDeSerializationOfType<T>(filename);
-            return t;
+            return DoXMLDeSerializationOfType<T>(filename);
         }
 
         /// <summary>
@@ -28,8 +27,7 @@ namespace V6_XMLSerialization
         /// </summary>
         public T ReadTypeWithValidation<T>(string filename, string schema)
         {
-            T t = DoXMLDeSerializationOfTypeWithValidation<T>(filename, schema);
-            return t;
+            return DoXMLDeSerializationOfTypeWithValidation<T>(filename, schema);
         }
 
         public void ValidateType(string filename, string schema)
@@ -142,9 +140,7 @@ namespace V6_XMLSerialization
             SchemaReaderSettings.ValidationEventHandler += new ValidationEventHandler(ValidationCallBack);
 
             // Now we can construct the special XML File reader
-            XmlReader FileReader = XmlReader.Create(filename, SchemaReaderSettings);
-
-            return FileReader;
+            return XmlReader.Create(filename, SchemaReaderSettings);
         }
 
         static void ValidationCallBack(object sender, ValidationEventArgs e)
