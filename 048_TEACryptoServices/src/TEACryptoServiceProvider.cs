@@ -145,16 +145,16 @@ namespace TEACryptoServices
 
             return true;
         }
-        private void get8Bytes(byte[] inBuf, byte[] outBuf, long lPos)
+        private void get8Bytes(byte[] outBuf, byte[] inBuf, long lPos)
         {
-            inBuf[0] = outBuf[lPos];
-            inBuf[1] = outBuf[lPos + 1];
-            inBuf[2] = outBuf[lPos + 2];
-            inBuf[3] = outBuf[lPos + 3];
-            inBuf[4] = outBuf[lPos + 4];
-            inBuf[5] = outBuf[lPos + 5];
-            inBuf[6] = outBuf[lPos + 6];
-            inBuf[7] = outBuf[lPos + 7];
+            outBuf[0] = inBuf[lPos];
+            outBuf[1] = inBuf[lPos + 1];
+            outBuf[2] = inBuf[lPos + 2];
+            outBuf[3] = inBuf[lPos + 3];
+            outBuf[4] = inBuf[lPos + 4];
+            outBuf[5] = inBuf[lPos + 5];
+            outBuf[6] = inBuf[lPos + 6];
+            outBuf[7] = inBuf[lPos + 7];
 
         }
         private void set8Bytes(byte[] inBuf, byte[] outBuf, long lPos)
