@@ -272,9 +272,9 @@ namespace PPRXMLFileCheckerNameSpace
             TEACryptoServiceProvider tea = new TEACryptoServiceProvider();
             tea.Padding = PaddingMode.Zeros;
 
-            int headerLenth = tea.HeaderLength;
-            Byte[] header = new Byte[headerLenth + 1];
-            fsSrc.Read(header, 0, headerLenth);
+            int headerLength = tea.HeaderLength;
+            Byte[] header = new Byte[headerLength + 1];
+            fsSrc.Read(header, 0, headerLength);
             fsSrc.Close();
 
             bool encrypted = true;
