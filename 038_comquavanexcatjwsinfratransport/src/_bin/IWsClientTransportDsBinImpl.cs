@@ -15,9 +15,9 @@ namespace com.quavanex.catjwsinfra.transport.bin
 
         private class BinaryResponse : com.quavanex.catjsystem.catjsyhttp.IDeserializable
         {
-            public BinaryResponse(BinaryEngine b)
+            public BinaryResponse(BinaryEngine engine)
             {
-                this.b = b;
+                this.engine = engine;
             }
 
             /// <exception cref="com.quavanex.catjsystem.catjsyhttp.TransportException">
@@ -25,18 +25,18 @@ namespace com.quavanex.catjwsinfra.transport.bin
             public virtual void deserialize(java.io.InputStream stream)
             {
                 // The flag must be set before deserialize so the stream is read as a response.
-                b.setResponse(true);
-                b.deserialize(stream);
+                engine.setResponse(true);
+                engine.deserialize(stream);
             }
 
-            private BinaryEngine b;
+            private BinaryEngine engine;
         }
 
         /// <exception cref="com.quavanex.catjwsinfra.CATServiceException">
         /// </exception>
         public virtual System.Object invoke(InterfaceDescriptor descriptor, java.lang.reflect.Method javaMethod, System.Object[] args, System.String serviceURL)
         {
-            BinaryEngine b = new BinaryEngine();
+            BinaryEngine engine = new BinaryEngine();
 
             try
             {
@@ -44,9 +44,9 @@ namespace com.quavanex.catjwsinfra.transport.bin
                 // Null if the Java method is not in the descriptor; the later getSoapAction call
                 // then fails and is wrapped as CATServiceException.
                 IMethod method = (IMethod)wsdlmap.get(javaMethod);
-                b.setMethod(method);
-                b.setParams(args);
-                b.setJavaMethod(javaMethod);
+                engine.setMethod(method);
+                engine.setParams(args);
+                engine.setJavaMethod(javaMethod);
 
                 java.util.Hashtable httpHeaders = new java.util.Hashtable();
                 // The SOAPAction header value is enclosed in double quotes.
@@ -54,16 +54,16 @@ namespace com.quavanex.catjwsinfra.transport.bin
                 httpHeaders.put("Content-Type", "application/octetstream");
                 // Invoke the transport using a ser-deser pair
                 HttpConnection httpConnection = new HttpConnection();
-                com.quavanex.catjsystem.catjsyhttp.IDeserializable ldeserial=new BinaryResponse(b);
+                com.quavanex.catjsystem.catjsyhttp.IDeserializable response=new BinaryResponse(engine);
                 // The same engine both serializes the request and receives the response.
-                httpConnection.transport(serviceURL, httpHeaders, b, ldeserial);
+                httpConnection.transport(serviceURL, httpHeaders, engine, response);
             }
             catch (System.Exception e)
             {
                 // Every failure, transport ones included, surfaces as a CATServiceException.
                 throw new CATServiceException(com.ms.vjsharp.lang.ThrowableWrapper.wrapThrowable(e));
             }
-            System.Object retValue = b.getReturnValue();
+            System.Object retValue = engine.getReturnValue();
             // A fault comes back as the return value and is thrown again here.
             if (retValue is CATServiceException)
                 throw (CATServiceException)retValue;
