@@ -51,7 +51,7 @@ namespace com.quavanex.catjwsinfra.transport.bin
                 java.util.Hashtable httpHeaders = new java.util.Hashtable();
                 // The SOAPAction header value is enclosed in double quotes.
                 httpHeaders.put("SOAPAction", "\"" + method.getSoapAction() + "\"");
-                httpHeaders.put("Content-Type", "application/octetstream");
+                httpHeaders.put("Content-Type", Constants.HEADERVAL_CONTENT_BINARY);
                 // Invoke the transport using a ser-deser pair
                 HttpConnection httpConnection = new HttpConnection();
                 com.quavanex.catjsystem.catjsyhttp.IDeserializable response=new BinaryResponse(engine);

@@ -46,7 +46,7 @@ namespace com.quavanex.catjwsinfra.transport.soap.literal
         {
             writer.write("<" + name);
             string ns = ((IModelElement)type).getName().getNamespaceURI();
-            bool declared = ns != null && !ns.Equals("http://www.w3.org/2001/XMLSchema");
+            bool declared = ns != null && !ns.Equals(com.quavanex.catjwsinfra.transport.soap.Constants.NS_URI_2001_SCHEMA_XSD);
             if (declared)
             {
                 NamespaceRegistry.Reference reference = registry.referenceNamespace(ns);
