@@ -109,10 +109,10 @@ namespace com.quavanex.catjwsinfra.transport.soap.literal {
                 writer.write("" + wsi.getErrorCode());
                 writer.write("</code>");
                 writer.write("<errorArguments");
-                NamespaceRegistry.Reference ref1 = registry.referenceNamespace("http://www.w3.org/2001/XMLSchema-instance");
-                if (ref1.getRefCount() == 1) {
+                NamespaceRegistry.Reference xsiRef = registry.referenceNamespace("http://www.w3.org/2001/XMLSchema-instance");
+                if (xsiRef.getRefCount() == 1) {
                     writer.write(" xmlns:");
-                    writer.write(ref1.getPrefix());
+                    writer.write(xsiRef.getPrefix());
                     writer.write("=\"");
                     writer.write("http://www.w3.org/2001/XMLSchema-instance");
                     writer.write("\"");
@@ -124,10 +124,10 @@ namespace com.quavanex.catjwsinfra.transport.soap.literal {
                     writer.write(" xsi:nil=\"true\"/>");
                 } else {
                     // Declaration of CATWSIError namespace
-                    NamespaceRegistry.Reference ref2 = registry.referenceNamespace("urn:com:quavanex:CATJWSInfra");
-                    if (ref2.getRefCount() == 1) {
+                    NamespaceRegistry.Reference argumentsNsRef = registry.referenceNamespace("urn:com:quavanex:CATJWSInfra");
+                    if (argumentsNsRef.getRefCount() == 1) {
                         writer.write(" xmlns:");
-                        writer.write(ref1.getPrefix());
+                        writer.write(xsiRef.getPrefix());
                         writer.write("=\"");
                         writer.write("urn:com:quavanex:CATJWSInfra");
                         writer.write("\"");
@@ -137,12 +137,12 @@ namespace com.quavanex.catjwsinfra.transport.soap.literal {
                     for (int i = 0; i < argsArray.Length; i++) {
 
                         writer.write("<");
-                        writer.write(ref2.getPrefix());
+                        writer.write(argumentsNsRef.getPrefix());
                         writer.write(":");
                         writer.write("" + "stringItem>");
                         writer.write(Util.encodeValue(argsArray[i]));
                         writer.write("</");
-                        writer.write(ref2.getPrefix());
+                        writer.write(argumentsNsRef.getPrefix());
                         writer.write(":");
                         writer.write("" + "stringItem>");
                     }

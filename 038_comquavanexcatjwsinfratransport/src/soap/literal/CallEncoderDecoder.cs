@@ -96,27 +96,27 @@ namespace com.quavanex.catjwsinfra.transport.soap.literal {
             try {
                 // The method element takes the interface's namespace, not the method's own.
                 string ns = ((IModelElement) _method.getInterface()).getName().getNamespaceURI();
-                NamespaceRegistry.Reference ref1 = registry.referenceNamespace(ns);
+                NamespaceRegistry.Reference methodNsRef = registry.referenceNamespace(ns);
 
                 // First : write tag to open Method
                 writer.write("<");
-                writer.write(ref1.getPrefix());
+                writer.write(methodNsRef.getPrefix());
                 writer.write(":");
                 string methodName = ((IModelElement) _method).getName().getLocalPart();
                 writer.write(methodName);
-                if (ref1.getRefCount() == 1) {
+                if (methodNsRef.getRefCount() == 1) {
                     writer.write(" xmlns:");
-                    writer.write(ref1.getPrefix());
+                    writer.write(methodNsRef.getPrefix());
                     writer.write("=\"");
                     writer.write(ns);
                     writer.write("\"");
                 }
 
                 // The xsi prefix must be in scope before any parameter can write xsi:nil.
-                NamespaceRegistry.Reference ref2 = registry.referenceNamespace("http://www.w3.org/2001/XMLSchema-instance");
-                if (ref2.getRefCount() == 1) {
+                NamespaceRegistry.Reference xsiRef = registry.referenceNamespace("http://www.w3.org/2001/XMLSchema-instance");
+                if (xsiRef.getRefCount() == 1) {
                     writer.write(" xmlns:");
-                    writer.write(ref2.getPrefix());
+                    writer.write(xsiRef.getPrefix());
                     writer.write("=\"");
                     writer.write("http://www.w3.org/2001/XMLSchema-instance");
                     writer.write("\"");
@@ -146,10 +146,10 @@ namespace com.quavanex.catjwsinfra.transport.soap.literal {
                     // namespace is referenced for the duration of this parameter only and released
                     // at the end of the loop body.
                     if (!StringImpl.equals(paramNs, "http://www.w3.org/2001/XMLSchema")) {
-                        NamespaceRegistry.Reference ref3 = registry.referenceNamespace(paramNs);
-                        if (ref3.getRefCount() == 1) {
+                        NamespaceRegistry.Reference paramNsRef = registry.referenceNamespace(paramNs);
+                        if (paramNsRef.getRefCount() == 1) {
                             writer.write(" xmlns:");
-                            writer.write(ref3.getPrefix());
+                            writer.write(paramNsRef.getPrefix());
                             writer.write("=\"");
                             writer.write(paramNs);
                             writer.write("\"");
@@ -196,7 +196,7 @@ namespace com.quavanex.catjwsinfra.transport.soap.literal {
 
                 // Third : close method tag
                 writer.write("</");
-                writer.write(ref1.getPrefix());
+                writer.write(methodNsRef.getPrefix());
                 writer.write(":");
                 writer.write(methodName);
                 writer.write(">");
