@@ -62,9 +62,8 @@ namespace com.quavanex.catjwsnameserver.catjwsuddiui
 					testerPwd = settings.getString("UDDIRegistry", "CATUDDIRemotePwd", null);
 					
 				}
-				catch(CATSettingException ex) 
+				catch(CATSettingException e) 
 				{
-                    CATSettingException e = ex;
 					TraceUtils.traceError(Utils.getTrace(), "Unable to read UDDI registry credential settings");
 					TraceUtils.traceException(Utils.getTrace(), e);
 				}
@@ -117,9 +116,8 @@ namespace com.quavanex.catjwsnameserver.catjwsuddiui
 					env.setValue("CATUDDIInquiryURL", inquiry);
 					env.save();
 				}
-				catch(CATEnvException ex)
+				catch(CATEnvException e)
 				{
-                  CATEnvException e = ex;
 					TraceUtils.traceError(Utils.getTrace(), "Unable to save UDDI inquiry URL and publish URL settings");
 					TraceUtils.traceException(Utils.getTrace(), e);
 					bgResult = false;
@@ -139,9 +137,8 @@ namespace com.quavanex.catjwsnameserver.catjwsuddiui
 					setting.setString("ProxyConfig", "ProxyPassword", proxyPassword, 0);
                     setting.saveRepo("ProxyConfig");
 				}
-				catch(CATSettingException ex)
+				catch(CATSettingException e)
 				{
-					CATSettingException e = ex;
 					TraceUtils.traceError(Utils.getTrace(), "Unable to save UDDI registry credential settings in current CATSetting repository");
 					TraceUtils.traceException(Utils.getTrace(), e);
 					bgResult = false;
