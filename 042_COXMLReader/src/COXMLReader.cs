@@ -189,8 +189,7 @@ namespace COXMLReader
 			if (EOF)
 				return false;
 			
-			bool tmp = base.Read();
-			return tmp;
+			return base.Read();
 		}
 
 		/// <summary>
