@@ -299,7 +299,7 @@ namespace com.quavanex.selveto.ipdwsimpl
             com.quavanex.pprgenericws.Status status = Constants.STATUS_OK;
 		    try
 		    {
-			    throw new CATServiceException(1000, "PPRGenericWS");
+			    throw new CATServiceException(PPRGenericWSErrorConstants.NOT_IMPLEMENTED_IN_SERVER, "PPRGenericWS");
 		    }
 		    finally 
 		    {
@@ -369,7 +369,7 @@ namespace com.quavanex.selveto.ipdwsimpl
             com.quavanex.pprgenericws.Status status = Constants.STATUS_OK;
 		    try
 		    {
-			    throw new CATServiceException(1000, "PPRGenericWS");
+			    throw new CATServiceException(PPRGenericWSErrorConstants.NOT_IMPLEMENTED_IN_SERVER, "PPRGenericWS");
 		    }
 		    finally 
 		    {

@@ -74,7 +74,7 @@ public class IWsServerTransportDsSoapImpl : IWsServerTransport
 
 				if (serviceInit == null)
 				{
-					throw new CATServiceException(101);
+					throw new CATServiceException(CATErrorConstants.SERVICE_UNKNOWN);
 				}
 				
 				// Exactly one body entry is accepted; zero or several are rejected with error 101.
