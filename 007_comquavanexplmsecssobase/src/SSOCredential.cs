@@ -88,23 +88,16 @@ namespace com.quavanex.plmsecssobase
 			
 			// Attribute values and the credential value are escaped for XML before being
 			// written; a null value is written as the text "null".
-			sb.append("<SSOCredential name=\"" + escapeXml(getCredentialName()) + "\" " + "applicationType=\"" + escapeXml(getCredentialApplicationType()) + "\" " + "applicationID=\"" + escapeXml(getCredentialApplicationID()) + "\" " + "owner=\"" + escapeXml(getOwner()) + "\">");
+			sb.append("<SSOCredential name=\"" + com.quavanex.catjsystem.catjsyxmlparser.Util.encodeAttributeValue(getCredentialName()) + "\" " + "applicationType=\"" + com.quavanex.catjsystem.catjsyxmlparser.Util.encodeAttributeValue(getCredentialApplicationType()) + "\" " + "applicationID=\"" + com.quavanex.catjsystem.catjsyxmlparser.Util.encodeAttributeValue(getCredentialApplicationID()) + "\" " + "owner=\"" + com.quavanex.catjsystem.catjsyxmlparser.Util.encodeAttributeValue(getOwner()) + "\">");
 			
 			SSOCredentialDescriptor d = getDescriptor();
 			
 			if (d != null)
 				sb.append(getDescriptor().ToString());
-			sb.append(escapeXml(getCredentialValue()));
+			sb.append(com.quavanex.catjsystem.catjsyxmlparser.Util.encodeAttributeValue(getCredentialValue()));
 			sb.append("</SSOCredential>");
 			
 			return sb.ToString();
-		}
-
-		internal static System.String escapeXml(System.String iValue)
-		{
-			if (iValue == null)
-				return null;
-			return iValue.Replace("&", "&amp;").Replace("<", "&lt;").Replace(">", "&gt;").Replace("\"", "&quot;").Replace("'", "&apos;");
 		}
 
 		/// <summary>

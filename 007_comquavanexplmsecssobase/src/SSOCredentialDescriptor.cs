@@ -94,7 +94,7 @@ namespace com.quavanex.plmsecssobase
 			
 			// Written as a self-closing element with the flags as "true" or "false", matching what
 			// SSOCredential.readFromXMLNode parses; the other values are escaped for XML.
-			sb.append("<SSOCredentialDescriptor name=\"" + SSOCredential.escapeXml(getName()) + "\" " + "type=\"" + SSOCredential.escapeXml(getType()) + "\" " + "validator=\"" + SSOCredential.escapeXml(getValidator()) + "\" " + "passwordState=\"" + (getPasswordState() ? "true" : "false") + "\" " + "hiddenState=\"" + (getHiddenState() ? "true" : "false") + "\"/>");
+			sb.append("<SSOCredentialDescriptor name=\"" + com.quavanex.catjsystem.catjsyxmlparser.Util.encodeAttributeValue(getName()) + "\" " + "type=\"" + com.quavanex.catjsystem.catjsyxmlparser.Util.encodeAttributeValue(getType()) + "\" " + "validator=\"" + com.quavanex.catjsystem.catjsyxmlparser.Util.encodeAttributeValue(getValidator()) + "\" " + "passwordState=\"" + (getPasswordState() ? "true" : "false") + "\" " + "hiddenState=\"" + (getHiddenState() ? "true" : "false") + "\"/>");
 			
 			return sb.ToString();
 		}
