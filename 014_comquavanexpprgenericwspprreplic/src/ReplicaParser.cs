@@ -1736,24 +1736,9 @@ namespace com.quavanex.pprgenericws.pprreplica {
                 model = cachemodels.getItem(i);
                 ClassDef clazz;
                 clazz = model.getClassDef();
-                bool bMatch;
-                bMatch = false;
                 int filenum;
                 filenum = clazz.getXsdNumber();
-                string cachefile;
-                cachefile = cache._xmls[filenum].getFile();
-                if ((cachefile != null)) {
-                    for (int j = 0; j < replica._xmls.Length; j++) {
-                        string curfile;
-                        curfile = replica._xmls[j].getFile();
-                        if (((curfile != null) 
-                                    && curfile.Equals(cachefile))) {
-                            bMatch = true;
-                            break;
-                        }
-                    }
-                }
-                if (bMatch) {
+                if (ReplicaParser.holdsXmlOf(replica, cache, filenum)) {
                     continue;
                 }
                 clazz.setXsdNumber((replica._xmls.Length + ReplicaParser.countUnmatchedXmls(replica, cache, filenum)));
@@ -1762,22 +1747,7 @@ namespace com.quavanex.pprgenericws.pprreplica {
             Vector tmpXmlV;
             tmpXmlV = new Vector();
             for (int i3 = 0; i3 < cache._xmls.Length; i3++) {
-                bool bFound;
-                bFound = false;
-                string cachefile;
-                cachefile = cache._xmls[i3].getFile();
-                if ((cachefile != null)) {
-                    for (int j = 0; j < replica._xmls.Length; j++) {
-                        string curfile;
-                        curfile = replica._xmls[j].getFile();
-                        if (((curfile != null) 
-                                    && curfile.Equals(cachefile))) {
-                            bFound = true;
-                            break;
-                        }
-                    }
-                }
-                if (bFound) {
+                if (ReplicaParser.holdsXmlOf(replica, cache, i3)) {
                     continue;
                 }
                 tmpXmlV.addElement(cache._xmls[i3]);
@@ -1797,26 +1767,28 @@ namespace com.quavanex.pprgenericws.pprreplica {
             int count;
             count = 0;
             for (int i = 0; i < limit; i++) {
-                bool bFound;
-                bFound = false;
-                string cachefile;
-                cachefile = cache._xmls[i].getFile();
-                if ((cachefile != null)) {
-                    for (int j = 0; j < replica._xmls.Length; j++) {
-                        string curfile;
-                        curfile = replica._xmls[j].getFile();
-                        if (((curfile != null) 
-                                    && curfile.Equals(cachefile))) {
-                            bFound = true;
-                            break;
-                        }
-                    }
-                }
-                if (!bFound) {
+                if (!ReplicaParser.holdsXmlOf(replica, cache, i)) {
                     count++;
                 }
             }
             return count;
+        }
+
+        // Whether the replica holds a schema file of the same name as the cache's file at that index.
+        private static bool holdsXmlOf(Replica replica, Replica cache, int index) {
+            string cachefile;
+            cachefile = cache._xmls[index].getFile();
+            if ((cachefile != null)) {
+                for (int j = 0; j < replica._xmls.Length; j++) {
+                    string curfile;
+                    curfile = replica._xmls[j].getFile();
+                    if (((curfile != null) 
+                                && curfile.Equals(cachefile))) {
+                        return true;
+                    }
+                }
+            }
+            return false;
         }
 
         public override bool isNamespaceAware() {
