@@ -103,7 +103,7 @@ Partial Class CD_ContainerArea
 
             oNode = oCV_Balancing.ScreenObjects.ItemByOID(sOID).oNode_NET
             lNewSourceX = CInt(VB6.PixelsToTwipsX(oNode.Rect.Left))
-            lNewSourceY = CInt(VB6.PixelsToTwipsX(oNode.Rect.Top))
+            lNewSourceY = CInt(VB6.PixelsToTwipsY(oNode.Rect.Top))
         End If
 
         ' This must happen before oContainerArea is reassigned below, so RemoveContainer still
@@ -288,7 +288,7 @@ Partial Class CD_ContainerArea
 
             oTargetContainerNode = oCV_Balancing.ScreenObjects.ItemByOID(sOID).oNode_NET
             lTargetCAX = CInt(VB6.PixelsToTwipsX(oTargetContainerNode.Rect.Left))
-            lTargetCAY = CInt(VB6.PixelsToTwipsX(oTargetContainerNode.Rect.Top))
+            lTargetCAY = CInt(VB6.PixelsToTwipsY(oTargetContainerNode.Rect.Top))
 
             lXCoordinate = lSourceCAX - lTargetCAX
             lYCoordinate = lSourceCAY - lTargetCAY
