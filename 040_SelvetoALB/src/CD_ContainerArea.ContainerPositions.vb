@@ -440,10 +440,10 @@ Partial Friend Class CD_ContainerArea
         ' now iterate List of cancelled processes and report process
         For Each iP As CD_Process In oCollProcessesCancelled
 
-            ' The inner TT translates the second sentence on its own before the two are joined.
+            ' Each sentence is translated on its own before the two are joined.
             ' gFPrint gets the process number, variant name and station name for %1 to %3.
-            oCApp.Log(gFPrint(TT("Material for Process %1 of %2 cannot be planned in %3. " & _
-                                 TT("Process cannot be balanced.")), _
+            oCApp.Log(gFPrint(TT("Material for Process %1 of %2 cannot be planned in %3. ") & _
+                                 TT("Process cannot be balanced."), _
                               iP.sNR, iP.oProductVariant.sName, _
                               Me.oStation.sName), _
                       "Material Area space constraint: ")
