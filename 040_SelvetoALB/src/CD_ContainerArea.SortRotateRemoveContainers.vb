@@ -70,7 +70,7 @@ Partial Friend Class CD_ContainerArea
 				' Bins inside a shelf are skipped because they are positioned with their
 				' shelf.
 				If oMatRel.bFixPos = False And oMatRel.eSide = eSide And oMatRel.bIsVisibleInContainerArea = True And oMatRel.bIsInShelf = False Then
-					If bCalPosition Then oMatRel.pGeometry.X = iX
+					If bCalPosition And oTempMatRelationColl.IsItem(oMatRel.sOID) = False Then oMatRel.pGeometry.X = iX
 					Sort.AddReference(oMatRel, False, False)
 					' Each bin starts where the previous one ends. For example, a start of 0
 					' and lengths 400 and 600 give X = 0 and 400, and the next bin starts at
@@ -104,10 +104,10 @@ Partial Friend Class CD_ContainerArea
 		'---------- add fColl to Sort------------------------------------------------------
 		For	Each oMatRel In Sort
 			If oMatRel.bIsContainer = True Then
-				If bCalPosition Then oMatRel.pGeometry.X = iX
 				' The OID check keeps a bin that was carried over from the next area from
 				' appearing twice.
 				If oTempMatRelationColl.IsItem(oMatRel.sOID) = False Then
+					If bCalPosition Then oMatRel.pGeometry.X = iX
 					oTempMatRelationColl.AddReference(oMatRel, False, False)
 					iX = oMatRel.pGeometry.X + oMatRel.GetTotalLength()
 				End If
@@ -198,31 +198,35 @@ Partial Friend Class CD_ContainerArea
 					If IsSomething(oMatRel.oMaterial.oContainer) Then
 						If oMatRel.bIsVisibleInContainerArea = True Then
 							If oRotatePBinMA = True Then
-								oMatRel.bRotated = True
 								' Fixed-area sizes have no container geometry to rebuild from,
 								' so length and width are swapped in place.
 								If oMatRel.eSelectedTab = enumMaterialPlaningTab.MPTAB_FIXEDAREA Then
-									dTempX = oMatRel.dFixLength
-									
-									oMatRel.dFixLength = oMatRel.dFixWidth
-									oMatRel.dFixWidth = dTempX
+									If oMatRel.bRotated = False Then
+										dTempX = oMatRel.dFixLength
+										
+										oMatRel.dFixLength = oMatRel.dFixWidth
+										oMatRel.dFixWidth = dTempX
+									End If
 								Else
 									' Other tabs rebuild both sizes from the container
 									' geometry, so repeating the call gives the same result.
 									oMatRel.dFixLength = oMatRel.oMaterial.oContainer.pGeometry.Width
 									oMatRel.dFixWidth = oMatRel.oMaterial.oContainer.pGeometry.Length
 								End If
+								oMatRel.bRotated = True
 							Else
-								oMatRel.bRotated = False
 								If oMatRel.eSelectedTab = enumMaterialPlaningTab.MPTAB_FIXEDAREA Then
-									dTempStoreV = oMatRel.dFixLength
-									
-									oMatRel.dFixLength = oMatRel.dFixWidth
-									oMatRel.dFixWidth = dTempStoreV
+									If oMatRel.bRotated = True Then
+										dTempStoreV = oMatRel.dFixLength
+										
+										oMatRel.dFixLength = oMatRel.dFixWidth
+										oMatRel.dFixWidth = dTempStoreV
+									End If
 								Else
 									oMatRel.dFixLength = oMatRel.oMaterial.oContainer.pGeometry.Length
 									oMatRel.dFixWidth = oMatRel.oMaterial.oContainer.pGeometry.Width
 								End If
+								oMatRel.bRotated = False
 							End If
 							' This is the running length of the visible bins in collection
 							' order, compared with the length left free of locks.
@@ -248,7 +252,7 @@ Partial Friend Class CD_ContainerArea
 			Next 
 			'-----------call calculate container position with startposition = -1
 
-			oStation.oContainerArea(eSide).CalcFixContainerPositions(-1)
+			oContainerArea.CalcFixContainerPositions(-1)
 			
 			If oFeature.IsAdvMatPlan = True Then
 				For	Each oMatRel In oContainerArea.oOutsideCorner.collMatRelation
