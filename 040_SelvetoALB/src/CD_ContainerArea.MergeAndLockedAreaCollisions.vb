@@ -322,9 +322,9 @@ Partial Friend Class CD_ContainerArea
         Dim oLockedAreaRec As Rectangle
         Dim nRemainLength As Integer
 
-        ' Only relations longer than one default station length reach the following areas. Shorter
+        ' Only relations whose end passes this station's end reach the following areas. Other
         ' ones fall through and return False.
-        If oMatRelToCheck.GetTotalLength() > modMain.oCDAta.oCSettings.oProject.DefaultStationLength Then
+        If oMatRelToCheck.pGeometry.X + oMatRelToCheck.GetTotalLength() > modMain.oCDAta.oCSettings.oProject.DefaultStationLength Then
             oNextContArea = GetNextContainerArea()
             ' The part sticking out past this station's end. E.g. station length 1000, X 300 and
             ' total length 1200 leave 500 to carry into the following areas.
