@@ -37,8 +37,8 @@ Partial Friend Class CD_ContainerArea
 					If collAllCont.IsItem(oMatRelation.sOID) Then
 						If oMatRelation.bIsInShelf Then
 							' A shelf relation is placed only after its shelf's father relation,
-							' so the shelf comes first. When the father is not among the
-							' candidates, the relation is skipped here and stays in collAllCont
+							' so the shelf comes first. When the father is neither placed nor among
+							' the candidates, the relation is skipped here and stays in collAllCont
 							' for the tail.
 							If collAllCont.IsItem(oMatRelation.oShelf.oFatherMatRel.sOID) Then
 								If Not ArrangeContInProcSeq.IsItem(oMatRelation.oShelf.oFatherMatRel.sOID) Then
@@ -46,7 +46,7 @@ Partial Friend Class CD_ContainerArea
 									
 									collAllCont.Remove(oMatRelation.oShelf.oFatherMatRel.sOID)
 								End If
-							Else
+							ElseIf Not ArrangeContInProcSeq.IsItem(oMatRelation.oShelf.oFatherMatRel.sOID) Then
 								GoTo MatUsedAgain0
 							End If
 						End If
@@ -71,7 +71,7 @@ Partial Friend Class CD_ContainerArea
 											
 											collAllCont.Remove(oRootMatRelationNew.oShelf.oFatherMatRel.sOID)
 										End If
-									Else
+									ElseIf Not ArrangeContInProcSeq.IsItem(oRootMatRelationNew.oShelf.oFatherMatRel.sOID) Then
 										GoTo MatUsedAgain0
 									End If
 								End If
