@@ -238,7 +238,7 @@ Partial Class CD_Data
                     If oCMatRel.sMasterMatRelationOID = sMasterMatRelationOID Then
                         ' ... only add the nested if it is not already added as the
                         ' top level material relation item holding this nested child.
-                        If Not colAllMaterialRelationsBySpecificOID.IsItem(oCMatRel.sOID) And
+                        If Not colAllMaterialRelationsBySpecificOID.IsItem(oCMaterialRelation.oContainerBunch.oProcess.sOID) And
                    Not oCMatRel.sMasterMatRelationOID = oCMaterialRelation.sMasterMatRelationOID Then
                             ' A nested match adds the process of the top-level holder, not
                             ' anything taken from the nested relation.
