@@ -17,6 +17,7 @@ Partial Friend Class CD_Data
 
     ' An invalid variant returns RV_UNDO before any workplace gets a relation entry.
     If UpdateAfterAddProVariant_IsPVOk(oProductVariant, bDuplicatePV) = False Then
+      oCApp.SetHourglass(False)
       Return enumReturnValue.RV_UNDO
     End If
 
@@ -106,7 +107,7 @@ Partial Friend Class CD_Data
             If oCDMR IsNot Nothing Then
               ' In the two same-parts master modes, relations that use the master are left to the
               ' merge step below.
-              If (Not (oCDAta.oCSettings.oBalancing.eLogisticsPlanning = enumLogisticsPlanning.LP_USE_MASTER_FOR_SAME_PARTS_FOR_SAME_MATERIALAREA _
+              If ((oCDAta.oCSettings.oBalancing.eLogisticsPlanning = enumLogisticsPlanning.LP_USE_MASTER_FOR_SAME_PARTS_FOR_SAME_MATERIALAREA _
                Or oCDAta.oCSettings.oBalancing.eLogisticsPlanning = enumLogisticsPlanning.LP_USE_MASTER_FOR_SAME_PARTS_FOR_SAME_STATION) _
                And oCDMR.bUseMasterForMaterialPlanning) = True Then
                 ' do nothing
@@ -325,7 +326,7 @@ Partial Friend Class CD_Data
         oWorkPlace.removeRelPWListBysOID(oProductVariant.sOID)
       Next
     Next
-    For Each oStation As CD_Station In oCDAta.oLine.collDeletedStations
+    For Each oStation As CD_Station In oCDAta.oLine.collDeletedStations.IncludingParallelStations
       For Each oWorkPlace As CD_Workplace In oStation.collWorkPlace
         oWorkPlace.removeRelPWListBysOID(oProductVariant.sOID)
       Next
