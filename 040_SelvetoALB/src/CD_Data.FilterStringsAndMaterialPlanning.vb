@@ -291,7 +291,7 @@ Err_:
 
         ' Without logistic data, only the attributes are copied, whichever tab is selected.
         If oMatRelationFrom.bHasLogisticData() Then
-            If oMatRelationFrom.eSelectedTab = enumMaterialPlaningTab.MPTAB_FIXEDAREA And oMatRelationFrom.eSelectedTab = enumMaterialPlaningTab.MPTAB_FIXEDAREA Then
+            If oMatRelationFrom.eSelectedTab = enumMaterialPlaningTab.MPTAB_FIXEDAREA And oMatRelationTo.eSelectedTab = enumMaterialPlaningTab.MPTAB_FIXEDAREA Then
                 CopyMatPlanningAttributes(oMatRelationFrom, oMatRelationTo)
 
             ElseIf oMatRelationFrom.eSelectedTab = enumMaterialPlaningTab.MPTAB_LOGISTIK And CBool(oMatRelationTo.eSelectedTab <> enumMaterialPlaningTab.MPTAB_LOGISTIK) Then
