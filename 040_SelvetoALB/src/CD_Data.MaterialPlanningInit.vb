@@ -94,15 +94,13 @@ Partial Friend Class CD_Data
                                         If oMaterialRelation.bIsVisibleInContainerArea = True And _
                                                 oMaterialRelation.oContainerArea Is Nothing = False Or _
                                                 oMaterialRelation.oOutsideCorner Is Nothing = False Then
-                                            ' With the same precedence this reads (bUpdateViews
-                                            ' And has an area) Or (has an outside corner And
-                                            ' visible in it). A reference shown in an outside
-                                            ' corner therefore gets a delete hint whatever
-                                            ' bUpdateViews is.
+                                            ' With views updating, a reference that has an area,
+                                            ' or is shown in an outside corner, gets a delete
+                                            ' hint.
                                             If (bUpdateViews = True And _
-                                                           oMaterialRelation.oContainerArea Is Nothing = False Or _
-                                                                oMaterialRelation.oOutsideCorner Is Nothing = False And _
-                                                                oMaterialRelation.bContainerIsVisibleInOC = True) Then
+                                                           (oMaterialRelation.oContainerArea Is Nothing = False Or _
+                                                                (oMaterialRelation.oOutsideCorner Is Nothing = False And _
+                                                                oMaterialRelation.bContainerIsVisibleInOC = True))) Then
                                                 ' The delete hint is submitted while area and corner
                                                 ' are still set, before the two lines below clear
                                                 ' them. Moving it after them would hand the view an
@@ -321,6 +319,7 @@ Partial Friend Class CD_Data
                                      Optional ByRef bProcMove As Boolean = False) As Boolean
         ' The function never assigns a result, so callers always receive False.
         Dim collMaterials As New CD_MaterialColl
+        Dim oMasterRelation As CD_MaterialRelation
         Dim oContainerArea As CD_ContainerArea
         Dim oMaterialRelation As CD_MaterialRelation
         Dim oProcess As CD_Process
@@ -344,8 +343,11 @@ Partial Friend Class CD_Data
                         oMaterialRelation.sMasterMatRelationOID = ""
                         oMaterialRelation.bContainerIsVisible = True
 
+                        oMasterRelation = oMaterialRelation
                         '-----the container found before becomes the reference
                         oMaterialRelation = collMaterials.ItemByUniqueMaterialNumber(sColourCode).oMaterialRelation
+                        collMaterials.Remove(sColourCode)
+                        collMaterials.AddUniqueReference(oMasterRelation.oMaterial, sColourCode)
                     End If
                     '- remove element from shelf if materialrelation is contained in a shelf
                     If oMaterialRelation.bIsInShelf = True Then
