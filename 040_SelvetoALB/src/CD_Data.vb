@@ -484,7 +484,7 @@ Partial Friend Class CD_Data
         'Now all materials are their but no children
         'Create children and parent relations
         For Each oMatrelOriginal In m_colMaterialRelations
-            If oMatrelOriginal.collAllMatRelsForMaterial Is Nothing = False Then
+            If oMatrelOriginal.collAllMatRelsForMaterial Is Nothing = False AndAlso oMatrelOriginal.bIsContainer Then
                 ' The clone is looked up by sOID, which relies on the first pass having added
                 ' every container.
                 oMatrelClone = oDataClone.colMaterialRelations.Item(oMatrelOriginal.sOID)
@@ -500,6 +500,7 @@ Partial Friend Class CD_Data
                     Else
                         oMatrel = New CD_MaterialRelation
                         oMatrelChild.CopyAttributes(oMatrel, False)
+                        oDataClone.colMaterialRelations.AddReference(oMatrel, False, True)
                     End If
                     If oMatrel.collAllMatRelsForMaterial Is Nothing Then
                         oMatrel.collAllMatRelsForMaterial = New Collection
