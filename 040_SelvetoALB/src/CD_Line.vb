@@ -574,6 +574,7 @@ Friend Class CD_Line
             sOID = oCDataMan.GetTempOID
         End If
         If sOID = "" Then
+            m_bJustInserting = False
             InsertStation = Nothing
             Exit Function
         End If
@@ -637,6 +638,7 @@ Friend Class CD_Line
                         ' Error 9988 is raised while any workplace still has related processes.
                         ' The station must be emptied first.
                         If (oCollRel.colProcessWorkplace.Count > 0) Then
+                            m_bJustDeleting = False
                             Err.Raise(9988)
                         End If
                     Next
@@ -972,7 +974,7 @@ Friend Class CD_Line
                         'EL-2132: Heavy stuff in Smart Shelves are not displayed correctly
                         'Now it is possible to delete smart shelfes with fixed contents. These have to be Unplanned.
                         oMatRel.oShelf.RemoveAll(True)
-                        oStation.oContainerArea(enumSide.S_LEFT).collMatRelation.Remove(oMatRel.sOID)
+                        oStation.oContainerArea(enumSide.S_RIGHT).oOutsideCorner.collMatRelation.Remove(oMatRel.sOID)
                         oCDAta.collShelves.Remove(oMatRel.oShelf.sOID)
                     End If
                 Next
