@@ -165,7 +165,7 @@ Friend Class CD_Material
             sNumber = mvarsNumber
         End Get
         Set(ByVal Value As String)
-            mvarsNumber = sNumber
+            mvarsNumber = Value
         End Set
     End Property
 
