@@ -247,7 +247,7 @@ Partial Friend Class CD_MaterialRelation
             End If
         End If
 		
-		dlgMaterialPlanning.Close()
+		oMaterialPlanningForm.Close()
 		Exit Function
 		
 ErrorHandler: 
@@ -319,13 +319,13 @@ Friend Function lAlongLine( _
         End If
 
         If lNewBehind = -1 Then
-            lBehind = Me.lStaple
+            lBehind = Me.lBehind
         Else
             lBehind = lNewBehind
         End If
 
         If lNewContainerQuantity = -1 Then
-            lPartsQuantity = lPartsQuantity
+            lPartsQuantity = mvarlContainerQuantity
         Else
             lPartsQuantity = lNewContainerQuantity
         End If
