@@ -286,9 +286,9 @@ Partial Friend Class CD_MaterialRelation
             If dlgRestrictionViolation.Tag = "TRUE" Then lRetWert = True
             dlgRestrictionViolation.Close()
             System.Windows.Forms.Application.DoEvents()
-            ' The value returned is the result of AcceptError, which checks the container area
-            ' again and may show the dialog a second time.
-            lRetWert = AcceptError()
+            ' When the user accepts, the value returned is the result of AcceptError, which checks
+            ' the container area again and may show the dialog a second time.
+            If lRetWert Then lRetWert = AcceptError()
         Else
             lRetWert = True
         End If
