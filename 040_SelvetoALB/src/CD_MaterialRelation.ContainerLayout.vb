@@ -30,7 +30,7 @@ Partial Friend Class CD_MaterialRelation
                 ' staple 5 spread over 2 rows needs 3 columns.
                 lContainerPrinciple = mvarlStaple \ lNumberOfRows + IIf(mvarlStaple Mod lNumberOfRows = 0, 0, 1)
 
-                If mvarlBehind > 0 Then
+                If mvarlBehind > 0 AndAlso mvarlStaple > 0 Then
                     ' These are the full stacks, and each one takes lContainerPrinciple columns.
                     lDummy = mvarlBeschickung \ mvarlStaple
                     lResult = lContainerPrinciple * lDummy
