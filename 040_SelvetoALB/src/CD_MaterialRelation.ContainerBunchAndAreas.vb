@@ -2,6 +2,7 @@ Partial Friend Class CD_MaterialRelation
 	Implements _CDDataObject
 
 #Region "Declaration"
+	Private Shared bCCBDoNotShowInvalidAngleMsg As Boolean = False
 #End Region
 
 	Public Function CheckContainerBunch(ByRef bRepairErrors As Boolean) As Boolean
@@ -150,12 +151,12 @@ Partial Friend Class CD_MaterialRelation
 				dTotalTop = dTotalTop + (dTotalWidthHelp - dTotalLengthPix) / 2
 			End If
 		Else
-			If Not oCDAta.bFixLayout Then
+			If Not oCDAta.bFixLayout And Not bCCBDoNotShowInvalidAngleMsg Then
 				dlgMsgBox.ShowDialog_Renamed(gFPrint(TT("The parts bin for part '%1', process '%2' was rotated in the layout."), m_oMaterial.sName, oContainerBunch.oProcess.sName) & vbNewLine & _
 					TT("Because the rotation angle is not 90° the rotation will be set back."), TT("Invalid rotation angle"), enumMsgBoxIcon.MBI_EXCLAMATION, TT("Do not show this message anymore"), "OK", "", "", "", "")
 
 				If (dlgMsgBox.eMsgBoxResult And enumMsgBoxResult.MBR_CHECKBOX1) Then
-					bCCBDoNotShowDiffAnglesMsg = True
+					bCCBDoNotShowInvalidAngleMsg = True
 				End If
 			End If
 		End If
@@ -379,6 +380,9 @@ Partial Friend Class CD_MaterialRelation
 			End If
 		Else
 			oMasterProcess = GetMasterProcessForMaterialPlanning()
+			If oMasterProcess Is Nothing Then
+				Return Nothing
+			End If
 			For Each oMatRelation In oMasterProcess.oContainerBunch.collMaterialRelation
 				' The match needs both the same real material OID and the same colour code. With
 				' no match the result is Nothing.
