@@ -129,7 +129,7 @@ Partial Friend Class CD_MaterialRelation
         If oFeature.IsAdvMatPlan = True Then
 
             If Not oOutsideCorner Is Nothing Then
-                If Not oMatRelCopy.oOutsideCorner Is Nothing Then
+                If IsSomething(oMatRelCopy) AndAlso Not oMatRelCopy.oOutsideCorner Is Nothing Then
                     If oOutsideCorner.sOID <> oMatRelCopy.oOutsideCorner.sOID Then
                         DataHasChanged = True
                     End If
@@ -138,7 +138,7 @@ Partial Friend Class CD_MaterialRelation
                 End If
             ElseIf Not oContainerArea Is Nothing Then
                 'Outside Corner extra prüfen, weil die auch oContainerArea von Typ 2 als Attribute hat
-                If Not oMatRelCopy.oContainerArea Is Nothing Then
+                If IsSomething(oMatRelCopy) AndAlso Not oMatRelCopy.oContainerArea Is Nothing Then
                     If oContainerArea.sOID <> oMatRelCopy.oContainerArea.sOID Then
                         DataHasChanged = True
                     End If
