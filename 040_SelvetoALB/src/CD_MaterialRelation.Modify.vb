@@ -609,7 +609,10 @@ Partial Friend Class CD_MaterialRelation
 									CD_MaterialRelation_Modify = modMain.enumReturnValue.RV_UNDO
 									Exit Function
 								Else
-									oMaterialRelation.oContainerArea.AddMatRel(oMaterialRelation, False, False, True, False, False, True, True)
+									' The container that does not fit leaves the shelf and is placed
+									' loose in the area.
+									oMaterialRelationTmp.oShelf = Nothing
+									oMaterialRelation.oContainerArea.AddMatRel(oMaterialRelationTmp, False, False, True, False, False, False, True)
 								End If
 							End If
 						Loop
