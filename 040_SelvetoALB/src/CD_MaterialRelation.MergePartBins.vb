@@ -424,8 +424,8 @@ Partial Friend Class CD_MaterialRelation
 
 
     ''' <summary>
-    ''' Only in material-area mode. Only the station's left area and its outside corner are
-    ''' searched, whatever side Me is on.
+    ''' Only in material-area mode. Only the station's area on Me's own side and its outside
+    ''' corner are searched.
     ''' </summary>
     Public Function GetSameMatRelationInCA() As CD_MaterialRelation
 
@@ -444,8 +444,8 @@ Partial Friend Class CD_MaterialRelation
             End If
 
             If IsSomething(oContainer) Then
-                oMatRel = oContainer.oStation.oContainerArea(enumSide.S_LEFT).collMatRelation.GetSameMatRelation(Me)
-                If Not IsSomething(oMatRel) Then oMatRel = oContainer.oStation.oContainerArea(enumSide.S_LEFT).oOutsideCorner.collMatRelation.GetSameMatRelation(Me)
+                oMatRel = oContainer.oStation.oContainerArea(oContainer.eSide).collMatRelation.GetSameMatRelation(Me)
+                If Not IsSomething(oMatRel) Then oMatRel = oContainer.oStation.oContainerArea(oContainer.eSide).oOutsideCorner.collMatRelation.GetSameMatRelation(Me)
 
             End If
         End If
