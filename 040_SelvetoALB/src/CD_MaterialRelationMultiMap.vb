@@ -29,7 +29,7 @@ Class CD_MaterialRelationMultiMap
             ElseIf oMatRelation.bIsInShelf Then
                 ' When the father has no container area, sOICStation is left unset and no
                 ' station is resolved.
-                If IsSomething(oMatRelation.oShelf.oFatherMatRel) And IsSomething(oMatRelation.oShelf.oFatherMatRel.oContainerArea) Then
+                If IsSomething(oMatRelation.oShelf.oFatherMatRel) AndAlso IsSomething(oMatRelation.oShelf.oFatherMatRel.oContainerArea) Then
                     sOICStation = oMatRelation.oShelf.oFatherMatRel.oContainerArea.oStation.sOID
                 End If
             Else
@@ -38,7 +38,7 @@ Class CD_MaterialRelationMultiMap
 
             If IsSomething(oStationList) Then
                 For Each CStationCont As StationWithContWithMatReln In oStationList
-                    If CStationCont.m_oStation_.sOIDReal = sOICStation Then
+                    If IsSomething(CStationCont.m_oStation_) AndAlso CStationCont.m_oStation_.sOIDReal = sOICStation Then
                         If CStationCont.m_oMatReln_.IsMaterialPlanningSame(oMatRelation) Then
                             Return CStationCont.m_oMatReln_
                         End If
@@ -73,12 +73,12 @@ Class CD_MaterialRelationMultiMap
             If IsSomething(oContainerArea) And Not oMatRelation.bIsInShelf Then
                 sOICStation = oContainerArea.oStation.sOIDReal
             ElseIf oMatRelation.bIsInShelf Then
-                If IsSomething(oMatRelation.oShelf.oFatherMatRel) And IsSomething(oMatRelation.oShelf.oFatherMatRel.oContainerArea) Then
+                If IsSomething(oMatRelation.oShelf.oFatherMatRel) AndAlso IsSomething(oMatRelation.oShelf.oFatherMatRel.oContainerArea) Then
                     sOICStation = oMatRelation.oShelf.oFatherMatRel.oContainerArea.oStation.sOID
                 End If
                 ' Runs after the container area check, so a father with an outside corner
                 ' overrides the station set just above.
-                If IsSomething(oMatRelation.oShelf.oFatherMatRel) And IsSomething(oMatRelation.oShelf.oFatherMatRel.oOutsideCorner) Then
+                If IsSomething(oMatRelation.oShelf.oFatherMatRel) AndAlso IsSomething(oMatRelation.oShelf.oFatherMatRel.oOutsideCorner) Then
                     sOICStation = oMatRelation.oShelf.oFatherMatRel.oOutsideCorner.oContainerArea.oStation.sOID
                 End If
             Else
@@ -114,7 +114,7 @@ Class CD_MaterialRelationMultiMap
                 sOICContArea = oMatRelation.oContainerArea.sOIDReal()
                 sOICStation = oMatRelation.oContainerArea.oStation.sOIDReal()
             ElseIf oMatRelation.bIsInShelf Then
-                If IsSomething(oMatRelation.oShelf.oFatherMatRel) And IsSomething(oMatRelation.oShelf.oFatherMatRel.oContainerArea) Then
+                If IsSomething(oMatRelation.oShelf.oFatherMatRel) AndAlso IsSomething(oMatRelation.oShelf.oFatherMatRel.oContainerArea) Then
                     sOICContArea = oMatRelation.oShelf.oFatherMatRel.oContainerArea.sOID
                     sOICStation = oMatRelation.oShelf.oFatherMatRel.oContainerArea.oStation.sOID
                 End If
@@ -127,7 +127,7 @@ Class CD_MaterialRelationMultiMap
 
             If IsSomething(oStationList) Then
                 For Each CStationCont As StationWithContWithMatReln In oStationList
-                    If CStationCont.m_oStation_.sOIDReal = sOICStation And CStationCont.m_oContArea_.sOIDReal = sOICContArea And CStationCont.m_oContArea_.eSide = oMatRelation.eSide Then
+                    If IsSomething(CStationCont.m_oStation_) AndAlso IsSomething(CStationCont.m_oContArea_) AndAlso CStationCont.m_oStation_.sOIDReal = sOICStation And CStationCont.m_oContArea_.sOIDReal = sOICContArea And CStationCont.m_oContArea_.eSide = oMatRelation.eSide Then
                         If CStationCont.m_oMatReln_.IsMaterialPlanningSame(oMatRelation) Then
                             Return CStationCont.m_oMatReln_
                         End If
@@ -162,13 +162,13 @@ Class CD_MaterialRelationMultiMap
                 sOICContArea = oContainerArea.sOIDReal()
                 sOICStation = oContainerArea.oStation.sOIDReal()
             ElseIf oMatRelation.bIsInShelf Then
-                If IsSomething(oMatRelation.oShelf.oFatherMatRel) And IsSomething(oMatRelation.oShelf.oFatherMatRel.oContainerArea) Then
+                If IsSomething(oMatRelation.oShelf.oFatherMatRel) AndAlso IsSomething(oMatRelation.oShelf.oFatherMatRel.oContainerArea) Then
                     sOICContArea = oMatRelation.oShelf.oFatherMatRel.oContainerArea.sOID
                     sOICStation = oMatRelation.oShelf.oFatherMatRel.oContainerArea.oStation.sOID
                 End If
                 ' The father's outside corner takes precedence over its container area when
                 ' both are set.
-                If IsSomething(oMatRelation.oShelf.oFatherMatRel) And IsSomething(oMatRelation.oShelf.oFatherMatRel.oOutsideCorner) Then
+                If IsSomething(oMatRelation.oShelf.oFatherMatRel) AndAlso IsSomething(oMatRelation.oShelf.oFatherMatRel.oOutsideCorner) Then
                     sOICContArea = oMatRelation.oShelf.oFatherMatRel.oOutsideCorner.oContainerArea.sOID
                     sOICStation = oMatRelation.oShelf.oFatherMatRel.oOutsideCorner.oContainerArea.oStation.sOID
                 End If
@@ -240,7 +240,7 @@ Class CD_MaterialRelationMultiMap
                 oStation = oMatRelation.oContainerArea.oStation
                 oContAreaToAdd = oMatRelation.oContainerArea
             ElseIf oMatRelation.bIsInShelf Then
-                If IsSomething(oMatRelation.oShelf.oFatherMatRel) And IsSomething(oMatRelation.oShelf.oFatherMatRel.oContainerArea) Then
+                If IsSomething(oMatRelation.oShelf.oFatherMatRel) AndAlso IsSomething(oMatRelation.oShelf.oFatherMatRel.oContainerArea) Then
                     oStation = oMatRelation.oShelf.oFatherMatRel.oContainerArea.oStation
                     oContAreaToAdd = oMatRelation.oShelf.oFatherMatRel.oContainerArea
                 End If
@@ -282,11 +282,11 @@ Class CD_MaterialRelationMultiMap
                 oStation = oContainerArea.oStation
                 oContAreaToAdd = oContainerArea
             ElseIf oMatRelation.bIsInShelf Then
-                If IsSomething(oMatRelation.oShelf.oFatherMatRel) And IsSomething(oMatRelation.oShelf.oFatherMatRel.oContainerArea) Then
+                If IsSomething(oMatRelation.oShelf.oFatherMatRel) AndAlso IsSomething(oMatRelation.oShelf.oFatherMatRel.oContainerArea) Then
                     oStation = oMatRelation.oShelf.oFatherMatRel.oContainerArea.oStation
                     oContAreaToAdd = oMatRelation.oShelf.oFatherMatRel.oContainerArea
                 End If
-                If IsSomething(oMatRelation.oShelf.oFatherMatRel) And IsSomething(oMatRelation.oShelf.oFatherMatRel.oOutsideCorner) Then
+                If IsSomething(oMatRelation.oShelf.oFatherMatRel) AndAlso IsSomething(oMatRelation.oShelf.oFatherMatRel.oOutsideCorner) Then
                     oStation = oMatRelation.oShelf.oFatherMatRel.oOutsideCorner.oContainerArea.oStation
                     oContAreaToAdd = oMatRelation.oShelf.oFatherMatRel.oOutsideCorner.oContainerArea
                 End If
