@@ -207,7 +207,7 @@ Friend Class CD_MaterialRelationNonKeyColl
                 For Each oCD_MatRelation2 In oCD_MatRelation.collAllMatRelsForMaterial
                     If oCD_MatRelation2.sOID = sOID Then
                         GetObjFromOID = oCD_MatRelation2
-                        Exit For
+                        Exit Function
                     End If
                 Next
             End If
@@ -232,7 +232,7 @@ Friend Class CD_MaterialRelationNonKeyColl
                 For Each oCD_MatRelation2 In oCD_MatRelation.collAllMatRelsForMaterial
                     If oCD_MatRelation2.sOIDReal = sOIDReal Then
                         GetObjFromRealOID = oCD_MatRelation2
-                        Exit For
+                        Exit Function
                     End If
                 Next
             End If
