@@ -202,7 +202,7 @@ Friend Class CD_OutsideCorner
             'hack_obsolete to change the balancing unit to selveto unit
             nd = oCV_Balancing.ScreenObjects.ItemByOID(sOID).oNode_NET
             nNewX = CInt(Microsoft.VisualBasic.Compatibility.VB6.PixelsToTwipsX(nd.Rect.Left))
-            nNewY = CInt(Microsoft.VisualBasic.Compatibility.VB6.PixelsToTwipsX(nd.Rect.Top))
+            nNewY = CInt(Microsoft.VisualBasic.Compatibility.VB6.PixelsToTwipsY(nd.Rect.Top))
         End If
 
 
@@ -1146,6 +1146,8 @@ errhandler:
                         If oMatRel.bPutIntoShelf(oShelf, False) <> enumShelfReturnValue.SRV_OK Then
                             Call RemoveContainer(oShelf.oFatherMatRel.sOID, False, False)
                             oCDAta.collShelves.Remove(oShelf.sOID)
+                        Else
+                            AddMatRel = True
                         End If
                     End If
                     If bDoNotCareForEnoughFreeSpace = False Then GoTo CONTAINER_WAS_PUT 'otherwise try old stuff
