@@ -500,7 +500,9 @@ Friend Class CD_Process
         oNewProcess.bProcessTimeHasChanged = m_bProcessTimeHasChanged
         oNewProcess.bIsNew = m_bIsNew
         oNewProcess.pProcessGraphPosition = pProcessGraphPosition.Clone
-        oNewProcess.oTSA = m_oTSA.Clone(oNewProcess)
+        If Not m_oTSA Is Nothing Then
+            oNewProcess.oTSA = m_oTSA.Clone(oNewProcess)
+        End If
         oNewProcess.oStandardProcess = m_oStandardProcess
         If Not m_dictTools Is Nothing Then
             For Each oTool As CD_Tool In m_dictTools.Values
@@ -934,7 +936,7 @@ Friend Class CD_Process
     ''' </summary>
     Public Function BalanceRemoveProcess(ByVal bReportProblems As Boolean, Optional ByVal bRecalcContainerPositions As Boolean = True) As Boolean
         If oFeature.IsAdvMatPlan Then
-            BalanceRemoveProcessNew(bReportProblems, bRecalcContainerPositions, True)
+            Return BalanceRemoveProcessNew(bReportProblems, bRecalcContainerPositions, True)
         Else
             Dim bWasInShelf As Boolean
             Dim oMatRelation As CD_MaterialRelation
@@ -1770,7 +1772,7 @@ Friend Class CD_Process
         If HasStationLinkeage() Then
             ' The station number must lie within lStatFrom..lStatTo. For example, a linkage of
             ' 3..5 fails at station 6.
-            If oWorkplace.oStation.GetStationNumber(True) > lStatTo Or oWorkplace.oStation.GetStationNumber(True) < lStatFrom Then
+            If (lStatTo > 0 And oWorkplace.oStation.GetStationNumber(True) > lStatTo) Or oWorkplace.oStation.GetStationNumber(True) < lStatFrom Then
                 CheckError = True
                 oError.bStationLinkeage = True
             End If
@@ -2485,7 +2487,7 @@ ERR_Handler:
         For Each oRelation As CDR_Process In collProcessRelations
             If oRelation.eRelationType = enumRelation.REL_SameProcessInVariant Then
                 Dim oIdenticalProcess As CD_Process
-                If Not oRelation.oIn.sOIDReal = sOIDReal Then
+                If oRelation.oIn.sOID = sOID Then
                     oIdenticalProcess = oRelation.oOut
                 Else
                     oIdenticalProcess = oRelation.oIn
