@@ -87,6 +87,7 @@ Friend Class CD_ProcessColl
         Dim i As Integer
         Dim o As CD_Process
 		Dim oAltProc As CD_Process
+		Dim j As Integer
 		
 		GetBeforePositionByWeightOLD = - 1
 		For i = 1 To mCol.Count
@@ -101,7 +102,11 @@ Friend Class CD_ProcessColl
             End If
 
             If o.dWeighttime < dWeighttime Then
-                GetBeforePositionByWeightOLD = i
+                ' The moves above can shift o, so its index is looked up again.
+                For j = 1 To mCol.Count
+                    If mCol.Item(j) Is o Then Exit For
+                Next j
+                GetBeforePositionByWeightOLD = j
                 Exit For
             End If
         Next i
