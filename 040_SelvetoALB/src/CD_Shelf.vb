@@ -209,20 +209,20 @@ Friend Class CD_Shelf
             End If
         Else
             Add = enumShelfReturnValue.SRV_FULL
-            If bRearrange Then
+            If bRearrange And Not bCalcOnly Then
                 bDoIt = True
             End If
         End If
 
         'The relation is stored in the shelf. No refresh necessary
 
+        oTLoc1 = oMatRel.oShelf
+        bvarIsInShelf2 = oMatRel.bIsInShelf
+        bvarFixPos2 = oMatRel.bFixPos
+        lvarShelfLevel2 = oMatRel.lShelfLevel
+        oTLoc3 = oMatRel.oContainerArea
+        If oFeature.IsAdvMatPlan Then oTLoc4 = oMatRel.oOutsideCorner
         If bCalcOnly Then
-            oTLoc1 = oMatRel.oShelf
-            bvarIsInShelf2 = oMatRel.bIsInShelf
-            bvarFixPos2 = oMatRel.bFixPos
-            lvarShelfLevel2 = oMatRel.lShelfLevel
-            oTLoc3 = oMatRel.oContainerArea
-            If oFeature.IsAdvMatPlan Then oTLoc4 = oMatRel.oOutsideCorner
             ' Clearing the graphic relation OIDs is not undone by the restore at the end of a
             ' calc-only call.
             oMatRel.collGraphicRelationOIDs.RemoveAll()
@@ -247,7 +247,7 @@ Friend Class CD_Shelf
             Add = enumShelfReturnValue.SRV_DOESNTFIT
 
             ' X and Y come from the values read on entry; the other fields come from the locals
-            ' filled only when bCalcOnly is set.
+            ' saved before the bin was assigned to this shelf.
             oMatRel.oShelf = oTLoc1
             oMatRel.oContainerArea = oTLoc3
             If oFeature.IsAdvMatPlan Then oMatRel.oOutsideCorner = oTLoc4
@@ -357,10 +357,13 @@ Friend Class CD_Shelf
 
         If lPosvar2 = 0 Then lPosvar2 = 1 'reinitiate lpost if lPosvar2 = 0 because then the first shelflevel is valid
         lLevelToInsert = lPosvar2
+        ' A level the caller set on the bin is kept; the level found above is used only without one.
+        If oMatRel.lShelfLevel > 0 Then lLevelToInsert = oMatRel.lShelfLevel
 
         lPosvar2 = m_collShelfLevels.Item(lLevelToInsert).lGetMatRelCollCount
-        ' Unlike Add, this uses lPosvar as the loop left it: the row end if the loop exited early,
-        ' otherwise 0.
+        ' As in Add, the end of the row on the chosen level is computed again before the room check.
+        lPosvar = 0
+        If lPosvar2 <> 0 Then lPosvar = m_collShelfLevels.Item(lLevelToInsert).oGetMatRelItem(lPosvar2).pGeometry.X + m_collShelfLevels.Item(lLevelToInsert).oGetMatRelItem(lPosvar2).GetTotalLength
         If m_pInnerGeometry.Length - lPosvar >= oMatRel.GetTotalLength Then
             If Not bCalcOnly Then
                 bDoIt = True
@@ -400,8 +403,8 @@ Friend Class CD_Shelf
             oMatRel.pGeometry.X = lPosvar
             oMatRel.pGeometry.Y = m_pInnerGeometry.Width - oMatRel.GetTotalWidth()
 
-            ' The bin is stored on its existing lShelfLevel, not on lLevelToInsert, and only if
-            ' that level is above 0.
+            ' The bin is stored on lLevelToInsert: its own level, or the one found above.
+            oMatRel.lShelfLevel = lLevelToInsert
             If oMatRel.lShelfLevel > 0 Then collMatRelation(oMatRel.lShelfLevel).AddReferenceAtEnd(oMatRel, 1)
 
             If Not bRearrange Then
@@ -947,6 +950,7 @@ Friend Class CD_Shelf
                 i += 1
             Next
         Next
+        Return True
     End Function
 
     Public Function ShelfLevelReorder(ByRef oMatRelToAdd As CD_MaterialRelation, ByRef oMatRelToReplace As CD_MaterialRelation)
