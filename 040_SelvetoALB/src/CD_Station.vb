@@ -441,8 +441,13 @@ Friend Class CD_Station
             End If
         End Get
         Set(ByVal value As String)
-            If value <> lGetDefaultName() & CStr(oCDAta.oCSettings.oBalancing.lNumberOffset - 1) Then
+            If value <> lGetDefaultName() Then
                 mvarsName = value
+                Me.SetDirty(True)
+                oCViewController.Submit(Me, enumHint.H_UPDATE)
+            ElseIf Len(mvarsName) > 0 Then
+                ' A stored name set back to the default name is dropped, so the default is shown.
+                mvarsName = ""
                 Me.SetDirty(True)
                 oCViewController.Submit(Me, enumHint.H_UPDATE)
             End If
@@ -1903,6 +1908,7 @@ ENDE:
             Next
 
         Next
+        Return True
     End Function
 
     ''' <summary>
@@ -1926,6 +1932,7 @@ ENDE:
         mvaroLine.collDeletedStations.AddReference(oSlaveStation, -1)
         m_collStations.Remove(oSlaveStation)
         oCViewController.Submit(Me, enumHint.H_UPDATE)
+        Return True
     End Function
 #End Region ' Slavestations
 
