@@ -215,10 +215,10 @@ Friend Class CD_TSA
 
         If slistTSAs.ContainsKey(Me) Then
             iIndex = slistTSAs.IndexOfKey(Me)
-            If iIndex >= slistTSAs.Count Or slistTSAs.Count = 0 Then
+            If iIndex + 1 >= slistTSAs.Count Or slistTSAs.Count = 0 Then
                 Return Nothing
             Else
-                Return slistTSAs.Values(iIndex)
+                Return slistTSAs.Values(iIndex + 1)
             End If
         Else
             Return Nothing
