@@ -1075,11 +1075,12 @@ err_Renamed:
 
         lMCC = oCDAta.oCSettings.oBalancing.lMultiCycleMaximum
 
+        oNextWorkplace = Me
         For lCount = 1 To oCDAta.oCSettings.oBalancing.lMultiCycleMaximum - 1
-            If GetNextWorkplace() Is Nothing Then
-                oNextWorkplace = GetNextWorkplaceforDrift()
+            If oNextWorkplace.GetNextWorkplace() Is Nothing Then
+                oNextWorkplace = oNextWorkplace.GetNextWorkplaceforDrift()
             Else
-                oNextWorkplace = GetNextWorkplace()
+                oNextWorkplace = oNextWorkplace.GetNextWorkplace()
             End If
 
             oObj = oNextWorkplace
@@ -1091,10 +1092,11 @@ err_Renamed:
                 End If
                 Select Case oNextWorkplace.LockStatus
                     Case enumLockStatus.SS_DRIFT, enumLockStatus.SS_LOCKED, enumLockStatus.SS_MANUAL_DRIFT, enumLockStatus.SS_NO_DRIFT, enumLockStatus.SS_OPEN
-                    ' Manually locked and multi cycle followers cap the span at lCount without
-                    ' ending the walk.
+                    ' Manually locked and multi cycle followers cap the span at lCount and end
+                    ' the walk.
                     Case enumLockStatus.SS_MANUALLYLOCKED, enumLockStatus.SS_MULTICYCLE
                         lMCC = lCount
+                        Exit For
                 End Select
             Else
                 ' No following workplace leaves the span unbounded here, so only the limit or the
@@ -1448,14 +1450,14 @@ err_Renamed:
                     ' follower, skipping manually locked ones.
                     iZahlDrift = Fix(TotalMaxTime() / (GetCapacityTime(oCDAta.GetMainModel, enumTimeType.TT_GROSS) * oCDAta.oCSettings.oBalancing.dSchranke)) * lMultiCycleCount
                     oOldWorkplace = oWorkplace
-                    If IsSomething(Me) Then
-                        If GetNextWorkplace() Is Nothing Then
-                            oWorkplace = GetNextWorkplaceforDrift()
+                    If IsSomething(oWorkplace) Then
+                        If oWorkplace.GetNextWorkplace() Is Nothing Then
+                            oWorkplace = oWorkplace.GetNextWorkplaceforDrift()
                         Else
-                            oWorkplace = GetNextWorkplace()
+                            oWorkplace = oWorkplace.GetNextWorkplace()
                         End If
                     End If
-                    Do While oWorkplace.LockStatus = enumLockStatus.SS_MANUALLYLOCKED
+                    Do While oWorkplace IsNot Nothing AndAlso oWorkplace.LockStatus = enumLockStatus.SS_MANUALLYLOCKED
                         If oWorkplace.GetNextWorkplace Is Nothing Then
                             oWorkplace = oWorkplace.GetNextWorkplaceforDrift()
                         Else
@@ -1487,10 +1489,9 @@ err_Renamed:
                     Return False
                 Else
                     If Not oWorkplace.LockStatus = enumLockStatus.SS_DRIFT Then
-                        Return False
-                    End If
-                    If Not oWorkplace.LockStatus = enumLockStatus.SS_MANUAL_DRIFT Then
-                        Return False
+                        If Not oWorkplace.LockStatus = enumLockStatus.SS_MANUAL_DRIFT Then
+                            Return False
+                        End If
                     End If
                 End If
             Next ilauf
@@ -1772,7 +1773,7 @@ err_Renamed:
                 iCount = iCount + 1
             End If
         Next oRel
-        rIdleTime = rIdleTime / iCount
+        If iCount > 0 Then rIdleTime = rIdleTime / iCount
         If rIdleTime = oCDAta.oCSettings.oBalancing.oTimePremises.dDefaultTaktTime Then rIdleTime = 0
         GetTotalIdleTime = rIdleTime
     End Function
@@ -1818,12 +1819,14 @@ err_Renamed:
                 oPreviousWorkplace = GetPreviousWorkplace()
             End If
 
+            oNextWorkplace = Me
             Do Until oPreviousWorkplace Is Nothing
                 Select Case oPreviousWorkplace.LockStatus
                     Case enumLockStatus.SS_MULTICYCLE
                         bMulticycleStartFound = True
                         Exit Do
                     Case enumLockStatus.SS_LOCKED
+                        oNextWorkplace = oPreviousWorkplace
                         If oPreviousWorkplace.GetPreviousWorkplace() Is Nothing Then
                             oPreviousWorkplace = oPreviousWorkplace.GetPreviousWorkplaceforDrift()
                         Else
@@ -1839,7 +1842,9 @@ err_Renamed:
                 'inconsistent data, error-meldung, letzte line des multicyles fixen
                 sMessage = gFPrint(TT(sMSG), m_oStation.sName, m_oWorkArea.GetName(False)) & vbCrLf & TT("Try to solve the problem.")
                 MsgBox(sMessage, MsgBoxStyle.Exclamation, TT("Corrupt data in multi cycle"))
-                If oPreviousWorkplace.GetNextWorkplace() Is Nothing Then
+                If oPreviousWorkplace Is Nothing Then
+                    oMulticyleHead = oNextWorkplace
+                ElseIf oPreviousWorkplace.GetNextWorkplace() Is Nothing Then
                     oMulticyleHead = oPreviousWorkplace.GetNextWorkplaceforDrift()
                 Else
                     oMulticyleHead = oPreviousWorkplace.GetNextWorkplace()
@@ -2092,7 +2097,7 @@ err_Renamed:
         Select Case Me.collWorkers.Count
             Case 0
             Case 1
-                Me.collWorkers.Remove(0)
+                Me.collWorkers.Remove(1)
             Case Else
                 Throw New NotInPMSmodeException("AttachWorkingUnit used outside PMS mode")
         End Select
