@@ -236,6 +236,8 @@ ErrH:
 				Throw oAttributeException
 			End If
 			
+		Catch eNotWritten As CE_AttributesNotWrittenException
+			Throw
 		Catch ex
             oAttributeException = New CE_AttributesNotWrittenException(ex)
             For nStep = 1 To Count
