@@ -65,6 +65,9 @@ Friend Class CE5_Client : Inherits C_Client
     ''' <summary> the thread that will create the process nodes </summary>
     Public m_loadStdProcessLibThread As New Thread(AddressOf LoadE5StandardProcessLibrary)
 
+    ''' <summary> number of objects visited while filling the standard process library </summary>
+    Private m_lStdProcCount As Int32
+
     ''' <summary> lock modes used for the e5 objects </summary>
     Private Const LM_READ As EPIPDCLIENTLib.EPLockMode = CType(1, EPIPDCLIENTLib.EPLockMode)
     ''' <summary>
@@ -389,12 +392,12 @@ Friend Class CE5_Client : Inherits C_Client
                 Throw oError
             End If
         End Try
-        ' the manufactoring concept
-        m_sManuConceptOID = m_oBDO_ManuConcept.GetAttribute("OID")
-
         If m_oBDO_ManuConcept Is Nothing Then
             Throw New ApplicationException(TT("The manufacturing concept was not found!"))
         End If
+
+        ' the manufactoring concept
+        m_sManuConceptOID = m_oBDO_ManuConcept.GetAttribute("OID")
 
         ' The concept is locked with LM_WRITE; UnlockAllObjects releases it with the same
         ' mode.
@@ -469,7 +472,7 @@ Friend Class CE5_Client : Inherits C_Client
             sProc = "something is wrong here. we have the project instead of the process plan"
             gDebugStop(sProc)
         End If
-        If LockObject(oBDOProcGraph, LM_READ, True) = False Then
+        If LockObject(m_oBDO_Proc, LM_READ, True) = False Then
             Throw New CE_InitAppException(TT("Process plan could not be locked"))
         End If
     End Sub
@@ -1487,7 +1490,7 @@ ERR1:
 
                     'unlock all cached workplaces
                     For Each oWp As CD_Workplace In oStation.collWorkPlace
-                        If Not oCDataMan.IsTempID(oStation.sOIDReal()) Then
+                        If Not oCDataMan.IsTempID(oStation.sOIDReal()) AndAlso Not oCDataMan.IsTempID(oWp.sOIDReal()) Then
                             oBdoNewChildNode = oQueryMachine.GetObjectById(oWp.sOIDReal())
                             If Not UnlockObject(oBdoNewChildNode, LM_WRITE_ALL) Then
                                 UnlockObject(oBdoNewChildNode, LM_WRITE_ALL)
@@ -1902,7 +1905,7 @@ action_canceled:
         ' Errors are reported with the step held in ii.
         If Err.Number Then
             gReportError(gFPrint("CE5_Client::SaveProject Step %1", ii), Err.Number, Err.Description, False, 16, "")
-        ElseIf Err.Number Then
+        Else
             If Not bIDChanged Then
                 MsgBox(gFPrint(TT("Save could not be not executed!"), "" & vbCrLf))
             End If
@@ -2589,6 +2592,7 @@ ERR1:
                         ' and fill the internal structure here -> the order of all processes
                         ' is given by this loop later on!
                         lCount = 0
+                        m_lStdProcCount = 0
                         ' Cleared first, so filling the library again does not keep processes
                         ' from an earlier run.
                         oTemplateLibrary.RemoveAllStandardProcesses()
@@ -2630,11 +2634,11 @@ ERR1:
         Dim processData As DOProjectRoot
         Dim pProcess As CD_ProcessData
         Dim bdoTemplate As DOProjectRoot
-        ' The counter is taken by value and raised on every call. Above 1000 the object is
-        ' skipped with a message.
-        maxStandardProcesses += 1
-        If maxStandardProcesses > 1000 Then
-            MessageBox.Show("Number of standard processes exceeds 1000", "Information", MessageBoxButtons.OK, MessageBoxIcon.Information)
+        ' A counter shared by all calls of one library load is raised on every call. Above
+        ' 1000 the object is skipped; the message is shown once, for the first skipped object.
+        m_lStdProcCount += 1
+        If m_lStdProcCount > 1000 Then
+            If m_lStdProcCount = 1001 Then MessageBox.Show("Number of standard processes exceeds 1000", "Information", MessageBoxButtons.OK, MessageBoxIcon.Information)
             Exit Sub
         End If
         ' first, get all childnodes 
