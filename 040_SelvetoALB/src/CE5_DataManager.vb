@@ -95,6 +95,7 @@ Friend Class CE5_DataManager
                        oStation = Nothing
                        Exit Function
                    End If
+                   oCDAta.oLine.collStations.RemoveAll()
                End If
            End With
 
@@ -747,6 +748,7 @@ Friend Class CE5_DataManager
                'get data from e5
                ' fill oNewData
                If Not m_oClient.UpdateProject(oCDNewData, oCDNewProcs) Then
+                   oCApp.ShowProgress(False, 100)
                    ProjectUpdate = enumReturnValue.RV_UNDO
                    Exit Function
                End If
@@ -818,6 +820,7 @@ Friend Class CE5_DataManager
                ' updated by this point.
                If Len(dlg.Tag) > 0 Then
                    If dlg.Tag = "CANCEL" Then
+                       dlg.Close()
                        ProjectUpdate = enumReturnValue.RV_UNDO
                        Exit Function
                    End If
