@@ -74,13 +74,13 @@ Partial Friend Class CE5_Load
                     For lIndex = collTempContainers.Count To 1 Step -1
                         ' The lookup spans both sides of the station. When the container found
                         ' shares the unique part container ID, the temporary container is marked
-                        ' as using a master, with the master OID set to its own OID.
+                        ' as using a master, with the master OID set to the found container's OID.
                         oMatRelation = collMatRelations.GetItemByMaterialNumber(collTempContainers(lIndex).oMaterial.sNumber)
                         If IsSomething(oMatRelation) Then
                             If oMatRelation.GetUniquePartContainerID() = collTempContainers(lIndex).GetUniquePartContainerID() Then
                                 collTempContainers(lIndex).bIsMasterForMaterialPlanning = False
                                 collTempContainers(lIndex).bUseMasterForMaterialPlanning = True
-                                collTempContainers(lIndex).sMasterMatRelationOID = collTempContainers(lIndex).sOID()
+                                collTempContainers(lIndex).sMasterMatRelationOID = oMatRelation.sOID()
                             End If
                         End If
                     Next
@@ -171,7 +171,7 @@ Partial Friend Class CE5_Load
                                 If oMatRelation.GetUniquePartContainerID() = collTempContainers(lIndex).GetUniquePartContainerID() Then
                                     collTempContainers(lIndex).bIsMasterForMaterialPlanning = False
                                     collTempContainers(lIndex).bUseMasterForMaterialPlanning = True
-                                    collTempContainers(lIndex).sMasterMatRelationOID = collTempContainers(lIndex).sOID()
+                                    collTempContainers(lIndex).sMasterMatRelationOID = oMatRelation.sOID()
                                 End If
                             End If
                         Next
@@ -268,7 +268,7 @@ Partial Friend Class CE5_Load
                                         sMsg = sMsg & TT("Eventually the dimensions of the shelf or of the parts bins have changed.") & vbCrLf
                                     Else
                                         sMsg = gFPrint(TT("Part '%1' does not fit into shelf '%2' anymore because of the shelf is filled up."), New Object() {oMatRelation.GetID(), oShelf.sName()}) & vbCrLf
-                                        TT("Evtl. haben sich die Abmessungen des Regals geaendert." & vbCrLf)
+                                        sMsg = sMsg & TT("Evtl. haben sich die Abmessungen des Regals geaendert." & vbCrLf)
                                     End If
                                     sMsg = sMsg & TT("The parts bin is set beside the shelf.")
                                     MsgBox(sMsg, MsgBoxStyle.Exclamation)
