@@ -193,7 +193,8 @@ err_exit:
             End If
             Return True
         Catch ex As Exception
-            ' Any exception is turned into False with no message shown.
+            ' Any exception is reported and turned into False.
+            gReportError("CE5_Load::LoadProcesses", Err.Number, ex.Message)
             Return False
         End Try
 
@@ -353,7 +354,7 @@ err_exit:
         ' Versions below 200 use the old loader.
         If oCDAta.oCSettings.lVialeVersion < VIALEVERSION200 Then
             LoadShelves = Me.LoadShelvesForOldALBVersion
-            Return True
+            Return LoadShelves
         End If
         ' Left and right container areas are loaded separately. A side without a container
         ' area is skipped.
