@@ -22,6 +22,7 @@ Partial Friend Class CE5_Load
 
             If IsSomething(oMasterMatRelationInContainerArea) Then
 
+                oContainerArea = Nothing
                 'Get the ContainerArea of MatRelation in ContainerArea
                 If Not oMasterMatRelationInContainerArea.oContainerArea Is Nothing Then
                     oContainerArea = oMasterMatRelationInContainerArea.oContainerArea
@@ -148,7 +149,7 @@ Partial Friend Class CE5_Load
 								oMatRelation.bUseMasterForMaterialPlanning = True
 								oMatRelation.bFixPos = False
 								oMatRelation.bFixSide = False
-								oMatRelation.sMasterMatRelationOID = MasterMaterialColl.Item(oMatRelation.oMaterial.sNumber).sOID
+								oMatRelation.sMasterMatRelationOID = MasterMaterialColl.ItemByMaterialNumber(oMatRelation.oMaterial.sNumber).oMaterialRelation.sOID()
 							Else
 								MasterMaterialColl.AddReference(oMatRelation.oMaterial)
 							End If
@@ -162,7 +163,7 @@ Partial Friend Class CE5_Load
 				For Each oMatRelation In oProc.oContainerBunch.collMaterialRelation
 					If oMatRelation.bUseMasterForMaterialPlanning Then
 						If MasterMaterialColl.IsItemByMaterialNumber(oMatRelation.oMaterial.sNumber) Then
-							oMatRelation.sMasterMatRelationOID = MasterMaterialColl.Item(oMatRelation.oMaterial.sNumber).oMaterialRelation.sOID()
+							oMatRelation.sMasterMatRelationOID = MasterMaterialColl.ItemByMaterialNumber(oMatRelation.oMaterial.sNumber).oMaterialRelation.sOID()
 						Else
                             DupMatRelColl.AddReference(oMatRelation)
 						End If
@@ -181,7 +182,7 @@ Partial Friend Class CE5_Load
                 oMatRelation.bIsMasterForMaterialPlanning = False
                 oMatRelation.bFixPos = False
                 oMatRelation.bFixSide = False
-                oMatRelation.sMasterMatRelationOID = MasterMaterialColl.Item(oMatRelation.oMaterial.sNumber).oMaterialRelation.sOID()
+                oMatRelation.sMasterMatRelationOID = MasterMaterialColl.ItemByMaterialNumber(oMatRelation.oMaterial.sNumber).oMaterialRelation.sOID()
 			Else
                 ' No master exists for this material number, so this relation becomes one. If it
                 ' has no container area but its process has a workplace, it is placed at 0,0 in
@@ -190,6 +191,7 @@ Partial Friend Class CE5_Load
                 oMatRelation.bIsMasterForMaterialPlanning = True
                 oMatRelation.bUseMasterForMaterialPlanning = False
                 oMatRelation.sMasterMatRelationOID = ""
+                MasterMaterialColl.AddReference(oMatRelation.oMaterial)
 				If oMatRelation.oContainerArea Is Nothing And IsSomething(oMatRelation.oContainerBunch.oProcess.oWorkplace) Then
                     oMatRelation.bFixPos = False
                     oMatRelation.bFixSide = False
@@ -258,6 +260,7 @@ Partial Friend Class CE5_Load
 
         oGlobalSettings.bDeleteEmptyStationsValue = vDummy
 
+        Return True
     End Function
 
 	Public Function AddProductVariant(ByRef oProductVariant As CD_ProductVariant) As Boolean Implements I_Load.AddProductVariant
