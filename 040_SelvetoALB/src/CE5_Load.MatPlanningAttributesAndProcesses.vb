@@ -180,7 +180,7 @@ Partial Friend Class CE5_Load
             ' Fields 27 and 28 are read together. The flag is a class field: once True for one
             ' relation, it stays True for all later relations, because the ElseIf leaves it
             ' unchanged.
-            If oCMPASupport.gGetStringItemNo(Merkmale, "|") >= 27 Then
+            If oCMPASupport.gGetStringItemNo(Merkmale, "|") >= 28 Then
                 oMatRelation.bIsMasterForMaterialPlanning = CShort(oCMPASupport.gGetStringItem(Merkmale, "|", 27)) <> 0
                 oMatRelation.bUseMasterForMaterialPlanning = CShort(oCMPASupport.gGetStringItem(Merkmale, "|", 28)) <> 0
                 m_bEnhancedMatPlanningAttributesLoaded = True
@@ -210,7 +210,7 @@ Partial Friend Class CE5_Load
 
                 oMatRelationMasterColl = oCDAta.GetAllMaterialRelationsByInternalID(sMasterIUUID)
 
-                If IsSomething(oMatRelationMasterColl) And (oMatRelationMasterColl.Count > 0) Then
+                If IsSomething(oMatRelationMasterColl) AndAlso (oMatRelationMasterColl.Count > 0) Then
                     ' If several visible relations share the UUID, the last one in the collection
                     ' becomes the master.
                     For Each oMatRelation2 In oMatRelationMasterColl
@@ -218,7 +218,7 @@ Partial Friend Class CE5_Load
                             oMatRelation.sMasterMatRelationOID = oMatRelation2.sOID
                         End If
                     Next oMatRelation2
-                ElseIf oMatRelationMasterColl.Count = 0 Then
+                ElseIf oMatRelationMasterColl Is Nothing OrElse oMatRelationMasterColl.Count = 0 Then
                     ' No relation with this UUID is loaded yet, so only the UUID is kept.
                     oMatRelation.sMasterInternalUUID = sMasterIUUID
                 End If
@@ -278,8 +278,7 @@ Partial Friend Class CE5_Load
         Dim bdoRelation As DOProjectRoot
         bdoRelation = CType(oSubCompItem.GetAttribute("relationobject2"), DOProjectRoot)
         Try
-            CreateProcess(bdoRelation, oSubCompItem, oProductVariant, bLoadOnStartUp)
-            Return True
+            Return CreateProcess(bdoRelation, oSubCompItem, oProductVariant, bLoadOnStartUp)
         Catch e As Exception
             Return False
         End Try
@@ -365,7 +364,7 @@ Partial Friend Class CE5_Load
 
         lLockState = 5000
         If Not CreateProcess_LoadTools(oProcess, bdoProcess) Then
-            Exit Function
+            Return False
         End If
 
         lLockState = 6000
