@@ -65,7 +65,7 @@ Partial Friend Class CE5_Load
 					' Both ends of a begin-begin link are collected as one multi-man group,
 					' without duplicates. The group always holds oProcess plus each partner added
 					' so far.
-					If enCp1 = enCp2 And enCp1 = Connectionpoint.CP_BEGIN Then
+					If enCp1 = enCp2 And enCp1 = Connectionpoint.CP_BEGIN And IsSomething(oProc1) And IsSomething(oProc2) Then
 						bIsOutgoingMustPrecedeRelation = True
 						If Not oConnectedProcs.IsItem(oProc1.sOID) Then
 							oConnectedProcs.AddReference(oProc1, -1, False)
@@ -85,11 +85,11 @@ Partial Friend Class CE5_Load
 							' instead of being loaded.
 							lLoadProcessRelations_DeleteNeedlessRelation(oProc1, bdoRelation)
 						ElseIf oProc1.oProductVariant.lSequenceNumber = oProc2.oProductVariant.lSequenceNumber Then
-							' The count is checked for every relation, normal ones included.
+							' The count is checked for multi-man relations only.
 							' Example: oProcess has begin-begin links to B and then C. After B the
 							' group holds 2 and the link loads. After C it holds 3, so that link
-							' and any later one are skipped.
-							If oConnectedProcs.Count <= 2 Then
+							' and any later multi-man one are skipped.
+							If Not bIsOutgoingMustPrecedeRelation OrElse oConnectedProcs.Count <= 2 Then
 								' The relation is added with relationobject2 first and
 								' relationobject1 second.
 								oProcRelation = oDataObject.AddProcessRelation(sOIDRelation, "", oProc2, oProc1, IIf(bIsOutgoingMustPrecedeRelation, SelvetoRelation.REL_MehrMann, SelvetoRelation.REL_Normalrelation), True)
@@ -361,6 +361,7 @@ L0:
 					Else
 						' When neither end is loaded there is no process to name, so no hint is
 						' shown.
+						oProcNotLoaded = Nothing
 						gDebugStop("")
 					End If
 					If IsSomething(oProcNotLoaded) And Not bSkipMessage Then
