@@ -85,6 +85,7 @@ Partial Friend Class CE5_Load
                     ' workplace station. Its position is reset to 0,0 and its side and position
                     ' are unfixed so it can be placed again, and a warning is shown.
                     oMatRel.sStationOID = oMatRel.oContainerBunch.oProcess.oWorkplace.oStation.sOID
+                    oMatRel.oContainerArea = oMatRel.oContainerBunch.oProcess.oWorkplace.oStation.oContainerArea(oMatRel.eSide)
                     oMatRel.pGeometry.X = 0
                     oMatRel.pGeometry.Y = 0
                     oMatRel.bFixSide = False
@@ -163,6 +164,7 @@ Partial Friend Class CE5_Load
 
         Dim j, k As Integer
         Dim collContainers As New Collection
+        Dim collVisited As New Collection
         Dim matRel As CD_MaterialRelation
         Dim limit As Integer
 
@@ -178,6 +180,10 @@ Partial Friend Class CE5_Load
             End If
 
             matRel = oProcess.oContainerBunch.collMaterialRelation(j)
+            ' Each relation is visited once, so two selected relations of one group do not
+            ' swap places without end.
+            If collVisited.Contains(matRel.sOID) Then Continue For
+            collVisited.Add(matRel, matRel.sOID)
             With matRel
 
                 If IsSomething(.collAllMatRelsForMaterial) Then
@@ -209,6 +215,8 @@ Partial Friend Class CE5_Load
                             ' one, which is added only if it is not already present. The
                             ' line-level collection below gets the same swap.
                             oProcess.oContainerBunch.collMaterialRelation.Remove(.sOID)
+                            ' The next relation has moved into slot j, so slot j is visited again.
+                            j -= 1
 
                             If Not oProcess.oContainerBunch.collMaterialRelation.IsItem(oMatRel.sOID) Then
                                 oProcess.oContainerBunch.collMaterialRelation.AddReference(oMatRel, False, False)
