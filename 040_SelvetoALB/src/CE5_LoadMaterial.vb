@@ -1547,6 +1547,8 @@ LoadContainer_Error:
                     ' 27.11.06 warn if the total length no longer fits into the material area
                     lStoredMatAreaLength = oMaterial.oMaterialRelation.GetTotalLength()
                     lStoredMatAreaWidth = oMaterial.oMaterialRelation.GetTotalWidth()
+                    oMaterial.oContainer.pGeometry.Length = lLength
+                    oMaterial.oContainer.pGeometry.Width = lWith
                     ' If the new size no longer fits, the relation falls back to the last saved
                     ' area as a fixed area.
                     If Not oMaterial.oMaterialRelation.RecalcMaterialAreaSize() Then
@@ -1680,7 +1682,7 @@ Container_Error:
                     If eResult And enumMsgBoxResult.MBR_BUTTON1 Then bPromptAnswerChanged = True : oState.bContainerChanged = True
                     If eResult And enumMsgBoxResult.MBR_BUTTON2 Then bPromptAnswerChanged = True : bPromptAnswerChangedYesAll = True : oState.bContainerChanged = True
                     If eResult And enumMsgBoxResult.MBR_BUTTON3 Then bPromptAnswerChanged = False
-                    If eResult And enumMsgBoxResult.MBR_BUTTON4 Then bPromptAnswerChangedNoAll = True
+                    If eResult And enumMsgBoxResult.MBR_BUTTON4 Then bPromptAnswerChanged = False : bPromptAnswerChangedNoAll = True
                     oState.bLogistikDataHasChanged = True
                 End If
                 bUseChangedContainerData = bPromptAnswerChanged
@@ -1708,7 +1710,7 @@ Container_Error:
                     eResult = dlgMsgBox.ShowDialog_Renamed(sMessage, "", enumMsgBoxIcon.MBI_INFORMATION, "", TT("Yes"), TT("Yes, all"), TT("No"), TT("No, all"), "")
                     If eResult And enumMsgBoxResult.MBR_BUTTON1 Then bPromptAnswerRemoved = True
                     If eResult And enumMsgBoxResult.MBR_BUTTON2 Then bPromptAnswerRemoved = True : bPromptAnswerRemovedYesAll = True
-                    If eResult And enumMsgBoxResult.MBR_BUTTON4 Then bPromptAnswerRemovedNoAll = True
+                    If eResult And enumMsgBoxResult.MBR_BUTTON4 Then bPromptAnswerRemoved = False : bPromptAnswerRemovedNoAll = True
                     If eResult And enumMsgBoxResult.MBR_BUTTON3 Then bPromptAnswerRemoved = False
                     ' A removed container marks bContainerChanged, unlike the other change types.
                     oState.bContainerChanged = True
