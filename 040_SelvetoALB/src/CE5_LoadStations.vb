@@ -86,19 +86,21 @@ Friend MustInherit Class CE5_LoadStations
                 iStationNo = iStationNo + 1
             Loop
             ' Second pass: a fresh enumerator is fetched from the line. A station is loaded again
-            ' when the entry at the same position in collNodes holds its index; Collection is
-            ' one-based, hence the +1. The loop stops once the index reaches the number of
-            ' entries.
+            ' when the next unmatched entry in collNodes holds its index; the indices were stored
+            ' in ascending order and Collection is one-based. The loop stops once every entry has
+            ' been matched.
             If collNodes.Count > 0 Then
                 enumCollStations = Client.oBDO_Line.GetChildren("nodes")
                 oBDOStation = enumCollStations.GetSingleNext()
                 iStationNo = 0
+                Dim iNodePos As Integer = 1
                 Do While Not oBDOStation Is Nothing
-                    If collNodes.Count <= iStationNo Then
+                    If collNodes.Count < iNodePos Then
                         Exit Do
                     End If
-                    If collNodes(iStationNo + 1) = iStationNo Then
+                    If collNodes(iNodePos) = iStationNo Then
                         LoadSingleStation(bOnlyTheFirst, oBDOStation, bLockObjects, sNameshortAttrName)
+                        iNodePos = iNodePos + 1
                     End If
                     oBDOStation = enumCollStations.GetSingleNext()
                     iStationNo = iStationNo + 1
@@ -562,9 +564,9 @@ errHandler:
         oContainerArea.pGeometry.SetTransformationMatrixValue _
             (5, tGraphicInformation.dblMatrix(6))
         oContainerArea.pGeometry.SetTransformationMatrixValue _
-            (6, tGraphicInformation.dblMatrix(7))
+            (6, tGraphicInformation.dblMatrix(8))
         oContainerArea.pGeometry.SetTransformationMatrixValue _
-            (7, tGraphicInformation.dblMatrix(8))
+            (7, tGraphicInformation.dblMatrix(9))
         oContainerArea.pGeometry.SetTransformationMatrixValue _
             (8, tGraphicInformation.dblMatrix(10))
         oContainerArea.pGeometry.RealX = tGraphicInformation.dblMatrix(12)
@@ -964,7 +966,7 @@ errHandler:
         oGraphicInfo.pGeometry.SetTransformationMatrixValue _
                 (5, tGraphicInformation.dblMatrix(6))
         oGraphicInfo.pGeometry.SetTransformationMatrixValue _
-                (6, tGraphicInformation.dblMatrix(7))
+                (6, tGraphicInformation.dblMatrix(8))
         oGraphicInfo.pGeometry.SetTransformationMatrixValue _
                 (7, tGraphicInformation.dblMatrix(9))
         oGraphicInfo.pGeometry.SetTransformationMatrixValue _
