@@ -52,11 +52,12 @@ Friend Class CE5_LoadStations_PMS
                         If oMasterStation.GetParallelStationIndexForLastSlaveStation + 1 = lSlaveStationID Then
                             'Master Station has the same count like the found Slave Station
                             oCurrentStation = CreateSlaveStation(oMasterStation, oLine, CType(oBDOStation.GetAttribute("OID"), String), CStr(GetAttrib(oBDOStation, sstationName, "", enumDataType.TYPE_STRING)), oSeqNumViaNameshort.GetSequenceNumber)
-                            ' If adding fails, the failure is only logged and the slave station
-                            ' object is still returned.
+                            ' If adding fails, the failure is logged and no slave station
+                            ' is returned.
                             If oMasterStation.AddSlaveStation(oCurrentStation) = False Then
                                 sMessage = TT("Slave Station in PMS mode could not be added to the related Master Station. The loading of the Slave Station is cancelled.")
                                 oCApp.Log(sMessage, "LOAD(SLAVE)STATION IN PMS-MODE")
+                                oCurrentStation = Nothing
                             End If
                         ElseIf oMasterStation.GetParallelStationIndexForLastSlaveStation + 1 < lSlaveStationID Then
                             'Master Station has a lower Slave-Count like the found Slave Station
