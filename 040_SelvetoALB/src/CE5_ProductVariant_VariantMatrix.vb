@@ -245,9 +245,9 @@ Friend Class CE5_ProductVariant_VariantMatrix
         Dim oRelLineCalcM As CE5_Relation = lGetRelLinePV(oProductVariant, bdoLine)
         If Not oRelLineCalcM Is Nothing Then
             oRelLineCalcM.bdoRelation.Delete(CType(1, EPG.EPDeleteOptions))
-            ' Releases the read locks on both ends of the deleted relation.
+            ' Releases the read lock on the variant object. The line and the process plan stay
+            ' locked for the session; UnlockAllObjects releases them.
             m_oClient.UnlockObject(oRelLineCalcM.bdoTarget, EPIPDCLIENTLib.EPLockMode.EPLockModeRead)
-            m_oClient.UnlockObject(oRelLineCalcM.bodStart, EPIPDCLIENTLib.EPLockMode.EPLockModeRead)
         End If
     End Sub
 
@@ -300,10 +300,10 @@ Friend Class CE5_ProductVariant_VariantMatrix
                                                     As Dictionary(Of String, CE5_Relation)
         Dim bdoProductVariant As EPG.DOProjectRoot = CType(m_oQueryMachine.GetObjectById(oProductVariant.sOIDReal), _
                                          EPG.DOProjectRoot)
-        ' The name is read from configuration with "" as fallback, not with
-        ' sDefaultNameRelProcCalcModel as in the constructor.
+        ' The name is read from configuration with sDefaultNameRelProcCalcModel as fallback,
+        ' as in the constructor.
         Dim sRelNameProcCalcM As String = oConfig.GetPTType(enumConfiguration.PT_RELATION_PROC_TO_CALCMODEL, _
-                                                     "")
+                                                     sDefaultNameRelProcCalcModel)
         Dim oRelationsProcPV As List(Of CE5_Relation) = CE5_Relation.GetRelations(bdoProductVariant, _
                                                                                  sRelNameProcCalcM, _
                                                                                  CE5_Relation.enumDirection.AGAINST_RELATION, _
@@ -313,8 +313,8 @@ Friend Class CE5_ProductVariant_VariantMatrix
         For Each oRelation As CE5_Relation In oRelationsProcPV
             Dim sOIDProcic As String = CStr(oRelation.bdoTarget.GetAttribute("OID"))
             ' Keeps only processes that are leaves of the process plan. A process linked twice
-            ' to the same variant makes Add throw ArgumentException.
-            If oDictAllProcs.ContainsKey(sOIDProcic) Then
+            ' to the same variant is added once, and the first relation found wins.
+            If oDictAllProcs.ContainsKey(sOIDProcic) AndAlso Not oDictProcs.ContainsKey(sOIDProcic) Then
                 oDictProcs.Add(sOIDProcic, oRelation)
             End If
         Next
