@@ -155,6 +155,7 @@ Friend Class CE5_ProductVariant_Workplan
             sPTName = oConfig.GetPTAtt(enumConfiguration.PT_PROCESSPLAN, "name")
             sType = oConfig.GetPTValue(enumConfiguration.PT_PROCESSPLAN, 0)
             oPTCollection = CType(m_oClient.oBDO_Project, IEP_BaseDataObject).GetChildren("ergoplantype")
+            If oPTCollection Is Nothing Then Return oPVDict
             oPT = CType(oPTCollection.GetSingleNext, DOProjectRoot)
             ' The first plan type whose configured attribute equals the configured value wins.
             ' sType is overwritten with its name, which is safe only because the loop exits right
@@ -320,7 +321,7 @@ Friend Class CE5_ProductVariant_Workplan
         ' A relation with a temporary OID has no stored object to look up, so Nothing is returned.
         If Not oCDataMan.IsTempID(oProductVariant.sOIDRelation) Then
             Dim bdoRelation As DOProjectRoot = CType(m_oClient.oQueryMachine.GetObjectById(oProductVariant.sOIDRelation), DOProjectRoot)
-            Dim oRelation As CE5_Relation = CE5_Relation.GetRelation(bdoRelation, bdoLine, Nothing, sDefaultNameRelPRP, CE5_Relation.enumDirection.TOWARDS_RELATION, Nothing, True)
+            Dim oRelation As CE5_Relation = CE5_Relation.GetRelation(bdoRelation, bdoLine, Nothing, m_sNameRelPRP, CE5_Relation.enumDirection.TOWARDS_RELATION, Nothing, True)
             Return oRelation
         End If
         Return Nothing
