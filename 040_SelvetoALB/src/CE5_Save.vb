@@ -109,7 +109,7 @@ Friend Class CE5_Save
         Catch ex As Exception
             ' The lock case is recognised only by comparing the message text with the one thrown
             ' by lSetAttributeEx. The two strings have to be changed together.
-            If ex.Message = "Could not write information to ALB Dummy partbins because the object is locked." Then
+            If ex.Message = TT("Could not write information to ALB Dummy partbins because the object is locked.") Then
                 Dim sError As String = String.Format(TT("Could not write information to '{0}' because the object is locked."), oObject.GetAttribute("name"))
                 MessageBox.Show(oCApp.frmmain, sError, TT("Error during save"), MessageBoxButtons.OK, MessageBoxIcon.Error)
             Else
@@ -843,6 +843,7 @@ NEXT_OLDMATRELATION:
                 bdoLeaf = m_oParent.oQueryMachine.GetObjectById(oMatRelation.sOIDReal)
             Catch ce As System.Runtime.InteropServices.COMException
                 If ce.ErrorCode = -2147219411 Then Exit Sub ' Object is no longer on the server
+                Throw
             End Try
         End If
         SaveMatPlanungDataSaveAttributes(bdoLeaf, oMatRelation)
@@ -2270,10 +2271,12 @@ ERROR_FUNC:
                     ' Each process relation is locked only while its attributes and internal ID
                     ' are written. If a lock fails, the method stops with False.
                     If m_oParent.LockObject(bdoNewProcPlan, CType(16, EPIPDCLIENTLib.EPLockMode), True) Then
-                        oCDataMan.MakeInternalProcessID(oProcess)
-                        m_SaveProductVariant.SaveRelPVProcAttributes(bdoNewProcPlan, oProcess)
-
-                        m_oParent.UnlockObject(bdoNewProcPlan, CType(16, EPIPDCLIENTLib.EPLockMode))
+                        Try
+                            oCDataMan.MakeInternalProcessID(oProcess)
+                            m_SaveProductVariant.SaveRelPVProcAttributes(bdoNewProcPlan, oProcess)
+                        Finally
+                            m_oParent.UnlockObject(bdoNewProcPlan, CType(16, EPIPDCLIENTLib.EPLockMode))
+                        End Try
                     Else
                         Return False
                     End If
