@@ -1841,7 +1841,7 @@ Err_:
 
                 'Collect all processes of the parts bin (#5032)
                 l_strTSANameAttribute = oCMPASupport.gAddStringItem(l_strTSANameAttribute, " | ", strTSA)
-                l_strCombined = oCMPASupport.gAddStringItem(l_strTSANameAttribute, " | ", strTSAID)
+                l_strCombined = oCMPASupport.gAddStringItem(l_strCombined, " | ", strTSAID)
 
             Next
         End If
@@ -1948,6 +1948,7 @@ Err_:
 
         ' Objects in the relationship_nodes table get no attributes written. Calling this with a
         ' link instead of a bin writes nothing, although the lookups above still run.
+        lSaveDummyContainerAttributes = True
         If Not bdoDummyContainer.GetTableName() = "relationship_nodes" Then
             If Not l_oAttrColl.gSetAttributes(bdoDummyContainer) Then
                 lSaveDummyContainerAttributes = False
@@ -1955,10 +1956,9 @@ Err_:
                 lSaveDummyContainerAttributes = True
             End If
         End If
-        lSaveDummyContainerAttributes = True
 
 Err_:
-        If Err.Number > 0 Then
+        If Err.Number <> 0 Then
             gReportError("CE5_Save:lSaveDummyContainerAttributes", Err.Number, Err.Description, False, 16, "")
             lSaveDummyContainerAttributes = False
         End If
@@ -2005,6 +2005,7 @@ Err_:
         End If
 
         ' As with dummy containers, objects in relationship_nodes get no attributes written.
+        lSaveLockedAreaAttributes = True
         If Not bdoLockedArea.GetTableName() = "relationship_nodes" Then
             If Not l_oAttrColl.gSetAttributes(bdoLockedArea) Then
                 lSaveLockedAreaAttributes = False
@@ -2013,10 +2014,8 @@ Err_:
             End If
         End If
 
-        lSaveLockedAreaAttributes = True
-
 Err_:
-        If Err.Number > 0 Then
+        If Err.Number <> 0 Then
             gReportError("CE5_Save:lSaveLockedAreaAttributes", Err.Number, Err.Description, False, 16, "")
             lSaveLockedAreaAttributes = False
         End If
