@@ -153,6 +153,7 @@ Friend MustInherit Class CE5_SaveStations
                     '/ --------------------------------------------
                     bdoStation = Client.oQueryMachine.GetObjectById(oStation.sOIDReal)
                     bdoSCI = Client.oQueryMachine.GetObjectById(oStation.sSCI_OID)
+                    bNewStation = False
                 End If
 
                 lSaveStationData(bdoStation, oStation)
@@ -456,12 +457,12 @@ Friend MustInherit Class CE5_SaveStations
                 Else
                     pPartbins = CType(bdoStation.GetChildren("nodes"), EPIPDCLIENTLib.IEnumBaseDataObject)
                     If pPartbins Is Nothing Then
-                        ' This leaves the whole method, not just this tool, so any tools after it
-                        ' in colTools are not processed when the station has no node children.
-                        Exit Sub
+                        ' Without node children there is nothing to match, so the tool is added
+                        ' again below and the remaining tools are still processed.
+                        bdoPartbin = Nothing
+                    Else
+                        bdoPartbin = CType(pPartbins.GetSingleNext(), DOProjectRoot)
                     End If
-
-                    bdoPartbin = CType(pPartbins.GetSingleNext(), DOProjectRoot)
                     While Not bdoPartbin Is Nothing
                         bdoTool = CType(bdoPartbin.GetAttribute("ergocompbase"), DOProjectRoot)
                         If gIsTypeOk(bdoTool, enumConfiguration.PT_TOOL, True) Then
