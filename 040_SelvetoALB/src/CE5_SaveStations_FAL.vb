@@ -129,6 +129,7 @@ Friend Class CE5_SaveStations_FAL
                     Or sPPWType = "relationship_nodes"
                         bdoWorkplace = bdoWorkplace.GetAttribute("relationobject2")
                         sPPWType = bdoWorkplace.GetTableName()
+                        bdoWorkplaceType = bdoWorkplace.GetAttribute("ergoplantype")
                         lCount = lCount + 1
                         If lCount > 10 Then
                             sError = TT("The created workplace is of a wrong plantype!")
@@ -158,8 +159,7 @@ Friend Class CE5_SaveStations_FAL
 
                 'the workplace-plant relations are stored as relations always
                 Try
-                    ' Any error while relinking is discarded, and saving the resource objects
-                    ' below still runs.
+                    ' Any error while relinking is passed on to the outer handler.
                     If modMain.oGlobalSettings.eTsaOption = modMain.enumTSAOptions.TSA_SaveTSAs Then
                         oWorkplace = oCDWorkplace.GetPreviousWorkplace()
                         If IsSomething(oWorkplace) Then
@@ -199,6 +199,7 @@ Friend Class CE5_SaveStations_FAL
                         End If
                     End If
                 Catch
+                    Throw
                 End Try
 
                 'workers
