@@ -282,7 +282,7 @@ Friend Class CE5_SaveStations_PMS
 				' The station is gone from the current line, so the relations of all its unlocked
 				' workplaces are deleted.
 				For Each oldWorkplace As CD_Workplace In oOldStation.collWorkPlace
-					If Not oldWorkplace.IsLockedSomehow Then
+					If Not oldWorkplace.IsLockedSomehow AndAlso oldWorkplace.collWorkers().Item(1) IsNot Nothing Then
 						DeleteRelation(oldWorkplace.NodeIdForWU)
 					End If
 				Next
