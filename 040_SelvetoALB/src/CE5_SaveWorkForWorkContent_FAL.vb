@@ -95,7 +95,7 @@ Error_Renamed:
                                     End If
                                 End If
                             End If
-                            Call lSaveAPlatzBelegung_CreateRelation(oCDProc)
+                            If Not lSaveAPlatzBelegung_CreateRelation(oCDProc) Then GoTo Error_Renamed
                         Else
                             'Sind irgendwelche Attribute der Rel. geändert worden?
                             If oCDProc.GetStartTime(False) <> _oCDProc.GetStartTime(False) OrElse _
@@ -319,7 +319,7 @@ Error_Renamed:
         bdoRelation = CE5_Save.AddChild(bdoWorkplace, bdoProcess, sRelType)
 
         lCCheckPoint = 400
-        Call lSaveAplatzBelegungAttributes(bdoRelation, oCDProcess, True)
+        If Not lSaveAplatzBelegungAttributes(bdoRelation, oCDProcess, True) Then GoTo error_renamed
 
         'sichiere existenz Pointer Rel.
         lCCheckPoint = 700
@@ -371,7 +371,7 @@ error_renamed:
         bdoRelation = oCE5Relation.bdoRelation
 
         lCCheckPoint = 20
-        Call lSaveAplatzBelegungAttributes(bdoRelation, oCDProcess, False)
+        If Not lSaveAplatzBelegungAttributes(bdoRelation, oCDProcess, False) Then GoTo Error_Renamed
 
         'alles im griff
         lSaveAPlatzBelegung_UpdateRelation = True
@@ -450,7 +450,7 @@ Error_Renamed:
         lSaveAplatzBelegungAttributes = True
 
 Error_Renamed:
-        If Err.Number > 0 Then
+        If Err.Number <> 0 Then
             gReportError(gFPrint("CE5_SaveWorkForWorkContent_FAL::lSaveAplatzBelegungAttributes Step %1", lCCheckPoint), Err.Number, Err.Description, False, 16, "")
             lSaveAplatzBelegungAttributes = False
         End If
