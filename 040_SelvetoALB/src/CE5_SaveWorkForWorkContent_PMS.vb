@@ -107,7 +107,7 @@ ErrL1:
         sSortindexPTName = oConfig.GetAttName(enumConfiguration.PT_PROC_RUNNINGON_PLANT, "sortindex", "sortindex")
         sMaxCarRelevantPTName = oConfig.GetAttName(enumConfiguration.PT_PROC_RUNNINGON_PLANT, "albismaxcarrelevant", "albismaxcarrelevant")
         sRunningon_PlantPTName = oConfig.GetPTType(enumConfiguration.PT_PROC_RUNNINGON_PLANT, "proc_runningon_plant")
-        If Not InStr(sRunningon_PlantPTName, "_reverse") Then
+        If InStr(sRunningon_PlantPTName, "_reverse") = 0 Then
             sRunningon_PlantPTName = sRunningon_PlantPTName & "_reverse"
         End If
 
@@ -124,8 +124,8 @@ ErrL1:
         ' A new id is made on every call, so re-creating an assignment never reuses an old
         ' pair id.
         sPairId = System.Guid.NewGuid.ToString()
-        Call lSaveAplatzBelegungAttributes(bdoRelStationProc, oCDProcess, True, sPairId)
-        Call lSaveAplatzBelegungAttributes(bdoRelWokingunitProc, oCDProcess, True, sPairId)
+        If Not lSaveAplatzBelegungAttributes(bdoRelStationProc, oCDProcess, True, sPairId) Then GoTo ErrL0
+        If Not lSaveAplatzBelegungAttributes(bdoRelWokingunitProc, oCDProcess, True, sPairId) Then GoTo ErrL0
         Relation = oCDProcess.oWorkplaceRelation.oServerRepresentation
         Relation.SetRelations(bdoRelStationProc, bdoRelWokingunitProc)
         ' Assigning a process clears coderulestring on both the station and the worker unit.
@@ -208,8 +208,8 @@ ErrL0:
         lStep = 80
         lSaveAplatzBelegungAttributes = True
 ErrL0:
-        ' Only positive error numbers are reported.
-        If Err.Number > 0 Then
+        ' Any nonzero error number is reported.
+        If Err.Number Then
             Call gReportError(gFPrint("CE5_SaveWorkForWorkContent_FAL::lSaveAplatzBelegungAttributes Step %1", lStep), Err.Number, Err.Description, , vbCritical)
             lSaveAplatzBelegungAttributes = False
         End If
@@ -389,8 +389,8 @@ ErrL12:
         lStep = 20
         Dim sPairId As String
         sPairId = System.Guid.NewGuid.ToString()
-        Call lSaveAplatzBelegungAttributes(bdoRelStationProc, oCDProcess, False, sPairId)
-        Call lSaveAplatzBelegungAttributes(bdoRelWokingunitProc, oCDProcess, False, sPairId)
+        If Not lSaveAplatzBelegungAttributes(bdoRelStationProc, oCDProcess, False, sPairId) Then GoTo ErrL0
+        If Not lSaveAplatzBelegungAttributes(bdoRelWokingunitProc, oCDProcess, False, sPairId) Then GoTo ErrL0
         lSaveAPlatzBelegung_UpdateRelation = True
 ErrL0:
         If Err.Number > 0 Then
