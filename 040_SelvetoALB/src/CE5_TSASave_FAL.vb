@@ -65,6 +65,8 @@ Friend Class CE5_TSASave_FAL
             Dim sError As String = TT("A behavior process could not be created.")
             Dim sAdvice As String = TT("The behavior plantype must be defined as a child of the workplace plantype!")
             Throw New ConfigurationProblemException(sError, sAdvice, COMexception)
+          Else
+            Throw
           End If
         End Try
         bdoBehavior = CE5_Save.AddChild(bdoWorkplace, bdoBehavior, "resource_owns_behavior")
@@ -156,9 +158,9 @@ Friend Class CE5_TSASave_FAL
           End If
         End If
       Else
-        ' The predecessor is gone: the relation is deleted only if the predecessor in the backup
-        ' had a real relation OID.
-        If IsSomething(OldPrevCDPredWorkplace) AndAlso Not (oCDataMan.IsTempID(OldPrevCDPredWorkplace.oBehavior.sRelationPrevBehaviorOID)) Then
+        ' The predecessor is gone: the relation is deleted only if this behavior's relation OID
+        ' is real.
+        If IsSomething(OldPrevCDPredWorkplace) AndAlso Not (oCDataMan.IsTempID(oBehavior.sRelationPrevBehaviorOID)) Then
           bdoRelPrevBehavior = m_oClient.oQueryMachine.GetObjectById(oBehavior.sRelationPrevBehaviorOID)
           If Not bdoRelPrevBehavior Is Nothing Then
             bdoRelPrevBehavior.Delete(EPDeleteOptions.ceDBDeleteNone)
@@ -189,6 +191,8 @@ Friend Class CE5_TSASave_FAL
               Dim sError As String = TT("A behavior process could not be created.")
               Dim sAdvice As String = TT("The behavior plantype must be defined as a child of the workplace plantype!")
               Throw New ConfigurationProblemException(sError, sAdvice, COMexception)
+            Else
+              Throw
             End If
           End Try
           ' NewChild returns a relationship object, so relationobject2 links are followed to reach
@@ -376,7 +380,7 @@ ExitLabel:
           End If
         End If
         If bCreateTSA Then
-          If Not lSaveProcessDataAttributes(bdoNewTSA, oTSA, enumProcessType.PT_TSA_TYPE) Then Return False
+          If Not lSaveProcessDataAttributes(bdoNewTSA, oTSA, enumProcessType.PT_TSA_TYPE) Then GoTo ExitLabel
           ' On the update path without relinking, bdoBehavior is still Nothing, so the link is
           ' loaded from the stored OID before labels are set.
           If bdoBehavior Is Nothing Then bdoBehavior = m_oClient.oQueryMachine.GetObjectById(oTSA.sRelBehaviorOIDReal)
@@ -666,8 +670,8 @@ ExitLabel:
   Private Function lSaveTSA_CreateAndUpdateWorkerRelations(ByVal oTSA As CD_TSA, ByVal oOldTSA As CD_TSA) As Boolean
     oCCallStack.Add("CE5_Save::lSaveTSA_CreateAndUpdateWorkerRelations")
     Dim bNewWorkplaceAssignment As Boolean
-    ' Worker relations are redone only when the TSA's workplace changed. Old relations whose
-    ' worker still exists are deleted, and all current relations are created again.
+    ' When the TSA's workplace changed, old relations whose worker still exists are deleted and
+    ' all current relations are created again. Relations with a temp OID are always created.
     If IsSomething(oOldTSA) AndAlso oTSA.sWorkplaceOID <> oOldTSA.sWorkplaceOID Then
       bNewWorkplaceAssignment = True
       If IsSomething(oOldTSA) Then
@@ -679,16 +683,18 @@ ExitLabel:
         Next
       End If
     End If
-    If IsSomething(oOldTSA) AndAlso oTSA.sWorkplaceOID <> oOldTSA.sWorkplaceOID Then
+    If IsSomething(oTSA.oProcess.oWorkplace) Then
       For Each oRelWorkerTSA As CDR_WorkerTSA In oTSA.collRelWorkerTSAOIDs
         If bNewWorkplaceAssignment Or oCDataMan.IsTempID(oRelWorkerTSA.sOIDReal) Then
           lSaveTSA_CreateTSAWorkerRelation(oRelWorkerTSA, oTSA)
         End If
       Next
     End If
-    If IsSomething(oOldTSA) Then
+    ' After a workplace change the old relations were deleted above; relations of a deleted worker
+    ' went with it.
+    If IsSomething(oOldTSA) And Not bNewWorkplaceAssignment Then
       For Each oRelWorkerTSA As CDR_WorkerTSA In oOldTSA.collRelWorkerTSAOIDs
-        If oCDataMan.IsTempID(oRelWorkerTSA.sOIDReal) Then
+        If Not oCDataMan.IsTempID(oRelWorkerTSA.sOIDReal) And IsSomething(oCDAta.GetWorkerFromOID(oRelWorkerTSA.sWorkerOID)) Then
           If Not oTSA.collRelWorkerTSAOIDs.IsItem(oRelWorkerTSA.sOID) Then
             lSaveTSA_DeleteTSAWorkerRelation(oRelWorkerTSA)
           End If
@@ -707,9 +713,11 @@ ExitLabel:
           Try
             bdoTSAWorkerRelation.Delete(EPDeleteOptions.ceDBDeleteNone)
           Catch e As System.Exception
-            ' Every exception from Delete is caught here. The relation stays in place and the save
-            ' goes on.
+            ' A relation that is no longer on the server is passed over and the save goes on. Other
+            ' errors are rethrown.
             If Err.Number = &H8004082D Then
+            Else
+              Throw
             End If
           End Try
         End If
@@ -797,7 +805,7 @@ ErrorLabel:
   End Function
   Private Sub lSaveTSA_DeletePartRelation(ByRef oMatRelation As CD_MaterialRelation)
     On Error GoTo LabelError
-    If oCDataMan.IsTempID(oMatRelation.sRelTSAPartOID) Then
+    If Not oCDataMan.IsTempID(oMatRelation.sRelTSAPartOID) Then
       Dim bdoRelTSAPart As DOProjectRoot = m_oClient.oQueryMachine.GetObjectById(oMatRelation.sRelTSAPartOID)
       If Not bdoRelTSAPart Is Nothing Then bdoRelTSAPart.Delete(EPDeleteOptions.ceDBDeleteNone)
     End If
