@@ -457,13 +457,19 @@ Friend Class CV6_Client
         Return bReturnValue
 
 L1:
-        ' A step that returned False arrives here with Err.Number 0. Such a failure is not
-        ' reported and only returns False.
+        ' A step that returned False arrives here with Err.Number 0. Such a failure is
+        ' reported with its step number, and the method returns False.
         If Err.Number <> 0 Then
             modS_HelperFunctions.gReportError(modS_HelperFunctions.gFPrint("CV6_Client::LoadProject Step %1", iStep), _
                                               Err.Number, Err.Description, False, 16, "")
             bReturnValue = False
+        Else
+            modS_HelperFunctions.gReportError(modS_HelperFunctions.gFPrint("CV6_Client::LoadProject Step %1", iStep), _
+                                              0, ModS_Language.TT("Loading Data"), False, 16, "")
+            bReturnValue = False
         End If
+        ' clear progress message
+        oCApp.ShowProgress(False, 100, "", 0, 0, "", "", 100)
         Return False
     End Function
 
