@@ -298,8 +298,8 @@ ErrorHandler:
 
         oNewSize = New SizeF(oNode.Size)
 
-        oNewSize.Height = lScaleViewLength(oOutsideCorner.oContainerArea.pGeometry.Width, oOutsideCorner.oContainerArea)
-        oNewSize.Width = lScaleViewWidth(oOutsideCorner.oContainerArea.pGeometry.Length, oOutsideCorner.oContainerArea)
+        oNewSize.Height = lScaleViewWidth(oOutsideCorner.oContainerArea.pGeometry.Width, oOutsideCorner.oContainerArea)
+        oNewSize.Width = lScaleViewLength(oOutsideCorner.oContainerArea.pGeometry.Length, oOutsideCorner.oContainerArea)
         oNode.Size = oNewSize
 
         'Set position for direction triangle too
