@@ -21,6 +21,7 @@ Friend Partial Class CV_Balancing2D
 			Me.oForm.AddFlowALB.Nodes.Clear()
 			'Resets all view setting
 			Me.oForm.ResetALBManagement()
+			lRemoveAll = True
 		Catch ex As Exception
 			gReportErrorEx(ex, False)
 		End Try
