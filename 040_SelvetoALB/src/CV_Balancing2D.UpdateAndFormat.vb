@@ -400,7 +400,7 @@ lERROR:
 				.Text = oMatRelation.oShelf.sName
 			Else
                    If oGlobalSettings.bShowPartsName Then
-                       .Text = IIf(IsSomething(oMatRelation.oMaterial), oMatRelation.oMaterial.sNumber, "")
+                       .Text = If(IsSomething(oMatRelation.oMaterial), oMatRelation.oMaterial.sNumber, "")
                    Else
                        ' oMaterial is dereferenced without a check here, so it must be set
                        ' whenever part names are not shown.
