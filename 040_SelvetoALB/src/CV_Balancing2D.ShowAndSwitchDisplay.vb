@@ -295,7 +295,7 @@ ErrHandler:
         For Each oPV As CD_ProductVariant In oCDAta.colProductVariant
             If oPV.bVisible Then
                 For Each oProcess As CD_Process In oPV.collProcessGraph
-                    strText = gFPrint("%1%2%3%4", oProcess.sNR, vbTab, oProcess.GetStartTime(False))
+                    strText = gFPrint("%1%2%3%4%5", oProcess.sNR, vbTab, If(oProcess.oWorkplace Is Nothing, "", oProcess.oWorkplace.sOID), vbTab, oProcess.GetStartTime(False))
                     WriteLine(lngFile, strText)
                 Next
             End If
@@ -569,13 +569,14 @@ ErrHandler:
             If Not TypeOf oItem Is Node Then Continue For
             oNode = CType(oItem, Node)
             If oNode.Properties("UserData").Value = enumClassType.CT_CONTAINER_AREA Then
-                oCA = oNode
-                If oNode.Properties("Key").Value = sOID Then Exit For
+                If oNode.Properties("Key").Value = sOID Then
+                    oCA = oNode
+                    Exit For
+                End If
             End If
         Next
 
-		' When no key matches, this is the last container-area node found, and Nothing only if the
-		' diagram has none.
+		' When no key matches, this is Nothing.
 		Return oCA
 		
 	End Function
