@@ -368,30 +368,30 @@ Partial Friend Class CV_BarGraph
     '                   aller Arbeitsplätze zur Taktzeit
     ' @Returns:         Faktor (aufgerundet)
     Private Function lCalcMaxCycleFactor(Optional ByRef oProductVariant As CD_ProductVariant = Nothing) As Integer
-        Dim iMaxCapacity As Integer
+        Dim iMaxCapacity As Double
         Dim dCapacityTime As Double
         Dim oStation As CD_Station
         Dim oWorkplace As CD_Workplace
 
-        ' Takes the larger of each workplace's gross capacity time and gross time, rounded to a
-        ' whole number by CInt. Example: 2.4 becomes 2 and 2.6 becomes 3.
+        ' Takes the larger of each workplace's gross capacity time and gross time, keeping the
+        ' fractional minutes.
         For Each oStation In oCDAta.oLine.collStations
             For Each oWorkplace In oStation.collWorkPlace
                 dCapacityTime = Math.Round(oWorkplace.GetCapacityTime(oProductVariant, enumTimeType.TT_GROSS), 5)
                 If dCapacityTime > iMaxCapacity Then
-                    iMaxCapacity = CInt(dCapacityTime)
+                    iMaxCapacity = dCapacityTime
                 End If
 
                 dCapacityTime = Math.Round(oWorkplace.GetGrossTime(""), 5)
 
                 If dCapacityTime > iMaxCapacity Then
-                    iMaxCapacity = CInt(dCapacityTime)
+                    iMaxCapacity = dCapacityTime
                 End If
             Next
         Next
 
-        ' A zero cycle time for the active model gives a factor of 1.
-        If oCDAta.oLine.collStations(1).dCycleTime(oCDAta.GetActiveModel) = 0 Then Return 1
+        ' A zero cycle time for the variant gives a factor of 1.
+        If oCDAta.oLine.collStations(1).dCycleTime(oProductVariant) = 0 Then Return 1
         ' A zero maximum is raised to 1 before dividing.
         If iMaxCapacity = 0 Then iMaxCapacity = 1
 
@@ -458,7 +458,7 @@ Partial Friend Class CV_BarGraph
                 dLeft = oForm.AddFlow_BarGraph.ScrollPosition.X
                 dTop = oForm.AddFlow_BarGraph.ScrollPosition.Y
                 ' Centers the node horizontally: left = node X - (view width - node width) / 2.
-                dLeft = CSng(oKnoten.Location.X - ((VB6.PixelsToTwipsX(m_AddFlow.Width) - oKnoten.Size.Width) / 2))
+                dLeft = CSng(oKnoten.Location.X - ((m_AddFlow.Width - oKnoten.Size.Width) / 2))
                 ' A node wider than the view would give a left edge to the right of the node, so
                 ' the scroll starts at 0 instead.
                 If dLeft > oKnoten.Location.X Then dLeft = 0
@@ -562,11 +562,12 @@ NextPass:
 CheckRemaining:
             If m_dictChanges.Count > 0 Then
                 iPass += 1
-                ' After more than ten passes with entries still left, a full rebuild runs. That
-                ' rebuild empties the dictionary, so the loop is bounded.
+                ' After more than ten passes with entries still left, a full rebuild runs and the
+                ' loop ends, even if that rebuild left entries behind.
                 If iPass > 10 Then
                     gDebugMsgBox("Restliche zu aktualisierende Objekte: " & CStr(m_dictChanges.Count))
                     lUpdateAll()
+                    GoTo ShowList
                 End If
                 GoTo NextPass
             End If
@@ -679,7 +680,7 @@ ShowList:
         ClearRuler()
         oForm.AddFlow_BarGraph.Nodes.Clear()
 
-        My.Forms.frmBarGraph.ResetBarGraphManagement()
+        oForm.ResetBarGraphManagement()
 
     End Function
 
@@ -1095,6 +1096,11 @@ ShowList:
         If IsSomething(oProcess) Then
             ' Processes without a workplace get no node.
             If IsSomething(oProcess.oWorkplace) Then
+                ' Processes of hidden variants get no node; their change entry is dropped.
+                If Not oProcess.oProductVariant.bVisible Then
+                    m_dictChanges.RemoveObject(oProcess)
+                    Return False
+                End If
                 oNode = lProcessCreate(oProcess)
 
                 oScreenObject = New CV_ScreenObject
@@ -1207,7 +1213,7 @@ ShowList:
                         ' x-Position der Station und des Arbeitsplatzes (WP) berechnen
                         oPoint.X = CInt(m_OffsetX + 60 + ((oStation.GetSequenceNumber - 1) * m_StationWidth) _
                                         + i_WP_spacing * (oWorkplace.GetSequenceNumber(Nothing) - 1) _
-                                        + (i_WP_spacing / 2) + (iWidth / 2))
+                                        + (iWidth / 2) + (iVisiblePVSeq - 1) * iWidth)
                     End If
 
                     ' Bars grow upward from the baseline m_OffsetY, so top = baseline - start *
@@ -1220,7 +1226,7 @@ ShowList:
                             iHeight = CInt(oGlobalSettings.dDefaultNodeWidth)
                             ' Sequence mode ignores times and stacks blocks of the default node
                             ' width by the process's sequence number at its workplace.
-                            oPoint.Y = CInt(m_OffsetY - ((oWorkplace.GetSeqNumberOfAll(oProcess) - 1) * iHeight))
+                            oPoint.Y = CInt(m_OffsetY - ((oWorkplace.GetSeqNumberOfAll(oProcess) - 1) * iHeight) - iHeight)
 
                         Case enumViewMode.VM_MAXTIME
 
@@ -1489,14 +1495,17 @@ ShowList:
         End If
 
         'In der MaxTime-Ansicht die Links von Prozessen ohne MaxCar ausblenden
-        If (oCV_Balancing.eViewModeALBZeit = enumViewMode.VM_MAXTIME) And Not oProcess.bIsMaxCarProcess() Then
+        If (eViewModeALBZeit = enumViewMode.VM_MAXTIME) And Not oProcess.bIsMaxCarProcess() Then
             oScreenObject = m_dictScreenObjects.ItemByOID(oProcess.sOID)
-            oNode = oScreenObject.oNode_NET
+            ' A process of a hidden variant has no node.
+            If IsSomething(oScreenObject) Then
+                oNode = oScreenObject.oNode_NET
 
-            For Each oHiddenLink As Lassalle.Flow.Link In oNode.Links
-                oHiddenLink.Hidden = True
-                oHiddenLink.Selectable = False
-            Next
+                For Each oHiddenLink As Lassalle.Flow.Link In oNode.Links
+                    oHiddenLink.Hidden = True
+                    oHiddenLink.Selectable = False
+                Next
+            End If
 
         End If
 
@@ -1796,20 +1805,22 @@ ShowList:
                         End If
                     Case 5
                         If oFeature.IsPMS Then
-                            dTakt_Gross = oWorkplace.oStation.dCycleTime(oCDAta.GetActiveModel)
-                            dStopProcessTime = oWorkplace.GetLastProcessEndTime(False, Nothing)
-                            dNetTimeVersa = oWorkplace.GetActiveRelWPList.GetNetTime(enumTimeSumType.TST_WEIGHTED, False)
+                            If IsSomething(oWorkplace.GetActiveRelWPList) Then
+                                dTakt_Gross = oWorkplace.oStation.dCycleTime(oCDAta.GetActiveModel)
+                                dStopProcessTime = oWorkplace.GetLastProcessEndTime(False, Nothing)
+                                dNetTimeVersa = oWorkplace.GetActiveRelWPList.GetNetTime(enumTimeSumType.TST_WEIGHTED, False)
 
-                            ' PMS waiting time is the later of cycle time and last process end,
-                            ' minus net time. Example: cycle 2.0, end 2.3, net 1.8 gives 0.500;
-                            ' with end 1.7 it gives 2.0 - 1.8 = 0.200.
-                            If dStopProcessTime < dTakt_Gross Then
-                                dProcess_duration = dTakt_Gross - dNetTimeVersa
-                            Else
-                                dProcess_duration = dStopProcessTime - dNetTimeVersa
+                                ' PMS waiting time is the later of cycle time and last process end,
+                                ' minus net time. Example: cycle 2.0, end 2.3, net 1.8 gives 0.500;
+                                ' with end 1.7 it gives 2.0 - 1.8 = 0.200.
+                                If dStopProcessTime < dTakt_Gross Then
+                                    dProcess_duration = dTakt_Gross - dNetTimeVersa
+                                Else
+                                    dProcess_duration = dStopProcessTime - dNetTimeVersa
+                                End If
+
+                                oScreenObject.oNode_NET.Text = dProcess_duration.ToString("0.000")
                             End If
-
-                            oScreenObject.oNode_NET.Text = dProcess_duration.ToString("0.000")
                         Else
                             oScreenObject.oNode_NET.Text = CStr(oWorkplace.GetNumberOfWorkers)
                         End If
@@ -1916,9 +1927,9 @@ ShowList:
                                 ' Labels close to the top edge are left without text, so they are
                                 ' not cut off.
                                 If .Location.Y > (.Size.Height / 2) Then
-                                    ' Label value is whole pixels divided by whole pixels per
-                                    ' minute. Example: Int(66.6) / Fix(66.6) = 66 / 66 = 1 minute.
-                                    .Text = CStr(Int(Int(dPositionY) / Fix(m_RScale)))
+                                    ' Label value is the position divided by the pixels per
+                                    ' minute, rounded. Example: 133.2 / 66.6 = 2 minutes.
+                                    .Text = CStr(CInt(Math.Round(dPositionY / m_RScale)))
                                     .AutoSize = CType(3, Lassalle.Flow.AutoSize)
                                     oLocation1.Y = CType(VB6.TwipsToPixelsY(oLocation1.Y - (.Size.Height / 2)), Single)
                                     oLocation1.X = CType(VB6.TwipsToPixelsX(oLocation1.X - .Size.Width), Single)
