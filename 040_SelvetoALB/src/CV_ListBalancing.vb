@@ -431,6 +431,8 @@ Friend Class CV_ListBalancing : Inherits CV_AbstractView
                     End If
 
 
+                    Dim bShown As Boolean = False
+
                     For Each oProcessWP In oWP.GetActiveRelWPList.colProcessWorkplace
 
                         'Is a standard process and dont show standard processes?
@@ -438,6 +440,7 @@ Friend Class CV_ListBalancing : Inherits CV_AbstractView
 
                             'Get Workplace in listview
                             lvItem = .lvWPList.Items.Add(oProcessWP.oProcess.sOID)
+                            bShown = True
 
                             'Workplace empty
                             lFillProcessData(oProcessWP.oProcess, lvItem)
@@ -472,8 +475,8 @@ Friend Class CV_ListBalancing : Inherits CV_AbstractView
 
                     If IsSomething(oProcessWP) Then
 
-                        'Is a standard process and dont show standard processes?
-                        If Not oProcessWP.oProcess.bIsStandardProcess Or oGlobalSettings.bShowStandardProcesses Then 'NO
+                        'Was any process row shown for this workplace?
+                        If bShown Then
 
                             dTotalTime = oWP.GetActiveRelWPList.GetNetTime(enumTimeSumType.TST_WEIGHTED, False)
                             ' A zero total is shown as an empty cell, the same as in the process
@@ -806,9 +809,9 @@ Friend Class CV_ListBalancing : Inherits CV_AbstractView
     Private Sub lFillAdditionalAttributes( _
             ByVal oProcess As CD_Process, ByVal lvItem As ListViewItem)
 
-        ' Filling starts at the current subitem count, so only the columns after those already
-        ' filled get a subitem.
-        Dim lIdx As Integer = lvItem.SubItems.Count
+        ' Filling starts after the fixed columns and writes into the subitems already added for
+        ' the attribute columns.
+        Dim lIdx As Integer = m_NoOfColumns + 1
 
         For lIdx = lIdx To lvWPList.Columns.Count - 1
 
@@ -837,7 +840,9 @@ Friend Class CV_ListBalancing : Inherits CV_AbstractView
 
             End If
 
-            lvItem.SubItems.Add(oItem)
+            If TypeOf oColumn.Tag Is C_AttributeConfig Then
+                lvItem.SubItems(lIdx) = oItem
+            End If
         Next
 
     End Sub
