@@ -196,7 +196,7 @@ Partial Friend Class CV_ProcessGraph
                                 lCreateProcessNode(nodeProcess, oProcess, dOffset)
 
                                 'MaxY bestimmen
-                                If .pProcessGraphPosition.Y > iMaxY Then
+                                If .pProcessGraphPosition.Y + 600 > iMaxY Then
                                     ' The stored maximum includes a 600-twip margin below the
                                     ' lowest process, and later processes are compared against
                                     ' that stored value.
@@ -227,8 +227,8 @@ Partial Friend Class CV_ProcessGraph
                                     ' Only the process that is the relation's oOut draws the link,
                                     ' so a relation listed at both of its processes gives one
                                     ' link. This pass takes every relation type except
-                                    ' REL_SameProcessInVariant.
-                                    If oProcessRelation.oOut.sOID = .sOID And oProcessRelation.eRelationType <> enumRelation.REL_SameProcessInVariant Then
+                                    ' REL_SameProcessInVariant and REL_IsAlternative.
+                                    If oProcessRelation.oOut.sOID = .sOID And oProcessRelation.eRelationType <> enumRelation.REL_SameProcessInVariant And oProcessRelation.eRelationType <> enumRelation.REL_IsAlternative Then
                                         oCAddFlowView.CreateRelationLink_NET(oProcessRelation, Me)
                                     End If
                                 Next
