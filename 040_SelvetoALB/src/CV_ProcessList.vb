@@ -173,11 +173,11 @@ Partial Friend Class CV_ProcessList
         ' parts and tools stay empty in this list.
         If TypeOf oProcess Is CD_StandardProcess Then
             lvItem.SubItems.Add(IIf(oProcess.bAuto, TT("Auto"), TT("Manual")))
-            lvItem.SubItems.Add(String.Format(oProcess.dValueAdding / 100, "0%"))
+            lvItem.SubItems.Add(Format(oProcess.dValueAdding / 100, "0%"))
             lvItem.SubItems.Add(IIf(oProcess.bMaxCar, "x", ""))
-            lvItem.SubItems.Add(String.Format(oProcess.dMaxTime, "0.000"))
-            lvItem.SubItems.Add(String.Format(oProcess.dCodeweight / 100, "0%"))
-            lvItem.SubItems.Add(String.Format(oProcess.dTime, "0.000"))
+            lvItem.SubItems.Add(Format(oProcess.dMaxTime, "0.000"))
+            lvItem.SubItems.Add(Format(oProcess.dCodeweight / 100, "0%"))
+            lvItem.SubItems.Add(Format(oProcess.dTime, "0.000"))
             lvItem.SubItems.Add(oProcess.oWorkArea.GetName(False))
             lvItem.SubItems.Add(IIf(oProcess.lStatFrom > 0, oProcess.lStatFrom & " - " & oProcess.lStatTo, ""))
             lvItem.SubItems.Add("")
@@ -390,11 +390,11 @@ Partial Friend Class CV_ProcessList
         lvItem.SubItems.Add(oProcess.sName)
 
         lvItem.SubItems.Add(IIf(oProcess.bAuto, TT("Auto"), TT("Manual")))
-        lvItem.SubItems.Add(String.Format(oProcess.dValueAdding / 100, "0%"))
+        lvItem.SubItems.Add(Format(oProcess.dValueAdding / 100, "0%"))
         lvItem.SubItems.Add(IIf(oProcess.bMaxCar, "x", ""))
-        lvItem.SubItems.Add(String.Format(oProcess.dMaxTime, "0.000"))
-        lvItem.SubItems.Add(String.Format(oProcess.dCodeweight / 100, "0%"))
-        lvItem.SubItems.Add(String.Format(oProcess.dTime, "0.000"))
+        lvItem.SubItems.Add(Format(oProcess.dMaxTime, "0.000"))
+        lvItem.SubItems.Add(Format(oProcess.dCodeweight / 100, "0%"))
+        lvItem.SubItems.Add(Format(oProcess.dTime, "0.000"))
         lvItem.SubItems.Add(oProcess.oWorkArea.GetName(False))
         lvItem.SubItems.Add(IIf(oProcess.lStatFrom > 0, oProcess.lStatFrom & " - " & oProcess.lStatTo, ""))
 
@@ -458,7 +458,7 @@ Partial Friend Class CV_ProcessList
         Dim iColumn As Integer
 
         If oFeature.IsFeatureSet(enumFeature.F_SHOW_USER_DEFINED_PROC_ATTRIBUTES_IN_PROCESSLIST) Then
-            For iColumn = lvItem.SubItems.Count To oForm.lvProcesses.Columns.Count - 1
+            For iColumn = 1 To oForm.lvProcesses.Columns.Count - 1
                 key = New ListViewItem.ListViewSubItem
                 Dim col As ColumnHeader = oForm.lvProcesses.Columns(iColumn)
 
@@ -471,7 +471,11 @@ Partial Friend Class CV_ProcessList
                     Catch ae As ArgumentException
                     End Try
                 End If
-                lvItem.SubItems.Add(key)
+                If iColumn >= lvItem.SubItems.Count Then
+                    lvItem.SubItems.Add(key)
+                ElseIf Not col.Tag Is Nothing AndAlso TypeOf col.Tag Is C_AttributeConfig Then
+                    lvItem.SubItems(iColumn) = key
+                End If
             Next
         End If
     End Sub
@@ -551,7 +555,7 @@ Partial Friend Class CV_ProcessList
         End If
 
         ' A line beyond the item count is reported and then treated as not found.
-        If lNewNode > oForm.lvProcesses.Items.Count Then
+        If lNewNode >= oForm.lvProcesses.Items.Count Then
             gReportError("CVorgangslisteDarstellung::SetSelectedNode", 8888, gFPrint(TT("Process %1 not found in list!"), oScreenObject.oDataObject.sOID), False, 16, "")
             lNewNode = -1
         End If
@@ -600,11 +604,11 @@ Partial Friend Class CV_ProcessList
 
     Friend Sub UpdateView()
         Dim lRow As Long
+        If Not Me.Visible Then
+            Exit Sub
+        End If
         Try
 
-            If Not Me.Visible Then
-                Exit Sub
-            End If
 
             oForm.lInitProductVariantAttrColums()
 
