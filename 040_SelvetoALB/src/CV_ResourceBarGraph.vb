@@ -159,18 +159,18 @@ Partial Friend Class CV_ResourceBarGraph
 
     dScrollPositionX = Me.oForm.AddFlow_BarGraph.ScrollPosition.X
     dScrollPositionY = Me.oForm.AddFlow_BarGraph.ScrollPosition.Y
-    dZoomY = Me.oAddFlowBarGraph.Zoom.Y / 100
+    dZoomY = Me.oAddFlowBarGraph.Zoom.Y
 
-    ' Centres the node horizontally: node left minus half the free view width, in twips. If the
+    ' Centres the node horizontally: node left minus half the free view width, in pixels. If the
     ' view is narrower than the node, the result exceeds the node's left and scrolling falls back
     ' to 0.
-    dScrollPositionX = (oKnoten.Location.X - (VB6.PixelsToTwipsX(Me.oAddFlowBarGraph.Width) - oKnoten.Size.Width) / 2)
+    dScrollPositionX = (oKnoten.Location.X - (Me.oAddFlowBarGraph.Width - oKnoten.Size.Width) / 2)
     If (dScrollPositionX > oKnoten.Location.X) Then
       dScrollPositionX = 0
     End If
 
-    If (dZoomY * (oKnoten.Location.Y + oKnoten.Size.Height) > VB6.PixelsToTwipsY(Me.oAddFlowBarGraph.Height) - 1350 + Me.oAddFlowBarGraph.ScrollPosition.Y) Then
-      dScrollPositionY = (dZoomY * oKnoten.Location.Y - (VB6.PixelsToTwipsY(Me.oAddFlowBarGraph.Height) - 1050 + oKnoten.Size.Height))
+    If (dZoomY * (oKnoten.Location.Y + oKnoten.Size.Height) > Me.oAddFlowBarGraph.Height - VB6.TwipsToPixelsY(1350) + Me.oAddFlowBarGraph.ScrollPosition.Y) Then
+      dScrollPositionY = (dZoomY * oKnoten.Location.Y - (Me.oAddFlowBarGraph.Height - VB6.TwipsToPixelsY(1050) + oKnoten.Size.Height))
     Else
       If oKnoten.Location.Y < Me.oAddFlowBarGraph.ScrollPosition.Y Then
         dScrollPositionY = oKnoten.Location.Y
@@ -477,9 +477,9 @@ Anzeige_Einblenden:
       Next
     Next
     With oCDAta.oLine.collStations(1)
-      ' A zero cycle time on the first station of the active model returns factor 1 before the
+      ' A zero cycle time on the first station for the given variant returns factor 1 before the
       ' division below.
-      If .dCycleTime(oCDAta.GetActiveModel()) = 0 Then
+      If .dCycleTime(oProductVariant) = 0 Then
         lCalcMaxCycleFactor = 1
         Exit Function
       End If
