@@ -103,7 +103,7 @@ errExit:
 
         ' Utilisation is a fraction where 1 means 100%. With no manual workplace that has a
         ' process, the minimum shows 100.00% and the maximum 0.00%.
-        MinAuslastung = 1
+        MinAuslastung = Double.MaxValue
         MaxAuslastung = 0
         dAuslSum = 0
         iErgoA = 0
@@ -185,6 +185,7 @@ errExit:
 
             End Select
         Next oCSt
+        If MinAuslastung = Double.MaxValue Then MinAuslastung = 1
 
         ' Standardabweichung
         If iAP > 0 Then
