@@ -558,6 +558,7 @@ ERROR_HANDLER:
 
         If m_bLoading Then
             Call oCViewController.UpdateMenu("WW2D")
+            m_bLoading = False
         End If
 
         ' Stored window bounds are applied only when all four are given. CInt raises on a
@@ -572,9 +573,9 @@ ERROR_HANDLER:
     End Sub
 
     Private Sub lClear()
-        oCCallStack.Add("Clear")
-
         If Not Me.oForm.Visible Then Exit Sub
+
+        oCCallStack.Add("Clear")
         Call lRemoveAll()
 
         oCCallStack.RemoveLast()
@@ -665,6 +666,7 @@ ERROR_HANDLER:
             Next
 
         Catch ex
+            gReportErrorEx(ex, False, 16)
         End Try
     End Sub
 
@@ -857,7 +859,7 @@ ERROR_HANDLER:
                 .Text = oMatRelation.oShelf.sName
             Else
                 If oGlobalSettings.bShowPartsName Then
-                    .Text = IIf(IsSomething(oMatRelation.oMaterial), oMatRelation.oMaterial.sNumber, "")
+                    .Text = If(IsSomething(oMatRelation.oMaterial), oMatRelation.oMaterial.sNumber, "")
                 Else
                     If IsSomething(oMatRelation.oMaterial.oContainer) Then
                         .Text = IIf(oMatRelation.HasContainer = True, oMatRelation.oMaterial.oContainer.sNummer, "")
@@ -2191,7 +2193,7 @@ ERROR_HANDLER:
             orcScreenObject = CType(en.Current, CV_ScreenObject)
             For intIndex = m_collProcessToTop.Count To 1 Step -1
                 If orcScreenObject.oNode_NET.Index = m_collProcessToTop.Item(intIndex) Then
-                    If Me.oForm.AddFlow.Nodes.Item(orcScreenObject.oNode_NET.Index) Is Nothing Then
+                    If Not Me.oForm.AddFlow.Nodes.Item(orcScreenObject.oNode_NET.Index) Is Nothing Then
                         Me.oForm.AddFlow.Nodes.Item(orcScreenObject.oNode_NET.Index).ZOrder = 0
                     End If
                 End If
