@@ -260,9 +260,9 @@ Friend Class CV_WorkplaceToolList
             oForm.Text = oForm.Text & " (" & TT("automatically merged") & ")"
         End If
         Try
-            With frmWorkplaceToolList.lvWpToolsProcs
+            With oForm.lvWpToolsProcs
                 .BeginUpdate()
-                frmWorkplaceToolList.Enabled = False
+                oForm.Enabled = False
                 Cursor.Current = Cursors.WaitCursor
                 ' Exit Sub inside Try still runs Finally, so EndUpdate and re-enabling happen on
                 ' this path too.
@@ -284,9 +284,11 @@ Friend Class CV_WorkplaceToolList
             MsgBox(sMsg)
 
         Finally
-            With frmWorkplaceToolList.lvWpToolsProcs
+            With oForm.lvWpToolsProcs
                 .EndUpdate()
-                frmWorkplaceToolList.Enabled = True
+                .Visible = True
+                oCApp.SetHourglass(False)
+                oForm.Enabled = True
                 Cursor.Current = Cursors.Default
             End With
         End Try
