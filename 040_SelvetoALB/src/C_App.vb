@@ -63,7 +63,9 @@ Friend Class C_App
 
 
     Public Sub SetHourglass(ByVal bOn As Boolean)
-        oCApp.frmmain.Enabled = True
+        ' Switching the hourglass on leaves the main form as it is, so a form disabled by
+        ' ShowProgress stays disabled; switching it off enables the main form.
+        If Not bOn Then oCApp.frmmain.Enabled = True
     End Sub
 
     Public Function GetCmdLineParameter(ByVal sName As String) As String
@@ -410,7 +412,7 @@ Friend Class C_App
                 iStep = 50
                 ' -1 means "advance the bar" rather than set an absolute position.
                 If lActual = -1 Then
-                    .prbAVOs.Value = Minimum(20, dlgProgress.prbAVOs.Value + 1)
+                    .prbAVOs.Value = Minimum(dlgProgress.prbAVOs.Maximum, dlgProgress.prbAVOs.Value + 1)
                 Else
                     ' Values above Maximum are skipped because ProgressBar.Value throws outside
                     ' Minimum..Maximum. A negative value other than -1 still throws and ends up at
@@ -614,9 +616,9 @@ L0:
         Dim sApp_Title As String
         'Use Standard-AppName
         If oFeature.GetFeatureValues(enumFeature.F_APPLICATION_TITLE, dApp_Title, sApp_Title) Then
-            System.Reflection.Assembly.GetExecutingAssembly().GetName().Name = sApp_Title
+            frmmain.Text = sApp_Title
         Else
-            System.Reflection.Assembly.GetExecutingAssembly().GetName().Name = TT("Automatic Line Balancing")
+            frmmain.Text = TT("Automatic Line Balancing")
         End If
 
     End Sub

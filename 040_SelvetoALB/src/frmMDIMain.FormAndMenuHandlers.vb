@@ -48,8 +48,6 @@ Partial Friend Class frmMDIMain
         cdlgOpenFile = New OpenFileDialog
         cdlgOpenFile.FileName = ""
 
-        Me.Text = modS_Language.TT(My.Application.Info.Title)
-
         ' The zoom entries are selected by position, so adding or reordering items changes what
         ' each SelectedIndex below means.
         cmbzoom.Items.Add("100%")
