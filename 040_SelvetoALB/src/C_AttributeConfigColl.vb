@@ -27,9 +27,9 @@ Friend Class C_AttributeConfigColl
 
         '- if UI-Name is empty -> use Config-Name
 
-        sAlignTemp = sConfig
-        ' UI name falls back to sConfig, not sTemp, so with empty sConfig and sUIName it stays
-        ' empty even when sDefault was used.
+        sAlignTemp = sTemp
+        ' UI name falls back to sTemp, so with empty sConfig and sUIName it takes
+        ' the name from sDefault.
         If Len(sUIName) > 0 Then sAlignTemp = sUIName
 
         '- Convert string-based enumeration
