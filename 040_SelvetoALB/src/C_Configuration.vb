@@ -393,6 +393,7 @@ ErrorHandler:
                 If oFeature.IsFeatureSet(enumFeature.F_DC_CONFIG) And vLogisticsPlanning = enumLogisticsPlanning.LP_USE_MASTER_FOR_SAME_PARTS Then
                     sMsg = TT("Hint: The option 'No duplicated parts bins for identical parts' is set as default value in the balancing configuration.") & vbCrLf & TT("This option is not supported in this version!") & vbCrLf & TT("The option will be switched to 'No duplicated parts bins for identical processes'")
                     MsgBox(sMsg, MsgBoxStyle.Exclamation, TT("Not supported option in balancing configuration"))
+                    vLogisticsPlanning = enumLogisticsPlanning.LP_USE_MASTER_FOR_SAME_PROCS
                     oCDAta.oCSettings.oBalancing.eLogisticsPlanning = enumLogisticsPlanning.LP_USE_MASTER_FOR_SAME_PROCS
                 Else
                     oCDAta.oCSettings.oBalancing.eLogisticsPlanning = CType(vLogisticsPlanning, enumLogisticsPlanning)
