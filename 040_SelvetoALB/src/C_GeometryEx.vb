@@ -916,7 +916,7 @@ Errorhandler:
         m_dTransformationMatrix(5) = -Sin(dRotationX) * Cos(dRotationY)
 
         m_dTransformationMatrix(6) = Sin(dRotationX) * Sin(dRotationZ) - Cos(dRotationX) * Sin(dRotationY) * Cos(dRotationZ)
-        m_dTransformationMatrix(7) = Sin(dRotationX) * Sin(dRotationZ) + Cos(dRotationX) * Sin(dRotationY) * Cos(dRotationZ)
+        m_dTransformationMatrix(7) = Sin(dRotationX) * Cos(dRotationZ) + Cos(dRotationX) * Sin(dRotationY) * Sin(dRotationZ)
         m_dTransformationMatrix(8) = Cos(dRotationX) * Cos(dRotationY)
     End Sub
 
@@ -968,7 +968,7 @@ Errorhandler:
                     sngConvertedYPos = sngTempYPos + TransformInternalYToReal + (oMaterialrelation.oContainerArea.pGeometry.Width / 2) - (Width / 2)
 
                     Dim oPath As New Point(CInt(sngConvertedXPos), CInt(sngConvertedYPos))
-                    Dim oSize As New Size(0, Width)
+                    Dim oSize As New Size(Length, Width)
 
                     GetAbsolutePosition = New Rectangle(oPath, oSize)
 
