@@ -216,6 +216,7 @@ Friend Class C_GlobalSettings
 
         oResult.bMoveIdenticalProcess = Me.bMoveIdenticalProcess
         oResult.bShowStandardProcesses = Me.bShowStandardProcesses
+        oResult.bMergeToolsAutomatically = Me.bMergeToolsAutomatically
         Clone = oResult
     End Function
     
