@@ -89,7 +89,7 @@ Partial Friend Class C_LineBalance
             lDoAutomaticBalancing = enumReturnValue.RV_TRUE
             oCCallStack.RemoveLast()
 
-            Return enumReturnValue.RV_FALSE
+            Return enumReturnValue.RV_TRUE
         End If
 
         lStep = 10
