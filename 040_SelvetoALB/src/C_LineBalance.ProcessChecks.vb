@@ -45,6 +45,12 @@ PROC_ERR:
 			Call gReportError("C_LineBalance::lFindProcesses", Err.Number, gFPrint(TT("Wrong process relations at process '%1'"), CStr(oPrc.sNR)))
 			On Error GoTo 0
 			Err.Raise(9987)
+		Else
+			Dim lErrNumber As Integer = Err.Number
+			Dim sErrSource As String = Err.Source
+			Dim sErrDescription As String = Err.Description
+			oCCallStack.RemoveLast()
+			Err.Raise(lErrNumber, sErrSource, sErrDescription)
 		End If
 	End Function
 
@@ -194,7 +200,7 @@ PROC_ERR:
                         ' right after the process being examined.
                         lSortProcesses.Remove(oAlternativeProcess.sOID)
 
-                        If colProc.Count > i + 1 Then
+                        If lSortProcesses.Count > i Then
                             lSortProcesses.AddReference(oAlternativeProcess, i + 1, False)
                         Else
                             lSortProcesses.AddReference(oAlternativeProcess, , False)
@@ -485,9 +491,10 @@ PROC_ERR:
                         MsgBox(sHead, MsgBoxStyle.OkOnly + MsgBoxStyle.Critical)
                     End If
 
-                    ' Length overflow with a fitting width is only a warning and returns True at
-                    ' once, so later processes and the shelves are not checked.
-                    Return True
+                    ' Length overflow with a fitting width is only a warning, shown once; later
+                    ' processes and the shelves are still checked.
+                    bSuppressMaterialMessage = True
+                    Continue For
                 End If
 
                 'Container hat grössere Breite als der Stationsstreifen!
