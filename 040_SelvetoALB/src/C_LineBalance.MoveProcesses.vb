@@ -45,6 +45,7 @@ Partial Friend Class C_LineBalance
 
 		If colProcess.Count = 0 Then
 			lMoveProcesses = enumReturnValue.RV_TRUE_NO_DATA_CHANGE
+			Call oCCallStack.RemoveLast()
 		Else
 			' Cleared at the start; the sequence check later reads and empties it.
 			oCViewController.collMovedProcesses.RemoveAll()
@@ -88,7 +89,7 @@ Partial Friend Class C_LineBalance
 				oProcess = colProcess.Item(k)
 
 				' to get reason for unbalanced
-				colLayerLevel.Add(oProcess.IsBalanced)
+				colLayerLevel.Add(oProcess.IsBalanced, oProcess.sOID)
 
 				If oProcess.collAssemblyProcessRelations.Count > 0 Then
 					For lLayerID As Integer = 1 To oProcess.collAssemblyProcessRelations.Count
@@ -177,14 +178,14 @@ Partial Friend Class C_LineBalance
 							oConMoveProcess = New C_MoveProcess
 							Call oConMoveProcess.SetData(oConProcess, oReplacedProcOfSameProc, oNewWorkplace, bInsertAsFirst, bInsertAsLast)
 
-							' colLayerLevel gets an entry for every process added to the list, in
-							' the same order.
+							' colLayerLevel gets an entry, keyed by process OID, for every process
+							' added to the list.
 							If bOrderPropertyChanged Then
 								'' Alle concurrenten Prozesse entweder vorne oder hinten einfügen '' 'V0.98b
-								Call colLayerLevel.Add(oConMoveProcess.oProcess.IsBalanced)
+								Call colLayerLevel.Add(oConMoveProcess.oProcess.IsBalanced, oConMoveProcess.oProcess.sOID)
 								Call oMoveProcessColl2.AddReference(oConMoveProcess, oMoveProcess2, Nothing)
 							Else
-								Call colLayerLevel.Add(oConMoveProcess.oProcess.IsBalanced)
+								Call colLayerLevel.Add(oConMoveProcess.oProcess.IsBalanced, oConMoveProcess.oProcess.sOID)
 								Call oMoveProcessColl2.AddReference(oConMoveProcess, Nothing, oMoveProcess2)
 							End If
 						End If
@@ -193,11 +194,11 @@ Partial Friend Class C_LineBalance
 			Next oMoveProcess2
 
 			'Start moving the processes
-			For lmovecounter = 1 To oMoveProcessColl2.Count
+			lmovecounter = 1
+			Do While lmovecounter <= oMoveProcessColl2.Count
 
-				' VB reads a For loop's upper bound once, when the loop starts. Alternatives added
-				' to oMoveProcessColl2 below therefore do not extend this loop; the counter is
-				' advanced for each one instead.
+				' The loop bound is read on every pass, so alternatives added to
+				' oMoveProcessColl2 below extend this loop; the counter is advanced past each one.
 				oMoveProcess = oMoveProcessColl2.Item(lmovecounter)
 				oProcess = oMoveProcess.oProcess
 				oMoveProcessColl4 = New C_MoveProcessColl
@@ -222,7 +223,7 @@ Partial Friend Class C_LineBalance
 								Call oMoveProcessFromAltProc.SetData(oProdPro, oMoveProcess.oReplacedProcess, oNewWorkplace, bInsertAsFirst, bInsertAsLast)
 								Call oMoveProcessColl4.AddReference(oMoveProcessFromAltProc, oMoveProcess, Nothing)
 
-								Call colLayerLevel.Add(oMoveProcessFromAltProc.oProcess.IsBalanced)
+								If Not colLayerLevel.Contains(oMoveProcessFromAltProc.oProcess.sOID) Then Call colLayerLevel.Add(oMoveProcessFromAltProc.oProcess.IsBalanced, oMoveProcessFromAltProc.oProcess.sOID)
 
 							End If
 						End If
@@ -250,7 +251,8 @@ Partial Friend Class C_LineBalance
 
 				oMoveProcessColl4.RemoveAll()
 
-			Next lmovecounter
+				lmovecounter += 1
+			Loop
 
 			' Keys come from GetOIDWithStationSequenceNumber, and iteration follows key order.
 			' SortedList.Add throws on a key that is already present, so each Add below is guarded
@@ -320,6 +322,7 @@ Partial Friend Class C_LineBalance
 				'this part of code has been used to fix VB6 #208 =======END========
 
 				'## V5.8.006 / V5.18.001 MOVED to get Config
+				oWPBeforeMove = Nothing
 				If oProcess.IsBalanced Then
 					oWPBeforeMove = oProcess.oWorkplace 'note to know if procs change WP
 
@@ -424,9 +427,9 @@ Partial Friend Class C_LineBalance
 
 				' teste auf Restriktionsverletzung
 				lCheckCounter = 0
-				' lCheckCounter counts only processes of active variants. It picks the balanced
-				' flag at that position in colLayerLevel, which holds one entry per process queued
-				' above, in the order they were queued.
+				' lCheckCounter counts only processes of active variants. The balanced flag is
+				' looked up in colLayerLevel by process OID, which holds one entry per process
+				' queued above.
 				For Each oProcess In cProcOrder
 					If oProcess.oProductVariant.bActive Then
 
@@ -437,7 +440,7 @@ Partial Friend Class C_LineBalance
 						bMoveSameStation = Not (oProcess.oOldWorkplace.oStation Is oNewWorkplace.oStation)
 						lCheckCounter = lCheckCounter + 1
 
-						If colLayerLevel.Item(lCheckCounter) Then
+						If If(colLayerLevel.Contains(oProcess.sOID), colLayerLevel.Item(oProcess.sOID), oProcess.IsBalanced) Then
 							If Not oProcess.CheckProcessMovement(bMoveSameStation, oError, False, False) Then
 								ENDROUTE = False
 								MsgBox("Process can not be moved because it is violating 'Process Assembly Process' link", MsgBoxStyle.OkOnly, "Process Movement Constraint")
@@ -501,7 +504,7 @@ Partial Friend Class C_LineBalance
 
 					' Yes opens the consistency check, Cancel undoes the move, and No keeps the
 					' move together with the violation.
-					k = MsgBox(sMessage, MsgBoxStyle.Critical + MsgBoxStyle.YesNoCancel + MsgBoxStyle.Question, Nothing)
+					k = MsgBox(sMessage, MsgBoxStyle.YesNoCancel + MsgBoxStyle.Question, Nothing)
 					Select Case k
 						Case MsgBoxResult.Yes
 							' ye refresh consistency results
