@@ -89,7 +89,7 @@ Partial Friend Class C_LineBalance
                 ' returns the first one that has an identical process in the workplace.
                 For iSeq = lMainProcSeq + 1 To oReplacedProcess.oWorkplace.colRelRWList(oReplacedProcess.oProductVariant.sOID).colProcessWorkplace.Count
                     oTempProcess2 = oReplacedProcess.oWorkplace.colRelRWList(oReplacedProcess.oProductVariant.sOID).colProcessWorkplace.Item(iSeq).oProcess
-                    oReplacedProcessINVariant = oTempProcess2.GetIdenticalProcessInWorkplace(oMainVariant, oReplacedProcess.oWorkplace)
+                    oReplacedProcessINVariant = oTempProcess2.GetIdenticalProcessInWorkplace(oProcessVariant, oReplacedProcess.oWorkplace)
                     If IsSomething(oReplacedProcessINVariant) Then
                         lMoveProcessesGetReplacedProcess = oReplacedProcessINVariant
                         GoTo END_NO_ERROR
@@ -101,12 +101,12 @@ Partial Friend Class C_LineBalance
                 'Search appropriate process in the next process before the replaced in the other variant.
                 lMainProcSeq = oReplacedProcess.GetSeqInWP
                 If lMainProcSeq >= 2 Then
-                    ' Exit For ends the loop after one pass, so only the direct predecessor at
-                    ' lMainProcSeq - 1 is checked.
+                    ' Walks the predecessors from lMainProcSeq - 1 backwards and stops at the first
+                    ' one that has an identical process in the workplace.
                     For iSeq = lMainProcSeq - 1 To 1 Step -1
                         oTempProcess2 = oReplacedProcess.oWorkplace.colRelRWList(oReplacedProcess.oProductVariant.sOID).colProcessWorkplace.Item(iSeq).oProcess
                         oReplacedProcessINVariant = oTempProcess2.GetIdenticalProcessInWorkplace(oProcessVariant, oReplacedProcess.oWorkplace)
-                        Exit For
+                        If IsSomething(oReplacedProcessINVariant) Then Exit For
                     Next iSeq
                     If IsSomething(oReplacedProcessINVariant) Then
                         'Replaced process is in the same workplace of the replace process.
@@ -194,7 +194,7 @@ END_NO_ERROR:
         'Determine the insert position. If oProcess has been balanced previously, then the 'bInsertAsFirst' should be
         'determined depending the stations sequence numbers.
         If oProcess.IsBalanced Then
-            If oProcess.oWorkplace.oStation IsNot Me Then
+            If oProcess.oWorkplace.oStation IsNot oNewWorkplace.oStation Then
                 ' Equal sequence numbers count as "not less", so a move within the same sequence
                 ' position inserts as last.
                 Dim bOldStationLessThanCurrent As Boolean = IIf(oProcess.oWorkplace.oStation.GetSequenceNumber < oNewWorkplace.oStation.GetSequenceNumber, True, False)
@@ -497,6 +497,7 @@ END_NO_ERROR:
         Dim oOriginalProcess As CD_Process
         Dim bInsertAsFirst As Boolean
         Dim bProcessSimulated As Boolean = False
+        Dim bAnyProcessSimulated As Boolean = False
         Dim oStdProc As CD_StandardProcess
         Dim colListStandardProcesses As New List(Of CD_StandardProcess)
         Dim collProcessAffected As New CD_ProcessColl
@@ -540,12 +541,13 @@ END_NO_ERROR:
                     Next
                 End If
                 If bProcessSimulated Then oCViewController.Submit(oPatternProcess, enumHint.H_INSERT)
+                If bProcessSimulated Then bAnyProcessSimulated = True
             Next
         End If
 
-        ' The result reflects only the last standard process in the list. An empty list gives
+        ' The result is RV_TRUE if any standard process in the list was inserted. An empty list gives
         ' RV_FALSE.
-        If bProcessSimulated Then
+        If bAnyProcessSimulated Then
             lInsertStandardProcesses = enumReturnValue.RV_TRUE
         Else
             lInsertStandardProcesses = enumReturnValue.RV_FALSE
