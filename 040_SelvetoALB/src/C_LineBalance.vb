@@ -91,6 +91,7 @@ Error_Renamed:
         End If
         ' The progress bar is reset on both the success and the error path.
         oCApp.ShowProgress(False) 'Reset ProgressBar!
+        oCCallStack.RemoveLast()
         'end of program
     End Function
 
