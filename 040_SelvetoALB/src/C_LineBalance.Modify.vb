@@ -338,7 +338,7 @@ Partial Friend Class C_LineBalance
 					End If
 					
 					If IsSomething(oOCorner) Then
-						If oOCorner.oContainerArea Is ContainerOrigin Then
+						If MateriaRel1.oOutsideCorner Is oOCorner Then
 							'If just some elemts are rearranged
 						Else
 							If Not MateriaRel1.oContainerArea Is Nothing Then
@@ -418,7 +418,7 @@ Partial Friend Class C_LineBalance
 					
 					If IsSomething(oAction.oObject) Then
 						If TypeOf oAction.oObject Is CD_ContainerArea Then
-							ContainerArea1 = CType(oAction.oObject3, CD_ContainerArea)
+							ContainerArea1 = CType(oAction.oObject, CD_ContainerArea)
 						End If
 						lReturn = oCDAta.lRearrangeMatArea(ContainerArea1, False)
 					End If
