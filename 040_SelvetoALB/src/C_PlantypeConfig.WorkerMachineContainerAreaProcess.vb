@@ -102,11 +102,11 @@ Partial Class C_PlantypeConfig
                     "Balancing/configuration/ALB/MaterialArea" & "/Attributes/" & _
                     "Attribute1", "Attribute", EPIPDCLIENTLib.SESSIONDATATYPE.SESSIONTYPE_REPLACE), _
                     "name", "")
-                    ' This entry reads slot Attribute1, the same slot as "name".
+                    ' This entry reads slot Attribute2.
                     .Add("nameshort", _
                     oSessMan.GetObjectDataVB(bdoServerSideProjectBDO, _
                     "Balancing/configuration/ALB/MaterialArea" & "/Attributes/" & _
-                    "Attribute1", "Attribute", EPIPDCLIENTLib.SESSIONDATATYPE.SESSIONTYPE_REPLACE), _
+                    "Attribute2", "Attribute", EPIPDCLIENTLib.SESSIONDATATYPE.SESSIONTYPE_REPLACE), _
                     "nameshort", "")
                     .Add("containerareaside", _
                     oSessMan.GetObjectDataVB(bdoServerSideProjectBDO, _
