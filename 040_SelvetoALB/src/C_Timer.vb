@@ -160,6 +160,7 @@ Friend Class C_Timer
 
             ' The lap text accumulates in m_sText and is output by the next Tell or Stopp.
             m_sText = m_sText + vbCrLf + vbTab + sText + vbTab + "Time: " & Format(dblProt, "0.00 ms")
+            Intermediate = dblProt
         End If
     End Function
 
@@ -171,8 +172,8 @@ Friend Class C_Timer
         dblLo = udtX.Lo
         dblHi = udtX.Hi
 
-        If dblLo < 0 Then dblLo = 2 ^ 32 + dblLo + 1
-        If dblHi < 0 Then dblHi = 2 ^ 32 + dblHi + 1
+        If dblLo < 0 Then dblLo = 2 ^ 32 + dblLo
+        If dblHi < 0 Then dblHi = 2 ^ 32 + dblHi
 
         ' Hi carries a weight of 2^32. Example: Lo = 5, Hi = 1 give 4,294,967,301.
         D = dblLo + dblHi * 2 ^ 32
