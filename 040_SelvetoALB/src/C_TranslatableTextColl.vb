@@ -133,7 +133,7 @@ Friend Class C_TranslatableTextColl
                         tstr = tstr & "(" & strKorrFile & ")"
                         MsgBox(tstr)
 
-                        Exit Function
+                        GoTo Exit_Function
                     End If
             End Select
         End If
@@ -154,7 +154,8 @@ Friend Class C_TranslatableTextColl
             strTrans = "Sprachumschaltung wegen falschem Format der Sprachdatei nicht moeglich!" & vbCrLf
             strTrans = strTrans & "Language switching not possible because of wrong format of language file!"
             MsgBox(strTrans)
-            Exit Function
+            objLanguageFile.Close()
+            GoTo Exit_Function
         End If
 
         ' The remaining lines come in pairs: the first line of each pair is passed as the key and
@@ -177,6 +178,7 @@ Friend Class C_TranslatableTextColl
         ' customized0407.rlg. If the file is missing, only the base file applies.
         strFile = gAddDirSep(strActPath) & strFileName
         If Not IO.File.Exists(strFile) Then
+            Init = True
             GoTo Exit_Function
         End If
 
@@ -191,7 +193,8 @@ Friend Class C_TranslatableTextColl
             strTrans = "Sprachumschaltung wegen falschem Format der Sprachdatei nicht moeglich!" & vbCrLf
             strTrans = strTrans & "Language switching not possible because of wrong format of language file!"
             MsgBox(strTrans)
-            Exit Function
+            objLanguageFile.Close()
+            GoTo Exit_Function
         End If
 
         Do
@@ -210,6 +213,7 @@ Friend Class C_TranslatableTextColl
         Loop Until strTrans Is Nothing
 
         objLanguageFile.Close()
+        Init = True
 
 Exit_Function:
         On Error GoTo 0
