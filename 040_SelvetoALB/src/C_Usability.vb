@@ -214,7 +214,7 @@ Friend Class C_Usability
 
 	''' <summary>
 	''' All candidates sharing the smallest gap time. A smaller gap clears the list. Equality is
-	''' tested against the minimum rounded to 5 decimals. Gaps of 1000000 or more are never taken.
+	''' tested with both gap and minimum rounded to 5 decimals. Gaps of 1000000 or more are never taken.
 	''' </summary>
 	Private Function lGetMinimumGapTimeAssignments() As CD_WorkPlaceAssignmentColl
 
@@ -230,7 +230,7 @@ Friend Class C_Usability
 				dAllowedTime = oProcessOnWorkplace.dGapTime
 				Call oReturnedColl.RemoveAll()
 				Call oReturnedColl.AddReference(oProcessOnWorkplace)
-			ElseIf oProcessOnWorkplace.dGapTime = System.Math.Round(dAllowedTime, 5) Then
+			ElseIf System.Math.Round(oProcessOnWorkplace.dGapTime, 5) = System.Math.Round(dAllowedTime, 5) Then
 				Call oReturnedColl.AddReference(oProcessOnWorkplace)
 			End If
 		Next
@@ -276,6 +276,7 @@ Friend Class C_Usability
 		Dim dMinDelta As Double
 		Dim dEndTime As Double
 		Dim dAllowedEndTime As Double
+		Dim dOldStartTime As Double
 		Dim oProcessToJoin As CD_Process
 		Dim oMchnProc As CD_Process
 		Dim oWPAToMerge As CD_WorkPlaceAssignment
@@ -298,8 +299,9 @@ Friend Class C_Usability
                     End If
                 Next
                 If oMerdedWPA Is Nothing = False Then
-                    ' The start time is changed even when the fit test below fails.
+                    ' The start time is restored when the fit test below fails.
                     If oMerdedWPA.dStartTime > oWPA.dStartTime Then
+                        dOldStartTime = oWPA.dStartTime
                         oWPA.dStartTime = oMerdedWPA.dStartTime
                         ' A process longer than cycle time minus way time is limited by the
                         ' maximum capacity, otherwise by the variant capacity. For example, cycle
@@ -315,8 +317,11 @@ Friend Class C_Usability
                         If Math.Round(dEndTime + oWPA.oWorkplace.GetWayTime(enumTimeSumType.TST_WEIGHTED), 5) < Math.Round(dAllowedEndTime, 5) Then
                             oNewReturnColl.AddReference(oWPA)
                             oNewReturnColl.AddReference(oMerdedWPA)
+                        Else
+                            oWPA.dStartTime = dOldStartTime
                         End If
                     Else
+                        dOldStartTime = oMerdedWPA.dStartTime
                         oMerdedWPA.dStartTime = oWPA.dStartTime
                         ' The cycle time and capacity here use oWPA's product variant.
                         If oMerdedWPA.oProcess.dTime > oMerdedWPA.oWorkplace.dCycleTime(oWPA.oProcess.oProductVariant) - oMerdedWPA.oWorkplace.GetWayTime(enumTimeSumType.TST_WEIGHTED) Then
@@ -328,6 +333,8 @@ Friend Class C_Usability
                         If Math.Round(dEndTime + oMerdedWPA.oWorkplace.GetWayTime(enumTimeSumType.TST_WEIGHTED), 5) < Math.Round(dAllowedEndTime, 5) Then
                             oNewReturnColl.AddReference(oWPA)
                             oNewReturnColl.AddReference(oMerdedWPA)
+                        Else
+                            oMerdedWPA.dStartTime = dOldStartTime
                         End If
                     End If
                 End If
