@@ -45,7 +45,9 @@ Friend Class CD_StationColl
                 lIndex = mCol.Count + 1
             Else
                 If lSequenceNumber > -1 Then
-                    lIndex = If(lIndex = mCol.Count + 1, -1, 0)
+                    For lIndex = 1 To mCol.Count
+                        If mCol(lIndex) Is oNextStation Then Exit For
+                    Next
                 Else
                     ' If oNextStation is not in the list, lIndex ends at Count + 1 and the station
                     ' is appended.
