@@ -111,8 +111,8 @@ L0:
         ' Count is separators plus one, and empty items count too: "a;;b" gives 3 and "a;b;" gives
         ' 3.
         If sSeparator.Length = 1 Then Return sString.Split(sSeparator).Length
-        ' A multi-character separator is treated as a regular-expression pattern here.
-        If sSeparator.Length > 1 Then Return System.Text.RegularExpressions.Regex.Split(sString, sSeparator).Length
+        ' A multi-character separator is matched as literal text here.
+        If sSeparator.Length > 1 Then Return sString.Split(New String() {sSeparator}, StringSplitOptions.None).Length
         Throw New ArgumentException("sSeparator must not be String.Empty", "sSeparator")
     End Function
     '----------------------------------------------------------------------------------------------------
