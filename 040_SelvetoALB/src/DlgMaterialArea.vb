@@ -375,7 +375,7 @@ Friend Class dlgMaterialArea
             Next
 
             For Each oMatRelation In m_oContainerArea.collMatRelation
-                If oMatRelation.bIsContainer And Not oMatRelation.bIsInShelf Then
+                If oMatRelation.bIsContainer And Not oMatRelation.bIsInShelf And oMatRelation.bIsVisibleInContainerArea Then
                     Dim Item As System.Windows.Forms.ListViewItem = lvContainer.Items.Add(oMatRelation.sOID)
                     Item.Font = New System.Drawing.Font(Item.Font, Item.Font.Style And Not FontStyle.Bold)
                     Item.SubItems.Add(IIf(IsSomething(oMatRelation.oMaterial), oMatRelation.oMaterial.sNumber, ""))
