@@ -98,7 +98,7 @@ Public Class DlgWorkingUnitAssignment
 
             neueWU.Name = dlg.TextBoxName.Text
             ' Every unit created here gets this same translated ID text; the check before closing
-            ' matches units by ID, not by reference.
+            ' matches units that share an ID by reference.
             neueWU.ID = String.Format(TT("new working unit"))
             Me.m_WorkingUnits.Add(neueWU)
 
@@ -653,8 +653,9 @@ Public Class DlgWorkingUnitAssignment
     End Function
 
     ''' <summary>
-    ''' Lists valid units that are not found by ID at any station or direct child station. Cancel
-    ''' keeps the dialog open. This method only warns and removes nothing.
+    ''' Lists valid units that are not found at any station or direct child station, by ID, or by
+    ''' reference where units share an ID. Cancel keeps the dialog open. This method only warns and
+    ''' removes nothing.
     ''' </summary>
     Private Function WarnedUserContinuesOK() As Boolean
         Dim caption As String
@@ -671,7 +672,7 @@ Public Class DlgWorkingUnitAssignment
         Next
 
         For Each wu In Me.m_WorkingUnits
-            If wu.IsValid AndAlso Not dicIDtoWU.ContainsKey(wu.ID) Then
+            If wu.IsValid AndAlso Not Me.IsAssignedAtStation(wu, dicIDtoWU) Then
                 msg += wu.Name + vbCrLf
             End If
         Next
@@ -710,6 +711,29 @@ Public Class DlgWorkingUnitAssignment
         Next
 
     End Sub
+
+    ''' <summary>
+    ''' An ID held by one unit only is matched by ID. Units sharing an ID are matched by reference.
+    ''' </summary>
+    Private Function IsAssignedAtStation(ByVal wu As WorkingUnit, ByVal dicIDtoWU As Dictionary(Of String, WorkingUnit)) As Boolean
+        If Not dicIDtoWU.ContainsKey(wu.ID) Then Return False
+        Dim sameID As Integer = 0
+        For Each other As WorkingUnit In Me.m_WorkingUnits
+            If other.ID = wu.ID Then sameID += 1
+        Next
+        If sameID < 2 Then Return True
+        For Each s As Station In Me.m_Stations
+            For Each assigned As WorkingUnit In s.ListWorkingUnits
+                If assigned Is wu Then Return True
+            Next
+            For Each child As Station In s.Stations
+                For Each assigned As WorkingUnit In child.ListWorkingUnits
+                    If assigned Is wu Then Return True
+                Next
+            Next
+        Next
+        Return False
+    End Function
 #End Region
 #End Region
 
