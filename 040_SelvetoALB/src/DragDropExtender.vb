@@ -38,14 +38,14 @@ Public Class DragDropExtender : Inherits Component : Implements IExtenderProvide
     ''' Bereinigt alle verwendeten Ressourcen.
     ''' </summary>
     Protected Overrides Sub Dispose(ByVal disposing As Boolean)
-        'Unregister Controls core events.
-        For Each ctrl As Control In New List(Of Control)(Me.m_ddProviderRegistry.Keys)
-            ' Keys are copied first because unregistering removes entries, and changing a
-            ' Dictionary while enumerating it throws InvalidOperationException. This runs
-            ' whether or not disposing is True.
-            lUnregisterControl(ctrl)
-        Next
         If disposing Then
+            'Unregister Controls core events.
+            For Each ctrl As Control In New List(Of Control)(Me.m_ddProviderRegistry.Keys)
+                ' Keys are copied first because unregistering removes entries, and changing a
+                ' Dictionary while enumerating it throws InvalidOperationException. This runs
+                ' only when disposing is True.
+                lUnregisterControl(ctrl)
+            Next
             If Not (components Is Nothing) Then
                 components.Dispose()
             End If
@@ -167,11 +167,13 @@ Public Class DragDropExtender : Inherits Component : Implements IExtenderProvide
                 'Global Variable to determine if ViewController is already working and recursive actions have to be blocked
                 oGlobalSettings.bIsDragDrop = True
 
-                'Execute drop operation.
-                executableCommands(0).Execute(e.Data, registry.GetCursorContext(e.X, e.Y))
-
-                'Global Variable to determine if ViewController is already working and recursive actions have to be blocked
-                oGlobalSettings.bIsDragDrop = False
+                Try
+                    'Execute drop operation.
+                    executableCommands(0).Execute(e.Data, registry.GetCursorContext(e.X, e.Y))
+                Finally
+                    'Global Variable to determine if ViewController is already working and recursive actions have to be blocked
+                    oGlobalSettings.bIsDragDrop = False
+                End Try
 
             ElseIf executableCommands.Count > 1 Then
                 ' # # # SAMPLE 2 # # #
