@@ -242,12 +242,12 @@ Public Class WindowBoundsPersistency
     ''' <param name="e">The System.Windows.Forms.FormClosingEventArgs that represents the event details.</param>
     ''' <remarks>The current bounds of the closing form are stored in internWindowBounds under the m_PersistenceKey name.</remarks>
     Private Sub FormClosing(ByVal sender As Object, ByVal e As FormClosingEventArgs)
-        ' This reads m_PersistenceKey directly, not through GetPersistenceKey. A key must
-        ' already exist, because the dictionary rejects Nothing as a key.
+        ' This reads the key through GetPersistenceKey, so a key always exists, because the
+        ' dictionary rejects Nothing as a key.
         Dim frm As Form = DirectCast(sender, Form)
 
         ' save the current bounds
-        internWindowBounds(m_PersistenceKey) = frm.Bounds
+        internWindowBounds(GetPersistenceKey(frm)) = frm.Bounds
     End Sub
 
     ''' <summary>
@@ -262,10 +262,10 @@ Public Class WindowBoundsPersistency
         Dim frm As Form = DirectCast(sender, Form)
 
         ' attempt to get the saved bounds
-        If internWindowBounds.ContainsKey(m_PersistenceKey) Then
+        If internWindowBounds.ContainsKey(GetPersistenceKey(frm)) Then
             ' A stored entry replaces the designer size and location completely. With no
             ' entry, the form keeps its own bounds.
-            frm.Bounds = internWindowBounds(m_PersistenceKey)
+            frm.Bounds = internWindowBounds(GetPersistenceKey(frm))
         End If
     End Sub
 
