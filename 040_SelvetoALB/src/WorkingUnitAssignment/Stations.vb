@@ -239,7 +239,7 @@ Public Class StationMaster : Inherits Station
             Next
 
             Return isOK
-        Catch ex As IndexOutOfRangeException
+        Catch ex As ArgumentOutOfRangeException
             gReportErrorEx(ex, False, 16)
             Return False
         End Try
@@ -268,17 +268,22 @@ Public Class StationMaster : Inherits Station
     End Sub
 
 
+    Private m_nodeFont As Font
+
     ''' <summary>
     ''' Bold text and the tooltip mark a failed pattern; the font comes from the node's TreeView.
     ''' </summary>
     Protected Overrides Sub SetNodeAppearanceAdditions()
+        Dim oldFont As Font = m_nodeFont
         If m_isOK Then
             m_treeNode.ToolTipText = ""
-            m_treeNode.NodeFont = New Font(m_treeNode.TreeView.Font, FontStyle.Regular)
+            m_nodeFont = New Font(m_treeNode.TreeView.Font, FontStyle.Regular)
         Else
             m_treeNode.ToolTipText = MSG_SameAssignmentPattern
-            m_treeNode.NodeFont = New Font(m_treeNode.TreeView.Font, FontStyle.Bold)
+            m_nodeFont = New Font(m_treeNode.TreeView.Font, FontStyle.Bold)
         End If
+        m_treeNode.NodeFont = m_nodeFont
+        If oldFont IsNot Nothing Then oldFont.Dispose()
     End Sub
 
 End Class
@@ -314,14 +319,19 @@ Public Class StationSlave : Inherits Station
         Return Master.IsAssignmentPatternOK()
     End Function
 
+    Private m_nodeFont As Font
+
     Protected Overrides Sub SetNodeAppearanceAdditions()
+        Dim oldFont As Font = m_nodeFont
         If m_isOK Then
             m_treeNode.ToolTipText = ""
-            m_treeNode.NodeFont = New Font(m_treeNode.TreeView.Font, FontStyle.Regular)
+            m_nodeFont = New Font(m_treeNode.TreeView.Font, FontStyle.Regular)
         Else
             m_treeNode.ToolTipText = MSG_SameAssignmentPattern
-            m_treeNode.NodeFont = New Font(m_treeNode.TreeView.Font, FontStyle.Bold)
+            m_nodeFont = New Font(m_treeNode.TreeView.Font, FontStyle.Bold)
         End If
+        m_treeNode.NodeFont = m_nodeFont
+        If oldFont IsNot Nothing Then oldFont.Dispose()
     End Sub
 
 End Class
