@@ -164,7 +164,7 @@ Friend Class dlgChangeActivePV
         sMainModelOID = oCDAta.GetMainModel.sOID
 
         If dSum <> 100 Then
-            Dim answer As MsgBoxResult = MsgBox(TT("The sum of the product variants weights is not 100%!") & vbCrLf & TT("Do you want to save the changes anyway?"), MsgBoxStyle.YesNo Or MsgBoxStyle.Critical Or MsgBoxStyle.Question, TT("Set weightings"))
+            Dim answer As MsgBoxResult = MsgBox(TT("The sum of the product variants weights is not 100%!") & vbCrLf & TT("Do you want to save the changes anyway?"), MsgBoxStyle.YesNo Or MsgBoxStyle.Question, TT("Set weightings"))
             ' Answering No keeps the dialog open and saves nothing.
             If answer = MsgBoxResult.No Then
                 Exit Sub
@@ -342,7 +342,7 @@ Friend Class dlgChangeActivePV
 
         txtSum.Text = Format(dSum, "0.00")
 
-        If dSum <> 100 Then
+        If System.Math.Round(dSum, 2) <> 100 Then
             txtSum.ForeColor = System.Drawing.Color.Red
         Else
             txtSum.ForeColor = System.Drawing.Color.Black
