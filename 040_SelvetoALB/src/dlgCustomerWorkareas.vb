@@ -148,32 +148,65 @@ Friend Class dlgCustomerWorkareas
 	
 	Private Sub cmdBack_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdBack.Click
 		Dim i As System.Int16
+		Dim j As Integer
+		Dim oWorkArea As CD_WorkArea
+		Dim oBodyPoint As CD_BodyPoint
+		Dim colKeep As CD_WorkAreaColl
+		Dim bUsed As Boolean
+		Dim sUsedItem As String
+		Dim sName As String
 		m_ActualWorkArea = m_ActualWorkArea - 1
-		Me.fraColor.BackColor = System.Drawing.ColorTranslator.FromOle(modMain.oCDAta.colAllowedWorkAreas.Item(m_ActualWorkArea).lColor)
-		Me.txtWorkareaname.Text = modMain.oCDAta.colAllowedWorkAreas.Item(m_ActualWorkArea).GetName()
+		oWorkArea = modMain.oCDAta.colAllowedWorkAreas.Item(m_ActualWorkArea)
+		Me.fraColor.BackColor = System.Drawing.ColorTranslator.FromOle(oWorkArea.lColor)
+		sName = oWorkArea.GetName()
+		Me.txtWorkareaname.Text = sName
 		For i = 0 To Me.chkBody.UBound
-			If CStr(m_ActualWorkArea) = Microsoft.VisualBasic.Right(Me.chkBody.Item(i).Text, 1) Then
+			bUsed = False
+			For Each oBodyPoint In oWorkArea.collBodyPoints
+				If oBodyPoint.sKey = Me.chkBody.Item(i).Tag Then
+					bUsed = True
+					Exit For
+				End If
+			Next
+			If bUsed Then
 				Me.chkBody.Item(i).CheckState = CheckState.Checked
+				' The area is edited again, so its number and name are taken off the box.
+				Me.chkBody.Item(i).Text = Microsoft.VisualBasic.Left(Me.chkBody.Item(i).Text, Len(Me.chkBody.Item(i).Text) - Len(CStr(m_ActualWorkArea)))
+				' An area saved without a name added only its comma.
+				sUsedItem = Me.ToolTip1.GetToolTip(Me.chkBody.Item(i))
+				If Microsoft.VisualBasic.Right(sUsedItem, Len(sName)) = sName Then sUsedItem = Microsoft.VisualBasic.Left(sUsedItem, Len(sUsedItem) - Len(sName))
+				If Microsoft.VisualBasic.Right(sUsedItem, 1) = "," Then sUsedItem = Microsoft.VisualBasic.Left(sUsedItem, Len(sUsedItem) - 1)
+				Me.ToolTip1.SetToolTip(Me.chkBody.Item(i), sUsedItem)
 			Else
 				Me.chkBody.Item(i).CheckState = CheckState.Unchecked
 			End If
 		Next 
+		' The area is saved again on Continue, so it leaves the model here.
+		colKeep = New CD_WorkAreaColl
+		For j = 1 To m_ActualWorkArea - 1
+			colKeep.AddReference(modMain.oCDAta.colAllowedWorkAreas.Item(j))
+		Next
+		modMain.oCDAta.colAllowedWorkAreas.RemoveAll()
+		For Each oWorkArea In colKeep
+			modMain.oCDAta.colAllowedWorkAreas.AddReference(oWorkArea)
+		Next
 		lInitInterface()
 	End Sub
 	
 	Private Sub cmdColor_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdcolor.Click
 		On Error Resume Next
 		
-		modMain.oCApp.frmmain.cdgProjektColor.ShowDialog(modMain.oCApp.frmmain)
+		Dim eResult As System.Windows.Forms.DialogResult = System.Windows.Forms.DialogResult.Cancel
+		eResult = modMain.oCApp.frmmain.cdgProjektColor.ShowDialog(modMain.oCApp.frmmain)
 		modMain.oCApp.frmmain.BringToFront()
 		
-		' Any error keeps the previous colour. Only an error-free dialog call copies the chosen
-		' colour.
+		' Any error keeps the previous colour. Only an error-free dialog call closed with OK copies
+		' the chosen colour.
 		If Err.Number = 32755 Then
 			Err.Clear()
 		ElseIf Err.Number <> 0 Then 
 			Err.Clear()
-		Else
+		ElseIf eResult = System.Windows.Forms.DialogResult.OK Then
 			Me.fraColor.BackColor = modMain.oCApp.frmmain.cdgProjektColor.Color
 		End If
 	End Sub
@@ -224,8 +257,8 @@ Friend Class dlgCustomerWorkareas
 				oBodyPoint = modMain.oCDAta.colAllowedBodyPoints.Item(Me.chkBody.Item(i).Tag)
 				oWorkArea.AddBodyPoint(oBodyPoint)
 				' The number of each work area that used this box is appended to its text, e.g.
-				' "13" for areas 1 and 3. cmdBack_Click compares only the last character of this
-				' text.
+				' "13" for areas 1 and 3. cmdBack_Click takes the last number off this text
+				' again.
 				Me.chkBody.Item(i).Text = Me.chkBody.Item(i).Text & m_ActualWorkArea
 				
 				' Tooltips collect the names of every area using the box, comma-separated, e.g.
