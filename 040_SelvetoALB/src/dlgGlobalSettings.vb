@@ -73,9 +73,10 @@ Partial Friend Class dlgGlobalSettings
         chkSAAttribut.CheckState = IIf(oGlobalSettings.bIndicateSAAttribut, System.Windows.Forms.CheckState.Checked, System.Windows.Forms.CheckState.Unchecked)
 
 
-        ' In PMS mode chkUnbelegte is disabled and keeps its designer state. The shelf box is
+        ' In PMS mode chkUnbelegte is disabled but still shows the stored value. The shelf box is
         ' still loaded at the end of this method.
         If (oFeature.IsPMS = True) Then
+            chkUnbelegte.CheckState = IIf(oGlobalSettings.bDeleteEmptyStationsValue, System.Windows.Forms.CheckState.Checked, System.Windows.Forms.CheckState.Unchecked)
             chkUnbelegte.Enabled = False
         Else
             chkUnbelegte.CheckState = IIf(oGlobalSettings.bDeleteEmptyStationsValue, System.Windows.Forms.CheckState.Checked, System.Windows.Forms.CheckState.Unchecked)
@@ -101,6 +102,7 @@ Partial Friend Class dlgGlobalSettings
     End Sub
 
     Private Sub InitializeScaling2D()
+        cmbScaleBalancing.Items.Clear()
         cmbScaleBalancing.Items.Add(TT("Not scaled"))
         cmbScaleBalancing.Items.Add(TT("Only Workplace Width"))
         cmbScaleBalancing.Items.Add(TT("All"))
@@ -115,6 +117,7 @@ Partial Friend Class dlgGlobalSettings
     End Sub
 
     Private Sub InitializeTSAModus()
+        cmbTSAMode.Items.Clear()
         cmbTSAMode.Items.Add(TT("Always save TSAs"))
         cmbTSAMode.Items.Add(TT("Ask for saving TSAs"))
         cmbTSAMode.Items.Add(TT("Don't save TSAs"))
@@ -130,6 +133,7 @@ Partial Friend Class dlgGlobalSettings
         End Select
     End Sub
     Private Sub InitializePartLoadModul()
+        cmbPartLoadMode.Items.Clear()
         cmbPartLoadMode.Items.Add(TT("Regular Load of Part & Containers"))
         cmbPartLoadMode.Items.Add(TT("Load of Parts & Containers by Parent"))
         cmbPartLoadMode.Items.Add(TT("Use Part Name & Number from Part Child Object"))
