@@ -43,7 +43,7 @@ Friend Class dlgLoadProductVariant
             m_eResult = enumReturnValue.RV_TRUE
             ' The item Name was set to sOIDReal in InitDialog, so it is the key into
             ' m_collProductVariant.
-            oProductVariant = m_collProductVariant(lvListViewNewPV.FocusedItem.Name)
+            oProductVariant = m_collProductVariant(lvListViewNewPV.SelectedItems(0).Name)
 
             Me.Hide()
 
