@@ -134,6 +134,8 @@ Friend Class dlgLoadedProcessses
 		Catch ex As Exception
 			Dim strStack As String
 
+			oCApp.SetHourglass(False)
+
 			strStack = TT("There is a failure.") & vbCrLf & vbCrLf & TT("Message: " & ex.Message) & vbCrLf & TT("Source : " & ex.Source) & vbCrLf & TT("Method : " & ex.TargetSite.ToString) & vbCrLf & TT("Stack  : " & ex.StackTrace)
 			oCApp.Log(strStack, "Exception")
 			MsgBox(strStack)
