@@ -258,7 +258,7 @@ Partial Friend Class dlgMaterialPlanning
 
                     End Select
 
-                    oCViewController.Submit(m_oMatRelation, enumHint.H_UPDATE)
+                    oCViewController.Submit(oMatToRelation, enumHint.H_UPDATE)
                 End If
             Next
         Else
