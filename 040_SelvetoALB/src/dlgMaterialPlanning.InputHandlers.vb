@@ -238,6 +238,8 @@ ERROR_HANDLER:
                         ' gives 1200.
                         fContainerWidthSum = lblPlatzMtr.Text * 1000
                     End If
+                Else
+                    fContainerWidthSum = lblPlatzMtr.Text * 1000
                 End If
 
                 Dim dGesamtbreite As Double = 0
@@ -290,6 +292,7 @@ ERROR_HANDLER:
         CalcResult()
         ' Without items there is no selection to show.
         If lvLogistikData.Items.Count = 0 Then Exit Sub
+        If lvLogistikData.SelectedIndices.Count = 0 Then Exit Sub
         ShowLoadTab(lvLogistikData.SelectedIndices.Item(0))
     End Sub
 
@@ -617,13 +620,14 @@ ERROR_HANDLER:
 
             ' Values of 32000 or more are rejected and the last typed character is removed.
             ' Changing the text raises TextChanged, which recalculates with the shortened value.
-            ' Until then iBeschickung stays 0.
+            ' The outer call then stops so the labels keep that result.
             If CInt(txtBeschickung.Text) < 32000 Then
                 iBeschickung = CShort(txtBeschickung.Text)
             Else
                 gMarkiereFalscheEingabe(txtBeschickung)
                 MsgBox(TT("This value must not be greater than 32000!"), MsgBoxStyle.Critical, TT("Error!"))
                 txtBeschickung.Text = VB.Left(txtBeschickung.Text, Len(txtBeschickung.Text) - 1)
+                Exit Sub
             End If
             Dim oMatRel As CD_MaterialRelation = lGetSelMatRel()
             With oMatRel
