@@ -234,6 +234,13 @@ ErrorHandler:
 			For i = 1 To 35 'eigentlich nur 1 - 27
 				If oMat.oMaterial.oContainer.CanBePutIntoShelf(i) Then lblPossibleShelves.Text = lblPossibleShelves.Text & i & ", "
 			Next 
+		Else
+			lblContainer.Text = TT("No parts bin assigned")
+			lblLength.Text = "0"
+			lblDepth.Text = "0"
+			lblContainerCount.Text = "0"
+			lblStandardShelf.Text = "0"
+			lblPossibleShelves.Text = ""
 		End If
 		' The loop leaves a trailing ", ", so levels 3, 4 and 5 give "3, 4, 5, ", which is trimmed
 		' to "3, 4, 5".
