@@ -39,6 +39,8 @@ Friend Class dlgMovedObjectsInLayout
                     oStationNode.Expand()
                     oStationColl.AddReference(oMatRel.oContainerArea.oStation)
 
+                Else
+                    oStationNode = oParent.Nodes(oMatRel.oContainerArea.oStation.sOID)
                 End If
                 If oMatRel.bIsInShelf Then
                     ' oShelfColl is shared with the moved-shelf branch below, so each shelf gets
@@ -48,6 +50,8 @@ Friend Class dlgMovedObjectsInLayout
                                                             oMatRel.oShelf.sName)
                         oShelfNode.Expand()
                         oShelfColl.AddReference(oMatRel.oShelf)
+                    Else
+                        oShelfNode = oParent.Nodes.Find(oMatRel.oShelf.sOID, True)(0)
                     End If
 
                     sShelfOID = oMatRel.oShelf.sOID
