@@ -358,7 +358,7 @@ Friend Class dlgNewChangeActivePV
                 WeightSum += Math.Round(CDbl(Me.txtWeight(i - 1).Text), 2)
             End If
         Next i
-        Return WeightSum
+        Return Math.Round(WeightSum, 2)
     End Function
 
     Private Sub set_txtWeightSum_color(ByVal dWeightSum As Double)
@@ -445,12 +445,11 @@ Friend Class dlgNewChangeActivePV
         If Me.SaveData() Then
             Me.Tag = "OK"
             Me.Hide()
+            ' Runs only after a successful save.
+            oCDAta.colProductVariant.ReSortProductVarByWeight()
         Else
             Me.Tag = "CANCEL"
         End If
-
-        ' Runs whether or not the save succeeded.
-        oCDAta.colProductVariant.ReSortProductVarByWeight()
     End Sub
 
     Private Sub btnCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCancel.Click
@@ -521,6 +520,7 @@ Friend Class dlgNewChangeActivePV
             For Each pv As CD_ProductVariant In oCDAta.colProductVariant
                 Me.opMainPV(i).Checked = pv.bMainVariant
                 Me.opActive(i).Checked = pv.bActive
+                Me.cbVisible(i).Checked = pv.bVisible
 
                 If pv.sName = "" Then
                     Me.txtPG(i).Text = gFPrint("Product Variant %1", i)
