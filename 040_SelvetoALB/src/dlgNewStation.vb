@@ -230,7 +230,9 @@ Friend Class dlgNewStation
                             ' 2000, lock length 200, bins of 800, 700 and 600 give sums of 800,
                             ' 1500 and 2100; only the third exceeds 1800.
                             If dTotalPBLength > oStation.oContainerArea(enumSide.S_LEFT).pGeometry.Length - oStation.oContainerArea(enumSide.S_LEFT).GetOverallLockLength() Then
+                                dTotalPBLength = dTotalPBLength - .GetTotalLength()
                                 ReportPBsExceedingLengthAfterRotate(oBin, bDoNotRepeatMessage, bNoToAll)
+                                dTotalPBLength = dTotalPBLength + .GetTotalLength()
                             End If
                             ' Runs after the report, so a bin reset by a "No" answer is
                             ' recalculated with its unrotated size.
@@ -272,7 +274,9 @@ Friend Class dlgNewStation
                             dTotalPBLength = dTotalPBLength + .GetTotalLength()
 
                             If dTotalPBLength > oStation.oContainerArea(enumSide.S_RIGHT).pGeometry.Length - oStation.oContainerArea(enumSide.S_RIGHT).GetOverallLockLength() Then
+                                dTotalPBLength = dTotalPBLength - .GetTotalLength()
                                 ReportPBsExceedingLengthAfterRotate(oBin, bDoNotRepeatMessage, bNoToAll)
+                                dTotalPBLength = dTotalPBLength + .GetTotalLength()
                             End If
                             .RecalcMaterialAreaSize()
                         End If
@@ -388,29 +392,41 @@ Friend Class dlgNewStation
                 If (eResult And enumMsgBoxResult.MBR_BUTTON2) Then
                     bDoNotRepeatMessage = False
                 End If
-                ' "No" resets this bin to the unrotated container geometry.
+                ' "No" restores this bin's previous rotation and size.
                 If (eResult And enumMsgBoxResult.MBR_BUTTON3) Then
-                    oExceedMatRel.bRotated = False
-                    oExceedMatRel.dFixLength = oExceedMatRel.oMaterial.oContainer.pGeometry.Length
-                    oExceedMatRel.dFixWidth = oExceedMatRel.oMaterial.oContainer.pGeometry.Width
+                    RetainPreviousRotation(oExceedMatRel)
                 End If
                 ' "No to all" also sets bNoToAll, so the else branch below resets every later
                 ' overflowing bin without asking.
                 If (eResult And enumMsgBoxResult.MBR_BUTTON4) Then
-                    oExceedMatRel.bRotated = False
-                    oExceedMatRel.dFixLength = oExceedMatRel.oMaterial.oContainer.pGeometry.Length
-                    oExceedMatRel.dFixWidth = oExceedMatRel.oMaterial.oContainer.pGeometry.Width
+                    RetainPreviousRotation(oExceedMatRel)
                     bDoNotRepeatMessage = False
                     bNoToAll = True
                 End If
             Else
                 If (bNoToAll) Then
-                    oExceedMatRel.bRotated = False
-                    oExceedMatRel.dFixLength = oExceedMatRel.oMaterial.oContainer.pGeometry.Length
-                    oExceedMatRel.dFixWidth = oExceedMatRel.oMaterial.oContainer.pGeometry.Width
+                    RetainPreviousRotation(oExceedMatRel)
                 End If
             End If
         End If
         ReportPBsExceedingLengthAfterRotate = True
     End Function
+
+    Private Sub RetainPreviousRotation(ByRef oMatRel As CD_MaterialRelation)
+        Dim dOldLength As Double
+        With oMatRel
+            .bRotated = Not m_oStation.bRotateContainers
+            If .eSelectedTab = enumMaterialPlaningTab.MPTAB_FIXEDAREA Then
+                dOldLength = .dFixLength
+                .dFixLength = .dFixWidth
+                .dFixWidth = dOldLength
+            ElseIf .bRotated Then
+                .dFixLength = .oMaterial.oContainer.pGeometry.Width
+                .dFixWidth = .oMaterial.oContainer.pGeometry.Length
+            Else
+                .dFixLength = .oMaterial.oContainer.pGeometry.Length
+                .dFixWidth = .oMaterial.oContainer.pGeometry.Width
+            End If
+        End With
+    End Sub
 End Class
