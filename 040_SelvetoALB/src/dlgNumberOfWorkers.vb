@@ -16,9 +16,9 @@ Friend Class dlgNumberOfWorkers
 		Select Case lAns
 			Case MsgBoxResult.Yes
 				Me.Tag = "FALSE"
+				Me.Hide()
 			Case Else
 				Me.Tag = "NoCANCEL"
-				Me.Hide()
 		End Select
 	End Sub
 	
