@@ -9,7 +9,7 @@ Public Class dlgParallel_Station
             m_noOfParallelStation = CInt(noOfParallelStation.Text)
         End If
         If m_noOfParallelStation > 9 Then
-            MsgBox(TT("Parallel Stations cannot be more than %1"), MsgBoxStyle.Critical + MsgBoxStyle.OkOnly)
+            MsgBox(Replace(TT("Parallel Stations cannot be more than %1"), "%1", CStr(9)), MsgBoxStyle.Critical + MsgBoxStyle.OkOnly)
             Exit Sub
         ElseIf (m_noOfParallelStation = 0) Then
             MsgBox(TT("Parallel Stations cannot be 0"), MsgBoxStyle.Critical + MsgBoxStyle.OkOnly)
