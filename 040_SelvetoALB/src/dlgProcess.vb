@@ -186,17 +186,20 @@ Friend Class dlgProcess
                 elMat = lvListMat.Items.Add(oMatRel.sOID)
                 ' Items.Add leaves one subitem, the item text, so the Insert branches normally
                 ' run. Either branch puts the value in the given column.
-                If elMat.SubItems.Count > 1 Then
-                    elMat.SubItems.Item(1).Text = oMatRel.oMaterial.sNumber
-                Else
-                    elMat.SubItems.Insert(1, New ListViewItem.ListViewSubItem(Nothing, oMatRel.oMaterial.sNumber))
-                End If
                 If IsSomething(oMatRel.oMaterial) Then
+                    If elMat.SubItems.Count > 1 Then
+                        elMat.SubItems.Item(1).Text = oMatRel.oMaterial.sNumber
+                    Else
+                        elMat.SubItems.Insert(1, New ListViewItem.ListViewSubItem(Nothing, oMatRel.oMaterial.sNumber))
+                    End If
                     If elMat.SubItems.Count > 2 Then
                         elMat.SubItems.Item(2).Text = oMatRel.oMaterial.sName
                     Else
                         elMat.SubItems.Insert(2, New ListViewItem.ListViewSubItem(Nothing, oMatRel.oMaterial.sName))
                     End If
+                Else
+                    elMat.SubItems.Insert(1, New ListViewItem.ListViewSubItem(Nothing, ""))
+                    elMat.SubItems.Insert(2, New ListViewItem.ListViewSubItem(Nothing, ""))
                 End If
                 If oMatRel.HasContainer() Then
                     ' "X" marks a relation that has a container.
@@ -265,7 +268,7 @@ Friend Class dlgProcess
             ' The long text is shown only when the attribute has a UI name. Otherwise the page
             ' keeps its default title and the box stays empty.
             If Len(oProcess.longTextAttribute.sUiName) > 0 Then
-                Me.TabControlMain.TabPages(2).Text = oProcess.longTextAttribute.sUiName
+                Me.TabPageUsrAttr2.Text = oProcess.longTextAttribute.sUiName
                 longText.Text = oProcess.longTextAttribute.sValue
             End If
         End If
@@ -497,7 +500,7 @@ Friend Class dlgProcess
                             m_oProcess.oWorkplace.oStation.oContainerArea(m_oProcess.oWorkplace.GetContainerAreaSide()).AddMatRel(oMaterialReation, False, False, True, False, False, True, True)
                         End If
                     End If
-                    If Not oColContainerAreas.IsItem(oMaterialReation.oContainerArea.sOID) Then oColContainerAreas.AddReference(oMaterialReation.oContainerArea)
+                    If IsSomething(oMaterialReation.oContainerArea) AndAlso Not oColContainerAreas.IsItem(oMaterialReation.oContainerArea.sOID) Then oColContainerAreas.AddReference(oMaterialReation.oContainerArea)
                     oMaterialReation.bFixPos = False
                     oMaterialReation.bFixSide = False
                 Next
@@ -711,17 +714,18 @@ Friend Class dlgProcess
         Dim sSub As String = "dlgProcess.cmdOK_Click"
         On Error GoTo Error_Renamed
         Dim iCntPas2d As Short = 0
+        Dim iCntMatRel As Short = 0
         Dim dTotalLength As Double = 0.0
         Dim oMatRel As CD_MaterialRelation
         For Each oMatRel In m_oProcess.oContainerBunch.collMaterialRelation
+            iCntMatRel += 1
             If oMatRel.bPlanned Then iCntPas2d += 1
             dTotalLength += oMatRel.GetTotalLength()
         Next
-        If lvListMat.SelectedItems.Count > 0 Then
-            Dim selectedItemIndex As Integer = lvListMat.SelectedItems.Item(0).Index
-            ' The selected row's index is compared with the number of planned relations in the
+        If iCntMatRel > 0 Then
+            ' The number of planned relations is compared with the number of relations in the
             ' whole container bunch.
-            If selectedItemIndex > iCntPas2d Then
+            If iCntPas2d < iCntMatRel Then
                 Dim gb As MsgBoxResult = MsgBox(TT("Not all material positions are taken into account!") & vbNewLine & _
                                 TT("Do you want to continue?"), _
                                 MsgBoxStyle.YesNo, _
@@ -786,7 +790,7 @@ Error_Renamed:
 
     Private Sub txtMaxZeit_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs) Handles txtMaxZeit.KeyPress
         Dim KeyAscii As Short = Asc(eventArgs.KeyChar)
-        Call gKeyCheckOK(txtVariante, "1234567890" & gsDec_Sep() & vbBack, 5, KeyAscii)
+        Call gKeyCheckOK(txtMaxZeit, "1234567890" & gsDec_Sep() & vbBack, 5, KeyAscii)
         eventArgs.KeyChar = Chr(KeyAscii)
         If (KeyAscii = 0) Then eventArgs.Handled = True
     End Sub
