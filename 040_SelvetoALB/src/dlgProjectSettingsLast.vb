@@ -617,6 +617,7 @@ Partial Friend Class dlgProjectSettings
 
 
         CheckLogicConsistency = True
+        oCCallStack.RemoveLast()
 
     End Function
 
