@@ -148,6 +148,9 @@ Friend Class dlgRenameWorkplace
         ' man kann hier ja auch ein CD_Workarea hineinreichen!!
         '
         oARTheoretischerFolgeTeil = m_oDataObject
+        If oARTheoretischerFolgeTeil.oWorkArea.GetName(False) = txtName.Text Then
+            Return enumReturnValue.RV_TRUE
+        End If
 
         ' der Meldungskontext ist hier die WORKAREA: 
         ' Also muss geprueft/aenderbar werden, ob eine WORKAREA denselben Namen hat:
@@ -191,7 +194,7 @@ Friend Class dlgRenameWorkplace
             '
 
             If oCDAta.bIdenticalWorkAreasForWorkplaces = True Then
-                For Each oAvail In oARTheoretischerFolgeTeil.oStation.collWorkPlace
+                For Each oAvail In oWerkTeil.oStation.collWorkPlace
                     If oAvail.oWorkArea.GetName(False) = txtName.Text Then
                         ' *-* Meldung alter Bereich existiert schon -> kein umbenennen moeglich *-*
                         MsgBox(gFPrint(TT("In this station already exists a workplace with the same name: %1"), txtName.Text))
