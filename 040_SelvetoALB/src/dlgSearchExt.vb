@@ -57,8 +57,8 @@ Friend NotInheritable Class dlgSearchExt
                 If Me.Top < b.Y Then Me.Top = b.Y
             End If
             If Not b.Contains(Me.Bounds.Right, Me.Bounds.Bottom) Then
-                If Me.Bounds.Right > b.Width Then Me.Left = b.Width - Me.Width
-                If Me.Bounds.Bottom > b.Height Then Me.Top = b.Height - Me.Height
+                If Me.Bounds.Right > b.Right Then Me.Left = b.Right - Me.Width
+                If Me.Bounds.Bottom > b.Bottom Then Me.Top = b.Bottom - Me.Height
             End If
         End If
     End Sub
@@ -322,9 +322,9 @@ Friend NotInheritable Class dlgSearchExt
                             For Each oProcessAttr In oProcess.collProcessAttributes
                                 If oProcessAttr.sUiName = sAttr Then
                                     If oProcessAttr.ePage = enumPageMode.PG_NOTES Then
-                                        ' Notes are compared on their plain-text form, without
-                                        ' normalizing it first.
-                                        bValid = lCompareSearchTextAndAttribute((oProcessAttr.sValueNonRTF), sSearchText)
+                                        ' Notes are compared on their plain-text form,
+                                        ' normalized like the search text.
+                                        bValid = lCompareSearchTextAndAttribute(NormalizeText(oProcessAttr.sValueNonRTF), sSearchText)
                                     Else
                                         sAttrValue = NormalizeText(oProcessAttr.sValue)
                                         bValid = lCompareSearchTextAndAttribute(sAttrValue, sSearchText)
@@ -388,6 +388,7 @@ Friend NotInheritable Class dlgSearchExt
                         Exit For
                     End If
                 Next
+                If Not oProcessAttr Is Nothing AndAlso oProcessAttr.sUiName <> sAttr Then oProcessAttr = Nothing
             End If
 
             If Not oProcessAttr Is Nothing Then
@@ -607,12 +608,12 @@ Friend NotInheritable Class dlgSearchExt
     ''' added where text is cut off before the start or after the end.
     ''' </summary>
     Private Function lGetStringSection(ByVal sWholeString As String, ByVal sSearchString As String) As String
-        Dim iPos As Short
+        Dim iPos As Integer
         Dim iStart As Integer
         Dim iLen As Integer
         iPos = InStr(UCase(sWholeString), UCase(sSearchString))
         iStart = Maximum(iPos - 10, 1)
-        iLen = Minimum(iPos + Len(sSearchString) + 10, Len(sWholeString) - iStart + 1)
+        iLen = Minimum(iPos - iStart + Len(sSearchString) + 10, Len(sWholeString) - iStart + 1)
         Return IIf(iStart > 1, "...", "") & Mid(sWholeString, iStart, iLen) & IIf(iStart + iLen < Len(sWholeString), "...", "")
     End Function
 
