@@ -7,7 +7,7 @@ Partial Friend Class dlgShelfPlanning
 
 #Region "WINAPI stuff for grayed close button"
 
-    Private Declare Function RemoveMenu Lib "user32" (ByVal hMenu As IntPtr, ByVal nPosition As Integer, ByVal wFlags As Long) As IntPtr
+    Private Declare Function RemoveMenu Lib "user32" (ByVal hMenu As IntPtr, ByVal nPosition As Integer, ByVal wFlags As Integer) As IntPtr
     Private Declare Function GetSystemMenu Lib "user32" (ByVal hWnd As IntPtr, ByVal bRevert As Boolean) As IntPtr
     Private Declare Function GetMenuItemCount Lib "user32" (ByVal hMenu As IntPtr) As Integer
     Private Declare Function DrawMenuBar Lib "user32" (ByVal hwnd As IntPtr) As Boolean
@@ -607,6 +607,7 @@ Partial Friend Class dlgShelfPlanning
                         iCurRow.SubItems.Add(oMatRel.oMaterial.oContainer.sName)
                     Else
                         iCurRow = lvContainers.Items.Add(New ListViewItem)
+                        iCurRow.SubItems.Add("")
                     End If
 
 
