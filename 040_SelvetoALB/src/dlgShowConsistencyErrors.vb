@@ -449,9 +449,10 @@ Friend Class dlgShowConsistencyErrors
     End Sub
 
     Private Sub Form_Resize(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Resize
-        ' lastWindowState is never assigned, so it keeps its default Normal. The layout below
-        ' therefore runs only while the window is in the Normal state.
+        ' lastWindowState is set to the current state first, so the layout below runs in every
+        ' window state.
         Static lastWindowState As FormWindowState
+        lastWindowState = Me.WindowState
         With Me
             Select Case .WindowState
                 Case lastWindowState
