@@ -112,7 +112,7 @@ Friend Class dlgShowLockedAreas
 				' stays in place even if the dialog is cancelled.
 				If oLA.lStartX = 0 And oLA.lStartY = 0 And oLA.lLength = 0 And oLA.lWidth = 0 Then
 					oLA.lStartX = oLA.lStart
-					oLA.lLength = oLA.lEnd
+					oLA.lLength = oLA.lEnd - oLA.lStart
 					oLA.lWidth = m_oContainerArea.pGeometry.Width
                 End If
 				lstr(0) = oLA.lStartX
@@ -161,6 +161,15 @@ Friend Class dlgShowLockedAreas
             lSaveData = False
             ' Check locked areas
             For i = 1 To 20
+
+                lS = 0
+                lE = 0
+                If i <= gvLockedArea.Rows.Count Then
+                    If Not lGetNumericValue(gvLockedArea, i - 1, 0, lS) OrElse Not lGetNumericValue(gvLockedArea, i - 1, 1, lE) Then
+                        MsgBox(modS_HelperFunctions.gFPrint(modS_Language.TT("No numeric value in row %1!"), i) & vbCrLf & modS_Language.TT("Please adopt the data."), MsgBoxStyle.Information, modS_Language.TT("Invalid data"))
+                        GoTo CleanUp
+                    End If
+                End If
 
                 ' A row with both start and end at 0 counts as unused.
                 If lS > 0 Or lE > 0 Then
