@@ -54,6 +54,7 @@ Private Sub CreateControls()
             lMatArea = lMatArea + 1
         Next
     End If
+    lTop = 680 + 480 * m_lMaxWorkplaces
     ' Material Right
     Label1(1).Parent = picLeft
     Label1(1).Text = TT("Material(R)")
@@ -437,7 +438,7 @@ Private Sub lInitScrollScale()
 	
     ' Each station column is 1050 twips wide, so this counts the whole columns between picLeft and
     ' picRight.
-    lVisibleStationQuantity = CInt((VB6.PixelsToTwipsX(picRight.Left) - (VB6.PixelsToTwipsX(picLeft.Left) + VB6.PixelsToTwipsX(picLeft.Width))) / 1050)
+    lVisibleStationQuantity = Int((VB6.PixelsToTwipsX(picRight.Left) - (VB6.PixelsToTwipsX(picLeft.Left) + VB6.PixelsToTwipsX(picLeft.Width))) / 1050)
     With HScroll1
         ' WinForms lets Value reach only Maximum - LargeChange + 1, so the last reachable value is
         ' the number of stations that cannot be shown. Example: 12 stations with 5 visible and
