@@ -114,7 +114,7 @@ Friend Class dlgZoom
 
         Dim ProcName As String = "frmAnsicht.hsbGroesse_Scroll"
 
-        hsbGroesse_Change(0)
+        hsbGroesse_Change(newScrollValue)
 
     End Sub
 
