@@ -83,7 +83,7 @@ Partial Friend Class frmBalancing2D
                 rCurrentPoint.X = oSourceNode.Location.X - 1 : rCurrentPoint.Y = oSourceNode.Location.Y + oSourceNode.Rect.Height : dTest = GetNodeAtPointSelf(rCurrentPoint) : If (dTest Is Nothing) Then GoTo lMoveToOldPosition
                 ' If the second probe also finds the dragged node, the method leaves without any
                 ' action and without moving the node back.
-                If dTest.Tag = oSourceNode.Tag Then Exit Sub
+                If dTest.Tag = oSourceNode.Tag Then oCCallStack.RemoveLast() : Exit Sub
             End If
 
             eNodeType = dTest.Properties("UserData").Value
@@ -106,7 +106,7 @@ Partial Friend Class frmBalancing2D
                                 ' into it. If it cannot, the code acts as if the move button was
                                 ' chosen and no dialog is shown.
                                 If oContainer.CanBePutIntoShelf(oContainerMR.oShelf.lNumberOfLevels) Then
-                                    dlgMsgBox.ShowDialog_Renamed(TT("Do you want to move the container or put it in the shelf?"), TT("Move container"), enumMsgBoxIcon.MBI_QUESTION, "", TT("in shelf"), TT("Cancel"))
+                                    dlgMsgBox.ShowDialog_Renamed(TT("Do you want to move the container or put it in the shelf?"), TT("Move container"), enumMsgBoxIcon.MBI_QUESTION, "", TT("in shelf"), TT("Move"), TT("Cancel"))
                                     eMsgResult = dlgMsgBox.eMsgBoxResult
                                 Else
                                     eMsgResult = enumMsgBoxResult.MBR_BUTTON2
@@ -125,6 +125,7 @@ Partial Friend Class frmBalancing2D
 
                                         Call oCViewController.Modify(oAction)
 
+                                        oCCallStack.RemoveLast()
                                         Exit Sub ' 28/09/2016 Failed to move Container
 
                                     Case enumMsgBoxResult.MBR_BUTTON2 '"Move"
@@ -147,6 +148,8 @@ Partial Friend Class frmBalancing2D
                                             End If
                                         Else
                                         End If
+                                    Case enumMsgBoxResult.MBR_BUTTON3 'Cancel
+                                        GoTo lMoveToOldPosition
                                     Case Else
 
                                         ' For an unexpected dialog result, execution continues
@@ -180,10 +183,11 @@ Partial Friend Class frmBalancing2D
                     oContainerArea = oCViewController.GetObjectFromOID(sOID)
 
                 Case modMain.enumClassType.CT_LOCKED_AREA
-                    ' oContainerMR stays set here. In advanced material planning, the action then
+                    ' For a tag with the "@LOCKED" marker, oContainerMR is set here. In advanced material planning, the action then
                     ' targets this relation's outside corner, not oContainerArea.
-                    oContainerMR = oCViewController.GetObjectFromOID(dTest.Tag)
+                    oContainerMR = Nothing
                     If InStr(dTest.Tag, "@LOCKED") <> 0 Then
+                        oContainerMR = oCViewController.GetObjectFromOID(dTest.Tag)
                         ' A tag containing "@LOCKED" holds the area OID as an "@"-separated item.
                         ' The item at index 1 is used.
                         sOID = oCMPASupport.gGetStringItem(dTest.Tag, "@", 1)
@@ -293,6 +297,7 @@ lMoveToOldPosition:
                 dTest = GetNodeAtPointSelf(New Point(oSourceNode.Location.X - 1, oSourceNode.Location.Y + oSourceNode.Rect.Height))
                 If (dTest Is Nothing) Then GoTo lMoveToOldPosition
                 If dTest.Tag = oSourceNode.Tag Then
+                    oCCallStack.RemoveLast()
                     Exit Sub
                 End If
             End If
@@ -321,6 +326,7 @@ lMoveToOldPosition:
                                         oAction.SetData(oCBalancing, enumAction.A_ADD_CONTAINER_TO_SHELF, oContainer, oContainerMR)
                                         'in this case we do not "Return" because the AddFlow action will give back and Exit without doing the ModifyChange
                                         Call oCViewController.Modify(oAction)
+                                        oCCallStack.RemoveLast()
                                         Exit Sub
 
                                     Case enumMsgBoxResult.MBR_BUTTON2 'Move
