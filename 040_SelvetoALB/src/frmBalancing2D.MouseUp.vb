@@ -34,6 +34,7 @@ Partial Friend Class frmBalancing2D
             ' The flag is reset before leaving, so only the one mouse up that follows a double
             ' click is skipped.
             m_bIsDoubleClick = False
+            oCCallStack.RemoveLast()
             Exit Sub
         End If
 
@@ -273,7 +274,7 @@ Partial Friend Class frmBalancing2D
                             Else
                                 'UPGRADE_NOTE: Das Objekt oProcessNode.Tag wurde nicht aufgelöst. Klicken Sie hier, um weitere Informationen zu erhalten: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6BA9B8D2-2A32-4B6E-8D36-44949974A5B4"'
                                 If oProcessNode.Tag = oContainerNode.Tag Then
-                                    Exit Sub
+                                    GoTo exit_Sub
                                 Else
                                     ' Only a workplace, a process or a workplace command is a
                                     ' valid drop target. Every other type leaves through exit_Sub,
@@ -398,15 +399,17 @@ Partial Friend Class frmBalancing2D
                             End If
                         End If
 
-                        oCViewController.Modify(oCAction)
+                        If IsSomething(oCorner) Then
+                            oCViewController.Modify(oCAction)
 
-                        oCorner.oLeftDirection.Selected = True
-                        oCorner.oRightDirection.Selected = True
+                            oCorner.oLeftDirection.Selected = True
+                            oCorner.oRightDirection.Selected = True
 
-                        oCorner.oLeftDirection.Selected = False
-                        oCorner.oRightDirection.Selected = False
-                        oCorner.oLeftDirection.ZOrder = AddFlowALB.Items.Count - 1
-                        oCorner.oRightDirection.ZOrder = AddFlowALB.Items.Count - 1
+                            oCorner.oLeftDirection.Selected = False
+                            oCorner.oRightDirection.Selected = False
+                            oCorner.oLeftDirection.ZOrder = AddFlowALB.Items.Count - 1
+                            oCorner.oRightDirection.ZOrder = AddFlowALB.Items.Count - 1
+                        End If
 
                     ElseIf oContainerNode.Properties("UserData").Value = enumClassType.CT_OUTSIDECORNER Then
                         Dim sKeyTag As String
