@@ -152,7 +152,7 @@ Partial Friend Class frmGroupOverview
             ' Border indices 7 to 12 are Excel's left, top, bottom and right edges and the inside
             ' vertical and horizontal lines.
             For i As Short = 7 To 12
-                .Selection.Borders(i).LineStyle = 0
+                .Selection.Borders(i).LineStyle = xlContinuous
                 .Selection.Borders(i).Weight = xlThin
             Next
 
