@@ -590,7 +590,7 @@ Partial Class frmMDIMain
         'mnuBeenden
         '
         Me.mnuBeenden.Name = "mnuBeenden"
-        Me.mnuBeenden.ShortcutKeys = CType((System.Windows.Forms.Keys.Control Or System.Windows.Forms.Keys.X), System.Windows.Forms.Keys)
+        Me.mnuBeenden.ShortcutKeys = CType((System.Windows.Forms.Keys.Alt Or System.Windows.Forms.Keys.F4), System.Windows.Forms.Keys)
         Me.mnuBeenden.Size = New System.Drawing.Size(169, 22)
         Me.mnuBeenden.Text = "E&xit"
         '
