@@ -443,10 +443,12 @@ ERROR_FUNCTION:
                 Next
             Else
                 For Each item In lvProcesses.Items
-                    ' The text is converted to Double implicitly under Option Strict Off. Unlike
-                    ' the branches above, this one has no empty-text check.
-                    dMaxProc += item.SubItems(8).Text
-                    dMaxCarProc += item.SubItems(10).Text
+                    ' The text is converted to Double implicitly under Option Strict Off. As in
+                    ' the branches above, rows with an empty time are left out of both sums.
+                    If item.SubItems(8).Text <> "" And item.SubItems(10).Text <> "" Then
+                        dMaxProc += item.SubItems(8).Text
+                        dMaxCarProc += item.SubItems(10).Text
+                    End If
 
                     Dim lvProcess As CD_Process = DirectCast(oCDAta.GetObjFromOID(item.SubItems(0).Text), CD_Process)
                     If eProcessPoolMode = enumProcessPoolMode.PPM_ALL Then
