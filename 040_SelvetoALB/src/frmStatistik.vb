@@ -20,6 +20,8 @@ Friend Class frmStatistik
         ' previous selection.
         AddProductVariantTabs()
         tabProductVariants.TabPages(0).Select()
+        tabProductVariants.SelectedIndex = 0
+        tabProductVariantsClickEvent(tabProductVariants, EventArgs.Empty)
         ' A control has only one parent, so adding the shared frames here moves them off the
         ' previous tab onto the selected one.
         tabProductVariants.SelectedTab.Controls.Add(fraProjekt)
