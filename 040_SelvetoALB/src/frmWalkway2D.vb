@@ -240,7 +240,7 @@ Friend Class frmWalkway2D
                     m_lStepCounter = 0
                 End If
                 If m_bStart Then
-                    Call SetButtons(True, True, True, False)
+                    Call SetButtons(False, True, True, False)
                 Else
                     Call SetButtons(True, False, False, True)
                 End If
@@ -498,7 +498,7 @@ Friend Class frmWalkway2D
             lCount = collWalkwayPoints.CountProcesses(0)
             If Me.lUpdateStarter = collWalkwayPoints.Count Then
                 m_lStepCounter = m_lStepCounter + 1
-                oCV_Walkway2D.lCreateOneProcess(Me.lUpdateStarter, oStation, m_lStepCounter)
+                oCV_Walkway2D.lUpdateOneProcess(Me.lUpdateStarter, oStation, m_lStepCounter)
                 Me.lUpdateStarter = 0
                 If Not m_bStart Then
                     Call SetButtons(True, False, False, True)
