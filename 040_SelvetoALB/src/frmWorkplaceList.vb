@@ -208,7 +208,7 @@ Partial Friend Class frmWorkplaceList
             Dim sOID As String = oItem.Text
             Dim oPrc As _CDDataObject = oCDAta.GetObjFromOID(sOID)
 
-            If oPrc.eClass <> enumClassType.CT_PROCESS Then
+            If Not IsSomething(oPrc) OrElse oPrc.eClass <> enumClassType.CT_PROCESS Then
                 bIsActive = False
                 Exit For
             End If
