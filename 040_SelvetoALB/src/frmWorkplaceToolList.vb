@@ -105,7 +105,7 @@ Partial Friend Class frmWorkplaceToolList
 	End Sub
 
 	''' <summary>
-	''' Layout uses the form's outer Width and Height, not ClientSize. For example, a form 800 wide
+	''' Width uses the form's outer Width; Height fills the ClientSize below Top 33. For example, a form 800 wide
 	''' gives a list 790 wide starting at Left 1. A hidden form is skipped.
 	''' </summary>
 	Private Sub frmWorkplaceToolList_Resized(ByVal WindowState_Renamed As FormWindowState)
@@ -117,7 +117,7 @@ Partial Friend Class frmWorkplaceToolList
 		lvWpToolsProcs.Top = 33
 		lvWpToolsProcs.Left = 1
 		lvWpToolsProcs.Width = Me.Width - 10
-		lvWpToolsProcs.Height = Me.Height
+		lvWpToolsProcs.Height = Me.ClientSize.Height - 33
 
 	End Sub
 
