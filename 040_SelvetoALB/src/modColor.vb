@@ -5,6 +5,7 @@ Module modColor
 
     Public Declare Function GetDeviceCaps Lib "gdi32" (ByVal hdc As Integer, ByVal nIndex As Integer) As Integer
     Private Declare Function GetDC Lib "user32" (ByVal hWnd As Integer) As Integer
+    Private Declare Function ReleaseDC Lib "user32" (ByVal hWnd As Integer, ByVal hdc As Integer) As Integer
     ''' <summary>
     ''' Index 12 for GetDeviceCaps is BITSPIXEL, the bits per pixel of the device.
     ''' </summary>
@@ -200,7 +201,9 @@ Module modColor
     ''' </summary>
     Public Function Colordepth() As Short
         'jetzt sind wir im gesamten Dialog
-        Colordepth = GetDeviceCaps(GetDC(0), BIT)
+        Dim hScreenDC As Integer = GetDC(0)
+        Colordepth = GetDeviceCaps(hScreenDC, BIT)
+        ReleaseDC(0, hScreenDC)
     End Function
 
 End Module
