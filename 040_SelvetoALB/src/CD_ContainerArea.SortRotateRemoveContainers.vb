@@ -260,27 +260,31 @@ Partial Friend Class CD_ContainerArea
 						If IsSomething(oMatRel.oMaterial.oContainer) Then
 							If oMatRel.bIsVisibleInContainerArea = True Then
 								If oRotatePBinMA = True Then
-									oMatRel.bRotated = True
 									If oMatRel.eSelectedTab = enumMaterialPlaningTab.MPTAB_FIXEDAREA Then
-										dTempX = oMatRel.dFixLength
-										
-										oMatRel.dFixLength = oMatRel.dFixWidth
-										oMatRel.dFixWidth = dTempX
+										If oMatRel.bRotated = False Then
+											dTempX = oMatRel.dFixLength
+											
+											oMatRel.dFixLength = oMatRel.dFixWidth
+											oMatRel.dFixWidth = dTempX
+										End If
 									Else
 										oMatRel.dFixLength = oMatRel.oMaterial.oContainer.pGeometry.Width
 										oMatRel.dFixWidth = oMatRel.oMaterial.oContainer.pGeometry.Length
 									End If
+									oMatRel.bRotated = True
 								Else
-									oMatRel.bRotated = False
 									If oMatRel.eSelectedTab = enumMaterialPlaningTab.MPTAB_FIXEDAREA Then
-										dTempStoreV = oMatRel.dFixLength
-										
-										oMatRel.dFixLength = oMatRel.dFixWidth
-										oMatRel.dFixWidth = dTempStoreV
+										If oMatRel.bRotated = True Then
+											dTempStoreV = oMatRel.dFixLength
+											
+											oMatRel.dFixLength = oMatRel.dFixWidth
+											oMatRel.dFixWidth = dTempStoreV
+										End If
 									Else
 										oMatRel.dFixLength = oMatRel.oMaterial.oContainer.pGeometry.Length
 										oMatRel.dFixWidth = oMatRel.oMaterial.oContainer.pGeometry.Width
 									End If
+									oMatRel.bRotated = False
 								End If
 								oMatRel.RecalcMaterialAreaSize()
 							End If
