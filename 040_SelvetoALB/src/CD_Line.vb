@@ -964,7 +964,7 @@ Friend Class CD_Line
                         'EL-2132: Heavy stuff in Smart Shelves are not displayed correctly
                         'Now it is possible to delete smart shelfes with fixed contents. These have to be Unplanned.
                         oMatRel.oShelf.RemoveAll(True)
-                        oStation.oContainerArea(enumSide.S_LEFT).collMatRelation.Remove(
+                        oStation.oContainerArea(enumSide.S_LEFT).oOutsideCorner.collMatRelation.Remove(
                         oMatRel.sOID)
                         oCDAta.collShelves.Remove(oMatRel.oShelf.sOID)
                     End If
