@@ -125,6 +125,23 @@ Partial Public Class XmlModeTests
         Assert.Equal("0/1", sLists)
     End Sub
 
+    ' The file's variant added once more is refused with a message box: the main window takes input again
+    <Fact>
+    Public Sub MainWindowTakesInputAfterARefusedVariant()
+        Load()
+        oCApp.frmmain.Show()
+        Dim oTimer As New Timer With {.Interval = 100}
+        AddHandler oTimer.Tick, Sub()
+                                    Dim oBox As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.GetType().Name = "MessageBoxForm")
+                                    If oBox IsNot Nothing Then oBox.AcceptButton.PerformClick()
+                                End Sub
+        oTimer.Start()
+        Dim eResult As enumReturnValue = oCDAta.UpdateAfterAddProVariant(oCDAta.colProductVariant(1))
+        oTimer.Dispose()
+        Assert.Equal(enumReturnValue.RV_UNDO, eResult)
+        Assert.True(oCApp.frmmain.Enabled)
+    End Sub
+
     ' Balancing > Product variants > Properties...: the weight column and the buttons lie inside the dialog
     <Fact>
     Public Sub ProductVariantPropertiesShowWeightAndButtons()
