@@ -345,6 +345,23 @@ Partial Public Class E5ModeTests
         Assert.Equal("Shelf A", XElement.Load(sDb).Elements("object").Single(Function(o) o.@id = "$id$(180)").Elements("attribute").Single(Function(a) a.@name = "name").Value)
     End Sub
 
+    ' With automatic shelf handling, the shelf's only bin BR-300 taken out of the left material area: the emptied shelf
+    ' goes with it
+    Private Shared Sub EmptiedShelfIsRemoved()
+        StartBehindLicence()
+        oGlobalSettings.bAutomaticShelfHandling = True
+        Dim oArea As CD_ContainerArea = CType(oCDAta.GetObjFromOID(LeftAreaS1), CD_ContainerArea)
+        Dim oBin As CD_MaterialRelation = oArea.collMatRelation.Cast(Of CD_MaterialRelation)().Single(Function(m) m.bIsInShelf)
+        oArea.RemoveContainer(oBin.sOID)
+        Assert.False(oCDAta.collShelves.IsItem("$id$(180)"))
+        Assert.False(oArea.collMatRelation.Cast(Of CD_MaterialRelation)().Any(Function(m) m.bIsShelf))
+    End Sub
+
+    <Fact>
+    Public Sub RemovingTheLastBinOfAShelfRemovesTheShelf()
+        Run("EmptiedShelfIsRemoved")
+    End Sub
+
     ' The sample with a shelf library (the template of the project's master plan type set holds it): one rack of 3
     ' levels; P1's bin BR-300 fits shelves of 2 and 3 levels
     Private Shared Sub AddShelfLibrary(ByVal oDb As XElement)
