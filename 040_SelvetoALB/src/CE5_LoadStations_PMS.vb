@@ -65,6 +65,7 @@ Friend Class CE5_LoadStations_PMS
                             If oMasterStation.AddSlaveStation(oCurrentStation) = False Then
                                 s = TT("Slave Station in PMS mode could not be added to the related Master Station. The loading of the Slave Station is cancelled.")
                                 oCApp.Log(s, "LOAD(SLAVE)STATION IN PMS-MODE")
+                                Return Nothing
                             End If
                             'Seq Subnumber has to be rewritten based on an incremental count which is already part in the SubNumber
                             Dim oCurrentSubNumber As Short
