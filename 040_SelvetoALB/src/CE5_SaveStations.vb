@@ -131,6 +131,7 @@ Friend MustInherit Class CE5_SaveStations
                         ' down the relationobject2 chain succeed.
                         bdoStation = bdoStation.GetAttribute("relationobject2")
                         sBDOOID = bdoStation.GetTableName()
+                        bdoPlantype = bdoStation.GetAttribute("ergoplantype")
                         i += 1
                         If i > 10 Then
                             errorMessage = modS_Language.TT("The station, which was created has a wrong plantype!")
