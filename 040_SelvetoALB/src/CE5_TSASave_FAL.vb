@@ -210,6 +210,7 @@ Friend Class CE5_TSASave_FAL
             If sTName <> oConfig.GetPTTypeEx(enumConfiguration.PT_WORKER) And bdoInnerWorker.GetAttribute(oConfig.GetPTAtt(enumConfiguration.PT_WORKER)) <> oConfig.GetPTValueEx(enumConfiguration.PT_WORKER) Or sTName = "relationship_nodes" Then
               bdoWorker = bdoWorker.GetAttribute("relationobject2")
               sTName = bdoWorker.GetTableName
+              bdoInnerWorker = bdoWorker.GetAttribute("ergoplantype")
             Else
               Exit For
             End If
@@ -323,6 +324,7 @@ ExitLabel:
             If sRelTSATName <> oConfig.GetPTType(enumConfiguration.PT_TSA) And bdoRelTSAType.GetAttribute(oConfig.GetPTAtt(enumConfiguration.PT_TSA)) <> oConfig.GetPTValue(enumConfiguration.PT_TSA) Or sRelTSATName = "relationship_nodes" Then
               bdoNewTSA = bdoNewTSA.GetAttribute("relationobject2")
               sRelTSATName = bdoNewTSA.GetTableName
+              bdoRelTSAType = bdoNewTSA.GetAttribute("ergoplantype")
             Else
               Exit For
             End If
