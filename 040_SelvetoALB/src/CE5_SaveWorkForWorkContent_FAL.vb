@@ -119,7 +119,7 @@ Error_Renamed:
                 Else
                     'Kein Backup vorhanden
                     If oCDProc.IsBalanced Then
-                        Call lSaveAPlatzBelegung_CreateRelation(oCDProc)
+                        If Not lSaveAPlatzBelegung_CreateRelation(oCDProc) Then GoTo Error_Renamed
                     End If
                 End If
 
