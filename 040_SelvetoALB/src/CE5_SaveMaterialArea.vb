@@ -1257,7 +1257,7 @@ Friend Class CE5_SaveMaterialArea
 ' default of False and reports nothing.
 Err_:
 
-        If Err.Number > 0 Then
+        If Err.Number <> 0 Then
             gReportError("CE5_Save::lSaveContainerArea_CreateRelation", Err.Number, Err.Description, False, 16, "")
             lSaveContainerArea_CreateRelation = False
         End If
@@ -1312,7 +1312,7 @@ Err_:
         lSaveContainerArea_CreateRelationLockedArea = True
 
 Err_:
-        If Err.Number > 0 Then
+        If Err.Number <> 0 Then
             gReportError("CE5_Save::lSaveContainerArea_CreateRelation", Err.Number, Err.Description, False, 16, "")
             lSaveContainerArea_CreateRelationLockedArea = False
         End If
