@@ -2184,7 +2184,7 @@ L_Exit:
 ERROR_FUNC:
         ' This label is also reached after a helper returned False with no error pending. In that
         ' case nothing is reported and the function returns its default False.
-        If Err.Number > 0 Then
+        If Err.Number <> 0 Then
             gReportError("CE5_Save:lSaveShelfRelationsForLayout", Err.Number, Err.Description, True)
             lSaveShelfRelationsForLayout = False
         End If
