@@ -377,7 +377,7 @@ error_renamed:
         lSaveAPlatzBelegung_UpdateRelation = True
 
 Error_Renamed:
-        If Err.Number > 0 Then
+        If Err.Number <> 0 Then
             gReportError(gFPrint("CE5_SaveWorkForWorkContent_FAL::lSaveAPlatzBelegung_UpdateRelation Step %1", lCCheckPoint), Err.Number, Err.Description, False, 16, "")
             lSaveAPlatzBelegung_UpdateRelation = False
         End If
