@@ -393,7 +393,7 @@ ErrL12:
         If Not lSaveAplatzBelegungAttributes(bdoRelWokingunitProc, oCDProcess, False, sPairId) Then GoTo ErrL0
         lSaveAPlatzBelegung_UpdateRelation = True
 ErrL0:
-        If Err.Number > 0 Then
+        If Err.Number <> 0 Then
             Call gReportError(gFPrint("CE5_SaveWorkForWorkContent_PMS::lSaveAPlatzBelegung_UpdateRelation Step %1", lStep), Err.Number, Err.Description, , vbCritical)
             lSaveAPlatzBelegung_UpdateRelation = False
         End If
