@@ -381,7 +381,7 @@ err_exit:
 
 err_exit:
         '--- Error handling --- -
-        If Err.Number > 0 Then
+        If Err.Number <> 0 Then
             gReportError("CE5_Load::LoadShelves", Err.Number, Err.Description)
             LoadShelves = False
         End If
