@@ -298,6 +298,26 @@ Partial Public Class E5ModeTests
                              End Sub)
     End Sub
 
+    ' Logistics planning "use master for same parts" (note item 3 = 2): P1 and P4 use the part SF-100, so the start
+    ' leaves P1's material relation master and lets P4's follow it
+    Private Shared Sub SamePartsMaster()
+        StartBehindLicence()
+        Dim PartOf = Function(sProcess As String) oCDAta.colProductVariant(1).GetProcessFromRealOID(sProcess).oContainerBunch.collMaterialRelation.Cast(Of CD_MaterialRelation)().Single(Function(r) r.oMaterial.sNumber = "SF-100")
+        Dim oP1Rel As CD_MaterialRelation = PartOf("$id$(0-70#0, 5)")
+        Dim oP4Rel As CD_MaterialRelation = PartOf("$id$(0-73#0, 5)")
+        Assert.True(oP1Rel.bIsMasterForMaterialPlanning)
+        Assert.False(oP4Rel.bIsMasterForMaterialPlanning)
+        Assert.Equal(oP1Rel.sOID, oP4Rel.sMasterMatRelationOID)
+    End Sub
+
+    <Fact>
+    Public Sub SamePartsModeLetsTheSecondRelationOfAPartFollowTheFirst()
+        Run("SamePartsMaster", Sub(oDb)
+                                   Dim oNote As XElement = oDb.Elements("object").Single(Function(o) o.@id = "$id$(20)").Elements("attribute").Single(Function(a) a.@name = "note")
+                                   oNote.Value = oNote.Value.Replace("0|286|3|", "0|286|2|")
+                               End Sub)
+    End Sub
+
     ' P2, not yet balanced, moved onto workplace 2 of station 1: its bin RF-200 comes to the station (outside corner of
     ' the material area, with free placement of part bins), and Re-Arrange Material Area > Left Side places it
     Private Shared Sub BinOfAMovedProcess()
