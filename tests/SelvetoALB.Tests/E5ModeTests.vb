@@ -102,6 +102,43 @@ Public Class E5ModeTests
         Run("Load")
     End Sub
 
+    ' Another client links P3 by an active begin-begin link to P5 of the work plan PV2, which is not in the balancing;
+    ' Project > Reload processes passes over that link and keeps the link from P2 to P3
+    Private Shared Sub ReloadBeginBeginLinkToAnotherWorkPlan()
+        StartBehindLicence()
+        Dim sDb As String = Environment.GetEnvironmentVariable("PLM_STUB_DB")
+        Dim oDb As XElement = XElement.Load(sDb)
+        oDb.Elements("object").Single(Function(o) o.@id = "$id$(0-72#0, 5)").Add(<list name="process_mustprecede_process"><child id="$id$(93)"/></list>)
+        oDb.Add(<object id="$id$(93)" table="relationship">
+                    <attribute name="relationname" type="string">process_mustprecede_process</attribute>
+                    <attribute name="relationobject1" type="object">$id$(0-72#0, 5)</attribute>
+                    <attribute name="relationobject2" type="object">$id$(0-74#0, 5)</attribute>
+                    <attribute name="isactive" type="bool">1</attribute>
+                    <attribute name="connectionpointsource" type="int">1</attribute>
+                    <attribute name="connectionpointtarget" type="int">1</attribute>
+                </object>)
+        oDb.Save(sDb)
+        Dim oTimer As New Timer With {.Interval = 300}
+        AddHandler oTimer.Tick, Sub()
+                                    Dim oDlg As dlgLoadedProcessses = Application.OpenForms.OfType(Of dlgLoadedProcessses)().FirstOrDefault()
+                                    If oDlg Is Nothing Then Return
+                                    oTimer.Stop()
+                                    oDlg.cmdOk.PerformClick()
+                                End Sub
+        oTimer.Start()
+        Dim oAction As New CD_Action
+        oAction.SetData(oCDAta, enumAction.A_UPDATE_FROM_E5)
+        oCViewController.Modify(oAction)
+        oTimer.Stop()
+        Assert.Equal(1, oCDAta.colProductVariant(1).GetProcessFromRealOID("$id$(0-72#0, 5)").collProcessRelations.Count)
+        Assert.DoesNotContain(colMessages, Function(m) m.Contains("have not been reloaded"))
+    End Sub
+
+    <Fact>
+    Public Sub ReloadPassesOverABeginBeginLinkToAProcessOutsideTheWorkPlan()
+        Run("ReloadBeginBeginLinkToAnotherWorkPlan")
+    End Sub
+
     ' Another client holds the balancing (the manufacturing concept) locked: the load stops with the lock message
     Private Shared Sub LockedLoad()
         Assert.ThrowsAny(Of Exception)(Sub() StartBehindLicence())
