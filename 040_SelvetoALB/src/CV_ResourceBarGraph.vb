@@ -605,7 +605,7 @@ Err_Handler:
     Me.m_dictScreenObjects.Clear()
     Me.oAddFlowBarGraph.Nodes.Clear()
     Call lClearRuler()
-    frmResourceBarGraph.ResetBarGraphManagement()
+    Me.oForm.ResetBarGraphManagement()
     Me.m_listWorkingUnits = New List(Of CD_WorkingUnit)
 
   End Function
