@@ -459,20 +459,20 @@ Anzeige_Einblenden:
   End Sub
   Private Function lCalcMaxCycleFactor(Optional ByRef oProductVariant As CD_ProductVariant = Nothing) As Integer
     Dim rCornerValue As Double
-    Dim iMaxCycleFactor As Integer
+    Dim iMaxCycleFactor As Double
 
-    ' Largest whole-minute value of gross capacity time and gross time over all workplaces. CInt
-    ' rounds to the nearest integer, halves to even.
+    ' Largest value of gross capacity time and gross time over all workplaces, keeping the
+    ' fractional minutes.
     For Each oStation As CD_Station In oCDAta.oLine.collStations
       For Each oWorkplace As CD_Workplace In oStation.collWorkPlace
         rCornerValue = System.Math.Round(oWorkplace.GetCapacityTime(oProductVariant, modMain.enumTimeType.TT_GROSS), 5)
         If rCornerValue > iMaxCycleFactor Then
-          iMaxCycleFactor = CInt(rCornerValue)
+          iMaxCycleFactor = rCornerValue
         End If
         'Calculate MinumumTime
         rCornerValue = System.Math.Round(oWorkplace.GetGrossTime(""), 5)
         If rCornerValue > iMaxCycleFactor Then
-          iMaxCycleFactor = CInt(rCornerValue)
+          iMaxCycleFactor = rCornerValue
         End If
       Next
     Next
