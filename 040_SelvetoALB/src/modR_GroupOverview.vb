@@ -1031,17 +1031,17 @@ ErrGroupOverview:
     End Function
 
     ''' <summary>
-    ''' Takes the largest last-process end time over all workplaces, rounded to five places and held
-    ''' as an Integer. This is divided by the first station's cycle time and passed to Cap. With
-    ''' Nothing, the active model's cycle time is used. Example: end time 150 and cycle time 60 give
-    ''' 2.5 before Cap. At least one station is needed.
+    ''' Takes the largest last-process end time over all workplaces, rounded to five places with its
+    ''' fractional minutes kept. This is divided by the first station's cycle time and passed to
+    ''' Cap. With Nothing, the active model's cycle time is used. Example: end time 150 and cycle
+    ''' time 60 give 2.5 before Cap. At least one station is needed.
     ''' </summary>
     Private Function lCalcMaxCycleFactor(ByRef oPV As CD_ProductVariant) As Integer
 
         Dim oStation As CD_Station
         Dim oWorkplace As CD_Workplace
         Dim dLetzteEnde As Double
-        Dim lReturnValue As Integer
+        Dim lReturnValue As Double
 
         ' The call stack entry pushed here is popped before return, so keep the two paired.
         oCCallStack.Add("CV_BarGraph.lCalcMaxCycleFactor")
