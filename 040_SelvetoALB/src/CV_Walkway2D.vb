@@ -610,12 +610,13 @@ ERROR_HANDLER:
 
         WriteLine(i1, gFPrint("AVO-Nr.%1APlatz%2AnfZeit", vbTab, vbTab))
 
-        ' After two blank lines, each product variant's processes follow as number and start time.
+        ' After two blank lines, each product variant's processes follow as number, workplace and
+        ' start time.
         For Each oProductVariant In oCDAta.colProductVariant
             e = oProductVariant.collProcessGraph.GetEnumerator
             While e.MoveNext()
                 oProcess = CType(e.Current, CD_Process)
-                sZeile = gFPrint("%1%2%3%4", oProcess.sNR, vbTab, oProcess.GetStartTime(False))
+                sZeile = gFPrint("%1%2%3%4%5", oProcess.sNR, vbTab, If(oProcess.oWorkplace Is Nothing, "", oProcess.oWorkplace.sOID), vbTab, oProcess.GetStartTime(False))
                 WriteLine(i1, sZeile)
             End While
         Next
@@ -1121,6 +1122,7 @@ ERROR_HANDLER:
             Me.m_dictScreenObjects.Clear()
             Me.oForm.AddFlow.Nodes.Clear()
             Me.oForm.ResetALBManagement()
+            lRemoveAll = True
         Catch ex
             gReportErrorEx(ex, False, 16)
         Finally
