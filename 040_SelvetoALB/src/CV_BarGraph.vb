@@ -681,6 +681,7 @@ ShowList:
         oForm.AddFlow_BarGraph.Nodes.Clear()
 
         oForm.ResetBarGraphManagement()
+        lRemoveAll = True
 
     End Function
 
