@@ -607,6 +607,7 @@ Err_Handler:
     Call lClearRuler()
     Me.oForm.ResetBarGraphManagement()
     Me.m_listWorkingUnits = New List(Of CD_WorkingUnit)
+    lRemoveAll = True
 
   End Function
 
