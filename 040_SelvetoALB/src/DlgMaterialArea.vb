@@ -157,8 +157,8 @@ Friend Class dlgMaterialArea
                 If oMatRelation.bIsVisibleInContainerArea Then
                     Dim Item As System.Windows.Forms.ListViewItem = lvContainer.Items.Add(oMatRelation.sOID)
                     Item.Font = New System.Drawing.Font(Item.Font, Item.Font.Style And Not FontStyle.Bold)
-                    Item.SubItems.Add(IIf(IsSomething(oMatRelation.oMaterial), oMatRelation.oMaterial.sNumber, ""))
-                    Item.SubItems.Add(IIf(IsSomething(oMatRelation.oMaterial), oMatRelation.oMaterial.sName, ""))
+                    Item.SubItems.Add(If(IsSomething(oMatRelation.oMaterial), oMatRelation.oMaterial.sNumber, ""))
+                    Item.SubItems.Add(If(IsSomething(oMatRelation.oMaterial), oMatRelation.oMaterial.sName, ""))
                     If oMatRelation.HasContainer Then
                         Item.SubItems.Add(oMatRelation.oMaterial.oContainer.sName)
                     Else
@@ -378,8 +378,8 @@ Friend Class dlgMaterialArea
                 If oMatRelation.bIsContainer And Not oMatRelation.bIsInShelf And oMatRelation.bIsVisibleInContainerArea Then
                     Dim Item As System.Windows.Forms.ListViewItem = lvContainer.Items.Add(oMatRelation.sOID)
                     Item.Font = New System.Drawing.Font(Item.Font, Item.Font.Style And Not FontStyle.Bold)
-                    Item.SubItems.Add(IIf(IsSomething(oMatRelation.oMaterial), oMatRelation.oMaterial.sNumber, ""))
-                    Item.SubItems.Add(IIf(IsSomething(oMatRelation.oMaterial), oMatRelation.oMaterial.sName, ""))
+                    Item.SubItems.Add(If(IsSomething(oMatRelation.oMaterial), oMatRelation.oMaterial.sNumber, ""))
+                    Item.SubItems.Add(If(IsSomething(oMatRelation.oMaterial), oMatRelation.oMaterial.sName, ""))
                     If oMatRelation.HasContainer Then
                         Item.SubItems.Add(oMatRelation.oMaterial.oContainer.sName)
                     Else
@@ -419,8 +419,8 @@ Friend Class dlgMaterialArea
                 If oMatRelation.bIsContainer And Not oMatRelation.bIsInShelf Then
                     Dim Item As System.Windows.Forms.ListViewItem = lvContainer.Items.Add(oMatRelation.sOID)
                     Item.Font = New System.Drawing.Font(Item.Font, Item.Font.Style And Not FontStyle.Bold)
-                    Item.SubItems.Add(IIf(IsSomething(oMatRelation.oMaterial), oMatRelation.oMaterial.sNumber, ""))
-                    Item.SubItems.Add(IIf(IsSomething(oMatRelation.oMaterial), oMatRelation.oMaterial.sName, ""))
+                    Item.SubItems.Add(If(IsSomething(oMatRelation.oMaterial), oMatRelation.oMaterial.sNumber, ""))
+                    Item.SubItems.Add(If(IsSomething(oMatRelation.oMaterial), oMatRelation.oMaterial.sName, ""))
                     If oMatRelation.HasContainer Then
                         Item.SubItems.Add(oMatRelation.oMaterial.oContainer.sName)
                     Else
