@@ -154,6 +154,21 @@ Partial Public Class XmlModeTests
         Return colTexts
     End Function
 
+    ' View > Bar Chart: the bar of a balanced process stands inside the column of its workplace
+    <Fact>
+    Public Sub BarChartDrawsTheBarInsideItsWorkplaceColumn()
+        Load()
+        MoveProcess("P1", Workplace(1, 1))
+        oCApp.frmmain.Show()
+        oCApp.frmmain.mnuBarGraph.Checked = False
+        oCApp.frmmain.mnuBarGraph.PerformClick()
+        Dim colNodes = oCV_BarGraph.oForm.AddFlow_BarGraph.Nodes.Cast(Of Lassalle.Flow.Node)()
+        Dim oBar As Lassalle.Flow.Node = colNodes.First(Function(n) CInt(n.Properties("UserData").Value) = enumClassType.CT_PROCESS And CStr(n.Tag) = Process("P1").sOID)
+        Dim oColumn As Lassalle.Flow.Node = colNodes.First(Function(n) CInt(n.Properties("UserData").Value) = enumClassType.CT_WORKPLACE And CStr(n.Tag) = Workplace(1, 1).sOID)
+        Assert.InRange(oBar.Location.X, oColumn.Location.X, oColumn.Location.X + oColumn.Size.Width - oBar.Size.Width)
+        oCV_BarGraph.oForm.Close()
+    End Sub
+
     ' Edit > Search: processes found by their description
     <Fact>
     Public Sub SearchFindsTheProcessByDescription()
