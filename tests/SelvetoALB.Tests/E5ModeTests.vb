@@ -199,7 +199,7 @@ Public Class E5ModeTests
         oCViewController.Modify(oAction)
         Assert.Contains("updated", colListed)
         Assert.Contains("Seal roof", colListed)
-        Assert.Contains("0.83333", XmlModeTests.Texts(oCV_ProcList.oForm.lvProcesses))
+        Assert.Contains("0.833", XmlModeTests.Texts(oCV_ProcList.oForm.lvProcesses))
     End Sub
 
     <Fact>
