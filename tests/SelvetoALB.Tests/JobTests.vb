@@ -169,6 +169,23 @@ Partial Public Class XmlModeTests
         oCV_BarGraph.oForm.Close()
     End Sub
 
+    ' A long job's progress dialog keeps the main window disabled until it is closed
+    <Fact>
+    Public Sub ProgressDialogKeepsTheMainWindowDisabledUntilClosed()
+        Load()
+        oCApp.frmmain.Show()
+        Dim bVisible As Boolean = oCApp.IsfrmMainVisible()
+        oCApp.SetfrmMainLoaded(True)
+        Try
+            oCApp.ShowProgress(True, 0, "Load progress", 0, 100)
+            Assert.False(oCApp.frmmain.Enabled)
+            oCApp.ShowProgress(False)
+            Assert.True(oCApp.frmmain.Enabled)
+        Finally
+            oCApp.SetfrmMainLoaded(bVisible)
+        End Try
+    End Sub
+
     ' Edit > Search: processes found by their description
     <Fact>
     Public Sub SearchFindsTheProcessByDescription()
