@@ -217,6 +217,29 @@ Partial Public Class XmlModeTests
         oDlg.Close()
     End Sub
 
+    ' Balancing > Automatic Balancing with a second product variant that has no processes yet: each dialog of the
+    ' balancing closed by its OK or Run, message boxes by their default; the line's processes end up balanced
+    <Fact>
+    Public Sub AutomaticBalancingPassesAVariantWithoutProcesses()
+        Load()
+        oCDAta.colProductVariant.AddReference(New CD_ProductVariant With {.sOID = "PV2", .sOIDReal = "PV2", .sName = "PV2", .dWeight = 1, .bActive = True})
+        oCApp.frmmain.Show()
+        Dim oTimer As New Timer With {.Interval = 300}
+        AddHandler oTimer.Tick, Sub()
+                                    For Each oDlg As Form In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Visible).ToList()
+                                        Dim oOk As Control = If(CType(oDlg.AcceptButton, Control), oDlg.Controls.Find("OKButton", True).Concat(oDlg.Controls.Find("cmdStarten", True)).Concat(oDlg.Controls.Find("cmdOk", True)).FirstOrDefault())
+                                        If oDlg Is oCApp.frmmain Or oOk Is Nothing Then Continue For
+                                        CType(oOk, IButtonControl).PerformClick()
+                                        Return
+                                    Next
+                                End Sub
+        oTimer.Start()
+        oCApp.frmmain.mnuALBNeuBerechnen.PerformClick()
+        oTimer.Dispose()
+        Assert.NotNull(Process("P1").oWorkplace)
+        Assert.NotNull(Process("P3").oWorkplace)
+    End Sub
+
     ' The main window's place: FormClosed stores it (SaveMDIWindowPosition), the next start's Load reads it
     <Fact>
     Public Sub MainWindowOpensWhereItWasClosed()
