@@ -112,6 +112,49 @@ Partial Public Class E5ModeTests
         Run("PmsLoadAfterAssignment", Nothing, sDb)
     End Sub
 
+    ' Balancing > Worker/Machine Assignment: New... twice (workers W3 and W4, each given the dialog's ID for a new unit),
+    ' W3 dragged onto station 2, OK: the warning before closing names W4, which no station holds
+    Private Shared Sub PmsNewWorkerLeftUnassigned()
+        StartBehindLicence()
+        OnDialog("DlgWorkingUnitAssignment", Sub(oDlg)
+                                                  For Each sName As String In {"Worker W3", "Worker W4"}
+                                                      OnDialog("DlgWorkingUnit", Sub(oNew)
+                                                                                     oNew.Controls.Find("TextBoxName", True)(0).Text = sName
+                                                                                     CType(oNew.Controls.Find("OK_Button", True)(0), Button).PerformClick()
+                                                                                 End Sub)
+                                                      CType(oDlg.Controls.Find("buttonWUNew", True)(0), Button).PerformClick()
+                                                  Next
+                                                  ' the main window, brought to the front when a New dialog closed, back behind this dialog, and the screen settled
+                                                  oDlg.BringToFront()
+                                                  MouseEvent(Sub(d) XTestFakeMotionEvent(d, -1, 0, 0, 0), 50)
+                                                  Dim oList As ListView = CType(oDlg.Controls.Find("listViewWorkingUnit", True)(0), ListView)
+                                                  Dim oTree As TreeView = CType(oDlg.Controls.Find("treeViewStations", True)(0), TreeView)
+                                                  Dim r As Rectangle = oList.Items.Cast(Of ListViewItem)().Single(Function(i) i.Text = "Worker W3").Bounds
+                                                  Dim pFrom As Point = oList.PointToScreen(New Point(r.Left + 20, r.Top + r.Height \ 2))
+                                                  ' station 2: the node after station 1 and its parallel station
+                                                  Dim oStation As TreeNode = oTree.Nodes(2)
+                                                  Dim pTo As Point = oTree.PointToScreen(New Point(oStation.Bounds.Left + 10, oStation.Bounds.Top + oStation.Bounds.Height \ 2))
+                                                  MouseEvent(Sub(d)
+                                                                 XTestFakeMotionEvent(d, -1, pFrom.X, pFrom.Y, 0)
+                                                                 XTestFakeButtonEvent(d, 1, True, 100)
+                                                                 For i As Integer = 1 To 10
+                                                                     XTestFakeMotionEvent(d, -1, pFrom.X + (pTo.X - pFrom.X) * i \ 10, pFrom.Y + (pTo.Y - pFrom.Y) * i \ 10, 50)
+                                                                 Next
+                                                                 XTestFakeButtonEvent(d, 1, False, 300)
+                                                             End Sub, 100)
+                                                  CType(oDlg.Controls.Find("buttonOK", True)(0), Button).PerformClick()
+                                              End Sub)
+        oCApp.frmmain.tsmiWorkerMachineAssignment.PerformClick()
+        Dim sWarning As String = ProgramRun.colMessages.Single(Function(m) m.StartsWith(TT("The following working units are not assigned to any station.")))
+        Assert.Contains("Worker W4", sWarning)
+        Assert.DoesNotContain("Worker W3", sWarning)
+    End Sub
+
+    <Fact>
+    Public Sub PmsNewWorkerLeftUnassignedIsNamedInTheWarning()
+        Run("PmsNewWorkerLeftUnassigned", Nothing, PmsDb())
+    End Sub
+
     ' 2D pop-up of W1's workplace in station 1 > Parallel station: dlgParallel_Station counts 2 stations; 3 adds the
     ' parallel station 1.3 with the same machine and worker, and the station's title counts 3. Project > Save
     Private Shared Sub PmsParallelStation()
