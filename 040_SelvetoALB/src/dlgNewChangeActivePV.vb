@@ -434,7 +434,7 @@ Friend Class dlgNewChangeActivePV
 
         ' A sum other than 100 only warns; the user may still save.
         If (dWeightSum <> 100.0) Then
-            Res = MsgBox(TT("The sum of the product variants weights is not 100%!") & vbNewLine & TT("Do you want to save the changes anyway?"), MsgBoxStyle.Question Or MsgBoxStyle.YesNo Or MsgBoxStyle.Critical, TT("Set weightings"))
+            Res = MsgBox(TT("The sum of the product variants weights is not 100%!") & vbNewLine & TT("Do you want to save the changes anyway?"), MsgBoxStyle.Question Or MsgBoxStyle.YesNo, TT("Set weightings"))
             If Res = MsgBoxResult.No Then
                 Return
             End If
@@ -552,7 +552,7 @@ Friend Class dlgNewChangeActivePV
 
             Me.UpdateTabIndices()
             Me.lblSumValue.Text = VB6.Format(dWeightSum, "0.00")
-            Me.set_txtWeightSum_color(dWeightSum)
+            Me.set_txtWeightSum_color(Math.Round(dWeightSum, 2))
             Me.txtTaktTime(0).Focus()
 
             If oCDAta.colProductVariant.Count() > 15 Then
