@@ -694,7 +694,9 @@ Partial Friend Class dlgGlobalSettings
                             ' too.
                             If dWidth > .pGeometry.Length - .GetOverallLockLength() Then
                                 ' Dialog
+                                dWidth -= oMatRel.GetTotalLength()
                                 ReportPBsExceedingLengthAfterRotate(oMatRel, bDoNotRepeatMessage, bNoToAll)
+                                dWidth += oMatRel.GetTotalLength()
                             End If
                             ' recalculates the material area 
                             oMatRel.RecalcMaterialAreaSize()
@@ -875,8 +877,8 @@ nextrel:
                     eQuestion1 = dlgMsgBox.ShowDialog_Renamed(sMsg, "Rotation Violation", enumMsgBoxIcon.MBI_INFORMATION, _
                                                       "", TT("Yes"), TT("Yes, all"), TT("No"), TT("No, all"), "")
                     ' The result is tested bit by bit: button 1 is Yes, 2 is Yes all, 3 is No and
-                    ' 4 is No all. Yes keeps the new dimensions. No resets the bin to unrotated
-                    ' container geometry.
+                    ' 4 is No all. Yes keeps the new dimensions. No gives the bin back its
+                    ' previous rotation and size.
                     If (eQuestion1 And enumMsgBoxResult.MBR_BUTTON1) Then
                         ' go on...
                     End If
@@ -892,31 +894,25 @@ nextrel:
                     If (eQuestion1 And enumMsgBoxResult.MBR_BUTTON3) Then
 
                         ' reset the last rotation 
-                        oExceedMatRel.bRotated = False
-                        oExceedMatRel.dFixLength = oExceedMatRel.oMaterial.oContainer.pGeometry.Length
-                        oExceedMatRel.dFixWidth = oExceedMatRel.oMaterial.oContainer.pGeometry.Width
+                        RetainPreviousRotation(oExceedMatRel)
                     End If
 
                     ' no, all
                     If (eQuestion1 And enumMsgBoxResult.MBR_BUTTON4) Then
 
                         ' reset the last rotation 
-                        oExceedMatRel.bRotated = False
-                        oExceedMatRel.dFixLength = oExceedMatRel.oMaterial.oContainer.pGeometry.Length
-                        oExceedMatRel.dFixWidth = oExceedMatRel.oMaterial.oContainer.pGeometry.Width
+                        RetainPreviousRotation(oExceedMatRel)
                         bDoNotRepeatMessage = False
                         bNoToAll = True
                     End If
 
                 Else
-                    ' This is reached only after an "all" answer. Only No all resets later bins,
-                    ' to unrotated container geometry.
+                    ' This is reached only after an "all" answer. Only No all resets later bins
+                    ' to their previous rotation and size.
                     If bNoToAll Then
 
                         ' reset the last rotation 
-                        oExceedMatRel.bRotated = False
-                        oExceedMatRel.dFixLength = oExceedMatRel.oMaterial.oContainer.pGeometry.Length
-                        oExceedMatRel.dFixWidth = oExceedMatRel.oMaterial.oContainer.pGeometry.Width
+                        RetainPreviousRotation(oExceedMatRel)
 
                     End If
                 End If
@@ -927,6 +923,22 @@ nextrel:
         Return bReturn
 
     End Function
+
+    Private Sub RetainPreviousRotation(ByRef oMatRel As CD_MaterialRelation)
+        Dim dOldLength As Double
+        oMatRel.bRotated = Not oGlobalSettings.bRotateContainers
+        If oMatRel.eSelectedTab = enumMaterialPlaningTab.MPTAB_FIXEDAREA Then
+            dOldLength = oMatRel.dFixLength
+            oMatRel.dFixLength = oMatRel.dFixWidth
+            oMatRel.dFixWidth = dOldLength
+        ElseIf oMatRel.bRotated Then
+            oMatRel.dFixLength = oMatRel.oMaterial.oContainer.pGeometry.Width
+            oMatRel.dFixWidth = oMatRel.oMaterial.oContainer.pGeometry.Length
+        Else
+            oMatRel.dFixLength = oMatRel.oMaterial.oContainer.pGeometry.Length
+            oMatRel.dFixWidth = oMatRel.oMaterial.oContainer.pGeometry.Width
+        End If
+    End Sub
 
     Private Sub cmbPartLoadMode_DropDown(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmbPartLoadMode.DropDown
         m_bUserDataChanged = True
