@@ -155,6 +155,27 @@ Partial Public Class XmlModeTests
         Assert.True(bFits)
     End Sub
 
+    ' The work areas of a new balancing (dlgCustomerWorkareas), 3 workplaces: areas 1 and 2 on the same body point
+    ' saved with Continue, Back to area 2 and Continue again: each area once in the model and in the box's tooltip
+    <Fact>
+    Public Sub WorkAreaSavedAgainAfterBackIsKeptOnce()
+        Load()
+        Dim oDlg As New dlgCustomerWorkareas
+        oDlg.Init(3, oCDAta.colAllowedWorkAreas)
+        ' the buttons' handlers, as a click runs them
+        Dim Click = Sub(sHandler As String) GetType(dlgCustomerWorkareas).GetMethod(sHandler, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(oDlg, {oDlg, EventArgs.Empty})
+        For Each sName As String In {"Front", "Roof"}
+            oDlg.chkBody(0).Checked = True
+            oDlg.txtWorkareaname.Text = sName
+            Click("cmdOK_Click")
+        Next
+        Click("cmdBack_Click")
+        Click("cmdOK_Click")
+        Assert.Equal({"Front", "Roof"}, oCDAta.colAllowedWorkAreas.Cast(Of CD_WorkArea)().Select(Function(a) a.GetName()))
+        Assert.Equal("Front,Roof", oDlg.ToolTip1.GetToolTip(oDlg.chkBody(0)))
+        oDlg.Dispose()
+    End Sub
+
 End Class
 
 Partial Public Class StartTests
