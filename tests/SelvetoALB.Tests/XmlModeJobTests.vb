@@ -176,6 +176,33 @@ Partial Public Class XmlModeTests
         oDlg.Dispose()
     End Sub
 
+    ' Station pop-up > Rename Workplace, OK with the name left as it is while identical work areas are required: no
+    ' message, the rename is done
+    <Fact>
+    Public Sub RenameWorkplaceKeepingItsNameIsAccepted()
+        Load()
+        oCDAta.bIdenticalWorkAreasForWorkplaces = True
+        oCApp.frmmain.Show()
+        Dim lMessages As Integer
+        Dim oTimer As New Timer With {.Interval = 100}
+        AddHandler oTimer.Tick, Sub()
+                                    For Each oForm As Form In Application.OpenForms.Cast(Of Form)().ToList()
+                                        If oForm.GetType().Name = "MessageBoxForm" Then
+                                            lMessages += 1
+                                            oForm.AcceptButton.PerformClick()
+                                            Return
+                                        End If
+                                    Next
+                                    Dim oDlg As dlgRenameWorkplace = Application.OpenForms.OfType(Of dlgRenameWorkplace)().FirstOrDefault(Function(f) f.Visible)
+                                    If oDlg IsNot Nothing Then oDlg.cmdOk.PerformClick()
+                                End Sub
+        oTimer.Start()
+        Dim eResult As enumReturnValue = Workplace(1, 1).ShowRenameWorkplaceDialog()
+        oTimer.Dispose()
+        Assert.Equal(0, lMessages)
+        Assert.Equal(enumReturnValue.RV_TRUE, eResult)
+    End Sub
+
 End Class
 
 Partial Public Class StartTests
