@@ -744,7 +744,7 @@ ErrGroupOverview:
             .Range(DataRange).Select()
 
             For SpaltenNr = 7 To 12
-                .Selection.Borders(SpaltenNr).LineStyle = 0
+                .Selection.Borders(SpaltenNr).LineStyle = xlContinuous
                 .Selection.Borders(SpaltenNr).Weight = xlThin
             Next SpaltenNr
             With .Selection
