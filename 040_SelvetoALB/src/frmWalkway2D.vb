@@ -511,7 +511,7 @@ Friend Class frmWalkway2D
                     m_lStepCounter = 0
                 End If
                 If m_bStart Then
-                    Call SetButtons(True, True, True, False)
+                    Call SetButtons(False, True, True, False)
                 Else
                     Call SetButtons(True, False, False, True)
                 End If
