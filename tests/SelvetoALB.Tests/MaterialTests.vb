@@ -258,6 +258,23 @@ Partial Public Class E5ModeTests
         RunAndSaveAgain("DragBinAndSave", "LoadAfterDrag")
     End Sub
 
+    ' P1's bin SF-100 (its container fits shelves of 2 levels) dragged onto the shelf: the question "move or put in the
+    ' shelf", answered Cancel, leaves it where it was
+    Private Shared Sub CancelledDropOnTheShelf()
+        StartBehindLicence()
+        Dim rBin As RectangleF = NodeRect("SF-100")
+        Dim rShelf As RectangleF = NodeRect("Shelf S1")
+        OnDialog("dlgMsgBox", Sub(oDlg) oDlg.Controls.OfType(Of Button)().First(Function(b) b.Text = "Cancel").PerformClick())
+        Drag("SF-100", rShelf.X + rShelf.Width / 2 - (rBin.X + rBin.Width / 2))
+        oCV_Balancing.UpdateView(Nothing)
+        Assert.Equal(rBin, NodeRect("SF-100"))
+    End Sub
+
+    <Fact>
+    Public Sub CancelledDropOnTheShelfLeavesTheBin()
+        Run("CancelledDropOnTheShelf", Sub(oDb) oDb.Elements("object").Single(Function(o) o.@id = "$id$(152)").Add(<attribute name="alb_shelfplanningattributes" type="string">2</attribute>, <attribute name="numberoflevels" type="int">2</attribute>))
+    End Sub
+
     ' The texts of the bins of the 2D view
     Private Shared Function Bins() As List(Of String)
         Return oCV_Balancing.oAddFlowALB.Nodes.Cast(Of Lassalle.Flow.Node)().Where(Function(n) n.Properties("UserData").Value = enumClassType.CT_CONTAINER).Select(Function(n) n.Text).ToList()
