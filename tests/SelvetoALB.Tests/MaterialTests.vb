@@ -441,4 +441,39 @@ Partial Public Class E5ModeTests
         Run("ReplaceShelfAfterCancel", AddressOf AddShelfLibrary)
     End Sub
 
+    ' Station 1 turns its bins; P1's bin SF-100 is turned, on a fixed area of 0.5 m along the line and 100 m across.
+    ' Station properties with "Rotate containers" cleared: turned back the bin exceeds its material area, and No
+    ' (retain the previous rotation) leaves it turned, with its fixed area
+    Private Shared Sub StationRotationKeptByNo()
+        StartBehindLicence()
+        Dim oStation As CD_Station = oCDAta.oLine.collStations(1)
+        oStation.bRotateContainers = True
+        Dim oBin As CD_MaterialRelation = CType(oCDAta.GetObjFromOID("$id$(154)"), CD_MaterialRelation)
+        oBin.bRotated = True
+        oBin.bFix = True
+        oBin.eSelectedTab = enumMaterialPlaningTab.MPTAB_FIXEDAREA
+        oBin.dFixLength = 500
+        oBin.dFixWidth = 100000
+        OnDialog("dlgStation", Sub(oDlg)
+                                   CType(oDlg.Controls.Find("ChkRotateContainersInStn", True)(0), CheckBox).Checked = False
+                                   CType(oDlg.Controls.Find("cmdOk", True)(0), Button).PerformClick()
+                               End Sub)
+        ' every question of the rotation answered No
+        Dim oTimer As New Timer With {.Interval = 300}
+        AddHandler oTimer.Tick, Sub()
+                                    Dim oDlg As Form = Application.OpenForms.OfType(Of Form)().FirstOrDefault(Function(f) f.GetType().Name = "dlgMsgBox" And f.Visible)
+                                    If oDlg IsNot Nothing Then oDlg.Controls.OfType(Of Button)().First(Function(b) b.Text = "No").PerformClick()
+                                End Sub
+        oTimer.Start()
+        oStation.ShowRenameStationDialog()
+        oTimer.Dispose()
+        Assert.Equal({True, True}, {oBin.bRotated, oBin.bFix})
+        Assert.Equal({500.0, 100000.0}, {oBin.dFixLength, oBin.dFixWidth})
+    End Sub
+
+    <Fact>
+    Public Sub NoToTheStationRotationKeepsTheBinAndItsFixedArea()
+        Run("StationRotationKeptByNo")
+    End Sub
+
 End Class
