@@ -87,7 +87,7 @@ Class CD_MaterialRelationMultiMap
 
             If IsSomething(oStationList) Then
                 For Each CStationCont As StationWithContWithMatReln In oStationList
-                    If CStationCont.m_oStation_.sOIDReal = sOICStation Then
+                    If IsSomething(CStationCont.m_oStation_) AndAlso CStationCont.m_oStation_.sOIDReal = sOICStation Then
                         Return CStationCont.m_oMatReln_
                     End If
                 Next
@@ -179,7 +179,7 @@ Class CD_MaterialRelationMultiMap
 
             If IsSomething(oStationList) Then
                 For Each CStationCont As StationWithContWithMatReln In oStationList
-                    If CStationCont.m_oStation_.sOIDReal = sOICStation And CStationCont.m_oContArea_.sOIDReal = sOICContArea And CStationCont.m_oContArea_.eSide = oMatRelation.eSide Then
+                    If IsSomething(CStationCont.m_oStation_) AndAlso IsSomething(CStationCont.m_oContArea_) AndAlso CStationCont.m_oStation_.sOIDReal = sOICStation And CStationCont.m_oContArea_.sOIDReal = sOICContArea And CStationCont.m_oContArea_.eSide = oMatRelation.eSide Then
                         Return CStationCont.m_oMatReln_
                     End If
                 Next
