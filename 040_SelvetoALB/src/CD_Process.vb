@@ -1685,7 +1685,7 @@ Friend Class CD_Process
                         ' A successor's upper station bound below the linked predecessor's lower
                         ' bound is impossible, so the successor's linkage is cleared. For example,
                         ' a predecessor at 3..10 and a successor at 1..2 fail because 2 < 3.
-                        If oProcess.lStatTo < oMaxStationTo.lStatFrom Then
+                        If oProcess.lStatTo > 0 And oProcess.lStatTo < oMaxStationTo.lStatFrom Then
                             sMsg = gFPrint(TT("Error in station linkage of process %1!"), oProcess.sNR)
                             MsgBox(gFPrint("%1%2%3%4%5", sMsg, vbCrLf, TT("The station link of the predecessor is larger than that of the successor."), vbCrLf, TT("The station link of this process will be deleted!")))
                             oProcess.lStatFrom = 0
@@ -1703,7 +1703,7 @@ Friend Class CD_Process
 
                 If Not (oProcess.lStatFrom = 0 And oProcess.lStatTo = 0) And IsSomething(oMaxStationTo) Then
                     ' min station from must be min satation to of its successors
-                    If oMaxStationTo.lStatTo > oProcess.lStatTo Then
+                    If oProcess.lStatTo > 0 And oMaxStationTo.lStatTo > oProcess.lStatTo Then
                         oMaxStationTo.lStatTo = oProcess.lStatTo
                     End If
 
