@@ -150,6 +150,18 @@ Public Class E5ModeTests
         Run("LockedLoad", Sub(oDb) oDb.Add(<lock object="$id$(20)" user="planner2" computer="PC2" date="2026-12-01 08:00:00" mode="2"/>), Nothing, "Abort")
     End Sub
 
+    ' Another client holds the work plan of the balancing (its process plan) locked: the load stops with the lock
+    ' message
+    Private Shared Sub LockedPlanLoad()
+        Assert.ThrowsAny(Of Exception)(Sub() StartBehindLicence())
+        Assert.StartsWith("The object 'Work plan PV1' was already locked by another user." & vbCrLf & "User: planner2", colMessages(0))
+    End Sub
+
+    <Fact>
+    Public Sub LoadOfALockedWorkPlanIsRefused()
+        Run("LockedPlanLoad", Sub(oDb) oDb.Add(<lock object="$id$(31)" user="planner2" computer="PC2" date="2026-12-01 08:00:00" mode="2"/>), Nothing, "Abort")
+    End Sub
+
     ' A work plan without identifier: InitApp reports the problem in dlgProblemReport; shown, its text and its buttons
     ' lie inside the form with the details collapsed, and Details shows them
     Private Shared Sub EmptyIdentifier()
