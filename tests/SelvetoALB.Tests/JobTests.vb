@@ -240,6 +240,34 @@ Partial Public Class XmlModeTests
         Assert.NotNull(Process("P3").oWorkplace)
     End Sub
 
+    ' The texts of the tree nodes and of all nodes below them
+    Private Shared Function TreeTexts(ByVal colNodes As TreeNodeCollection) As List(Of String)
+        Dim colTexts As New List(Of String)
+        For Each oNode As TreeNode In colNodes
+            colTexts.Add(oNode.Text)
+            colTexts.AddRange(TreeTexts(oNode.Nodes))
+        Next
+        Return colTexts
+    End Function
+
+    ' Tools > Consistency Check: a process linked to station 2 and on (no upper station, 0) and balanced in station 2
+    ' fulfils its station link
+    <Fact>
+    Public Sub ConsistencyCheckAcceptsAStationLinkWithoutUpperStation()
+        Load()
+        oGlobalSettings.bShowRestrictionViolationDlg = False
+        ' stations numbered from 1, as in the balancings of E5 mode
+        oCDAta.oCSettings.oBalancing.lNumberOffset = 1
+        Process("P1").lStatFrom = 2
+        MoveProcess("P1", Workplace(2, 1))
+        oCApp.frmmain.Show()
+        dlgShowConsistencyErrors.ShowConsistencyCheckDlg(True)
+        Dim oDlg As dlgShowConsistencyErrors = Application.OpenForms.OfType(Of dlgShowConsistencyErrors)().Last()
+        Dim colTexts As List(Of String) = TreeTexts(oDlg.tvwInconsistencies.Nodes)
+        oDlg.Close()
+        Assert.DoesNotContain(colTexts, Function(s) s.StartsWith("Station link"))
+    End Sub
+
     ' The main window's place: FormClosed stores it (SaveMDIWindowPosition), the next start's Load reads it
     <Fact>
     Public Sub MainWindowOpensWhereItWasClosed()
