@@ -268,6 +268,37 @@ Partial Public Class XmlModeTests
         Assert.DoesNotContain(colTexts, Function(s) s.StartsWith("Station link"))
     End Sub
 
+    ' Station pop-up > Properties (A_EDIT on the station): dlgStation gets sName and is confirmed with OK
+    Private Shared Sub RenameStation(ByVal oStation As CD_Station, ByVal sName As String)
+        Dim oTimer As New Timer With {.Interval = 200}
+        AddHandler oTimer.Tick, Sub()
+                                    Dim oDlg As dlgStation = Application.OpenForms.OfType(Of dlgStation)().FirstOrDefault(Function(f) f.Visible)
+                                    If oDlg Is Nothing Then Return
+                                    oTimer.Stop()
+                                    oDlg.Controls.Find("txtName", True)(0).Text = sName
+                                    CType(oDlg.Controls.Find("cmdOk", True)(0), Button).PerformClick()
+                                End Sub
+        oTimer.Start()
+        Dim oAction As New CD_Action
+        oAction.SetData(oStation, enumAction.A_EDIT)
+        oCViewController.Modify(oAction)
+    End Sub
+
+    ' The station dialog confirmed with the station's default name (stations numbered from 1): a station inserted
+    ' before it gives it the name of its new number
+    <Fact>
+    Public Sub StationConfirmedWithItsDefaultNameIsRenumbered()
+        Load()
+        oCApp.frmmain.Show()
+        oCDAta.oCSettings.oBalancing.lNumberOffset = 1
+        Dim oStation As CD_Station = oCDAta.oLine.collStations(1)
+        RenameStation(oStation, "Station 1")
+        Dim oAction As New CD_Action
+        oAction.SetData(oCDAta.oLine, enumAction.A_INSERT, oStation, Nothing, -1)
+        oCViewController.Modify(oAction)
+        Assert.Equal("Station 2", oStation.sName)
+    End Sub
+
     ' The main window's place: FormClosed stores it (SaveMDIWindowPosition), the next start's Load reads it
     <Fact>
     Public Sub MainWindowOpensWhereItWasClosed()
