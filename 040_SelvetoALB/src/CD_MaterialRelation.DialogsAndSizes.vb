@@ -873,6 +873,24 @@ Public Sub ResetOCContainerPositionAttr(Optional ByRef bUpdateScreen As Boolean 
 End Sub
 
 
+''' "No" to rotating all bins by bRotateContainers gives the bin back the rotation it had before: a
+''' fixed-area bin swaps its length and width back, other bins take the container geometry of that rotation.
+Friend Sub RetainPreviousRotation(ByVal bRotateContainers As Boolean)
+    Dim dSwap As Double
+    bRotated = Not bRotateContainers
+    If eSelectedTab = enumMaterialPlaningTab.MPTAB_FIXEDAREA Then
+        dSwap = dFixLength
+        dFixLength = dFixWidth
+        dFixWidth = dSwap
+    ElseIf bRotated Then
+        dFixLength = oMaterial.oContainer.pGeometry.Width
+        dFixWidth = oMaterial.oContainer.pGeometry.Length
+    Else
+        dFixLength = oMaterial.oContainer.pGeometry.Length
+        dFixWidth = oMaterial.oContainer.pGeometry.Width
+    End If
+End Sub
+
 #End Region
 
 End Class

@@ -894,14 +894,14 @@ nextrel:
                     If (eQuestion1 And enumMsgBoxResult.MBR_BUTTON3) Then
 
                         ' reset the last rotation 
-                        RetainPreviousRotation(oExceedMatRel)
+                        oExceedMatRel.RetainPreviousRotation(oGlobalSettings.bRotateContainers)
                     End If
 
                     ' no, all
                     If (eQuestion1 And enumMsgBoxResult.MBR_BUTTON4) Then
 
                         ' reset the last rotation 
-                        RetainPreviousRotation(oExceedMatRel)
+                        oExceedMatRel.RetainPreviousRotation(oGlobalSettings.bRotateContainers)
                         bDoNotRepeatMessage = False
                         bNoToAll = True
                     End If
@@ -912,7 +912,7 @@ nextrel:
                     If bNoToAll Then
 
                         ' reset the last rotation 
-                        RetainPreviousRotation(oExceedMatRel)
+                        oExceedMatRel.RetainPreviousRotation(oGlobalSettings.bRotateContainers)
 
                     End If
                 End If
@@ -923,22 +923,6 @@ nextrel:
         Return bReturn
 
     End Function
-
-    Private Sub RetainPreviousRotation(ByRef oMatRel As CD_MaterialRelation)
-        Dim dOldLength As Double
-        oMatRel.bRotated = Not oGlobalSettings.bRotateContainers
-        If oMatRel.eSelectedTab = enumMaterialPlaningTab.MPTAB_FIXEDAREA Then
-            dOldLength = oMatRel.dFixLength
-            oMatRel.dFixLength = oMatRel.dFixWidth
-            oMatRel.dFixWidth = dOldLength
-        ElseIf oMatRel.bRotated Then
-            oMatRel.dFixLength = oMatRel.oMaterial.oContainer.pGeometry.Width
-            oMatRel.dFixWidth = oMatRel.oMaterial.oContainer.pGeometry.Length
-        Else
-            oMatRel.dFixLength = oMatRel.oMaterial.oContainer.pGeometry.Length
-            oMatRel.dFixWidth = oMatRel.oMaterial.oContainer.pGeometry.Width
-        End If
-    End Sub
 
     Private Sub cmbPartLoadMode_DropDown(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmbPartLoadMode.DropDown
         m_bUserDataChanged = True

@@ -394,39 +394,21 @@ Friend Class dlgNewStation
                 End If
                 ' "No" restores this bin's previous rotation and size.
                 If (eResult And enumMsgBoxResult.MBR_BUTTON3) Then
-                    RetainPreviousRotation(oExceedMatRel)
+                    oExceedMatRel.RetainPreviousRotation(m_oStation.bRotateContainers)
                 End If
                 ' "No to all" also sets bNoToAll, so the else branch below resets every later
                 ' overflowing bin without asking.
                 If (eResult And enumMsgBoxResult.MBR_BUTTON4) Then
-                    RetainPreviousRotation(oExceedMatRel)
+                    oExceedMatRel.RetainPreviousRotation(m_oStation.bRotateContainers)
                     bDoNotRepeatMessage = False
                     bNoToAll = True
                 End If
             Else
                 If (bNoToAll) Then
-                    RetainPreviousRotation(oExceedMatRel)
+                    oExceedMatRel.RetainPreviousRotation(m_oStation.bRotateContainers)
                 End If
             End If
         End If
         ReportPBsExceedingLengthAfterRotate = True
     End Function
-
-    Private Sub RetainPreviousRotation(ByRef oMatRel As CD_MaterialRelation)
-        Dim dOldLength As Double
-        With oMatRel
-            .bRotated = Not m_oStation.bRotateContainers
-            If .eSelectedTab = enumMaterialPlaningTab.MPTAB_FIXEDAREA Then
-                dOldLength = .dFixLength
-                .dFixLength = .dFixWidth
-                .dFixWidth = dOldLength
-            ElseIf .bRotated Then
-                .dFixLength = .oMaterial.oContainer.pGeometry.Width
-                .dFixWidth = .oMaterial.oContainer.pGeometry.Length
-            Else
-                .dFixLength = .oMaterial.oContainer.pGeometry.Length
-                .dFixWidth = .oMaterial.oContainer.pGeometry.Width
-            End If
-        End With
-    End Sub
 End Class

@@ -326,19 +326,19 @@ Friend Class dlgStation
                ' "No" gives the bin back its previous orientation and its previous length and
                ' width.
                If eRet And enumMsgBoxResult.MBR_BUTTON3 Then
-                  RetainPreviousRotation(oExceedMatRel)
+                  oExceedMatRel.RetainPreviousRotation(m_oStation.bRotateContainers)
                End If
                ' Also stops asking; bNoToAll makes the branch below apply the same reset to every
                ' later exceeding bin.
                If eRet And enumMsgBoxResult.MBR_BUTTON4 Then
-                  RetainPreviousRotation(oExceedMatRel)
+                  oExceedMatRel.RetainPreviousRotation(m_oStation.bRotateContainers)
                   bDoNotRepeatMessage = False
                   bNoToAll = True
                End If
 
             Else
                If bNoToAll Then
-                  RetainPreviousRotation(oExceedMatRel)
+                  oExceedMatRel.RetainPreviousRotation(m_oStation.bRotateContainers)
                End If
             End If
          End If
@@ -346,26 +346,4 @@ Friend Class dlgStation
 
       ReportPBsExceedingLengthAfterRotate = True
    End Function
-
-   ''' <summary>
-   ''' Gives the bin back the orientation it had before RotateAllPartBins: a fixed-area bin swaps
-   ''' its length and width back, other bins take the container geometry of that orientation.
-   ''' </summary>
-   Private Sub RetainPreviousRotation(ByRef oMatRel As CD_MaterialRelation)
-      Dim dSwap As Double
-      With oMatRel
-         .bRotated = Not m_oStation.bRotateContainers
-         If .eSelectedTab = enumMaterialPlaningTab.MPTAB_FIXEDAREA Then
-            dSwap = .dFixLength
-            .dFixLength = .dFixWidth
-            .dFixWidth = dSwap
-         ElseIf .bRotated Then
-            .dFixLength = .oMaterial.oContainer.pGeometry.Width
-            .dFixWidth = .oMaterial.oContainer.pGeometry.Length
-         Else
-            .dFixLength = .oMaterial.oContainer.pGeometry.Length
-            .dFixWidth = .oMaterial.oContainer.pGeometry.Width
-         End If
-      End With
-   End Sub
 End Class
