@@ -69,6 +69,18 @@ Partial Public Class E5ModeTests
         Run("PmsResourceBarChart", Nothing, PmsDb())
     End Sub
 
+    ' A drag with the real mouse, queued at once: the drag holds the program in its own loop until the button is up
+    Private Shared Sub DragWithMouse(ByVal pFrom As Point, ByVal pTo As Point)
+        MouseEvent(Sub(d)
+                       XTestFakeMotionEvent(d, -1, pFrom.X, pFrom.Y, 0)
+                       XTestFakeButtonEvent(d, 1, True, 100)
+                       For i As Integer = 1 To 10
+                           XTestFakeMotionEvent(d, -1, pFrom.X + (pTo.X - pFrom.X) * i \ 10, pFrom.Y + (pTo.Y - pFrom.Y) * i \ 10, 50)
+                       Next
+                       XTestFakeButtonEvent(d, 1, False, 300)
+                   End Sub, 100)
+    End Sub
+
     ' Balancing > Worker/Machine Assignment: worker W2 dragged with the mouse onto station 1 and onto its parallel
     ' station (the same pattern in both), OK; W2 joins both. Project > Save
     Private Shared Sub PmsWorkerMachineAssignment()
@@ -80,15 +92,7 @@ Partial Public Class E5ModeTests
                                                   Dim pFrom As Point = oList.PointToScreen(New Point(r.Left + 20, r.Top + r.Height \ 2))
                                                   For Each oStation As TreeNode In {oTree.Nodes(0), oTree.Nodes(1)}
                                                       Dim pTo As Point = oTree.PointToScreen(New Point(oStation.Bounds.Left + 10, oStation.Bounds.Top + oStation.Bounds.Height \ 2))
-                                                      ' queued at once: the drag holds the program in its own loop until the button is up
-                                                      MouseEvent(Sub(d)
-                                                                     XTestFakeMotionEvent(d, -1, pFrom.X, pFrom.Y, 0)
-                                                                     XTestFakeButtonEvent(d, 1, True, 100)
-                                                                     For i As Integer = 1 To 10
-                                                                         XTestFakeMotionEvent(d, -1, pFrom.X + (pTo.X - pFrom.X) * i \ 10, pFrom.Y + (pTo.Y - pFrom.Y) * i \ 10, 50)
-                                                                     Next
-                                                                     XTestFakeButtonEvent(d, 1, False, 300)
-                                                                 End Sub, 100)
+                                                      DragWithMouse(pFrom, pTo)
                                                   Next
                                                   CType(oDlg.Controls.Find("buttonOK", True)(0), Button).PerformClick()
                                               End Sub)
@@ -134,14 +138,7 @@ Partial Public Class E5ModeTests
                                                   ' station 2: the node after station 1 and its parallel station
                                                   Dim oStation As TreeNode = oTree.Nodes(2)
                                                   Dim pTo As Point = oTree.PointToScreen(New Point(oStation.Bounds.Left + 10, oStation.Bounds.Top + oStation.Bounds.Height \ 2))
-                                                  MouseEvent(Sub(d)
-                                                                 XTestFakeMotionEvent(d, -1, pFrom.X, pFrom.Y, 0)
-                                                                 XTestFakeButtonEvent(d, 1, True, 100)
-                                                                 For i As Integer = 1 To 10
-                                                                     XTestFakeMotionEvent(d, -1, pFrom.X + (pTo.X - pFrom.X) * i \ 10, pFrom.Y + (pTo.Y - pFrom.Y) * i \ 10, 50)
-                                                                 Next
-                                                                 XTestFakeButtonEvent(d, 1, False, 300)
-                                                             End Sub, 100)
+                                                  DragWithMouse(pFrom, pTo)
                                                   CType(oDlg.Controls.Find("buttonOK", True)(0), Button).PerformClick()
                                               End Sub)
         oCApp.frmmain.tsmiWorkerMachineAssignment.PerformClick()
