@@ -148,10 +148,8 @@ Friend Class dlgCustomerWorkareas
 	
 	Private Sub cmdBack_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdBack.Click
 		Dim i As System.Int16
-		Dim j As Integer
 		Dim oWorkArea As CD_WorkArea
 		Dim oBodyPoint As CD_BodyPoint
-		Dim colKeep As CD_WorkAreaColl
 		Dim bUsed As Boolean
 		Dim sUsedItem As String
 		Dim sName As String
@@ -182,14 +180,9 @@ Friend Class dlgCustomerWorkareas
 			End If
 		Next 
 		' The area is saved again on Continue, so it leaves the model here.
-		colKeep = New CD_WorkAreaColl
-		For j = 1 To m_ActualWorkArea - 1
-			colKeep.AddReference(modMain.oCDAta.colAllowedWorkAreas.Item(j))
-		Next
-		modMain.oCDAta.colAllowedWorkAreas.RemoveAll()
-		For Each oWorkArea In colKeep
-			modMain.oCDAta.colAllowedWorkAreas.AddReference(oWorkArea)
-		Next
+		Do While modMain.oCDAta.colAllowedWorkAreas.Count >= m_ActualWorkArea
+			modMain.oCDAta.colAllowedWorkAreas.Remove(modMain.oCDAta.colAllowedWorkAreas.Count)
+		Loop
 		lInitInterface()
 	End Sub
 	
