@@ -37,7 +37,7 @@ Module modMatrixLib
 		aMatrix.n = n
 
 		' With no values passed, UBound is -1 and the elements stay zero.
-		If UBound(Values) > 0 Then
+		If UBound(Values) >= 0 Then
 
 			For m_Element = 0 To m - 1
 
@@ -261,7 +261,7 @@ Module modMatrixLib
 				Determinant = 1
 				Dim Multiplier As Double
 
-				' Gaussian elimination without row exchanges. Counters are 1-based and indexed
+				' Gaussian elimination, exchanging rows only at a zero pivot. Counters are 1-based and indexed
 				' minus one. After column m is cleared below the diagonal, its pivot is multiplied
 				' into the result. Example: [[2,1,0],[4,3,0],[0,0,5]] uses multiplier 2 on row 2,
 				' which gives pivots 2, 1 and 5, so the determinant is 10.
@@ -269,12 +269,21 @@ Module modMatrixLib
 
 					For m2 = m + 1 To n ' m2 = Row
 
-						' A zero pivot ends the calculation with 0. No other row is tried as
-						' pivot.
+						' A zero pivot is exchanged with a lower row holding a non-zero value in
+						' this column, which flips the sign. If there is none, the result is 0.
 						If dMatGauss.Element(m - 1, m - 1) = 0 Then
-							' Return 0 if matrix contains a zero on the diagonal
-							' after conversion to an upper triangle matrix.
-							Return CDbl(0)
+							For mAdd = m2 To n
+								If dMatGauss.Element(mAdd - 1, m - 1) <> 0 Then
+									Exit For
+								End If
+							Next mAdd
+							If mAdd > n Then
+								' Return 0 if matrix contains a zero on the diagonal
+								' after conversion to an upper triangle matrix.
+								Return CDbl(0)
+							End If
+							dMatGauss = SwapRow(dMatGauss, CShort(m - 1), CShort(mAdd - 1))
+							Determinant = -Determinant
 
 						ElseIf dMatGauss.Element(m2 - 1, m2 - 1) - (dMatGauss.Element(m2 - 1, m - 1) / dMatGauss.Element(m - 1, m - 1)) * dMatGauss.Element(m - 1, m2 - 1) = 0 Then
 
@@ -341,6 +350,7 @@ Module modMatrixLib
 		ElseIf n = 1 Then
 			aMat = CreateMatrix(1, 1, 1 / dMat.Element(0, 0))
 			InvertMatrix = aMat
+			Exit Function
 		End If
 
 		' Computed once and reused for the zero check and for the final scaling.
@@ -364,7 +374,7 @@ Module modMatrixLib
 				' Cofactor sign. Both counters are offset by one, so the parity matches 0-based
 				' indices. Example: m2 = 1, K = 2 gives -1.
 				Factor = CShort((-1) ^ (m2 + K))
-				aMat.Element(m2, K) = Determinant(SubMat_n) * Factor
+				aMat.Element(m2 - 1, K - 1) = Determinant(SubMat_n) * Factor
 			Next K
 		Next m2
 
@@ -401,8 +411,8 @@ Module modMatrixLib
 		m = dMatDestTemp.m
 		n = dMatDestTemp.n
 
-		m_copy = CShort(IIf(dMatSrc.m >= m, m - dMatSrc.m + 1, IIf(dMatSrc.m < m, dMatSrc.m, m)))
-		n_copy = CShort(IIf(dMatSrc.n >= n, n - dMatSrc.n + 1, IIf(dMatSrc.n < n, dMatSrc.n, n)))
+		m_copy = CShort(IIf(dMatSrc.m >= m, m - mPos + 1, IIf(dMatSrc.m < m, dMatSrc.m, m)))
+		n_copy = CShort(IIf(dMatSrc.n >= n, n - nPos + 1, IIf(dMatSrc.n < n, dMatSrc.n, n)))
 
 		' mPos and nPos are taken as 1-based positions.
 		mPos = mPos - 1
@@ -442,8 +452,8 @@ Module modMatrixLib
 		m = dMatDestTemp.m
 		n = dMatDestTemp.n
 
-		m_copy = CShort(IIf(dMatSrc.m >= m, m - dMatSrc.m + 1, IIf(dMatSrc.m < m, dMatSrc.m, m)))
-		n_copy = CShort(IIf(dMatSrc.n >= n, n - dMatSrc.n + 1, IIf(dMatSrc.n < n, dMatSrc.n, n)))
+		m_copy = CShort(IIf(dMatSrc.m >= m, m - mPos + 1, IIf(dMatSrc.m < m, dMatSrc.m, m)))
+		n_copy = CShort(IIf(dMatSrc.n >= n, n - nPos + 1, IIf(dMatSrc.n < n, dMatSrc.n, n)))
 
 		mPos = mPos - 1
 		nPos = nPos - 1
@@ -475,7 +485,7 @@ Module modMatrixLib
 		Dim dTmp As Double
 		Dim k As Short
 
-		For k = 0 To dMat.m - 1
+		For k = 0 To dMat.n - 1
 			dTmp = dNewMat.Element(RowA, k)
 			dNewMat.Element(RowA, k) = dNewMat.Element(RowB, k)
 			dNewMat.Element(RowB, k) = dTmp
@@ -503,7 +513,7 @@ Module modMatrixLib
 		' A 1x1 input asks CreateMatrix for a 0 dimension, which raises error 1000.
 		aMat = CreateMatrix(CShort(m - 1), CShort(n - 1))
 
-		m1 = 0
+		m1 = -1
 		For m_eRow = 0 To m - 2
 			If m_eRow = eRow Then
 				m1 = m1 + 2
@@ -511,7 +521,7 @@ Module modMatrixLib
 				m1 = m1 + 1
 			End If
 
-			n1 = 0
+			n1 = -1
 			For n_eCol = 0 To n - 2
 				If n_eCol = eCol Then
 					n1 = n1 + 2
@@ -700,11 +710,11 @@ Module modMatrixLib
 				If i = j Then
 					' Example: rounding to 5 decimals makes 1.000004 pass and 1.000006 fail, since
 					' any rounded deviation above zero is at least 0.00001.
-					If Math.Round(oMatrix.Element(i, j) - 1, 5) > 0.000001 Then
+					If Math.Abs(Math.Round(oMatrix.Element(i, j) - 1, 5)) > 0.000001 Then
 						Return False
 					End If
 				Else
-					If Math.Round(oMatrix.Element(i, j), 5) > 0.000001 Then
+					If Math.Abs(Math.Round(oMatrix.Element(i, j), 5)) > 0.000001 Then
 						Return False
 					End If
 				End If
