@@ -472,6 +472,7 @@ Friend Class C_SettingBalancing
         Me.lMultiCycleMaximum = oSettings.lMultiCycleMaximum
         Me.lMaxStations = oSettings.lMaxStations
         Me.eLogisticsPlanning = oSettings.eLogisticsPlanning
+        Me.m_dCalculationPeriod = oSettings.m_dCalculationPeriod
         Me.m_chkFreePlacement = oSettings.m_chkFreePlacement
 
 
