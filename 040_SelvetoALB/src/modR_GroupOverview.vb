@@ -23,15 +23,17 @@ Friend Module modR_GroupOverview
 
 
     ''' <summary>
-    ''' Sets landscape orientation and the header and footer on the first chart only. It is called
-    ''' after every variant chart, so it restyles that same chart each time.
+    ''' Sets landscape orientation and the header and footer on every chart. It is called
+    ''' after every variant chart, so earlier charts are restyled each time.
     ''' </summary>
     Public Sub FormatHeader(ByRef oExcelApp As Object)
-        With oExcelApp.charts(1).pagesetup
+        For Each oChart As Object In oExcelApp.charts
+        With oChart.pagesetup
             .Orientation = 2
             .CenterHeader = TT("Project: ") & Trim(oCDAta.oCSettings.oProject.sName) & TT("     Balancing:") & Trim(oCDAta.oCSettings.oBalancing.sName)
             .CenterFooter = TT("Printing date: ") & DateValue(Now)
         End With
+        Next
     End Sub 'gFormatOverviewHeader
 
     Public Sub ShowGroupOverview(ByVal bEmbedded As Boolean)
@@ -274,6 +276,13 @@ CatchIt:    'Fehlerbehandlung
 
         If Err.Number <> 0 Then
             gReportError("modR_GroupOverview::pShowExcelGroupOverview", Err.Number, Err.Description)
+            oCApp.ShowProgress(False)
+            thCurrent.CurrentCulture = ciStored
+            ' The unfinished workbook is closed unsaved, and an Excel started by this run is quit.
+            If Not WB Is Nothing Then
+                WB.Close(False)
+                If Not m_bExcelIsRunning Then oExcelApp.Quit()
+            End If
         Else
         End If
 
@@ -499,8 +508,8 @@ CatchIt:    'Fehlerbehandlung
                                         ' non-value-adding.
                                         AVOsOfOnePos.AddWS(oColum.dValueAdding / 100 * oColum.dTime * oColum.oProductVariant.dWeight)
                                         AVOsOfOnePos.AddNWS(((100 - oColum.dValueAdding) / 100) * oColum.dTime * oColum.oProductVariant.dWeight)
-                                        xlSheet.cells(NumberOfNextCell, iCol).Value = AVOsOfOnePos.LastWS
-                                        xlSheet.cells(NumberOfNextCell, iCol + 1).Value = AVOsOfOnePos.LastNWS
+                                        xlSheet.cells(NumberOfNextCell, iCol).Value = CDbl(xlSheet.cells(NumberOfNextCell, iCol).Value) + AVOsOfOnePos.LastWS
+                                        xlSheet.cells(NumberOfNextCell, iCol + 1).Value = CDbl(xlSheet.cells(NumberOfNextCell, iCol + 1).Value) + AVOsOfOnePos.LastNWS
                                     Next iArbeitsplatz
                                 Next i
                                 ' Walk time goes to column 4n+2, where n = iMaxAVsPerWP. This is
@@ -705,7 +714,7 @@ ErrExit:
             'Fehlerbehandlung
 
             If Err.Number <> 0 Then
-                gReportError("modR_GroupOverview::Gruppenuebersicht_Anzeigen", Err.Number, Err.Description)
+                Err.Raise(Err.Number, Err.Source, Err.Description)
             End If
             oCApp.ShowProgress(False)
         End If
