@@ -44,6 +44,7 @@ Module modR_XlsProcessList
 
     If IsSomething(oExcelApp) = False Then
       Call InitExcel_Error()
+      Thread.CurrentThread.CurrentCulture = ciSave
       Exit Sub
     End If
     On Error GoTo L0
@@ -140,6 +141,8 @@ Module modR_XlsProcessList
       Call StartExcel(sFileDatei)
     End If
 
+' Normal completion also passes through here, where Err.Number is 0.
+L0:
     Thread.CurrentThread.CurrentCulture = ciSave
     ' collUniqueTableNames is module-level and keyed by sOID, so it must be emptied before the
     ' next call. Otherwise Collection.Add raises on the already-used keys. It is emptied from the
@@ -147,8 +150,6 @@ Module modR_XlsProcessList
     For iAction = collUniqueTableNames.Count To 1 Step -1
       collUniqueTableNames.Remove(iAction)
     Next
-' Normal completion also passes through here, where Err.Number is 0.
-L0:
     If Err.Number <> 0 Then
       Call gReportError("modR_XlsProcessList::pShowProcessList", Err.Number, Err.Description, msgStyle:=(MsgBoxStyle.Critical + MsgBoxStyle.OKOnly)) : Exit Sub
     End If
@@ -243,7 +244,11 @@ L0:
 
         ' The combined sheet is recognised by its name, not by a Nothing variant. After the loop
         ' in gShowProcessList, oProdVar still holds the last variant.
-        If oXLSheet.Name.ToString = "All together" Then
+        If oXLSheet.Name.ToString = TT("All together") Then
+          iRowNeuSpalte = 0
+          For Each oProductVariant In oCDAta.colProductVariant
+            iRowNeuSpalte += oProductVariant.collProcessGraph.Count
+          Next
           For Each oProductVariant In oCDAta.colProductVariant
             For Each oPro In oProductVariant.collProcessGraph
 
@@ -289,7 +294,7 @@ L0:
                     strMaterial = strMaterial & oMR.oMaterial.sName & vbLf
                   End If
                   ' At the last relation the trailing line break is removed.
-                  If iIndex = oPro.oContainerBunch.collMaterialRelation.Count Then
+                  If iIndex = oPro.oContainerBunch.collMaterialRelation.Count And Right(strMaterial, 1) = vbLf Then
                     strMaterial = Left(strMaterial, Len(strMaterial) - 1)
                   End If
                   iIndex += 1
@@ -362,7 +367,7 @@ L0:
                 If oMR.bIsFirstLogisticPart = True Then
                   strMaterial = strMaterial & oMR.oMaterial.sName & vbLf
                 End If
-                If iIndex = oPro.oContainerBunch.collMaterialRelation.Count Then
+                If iIndex = oPro.oContainerBunch.collMaterialRelation.Count And Right(strMaterial, 1) = vbLf Then
                   strMaterial = Left(strMaterial, Len(strMaterial) - 1)
                 End If
                 iIndex += 1
