@@ -49,6 +49,7 @@ Module modR_XlsStationAllocation
 		If oExcelApp Is Nothing Then
 			Call InitExcel_Error()
 			Err.Clear()
+			fNewThread.CurrentCulture = actCultureInfo
 			Exit Sub
 		Else
 			If Err.Number Then Err.Clear()
@@ -176,6 +177,12 @@ Module modR_XlsStationAllocation
 ErrHandler: ' Error-handling routine.
 		If Err.Number Then
 			Call gReportError("modR_XlsStationAllocation::pShowStationAllocation", Err.Number, Err.Description)
+			If Not oExcelApp Is Nothing Then oExcelApp.Quit()
+			Call ReleaseComObject(oExcelApp)
+			Call ReleaseComObject(xlSheet1)
+			Call ReleaseComObject(xlBook)
+			Call ReleaseComObject(xlBook1)
+			Threading.Thread.CurrentThread.CurrentCulture = actCultureInfo
 		Else
 		End If
 	End Sub
@@ -650,7 +657,11 @@ ErrHandler: ' Error-handling routine.
 							' material adds one container line plus an empty part line and an
 							' empty description line.
 							If Not ollMaterialRelation.IsItem(oMatRelAll.sOID) Then
-								strContainer = strContainer & IIf(VB.Len(strContainer) > 0, vbLf, "") & oMatRelAll.oMaterial.oContainer.sName
+								If Not (oMatRelAll.oMaterial.oContainer Is Nothing) Then
+									strContainer = strContainer & IIf(VB.Len(strContainer) > 0, vbLf, "") & oMatRelAll.oMaterial.oContainer.sName
+								Else
+									strContainer = strContainer & IIf(VB.Len(strContainer) > 0, vbLf, "")
+								End If
 								strParts = strParts & IIf(VB.Len(strParts) > 0, vbLf, "")
 								strDescription = strDescription & vbLf
 								Call ollMaterialRelation.AddReference(oMatRelAll)
@@ -781,6 +792,7 @@ ErrHandler: ' Error-handling routine.
 							oMaterialRel = oMatRelAll.GetMaterialForMaterialPlanning(True)
 							
 							'BTN-17475
+							oContainerArea = Nothing
 							If Not (oMaterialRel.oContainerArea Is Nothing) Then
 								oContainerArea = oMaterialRel.oContainerArea
 							ElseIf Not (oMaterialRel.oOutsideCorner Is Nothing) Then
@@ -802,21 +814,24 @@ ErrHandler: ' Error-handling routine.
 							End If
 						Else
 							'BTN-17475
+							oContainerArea = Nothing
 							If Not (oMatRelAll.oContainerArea Is Nothing) Then
 								oContainerArea = oMatRelAll.oContainerArea
 							ElseIf Not (oMatRelAll.oOutsideCorner Is Nothing) Then
 								oContainerArea = oMatRelAll.oOutsideCorner.oContainerArea
 							End If
 							
-							If Not (oContainerArea.oStation.sName = "Station " & oContainerArea.oStation.GetStationNumber(False)) Then
-								strSide = strSide & IIf(VB.Len(strSide) > 0, vbLf, "") & oContainerArea.oStation.GetStationNumber(False) & "/" & oContainerArea.oStation.sName & ", " & IIf(oMatRelAll.eSide = enumSide.S_LEFT, TT("Left"), TT("Right"))
-							Else
-								strSide = strSide & IIf(VB.Len(strSide) > 0, vbLf, "") & oContainerArea.oStation.sName & ", " & IIf(oMatRelAll.eSide = enumSide.S_LEFT, TT("Left"), TT("Right"))
-							End If
-							If oMatRelAll.eSelectedTab = enumMaterialPlaningTab.MPTAB_FIXEDAREA Then
-								strFixArea = strFixArea & IIf(VB.Len(strFixArea) > 0, vbLf, "") & TT("Fixed surface")
-							Else
-								strFixArea = strFixArea & IIf(VB.Len(strFixArea) > 0, vbLf, "") & oMatRelAll.GetNumberOfContainers
+							If IsSomething(oContainerArea) Then
+								If Not (oContainerArea.oStation.sName = "Station " & oContainerArea.oStation.GetStationNumber(False)) Then
+									strSide = strSide & IIf(VB.Len(strSide) > 0, vbLf, "") & oContainerArea.oStation.GetStationNumber(False) & "/" & oContainerArea.oStation.sName & ", " & IIf(oMatRelAll.eSide = enumSide.S_LEFT, TT("Left"), TT("Right"))
+								Else
+									strSide = strSide & IIf(VB.Len(strSide) > 0, vbLf, "") & oContainerArea.oStation.sName & ", " & IIf(oMatRelAll.eSide = enumSide.S_LEFT, TT("Left"), TT("Right"))
+								End If
+								If oMatRelAll.eSelectedTab = enumMaterialPlaningTab.MPTAB_FIXEDAREA Then
+									strFixArea = strFixArea & IIf(VB.Len(strFixArea) > 0, vbLf, "") & TT("Fixed surface")
+								Else
+									strFixArea = strFixArea & IIf(VB.Len(strFixArea) > 0, vbLf, "") & oMatRelAll.GetNumberOfContainers
+								End If
 							End If
 						End If
 					Next oMatRelAll
@@ -830,6 +845,7 @@ ErrHandler: ' Error-handling routine.
 						oMaterialRel = oMatRel.GetMaterialForMaterialPlanning(True)
 						
 						'BTN-17475
+						oContainerArea = Nothing
 						If Not (oMaterialRel.oContainerArea Is Nothing) Then
 							oContainerArea = oMaterialRel.oContainerArea
 						ElseIf Not (oMaterialRel.oOutsideCorner Is Nothing) Then
@@ -851,21 +867,24 @@ ErrHandler: ' Error-handling routine.
 						End If
 					Else
 						'BTN-17475
+						oContainerArea = Nothing
 						If Not (oMatRel.oContainerArea Is Nothing) Then
 							oContainerArea = oMatRel.oContainerArea
 						ElseIf Not (oMatRel.oOutsideCorner Is Nothing) Then
 							oContainerArea = oMatRel.oOutsideCorner.oContainerArea
 						End If
 						
-						If Not (oContainerArea.oStation.sName = "Station " & oContainerArea.oStation.GetStationNumber(False)) Then
-							strSide = strSide & IIf(VB.Len(strSide) > 0, vbLf, "") & oContainerArea.oStation.GetStationNumber(False) & "/" & oContainerArea.oStation.sName & ", " & IIf(oMatRel.eSide = enumSide.S_LEFT, TT("Left"), TT("Right"))
-						Else
-							strSide = strSide & IIf(VB.Len(strSide) > 0, vbLf, "") & oContainerArea.oStation.sName & ", " & IIf(oMatRel.eSide = enumSide.S_LEFT, TT("Left"), TT("Right"))
-						End If
-						If oMatRel.eSelectedTab = enumMaterialPlaningTab.MPTAB_FIXEDAREA Then
-							strFixArea = strFixArea & IIf(VB.Len(strFixArea) > 0, vbLf, "") & TT("Fixed surface")
-						Else
-							strFixArea = strFixArea & IIf(VB.Len(strFixArea) > 0, vbLf, "") & oMatRel.GetNumberOfContainers
+						If IsSomething(oContainerArea) Then
+							If Not (oContainerArea.oStation.sName = "Station " & oContainerArea.oStation.GetStationNumber(False)) Then
+								strSide = strSide & IIf(VB.Len(strSide) > 0, vbLf, "") & oContainerArea.oStation.GetStationNumber(False) & "/" & oContainerArea.oStation.sName & ", " & IIf(oMatRel.eSide = enumSide.S_LEFT, TT("Left"), TT("Right"))
+							Else
+								strSide = strSide & IIf(VB.Len(strSide) > 0, vbLf, "") & oContainerArea.oStation.sName & ", " & IIf(oMatRel.eSide = enumSide.S_LEFT, TT("Left"), TT("Right"))
+							End If
+							If oMatRel.eSelectedTab = enumMaterialPlaningTab.MPTAB_FIXEDAREA Then
+								strFixArea = strFixArea & IIf(VB.Len(strFixArea) > 0, vbLf, "") & TT("Fixed surface")
+							Else
+								strFixArea = strFixArea & IIf(VB.Len(strFixArea) > 0, vbLf, "") & oMatRel.GetNumberOfContainers
+							End If
 						End If
 					End If
 				End If
@@ -917,6 +936,7 @@ ErrHandler: ' Error-handling routine.
 					' 09.09.05: wegen Report III: Vorgabe eines Zahlenformates
 					'UPGRADE_WARNING: Couldn't resolve default property of object oXLSheet.cells().NumberFormat. Click for more: 'FD1C8D9A-AE30-45C9-98AA-DD17ED1DB358'
 					oXLSheet.cells(iZeile, 11).NumberFormat = modS_Language.TwoDecimalsPercentageFormat
+					oXLSheet.cells(iZeile, 13).NumberFormat = modS_Language.TwoDecimalsPercentageFormat
 				End If
 				'UPGRADE_WARNING: Couldn't resolve default property of object oXLSheet.cells().Value. Click for more: 'FD1C8D9A-AE30-45C9-98AA-DD17ED1DB358'
 				oXLSheet.cells(iZeile, 14).Value = IIf(oProcess.bMaxCar, "x", "")
