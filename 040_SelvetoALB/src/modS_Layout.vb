@@ -39,9 +39,9 @@ Module modS_Layout
 
     Public Function ArcSin(ByRef dX As Double) As Double
         ' Rounding to 15 digits also sends values such as 0.9999999999999999 here, keeping a zero
-        ' or negative square root out of the formula below. Any such input gives -π/2.
+        ' or negative square root out of the formula below. Any such input gives π/2 with the sign of the input.
         If Math.Round(Math.Abs(dX), 15) >= 1 Then
-            ArcSin = (-4 * System.Math.Atan(1)) / 2 '-PI()/2
+            ArcSin = Math.Sign(dX) * (4 * System.Math.Atan(1)) / 2 'Sign(x)*PI()/2
         Else
             ' asin(x) = atan(x / sqrt(1 - x²)). For 0.5 that is atan(0.5774), about 0.5236 (π/6).
             ArcSin = Math.Atan(dX / Math.Sqrt(-dX * dX + 1))
