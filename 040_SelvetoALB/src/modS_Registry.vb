@@ -66,6 +66,10 @@ Module modS_Registry
         ' again means the first read of a missing value seeds the registry.
         If lResult = 2 Then
             lResult = lSetValueEx(lhKey, szValueName, 1, CStr(vDefault))
+            If lResult <> ERROR_NONE Then
+                vValue = vDefault
+                GoTo Reg_lQueryValueEx_Exit
+            End If
             lResult = RegQueryValueExNULL(lhKey, szValueName, 0, lValueType, 0, lData)
         End If
 
@@ -189,6 +193,8 @@ Reg_gGetKeyValue:
             gCreateNewKey(sKeyName, lPredefinedKey)
             lResult = RegOpenKeyEx(lPredefinedKey, sKeyName, 0, KEY_ALL_ACCESS, lhKey)
             If lResult <> 0 Then GoTo Reg_gQueryValue
+        ElseIf lResult <> 0 Then
+            GoTo Reg_gQueryValue
         End If
 
         sKeyName = sTmpKeyName
