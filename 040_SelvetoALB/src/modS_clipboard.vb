@@ -42,8 +42,11 @@ Module modS_Clipboard
 						' Success only when the clipboard returns the same handle that was passed
 						' in.
 						PutEnhMetafileOnClipboard = hEMF2.Equals(hEMF)
-						CloseClipboard()
 					End If
+					CloseClipboard()
+				End If
+				If Not PutEnhMetafileOnClipboard Then
+					DeleteEnhMetaFile(hEMF)
 				End If
 			End If
 
