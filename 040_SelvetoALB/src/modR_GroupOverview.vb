@@ -122,6 +122,7 @@ Friend Module modR_GroupOverview
         If oExcelApp Is Nothing Then
             oCApp.ShowProgress(False)
             InitExcel_Error()
+            thCurrent.CurrentCulture = ciStored
             Exit Sub
         End If
         On Error GoTo CatchIt
