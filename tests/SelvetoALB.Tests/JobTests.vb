@@ -39,6 +39,39 @@ Partial Public Class XmlModeTests
         Assert.Equal(20, oSheet.GetRow(2).GetCell(6).NumericCellValue)
     End Sub
 
+    ' A second product variant PV2 with a copy of P3 (30 s) on workplace 1 of station 1
+    Private Shared Sub AddVariantWithP3()
+        Dim oPV2 As New CD_ProductVariant With {.sOID = "PV2", .sOIDReal = "PV2", .sName = "PV2", .dWeight = 1}
+        oCDAta.colProductVariant.AddReference(oPV2)
+        For Each oStation As CD_Station In oCDAta.oLine.collStations
+            For Each oWorkplace As CD_Workplace In oStation.collWorkPlace
+                oWorkplace.colRelRWList.Add("PV2", oWorkplace)
+            Next
+        Next
+        Dim oCopy As CD_Process = Process("P3").Clone(Nothing)
+        oCopy.oProductVariant = oPV2
+        oCopy.sOID = "PV2P3"
+        oPV2.collProcessGraph.AddReference(oCopy)
+        Assert.True(Workplace(1, 1).AddProcess(oCopy, -1, 0))
+    End Sub
+
+    ' Tools > Excel Evaluation > Process list, user language German, two product variants: the sheet of all variants
+    ' together lists the processes of both
+    <Fact>
+    Public Sub ProcessListOfAllVariantsListsTheProcessesOfEachInTheUserLanguage()
+        Load()
+        AddVariantWithP3()
+        Dim colText As C_TranslatableTextColl = oCApp.colText
+        oCApp.colText = New C_TranslatableTextColl
+        oCApp.colText.Add("All together", "Alle zusammen")
+        Try
+            Dim oSheet = Export(AddressOf gShowProcessList, "Process List").GetSheet("Alle zusammen")
+            Assert.Equal({"Process 1", "Process 2", "Process 3", "Process 3", "Sum:"}, Enumerable.Range(1, oSheet.LastRowNum).Select(Function(r) oSheet.GetRow(r)?.GetCell(1)?.ToString()))
+        Finally
+            oCApp.colText = colText
+        End Try
+    End Sub
+
     ' Tools > Excel Evaluation > Station Assignment
     <Fact>
     Public Sub StationAssignmentExportListsTheBalancedProcess()
