@@ -72,6 +72,25 @@ Partial Public Class XmlModeTests
         End Try
     End Sub
 
+    ' Tools > Excel Evaluation > Group overview, not summarized, two product variants on one workplace: the chart data of
+    ' all variants together holds the time of both (P1 10 s + P3 of PV2 30 s)
+    <Fact>
+    Public Sub GroupOverviewOfAllVariantsAddsTheTimesOfEach()
+        Load()
+        MoveProcess("P1", Workplace(1, 1))
+        AddVariantWithP3()
+        ' "Summarize the Group Overview?" No
+        Dim oTimer As New Timer With {.Interval = 100}
+        AddHandler oTimer.Tick, Sub()
+                                    Dim oBox As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.GetType().Name = "MessageBoxForm")
+                                    oBox?.Controls.OfType(Of Button)().First(Function(b) b.Text.Replace("&", "") = "No").PerformClick()
+                                End Sub
+        oTimer.Start()
+        Dim oBook As HSSFWorkbook = Export(Sub() ShowGroupOverview(False), "Group overview")
+        oTimer.Dispose()
+        Assert.Equal(40.0, oBook.GetSheet("All together").GetRow(0).GetCell(1).NumericCellValue)
+    End Sub
+
     ' Tools > Excel Evaluation > Station Assignment
     <Fact>
     Public Sub StationAssignmentExportListsTheBalancedProcess()
