@@ -775,7 +775,11 @@ ErrHandler: ' Error-handling routine.
 					Dim oMatRelAll As CD_MaterialRelation
 					For	Each oMatRelAll In oMatRel.collAllMatRelsForMaterial
 						If Not ollMaterialRelation.IsItem(oMatRelAll.sOID) Then
-							strContainer = strContainer & IIf(VB.Len(strContainer) > 0, vbLf, "") & oMatRelAll.oMaterial.oContainer.sName
+							If Not (oMatRelAll.oMaterial.oContainer Is Nothing) Then
+								strContainer = strContainer & IIf(VB.Len(strContainer) > 0, vbLf, "") & oMatRelAll.oMaterial.oContainer.sName
+							Else
+								strContainer = strContainer & IIf(VB.Len(strContainer) > 0, vbLf, "")
+							End If
 							strParts = strParts & IIf(VB.Len(strParts) > 0, vbLf, "")
 							strDescription = strDescription & vbLf
 							Call ollMaterialRelation.AddReference(oMatRelAll)
