@@ -257,6 +257,23 @@ Public Class E5ModeTests
         Run("AddVariant")
     End Sub
 
+    ' Tools > Excel Evaluation > Station Assignment with the added variant: on the sheet "All together", P1's variant
+    ' weight (PV %) and its share of the workplace (%) are percentages
+    Private Shared Sub StationAssignmentOfTwoVariants()
+        AddVariant()
+        pShowStationAllocation()
+        Using oStream As New FileStream(Directory.GetFiles(Environment.GetEnvironmentVariable("temp"), "Station Assignment_*.xls").Single(), FileMode.Open)
+            Dim oRow = New NPOI.HSSF.UserModel.HSSFWorkbook(oStream).GetSheet("All together").GetRow(2)
+            Assert.Equal("Weld side frame", oRow.GetCell(7).StringCellValue)
+            Assert.Equal({"0.00%", "0.00%"}, {oRow.GetCell(10).CellStyle.GetDataFormatString(), oRow.GetCell(12).CellStyle.GetDataFormatString()})
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub StationAssignmentOfTwoVariantsShowsWeightAndShareAsPercent()
+        Run("StationAssignmentOfTwoVariants")
+    End Sub
+
     ' A new balancing (a line without stations and balancing version): Yes to automatic balancing, then the new
     ' balancing's dialogs (workplaces, body direction, Base Data, the balancing parameters) each closed by its OK or
     ' Run; the balancing ends with every process on a new station
