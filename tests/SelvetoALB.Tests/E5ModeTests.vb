@@ -310,13 +310,18 @@ Public Class E5ModeTests
     Private Const P2 As String = "$id$(0-71#0, 5)"
     Private Const WorkplaceS2W1 As String = "$id$(48)"
 
-    ' Drag P2 onto workplace 1 of station 2, then Project > Save
-    Private Shared Sub MoveAndSave()
-        StartBehindLicence()
+    ' Drag P2 onto workplace 1 of station 2
+    Private Shared Sub MoveP2()
         Dim oAction As New CD_Action
         oAction.SetData(oCBalancing, enumAction.A_PROCESSMOVE, oCDAta.colProductVariant(1).GetProcessFromRealOID(P2), oCDAta.oLine.GetWorkplaceFromRealOID(WorkplaceS2W1), -1)
         oCViewController.Modify(oAction)
-        oAction = New CD_Action
+    End Sub
+
+    ' Drag P2 onto workplace 1 of station 2, then Project > Save
+    Private Shared Sub MoveAndSave()
+        StartBehindLicence()
+        MoveP2()
+        Dim oAction As New CD_Action
         oAction.SetData(oCDAta, enumAction.A_SAVE_TO_E5)
         oCViewController.Modify(oAction)
         Assert.False(oCDAta.IsDirty)
@@ -336,6 +341,20 @@ Public Class E5ModeTests
         Dim oRelation As XElement = XElement.Load(sDb).Elements("object").Single(Function(o) o.Elements("attribute").Any(Function(a) a.Value = "proc_runningon_plant") And o.Elements("attribute").Any(Function(a) a.Value = P2))
         Assert.Contains(oRelation.Elements("attribute"), Function(a) CStr(a.@name) = "relationobjecttarget" And a.Value = WorkplaceS2W1)
         Run("LoadAfterSave", Nothing, sDb)
+    End Sub
+
+    ' A balancing with a calculation period of 90 s: Edit > Undo of a move keeps it in the status bar
+    Private Shared Sub UndoKeepsCalculationPeriod()
+        StartBehindLicence()
+        oGlobalSettings.bUndo = True
+        MoveP2()
+        oCApp.frmmain.mnuB_Undo.PerformClick()
+        Assert.Equal("1.500", oCV_Balancing.oForm.lblCalcPeriod.Text)
+    End Sub
+
+    <Fact>
+    Public Sub UndoKeepsTheCalculationPeriod()
+        Run("UndoKeepsCalculationPeriod", Sub(oDb) oDb.Elements("object").Single(Function(o) o.@id = "$id$(20)").Add(<attribute name="calculationperiod_alb" type="int">90</attribute>))
     End Sub
 
     ' View > Precedence Graph, a click on P2: P2 is selected in the graph and in the process list
