@@ -422,8 +422,9 @@ Public Class E5ModeTests
         StartBehindLicence()
         Dim colLines As New List(Of String)
         Dim oTimer As New Timer With {.Interval = 300}
+        ' the dialog's Load lists the lines behind a progress display, whose DoEvents ticks the timer: OK waits for the list
         AddHandler oTimer.Tick, Sub()
-                                    Dim oDlg As dlgProjectOpen = Application.OpenForms.OfType(Of dlgProjectOpen)().FirstOrDefault(Function(f) f.Visible)
+                                    Dim oDlg As dlgProjectOpen = Application.OpenForms.OfType(Of dlgProjectOpen)().FirstOrDefault(Function(f) f.Visible And f.lvListView.Items.Count > 0)
                                     If oDlg Is Nothing Then Return
                                     oTimer.Stop()
                                     colLines.AddRange(XmlModeTests.Texts(oDlg.lvListView))
