@@ -1,7 +1,7 @@
 // Stand-in for the ERGOPLANDOIMPLLib COM type library of the PLM database server (the business data objects,
 // the generic query, graphic data, locks and rights), shaped as its interop assembly: interfaces for the COM
 // interfaces and coclasses, enums and structs. The working classes behind them are in Database.cs,
-// DataObject.cs and GenericQuery.cs.
+// DOProjectRootClass.cs and EPGenericQueryClass.cs.
 using System;
 
 namespace ERGOPLANDOIMPLLib
