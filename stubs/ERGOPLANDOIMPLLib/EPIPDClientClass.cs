@@ -12,7 +12,7 @@ namespace EPIPDCLIENTLib
 {
     public class EPIPDClientClass : EPIPDClient
     {
-        const int REGDB_E_CLASSNOTREG = unchecked((int)0x80040154);
+        internal const int REGDB_E_CLASSNOTREG = unchecked((int)0x80040154);
 
         string user;
         string password;

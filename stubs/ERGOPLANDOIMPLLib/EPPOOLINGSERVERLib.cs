@@ -110,7 +110,7 @@ namespace EPPOOLINGSERVERLib
         {
             Type t = typeof(Database).Assembly.GetTypes().FirstOrDefault(x => x.GetCustomAttributes(typeof(ProgIdAttribute), false).Length > 0 && match(x));
             if (t == null)
-                throw Database.Error(unchecked((int)0x80040154), "Class " + what + " is not registered.");
+                throw Database.Error(EPIPDCLIENTLib.EPIPDClientClass.REGDB_E_CLASSNOTREG, "Class " + what + " is not registered.");
             return t;
         }
 
