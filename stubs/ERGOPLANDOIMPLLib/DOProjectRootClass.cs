@@ -471,7 +471,6 @@ namespace ERGOPLANDOIMPLLib
             foreach (DOProjectRootClass p in Database.Objects.Values)
                 foreach (List<DOProjectRootClass> l in p.Lists.Values)
                     l.Remove(this);
-            int o = (int)options;
             foreach (KeyValuePair<string, List<DOProjectRootClass>> l in Lists)
             {
                 string table;
@@ -481,11 +480,11 @@ namespace ERGOPLANDOIMPLLib
                     if (c.Deleted)
                         continue;
                     // relation objects of this object go with it; children only on cascade and when unused elsewhere
-                    if (relations || ((o & 2) != 0 && !Database.Objects.Values.Any(p => p.Lists.Values.Any(x => x.Contains(c)))))
+                    if (relations || ((options & EPDeleteOptions.EP_DP_CASCADE) != 0 && !Database.Objects.Values.Any(p => p.Lists.Values.Any(x => x.Contains(c)))))
                         c.Delete(options);
                 }
             }
-            if ((o & 4) != 0)
+            if ((options & EPDeleteOptions.ceDBDeleteRelationships) != 0)
                 foreach (DOProjectRootClass r in Database.Objects.Values.Where(r => r.Attributes.Values.Contains(this) && r.Attributes.ContainsKey("relationname")).ToList())
                     if (!r.Deleted)
                         r.Delete(EPDeleteOptions.ceDBDeleteNone);
