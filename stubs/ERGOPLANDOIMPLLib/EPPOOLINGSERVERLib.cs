@@ -136,7 +136,7 @@ namespace EPPOOLINGSERVERLib
 
         public IPDSERVERLib.EPLockInfo LockObject(int clientId, string objectId, string objectType, int lockMode)
         {
-            ClientSession c = Database.Client(clientId);
+            Database.Client(clientId);
             DOProjectRootClass o = Database.Find(objectId);
             if (o == null)
                 throw Database.Error(Database.E_NOTFOUND, "Object '" + objectId + "' not found.");
