@@ -275,7 +275,7 @@ Partial Public Class E5ModeTests
         Dim sDb As String = PmsDb()
         Run("PmsMoveAndSave", Nothing, sDb)
         ' one relation to the station and one to the worker, with the same pair id
-        Dim colPairs = XElement.Load(sDb).Elements("object").Where(Function(o) o.Elements("attribute").Any(Function(a) a.Value = "proc_runningon_plant") And o.Elements("attribute").Any(Function(a) CStr(a.@name) = "relationobject1" And a.Value = "$id$(0-72#0, 5)")).Select(Function(o) o.Elements("attribute").Single(Function(a) a.@name = "relationobject2").Value & " " & o.Elements("attribute").Single(Function(a) a.@name = "internalbalancingdata").Value.Split("|"c)(4)).ToList()
+        Dim colPairs = XElement.Load(sDb).Elements("object").Where(Function(o) o.Elements("attribute").Any(Function(a) a.Value = "proc_runningon_plant") And o.Elements("attribute").Any(Function(a) a.@name = "relationobject1" And a.Value = "$id$(0-72#0, 5)")).Select(Function(o) o.Elements("attribute").Single(Function(a) a.@name = "relationobject2").Value & " " & o.Elements("attribute").Single(Function(a) a.@name = "internalbalancingdata").Value.Split("|"c)(4)).ToList()
         Assert.Equal({"$id$(43)", "$id$(52)"}, colPairs.Select(Function(s) s.Split(" "c)(0)).OrderBy(Function(s) s))
         Assert.Single(colPairs.Select(Function(s) s.Split(" "c)(1)).Distinct())
         Run("PmsLoadAfterMove", Nothing, sDb)
