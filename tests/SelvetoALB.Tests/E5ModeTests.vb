@@ -59,26 +59,26 @@ Public Class E5ModeTests
         End Try
     End Sub
 
-    Private Shared Function Call_(ByVal sName As String) As Object
+    Private Shared Function CallAppMethod(ByVal sName As String) As Object
         Return GetType(C_App).GetMethod(sName, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(oCApp, Nothing)
     End Function
 
     ' C_App.InitApp: the steps before the licence checkout, then those after a successful one
     Private Shared Sub StartBehindLicence()
-        Call_("InitLanguage")
-        Call_("InitGlobalVars")
-        Call_("AnalyseCmdParameter")
+        CallAppMethod("InitLanguage")
+        CallAppMethod("InitGlobalVars")
+        CallAppMethod("AnalyseCmdParameter")
         oCApp.frmmain.Show()
         oCApp.frmmain.WindowState = FormWindowState.Maximized
         oCDataMan.Init(enumBDSSource.BDS_E5Client)
         oCV_ProcGraph.Init(oGlobalSettings.lNodeHeightProcessGraph, oGlobalSettings.lNodeWidthProcessGraph, oGlobalSettings.bShowAVONummer, oGlobalSettings.bShowAVOName)
         Assert.True(oCDataMan.oCE5_Client.LoadProjectData(True))
-        Assert.True(CBool(Call_("InitWorkplaceConfiguration")))
+        Assert.True(CBool(CallAppMethod("InitWorkplaceConfiguration")))
         Assert.True(oCDataMan.ProjectLoad())
         oCDataMan.DetectCreateResType()
         oCViewController.ResetSubmitList()
-        If oCDAta.oLine.collStations.Count = 0 Or oCDAta.IsNewBalancing() Then Assert.True(CBool(Call_("InitNewBalancing")))
-        Call_("ShowMDIChildWindows")
+        If oCDAta.oLine.collStations.Count = 0 Or oCDAta.IsNewBalancing() Then Assert.True(CBool(CallAppMethod("InitNewBalancing")))
+        CallAppMethod("ShowMDIChildWindows")
         oCViewController.ResetSubmitList()
         oCV_Balancing.AdjustViewForZoom(enumBalancing2DZoomModes.ZM_WITH_MATERIAL_AREA)
     End Sub
