@@ -45,8 +45,8 @@ Module ProgramRun
                 colMessages.Add(sText)
                 ' PROGRAMRUN_ANSWER names another button to click
                 Dim sAnswer As String = Environment.GetEnvironmentVariable("PROGRAMRUN_ANSWER") & ""
-                Dim oButton As Control = oForm.Controls.OfType(Of Button)().FirstOrDefault(Function(b) b.Text.Replace("&", "") = sAnswer)
-                If oButton Is Nothing Then oForm.AcceptButton.PerformClick() Else CType(oButton, Button).PerformClick()
+                Dim oButton As Button = oForm.Controls.OfType(Of Button)().FirstOrDefault(Function(b) b.Text.Replace("&", "") = sAnswer)
+                If oButton Is Nothing Then oForm.AcceptButton.PerformClick() Else oButton.PerformClick()
                 Return
             End If
         Next
