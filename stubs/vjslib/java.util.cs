@@ -240,7 +240,7 @@ namespace java.util
 		{
 			get
 			{
-				var l = new List<object>(map.keys0);
+				var l = new List<object>(map.keysInOrder);
 				if (kind == 1) for (int i = 0; i < l.Count; i++) l[i] = map.get(l[i]);
 				if (kind == 2) for (int i = 0; i < l.Count; i++) l[i] = new Entry(map, l[i]);
 				return l;
@@ -251,7 +251,7 @@ namespace java.util
 		public override bool remove(object o)
 		{
 			if (kind == 0) { bool had = map.containsKey(o); map.remove(o); return had; }
-			foreach (object k in map.keys0) if (NullSafe.eq(kind == 1 ? map.get(k) : new Entry(map, k), o)) { map.remove(k); return true; }
+			foreach (object k in map.keysInOrder) if (NullSafe.eq(kind == 1 ? map.get(k) : new Entry(map, k), o)) { map.remove(k); return true; }
 			return false;
 		}
 		public override void clear() => map.clear();
@@ -263,7 +263,7 @@ namespace java.util
 	{
 		private readonly Dictionary<object, object> map = new Dictionary<object, object>(new NullSafe());
 		private readonly List<object> order = new List<object>();
-		internal IEnumerable<object> keys0 => order.ConvertAll(k => k == NullSafe.NULL ? null : k);
+		internal IEnumerable<object> keysInOrder => order.ConvertAll(k => k == NullSafe.NULL ? null : k);
 		private static object wrap(object k) => k ?? NullSafe.NULL;
 		public HashMap() { }
 		public HashMap(int capacity) { }
@@ -304,7 +304,7 @@ namespace java.util
 		public Hashtable() { }
 		public Hashtable(int capacity) { }
 		internal override void check(object key, object value) { if (key == null || value == null) throw new NullPointerException(); }
-		public virtual Enumeration keys() => new ListCursor(new List<object>(keys0), null);
+		public virtual Enumeration keys() => new ListCursor(new List<object>(keysInOrder), null);
 		public virtual Enumeration elements() => new ListCursor(((MapView)values()).items, null);
 		/// <summary>Java's Hashtable.contains tests the values.</summary>
 		public virtual bool contains(object value) { if (value == null) throw new NullPointerException(); return containsValue(value); }
