@@ -141,8 +141,8 @@ namespace com.quavanex.selveto.ipdifcomimpl
                     lockInfo.lLockMode = lockInfo.lNumOfLocks = lockInfo.lProcessID = 0;
                     lockInfo.bstrObjectId = lockData.getObjectId();
                     lockInfo.bstrComputerName = lockInfo.bstrLockDate = lockInfo.bstrUserName = "";
-                    int lockModeNew = (int)lockData.getAddLockMode();
-                    int lockModeDelete = (int)lockData.getDelLockMode();
+                    int lockModeNew = lockData.getAddLockMode();
+                    int lockModeDelete = lockData.getDelLockMode();
                     int state = 0;
 				
                     Boolean lockSuccessful = true;
