@@ -459,12 +459,12 @@ namespace com.quavanex.selveto.ipdutilities
 		{
 			java.util.Hashtable parsedClassDefHT = new java.util.Hashtable();
 			int counter = 0;
-			int pos = (iClassName.IndexOf((System.String) " _ "));
+			int pos = (iClassName.IndexOf(" _ "));
 			while (pos >= 0)
 			{
 				parsedClassDefHT.put(counter.ToString(), iClassName.Substring(0, pos));
 				iClassName = iClassName.Substring(pos + " _ ".Length, iClassName.Length - (pos + " _ ".Length));
-				pos = (iClassName.IndexOf((System.String) " _ "));
+				pos = (iClassName.IndexOf(" _ "));
 				counter = counter + 1;
 			}
 			parsedClassDefHT.put(counter.ToString(), iClassName);
@@ -472,7 +472,7 @@ namespace com.quavanex.selveto.ipdutilities
 			int len = ++counter;
 			System.String[] parsedClassDef = new System.String[len];
 			for (int i = 0; i < counter; i++)
-				parsedClassDef[i] = (System.String) parsedClassDefHT.get(i.ToString()).ToString();
+				parsedClassDef[i] = parsedClassDefHT.get(i.ToString()).ToString();
 
 			return parsedClassDef;
 		}
