@@ -281,8 +281,7 @@ namespace com.quavanex.selveto.ipdutilities
 		
         	public static com.quavanex.catjsystem.catjsyreplica.ClassDef getBasicObjectClassDef(com.quavanex.selveto.pprwebbrowser.ipd.IPDReplica ioContainer, System.String replicaName)
 		{
-			com.quavanex.catjsystem.catjsyreplica.ClassDef basicObjectClassDef = getBasicObjectClassDef(ioContainer);
-			return basicObjectClassDef;
+			return getBasicObjectClassDef(ioContainer);
 		}
 
 		
