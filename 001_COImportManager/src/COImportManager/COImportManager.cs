@@ -1585,8 +1585,7 @@ namespace COImportManager
 
         public bool UnitTests()
         {
-            bool success = false;
-            return success;
+            return false;
         }
 
         public bool Dump()
