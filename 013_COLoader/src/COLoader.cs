@@ -837,8 +837,7 @@ namespace COLoader
 				return false;
 			}
 
-			bool ok = COImportManager.COImportManager.Instance.SetProjectId(projectId, true);
-			return ok;
+			return COImportManager.COImportManager.Instance.SetProjectId(projectId, true);
 		}
 		
 		/// <summary>
