@@ -1,4 +1,4 @@
-// The two helpers of IPDConfigFactoryCOM that getPCEnum2 and getPPRRelationsEnum(string, string) call, made as
+// The two helpers of IPDConfigFactoryCOM that getPCEnum2 and getPPRRelationsEnum(string, string) call, beside
 // their siblings getPCEnumInternal and getPPRRelationsEnumInternal(IPDBaseDataObject, string).
 namespace com.quavanex.selveto.ipdifcomimpl
 {

@@ -1,5 +1,5 @@
-// The session utility of the IPD web service, written from its callers (044 IPDGenericServices,
-// IPDPPRServicesImpl; 027 IPDTypeCache, IPDPPRServicesReplica, IPDObjectMetaData) over the session table of IPDNETUtils.
+// The session utility of the IPD web service, over the session table of IPDNETUtils. Used by 044
+// (IPDGenericServices, IPDPPRServicesImpl) and 027 (IPDTypeCache, IPDPPRServicesReplica, IPDObjectMetaData).
 namespace com.quavanex.selveto.ipdutilities
 {
 	using com.quavanex.catjsystem;

@@ -1,4 +1,4 @@
-// Written from its callers (027 IPDConfigurationManager and the trace fields of 027/044).
+// Used by 027 IPDConfigurationManager and the trace fields of 027/044.
 namespace com.quavanex.selveto.ipdutilities
 {
 	using com.quavanex.catjsystem;

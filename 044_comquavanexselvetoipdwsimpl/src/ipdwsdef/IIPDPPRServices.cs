@@ -1,4 +1,4 @@
-// The service interface that IPDPPRServices implements (JavaInterfaces names it), written from that class.
+// The service interface that IPDPPRServices implements (JavaInterfaces names it).
 namespace com.quavanex.selveto.ipdwsdef
 {
     [com.ms.vjsharp.cor.JavaInterface]
