@@ -119,13 +119,13 @@ namespace COImport
                 if (m_partInstances == null)
                     return 0;
 
-                Dictionary<string, EPPartInstanceProxy>.Enumerator modEnum = m_partInstances.GetEnumerator();
-                while (modEnum.MoveNext())
+                Dictionary<string, EPPartInstanceProxy>.Enumerator piEnum = m_partInstances.GetEnumerator();
+                while (piEnum.MoveNext())
                 {
-                    EPPartInstanceProxy mod = modEnum.Current.Value;
-                    if (mod != null)
+                    EPPartInstanceProxy pi = piEnum.Current.Value;
+                    if (pi != null)
                     {
-                        mod.dump(false);
+                        pi.dump(false);
                     }
                 }
                 return m_partInstances.Count;
@@ -139,13 +139,13 @@ namespace COImport
                 sLine += ") ----";
                 COLogger.Instance.Log(sLine);
 
-                Queue<string>.Enumerator midEnum = m_partInstancesToLoad.GetEnumerator();
-                while (midEnum.MoveNext())
+                Queue<string>.Enumerator piIdEnum = m_partInstancesToLoad.GetEnumerator();
+                while (piIdEnum.MoveNext())
                 {
-                    string modId = midEnum.Current;
-                    if (modId != "")
+                    string piId = piIdEnum.Current;
+                    if (piId != "")
                     {
-                        sLine = modId + " (?)";
+                        sLine = piId + " (?)";
                         COLogger.Instance.Log(sLine);
                     }
                 }
