@@ -74,11 +74,11 @@ namespace COImport
         {
             if (m_ipdObject != null)
             {
-                bool bSucess = false;
+                bool bSuccess = false;
                 try
                     {
                         m_ipdObject.SetAttributes(ref attributes);
-                        bSucess = true;
+                        bSuccess = true;
                     }
                     catch (Exception e)
                     {
@@ -91,7 +91,7 @@ namespace COImport
                             sMessage = "Exception '" + e.Message + "' occured during SetAttributes(...).";
                         COLogger.Instance.CriticalError(sMessage);
                     }
-                return bSucess;
+                return bSuccess;
             }
             else
                 return false;
