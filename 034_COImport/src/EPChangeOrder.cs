@@ -337,9 +337,7 @@ namespace COImport
                 return null;
 
             IdMatch m = new IdMatch(ccoId);
-            EPChangeOrderLink col = m_childChangeOrders.Find(m.Compare);
-
-            return col;
+            return m_childChangeOrders.Find(m.Compare);
         }
 
         public bool deleteChildChangeOrder(EPChangeOrderLink ccol)
@@ -513,9 +511,7 @@ namespace COImport
                 return null;
 
             IdMatch m = new IdMatch(piId, op);
-            EPPartInstanceLink pil = m_partInstances.Find(m.Compare);
-
-            return pil;
+            return m_partInstances.Find(m.Compare);
         }
 
         public bool usesPartInstance(string piId, EPPartInstanceLink.OperationType op)
@@ -524,9 +520,7 @@ namespace COImport
                 return false;
 
             IdMatch m = new IdMatch(piId, op);
-            bool result = m_partInstances.Exists(m.Compare);
-
-            return result;
+            return m_partInstances.Exists(m.Compare);
         }
 
         public bool deletePartInstance(EPPartInstanceLink pil)
