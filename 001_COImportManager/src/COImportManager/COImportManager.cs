@@ -33,11 +33,9 @@ namespace COImportManager
                 return false;
             }
 
-            bool res = true;
-
             COLogger.Instance.Log("COImportManager initialized.");
 
-            return res;
+            return true;
         }
 
         public void Terminate()
