@@ -520,8 +520,7 @@ namespace com.quavanex.selveto.ipdifcomimpl
         public virtual java.util.Vector updateObjectLocks
             (java.util.Vector lockdata, java.util.Vector oNewLockState)
         {
-            IPDServerCOM myIPDServer = _ipdServer;
-            return myIPDServer.updateObjectLocks(getClientID(), lockdata, oNewLockState);
+            return _ipdServer.updateObjectLocks(getClientID(), lockdata, oNewLockState);
         }
 
         /// 	<summary> * nextValidElem(java.util.StringTokenizer)
