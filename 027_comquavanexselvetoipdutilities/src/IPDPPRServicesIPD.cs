@@ -241,8 +241,7 @@ namespace com.quavanex.selveto.ipdutilities
 		//@throws PPRIPDCOMException
 		private static string getAttributebasedBitmap(IPDConnector ipdConnector, IPDBaseDataObject obj)
 		{
-			string result = ""; //$NON-NLS-1$
-			return result;
+			return ""; //$NON-NLS-1$
 		}
 		
 		//@throws PPRIPDException
