@@ -123,8 +123,7 @@ namespace PPRLoaderNameSpace
 
                 } else if (importType.Equals("Usage"))
                 {
-                    string msg = "Please use LCALoader/VPMLoader directly to retrieve usage information.\n";
-                    Console.Write(msg);
+                    Console.Write("Please use LCALoader/VPMLoader directly to retrieve usage information.\n");
 
                     exitCode = 0;
                 } else if (xmlFile.Equals(""))
@@ -146,8 +145,7 @@ namespace PPRLoaderNameSpace
             }
             else
             {
-                string str = "Exiting.\n";
-                Console.Write(str);
+                Console.Write("Exiting.\n");
                 exitCode = 1;
             }
             return exitCode;
