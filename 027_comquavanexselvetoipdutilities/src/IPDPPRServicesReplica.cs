@@ -317,11 +317,11 @@ namespace com.quavanex.selveto.ipdutilities
 			System.String prevChildrenType = "";
 			while (childrenEnum.hasMoreElements())
 			{
-				com.quavanex.selveto.ipdif.IPDBaseDataObject tempBDO = (com.quavanex.selveto.ipdif.IPDBaseDataObject) childrenEnum.nextElement();
-				if (tempBDO != null)
+				com.quavanex.selveto.ipdif.IPDBaseDataObject child = (com.quavanex.selveto.ipdif.IPDBaseDataObject) childrenEnum.nextElement();
+				if (child != null)
 				{
-					System.String typeName = tempBDO.getTypeName();
-					addBasicObjectInstanceToClassDef(ipdConnector, ioContainer, aBasicObjectClassDef, tempBDO);
+					System.String typeName = child.getTypeName();
+					addBasicObjectInstanceToClassDef(ipdConnector, ioContainer, aBasicObjectClassDef, child);
 					// This tracks whether all children share one type. The first type seen is
 					// kept. When a different type turns up, the value is cleared and tracking
 					// stops, so the class name gets an empty type part. Because modifyClassName
@@ -351,11 +351,11 @@ namespace com.quavanex.selveto.ipdutilities
 			System.String prevParentType = "";
 			while (parentsEnum.hasMoreElements())
 			{
-				com.quavanex.selveto.ipdif.IPDBaseDataObject tempBDO = (com.quavanex.selveto.ipdif.IPDBaseDataObject) parentsEnum.nextElement();
-				if (tempBDO != null)
+				com.quavanex.selveto.ipdif.IPDBaseDataObject parent = (com.quavanex.selveto.ipdif.IPDBaseDataObject) parentsEnum.nextElement();
+				if (parent != null)
 				{
-					addBasicObjectInstanceToClassDef(ipdConnector, ioContainer, aBasicObjectClassDef, tempBDO);
-					System.String typeName = tempBDO.getTypeName();
+					addBasicObjectInstanceToClassDef(ipdConnector, ioContainer, aBasicObjectClassDef, parent);
+					System.String typeName = parent.getTypeName();
 					// Same single-type tracking as for children. A mixed set of parents leaves the
 					// type part of the class name unchanged.
 					if (isFirstIter)
