@@ -88,9 +88,9 @@ namespace GeometryLibrary
             if (d != 0) //if d is zero, lines are paralell and there is no unique intersection
             {
                 double dotp = dotProduct(normal2, ap);
-                double dot1 = -(dotp / d);
+                double fraction = -(dotp / d);
 
-                result = new LineIntersectionType(dot1);
+                result = new LineIntersectionType(fraction);
             }
 
             return result;
@@ -141,18 +141,18 @@ namespace GeometryLibrary
                     // upper bound and entering raises the lower bound.
                     if (dotp > 0)
                     {
-                        double tmp = intersectionType.getFractionalPosition();
-                        if (tmp < lowestClipFraction)
+                        double fraction = intersectionType.getFractionalPosition();
+                        if (fraction < lowestClipFraction)
                         {
-                            lowestClipFraction = tmp;
+                            lowestClipFraction = fraction;
                         }
                     }
                     else if (dotp < 0)
                     {
-                        double tmp = intersectionType.getFractionalPosition();
-                        if (tmp > highestClipFraction)
+                        double fraction = intersectionType.getFractionalPosition();
+                        if (fraction > highestClipFraction)
                         {
-                            highestClipFraction = tmp;
+                            highestClipFraction = fraction;
                         }
                     }
                     else if (isLeft(polygonEdge, segment.Origin))
