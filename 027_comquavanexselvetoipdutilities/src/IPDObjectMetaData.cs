@@ -170,7 +170,7 @@ namespace com.quavanex.selveto.ipdutilities
 		/// <returns> The class name of a replica instance. </returns>
 		public virtual string getType()
 		{
-			return ((Element)_instance.getClassDef()).getName();
+			return _instance.getClassDef().getName();
 		}
 		
 		/// <returns> Whether an instance is marked as "delete" in an updatereplay. </returns>
@@ -205,7 +205,7 @@ namespace com.quavanex.selveto.ipdutilities
         /// <returns> Whether an instance is a startpoint aka startobject. </returns>
         public virtual bool isStartPoint()
         {
-            string Type = ((Element)_instance.getClassDef()).getName();
+            string Type = _instance.getClassDef().getName();
             return StringImpl.equals(Type, "startobjects");
         }
 
@@ -253,7 +253,7 @@ namespace com.quavanex.selveto.ipdutilities
                             {
                                 // A missing relationship attribute on one instance is logged and
                                 // skipped so the remaining attributes are still collected.
-                                addInstances(vec, ((Element)attrib).getName(), fillin_child_ids);
+                                addInstances(vec, attrib.getName(), fillin_child_ids);
                             }
                             catch (PPRReplicaAttributeNotFoundException ignore)
                             {

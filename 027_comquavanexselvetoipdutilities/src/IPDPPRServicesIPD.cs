@@ -296,7 +296,7 @@ namespace com.quavanex.selveto.ipdutilities
 			// replica needs no preparation.
 			if (def_error == null)
 				def_error = ioResult.createClassDef("error");
-			if (!ioResult.hasAttribute(((Element) def_error).getName(), "errorstate"))
+			if (!ioResult.hasAttribute(def_error.getName(), "errorstate"))
 				ioResult.createAttribute("error", "errorstate", AttributeType.Integer);
 			IPDInstance errorInst = ioResult.createIPDInstance("error", iInstanceID);
 			try
