@@ -219,7 +219,7 @@ namespace com.quavanex.selveto.ipdwsimpl {
             // If the same object is already in the result and this relation attribute is already
             // filled, the value is copied instead of expanded again. This keeps an object that is
             // reached twice from being queried and added twice.
-            if (existing != null && ioResult.hasAttribute(((com.quavanex.catjsystem.catjsyreplica.Element)existing.getClassDef()).getName(), iRelattribute) && ioResult.getValue(existing, iRelattribute) != null) {
+            if (existing != null && ioResult.hasAttribute(existing.getClassDef().getName(), iRelattribute) && ioResult.getValue(existing, iRelattribute) != null) {
                 com.quavanex.selveto.ipdutilities.IPDPPRServicesReplica.copyValue(ioResult, existing, iStartObjectInstance, iRelattribute);
                 return status;
             } else {
@@ -267,7 +267,7 @@ namespace com.quavanex.selveto.ipdwsimpl {
                                 // Children of these classes are shown in their own explorer view.
                                 // The view name is appended to their id so that a later expansion
                                 // of that child finds it in the first token after "@".
-                                if (com.ms.vjsharp.lang.StringImpl.equals(((com.quavanex.catjsystem.catjsyreplica.Element)childInstance.getClassDef()).getName(), "ergoplantypeset")) childViewName = "ergoexplorer-pts"; else if (com.ms.vjsharp.lang.StringImpl.equals(((com.quavanex.catjsystem.catjsyreplica.Element)childInstance.getClassDef()).getName(), "systemelementsroot")) childViewName = "ergoexplorer-library"; else if (com.ms.vjsharp.lang.StringImpl.equals(((com.quavanex.catjsystem.catjsyreplica.Element)childInstance.getClassDef()).getName(), "ergoplantypeset_wsc")) childViewName = "ergoexplorer-wscpts"; else if (com.ms.vjsharp.lang.StringImpl.equals(((com.quavanex.catjsystem.catjsyreplica.Element)childInstance.getClassDef()).getName(), "ergoplantypewsc")) childViewName = "ergoexplorer-library";
+                                if (com.ms.vjsharp.lang.StringImpl.equals(childInstance.getClassDef().getName(), "ergoplantypeset")) childViewName = "ergoexplorer-pts"; else if (com.ms.vjsharp.lang.StringImpl.equals(childInstance.getClassDef().getName(), "systemelementsroot")) childViewName = "ergoexplorer-library"; else if (com.ms.vjsharp.lang.StringImpl.equals(childInstance.getClassDef().getName(), "ergoplantypeset_wsc")) childViewName = "ergoexplorer-wscpts"; else if (com.ms.vjsharp.lang.StringImpl.equals(childInstance.getClassDef().getName(), "ergoplantypewsc")) childViewName = "ergoexplorer-library";
                                 com.quavanex.selveto.ipdutilities.IPDPPRServicesReplica.addRelatedObject(ipdConnector, childObject, childInstance, iDirection, selparser, ioResult, oAllChildrenObjInsts, oAllChildrenObjBDOs);
                                 oAllChildren.addElement(childInstance);
                                 // The suffix is added only when a view is known and the id does
@@ -530,7 +530,7 @@ namespace com.quavanex.selveto.ipdwsimpl {
             while (elements.hasMoreElements()) {
                 com.quavanex.selveto.ipdif.IPDBaseDataObject startObject = (com.quavanex.selveto.ipdif.IPDBaseDataObject)elements.nextElement();
                 com.quavanex.selveto.pprwebbrowser.ipd.IPDInstance startInstance = null;
-                if (startObject != null) startInstance = com.quavanex.selveto.ipdutilities.IPDPPRServicesReplica.getProperties(ipdConnector, ioResult, startObject, startClassDef); else startInstance = ioResult.createIPDInstance(((com.quavanex.catjsystem.catjsyreplica.Element)startClassDef).getName(), com.ms.vjsharp.lang.StringImpl.createString(iStartObjectIdentifier.getIdentifier()));
+                if (startObject != null) startInstance = com.quavanex.selveto.ipdutilities.IPDPPRServicesReplica.getProperties(ipdConnector, ioResult, startObject, startClassDef); else startInstance = ioResult.createIPDInstance(startClassDef.getName(), com.ms.vjsharp.lang.StringImpl.createString(iStartObjectIdentifier.getIdentifier()));
                 // The instance gets exactly the identifier the client sent, so the client can
                 // match it even for folder and VPM ids.
                 ioResult.setID(startInstance, com.ms.vjsharp.lang.StringImpl.createString(iStartObjectIdentifier.getIdentifier()));
@@ -547,7 +547,7 @@ namespace com.quavanex.selveto.ipdwsimpl {
         /// attribute.
         /// </summary>
         public static void adaptUserToLCA(com.quavanex.selveto.ipdif.IPDConnector ipdConnector, com.quavanex.selveto.pprwebbrowser.ipd.IPDReplica ioContainer, com.quavanex.selveto.pprwebbrowser.ipd.IPDInstance ioInst, string iAttribute) {
-            if (ioContainer.hasAttribute(((com.quavanex.catjsystem.catjsyreplica.Element)ioInst.getClassDef()).getName(), iAttribute)) ioContainer.setValue(ioInst, iAttribute, ipdConnector.getLcaUserName((string)ioContainer.getValue(ioInst, iAttribute)));
+            if (ioContainer.hasAttribute(ioInst.getClassDef().getName(), iAttribute)) ioContainer.setValue(ioInst, iAttribute, ipdConnector.getLcaUserName((string)ioContainer.getValue(ioInst, iAttribute)));
         }
 
         /// <summary>
@@ -637,7 +637,7 @@ namespace com.quavanex.selveto.ipdwsimpl {
                 java.util.Enumeration names = childListNames.elements();
                 while (names.hasMoreElements()) {
                     string name = (string)names.nextElement();
-                    oResult.createAttribute(((com.quavanex.catjsystem.catjsyreplica.Element)typeClassDef).getName(), new java.lang.StringBuffer().append("relation_").append(name).ToString(), com.quavanex.catjsystem.catjsyreplica.AttributeType.String);
+                    oResult.createAttribute(typeClassDef.getName(), new java.lang.StringBuffer().append("relation_").append(name).ToString(), com.quavanex.catjsystem.catjsyreplica.AttributeType.String);
                 }
             } else if (iModeClause.getClause() != null && com.ms.vjsharp.lang.StringImpl.equals(iModeClause.getClause(), "RELATIONS")) com.quavanex.selveto.ipdutilities.IPDPPRServicesReplica.createRelationStructure(ipdConnector, com.ms.vjsharp.lang.StringImpl.createString(iType.getID()), oResult); else {
                 string typeName = com.ms.vjsharp.lang.StringImpl.createString(iType.getID());
@@ -690,7 +690,7 @@ namespace com.quavanex.selveto.ipdwsimpl {
                             if (com.quavanex.selveto.ipdutilities.Utilities.getAttributeBoolean(attribute.getProperty(28))) include = false;
                         } else if (com.ms.vjsharp.lang.StringImpl.equals(mode.getClause(), "QUERY") || com.ms.vjsharp.lang.StringImpl.equals(mode.getClause(), "EASY QUERY")) if (!com.quavanex.selveto.ipdutilities.Utilities.getAttributeBoolean(attribute.getProperty(9))) include = false;
                         if (include) {
-                            com.quavanex.selveto.pprwebbrowser.ipd.IPDInstance attrPropInstance = replica.createIPDInstance(((com.quavanex.catjsystem.catjsyreplica.Element)attrPropClassDef).getName(), attribute.getProperty(17).ToString());
+                            com.quavanex.selveto.pprwebbrowser.ipd.IPDInstance attrPropInstance = replica.createIPDInstance(attrPropClassDef.getName(), attribute.getProperty(17).ToString());
                             com.quavanex.selveto.ipdutilities.IPDPPRServicesReplica.fillAttrPropInstance(replica, attribute, attrPropInstance);
                         }
                     }
@@ -712,13 +712,13 @@ namespace com.quavanex.selveto.ipdwsimpl {
                 if (com.ms.vjsharp.lang.StringImpl.equals(mode.getClause(), "CREATE") || com.ms.vjsharp.lang.StringImpl.equals(mode.getClause(), "MODIFY")) {
                     if (com.quavanex.selveto.ipdutilities.Utilities.getAttributeBoolean(attribute.getProperty(28))) {
                         try {
-                            ioContainer.removeAttribute(((com.quavanex.catjsystem.catjsyreplica.Element)classdef).getName(), com.quavanex.selveto.ipdutilities.Utilities.getAttributeString(attribute.getProperty(0)));
+                            ioContainer.removeAttribute(classdef.getName(), com.quavanex.selveto.ipdutilities.Utilities.getAttributeString(attribute.getProperty(0)));
                         } catch (com.quavanex.selveto.pprwebbrowser.exception.PPRReplicaAttributeNotFoundException) {
                         }
                     }
                 } else if (com.ms.vjsharp.lang.StringImpl.equals(mode.getClause(), "QUERY") || com.ms.vjsharp.lang.StringImpl.equals(mode.getClause(), "EASY QUERY")) if (!com.quavanex.selveto.ipdutilities.Utilities.getAttributeBoolean(attribute.getProperty(9))) {
                     try {
-                        ioContainer.removeAttribute(((com.quavanex.catjsystem.catjsyreplica.Element)classdef).getName(), com.quavanex.selveto.ipdutilities.Utilities.getAttributeString(attribute.getProperty(0)));
+                        ioContainer.removeAttribute(classdef.getName(), com.quavanex.selveto.ipdutilities.Utilities.getAttributeString(attribute.getProperty(0)));
                     } catch (com.quavanex.selveto.pprwebbrowser.exception.PPRReplicaAttributeNotFoundException) {
                     }
                 }
@@ -730,14 +730,14 @@ namespace com.quavanex.selveto.ipdwsimpl {
         /// the class, converted to that attribute's type.
         /// </summary>
         public static void addDefaultInstance(com.quavanex.selveto.ipdif.IPDConnector connector, com.quavanex.selveto.pprwebbrowser.ipd.IPDReplica ioContainer, string typeName, com.quavanex.pprgenericws.ModeClause mode, com.quavanex.catjsystem.catjsyreplica.ClassDef classdef) {
-            com.quavanex.selveto.pprwebbrowser.ipd.IPDInstance defaults = ioContainer.createIPDInstance(((com.quavanex.catjsystem.catjsyreplica.Element)classdef).getName(), "DefaultSettings");
+            com.quavanex.selveto.pprwebbrowser.ipd.IPDInstance defaults = ioContainer.createIPDInstance(classdef.getName(), "DefaultSettings");
             com.quavanex.selveto.ipdif.IPDType type = com.quavanex.selveto.ipdutilities.IPDPPRServicesUtil.getConfigManager().getType(connector, typeName);
             java.util.Enumeration attributes = type.getAttributeEnum();
             while (attributes.hasMoreElements()) {
                 com.quavanex.selveto.ipdif.IPDAttribute attribute = (com.quavanex.selveto.ipdif.IPDAttribute)attributes.nextElement();
                 string attributeName = com.quavanex.selveto.ipdutilities.Utilities.getAttributeString(attribute.getProperty(0));
-                if (ioContainer.hasAttribute(((com.quavanex.catjsystem.catjsyreplica.Element)classdef).getName(), attributeName)) {
-                    com.quavanex.catjsystem.catjsyreplica.AttributeDef attributeDef = ioContainer.getAttribute(((com.quavanex.catjsystem.catjsyreplica.Element)classdef).getName(), attributeName);
+                if (ioContainer.hasAttribute(classdef.getName(), attributeName)) {
+                    com.quavanex.catjsystem.catjsyreplica.AttributeDef attributeDef = ioContainer.getAttribute(classdef.getName(), attributeName);
                     ioContainer.setValue(defaults, attributeName, com.quavanex.selveto.ipdutilities.Utilities.instVal(attributeDef, attribute.getProperty(4)));
                 }
             }
@@ -791,7 +791,7 @@ namespace com.quavanex.selveto.ipdwsimpl {
             oStreamedDocument.setValue(new com.quavanex.catjsystem.catjsyreplica.Replica("GET_DOCUMENTSTREAM1"));
             com.quavanex.selveto.pprwebbrowser.ipd.IPDReplica replica = new com.quavanex.selveto.pprwebbrowser.ipd.IPDReplica(oStreamedDocument.getValue());
             com.quavanex.catjsystem.catjsyreplica.ClassDef streamClassDef = replica.createClassDef("Stream");
-            replica.createAttribute(((com.quavanex.catjsystem.catjsyreplica.Element)streamClassDef).getName(), "Datas", com.quavanex.catjsystem.catjsyreplica.AttributeType.Binary);
+            replica.createAttribute(streamClassDef.getName(), "Datas", com.quavanex.catjsystem.catjsyreplica.AttributeType.Binary);
             com.quavanex.selveto.ipdif.IPDBaseDataObject bdo = ipdConnector.findBdoById(iObjectIdentifier);
             string filePath = "";
             string extension = "";
@@ -910,7 +910,7 @@ namespace com.quavanex.selveto.ipdwsimpl {
                             if ((object)com.quavanex.catjsystem.catjsyreplica.AttributeType.Relationship.getName() == (object)attribute.getAttributeType().getName()) {
                                 try {
                                     hasRelations = true;
-                                    object value = metaData.getInstance().getValue(((com.quavanex.catjsystem.catjsyreplica.Element)attribute).getName());
+                                    object value = metaData.getInstance().getValue(attribute.getName());
                                     if (value != null && value is com.quavanex.selveto.pprwebbrowser.ipd.IPDInstance[]) hasRelatedInstances = true;
                                 } catch (com.quavanex.selveto.pprwebbrowser.exception.PPRReplicaAttributeNotFoundException) {
                                 }
@@ -1016,7 +1016,7 @@ namespace com.quavanex.selveto.ipdwsimpl {
                     bool removeAll = false;
                     for (int index = 0; index < children.size(); index++) {
                         com.quavanex.selveto.pprwebbrowser.ipd.IPDInstance child = (com.quavanex.selveto.pprwebbrowser.ipd.IPDInstance)children.elementAt(index);
-                        if (com.ms.vjsharp.lang.StringImpl.equals(((com.quavanex.catjsystem.catjsyreplica.Element)child.getClassDef()).getName(), "modstatement")) {
+                        if (com.ms.vjsharp.lang.StringImpl.equals(child.getClassDef().getName(), "modstatement")) {
                             removeAll = true;
                             break;
                         }
