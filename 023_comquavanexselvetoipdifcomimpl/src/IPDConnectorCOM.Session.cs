@@ -113,7 +113,7 @@ namespace com.quavanex.selveto.ipdifcomimpl
 					attribute = attribute.Substring(dot + 1);
 				}
 				object criterion = compiledQuery.containsKey(value) ? compiledQuery.get(value) : (value.Equals("NULL", StringComparison.OrdinalIgnoreCase) ? null : value);
-				query.setSearchAttribute(attribute, numOperator(op), criterion, 0);
+				query.setSearchAttribute(attribute, numOperator(op), criterion, IPDQuery_Fields.SC_NoCatenation);
 				catenation = 0;
 				hasCondition = true;
 			}

@@ -325,7 +325,7 @@ namespace com.quavanex.selveto.ipdifcomimpl
                 query.setSearchTable("relationship_nodes");
                 // Searches for every relationship node that points at the child; the source of
                 // each node is a parent.
-                query.setSearchAttribute("relationobjecttarget", 1, iChild, 0);
+                query.setSearchAttribute("relationobjecttarget", IPDQuery_Fields.SO_Equal, iChild, IPDQuery_Fields.SC_NoCatenation);
                 java.util.Enumeration nodes = query.getSearchResult();
 
                 if (nodes.hasMoreElements())
@@ -382,7 +382,7 @@ namespace com.quavanex.selveto.ipdifcomimpl
             com.quavanex.selveto.ipdif.IPDQuery query = this.getNewQuery();
             query.resetSearch(0);
             query.setSearchTable("singleuser");
-            query.setSearchAttribute("nameshort", 1, iIPDUsername, 0);
+            query.setSearchAttribute("nameshort", IPDQuery_Fields.SO_Equal, iIPDUsername, IPDQuery_Fields.SC_NoCatenation);
             java.util.Enumeration users = query.getSearchResult();
             // Exactly one user has to match. No match and more than one match both throw, so the
             // caller never gets an ambiguous user ID.
@@ -439,7 +439,7 @@ namespace com.quavanex.selveto.ipdifcomimpl
 			query.setSearchTable("ergocompbase");
 			// The VPM ID is upper-cased before the search, so callers may pass it in any case.
 			// Operator 9 is passed to setSearchAttribute as it stands.
-			query.setSearchAttribute("lcaoid", 9, vpmId.ToUpper(), 0);
+			query.setSearchAttribute("lcaoid", IPDQuery_Fields.SO_Equal | IPDQuery_Fields.SO_CaseSensitive, vpmId.ToUpper(), IPDQuery_Fields.SC_NoCatenation);
 			return query.getSearchResult();
         }
 
@@ -453,7 +453,7 @@ namespace com.quavanex.selveto.ipdifcomimpl
 			string instanceId = vpmId.Substring("+".Length).ToLower();
 			query.resetSearch(0);
 			query.setSearchTable("ergocompbase");
-			query.setSearchAttribute("vpm_instanceid1", 9, instanceId, 0);
+			query.setSearchAttribute("vpm_instanceid1", IPDQuery_Fields.SO_Equal | IPDQuery_Fields.SO_CaseSensitive, instanceId, IPDQuery_Fields.SC_NoCatenation);
 			return query.getSearchResult();
         }
 
@@ -504,7 +504,7 @@ namespace com.quavanex.selveto.ipdifcomimpl
             // Calls that overlap on the same connector will interfere with each other.
             _query.resetSearch(0);
             _query.setSearchTable("changeorder");
-            _query.setSearchAttribute("lcaactionid", 1, ActionId, 0);
+            _query.setSearchAttribute("lcaactionid", IPDQuery_Fields.SO_Equal, ActionId, IPDQuery_Fields.SC_NoCatenation);
             java.util.Enumeration objEnum = _query.getSearchResult();
             if (objEnum.hasMoreElements())
             {
@@ -567,17 +567,17 @@ namespace com.quavanex.selveto.ipdifcomimpl
                 // Comparison operators map to the numbers 1 to 6. An unknown operator or null
                 // gives 0.
                 if (elem.Equals("="))
-                    result=1;
+                    result=IPDQuery_Fields.SO_Equal;
                 else if (elem.Equals("!="))
-                    result=2;
+                    result=IPDQuery_Fields.SO_NotEqual;
                 else if (elem.Equals("<"))
-                    result=3;
+                    result=IPDQuery_Fields.SO_LessThan;
                 else if (elem.Equals("<="))
-                    result=4;
+                    result=IPDQuery_Fields.SO_LessThanOrEqual;
                 else if (elem.Equals(">"))
-                    result=5;
+                    result=IPDQuery_Fields.SO_GreaterThan;
                 else if (elem.Equals(">="))
-                    result=6;
+                    result=IPDQuery_Fields.SO_GreaterThanOrEqual;
             }
             else
                 result=0;
@@ -603,15 +603,15 @@ namespace com.quavanex.selveto.ipdifcomimpl
                 // AND and OR are 1 and 2, the brackets are 4 and 8, and XOR is 16. Unknown text or
                 // null gives 0.
                 if (elem.Equals("AND"))
-                    result=1;
+                    result=IPDQuery_Fields.SC_And;
                 else if (elem.Equals("OR"))
-                    result=2;
+                    result=IPDQuery_Fields.SC_Or;
                 else if (elem.Equals("("))
-                    result=4;
+                    result=IPDQuery_Fields.SC_OpenBracket;
                 else if (elem.Equals(")"))
-                    result=8;
+                    result=IPDQuery_Fields.SC_CloseBracket;
                 else if (elem.Equals("XOR"))
-                    result=16;
+                    result=IPDQuery_Fields.SC_ExclusiveOr;
             }
             else
                 result=0;

@@ -430,11 +430,11 @@ namespace com.quavanex.selveto.ipdutilities
                 subQuery.setSearchTable("ergoplantype");
                 // Finds the master plan type with the parent's name, then the plan type of the
                 // current project derived from it, to get the project's configtypename.
-                subQuery.setSearchAttribute("name", 1, PType, 1);
-                subQuery.setSearchAttribute("master", 1, null, 0);
+                subQuery.setSearchAttribute("name", IPDQuery_Fields.SO_Equal, PType, IPDQuery_Fields.SC_And);
+                subQuery.setSearchAttribute("master", IPDQuery_Fields.SO_Equal, null, IPDQuery_Fields.SC_NoCatenation);
                 query.setSearchTable("ergoplantype");
-                query.setSubQuery("master", 1, subQuery, 1);
-                query.setSearchAttribute("ergoproject", 1, _project, 0);
+                query.setSubQuery("master", IPDQuery_Fields.SO_Equal, subQuery, IPDQuery_Fields.SC_And);
+                query.setSearchAttribute("ergoproject", IPDQuery_Fields.SO_Equal, _project, IPDQuery_Fields.SC_NoCatenation);
                 java.util.Enumeration result = query.getSearchResult();
                 // Without a matching project plan type the parent type name itself is used as the
                 // configuration type.

@@ -330,7 +330,7 @@ namespace com.quavanex.selveto.ipdwsimpl {
                     com.quavanex.selveto.ipdif.IPDQuery query = ipdConnector.getNewQuery();
                     query.resetSearch(0);
                     query.setSearchTable("ergocompprocessdefault");
-                    if (com.ms.vjsharp.lang.StringImpl.equals(iRelation, "changeorderbegin")) query.setSearchAttribute("changeorderbegin", 1, iStartObjectBDO, 0); else query.setSearchAttribute("changeorderend", 1, iStartObjectBDO, 0);
+                    if (com.ms.vjsharp.lang.StringImpl.equals(iRelation, "changeorderbegin")) query.setSearchAttribute("changeorderbegin", com.quavanex.selveto.ipdif.IPDQuery_Fields.SO_Equal, iStartObjectBDO, com.quavanex.selveto.ipdif.IPDQuery_Fields.SC_NoCatenation); else query.setSearchAttribute("changeorderend", com.quavanex.selveto.ipdif.IPDQuery_Fields.SO_Equal, iStartObjectBDO, com.quavanex.selveto.ipdif.IPDQuery_Fields.SC_NoCatenation);
                     java.util.Enumeration processes = query.getSearchResult();
                     processes = filterForProject(processes, selparser);
                     // Only the first matching process is used, even if the query returns more.
@@ -357,10 +357,10 @@ namespace com.quavanex.selveto.ipdwsimpl {
                     com.quavanex.selveto.ipdif.IPDQuery relationshipQuery = ipdConnector.getNewQuery();
                     relationshipQuery.resetSearch(0);
                     relationshipQuery.setSearchTable("relationship");
-                    relationshipQuery.setSearchAttribute("relationobjectsource", 1, internalId, 0);
-                    relationshipQuery.setSearchCatenation(2);
-                    relationshipQuery.setSearchAttribute("relationobjecttarget", 1, internalId, 0);
-                    consumedQuery.setSubQuery("relationobjecttarget", 1, relationshipQuery, 0);
+                    relationshipQuery.setSearchAttribute("relationobjectsource", com.quavanex.selveto.ipdif.IPDQuery_Fields.SO_Equal, internalId, com.quavanex.selveto.ipdif.IPDQuery_Fields.SC_NoCatenation);
+                    relationshipQuery.setSearchCatenation(com.quavanex.selveto.ipdif.IPDQuery_Fields.SC_Or);
+                    relationshipQuery.setSearchAttribute("relationobjecttarget", com.quavanex.selveto.ipdif.IPDQuery_Fields.SO_Equal, internalId, com.quavanex.selveto.ipdif.IPDQuery_Fields.SC_NoCatenation);
+                    consumedQuery.setSubQuery("relationobjecttarget", com.quavanex.selveto.ipdif.IPDQuery_Fields.SO_Equal, relationshipQuery, com.quavanex.selveto.ipdif.IPDQuery_Fields.SC_NoCatenation);
                     java.util.Enumeration consumedRelations = consumedQuery.getSearchResult();
                     consumedRelations = filterForProject(consumedRelations, selparser);
                     // Only the first consumed relation is followed. The action proxy is added to
@@ -758,7 +758,7 @@ namespace com.quavanex.selveto.ipdwsimpl {
                         query.resetSearch(0);
                         query.setSearchTable("ergoplantype");
                         com.quavanex.selveto.ipdif.IPDBaseDataObject project = ipdConnector.findBdoById(com.ms.vjsharp.lang.StringImpl.createString(iPackages[index].getID()));
-                        query.setSearchAttribute("ergoproject", 1, project, 0);
+                        query.setSearchAttribute("ergoproject", com.quavanex.selveto.ipdif.IPDQuery_Fields.SO_Equal, project, com.quavanex.selveto.ipdif.IPDQuery_Fields.SC_NoCatenation);
                         java.util.Enumeration plantypes = query.getSearchResult();
                         addClassIDs(ipdConnector, plantypes, com.ms.vjsharp.lang.StringImpl.createString(iPackages[index].getID()), true, classIDs);
                     }
