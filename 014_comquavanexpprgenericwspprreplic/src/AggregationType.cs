@@ -40,7 +40,7 @@ namespace com.quavanex.pprgenericws.pprreplica
             string xsdName = getXsdType();
             // Rejects a name that is empty, or that changes under XML value encoding, so it can be
             // written into schema text as is.
-            if (xsdName == null || xsdName.Length == 0 || (bool)!StringImpl.equals(Util.encodeValue(xsdName), xsdName))
+            if (xsdName == null || xsdName.Length == 0 || !StringImpl.equals(Util.encodeValue(xsdName), xsdName))
                 throw new java.lang.RuntimeException("AggregationType error: " + xsdName + " is invalid");
 
             // XSD names must be unique; a second instance with the same name fails static
@@ -67,7 +67,7 @@ namespace com.quavanex.pprgenericws.pprreplica
             for (java.util.Enumeration e = registeredAggregationTypes.elements(); e.hasMoreElements(); )
             {
                 AggregationType a = (AggregationType)e.nextElement();
-                if ((bool)StringImpl.equals(a.getXsdType(), xsd))
+                if (StringImpl.equals(a.getXsdType(), xsd))
                     return a;
             }
 

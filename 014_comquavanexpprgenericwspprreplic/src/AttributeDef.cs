@@ -595,7 +595,7 @@ namespace com.quavanex.pprgenericws.pprreplica
                 return false;
             // A null name on this side with a null on the other passes; a non-null name compares
             // by string value.
-            if (this._attributeName != null && (bool)!StringImpl.equals(this._attributeName, attribute._attributeName))
+            if (this._attributeName != null && !StringImpl.equals(this._attributeName, attribute._attributeName))
                 return false;
             if (this._attributeType != attribute._attributeType)
                 return false;
@@ -603,10 +603,10 @@ namespace com.quavanex.pprgenericws.pprreplica
                 return false;
             if (this._accessMode != attribute._accessMode)
                 return false;
-            if ((bool)(this.isMandatory() != attribute.isMandatory()))
+            if (this.isMandatory() != attribute.isMandatory())
                 return false;
             // An unset uniqueness counts as false, so unset and explicit false compare equal.
-            if ((bool)(this.isUnique() != attribute.isUnique()))
+            if (this.isUnique() != attribute.isUnique())
                 return false;
             if (this._length != attribute._length)
                 return false;
@@ -630,7 +630,7 @@ namespace com.quavanex.pprgenericws.pprreplica
             // set to Shared.
             if (this._aggregationType != attribute._aggregationType)
                 return false;
-            if ((bool)(this.isMultiValuated() != attribute.isMultiValuated()))
+            if (this.isMultiValuated() != attribute.isMultiValuated())
                 return false;
 
             // _target could be null or not.
@@ -646,7 +646,7 @@ namespace com.quavanex.pprgenericws.pprreplica
                     return false;
                 for (int i = 0; i < _targets.Length; i++)
                 {
-                    if ((bool)!StringImpl.equals(_targets[i], attribute._targets[i]))
+                    if (!StringImpl.equals(_targets[i], attribute._targets[i]))
                         return false;
                 }
             }
