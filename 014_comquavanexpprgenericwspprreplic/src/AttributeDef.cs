@@ -463,16 +463,16 @@ namespace com.quavanex.pprgenericws.pprreplica
             stream.writeByte((this._accessMode != null) ? AccessMode.indexOf(_accessMode) : -1);
             // Aggregation code: 0 none, 1 Composition, 2 Shared.
             if (_aggregationType != null)
-                stream.writeByte((int)((_aggregationType == AggregationType.Composition) ? (int)1 : (int)2));
+                stream.writeByte((_aggregationType == AggregationType.Composition) ? 1 : 2);
             else
-                stream.writeByte((int)0);
+                stream.writeByte(0);
             stream.writeBoolean(_isMandatory);
             stream.writeInt(_length);
             stream.writeObject(_uuid != null ? _uuid.getUuid() : null);
             stream.writeObject(this._classDef);
             stream.writeBoolean(_isMultivaluated);
-            stream.writeObject((System.Object[])_targets);
-            stream.writeObject((System.Object[])_targetRefs);
+            stream.writeObject(_targets);
+            stream.writeObject(_targetRefs);
             stream.writeBoolean(_lock);
             stream.writeObject(_CAAComment);
             stream.writeObject(_isUnique);
