@@ -33,7 +33,7 @@ namespace com.quavanex.pprgenericws.pprreplica
 		[JavaThrownExceptions("1;java/lang/CloneNotSupportedException;")]
 		[JavaFlags(4227077)]
 		public System.Object MemberwiseClone() {
-			ObjectImpl.clone(((System.Object)this));
+			ObjectImpl.clone(this);
 			return base.MemberwiseClone();
 		}
 	}

@@ -40,10 +40,10 @@ namespace com.quavanex.pprgenericws.pprreplica.dsattributes {
         [com.ms.vjsharp.cor.JavaThrownExceptions("1;java/lang/CloneNotSupportedException;")]
         [com.ms.vjsharp.cor.JavaFlags(4227077)]
         public virtual object MemberwiseClone() {
-            com.ms.vjsharp.lang.ObjectImpl.clone((object)this);
+            com.ms.vjsharp.lang.ObjectImpl.clone(this);
             return base.MemberwiseClone();
         }
         [com.ms.vjsharp.cor.JavaFlags(4227073)]
-        public override string ToString() => com.ms.vjsharp.lang.ObjectImpl.jloToString((object)this);
+        public override string ToString() => com.ms.vjsharp.lang.ObjectImpl.jloToString(this);
     }
 }

@@ -12,7 +12,7 @@ namespace com.quavanex.pprgenericws.pprreplica.exceptions {
         public override object MemberwiseClone() {
             // Runs the runtime's clone check first, so a failing check throws before the shallow
             // copy is made.
-            com.ms.vjsharp.lang.ObjectImpl.clone((object)this);
+            com.ms.vjsharp.lang.ObjectImpl.clone(this);
             return base.MemberwiseClone();
         }
     }

@@ -11,7 +11,7 @@ namespace com.quavanex.pprgenericws.pprreplica.exceptions {
         [com.ms.vjsharp.cor.JavaFlags(4227077)]
         public override object MemberwiseClone() {
             // The clone check runs first; only if it returns is the shallow copy made.
-            com.ms.vjsharp.lang.ObjectImpl.clone((object)this);
+            com.ms.vjsharp.lang.ObjectImpl.clone(this);
             return base.MemberwiseClone();
         }
     }
