@@ -203,7 +203,7 @@ public virtual void verify()
 				if (cls == null)
 					throw new ClassDefException(
 						"no ClassDef already defined for " + superName);
-				ClassDef llSuperClass = ((Model) cls).getClassDef();
+				ClassDef llSuperClass = cls.getClassDef();
 				if (llSuperClass == null)
 					throw new ClassDefException(
 						"superClass undefined for ClassDef " + lClassName);

@@ -112,7 +112,7 @@ namespace com.quavanex.pprgenericws.pprreplica
                 for (int i = list.Count - 1; i >= 0; i--)
                 {
                     System.WeakReference reference = (System.WeakReference)list[i];
-                    if (reference.Target == (System.Object)listener)
+                    if (reference.Target == listener)
                         list.RemoveAt(i);
                 }
             }

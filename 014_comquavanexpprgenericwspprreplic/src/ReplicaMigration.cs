@@ -438,7 +438,7 @@ public class ReplicaMigration
 				//Attribute Properties
 				com.quavanex.catjsystem.catjsyreplica.Property property=new com.quavanex.catjsystem.catjsyreplica.Property("GeneralProperties");
 				transferMetaAttributes(attributeDef,property);
-				if (property.getPropertyFields().Length>0) ((com.quavanex.catjsystem.catjsyreplica.Element)attributeNew).addProperty(property);
+				if (property.getPropertyFields().Length>0) attributeNew.addProperty(property);
 				classDefNew.getAttributes().add(attributeNew);
 				
 				//Debug

@@ -1611,7 +1611,7 @@ namespace com.quavanex.pprgenericws.pprreplica {
             ReplicaParser.Xml xml;
             xml = this._xmlstack.getCurrentXml();
             for (int i = 0; (i < this._xmls.Length);i++) {
-                if (((object)this._xmls[i] == xml)) {
+                if ((this._xmls[i] == xml)) {
                     return i;
                 }
             }
@@ -1694,7 +1694,7 @@ namespace com.quavanex.pprgenericws.pprreplica {
                         env = session.getEnv();
                         if ((env != null)) {
                             string catInstallPath;
-                            catInstallPath = env.getValue("CATInstallPath", (string)null);
+                            catInstallPath = env.getValue("CATInstallPath", null);
                             if ((catInstallPath != null)) {
                                 StringBuffer buf;
                                 buf = new StringBuffer();

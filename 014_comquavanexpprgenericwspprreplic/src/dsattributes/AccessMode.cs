@@ -16,12 +16,12 @@ namespace com.quavanex.pprgenericws.pprreplica.dsattributes {
         /// throwing.
         /// </summary>
         public static AccessMode getAccessModeFromXsd(string xsd) {
-            for (int index = 0; index < _acc.Length; index++) if (com.ms.vjsharp.lang.StringImpl.equals(_acc[index].access, (object)xsd)) return _acc[index];
+            for (int index = 0; index < _acc.Length; index++) if (com.ms.vjsharp.lang.StringImpl.equals(_acc[index].access, xsd)) return _acc[index];
             return null;
         }
         public static int indexOf(AccessMode mode) {
             // Compares references, not text, so only the shared instances are found.
-            for (int index = 0; index < _acc.Length; index++) if ((object)_acc[index] == (object)mode) return index;
+            for (int index = 0; index < _acc.Length; index++) if (_acc[index] == mode) return index;
             return -1;
         }
         /// <summary>

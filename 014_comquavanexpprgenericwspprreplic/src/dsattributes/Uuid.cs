@@ -27,13 +27,13 @@ namespace com.quavanex.pprgenericws.pprreplica.dsattributes {
                     if (c < '\0' || c > 127) throw new java.lang.RuntimeException(new java.lang.StringBuffer().append("invalid uuid ").append(s).ToString());
                     // Each position has its own allowed set, so a valid character in the wrong
                     // place still fails.
-                    if (!table_AIX[pos][(int)c]) throw new java.lang.RuntimeException(new java.lang.StringBuffer().append("invalid uuid ").append(s).ToString());
+                    if (!table_AIX[pos][c]) throw new java.lang.RuntimeException(new java.lang.StringBuffer().append("invalid uuid ").append(s).ToString());
                 }
             } else if (com.ms.vjsharp.lang.StringImpl.length(s) == LENGTH_WINDOWS) {
                 for (int pos = 0; pos < LENGTH_WINDOWS; pos++) {
                     char c = com.ms.vjsharp.lang.StringImpl.charAt(s, pos);
                     if (c < '\0' || c > 127) throw new java.lang.RuntimeException(new java.lang.StringBuffer().append("invalid uuid ").append(s).ToString());
-                    if (!table_WINDOWS[pos][(int)c]) throw new java.lang.RuntimeException(new java.lang.StringBuffer().append("invalid uuid ").append(s).ToString());
+                    if (!table_WINDOWS[pos][c]) throw new java.lang.RuntimeException(new java.lang.StringBuffer().append("invalid uuid ").append(s).ToString());
                 }
             } else throw new java.lang.RuntimeException(new java.lang.StringBuffer().append("invalid uuid ").append(s).ToString());
         }

@@ -16,12 +16,12 @@ namespace com.quavanex.pprgenericws.pprreplica.dsattributes {
         /// throwing.
         /// </summary>
         public static Visibility getVisibilityFromXsd(string xsd) {
-            for (int index = 0; index < _vis.Length; index++) if (com.ms.vjsharp.lang.StringImpl.equals(_vis[index].type, (object)xsd)) return _vis[index];
+            for (int index = 0; index < _vis.Length; index++) if (com.ms.vjsharp.lang.StringImpl.equals(_vis[index].type, xsd)) return _vis[index];
             return null;
         }
         public static int indexOf(Visibility vis) {
             // Compares references, not text, so only the shared instances are found.
-            for (int index = 0; index < _vis.Length; index++) if ((object)_vis[index] == (object)vis) return index;
+            for (int index = 0; index < _vis.Length; index++) if (_vis[index] == vis) return index;
             return -1;
         }
         /// <summary>
