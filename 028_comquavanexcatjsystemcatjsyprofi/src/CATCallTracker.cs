@@ -280,14 +280,14 @@ namespace com.quavanex.catjsystem.catjsyprofiler
 			// Overwritten after construction, so no call-tree table is allocated for the loaded
 			// mode.
 			newTracker._mode = java.lang.Integer.parseInt(root.getAttr("Mode", "0"));
-			java.util.Enumeration children = ((CATXmlDefaultNode) root).getChildren();
+			java.util.Enumeration children = root.getChildren();
 			for (; children.hasMoreElements(); )
 			{
 				CATXMLNode node = (CATXMLNode) children.nextElement();
 				if (node.tagIs("ClassesStats"))
 				{
 					newTracker._classesTable = new java.util.Hashtable();
-					java.util.Enumeration statsEnum = ((CATXmlDefaultNode) node).getChildren();
+					java.util.Enumeration statsEnum = node.getChildren();
 					for (; statsEnum.hasMoreElements(); )
 					{
 						CATXMLNode child = (CATXMLNode) statsEnum.nextElement();

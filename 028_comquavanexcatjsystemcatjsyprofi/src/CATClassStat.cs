@@ -124,7 +124,7 @@ namespace com.quavanex.catjsystem.catjsyprofiler
 			newStat._exclTime = java.lang.Long.parseLong(iNode.getAttr("ExclTime", "0"));
 			// Always created here, so a loaded stat returns an enumeration even with no methods.
 			newStat._methods = new java.util.Hashtable();
-			java.util.Enumeration children = ((CATXmlDefaultNode) iNode).getChildren();
+			java.util.Enumeration children = iNode.getChildren();
 			for (; children.hasMoreElements(); )
 			{
 				CATXMLNode child = (CATXMLNode) children.nextElement();
