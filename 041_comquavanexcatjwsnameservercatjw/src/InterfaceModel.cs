@@ -28,7 +28,7 @@ public sealed class InterfaceModel : CATKeyTableModel
     {
     // -1 means no query has completed yet; it stays -1 if the first query throws before timing
     // ends.
-    _queryDuration = (long)-1;
+    _queryDuration = -1;
     this._parent = parent;
     }
 

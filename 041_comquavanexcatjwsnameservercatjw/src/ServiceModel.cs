@@ -38,7 +38,7 @@ public sealed class ServiceModel : CATKeyTableModel
     {
 
     _portTypeTModelKeyFilter = null;
-    _queryDuration = (long)-1;
+    _queryDuration = -1;
     this._parent = parent;
     }
    
