@@ -43,8 +43,7 @@ namespace com.quavanex.catjsystem.binarystream
 					if (r < 0) throw new java.io.IOException("End of binary stream");
 					off += r;
 				}
-				byte[] u = (byte[])(System.Array)b;
-				return u;
+				return (byte[])(System.Array)b;
 			}
 			private byte[] num(int n) { byte[] b = take(n); if (System.BitConverter.IsLittleEndian) System.Array.Reverse(b); return b; }
 			public sbyte readByte() => (sbyte)take(1)[0];
