@@ -156,8 +156,7 @@ namespace com.quavanex.plmsecssobase
 			}
 			else
 			{
-				int dim = 0;
-				return new SSOCredential[dim];
+				return new SSOCredential[0];
 			}
 		}
 
