@@ -41,7 +41,7 @@ namespace com.quavanex.catjsystem.catjsyodt
                 java.lang.System.@out.println("Error: env. var. 'ODTEnvFile' missing. Use java parameter ODTEnvFile=[Environment file path]");
                 // Exit 129 means the ODTEnvFile property is missing; 128 means the file could not
                 // be opened or read.
-                java.lang.System.exit(129);
+                java.lang.System.exit(CATIOdt_Fields.RC_MISSING_ARG);
             }
 
             java.util.Properties odtEnvProps = new java.util.Properties();
@@ -67,12 +67,12 @@ namespace com.quavanex.catjsystem.catjsyodt
             catch (java.io.FileNotFoundException e)
             {
                 java.lang.System.@out.println("Error: could not find 'ODTEnvFile' file: '" + odtEnv + "'");
-                java.lang.System.exit(128);
+                java.lang.System.exit(CATIOdt_Fields.RC_INTERNAL_ERROR);
             }
             catch (java.io.IOException e)
             {
                 java.lang.System.@out.println("Error: while reading 'ODTEnvFile' file: '" + odtEnv + "'");
-                java.lang.System.exit(128);
+                java.lang.System.exit(CATIOdt_Fields.RC_INTERNAL_ERROR);
             }
 
 
