@@ -89,52 +89,52 @@ namespace com.quavanex.pprgenericws.pprreplica
             _items[attributeIndex] = null;
         }
 
-        public virtual void  setValue(System.String attributeName, System.Object object_Renamed)
+        public virtual void  setValue(System.String attributeName, System.Object value)
         {
             int i = _set.getModel().getClassDef().getAttributes().indexOf(attributeName);
             if (i == - 1)
                 throw new ArgumentException("attribute " + attributeName + " not defined");
-            setValue(i, object_Renamed);
+            setValue(i, value);
         }
 
         /// <summary>
         /// Public setters always take the checked path: type and relationship checks run and the
         /// modified flag is set.
         /// </summary>
-        public virtual void  setValue(int attributeIndex, System.Object object_Renamed)
+        public virtual void  setValue(int attributeIndex, System.Object value)
         {
-            setValue(attributeIndex, object_Renamed, false);
+            setValue(attributeIndex, value, false);
         }
 
         /*package*/
-        public virtual void  setValue(System.String attributeName, System.Object object_Renamed, bool bFromParser)
+        public virtual void  setValue(System.String attributeName, System.Object value, bool bFromParser)
         {
             int i = _set.getModel().getClassDef().getAttributes().indexOf(attributeName);
             if (i == - 1)
                 throw new ArgumentException("attribute " + attributeName + " not defined");
-            setValue(i, object_Renamed, bFromParser);
+            setValue(i, value, bFromParser);
         }
 
         /*package*/
-        public virtual void  setValue(int attributeIndex, System.Object object_Renamed, bool bFromParser)
+        public virtual void  setValue(int attributeIndex, System.Object value, bool bFromParser)
         {
-            if (object_Renamed == null)
+            if (value == null)
                 throw new ArgumentNullException();
 
             com.quavanex.pprgenericws.pprreplica.AttributeDefList ADList = _set.getModel().getClassDef().getAttributes();
             AttributeDef attrDef = ADList.getItem(attributeIndex);
             AttributeType attrType = attrDef.getAttributeType();
-            if (!bFromParser && !attrType.isValidObject(attrDef.isMultiValuated(), object_Renamed))
+            if (!bFromParser && !attrType.isValidObject(attrDef.isMultiValuated(), value))
                 throw new ArgumentException("AttributeType " + attrType.getName() + " expected");
             // A length of -1 means the attribute has no length limit.
             int length = attrDef.getLength();
-            if (length != - 1 && !attrType.isLengthConstraintVerified(attrDef.isMultiValuated(), length, object_Renamed))
+            if (length != - 1 && !attrType.isLengthConstraintVerified(attrDef.isMultiValuated(), length, value))
                 throw new LengthConstraintException("length limited to " + length);
 
             // The definition is locked only after the value has passed the type and length checks.
             attrDef.@lock();
 
-            System.Object theObject = object_Renamed;
+            System.Object theObject = value;
             // Each target must match an allowed class, either by class UUID or by class name. The
             // search walks up the superclass chain, so a subclass of an allowed class is accepted.
             if (!bFromParser && attrType == com.quavanex.pprgenericws.pprreplica.AttributeType.Relationship)
@@ -564,9 +564,9 @@ namespace com.quavanex.pprgenericws.pprreplica
                 os.writeObject(_items);
                 os.finish();
                 ByteArrayInputStream byteIn = new ByteArrayInputStream(byteOut.toByteArray());
-                com.quavanex.catjsystem.binarystream.ObjectInputStream is_Renamed = new com.quavanex.catjsystem.binarystream.ObjectInputStream(byteIn, false);
-                instance._items = (System.Object[]) is_Renamed.readObject();
-                is_Renamed.finish();
+                com.quavanex.catjsystem.binarystream.ObjectInputStream objectIn = new com.quavanex.catjsystem.binarystream.ObjectInputStream(byteIn, false);
+                instance._items = (System.Object[]) objectIn.readObject();
+                objectIn.finish();
             }
             catch (IOException e)
             {
