@@ -840,20 +840,20 @@ namespace com.quavanex.pprgenericws.pprreplica {
                     case 33:
                     {
                         if (xml.isSoapXsd()) {
-                            string base_2;
-                            base_2 = cr.getXmlAttributeValue("base", attributes);
-                            if ((base_2 != null)) {
+                            string qualifiedBase;
+                            qualifiedBase = cr.getXmlAttributeValue("base", attributes);
+                            if ((qualifiedBase != null)) {
                                 int i;
-                                i = base_2.IndexOf(':');
+                                i = qualifiedBase.IndexOf(':');
                                 if ((i != -1)) {
                                     string prefix;
-                                    prefix = base_2.Substring(0, i);
-                                    string base2;
-                                    base2 = base_2.Substring((i + 1));
+                                    prefix = qualifiedBase.Substring(0, i);
+                                    string baseLocalName;
+                                    baseLocalName = qualifiedBase.Substring((i + 1));
                                     string uri2;
                                     uri2 = (string)this._xmlstack.getCurrentXml().getNamespaces().get(prefix);
                                     if ((uri2.Equals(NSSOAPENC) 
-                                                && base2.Equals("Array"))) {
+                                                && baseLocalName.Equals("Array"))) {
                                         AttributeDefList atts;
                                         atts = (AttributeDefList)currppr_element;
                                         AttributeDef newAtt;
@@ -1421,13 +1421,13 @@ namespace com.quavanex.pprgenericws.pprreplica {
                         currentInstance = instance.getInstance();
                         Hashtable values2;
                         values2 = instance.getInstanceValues();
-                        Enumeration enum_;
-                        enum_ = values2.keys();
-                        while (((enum_.hasMoreElements() 
+                        Enumeration attributeNames;
+                        attributeNames = values2.keys();
+                        while (((attributeNames.hasMoreElements() 
                                     != false) 
                                     == true)) {
                             string name;
-                            name = (string)enum_.nextElement();
+                            name = (string)attributeNames.nextElement();
                             AttributeDef attd2;
                             attd2 = currentInstance.getClassDef().getAttributes().getItem(name);
                             AttributeType type2;
@@ -1486,12 +1486,12 @@ namespace com.quavanex.pprgenericws.pprreplica {
                             if ((xml.getPointedInstances() == null)) {
                                 xml.setPointedInstances(new Hashtable());
                             }
-                            Enumeration enum_2;
-                            enum_2 = xml.getDeferInstancePointers().elements();
-                            while ((enum_2.hasMoreElements() 
+                            Enumeration deferredPointers;
+                            deferredPointers = xml.getDeferInstancePointers().elements();
+                            while ((deferredPointers.hasMoreElements() 
                                         != false)) {
                                 object[] block;
-                                block = ((object[])(enum_2.nextElement()));
+                                block = ((object[])(deferredPointers.nextElement()));
                                 Instance currentInstance2;
                                 currentInstance2 = (Instance)block[0];
                                 string name2;
