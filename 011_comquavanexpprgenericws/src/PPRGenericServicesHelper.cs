@@ -28,12 +28,10 @@ namespace com.quavanex.pprgenericws
 			global::com.quavanex.pprgenericws.UserNamePassword iUserIdentity, 
 			global::com.quavanex.pprgenericws.ReplicaHolder oUserEnvironment)
 		{
-			// The local assigned null and then returned is the body shared by every member here.
+			// Returning null is the body shared by every member here.
 			// An override that calls base gets only this null back, so there is nothing to chain
 			// to.
-			global::com.quavanex.pprgenericws.Status jdo_ReturnValue;
-			jdo_ReturnValue = null;
-			return jdo_ReturnValue;
+			return null;
 		}
 
 		/// <summary>
@@ -46,9 +44,7 @@ namespace com.quavanex.pprgenericws
 			global::com.quavanex.pprgenericws.pprreplica.Replica iSelectedEnvironment, 
 			global::com.quavanex.catjwsinfra.SessionTokenHolder oSessionId)
 		{
-			global::com.quavanex.pprgenericws.Status jdo_ReturnValue;
-			jdo_ReturnValue = null;
-			return jdo_ReturnValue;
+			return null;
 		}
 
 		/// <summary>
@@ -58,9 +54,7 @@ namespace com.quavanex.pprgenericws
 		public virtual global::com.quavanex.pprgenericws.Status sessionLogout(
 			global::com.quavanex.catjwsinfra.SessionToken iSessionId)
 		{
-			global::com.quavanex.pprgenericws.Status jdo_ReturnValue;
-			jdo_ReturnValue = null;
-			return jdo_ReturnValue;
+			return null;
 		}
 
 		[JavaThrownExceptions("1;com/quavanex/catjwsinfra/CATServiceException;")]
@@ -68,9 +62,7 @@ namespace com.quavanex.pprgenericws
 			global::com.quavanex.catjwsinfra.SessionToken iSessionId, 
 			global::com.quavanex.pprgenericws.PackageDefinitionArrayHolder oPackages)
 		{
-			global::com.quavanex.pprgenericws.Status jdo_ReturnValue;
-			jdo_ReturnValue = null;
-			return jdo_ReturnValue;
+			return null;
 		}
 
 		/// <summary>
@@ -83,9 +75,7 @@ namespace com.quavanex.pprgenericws
 			global::com.quavanex.pprgenericws.PackageIdentifier[] iPackages, 
 			global::com.quavanex.pprgenericws.ClassIdentifierArrayHolder oTypes)
 		{
-			global::com.quavanex.pprgenericws.Status jdo_ReturnValue;
-			jdo_ReturnValue = null;
-			return jdo_ReturnValue;
+			return null;
 		}
 
 		[JavaThrownExceptions("1;com/quavanex/catjwsinfra/CATServiceException;")]
@@ -94,9 +84,7 @@ namespace com.quavanex.pprgenericws
 			global::com.quavanex.pprgenericws.ClassIdentifier iClassId, 
 			global::com.quavanex.pprgenericws.ReplicaHolder oClassDefinition)
 		{
-			global::com.quavanex.pprgenericws.Status jdo_ReturnValue;
-			jdo_ReturnValue = null;
-			return jdo_ReturnValue;
+			return null;
 		}
 
 		[JavaThrownExceptions("1;com/quavanex/catjwsinfra/CATServiceException;")]
@@ -107,9 +95,7 @@ namespace com.quavanex.pprgenericws
 			global::com.quavanex.pprgenericws.ModeClause iModeClause, 
 			global::com.quavanex.pprgenericws.ReplicaHolder oAttributes)
 		{
-			global::com.quavanex.pprgenericws.Status jdo_ReturnValue;
-			jdo_ReturnValue = null;
-			return jdo_ReturnValue;
+			return null;
 		}
 
 		/// <summary>
@@ -123,9 +109,7 @@ namespace com.quavanex.pprgenericws
 			global::com.quavanex.pprgenericws.ModeClause iModeClause, 
 			global::com.quavanex.pprgenericws.ReplicaHolder oAttributes)
 		{
-			global::com.quavanex.pprgenericws.Status jdo_ReturnValue;
-			jdo_ReturnValue = null;
-			return jdo_ReturnValue;
+			return null;
 		}
 
 		/// <summary>
@@ -142,9 +126,7 @@ namespace com.quavanex.pprgenericws
 			global::com.quavanex.pprgenericws.ReplicaHolder oAttrDefs, 
 			global::com.quavanex.pprgenericws.pprvisualdef.PPRDisplayDefinitionHolder oDisplayCharacteristics)
 		{
-			global::com.quavanex.pprgenericws.Status jdo_ReturnValue;
-			jdo_ReturnValue = null;
-			return jdo_ReturnValue;
+			return null;
 		}
 
 		[JavaThrownExceptions("1;com/quavanex/catjwsinfra/CATServiceException;")]
@@ -155,9 +137,7 @@ namespace com.quavanex.pprgenericws
 			global::com.quavanex.pprgenericws.ReplicaHolder oAttrDefs, 
 			global::com.quavanex.pprgenericws.pprvisualdef.PPRDisplayDefinitionArrayHolder oDisplayCharacteristics)
 		{
-			global::com.quavanex.pprgenericws.Status jdo_ReturnValue;
-			jdo_ReturnValue = null;
-			return jdo_ReturnValue;
+			return null;
 		}
 
 		/// <summary>
@@ -170,9 +150,7 @@ namespace com.quavanex.pprgenericws
 			global::com.quavanex.pprgenericws.pprreplica.Replica iData,  
 			global::com.quavanex.pprgenericws.IdentifierHolder oObjectIdentifier)
 		{
-			global::com.quavanex.pprgenericws.Status jdo_ReturnValue;
-			jdo_ReturnValue = null;
-			return jdo_ReturnValue;
+			return null;
 		}
 
 		[JavaThrownExceptions("1;com/quavanex/catjwsinfra/CATServiceException;")]
@@ -181,9 +159,7 @@ namespace com.quavanex.pprgenericws
 			global::com.quavanex.pprgenericws.pprreplica.Replica iData,  
 			global::com.quavanex.pprgenericws.IdentifierArrayHolder oObjectIdentifiers)
 		{
-			global::com.quavanex.pprgenericws.Status jdo_ReturnValue;
-			jdo_ReturnValue = null;
-			return jdo_ReturnValue;
+			return null;
 		}
 
 		[JavaThrownExceptions("1;com/quavanex/catjwsinfra/CATServiceException;")]
@@ -191,9 +167,7 @@ namespace com.quavanex.pprgenericws
 			global::com.quavanex.catjwsinfra.SessionToken iSessionId, 
 			global::com.quavanex.pprgenericws.Identifier iObjectIdentifier)
 		{
-			global::com.quavanex.pprgenericws.Status jdo_ReturnValue;
-			jdo_ReturnValue = null;
-			return jdo_ReturnValue;
+			return null;
 		}
 
 		[JavaThrownExceptions("1;com/quavanex/catjwsinfra/CATServiceException;")]
@@ -201,9 +175,7 @@ namespace com.quavanex.pprgenericws
 			global::com.quavanex.catjwsinfra.SessionToken iSessionId, 
 			global::com.quavanex.pprgenericws.Identifier[] iObjectIdentifiers)
 		{
-			global::com.quavanex.pprgenericws.Status jdo_ReturnValue;
-			jdo_ReturnValue = null;
-			return jdo_ReturnValue;
+			return null;
 		}
 
 		/// <summary>
@@ -214,9 +186,7 @@ namespace com.quavanex.pprgenericws
 			global::com.quavanex.catjwsinfra.SessionToken iSessionId,
 			global::com.quavanex.pprgenericws.pprreplica.Replica iData)
 		{
-			global::com.quavanex.pprgenericws.Status jdo_ReturnValue;
-			jdo_ReturnValue = null;
-			return jdo_ReturnValue;
+			return null;
 		}
 
 		[JavaThrownExceptions("1;com/quavanex/catjwsinfra/CATServiceException;")]
@@ -226,9 +196,7 @@ namespace com.quavanex.pprgenericws
 			global::com.quavanex.pprgenericws.SelectClause iSelectClause, 
 			global::com.quavanex.pprgenericws.ReplicaHolder oResults)
 		{
-			global::com.quavanex.pprgenericws.Status jdo_ReturnValue;
-			jdo_ReturnValue = null;
-			return jdo_ReturnValue;
+			return null;
 		}
 
 		[JavaThrownExceptions("1;com/quavanex/catjwsinfra/CATServiceException;")]
@@ -238,9 +206,7 @@ namespace com.quavanex.pprgenericws
 			global::com.quavanex.pprgenericws.SelectClause iSelectClause, 
 			global::com.quavanex.pprgenericws.ReplicaHolder oResults)
 		{
-			global::com.quavanex.pprgenericws.Status jdo_ReturnValue;
-			jdo_ReturnValue = null;
-			return jdo_ReturnValue;
+			return null;
 		}
 
 		[JavaThrownExceptions("1;com/quavanex/catjwsinfra/CATServiceException;")]
@@ -249,9 +215,7 @@ namespace com.quavanex.pprgenericws
 			global::com.quavanex.pprgenericws.SelectExpression iSelectExpression, 
 			global::com.quavanex.catjwsinfra.catjwsitype.IntHolder oResultsCount)
 		{
-			global::com.quavanex.pprgenericws.Status jdo_ReturnValue;
-			jdo_ReturnValue = null;
-			return jdo_ReturnValue;
+			return null;
 		}
 
 		/// <summary>
@@ -266,9 +230,7 @@ namespace com.quavanex.pprgenericws
 			int EndRange, 
 			global::com.quavanex.pprgenericws.ReplicaHolder oResults)
 		{
-			global::com.quavanex.pprgenericws.Status jdo_ReturnValue;
-			jdo_ReturnValue = null;
-			return jdo_ReturnValue;
+			return null;
 		}
 
 		/// <summary>
@@ -285,9 +247,7 @@ namespace com.quavanex.pprgenericws
 			int iNumberOfLevels, 
 			global::com.quavanex.catjwsinfra.catjwsitype.IntHolder oNumberOfEntities)
 		{
-			global::com.quavanex.pprgenericws.Status jdo_ReturnValue;
-			jdo_ReturnValue = null;
-			return jdo_ReturnValue;
+			return null;
 		}
 
 		[JavaThrownExceptions("1;com/quavanex/catjwsinfra/CATServiceException;")]
@@ -300,9 +260,7 @@ namespace com.quavanex.pprgenericws
 			int iNumberOfLevels, 
 			global::com.quavanex.pprgenericws.ReplicaHolder oResults)
 		{
-			global::com.quavanex.pprgenericws.Status jdo_ReturnValue;
-			jdo_ReturnValue = null;
-			return jdo_ReturnValue;
+			return null;
 		}
 
 		[JavaThrownExceptions("1;com/quavanex/catjwsinfra/CATServiceException;")]
@@ -315,9 +273,7 @@ namespace com.quavanex.pprgenericws
 			int iNumberOfLevels, 
 			com.quavanex.catjwsinfra.catjwsitype.IntHolder oNumberOfEntities)
 		{
-			global::com.quavanex.pprgenericws.Status jdo_ReturnValue;
-			jdo_ReturnValue = null;
-			return jdo_ReturnValue;
+			return null;
 		}
 
 		/// <summary>
@@ -335,9 +291,7 @@ namespace com.quavanex.pprgenericws
 			global::com.quavanex.pprgenericws.SelectExpression iSelectExpression, 
 			global::com.quavanex.pprgenericws.ReplicaHolder oResults)
 		{
-			global::com.quavanex.pprgenericws.Status jdo_ReturnValue;
-			jdo_ReturnValue = null;
-			return jdo_ReturnValue;
+			return null;
 		}
 
 		/// <summary>
@@ -350,9 +304,7 @@ namespace com.quavanex.pprgenericws
 			global::com.quavanex.pprgenericws.Identifier iObjectIdentifier, 
 			global::com.quavanex.pprgenericws.ReplicaHolder oStreamedDocument)
 		{
-			global::com.quavanex.pprgenericws.Status jdo_ReturnValue;
-			jdo_ReturnValue = null;
-			return jdo_ReturnValue;
+			return null;
 		}
 
 		/// <summary>
@@ -366,15 +318,9 @@ namespace com.quavanex.pprgenericws
 			global::com.quavanex.mimexchange.MimeInfoHolder oMimeInfo,
 			global::com.quavanex.pprgenericws.ReplicaHolder oStreamedDocument)
 		{
-			global::com.quavanex.pprgenericws.Status jdo_ReturnValue;
-			jdo_ReturnValue = null;
-			return jdo_ReturnValue;
+			return null;
 		}
 
-		/// <summary>
-		/// Returns null directly, which has the same effect as the local-variable pattern in the
-		/// other members.
-		/// </summary>
 		[JavaThrownExceptions("1;com/quavanex/catjwsinfra/CATServiceException;")]
 		public virtual global::com.quavanex.pprgenericws.Status getDocumentURL(
 			global::com.quavanex.catjwsinfra.SessionToken iSessionId, 
