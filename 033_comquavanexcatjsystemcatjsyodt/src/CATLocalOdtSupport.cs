@@ -152,8 +152,8 @@ namespace com.quavanex.catjsystem.catjsyodt
 		
 		public override int getMode()
 		{
-			// Mode 1 marks the local, console-based runtime.
-			return 1;
+			// LOCAL_MODE marks the local, console-based runtime.
+			return CATIOdtSupport_Fields.LOCAL_MODE;
 		}
 	}
 }
