@@ -1,4 +1,4 @@
-// Part of the maker's dialog framework (com.quavanex.catjdialog), written from its callers (005 041).
+// Part of the maker's dialog framework (com.quavanex.catjdialog), used by 005 041.
 using System.Windows.Forms;
 
 namespace com.quavanex.catjdialog

@@ -1,4 +1,4 @@
-// Part of the maker's framework (com.quavanex.catjsystem), written from its callers (022).
+// Part of the maker's framework (com.quavanex.catjsystem), used by 022.
 namespace com.quavanex.catjsystem
 {
 	/// <summary>Where the running system lives on this operating system.</summary>

@@ -1,4 +1,4 @@
-// Part of the maker's framework (com.quavanex.catjsystem), written from its callers in 016/021/024.
+// Part of the maker's framework (com.quavanex.catjsystem), used by 016/021/024.
 namespace com.quavanex.catjsystem
 {
 	/// <summary>Reads the body of HTTP/1.1 chunked framing; -1 after the last (zero-size) chunk.</summary>

@@ -1,4 +1,4 @@
-// Part of the maker's framework (com.quavanex.catjsystem), written from its callers in 016/021/024.
+// Part of the maker's framework (com.quavanex.catjsystem), used by 016/021/024.
 namespace com.quavanex.catjsystem
 {
 	/// <summary>Registry of cookie filters; <see cref="filterCookies"/> passes cookies through each in turn.</summary>

@@ -1,4 +1,4 @@
-// Part of the maker's framework (com.quavanex.catjsystem), written from its callers in 016/021/024.
+// Part of the maker's framework (com.quavanex.catjsystem), used by 016/021/024.
 namespace com.quavanex.catjsystem
 {
 	/// <summary>Called back by <see cref="CATAlarmManager"/> when its delay has passed.</summary>

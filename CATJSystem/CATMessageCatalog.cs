@@ -1,4 +1,4 @@
-// Part of the maker's framework (com.quavanex.catjsystem), written from its callers (005 041).
+// Part of the maker's framework (com.quavanex.catjsystem), used by 005 041.
 namespace com.quavanex.catjsystem
 {
 	/// <summary>

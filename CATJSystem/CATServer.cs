@@ -1,4 +1,4 @@
-// Part of the maker's framework (com.quavanex.catjsystem), written from its callers (024 033, CATServerManager).
+// Part of the maker's framework (com.quavanex.catjsystem), used by 024 033, CATServerManager.
 namespace com.quavanex.catjsystem
 {
 	/// <summary>A server plugin of the framework, made by CATServerManager and set up once for an environment.</summary>

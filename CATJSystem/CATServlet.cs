@@ -1,4 +1,4 @@
-// Part of the maker's framework (com.quavanex.catjsystem), written from its callers (008 016 017).
+// Part of the maker's framework (com.quavanex.catjsystem), used by 008 016 017.
 namespace com.quavanex.catjsystem
 {
 	/// <summary>

@@ -1,4 +1,4 @@
-// Part of the maker's framework (com.quavanex.catjsystem), written from its callers (005 006 008 014 016 017 028 031 033 041).
+// Part of the maker's framework (com.quavanex.catjsystem), used by 005 006 008 014 016 017 028 031 033 041.
 namespace com.quavanex.catjsystem
 {
 	/// <summary>

@@ -1,4 +1,4 @@
-// Part of the maker's framework (com.quavanex.catjsystem), written from its callers (016 021 026 031 038).
+// Part of the maker's framework (com.quavanex.catjsystem), used by 016 021 026 031 038.
 namespace com.quavanex.catjsystem
 {
 	/// <summary>

@@ -1,4 +1,4 @@
-// Part of the maker's framework (com.quavanex.catjsystem), written from its callers (014 017 033).
+// Part of the maker's framework (com.quavanex.catjsystem), used by 014 017 033.
 namespace com.quavanex.catjsystem
 {
 	/// <summary>File look-ups along a path list such as CATInstallPath (entries joined by the path separator).</summary>

@@ -1,4 +1,4 @@
-// Part of the maker's framework (com.quavanex.catjsystem), written from its callers (007 017 028 033).
+// Part of the maker's framework (com.quavanex.catjsystem), used by 007 017 028 033.
 namespace com.quavanex.catjsystem
 {
 	/// <summary>

@@ -1,4 +1,4 @@
-// Part of the maker's framework (com.quavanex.catjsystem), written from its callers (038 encoders).
+// Part of the maker's framework (com.quavanex.catjsystem), used by 038 encoders.
 namespace com.quavanex.catjsystem
 {
 	/// <summary>

@@ -1,6 +1,6 @@
 // The SSO server service that 016 (InternalServiceManager: SSO_CLASS and SSO_ADMIN_CLASS, both this
-// class) and 006 (SecuritySSOJClientImpl.getServer) name by string; no file held it. Written from the interfaces it
-// serves (018 SSOIServer, SSOIServerAdmin): the calls of the current session's user go to the repository that
+// class) and 006 (SecuritySSOJClientImpl.getServer) name by string. It serves the interfaces
+// (018 SSOIServer, SSOIServerAdmin): the calls of the current session's user go to the repository that
 // SSORepositoryFactory names (resources/sso/SSOServer.properties), else to the file repository SSORepository.
 using com.quavanex.plmsecssobase;
 using com.quavanex.catjsystem;

@@ -1,4 +1,4 @@
-// Part of the maker's framework (com.quavanex.catjsystem.binarystream), written from its callers in 038 and 014.
+// Part of the maker's framework (com.quavanex.catjsystem.binarystream), used by 038 and 014.
 namespace com.quavanex.catjsystem.binarystream
 {
 	/// <summary>

@@ -1,4 +1,4 @@
-// Part of the maker's framework (com.quavanex.catjsystem.catjsydynamicproxy), written from its callers in 016/021.
+// Part of the maker's framework (com.quavanex.catjsystem.catjsydynamicproxy), used by 016/021.
 namespace com.quavanex.catjsystem.catjsydynamicproxy
 {
 	/// <summary>Receives every interface call made on a proxy built by <see cref="Proxy.newProxyInstance"/>.</summary>

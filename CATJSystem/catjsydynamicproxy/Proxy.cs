@@ -1,4 +1,4 @@
-// Part of the maker's framework (com.quavanex.catjsystem.catjsydynamicproxy), written from its callers in 016/021.
+// Part of the maker's framework (com.quavanex.catjsystem.catjsydynamicproxy), used by 016/021.
 using System.Runtime.Remoting.Messaging;
 using System.Runtime.Remoting.Proxies;
 

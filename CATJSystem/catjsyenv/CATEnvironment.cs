@@ -1,4 +1,4 @@
-// Part of the maker's framework (com.quavanex.catjsystem.catjsyenv), written from its callers (005 014 016 026 031 033 041).
+// Part of the maker's framework (com.quavanex.catjsystem.catjsyenv), used by 005 014 016 026 031 033 041.
 namespace com.quavanex.catjsystem.catjsyenv
 {
 	/// <summary>

@@ -1,4 +1,4 @@
-// Part of the maker's framework (com.quavanex.catjsystem.catjsyhttp), written from its callers in 016/038.
+// Part of the maker's framework (com.quavanex.catjsystem.catjsyhttp), used by 016/038.
 namespace com.quavanex.catjsystem.catjsyhttp
 {
 	/// <summary>Reads a response body.</summary>

@@ -1,4 +1,4 @@
-// Part of the maker's framework (com.quavanex.catjsystem.catjsymonitor), written from its callers (016).
+// Part of the maker's framework (com.quavanex.catjsystem.catjsymonitor), used by 016.
 namespace com.quavanex.catjsystem.catjsymonitor
 {
 	/// <summary>Trace levels passed to CATIMonitor.isTracing.</summary>

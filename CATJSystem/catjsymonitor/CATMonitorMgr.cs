@@ -1,4 +1,4 @@
-// Part of the maker's framework (com.quavanex.catjsystem.catjsymonitor), written from its callers (016).
+// Part of the maker's framework (com.quavanex.catjsystem.catjsymonitor), used by 016.
 // The monitors themselves are part 010 (CATJSyMonitor): these are the short entry points other parts call.
 namespace com.quavanex.catjsystem.catjsymonitor
 {

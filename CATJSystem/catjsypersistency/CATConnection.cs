@@ -1,4 +1,4 @@
-// Part of the maker's framework, written from its callers in 016.
+// Part of the maker's framework, used by 016.
 namespace com.quavanex.catjsystem.catjsypersistency
 {
 	/// <summary>

@@ -1,5 +1,5 @@
-// Part of the maker's framework (com.quavanex.catjsystem.catjsyreplica, the replica object model), written from
-// its callers (011 v2 interface, 014 ReplicaMigration, 019 IPDReplica/IPDInstance, 027, 044).
+// Part of the maker's framework (com.quavanex.catjsystem.catjsyreplica, the replica object model), used by
+// (011 v2 interface, 014 ReplicaMigration, 019 IPDReplica/IPDInstance, 027, 044).
 namespace com.quavanex.catjsystem.catjsyreplica
 {
 	/// <summary>The attributes of a <see cref="ClassDef"/>, in order; an instance's values are indexed by position here.</summary>

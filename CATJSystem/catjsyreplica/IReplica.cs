@@ -1,4 +1,4 @@
-// Part of the maker's framework (com.quavanex.catjsystem.catjsyreplica), written from its callers (021 ClrConverter).
+// Part of the maker's framework (com.quavanex.catjsystem.catjsyreplica), used by 021 ClrConverter.
 namespace com.quavanex.catjsystem.catjsyreplica
 {
 	/// <summary>What a replica shows to the CLR bridge; <see cref="Replica"/> implements it.</summary>

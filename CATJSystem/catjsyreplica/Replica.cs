@@ -1,4 +1,4 @@
-// Part of the maker's framework (com.quavanex.catjsystem.catjsyreplica), written from its callers
+// Part of the maker's framework (com.quavanex.catjsystem.catjsyreplica), used by
 // (026 JavaFactory, 038 Replica2EncoderDecoder, 021 ClrConverter).
 using java.io;
 

@@ -1,4 +1,4 @@
-// Part of the maker's framework (com.quavanex.catjsystem.catjsyreplica), written from its callers (038 Replica2EncoderDecoder).
+// Part of the maker's framework (com.quavanex.catjsystem.catjsyreplica), used by 038 Replica2EncoderDecoder.
 using com.quavanex.catjsystem.catjsyxmlparser;
 
 namespace com.quavanex.catjsystem.catjsyreplica

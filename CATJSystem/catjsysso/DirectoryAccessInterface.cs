@@ -1,4 +1,4 @@
-// Part of the maker's framework (com.quavanex.catjsystem.catjsysso), written from its callers (018 SSOIServerRepository, 017 SSORepository).
+// Part of the maker's framework (com.quavanex.catjsystem.catjsysso), used by 018 SSOIServerRepository, 017 SSORepository.
 namespace com.quavanex.catjsystem.catjsysso
 {
 	/// <summary>A directory of users that answers authorisation and credential questions.</summary>

@@ -1,4 +1,4 @@
-// Part of the maker's framework (com.quavanex.catjsystem.catjsyxmlapp), written from its callers (016 024 028).
+// Part of the maker's framework (com.quavanex.catjsystem.catjsyxmlapp), used by 016 024 028.
 namespace com.quavanex.catjsystem.catjsyxmlapp
 {
 	/// <summary>

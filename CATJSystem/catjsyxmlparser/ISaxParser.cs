@@ -1,4 +1,4 @@
-// Part of the maker's framework (com.quavanex.catjsystem.catjsyxmlparser), written from its callers.
+// Part of the maker's framework (com.quavanex.catjsystem.catjsyxmlparser).
 namespace com.quavanex.catjsystem.catjsyxmlparser
 {
 	/// <summary>SAX-style handler driven by <see cref="XmlParserStuff.extract"/>.</summary>

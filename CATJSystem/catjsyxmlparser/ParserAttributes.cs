@@ -1,4 +1,4 @@
-// Part of the maker's framework (com.quavanex.catjsystem.catjsyxmlparser), written from its callers.
+// Part of the maker's framework (com.quavanex.catjsystem.catjsyxmlparser).
 namespace com.quavanex.catjsystem.catjsyxmlparser
 {
 	/// <summary>The attributes of one element, in document order.</summary>

@@ -1,4 +1,4 @@
-// Part of the maker's framework (com.quavanex.catjsystem.catjsyxmlparser), written from its callers.
+// Part of the maker's framework (com.quavanex.catjsystem.catjsyxmlparser).
 namespace com.quavanex.catjsystem.catjsyxmlparser
 {
 	/// <summary>Raised by a SAX handler or by the parser when a document cannot be read.</summary>

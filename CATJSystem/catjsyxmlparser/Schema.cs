@@ -1,4 +1,4 @@
-// Part of the maker's framework (com.quavanex.catjsystem.catjsyxmlparser), written from its caller
+// Part of the maker's framework (com.quavanex.catjsystem.catjsyxmlparser), used by
 // (014 pprreplica.ReplicaParser, which derives from it and switches on the tokens of schemaTree).
 namespace com.quavanex.catjsystem.catjsyxmlparser
 {

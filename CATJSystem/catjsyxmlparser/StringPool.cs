@@ -1,4 +1,4 @@
-// Part of the maker's framework (com.quavanex.catjsystem.catjsyxmlparser), written from its callers (014 ClassDef, AttributeDef).
+// Part of the maker's framework (com.quavanex.catjsystem.catjsyxmlparser), used by 014 ClassDef, AttributeDef.
 namespace com.quavanex.catjsystem.catjsyxmlparser
 {
 	/// <summary>Pool of shared strings: equal strings come back as one object (so they compare by reference).</summary>

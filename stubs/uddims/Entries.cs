@@ -1,5 +1,5 @@
 // Stand-in for the UDDI client library behind com.quavanex.uddims.MsUddiFactory (a UDDI v2 registry client): the
-// registry's structures, written from the calls of 016 (com.quavanex.catjwsinfra.uddi) and 041.
+// registry's structures, as 016 (com.quavanex.catjwsinfra.uddi) and 041 call them.
 namespace com.quavanex.uddims
 {
 	using com.quavanex.uddiitf;

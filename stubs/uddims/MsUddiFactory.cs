@@ -1,6 +1,6 @@
 // Stand-in for the UDDI client library behind com.quavanex.uddims.MsUddiFactory, which 036's UddiFactory loads by
 // name, and for the UDDI v2 registry it talks to: a small registry kept in the file that the inquiry and publish
-// URLs name (file: URLs), written from the calls of 016 (com.quavanex.catjwsinfra.uddi) and 041. Names match
+// URLs name (file: URLs), as 016 (com.quavanex.catjwsinfra.uddi) and 041 call it. Names match
 // whole, ignoring case, with % standing for any text; a category bag or tModel bag matches when all its entries
 // are found. A new registry file holds the registry's own tModels (uddi-org:types and those of the WSDL mapping).
 namespace com.quavanex.uddims

@@ -1,4 +1,4 @@
-// The v1 holder of the MIME description (com.quavanex.mimexchange), written from its callers (011 IPPRGenericServices,
+// The v1 holder of the MIME description (com.quavanex.mimexchange), used by (011 IPPRGenericServices,
 // PPRGenericServicesHelper getDocumentStream1); same shape as the v2 com.quavanex.pprgenericws.MimeInfoHolder.
 using com.quavanex.catjwsinfra.catjwsitype;
 namespace com.quavanex.mimexchange

@@ -1,5 +1,5 @@
-// Display definitions of the PPR generic web service (com.quavanex.pprgenericws.pprvisualdef), written from
-// their callers (011 IPPRGenericServices2 holders, 027 IPDConfigurationManager.fillVisualCharacteristics).
+// Display definitions of the PPR generic web service (com.quavanex.pprgenericws.pprvisualdef), used by
+// (011 IPPRGenericServices2 holders, 027 IPDConfigurationManager.fillVisualCharacteristics).
 namespace com.quavanex.pprgenericws.pprvisualdef
 {
 	/// <summary>A group of attributes on a page: number, name, visible, expanded, its attributes.</summary>

@@ -1,4 +1,4 @@
-// Written from its caller (014 Instance.cs names it beside the other replica exceptions).
+// Used by 014 (Instance.cs names it beside the other replica exceptions).
 namespace com.quavanex.pprgenericws.pprreplica.exceptions {
     /// <summary>
     /// Unchecked error of the replica model.

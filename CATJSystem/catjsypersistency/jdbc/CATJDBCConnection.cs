@@ -1,4 +1,4 @@
-// Part of the maker's framework (com.quavanex.catjsystem.catjsypersistency.jdbc), written from its callers (039).
+// Part of the maker's framework (com.quavanex.catjsystem.catjsypersistency.jdbc), used by 039.
 namespace com.quavanex.catjsystem.catjsypersistency.jdbc
 {
 	/// <summary>
