@@ -10,9 +10,6 @@ Partial Friend Class CD_MaterialRelation
 
 #Region "Properties"
 	
-	'= TD CE60031 - CE60169: Unterstützung Rotation auch im DialogMaterialplanung
-	'= TD CE60031 - CE60202
-	'= TD CE60349 - CE60177: TD CE60380 Unterst. Materialbestand auf Biegezelle
 	
 	Public Function ShowMaterialPlanningDialog( _
         Optional ByRef bReadonly As Boolean = False, _
@@ -45,7 +42,6 @@ Partial Friend Class CD_MaterialRelation
 		' after saving is the only way a change in the kind of planning is detected, so it must
 		' stay ahead of gShowDialog.
 		oMaterialPlanningForm.SnapActiveModeData(sOldMaterialData)
-		'TD CE60157: Modaler Dialog parallel zum Auto-Spiegel
 	    gShowDialog(oMaterialPlanningForm)
 
         ' Check if the initialization process done a reset
@@ -240,7 +236,7 @@ Partial Friend Class CD_MaterialRelation
 
         End If
 		
-        '# TD SDQ-180: dlg Prozess wurde geschlossen
+        'dlg Prozess wurde geschlossen
         If Not bCalledDirectly Then
             If Not dlgProcess.Visible Then
                 gShowDialog(dlgProcess)
@@ -297,9 +293,6 @@ ErrorHandler:
 '= 2. Calculate Interval of containers
 
 '================================================================================
-'TD SE20838: IN Materialbestand lÃ¶schen wird der zusammengeklammerte INJ-Bereich nicht gelÃ¶scht.
-'= TD CE60031 - CE60165: Lochabstand bei fester Positionierung
-'TD Se30096: Überschneidung von Invalidation in balancing
 Friend Function lAlongLine( _
                     Optional ByRef lNewStapel As Integer = -1, _
                     Optional ByRef lNewBehind As Integer = -1, _
@@ -363,11 +356,6 @@ Friend Function lAlongLine( _
 End Function
 
 
-'= TD CE60031 - CE60202
-'= TD CE60349 - CE60177: TD CE60380 Unterst. Materialbestand auf Biegezelle
-'= TD SE20941: Frage zu Verteilen auf Stapelplätzen.
-'= TD SE20803: Nachverteilen -> Nachverteilt werden die Gebinde über die dazugehörigen Stapelplätze.
-'TD SE20838: IN Materialbestand lÃ¶schen wird der zusammengeklammerte INJ-Bereich nicht gelÃ¶scht.
 Friend Function lContainerQuantity( _
                       Optional ByRef lNewBeschickung As Integer = -1, _
                       Optional ByRef dNewSafety As Double = -1) As Integer
@@ -425,7 +413,6 @@ Friend Function lContainerQuantity( _
     End With
 End Function
 
-'= TD CE60031 - CE60169: Unterstützung Rotation auch im DialogMaterialplanning
 Public Function GetOneContainerLength() As Integer
     ' A locked area uses its own geometry and the fixed-area tab uses the entered size. The Double
     ' fix size is implicitly converted to Integer, which rounds to the nearest whole number.
@@ -485,10 +472,8 @@ Public Function GetOneContainerHeight() As Integer
 
 End Function
 
-'= TD CE60031 - CE60169: Unterstützung Rotation auch im DialogMaterialplanning
 '================================================================================
 '= Calculates the Receptor overall width for a shelf, or the overall width of a materialrelation
-'TD SE20838: IN Materialbestand lÃ¶schen wird der zusammengeklammerte INJ-Bereich nicht gelÃ¶scht.
 Friend Function GetOverallWidth(Optional ByRef lNewBehind As Integer = -1, _
                                 Optional ByRef bNewRotated As Object = Nothing) As Integer
     Dim lBehind As Integer
@@ -569,9 +554,6 @@ Friend Function GetOverallLength(ByVal lNewAlongLine As Integer, _
 End Function
 
 
-'= SE20941: Frage zu Verteilen auf Stapelplätzen.
-'= TD SE20803: Nachverteilen -> Nachverteilt werden die Gebinde über die dazugehörigen Stapelplätze.
-'TD SE20838: IN Materialbestand lÃ¶schen wird der zusammengeklammerte INJ-Bereich nicht gelÃ¶scht.
 Friend Function GetTotalLength() As Double
     Dim vObject As Object
 
@@ -596,15 +578,13 @@ Friend Function GetTotalLength() As Double
         End If
 
     ElseIf m_bFix Then
-        GetTotalLength = Math.Round(dFixLength, 2) 'TD CE60031 - CE60169: Unterstützung Rotation auch im DialogMaterialplanning
+        GetTotalLength = Math.Round(dFixLength, 2)
     Else
         GetTotalLength = Math.Round(CDec(GetOverallLength(-1, mvarbRotated)), 2)
     End If
 End Function
 
 
-'TD SE20838: IN Materialbestand lÃ¶schen wird der zusammengeklammerte INJ-Bereich nicht gelÃ¶scht.
-'= TD CE60165: Befestigungspositionierung auf der Fläche
 Friend Function GetTotalWidth() As Double
     Dim vObject As Object
 
@@ -680,7 +660,7 @@ Public Sub ResetContainerPositionAttr(Optional ByRef bUpdateScreen As Boolean = 
         ' The old side of the previous station is recalculated first. The new station is
         ' recalculated only when it differs, so one station is never processed twice on the same
         ' side.
-        oCurStation.oContainerArea(eOldSide).CalcContainerPositions(Not bUpdateScreen, Nothing) 'TD SE20940: Projektierungsverfahren (global, Station) funktioniert nicht richtig.
+        oCurStation.oContainerArea(eOldSide).CalcContainerPositions(Not bUpdateScreen, Nothing)
 
         If bUpdateScreen Then
             oCViewController.Submit(oCurStation.oContainerArea(eOldSide), enumHint.H_UPDATE)
@@ -688,7 +668,7 @@ Public Sub ResetContainerPositionAttr(Optional ByRef bUpdateScreen As Boolean = 
 
         If oCurStation.sOID <> oStation.sOID Then
 
-            oStation.oContainerArea(eCurSide).CalcContainerPositions(Not bUpdateScreen, Nothing) 'TD SE20940: Projektierungsverfahren (global, Station) funktioniert nicht richtig.
+            oStation.oContainerArea(eCurSide).CalcContainerPositions(Not bUpdateScreen, Nothing)
 
             If bUpdateScreen Then
                 oCViewController.Submit(oStation.oContainerArea(eCurSide), enumHint.H_UPDATE)
@@ -707,14 +687,14 @@ Public Sub ResetContainerPositionAttr(Optional ByRef bUpdateScreen As Boolean = 
             eSide = eCurSide
         End If
 
-        oCurStation.oContainerArea(eOldSide).CalcContainerPositions(Not bUpdateScreen, Nothing) 'TD SE20940: Projektierungsverfahren (global, Station) funktioniert nicht richtig.
+        oCurStation.oContainerArea(eOldSide).CalcContainerPositions(Not bUpdateScreen, Nothing)
 
         If bUpdateScreen Then oCViewController.Submit(oCurStation.oContainerArea(eOldSide), enumHint.H_UPDATE)
 
         ' The second side is recalculated only when the side really changed, because the station
         ' stays the same here.
         If eOldSide <> eCurSide Then
-            oCurStation.oContainerArea(eCurSide).CalcContainerPositions(Not bUpdateScreen, Nothing) 'TD SE20940: Projektierungsverfahren (global, Station) funktioniert nicht richtig.
+            oCurStation.oContainerArea(eCurSide).CalcContainerPositions(Not bUpdateScreen, Nothing)
 
             If bUpdateScreen Then oCViewController.Submit(oCurStation.oContainerArea(eCurSide), enumHint.H_UPDATE)
         End If
@@ -728,7 +708,6 @@ Public Sub ResetContainerPositionAttr(Optional ByRef bUpdateScreen As Boolean = 
             eOldSide = oContainerArea.eSide
             eCurSide = oContainerArea.eSide
 
-            'TD CE60207 - Station: Station Ecken müssen löschbar sein
             If oFeature.IsAdvMatPlan Then
                 ' The side is read from oContainerArea before RemoveContainer is called. With
                 ' advanced material planning the relation is moved to the corner of the new
@@ -747,7 +726,7 @@ Public Sub ResetContainerPositionAttr(Optional ByRef bUpdateScreen As Boolean = 
             ' old area, which the recalculation below needs.
             sStationOID = oNewStation.sOID
 
-            oCurStation.oContainerArea(eOldSide).CalcContainerPositions(Not bUpdateScreen, Nothing) 'TD SE20940: Projektierungsverfahren (global, Station) funktioniert nicht richtig.
+            oCurStation.oContainerArea(eOldSide).CalcContainerPositions(Not bUpdateScreen, Nothing)
 
             If bUpdateScreen Then
                 oCViewController.Submit(oCurStation.oContainerArea(eOldSide), enumHint.H_UPDATE)
@@ -755,7 +734,7 @@ Public Sub ResetContainerPositionAttr(Optional ByRef bUpdateScreen As Boolean = 
 
             If oCurStation.sOID <> oNewStation.sOID Then
 
-                oNewStation.oContainerArea(eCurSide).CalcContainerPositions(Not bUpdateScreen, Nothing) 'TD SE20940: Projektierungsverfahren (global, Station) funktioniert nicht richtig.
+                oNewStation.oContainerArea(eCurSide).CalcContainerPositions(Not bUpdateScreen, Nothing)
 
                 If bUpdateScreen Then
                     oCViewController.Submit(oNewStation.oContainerArea(eCurSide), enumHint.H_UPDATE)
@@ -799,7 +778,7 @@ Public Sub ResetOCContainerPositionAttr(Optional ByRef bUpdateScreen As Boolean 
             eSide = eCurSide
         End If
 
-        oCurStation.oContainerArea(eOldSide).oOutsideCorner.CalcContainerPositions(Not bUpdateScreen, Nothing) 'TD SE20940: Projektierungsverfahren (global, Station) funktioniert n
+        oCurStation.oContainerArea(eOldSide).oOutsideCorner.CalcContainerPositions(Not bUpdateScreen, Nothing)
 
         If bUpdateScreen Then
             oCViewController.Submit(oCurStation.oContainerArea(eOldSide).oOutsideCorner, enumHint.H_UPDATE)
@@ -808,7 +787,7 @@ Public Sub ResetOCContainerPositionAttr(Optional ByRef bUpdateScreen As Boolean 
    
         If oCurStation.sOID <> oStation.sOID Then
 
-            oStation.oContainerArea(eCurSide).oOutsideCorner.CalcContainerPositions(Not bUpdateScreen, Nothing) 'TD SE20940: Projektierungsverfahren (global, Station) funktioniert nich
+            oStation.oContainerArea(eCurSide).oOutsideCorner.CalcContainerPositions(Not bUpdateScreen, Nothing)
 
             If bUpdateScreen Then
                 oCViewController.Submit(oStation.oContainerArea(eCurSide).oOutsideCorner, enumHint.H_UPDATE)
@@ -832,7 +811,7 @@ Public Sub ResetOCContainerPositionAttr(Optional ByRef bUpdateScreen As Boolean 
         If bUpdateScreen Then oCViewController.Submit(oCurStation.oContainerArea(eOldSide).oOutsideCorner, enumHint.H_UPDATE)
 
         If eOldSide <> eCurSide Then
-            oCurStation.oContainerArea(eCurSide).oOutsideCorner.CalcContainerPositions(Not bUpdateScreen, Nothing) 'TD SE20940: Projektierungsverfahren (global, Station) funktion
+            oCurStation.oContainerArea(eCurSide).oOutsideCorner.CalcContainerPositions(Not bUpdateScreen, Nothing)
 
             If bUpdateScreen Then oCViewController.Submit(oCurStation.oContainerArea(eCurSide).oOutsideCorner, enumHint.H_UPDATE)
         End If
@@ -846,7 +825,6 @@ Public Sub ResetOCContainerPositionAttr(Optional ByRef bUpdateScreen As Boolean 
             eOldSide = oOutsideCorner.oContainerArea.eSide
             eCurSide = oOutsideCorner.oContainerArea.eSide
 
-            'TD CE60207 - Station: Station Ecken müssen löschbar sein
             oOutsideCorner = oNewStation.oContainerArea(oOutsideCorner.oContainerArea.eSide).oOutsideCorner
             If Not (oContainerArea Is Nothing) Then
                 oContainerArea.RemoveContainer(sOID(), False, False)
@@ -854,7 +832,7 @@ Public Sub ResetOCContainerPositionAttr(Optional ByRef bUpdateScreen As Boolean 
 
             sStationOID = oNewStation.sOID
 
-            oCurStation.oContainerArea(eOldSide).oOutsideCorner.CalcContainerPositions(Not bUpdateScreen, Nothing) 'TD SE20940: Projektierungsverfahren (global, Station) funktioniert n
+            oCurStation.oContainerArea(eOldSide).oOutsideCorner.CalcContainerPositions(Not bUpdateScreen, Nothing)
 
             If bUpdateScreen Then
                 oCViewController.Submit(oCurStation.oContainerArea(eOldSide).oOutsideCorner, enumHint.H_UPDATE)
@@ -862,7 +840,7 @@ Public Sub ResetOCContainerPositionAttr(Optional ByRef bUpdateScreen As Boolean 
 
             If oCurStation.sOID <> oNewStation.sOID Then
 
-                oNewStation.oContainerArea(eCurSide).oOutsideCorner.CalcContainerPositions(Not bUpdateScreen, Nothing) 'TD SE20940: Projektierungsverfahren (global, Station) funkti
+                oNewStation.oContainerArea(eCurSide).oOutsideCorner.CalcContainerPositions(Not bUpdateScreen, Nothing)
 
                 If bUpdateScreen Then
                     oCViewController.Submit(oNewStation.oContainerArea(eCurSide).oOutsideCorner, enumHint.H_UPDATE)
