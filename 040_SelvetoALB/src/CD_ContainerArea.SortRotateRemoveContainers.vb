@@ -500,7 +500,6 @@ Partial Friend Class CD_ContainerArea
 		'+------------------------------
 		' Set the vertical position of shelf according to its side
 		'+-----------------------------
-		'---Start: Modification to fix Changes 8834 (Jira #240) --------------------------
 		If eSide = enumSide.S_LEFT Then
 			' Left-side shelves sit against the far edge. For example, a default width of 1200
 			' and a shelf width of 400 give Y = 800, while right-side shelves sit at 0.
@@ -508,7 +507,6 @@ Partial Friend Class CD_ContainerArea
 		Else
 			oMatrel.pGeometry.Y = 0
 		End If
-		'---End: Modification to fix Changes 8834 (Jira #240) ----------------------------
 		
 		
 		oCDAta.collShelves.AddReference(oNewShelf)

@@ -602,7 +602,6 @@ Friend Class CD_Line
     End Function
 
     '01.09.09
-    'EL-225
     Public Function DeleteStation(ByRef oStation As CD_Station, Optional ByRef bPermanent As Boolean = False) As Boolean
 
         '14.04.2011
@@ -652,19 +651,16 @@ Friend Class CD_Line
                         oNextStation.oContainerArea(enumSide.S_LEFT).lStartFloatingPosition = oStation.oContainerArea(enumSide.S_LEFT).lStartFloatingPosition
                         bUpdatPosOfNextStation = True
                     End If
-                    'Russia change request
                     If oNextStation.oContainerArea(enumSide.S_RIGHT).lStartFloatingPosition <> oStation.oContainerArea(enumSide.S_RIGHT).lStartFloatingPosition Then
                         oNextStation.oContainerArea(enumSide.S_RIGHT).lStartFloatingPosition = oStation.oContainerArea(enumSide.S_RIGHT).lStartFloatingPosition
                         bUpdatPosOfNextStation = True
                     End If
 
-                    'Russia change request
                     If oNextStation.oContainerArea(enumSide.S_LEFT).lStartFixPosition <> oStation.oContainerArea(enumSide.S_LEFT).lStartFixPosition Then
                         oNextStation.oContainerArea(enumSide.S_LEFT).lStartFixPosition = oStation.oContainerArea(enumSide.S_LEFT).lStartFixPosition
                         bUpdatPosOfNextStation = True
                     End If
 
-                    'Russia change request
                     If oNextStation.oContainerArea(enumSide.S_RIGHT).lStartFixPosition <> oStation.oContainerArea(enumSide.S_RIGHT).lStartFixPosition Then
                         oNextStation.oContainerArea(enumSide.S_RIGHT).lStartFixPosition = oStation.oContainerArea(enumSide.S_RIGHT).lStartFixPosition
                         bUpdatPosOfNextStation = True
@@ -941,8 +937,7 @@ Friend Class CD_Line
         If bRemoveFixPosContainersInShelf Or oGlobalSettings.bAutomaticShelfHandling Then
             For Each oMatRel In oStation.oContainerArea(enumSide.S_LEFT).collMatRelation
                 If oMatRel.bIsShelf Then
-                    'EL-2132: Heavy stuff in Smart Shelves are not displayed correctly
-                    'Now it is possible to delete smart shelfes with fixed contents. These have to be Unplanned.
+                    'Smart shelves with fixed contents are deleted too; their contents are unplanned.
                     oMatRel.oShelf.RemoveAll(True)
                     oStation.oContainerArea(enumSide.S_LEFT).collMatRelation.Remove(
                     oMatRel.sOID)
@@ -951,8 +946,7 @@ Friend Class CD_Line
             Next
             For Each oMatRel In oStation.oContainerArea(enumSide.S_RIGHT).collMatRelation
                 If oMatRel.bIsShelf Then
-                    'EL-2132: Heavy stuff in Smart Shelves are not displayed correctly
-                    'Now it is possible to delete smart shelfes with fixed contents. These have to be Unplanned.
+                    'Smart shelves with fixed contents are deleted too; their contents are unplanned.
                     oMatRel.oShelf.RemoveAll(True)
                     oStation.oContainerArea(enumSide.S_RIGHT).collMatRelation.Remove(oMatRel.sOID)
                     oCDAta.collShelves.Remove(oMatRel.oShelf.sOID)
@@ -961,8 +955,7 @@ Friend Class CD_Line
             If oFeature.IsAdvMatPlan Then
                 For Each oMatRel In oStation.oContainerArea(enumSide.S_LEFT).oOutsideCorner.collMatRelation
                     If oMatRel.bIsShelf Then
-                        'EL-2132: Heavy stuff in Smart Shelves are not displayed correctly
-                        'Now it is possible to delete smart shelfes with fixed contents. These have to be Unplanned.
+                        'Smart shelves with fixed contents are deleted too; their contents are unplanned.
                         oMatRel.oShelf.RemoveAll(True)
                         oStation.oContainerArea(enumSide.S_LEFT).oOutsideCorner.collMatRelation.Remove(
                         oMatRel.sOID)
@@ -971,8 +964,7 @@ Friend Class CD_Line
                 Next
                 For Each oMatRel In oStation.oContainerArea(enumSide.S_RIGHT).oOutsideCorner.collMatRelation
                     If oMatRel.bIsShelf Then
-                        'EL-2132: Heavy stuff in Smart Shelves are not displayed correctly
-                        'Now it is possible to delete smart shelfes with fixed contents. These have to be Unplanned.
+                        'Smart shelves with fixed contents are deleted too; their contents are unplanned.
                         oMatRel.oShelf.RemoveAll(True)
                         oStation.oContainerArea(enumSide.S_RIGHT).oOutsideCorner.collMatRelation.Remove(oMatRel.sOID)
                         oCDAta.collShelves.Remove(oMatRel.oShelf.sOID)

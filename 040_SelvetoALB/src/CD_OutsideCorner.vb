@@ -661,7 +661,7 @@ SkipAdjustingContainerPosition:
                                         If container.bIsShelf Then
 
                                             For nlevelCount As Integer = 1 To container.oShelf.lNumberOfLevels
-                                                'Mod CCBUG_1678 : adding matrels in right sequence
+                                                'adding matrels in right sequence
                                                 For Each MatRelation As CD_MaterialRelation In container.oShelf.collMatRelation(nlevelCount)
 
                                                     'Without sequence checking directly adding
@@ -685,7 +685,7 @@ SkipAdjustingContainerPosition:
                                             End If
                                             ' fetch the containers in shelf and insert them
                                             For nLevelCount As Integer = 1 To container.oShelf.lNumberOfLevels
-                                                'Mod CCBUG_1678 : adding matrels in right sequence
+                                                'adding matrels in right sequence
                                                 For Each MatRelation As CD_MaterialRelation In container.oShelf.collMatRelation(nLevelCount)
 
                                                     'Without sequence checking directly adding
@@ -1292,7 +1292,6 @@ CONTAINER_WAS_PUT:
                 End If
             Next
         Next
-        'CCBUG_1424
         'In case it is not found then just return empty string
         Return retStr.ToString
     End Function

@@ -172,9 +172,6 @@ Friend Class CD_ShelfLevel
         Class_Terminate_Renamed()
         MyBase.Finalize()
     End Sub
-    '--+--------ARR-ROW-BUG-09-08-31--------+   2009-08-24
-    ' These procedures are added due to review
-    '++-------------------------------------++
 	
 	Friend Property dFloorHeight() As Double
 		Get

@@ -447,7 +447,7 @@ ERR_LABEL:
                 ' triggers a change.
                 For Each oProductVariant As CD_ProductVariant In oCDAta.colProductVariant
                     vCheckSum = oProductVariant.CalcProcessCheckSum(False)
-                    'If the process data timestamp has changed, a message is displayed INBDEV-2170
+                    'If the process data timestamp has changed, a message is displayed
                     'Rounding to 0 digit, otherwise pop-up is always opened until RGO information is published in DB
                     If Math.Round(vCheckSum, 0) <> Math.Round(oProductVariant.lProcessGraphCheckSum, 0) _
                         And oProductVariant.lProcessGraphCheckSum > 0 Then

@@ -945,7 +945,7 @@ Friend Class CE5_SaveMaterialArea
                                         Next
                                     End If
 
-                                    'AlsoCheck if material relation has changed its area & fix for #5135
+                                    'AlsoCheck if material relation has changed its area
                                     If Not l_oMatRelBackUp.oContainerArea Is Nothing Then
                                         If l_bFound And l_oMatRel.oContainerArea.sOID() = l_oMatRelBackUp.oContainerArea.sOID() Then
                                             If Not lSaveContainerArea_UpdateRelation(bdoContainerArea, l_oGraphicInfo) Then Return False
