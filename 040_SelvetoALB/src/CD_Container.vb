@@ -108,7 +108,6 @@ Friend Class CD_Container
         ' add material as parameter
         Dim oContainerNew As CD_Container
         oContainerNew = New CD_Container
-        Dim error_sString As String
         ' The clone keeps the same OID, name, number and shelf data. Only the material differs.
         oContainerNew.SetData(mvarsOID, mvarsName, mvarsNummer, m_lPossibleShelves, m_lDefaultShelfLevel)
         ' The geometry is cloned as well, so the copy does not share it with this container.
@@ -117,8 +116,7 @@ Friend Class CD_Container
         oContainerNew.oMaterial = oMat
         ' A missing material only triggers gDebugStop. The clone is still returned.
         If oContainerNew.oMaterial Is Nothing Then
-            error_sString = "kein Material beim Clonen von Container!!!"
-            gDebugStop(error_sString)
+            gDebugStop("kein Material beim Clonen von Container!!!")
         End If
         Clone = oContainerNew
     End Function

@@ -479,7 +479,7 @@ ErrorHandler:
             Dim shortM As Short = CShort(Month(d))
             Dim shortD As Short = CShort(DateAndTime.Day(d))
 
-            Dim sDay, sMonth, sDate As String
+            Dim sDay, sMonth As String
 
             sDay = CStr(IIf(shortD < 10, "0" & CStr(shortD), CStr(shortD)))
             sMonth = CStr(IIf(shortM < 10, "0" & CStr(shortM), CStr(shortM)))
@@ -487,9 +487,7 @@ ErrorHandler:
             If shortY = 1899 Then Return "" 'Dont store
             ' Stored as MM-DD-YYYY with zero padding, so month 3 and day 7 give "03-07-" followed
             ' by the year. The status dialog parses this layout back with Left, Mid and Right.
-            sDate = sMonth & "-" & sDay & "-" & shortY 'iso
-
-            lGetFilterValue = sDate
+            lGetFilterValue = sMonth & "-" & sDay & "-" & shortY 'iso
         ElseIf IsArray(CheckAttribCondFilter) Then
             'Multi Auswahl
             E = 3

@@ -250,7 +250,6 @@ Partial Friend Class CD_MaterialRelation
         Dim bPartIdIsUsed As Boolean
         Dim bProcNameIsUsed As Boolean
         Dim bProcIdIsUsed As Boolean
-        Dim bIsInitialized As Boolean = False
         Dim oMatRelCollUnique As CD_MaterialRelationColl
         Dim oMatRelItem As CD_MaterialRelation
         Dim oMatRelItemChild As CD_MaterialRelation
@@ -331,8 +330,7 @@ Partial Friend Class CD_MaterialRelation
         Next
 
         ' True only when labels were built; False when the mode is off or Me is hidden.
-        bIsInitialized = True
-        Return bIsInitialized
+        Return True
     End Function
 
     ''' <summary>

@@ -109,7 +109,6 @@ Friend Class CD_MaterialRelationNonKeyColl
     Public ReadOnly Property Item(ByVal vntIndexKey As String) As CD_MaterialRelation
         Get
             Dim col As CD_MaterialRelation
-            Dim sText As String
             If mCol.Contains(vntIndexKey) Then
                 Item = mCol.Item(vntIndexKey)
             Else
@@ -120,8 +119,7 @@ Friend Class CD_MaterialRelationNonKeyColl
                         Return col
                     End If
                 Next
-                sText = ""
-                gDebugStop(sText)
+                gDebugStop("")
                 Return Nothing
             End If
         End Get

@@ -1298,7 +1298,6 @@ CONTAINER_WAS_PUT:
 
     Public Function ArrangeAllContainersInPageSeq() As Boolean
         Dim visblsetting As Integer
-        Dim bretval As Boolean = False
         Dim dictPagesCreated As Generic.Dictionary(Of Integer, CD_MaterialRelation)
         m_DictMatRelnInPageFormat.Clear()
 
@@ -1443,9 +1442,7 @@ CONTAINER_WAS_PUT:
         ' for each page get a dictionary, it will be in any state either a placeholder
         ' or filled with values and in any sequence
 
-        bretval = True
-
-        Return bretval
+        Return True
 
     End Function
 

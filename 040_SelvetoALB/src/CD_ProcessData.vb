@@ -472,7 +472,6 @@ Friend MustInherit Class CD_ProcessData
 	''' RV_FALSE, "UNDO" gives RV_UNDO, and "OK" gives RV_TRUE only if SaveData succeeds.
 	''' </summary>
 	Friend Function ShowAVODialog(ByVal bIsMasterProcessForMaterialPlanning As Boolean, Optional ByVal bHasIdenticalProcess As Boolean = False) As enumReturnValue
-		Dim sMsg As String
 		
         dlgProcess.LoadData(Me)
         dlgProcess.SetReadOnly(True)
@@ -520,8 +519,7 @@ Friend MustInherit Class CD_ProcessData
             End If
         Else
             ' An unexpected Tag is reported through gDebugStop and still counts as RV_TRUE.
-            sMsg = ""
-            gDebugStop(sMsg)
+            gDebugStop("")
             ShowAVODialog = enumReturnValue.RV_TRUE
         End If
 	

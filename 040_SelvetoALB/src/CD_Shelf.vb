@@ -139,7 +139,6 @@ Friend Class CD_Shelf
         Dim oTLoc3 As CD_ContainerArea
         Dim oTLoc4 As CD_OutsideCorner
 
-        Dim stmp1 As String
 
         Dim eHint As enumHint
 
@@ -157,8 +156,7 @@ Friend Class CD_Shelf
             bTLoc1 = IsSomething(m_oFatherMatRel)
             If bTLoc0 And bTLoc1 Then
                 If Not oMatRel.oShelf.oFatherMatRel.sOID = Me.oFatherMatRel.sOID Then
-                    stmp1 = ""
-                    gDebugStop(stmp1)
+                    gDebugStop("")
                 End If
             End If
         End If
@@ -314,7 +312,6 @@ Friend Class CD_Shelf
         Dim oTLoc3 As CD_ContainerArea
         Dim oTLoc4 As CD_OutsideCorner
 
-        Dim stmp1 As String
 
         Dim eHint As enumHint
 
@@ -329,8 +326,7 @@ Friend Class CD_Shelf
             bTLoc1 = IsSomething(m_oFatherMatRel)
             If bTLoc0 And bTLoc1 Then
                 If Not oMatRel.oShelf.oFatherMatRel.sOID = Me.oFatherMatRel.sOID Then
-                    stmp1 = ""
-                    gDebugStop(stmp1)
+                    gDebugStop("")
                 End If
             End If
         End If

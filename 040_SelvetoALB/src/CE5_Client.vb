@@ -464,13 +464,11 @@ Friend Class CE5_Client : Inherits C_Client
     Private Sub LoadProcessPlan(ByVal oBDOProcGraph As DOProjectRoot)
         ' the process model
         m_oBDO_Proc = oBDOProcGraph.GetAttribute("DODefaultImpl")
-        Dim sProc As String
 
         ' A graph from the ergoproject table means the wrong object was handed in. This only
         ' reaches gDebugStop; loading continues.
         If oBDOProcGraph.GetTableName = "ergoproject" Then
-            sProc = "something is wrong here. we have the project instead of the process plan"
-            gDebugStop(sProc)
+            gDebugStop("something is wrong here. we have the project instead of the process plan")
         End If
         If LockObject(m_oBDO_Proc, LM_READ, True) = False Then
             Throw New CE_InitAppException(TT("Process plan could not be locked"))

@@ -168,8 +168,7 @@ Partial Friend Class CE5_Load
 
     If (oFeature.IsAdvMatPlan = True) Then
 
-      Dim bOK As Boolean = InitAfterLoadAndBackupIsStoredNew()
-      Return bOK
+      Return InitAfterLoadAndBackupIsStoredNew()
 
     Else
 

@@ -180,9 +180,7 @@ Partial Friend Class CE5_Load
 
         oCDAta.bFixLayout = m_oParent.oBDO_Line.GetAttribute(sFixLayout)
 
-        Dim sRef As String
-        sRef = ""
-        oCDAta.oLine.SetData(sRef, m_oParent.oBDO_Line.GetAttribute("OID"), oCDAta.oCSettings.oProject.sResName)
+        oCDAta.oLine.SetData("", m_oParent.oBDO_Line.GetAttribute("OID"), oCDAta.oCSettings.oProject.sResName)
 
         'assign the line body direction
         If oFeature.IsFeatureSet(enumFeature.F_BODY_DIRECTION) Then

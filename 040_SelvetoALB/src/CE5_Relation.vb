@@ -79,7 +79,6 @@ Friend Class CE5_Relation
                                        Optional ByVal bAscending As Boolean = True) As CE5_Relation
         'If bdoStart is nothing, we begin from bdoRelation (Exception)
 
-        Dim oResult As CE5_Relation
 
         ' These defaults always use relationobject1 as start and relationobject2 as target,
         ' whatever eRelationDirection is. The name is stored as given, not directed.
@@ -89,9 +88,7 @@ Friend Class CE5_Relation
         If bdoTarget Is Nothing Then
             bdoTarget = ToDOProjectRoot(bdoRelation.GetAttribute(sRelationobject2))
         End If
-        oResult = New CE5_Relation(bdoStart, bdoRelation, bdoTarget, sRelationName, eRelationDirection, sSortIndex, bAscending)
-
-        Return oResult
+        Return New CE5_Relation(bdoStart, bdoRelation, bdoTarget, sRelationName, eRelationDirection, sSortIndex, bAscending)
     End Function
     Public Shared Function GetRelations(ByVal bdoStart As ERGOPLANDOIMPLLib.DOProjectRoot,
                                         Optional ByVal sRelationName As String = sChildRelationName,

@@ -2175,8 +2175,7 @@ L_Exit:
                     End If
                 Next oRel
             Case Else
-                Dim sDebug As String = "This case must not happen!!"
-                gDebugStop(sDebug)
+                gDebugStop("This case must not happen!!")
                 lSaveShelfRelationsForLayout = False
         End Select
         lSaveShelfRelationsForLayout = True

@@ -89,11 +89,7 @@ Friend Class C_AttributeConfigColl
 
     Function IsItem(ByVal sKey As String) As Boolean
         '- returns false (no error) if key does not exitst
-        Dim bx As Boolean
-        Dim aDummy As C_AttributeConfig
-        bx = False
-        bx = mCol.Contains(sKey)
-        IsItem = bx
+        IsItem = mCol.Contains(sKey)
     End Function
 
     ''' <summary>

@@ -15,7 +15,6 @@ Friend Class C_MetaFactory
     ''' returning Nothing.
     ''' </summary>
     Public Shared Function GetClient(ByVal eBDSSource As enumBDSSource) As C_Client
-        Dim oClient As C_Client
         Dim oI_Factory As I_Factory
 
         Select Case eBDSSource
@@ -30,9 +29,7 @@ Friend Class C_MetaFactory
 
         End Select
 
-        oClient = oI_Factory.GetClient()
-
-        Return oClient
+        Return oI_Factory.GetClient()
     End Function
 
 End Class
