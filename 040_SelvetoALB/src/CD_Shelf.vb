@@ -131,19 +131,19 @@ Friend Class CD_Shelf
         Dim lPosvar2 As Integer
         Dim bDoIt As Boolean
 
-        Dim oTLoc1 As CD_Shelf
-        Dim bvarIsInShelf2 As Boolean
-        Dim bvarFixPos2 As Boolean
-        Dim lvarShelfLevel2 As Integer
+        Dim oOldShelf As CD_Shelf
+        Dim bOldIsInShelf As Boolean
+        Dim bOldFixPos As Boolean
+        Dim lOldShelfLevel As Integer
 
-        Dim oTLoc3 As CD_ContainerArea
-        Dim oTLoc4 As CD_OutsideCorner
+        Dim oOldContainerArea As CD_ContainerArea
+        Dim oOldOutsideCorner As CD_OutsideCorner
 
 
         Dim eHint As enumHint
 
-        Dim bTLoc0 As Boolean
-        Dim bTLoc1 As Boolean
+        Dim bFatherExists As Boolean
+        Dim bOwnFatherExists As Boolean
 
         Dim lOldXLoc As Integer = oMatRel.pGeometry.X
         Dim lOldYLoc As Integer = oMatRel.pGeometry.Y
@@ -152,9 +152,9 @@ Friend Class CD_Shelf
         If oMatRel.bIsInShelf And Not bCalcOnly Then
             ' A bin already in a shelf with a different father OID only triggers a debug stop; the
             ' add continues.
-            bTLoc0 = IsSomething(oMatRel.oShelf.oFatherMatRel)
-            bTLoc1 = IsSomething(m_oFatherMatRel)
-            If bTLoc0 And bTLoc1 Then
+            bFatherExists = IsSomething(oMatRel.oShelf.oFatherMatRel)
+            bOwnFatherExists = IsSomething(m_oFatherMatRel)
+            If bFatherExists And bOwnFatherExists Then
                 If Not oMatRel.oShelf.oFatherMatRel.sOID = Me.oFatherMatRel.sOID Then
                     gDebugStop("")
                 End If
@@ -214,12 +214,12 @@ Friend Class CD_Shelf
 
         'The relation is stored in the shelf. No refresh necessary
 
-        oTLoc1 = oMatRel.oShelf
-        bvarIsInShelf2 = oMatRel.bIsInShelf
-        bvarFixPos2 = oMatRel.bFixPos
-        lvarShelfLevel2 = oMatRel.lShelfLevel
-        oTLoc3 = oMatRel.oContainerArea
-        If oFeature.IsAdvMatPlan Then oTLoc4 = oMatRel.oOutsideCorner
+        oOldShelf = oMatRel.oShelf
+        bOldIsInShelf = oMatRel.bIsInShelf
+        bOldFixPos = oMatRel.bFixPos
+        lOldShelfLevel = oMatRel.lShelfLevel
+        oOldContainerArea = oMatRel.oContainerArea
+        If oFeature.IsAdvMatPlan Then oOldOutsideCorner = oMatRel.oOutsideCorner
         If bCalcOnly Then
             ' Clearing the graphic relation OIDs is not undone by the restore at the end of a
             ' calc-only call.
@@ -229,9 +229,9 @@ Friend Class CD_Shelf
         oMatRel.oShelf = Me
         oMatRel.bIsInShelf = True
         oMatRel.bFixPos = True
-        bTLoc0 = IsSomething(m_oFatherMatRel)
+        bFatherExists = IsSomething(m_oFatherMatRel)
         ' The bin takes the father's container area, or, in advanced planning, its outside corner.
-        If bTLoc0 Then
+        If bFatherExists Then
             If Not m_oFatherMatRel.oContainerArea Is Nothing Then
                 oMatRel.oContainerArea = m_oFatherMatRel.oContainerArea
             ElseIf Not m_oFatherMatRel.oOutsideCorner Is Nothing And oFeature.IsAdvMatPlan Then
@@ -246,12 +246,12 @@ Friend Class CD_Shelf
 
             ' X and Y come from the values read on entry; the other fields come from the locals
             ' saved before the bin was assigned to this shelf.
-            oMatRel.oShelf = oTLoc1
-            oMatRel.oContainerArea = oTLoc3
-            If oFeature.IsAdvMatPlan Then oMatRel.oOutsideCorner = oTLoc4
-            oMatRel.bIsInShelf = bvarIsInShelf2
-            oMatRel.bFixPos = bvarFixPos2
-            oMatRel.lShelfLevel = lvarShelfLevel2
+            oMatRel.oShelf = oOldShelf
+            oMatRel.oContainerArea = oOldContainerArea
+            If oFeature.IsAdvMatPlan Then oMatRel.oOutsideCorner = oOldOutsideCorner
+            oMatRel.bIsInShelf = bOldIsInShelf
+            oMatRel.bFixPos = bOldFixPos
+            oMatRel.lShelfLevel = lOldShelfLevel
             oMatRel.pGeometry.X = lOldXLoc
             oMatRel.pGeometry.Y = lOldYLoc
             Exit Function
@@ -272,12 +272,12 @@ Friend Class CD_Shelf
         End If
 
         If bCalcOnly Then
-            oMatRel.oShelf = oTLoc1
-            oMatRel.oContainerArea = oTLoc3
-            If oFeature.IsAdvMatPlan Then oMatRel.oOutsideCorner = oTLoc4
-            oMatRel.bIsInShelf = bvarIsInShelf2
-            oMatRel.bFixPos = bvarFixPos2
-            oMatRel.lShelfLevel = lvarShelfLevel2
+            oMatRel.oShelf = oOldShelf
+            oMatRel.oContainerArea = oOldContainerArea
+            If oFeature.IsAdvMatPlan Then oMatRel.oOutsideCorner = oOldOutsideCorner
+            oMatRel.bIsInShelf = bOldIsInShelf
+            oMatRel.bFixPos = bOldFixPos
+            oMatRel.lShelfLevel = lOldShelfLevel
         End If
 
     End Function
@@ -304,27 +304,27 @@ Friend Class CD_Shelf
         Dim lPosvar2 As Integer
         Dim bDoIt As Boolean
 
-        Dim oTLoc1 As CD_Shelf
-        Dim bvarIsInShelf2 As Boolean
-        Dim bvarFixPos2 As Boolean
-        Dim lvarShelfLevel2 As Integer
+        Dim oOldShelf As CD_Shelf
+        Dim bOldIsInShelf As Boolean
+        Dim bOldFixPos As Boolean
+        Dim lOldShelfLevel As Integer
 
-        Dim oTLoc3 As CD_ContainerArea
-        Dim oTLoc4 As CD_OutsideCorner
+        Dim oOldContainerArea As CD_ContainerArea
+        Dim oOldOutsideCorner As CD_OutsideCorner
 
 
         Dim eHint As enumHint
 
-        Dim bTLoc0 As Boolean
-        Dim bTLoc1 As Boolean
+        Dim bFatherExists As Boolean
+        Dim bOwnFatherExists As Boolean
         Dim lOldXLoc As Integer = oMatRel.pGeometry.X
         Dim lOldYLoc As Integer = oMatRel.pGeometry.Y
         'Check if this is already in a shelf ----------
 
         If oMatRel.bIsInShelf And Not bCalcOnly Then
-            bTLoc0 = IsSomething(oMatRel.oShelf.oFatherMatRel)
-            bTLoc1 = IsSomething(m_oFatherMatRel)
-            If bTLoc0 And bTLoc1 Then
+            bFatherExists = IsSomething(oMatRel.oShelf.oFatherMatRel)
+            bOwnFatherExists = IsSomething(m_oFatherMatRel)
+            If bFatherExists And bOwnFatherExists Then
                 If Not oMatRel.oShelf.oFatherMatRel.sOID = Me.oFatherMatRel.sOID Then
                     gDebugStop("")
                 End If
@@ -374,20 +374,20 @@ Friend Class CD_Shelf
         'The relation is stored in the shelf. No refresh necessary
 
         If bCalcOnly Then
-            oTLoc1 = oMatRel.oShelf
-            bvarIsInShelf2 = oMatRel.bIsInShelf
-            bvarFixPos2 = oMatRel.bFixPos
-            lvarShelfLevel2 = oMatRel.lShelfLevel
-            oTLoc3 = oMatRel.oContainerArea
-            If oFeature.IsAdvMatPlan Then oTLoc4 = oMatRel.oOutsideCorner
+            oOldShelf = oMatRel.oShelf
+            bOldIsInShelf = oMatRel.bIsInShelf
+            bOldFixPos = oMatRel.bFixPos
+            lOldShelfLevel = oMatRel.lShelfLevel
+            oOldContainerArea = oMatRel.oContainerArea
+            If oFeature.IsAdvMatPlan Then oOldOutsideCorner = oMatRel.oOutsideCorner
             oMatRel.collGraphicRelationOIDs.RemoveAll()
         End If
 
         oMatRel.oShelf = Me
         oMatRel.bIsInShelf = True
         oMatRel.bFixPos = True
-        bTLoc0 = IsSomething(m_oFatherMatRel)
-        If bTLoc0 Then
+        bFatherExists = IsSomething(m_oFatherMatRel)
+        If bFatherExists Then
             If Not m_oFatherMatRel.oContainerArea Is Nothing Then
                 oMatRel.oContainerArea = m_oFatherMatRel.oContainerArea
             ElseIf Not m_oFatherMatRel.oOutsideCorner Is Nothing And oFeature.IsAdvMatPlan Then
@@ -410,20 +410,20 @@ Friend Class CD_Shelf
         End If
 
         If bCalcOnly Then
-            oMatRel.oShelf = oTLoc1
-            oMatRel.oContainerArea = oTLoc3
-            If oFeature.IsAdvMatPlan Then oMatRel.oOutsideCorner = oTLoc4
-            oMatRel.bIsInShelf = bvarIsInShelf2
-            oMatRel.bFixPos = bvarFixPos2
-            oMatRel.lShelfLevel = lvarShelfLevel2
+            oMatRel.oShelf = oOldShelf
+            oMatRel.oContainerArea = oOldContainerArea
+            If oFeature.IsAdvMatPlan Then oMatRel.oOutsideCorner = oOldOutsideCorner
+            oMatRel.bIsInShelf = bOldIsInShelf
+            oMatRel.bFixPos = bOldFixPos
+            oMatRel.lShelfLevel = lOldShelfLevel
         End If
     End Function
     Public Function AddandReplace(ByRef oMatRelToAdd As CD_MaterialRelation, ByRef oMatRelToReplace As CD_MaterialRelation)
-        Dim oTLoc3 As CD_ContainerArea
-        Dim lvarShelfLevel2 As Integer
-        oTLoc3 = oMatRelToReplace.oContainerArea
+        Dim oReplacedContainerArea As CD_ContainerArea
+        Dim lShelfLevelPosition As Integer
+        oReplacedContainerArea = oMatRelToReplace.oContainerArea
         ' Throws if the replaced bin has no container area.
-        oTLoc3.RemoveContainer(oMatRelToReplace.sOID, False, True)
+        oReplacedContainerArea.RemoveContainer(oMatRelToReplace.sOID, False, True)
         oMatRelToAdd.lShelfLevel = oMatRelToReplace.lShelfLevel  'setting of variables needed for adding material relation at same position
         oMatRelToAdd.bIsInShelf = True
         oMatRelToAdd.bFixPos = oMatRelToReplace.bFixPos
@@ -433,7 +433,7 @@ Friend Class CD_Shelf
 
         ' The returned index is the removed bin's slot. The new bin is inserted at that slot
         ' afterwards, so it keeps the old bin's place in the level order.
-        lvarShelfLevel2 = m_collShelfLevels.Item(oMatRelToReplace.lShelfLevel).RemoveMatRelIndex(oMatRelToReplace)
+        lShelfLevelPosition = m_collShelfLevels.Item(oMatRelToReplace.lShelfLevel).RemoveMatRelIndex(oMatRelToReplace)
 
         oMatRelToReplace.bIsInShelf = False
         oMatRelToReplace.oShelf = Nothing
@@ -441,7 +441,7 @@ Friend Class CD_Shelf
         oMatRelToReplace.lShelfLevel = 1
 
 
-        Me.m_collShelfLevels.Item(oMatRelToAdd.lShelfLevel).AddMatRelByIndex(oMatRelToAdd, lvarShelfLevel2)
+        Me.m_collShelfLevels.Item(oMatRelToAdd.lShelfLevel).AddMatRelByIndex(oMatRelToAdd, lShelfLevelPosition)
         oMatRelToAdd.oContainerArea = Me.oFatherMatRel.oContainerArea
         oMatRelToAdd.collGraphicRelationOIDs.RemoveAll()
 
@@ -664,7 +664,7 @@ Friend Class CD_Shelf
         Dim sContainerName As String
         Dim retValue As MsgBoxResult
         Dim sMsgString As String
-        Dim oTLoc As CD_ContainerArea
+        Dim oBinContainerArea As CD_ContainerArea
         Dim oTLoc2 As CD_Shelf
         Dim sLevel As String
         For lLevels = 1 To oShelf.lNumberOfLevels
@@ -676,14 +676,14 @@ Friend Class CD_Shelf
                     ' Finds the container area from the bin itself, then from its outside corner,
                     ' then from the shelf's father relation.
                     If IsSomething(oMatRel.oContainerArea) Then
-                        oTLoc = oMatRel.oContainerArea
+                        oBinContainerArea = oMatRel.oContainerArea
                     ElseIf IsSomething(oMatRel.oOutsideCorner) Then
-                        oTLoc = oMatRel.oOutsideCorner.oContainerArea
+                        oBinContainerArea = oMatRel.oOutsideCorner.oContainerArea
                     ElseIf oMatRel.bIsInShelf Then
                         If IsSomething(oMatRel.oShelf.oFatherMatRel.oContainerArea) Then
-                            oTLoc = oMatRel.oShelf.oFatherMatRel.oContainerArea
+                            oBinContainerArea = oMatRel.oShelf.oFatherMatRel.oContainerArea
                         Else
-                            oTLoc = oMatRel.oShelf.oFatherMatRel.oOutsideCorner.oContainerArea
+                            oBinContainerArea = oMatRel.oShelf.oFatherMatRel.oOutsideCorner.oContainerArea
                         End If
                     End If
 
@@ -697,7 +697,7 @@ Friend Class CD_Shelf
                     ' bShelfInconsistencyCheck then keeps the last answer for every later
                     ' overfilled bin.
                     If Not bCCBDoNotShowIncShelfMsg Then
-                        sMsgString = gFPrint(TT("The Partsbin '%1' does not fit into the Shelf '%2' in Station '%3'."), sContainerName, oMatRel.oShelf.sName, oTLoc.oStation.sName) & vbCrLf
+                        sMsgString = gFPrint(TT("The Partsbin '%1' does not fit into the Shelf '%2' in Station '%3'."), sContainerName, oMatRel.oShelf.sName, oBinContainerArea.oStation.sName) & vbCrLf
                         sMsgString = sMsgString & vbCrLf & TT("Should the parts bin be removed from the shelf and placed into a new shelf?")
                         retValue = dlgMsgBox.ShowDialog_Renamed(sMsgString, TT("Shelf Data Inconsistency"), enumMsgBoxIcon.MBI_QUESTION, TT("Do not show this message anymore"), TT("Yes"), TT("No"), "", "", "")
                         If (dlgMsgBox.eMsgBoxResult And enumMsgBoxResult.MBR_CHECKBOX1) Then
@@ -864,18 +864,18 @@ Friend Class CD_Shelf
         End If
     End Function
 
-    Dim w As Double
+    Dim m_dMaxOverhang As Double
     Public Function GetMaxOverhang() As Double
-        Dim oTLoc3 As CD_ShelfLevel
+        Dim oShelfLevel As CD_ShelfLevel
         ' Once a positive overhang is cached it is never computed again. If all overhangs are 0 or
         ' less, the levels are scanned on every call and 0 is returned.
-        If w > 0 Then
-            GetMaxOverhang = w
+        If m_dMaxOverhang > 0 Then
+            GetMaxOverhang = m_dMaxOverhang
         Else
-            For Each oTLoc3 In m_collShelfLevels
-                If oTLoc3.dOverhang > GetMaxOverhang Then
-                    GetMaxOverhang = oTLoc3.dOverhang
-                    w = GetMaxOverhang
+            For Each oShelfLevel In m_collShelfLevels
+                If oShelfLevel.dOverhang > GetMaxOverhang Then
+                    GetMaxOverhang = oShelfLevel.dOverhang
+                    m_dMaxOverhang = GetMaxOverhang
                 End If
             Next
         End If
@@ -950,10 +950,10 @@ Friend Class CD_Shelf
     End Function
 
     Public Function ShelfLevelReorder(ByRef oMatRelToAdd As CD_MaterialRelation, ByRef oMatRelToReplace As CD_MaterialRelation)
-        Dim oTLoc3 As CD_ContainerArea
-        Dim m_lShelfLevelPosition As Integer
-        oTLoc3 = oMatRelToReplace.oContainerArea
-        oTLoc3.RemoveContainer(oMatRelToReplace.sOID, False, True)
+        Dim oReplacedContainerArea As CD_ContainerArea
+        Dim lShelfLevelPosition As Integer
+        oReplacedContainerArea = oMatRelToReplace.oContainerArea
+        oReplacedContainerArea.RemoveContainer(oMatRelToReplace.sOID, False, True)
         oMatRelToAdd.lShelfLevel = oMatRelToReplace.lShelfLevel  'setting of variables needed for adding material relation at same position
         oMatRelToAdd.bIsInShelf = True
         oMatRelToAdd.bFixPos = oMatRelToReplace.bFixPos
@@ -962,14 +962,14 @@ Friend Class CD_Shelf
         oMatRelToAdd.oShelf = Me
 
         'get ShelfLevelPosition here
-        m_lShelfLevelPosition = m_collShelfLevels.Item(oMatRelToReplace.lShelfLevel).RemoveMatRelIndex(oMatRelToReplace)
+        lShelfLevelPosition = m_collShelfLevels.Item(oMatRelToReplace.lShelfLevel).RemoveMatRelIndex(oMatRelToReplace)
 
         oMatRelToReplace.bIsInShelf = False
         oMatRelToReplace.oShelf = Nothing
         oMatRelToReplace.lShelfLevel = 1
 
         'add material relation at specific Shelf level
-        m_collShelfLevels.Item(oMatRelToAdd.lShelfLevel).AddMatRelByIndex(oMatRelToAdd, m_lShelfLevelPosition)
+        m_collShelfLevels.Item(oMatRelToAdd.lShelfLevel).AddMatRelByIndex(oMatRelToAdd, lShelfLevelPosition)
         oMatRelToAdd.oContainerArea = oFatherMatRel.oContainerArea
         oMatRelToAdd.collGraphicRelationOIDs.RemoveAll()
 
