@@ -568,9 +568,9 @@ Friend Class CE5_LoadMaterial
 
                             colMaterialAttributes = New Collection
 
-                            Dim tmpPOSKI As DOProjectRoot = lGetProductFromPosV(bdoPart, sUseNumberFromChild)
+                            Dim bdoPosVChild As DOProjectRoot = lGetProductFromPosV(bdoPart, sUseNumberFromChild)
 
-                            If tmpPOSKI Is Nothing Then
+                            If bdoPosVChild Is Nothing Then
                                 oCApp.Log(gFPrint(TT("The process %1 is linked to a PosV, which has no PosVH assigned!"), oCDProcess.sNR), TT("Loading parts relations"))
                                 bdoRelation_ManuConcept_PC = rsRelations.GetSingleNext
                                 Continue Do
@@ -580,8 +580,8 @@ Friend Class CE5_LoadMaterial
                             ' child.
                             bdoPosV = bdoPart
                             colMaterialAttributes.Add(GetAttrib(bdoPosV, "OID", Nothing, enumDataType.TYPE_STRING), "OID")
-                            colMaterialAttributes.Add(GetAttrib(tmpPOSKI, sName_PartNumber, "", enumDataType.TYPE_STRING), sName_PartNumber)
-                            colMaterialAttributes.Add(GetAttrib(tmpPOSKI, sName_PartNumberShort, "", enumDataType.TYPE_STRING), sName_PartNumberShort)
+                            colMaterialAttributes.Add(GetAttrib(bdoPosVChild, sName_PartNumber, "", enumDataType.TYPE_STRING), sName_PartNumber)
+                            colMaterialAttributes.Add(GetAttrib(bdoPosVChild, sName_PartNumberShort, "", enumDataType.TYPE_STRING), sName_PartNumberShort)
                         Else
                             If oGlobalSettings.ePartLoadOption = enumPartLoadOptions.PART_LOAD_REGULAR Then
                                 lIndex = 600

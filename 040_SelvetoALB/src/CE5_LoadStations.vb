@@ -1050,12 +1050,12 @@ errHandler:
         ''' </summary>
         Private Sub parseNameShortVal(ByRef sNameshortVal As String)
             With sNameshortVal
-                Dim som() As String
-                som = .Split(".")
-                If som.Length > 0 And som.Length < 3 Then
-                    If IsNumeric(som(0)) Then m_iSeqNum = CInt(som(0))
-                    If som.Length > 1 Then
-                        If IsNumeric(som(1)) Then m_iSeqSubNum = CInt(som(1))
+                Dim sParts() As String
+                sParts = .Split(".")
+                If sParts.Length > 0 And sParts.Length < 3 Then
+                    If IsNumeric(sParts(0)) Then m_iSeqNum = CInt(sParts(0))
+                    If sParts.Length > 1 Then
+                        If IsNumeric(sParts(1)) Then m_iSeqSubNum = CInt(sParts(1))
                     End If
                 End If
             End With
