@@ -981,7 +981,7 @@ Friend Class CD_Workplace
 
         Const sPROC As String = "CD_Workplace::AddProcess"
         oCCallStack.Add(sPROC)
-        On Error GoTo err_Renamed
+        On Error GoTo ErrorHandler
         Dim lStep As Integer
 
         ' lStep tells in the error report which step failed.
@@ -1001,7 +1001,7 @@ Friend Class CD_Workplace
         End If
 
 ' The normal path also runs through this label; Err.Number is 0 there.
-err_Renamed:
+ErrorHandler:
         If Err.Number <> 0 Then
             gReportError(gFPrint("CD_Workplace::AddProcess, Step %1", lStep), Err.Number, Err.Description, False, 16, "")
         End If
@@ -1364,7 +1364,7 @@ err_Renamed:
     Friend Function CalcWalkway(Optional ByRef sOID As String = "") As Boolean
         Dim oRelPVL As CD_RelPWList
 
-        On Error GoTo err_Renamed
+        On Error GoTo ErrorHandler
 
         If oFeature.IsPMS Then
             Return True
@@ -1386,7 +1386,7 @@ err_Renamed:
 Exit_function:
         Exit Function
 
-err_Renamed:
+ErrorHandler:
         CalcWalkway = False
         If Err.Number <> 0 Then
             gReportError("CalcWalkway", Err.Number, Err.Description, False, 16, "")

@@ -22,7 +22,7 @@ Friend Class CE5_SaveWorkForWorkContent_FAL
     Friend Overrides Function SaveWorkForWorkContent(ByRef bSaveAs As Boolean) As Boolean
         Dim oCDDataBackup As CD_Data
 
-        On Error GoTo Error_Renamed
+        On Error GoTo ErrorHandler
         oCCallStack.Add("CE5_SaveWorkForWorkContent_FAL::SaveWorkForWorkContent")
 
         ' For "save as" only relations and attributes are created and nothing is deleted. For a
@@ -32,19 +32,19 @@ Friend Class CE5_SaveWorkForWorkContent_FAL
             oCDDataBackup = oCDataMan.GetDataBackup
 
             If IsSomething(oCDDataBackup) Then
-                If Not lSaveAPlatzBelegung_UpdateProcRels() Then GoTo Error_Renamed
+                If Not lSaveAPlatzBelegung_UpdateProcRels() Then GoTo ErrorHandler
             Else
-                If Not lSaveAPlatzBelegung_CreateProcRels() Then GoTo Error_Renamed
+                If Not lSaveAPlatzBelegung_CreateProcRels() Then GoTo ErrorHandler
             End If
         Else
-            If Not lSaveAPlatzBelegung_SaveAs() Then GoTo Error_Renamed
+            If Not lSaveAPlatzBelegung_SaveAs() Then GoTo ErrorHandler
         End If
 
         SaveWorkForWorkContent = True
 
         oCCallStack.RemoveLast()
         Exit Function
-Error_Renamed:
+ErrorHandler:
         ' Reaching here with Err.Number 0 means a helper returned False and has already reported,
         ' so only the False result is set.
         If Err.Number <> 0 Then
@@ -66,7 +66,7 @@ Error_Renamed:
         Dim oCDPVarCurrent As CD_ProductVariant
 
         oCCallStack.Add("CE5_SaveWorkForWorkContent_FAL::SaveAPlatzBelegung_UpdateProcRels")
-        On Error GoTo Error_Renamed
+        On Error GoTo ErrorHandler
 
         'Löschen bzw. Anlegen von ProzeßBeziehungen
         For Each oCDPVar In oCDAta.colProductVariant
@@ -95,7 +95,7 @@ Error_Renamed:
                                     End If
                                 End If
                             End If
-                            If Not lSaveAPlatzBelegung_CreateRelation(oCDProc) Then GoTo Error_Renamed
+                            If Not lSaveAPlatzBelegung_CreateRelation(oCDProc) Then GoTo ErrorHandler
                         Else
                             'Sind irgendwelche Attribute der Rel. geändert worden?
                             If oCDProc.GetStartTime(False) <> _oCDProc.GetStartTime(False) OrElse _
@@ -106,7 +106,7 @@ Error_Renamed:
                                 oCDProc.bUseMasterProcessForMaterialPlanning <> _oCDProc.bUseMasterProcessForMaterialPlanning OrElse _
                                 oCDataMan.bNewPVSequenceNumber Then
 
-                                If Not lSaveAPlatzBelegung_UpdateRelation(oCDProc) Then GoTo Error_Renamed
+                                If Not lSaveAPlatzBelegung_UpdateRelation(oCDProc) Then GoTo ErrorHandler
                             End If
                         End If
 
@@ -119,16 +119,16 @@ Error_Renamed:
                 Else
                     'Kein Backup vorhanden
                     If oCDProc.IsBalanced Then
-                        If Not lSaveAPlatzBelegung_CreateRelation(oCDProc) Then GoTo Error_Renamed
+                        If Not lSaveAPlatzBelegung_CreateRelation(oCDProc) Then GoTo ErrorHandler
                     End If
                 End If
 
                 ' The TSA is saved for every current process, whatever happened to its relation.
                 ' The backup TSA is passed when one exists so the save can compare against it.
                 If _oCDProc Is Nothing Then
-                    If Not TSASave.SaveTSA(oCDProc.oTSA, Nothing) Then GoTo Error_Renamed
+                    If Not TSASave.SaveTSA(oCDProc.oTSA, Nothing) Then GoTo ErrorHandler
                 Else
-                    If Not TSASave.SaveTSA(oCDProc.oTSA, _oCDProc.oTSA) Then GoTo Error_Renamed
+                    If Not TSASave.SaveTSA(oCDProc.oTSA, _oCDProc.oTSA) Then GoTo ErrorHandler
                 End If
             Next
         Next
@@ -169,7 +169,7 @@ Error_Renamed:
         lSaveAPlatzBelegung_UpdateProcRels = True
         oCCallStack.RemoveLast()
         Exit Function
-Error_Renamed:
+ErrorHandler:
         ' A jump with Err.Number 0 comes from a helper that already reported. The function then
         ' returns its default False.
         If Err.Number <> 0 Then
@@ -184,7 +184,7 @@ Error_Renamed:
     Private Function lSaveAPlatzBelegung_CreateProcRels() As Boolean
         Dim oCDWP As CD_Workplace
         Dim lWPStation As Short
-        On Error GoTo Error_Renamed
+        On Error GoTo ErrorHandler
         Dim oCDStation As CD_Station
         Dim oRelPWList As CD_RelPWList
         Dim oProcWP As CDR_ProcessWorkplace
@@ -201,8 +201,8 @@ Error_Renamed:
                     For Each oRelPWList In oCDWP.colRelRWList
                         For Each oProcWP In oRelPWList.colProcessWorkplace
                             oCDProcess = oProcWP.oProcess
-                            If Not lSaveAPlatzBelegung_CreateRelation(oCDProcess) Then GoTo Error_Renamed
-                            If Not TSASave.SaveTSA(oCDProcess.oTSA, Nothing) Then GoTo Error_Renamed
+                            If Not lSaveAPlatzBelegung_CreateRelation(oCDProcess) Then GoTo ErrorHandler
+                            If Not TSASave.SaveTSA(oCDProcess.oTSA, Nothing) Then GoTo ErrorHandler
                         Next oProcWP
                     Next oRelPWList
                 Else
@@ -216,7 +216,7 @@ Error_Renamed:
 
 ' On success, control falls through into this label. Err.Number is 0 there, so the True result
 ' stands.
-Error_Renamed:
+ErrorHandler:
         If Err.Number <> 0 Then
             gReportError("CE5_SaveWorkForWorkContent::lSaveAPlatzBelegung_CreateProcRels", Err.Number, Err.Description, False, 16, "")
             lSaveAPlatzBelegung_CreateProcRels = False
@@ -226,7 +226,7 @@ Error_Renamed:
 
     Private Function lSaveAPlatzBelegung_SaveAs() As Boolean
         Dim oCDWP As CD_Workplace
-        On Error GoTo Error_Renamed
+        On Error GoTo ErrorHandler
         Dim oCDStation As CD_Station
         Dim oRelPWList As CD_RelPWList
         Dim oProcWP As CDR_ProcessWorkplace
@@ -240,8 +240,8 @@ Error_Renamed:
                     If Not oCDataMan.IsTempID(oCDWP.sOIDReal()) Then
                         For Each oProcWP In oRelPWList.colProcessWorkplace
                             oCDProcess = oProcWP.oProcess
-                            If Not lSaveAPlatzBelegung_CreateRelation(oCDProcess) Then GoTo Error_Renamed
-                            If Not TSASave.SaveTSA(oCDProcess.oTSA, Nothing) Then GoTo Error_Renamed
+                            If Not lSaveAPlatzBelegung_CreateRelation(oCDProcess) Then GoTo ErrorHandler
+                            If Not TSASave.SaveTSA(oCDProcess.oTSA, Nothing) Then GoTo ErrorHandler
                         Next oProcWP
                     Else
                         Err.Raise(9999, "CE5_SaveWorkForWorkContentFAL::lSaveAPlatzBelegung", TT("TempOID found during saving"))
@@ -252,7 +252,7 @@ Error_Renamed:
 
         lSaveAPlatzBelegung_SaveAs = True
 
-Error_Renamed:
+ErrorHandler:
         If Err.Number <> 0 Then
             gReportError("CE5_SaveWorkForWorkContent_FAL::lSaveAPlatzBelegung_SaveAs", Err.Number, Err.Description, False, 16, "")
             lSaveAPlatzBelegung_SaveAs = False
@@ -287,7 +287,7 @@ Error_Renamed:
         Dim sAttNameMaxCar As String
 
         oCCallStack.Add("CE5_SaveWorkForWorkContent_FAL::lSaveAPlatzBelegung_CreateRelation")
-        On Error GoTo Error_Renamed
+        On Error GoTo ErrorHandler
 
         lCCheckPoint = 100
         sAttNameShortName = oConfig.GetAttName(enumConfiguration.PT_PROC_RUNNINGON_PLANT, "nameshort", "nameshort")
@@ -319,7 +319,7 @@ Error_Renamed:
         bdoRelation = CE5_Save.AddChild(bdoWorkplace, bdoProcess, sRelType)
 
         lCCheckPoint = 400
-        If Not lSaveAplatzBelegungAttributes(bdoRelation, oCDProcess, True) Then GoTo error_renamed
+        If Not lSaveAplatzBelegungAttributes(bdoRelation, oCDProcess, True) Then GoTo ErrorHandler
 
         'sichiere existenz Pointer Rel.
         lCCheckPoint = 700
@@ -341,7 +341,7 @@ Error_Renamed:
         If Client.LockObject(bdoRelation, EPIPDCLIENTLib.EPLockMode.EPLockModeWrite, True) Then
         End If
 
-error_renamed:
+ErrorHandler:
         If Err.Number <> 0 Then
             If lCCheckPoint = 300 Then
                 sMsg = vbCrLf & gFPrint("Problems creating relation of type '%1'", sRelType)
@@ -363,7 +363,7 @@ error_renamed:
         Dim oCE5Relation As CE5_ProcessWorkplaceRelation_FAL
 
         oCCallStack.Add("CE5_SaveWorkForWorkContent_FAL::SaveAPlatzBelegung_UpdateRelation")
-        On Error GoTo Error_Renamed
+        On Error GoTo ErrorHandler
 
         'hole Relation
         lCCheckPoint = 10
@@ -371,12 +371,12 @@ error_renamed:
         bdoRelation = oCE5Relation.bdoRelation
 
         lCCheckPoint = 20
-        If Not lSaveAplatzBelegungAttributes(bdoRelation, oCDProcess, False) Then GoTo Error_Renamed
+        If Not lSaveAplatzBelegungAttributes(bdoRelation, oCDProcess, False) Then GoTo ErrorHandler
 
         'alles im griff
         lSaveAPlatzBelegung_UpdateRelation = True
 
-Error_Renamed:
+ErrorHandler:
         If Err.Number <> 0 Then
             gReportError(gFPrint("CE5_SaveWorkForWorkContent_FAL::lSaveAPlatzBelegung_UpdateRelation Step %1", lCCheckPoint), Err.Number, Err.Description, False, 16, "")
             lSaveAPlatzBelegung_UpdateRelation = False
@@ -397,7 +397,7 @@ Error_Renamed:
         Dim sValDummy As String
 
         oCCallStack.Add("CE5_SaveWorkForWorkContent_FAL::lSaveAplatzBelegungAttributes")
-        On Error GoTo Error_Renamed
+        On Error GoTo ErrorHandler
 
         lCCheckPoint = 10
         'Attribute der Relation setzen
@@ -449,7 +449,7 @@ Error_Renamed:
         lCCheckPoint = 80
         lSaveAplatzBelegungAttributes = True
 
-Error_Renamed:
+ErrorHandler:
         If Err.Number <> 0 Then
             gReportError(gFPrint("CE5_SaveWorkForWorkContent_FAL::lSaveAplatzBelegungAttributes Step %1", lCCheckPoint), Err.Number, Err.Description, False, 16, "")
             lSaveAplatzBelegungAttributes = False

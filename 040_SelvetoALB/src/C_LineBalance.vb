@@ -22,7 +22,7 @@ Partial Friend Class C_LineBalance
 
         oCCallStack.Add("CD_LineBalancing::lBalanceIdenticalProcesses")
 
-        On Error GoTo Error_Renamed
+        On Error GoTo ErrorHandler
         lBalanceIdenticalProcesses = enumReturnValue.RV_TRUE
 
         For Each oProcessToCheck As CD_Process In oProVarToBalance.collProcessGraph
@@ -82,7 +82,7 @@ Partial Friend Class C_LineBalance
 
         lCnt = 33
         'end of program
-Error_Renamed:
+ErrorHandler:
         ' Success also falls through to this label, with Err.Number 0, so only a real error turns
         ' the result into RV_UNDO.
         If Err.Number Then
