@@ -797,7 +797,7 @@ errHandler:
                             Then
                             If oContainerArea.eSide = S_LEFT Then
                                 sAreYouSure = gFPrint(TT("Locked area %1 is out of bounds or does not fit in left material area of %2."), _
-                                                      CStr(oContGraphInfo.oMatRelation.oLockedArea.sName) & " (" & _
+                                                      oContGraphInfo.oMatRelation.oLockedArea.sName & " (" & _
                                                       CStr(oContGraphInfo.oMatRelation.oLockedArea.lStartX) & "-" & _
                                                       CStr(oContGraphInfo.oMatRelation.oLockedArea.lStartY) & "-" & _
                                                       CStr(oContGraphInfo.oMatRelation.oLockedArea.lLength) & "-" & _
@@ -807,7 +807,7 @@ errHandler:
                                 Call MsgBox(sAreYouSure, MsgBoxStyle.Information, TT("Invalid data"))
                             Else
                                 sAreYouSure = gFPrint(TT("Locked area %1 is out of bounds or does not fit in right material area of %2."), _
-                                                      CStr(oContGraphInfo.oMatRelation.oLockedArea.sName) & " (" & _
+                                                      oContGraphInfo.oMatRelation.oLockedArea.sName & " (" & _
                                                       CStr(oContGraphInfo.oMatRelation.oLockedArea.lStartX) & "-" & _
                                                       CStr(oContGraphInfo.oMatRelation.oLockedArea.lStartY) & "-" & _
                                                       CStr(oContGraphInfo.oMatRelation.oLockedArea.lLength) & "-" & _
@@ -820,7 +820,7 @@ errHandler:
                         ElseIf oContGraphInfo.oMatRelation.oLockedArea.lStartX + oContGraphInfo.oMatRelation.oLockedArea.lLength > oContainerArea.pGeometry.Length Then
                             If oContainerArea.eSide = S_LEFT Then
                                 sAreYouSure = gFPrint(TT("Locked area %1 is out of bounds or does not fit in left material area of %2."), _
-                                                      CStr(oContGraphInfo.oMatRelation.oLockedArea.sName) & " (" & _
+                                                      oContGraphInfo.oMatRelation.oLockedArea.sName & " (" & _
                                                       CStr(oContGraphInfo.oMatRelation.oLockedArea.lStartX) & "-" & _
                                                       CStr(oContGraphInfo.oMatRelation.oLockedArea.lStartY) & "-" & _
                                                       CStr(oContGraphInfo.oMatRelation.oLockedArea.lLength) & "-" & _
@@ -830,7 +830,7 @@ errHandler:
                                 Call MsgBox(sAreYouSure, MsgBoxStyle.Information, TT("Invalid data"))
                             Else
                                 sAreYouSure = gFPrint(TT("Locked area %1 is out of bounds or does not fit in right material area of %2."), _
-                                                      CStr(oContGraphInfo.oMatRelation.oLockedArea.sName) & " (" & _
+                                                      oContGraphInfo.oMatRelation.oLockedArea.sName & " (" & _
                                                       CStr(oContGraphInfo.oMatRelation.oLockedArea.lStartX) & "-" & _
                                                       CStr(oContGraphInfo.oMatRelation.oLockedArea.lStartY) & "-" & _
                                                       CStr(oContGraphInfo.oMatRelation.oLockedArea.lLength) & "-" & _
@@ -843,7 +843,7 @@ errHandler:
                         ElseIf oContGraphInfo.oMatRelation.oLockedArea.lStartY + oContGraphInfo.oMatRelation.oLockedArea.lWidth > oContainerArea.pGeometry.Width Then
                             If oContainerArea.eSide = S_LEFT Then
                                 sAreYouSure = gFPrint(TT("Locked area %1 is out of bounds or does not fit in left material area of %2."), _
-                                                      CStr(oContGraphInfo.oMatRelation.oLockedArea.sName) & " (" & _
+                                                      oContGraphInfo.oMatRelation.oLockedArea.sName & " (" & _
                                                       CStr(oContGraphInfo.oMatRelation.oLockedArea.lStartX) & "-" & _
                                                       CStr(oContGraphInfo.oMatRelation.oLockedArea.lStartY) & "-" & _
                                                       CStr(oContGraphInfo.oMatRelation.oLockedArea.lLength) & "-" & _
@@ -853,7 +853,7 @@ errHandler:
                                 Call MsgBox(sAreYouSure, MsgBoxStyle.Information, TT("Invalid data"))
                             Else
                                 sAreYouSure = gFPrint(TT("Locked area %1 is out of bounds or does not fit in right material area of %2."), _
-                                                      CStr(oContGraphInfo.oMatRelation.oLockedArea.sName) & " (" & _
+                                                      oContGraphInfo.oMatRelation.oLockedArea.sName & " (" & _
                                                       CStr(oContGraphInfo.oMatRelation.oLockedArea.lStartX) & "-" & _
                                                       CStr(oContGraphInfo.oMatRelation.oLockedArea.lStartY) & "-" & _
                                                       CStr(oContGraphInfo.oMatRelation.oLockedArea.lLength) & "-" & _

@@ -42,7 +42,7 @@ PROC_ERR:
 		' Error 457 is reported with the number of the current process and raised again as 9987
 		' after clearing the handler, so it reaches the caller.
 		If Err.Number = 457 Then
-			Call gReportError("C_LineBalance::lFindProcesses", Err.Number, gFPrint(TT("Wrong process relations at process '%1'"), CStr(oPrc.sNR)))
+			Call gReportError("C_LineBalance::lFindProcesses", Err.Number, gFPrint(TT("Wrong process relations at process '%1'"), oPrc.sNR))
 			On Error GoTo 0
 			Err.Raise(9987)
 		Else
