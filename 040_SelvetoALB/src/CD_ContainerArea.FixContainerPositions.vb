@@ -342,7 +342,7 @@ Partial Friend Class CD_ContainerArea
         Dim oNextMatRelation As CD_MaterialRelation
         Dim oNextStation As CD_Station
         Dim oMatRelColl As CD_MaterialRelationColl
-        Dim errDummy As Integer
+        Dim lLastFixEndPosition As Integer
         Dim oTempWF As CD_Station
         Dim bTempBool As Boolean
         Dim oTempContainerArea As CD_ContainerArea
@@ -527,13 +527,13 @@ Partial Friend Class CD_ContainerArea
                 oMatRelation = Me.GetLastFixShelfOrContainer
 
                 'Get last end position of the last fix container
-                errDummy = Me.GetLastFixEndPosition
+                lLastFixEndPosition = Me.GetLastFixEndPosition
 
-                If errDummy > lDefaultStationLength Then
+                If lLastFixEndPosition > lDefaultStationLength Then
                     ' Number of following areas reached by the overflow. Example: station length
                     ' 1000 and last fix end 2300 give Ceiling(1.3) = 2. The rounding to 5 decimals
                     ' keeps an exact 2000 at 1.0, so it does not round up to 2.
-                    iMax = CType(Math.Ceiling(Math.Round((errDummy - lDefaultStationLength) / lDefaultStationLength, 5)), Integer)
+                    iMax = CType(Math.Ceiling(Math.Round((lLastFixEndPosition - lDefaultStationLength) / lDefaultStationLength, 5)), Integer)
                     oTempContainerArea = Me.GetNextContainerArea
                     For i = 1 To iMax
                         If IsSomething(oTempContainerArea) Then
@@ -541,7 +541,7 @@ Partial Friend Class CD_ContainerArea
                             ' station length. The last reached area gets the remainder. Example:
                             ' end 2300 gives 1000 for the first following area and 300 for the
                             ' second.
-                            If errDummy - (i + 1) * lDefaultStationLength > 0 Then
+                            If lLastFixEndPosition - (i + 1) * lDefaultStationLength > 0 Then
                                 oTempContainerArea.lStartFixPosition = lDefaultStationLength
                                 ' A floating start lying behind the new fix start is reset to 0.
                                 If oTempContainerArea.lStartFixPosition < oTempContainerArea.lStartFloatingPosition Then 'containers float over start of the region 
@@ -555,7 +555,7 @@ Partial Friend Class CD_ContainerArea
                                 oCViewController.Submit(oTempContainerArea, enumHint.H_UPDATE)
                                 oTempContainerArea = oTempContainerArea.GetNextContainerArea
                             Else
-                                oTempContainerArea.lStartFixPosition = errDummy - i * lDefaultStationLength
+                                oTempContainerArea.lStartFixPosition = lLastFixEndPosition - i * lDefaultStationLength
                                 If oTempContainerArea.lStartFixPosition < oTempContainerArea.lStartFloatingPosition Then 'containers float over start of the region 
                                     oTempContainerArea.lStartFloatingPosition = 0
                                 End If

@@ -26,7 +26,7 @@ Partial Friend Class CE5_Load
         Dim oCA As CD_ContainerArea
         Dim oGI As CD_GraphicInfo
         Dim oMR As CD_MaterialRelation
-        Dim oCADummy As CD_ContainerArea
+        Dim oMatRelContainerArea As CD_ContainerArea
         Dim oMRParent As CD_MaterialRelation = Nothing
         Const sCCKeyCollision As String = "Software\selveto\ergoplan\common"
         Const sCCValCollision As String = "DEL_COLLISION_CHK_TOL"
@@ -116,7 +116,7 @@ Partial Friend Class CE5_Load
                 If IsSomething(oMR.oContainerArea) Then
                     ' Keeps the area the container leaves, so that area can still be recalculated
                     ' further down after RemoveContainer.
-                    oCADummy = oMR.oContainerArea
+                    oMatRelContainerArea = oMR.oContainerArea
 
                     oMR.oContainerArea.RemoveContainer(oMR.sOID, False, False)
                     oMR.eSide = oMR.oContainerBunch.eSide
@@ -130,8 +130,8 @@ Partial Friend Class CE5_Load
 
                     ' IsItem guards against duplicates, so each area is recalculated only once in
                     ' the loop over oCAContained.
-                    If Not oCAContained.IsItem(oCADummy.sOID) Then
-                        oCAContained.AddReference(oCADummy)
+                    If Not oCAContained.IsItem(oMatRelContainerArea.sOID) Then
+                        oCAContained.AddReference(oMatRelContainerArea)
                     End If
                 End If
             ElseIf (oMR.bUseNewLogisticsData Or oMR.bContainerDataChangedInE5) And IsSomething(oMR.oContainerArea) Then
@@ -334,18 +334,18 @@ Partial Friend Class CE5_Load
                 ' taken out of their area, so they get placed again from the outside corner.
                 If oMR.bHasNewContainerInE5 Or oMR.bRepositionAfterLoad Or oCDataMan.IsTempID(oMR.sOID) Or oMR.bContainerDataChangedInE5 Then
                     If Not oMR.oContainerArea Is Nothing Then
-                        oCADummy = oMR.oContainerArea
-                        If IsSomething(oCADummy) Then
-                            oCADummy.RemoveContainer(oMR.sOID, False, False)
+                        oMatRelContainerArea = oMR.oContainerArea
+                        If IsSomething(oMatRelContainerArea) Then
+                            oMatRelContainerArea.RemoveContainer(oMR.sOID, False, False)
                             ' OC must be set because other functions check AddRel on OC
-                            oMR.oOutsideCorner = oCADummy.oOutsideCorner
+                            oMR.oOutsideCorner = oMatRelContainerArea.oOutsideCorner
                         End If
                     Else
                         If Not oMR.oOutsideCorner Is Nothing Then
-                            oCADummy = oMR.oOutsideCorner.oContainerArea
-                            If IsSomething(oCADummy) Then
-                                oCADummy.RemoveContainer(oMR.sOID, False, False)
-                                oMR.oOutsideCorner = oCADummy.oOutsideCorner
+                            oMatRelContainerArea = oMR.oOutsideCorner.oContainerArea
+                            If IsSomething(oMatRelContainerArea) Then
+                                oMatRelContainerArea.RemoveContainer(oMR.sOID, False, False)
+                                oMR.oOutsideCorner = oMatRelContainerArea.oOutsideCorner
                             End If
                         End If
                     End If

@@ -223,12 +223,12 @@ Partial Friend Class CE5_Load
     Public Function UpdateWPWithChangedProcTimes() As Boolean Implements I_Load.UpdateWPWithChangedProcTimes
 
 		Dim i As Integer
-		Dim vDummy As Boolean
+		Dim bSavedDeleteEmptyStations As Boolean
 		Dim nNumberChangedTimesWp As Integer
 
 		' Deleting empty stations is switched off while workplaces are reorganized and restored at
 		' the end.
-		vDummy = oGlobalSettings.bDeleteEmptyStationsValue
+		bSavedDeleteEmptyStations = oGlobalSettings.bDeleteEmptyStationsValue
 		oGlobalSettings.bDeleteEmptyStationsValue = False
 
 		'ReorganizeProcesses where process times have changed
@@ -258,7 +258,7 @@ Partial Friend Class CE5_Load
 
         End If
 
-        oGlobalSettings.bDeleteEmptyStationsValue = vDummy
+        oGlobalSettings.bDeleteEmptyStationsValue = bSavedDeleteEmptyStations
 
         Return True
     End Function

@@ -623,9 +623,9 @@ ErrorHandler:
         pWalkWy = Replace(pWalkWy, System.Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator, ".")
         sNote = oCMPASupport.gAddStringItem(sNote, "|", pWalkWy)
         'SnapDist
-        Dim H As String = CStr(Math.Round(oCDAta.oCSettings.oBalancing.m_SnapDist, 5))
-        H = Replace(H, System.Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator, ".")
-        sNote = oCMPASupport.gAddStringItem(sNote, "|", H)
+        Dim sSnapDist As String = CStr(Math.Round(oCDAta.oCSettings.oBalancing.m_SnapDist, 5))
+        sSnapDist = Replace(sSnapDist, System.Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator, ".")
+        sNote = oCMPASupport.gAddStringItem(sNote, "|", sSnapDist)
         'Snap
         sNote = oCMPASupport.gAddStringItem(sNote, "|", CStr(oCDAta.oCSettings.oBalancing.m_Snap))
         'MarkMatArea
