@@ -60,8 +60,6 @@ Partial Friend Class CD_Data
 	
 	Public Sub GetDataForALBStatusBar(ByRef iTotalNumberOfWorkers As Integer, ByRef dEfficiency As Double, ByRef dWork As Double, ByRef dValueAdding As Double, ByRef dNonValueAdding As Double, ByRef dUtilization As Double, ByRef dIdleTime As Double)
 		
-		Dim G As Integer
-		
 		oCCallStack.Add("CD_Data.GetDataForALBStatusBar")
 		
 		On Error GoTo ErrorHandler
@@ -69,7 +67,6 @@ Partial Friend Class CD_Data
 		' These are reset first. An error partway through leaves the outputs not yet assigned at
 		' these values.
 		dWork = 0
-		G = 0
 		iTotalNumberOfWorkers = 0
 		
 		' The view mode picks either the max-time sums or the weighted sums. All four values must

@@ -623,10 +623,9 @@ Friend Class CD_Shelf
                             , Optional ByRef sciOID As String = "")
 
 
-        Dim stmp As String
 
         ' Only a debug stop; empty OIDs are still stored.
-        If Len(sOID) = 0 Or Len(sOIDReal) = 0 Then stmp = "" : gDebugStop(stmp)
+        If Len(sOID) = 0 Or Len(sOIDReal) = 0 Then gDebugStop("")
 
         mvarsOIDReal = sOIDReal
         mvarsOID = sOID
