@@ -16,9 +16,6 @@ Friend Class C_TranslatableText
             sTranslated = mvarsTranslated
         End Get
         Set(ByVal vData As String)
-            'Um Fehler L VB.Base:5, L §5.2.3 zu beheben
-            Dim procName As String
-            procName = "CTranslatableText.sTranslated"
 
             ' Init replaces this value when the customized language file has a line for the same
             ' original.
@@ -32,9 +29,6 @@ Friend Class C_TranslatableText
             sOriginal = mvarsOriginal
         End Get
         Set(ByVal vData As String)
-            'Um Fehler L VB.Base:5, L §5.2.3 zu beheben
-            Dim procName As String
-            procName = "CTranslatableText.sOriginal"
 
             mvarsOriginal = vData
         End Set

@@ -60,9 +60,6 @@ Friend Class C_TranslatableTextColl
     End Function
 
     Private Sub Class_Initialize_Renamed()
-        'Um Fehler L VB.Base:5, L §5.2.3 zu beheben
-        Dim procName As String
-        procName = "CTTColl.Class_Initialize"
 
         mCol = New Collection
     End Sub
@@ -71,9 +68,6 @@ Friend Class C_TranslatableTextColl
         Class_Initialize_Renamed()
     End Sub
     Private Sub Class_Terminate_Renamed()
-        'Um Fehler L VB.Base:5, L §5.2.3 zu beheben
-        Dim procName As String
-        procName = "CTTColl.Class_Terminate"
 
         mCol = Nothing
     End Sub
