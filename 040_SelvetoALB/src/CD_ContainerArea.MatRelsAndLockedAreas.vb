@@ -467,14 +467,14 @@ PLACE_BIN_ON_FLOOR:
         ' In this mode the opposite side's area of the same station is also searched; eSideLeft
         ' holds the opposite of eSide.
         If oCDAta.oCSettings.oBalancing.eLogisticsPlanning = enumLogisticsPlanning.LP_USE_MASTER_FOR_SAME_PARTS_FOR_SAME_STATION Then
-            Dim mymml As CD_Station = oStation : If Not IsSomething(mymml) Then Exit Function
+            Dim oAreaStation As CD_Station = oStation : If Not IsSomething(oAreaStation) Then Exit Function
             If eSide0 = enumSide.S_LEFT Then
                 eSideLeft = enumSide.S_RIGHT
             ElseIf eSide0 = enumSide.S_RIGHT Then
                 eSideLeft = enumSide.S_LEFT
             End If
 
-            With mymml.oContainerArea(eSideLeft)
+            With oAreaStation.oContainerArea(eSideLeft)
                 For Each oMatRel In .collMatRelation
                     If oMatRel.sOID = oMatRelation.sOID Then Continue For
                     If oMatRel.GetUniquePartContainerID = oMatRelation.GetUniquePartContainerID AndAlso oMatRel.IsMaterialPlanningSame(oMatRelation) AndAlso oMatRel.bIsVisibleInContainerArea Then

@@ -26,7 +26,7 @@ Partial Friend Class CD_MaterialRelation
 		Dim msgRet As MsgBoxResult
 		Dim ecSide As modMain.enumSide
 		Dim oNode As Node
-		Dim lavnewsize As SizeF
+		Dim newNodeSize As SizeF
 		Dim oShelfBefore As CD_Shelf
 		Dim lShelfLevelsCount As Integer
 		Dim strPageCount As String
@@ -83,9 +83,9 @@ Partial Friend Class CD_MaterialRelation
 						If Not Me.oOutsideCorner Is Nothing Then
 							oNode = modMain.oCV_Balancing.oForm.AddFlowALB.SelectedItem
 							If Not oNode Is Nothing Then
-								lavnewsize = New SizeF(oNode.Size)
-								lavnewsize.Width = CSng(modMain.oCV_Balancing.lScaleViewLength(modMain.oCDAta.oCSettings.oProject.DefaultStationLength, Me))
-								oNode.Size = lavnewsize
+								newNodeSize = New SizeF(oNode.Size)
+								newNodeSize.Width = CSng(modMain.oCV_Balancing.lScaleViewLength(modMain.oCDAta.oCSettings.oProject.DefaultStationLength, Me))
+								oNode.Size = newNodeSize
 							End If
 						End If
 					End If

@@ -132,17 +132,17 @@ Friend Class CE5_LoadStations_PMS
                 End If
             End If
         Else
-            Dim iderid As String
-            iderid = ""
+            Dim sNameAttribute As String
+            sNameAttribute = ""
             ' The name attribute used in the report depends on whether the child is a worker or a
             ' machine.
             If gIsTypeOk(bdoChildOfStation, enumConfiguration.PT_WORKER) Then
-                iderid = oConfig.GetAttName(enumConfiguration.PT_WORKER, "name", "name")
+                sNameAttribute = oConfig.GetAttName(enumConfiguration.PT_WORKER, "name", "name")
             ElseIf gIsTypeOk(bdoChildOfStation, enumConfiguration.PT_MACHINE) Then
-                iderid = oConfig.GetAttName(enumConfiguration.PT_MACHINE, "name", "name")
+                sNameAttribute = oConfig.GetAttName(enumConfiguration.PT_MACHINE, "name", "name")
             End If
             Dim sChildResourceName As String
-            sChildResourceName = CType(bdoChildOfStation.GetAttribute(iderid), String)
+            sChildResourceName = CType(bdoChildOfStation.GetAttribute(sNameAttribute), String)
             Dim sParentStationName As String
             sParentStationName = oStation.sName
 
