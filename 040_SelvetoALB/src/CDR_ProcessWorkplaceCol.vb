@@ -114,7 +114,7 @@ Friend Class CDR_ProcessWorkplaceCol
         If lPos = -1 Or mCol.Count = 0 Then
             mCol.Add(oRelationProcWP, oRelationProcWP.sKey)
         Else
-            mCol.Add(oRelationProcWP, oRelationProcWP.sKey, CObj(lPos))
+            mCol.Add(oRelationProcWP, oRelationProcWP.sKey, lPos)
         End If
 
         AddReference = True

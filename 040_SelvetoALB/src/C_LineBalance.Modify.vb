@@ -97,7 +97,7 @@ Partial Friend Class C_LineBalance
 						If oFeature.IsAdvMatPlan = True Then
 							' The runtime type is matched by its full name, so only that exact
 							' class takes the outside-corner path.
-							If CType(oAction.oObject3, Object).ToString = "Selveto.ALB.CD_OutsideCorner" Then
+							If oAction.oObject3.ToString = "Selveto.ALB.CD_OutsideCorner" Then
 								oOCorner1 = CType(oAction.oObject3, CD_OutsideCorner)
 							Else
 								ContainerArea1 = CType(oAction.oObject3, CD_ContainerArea)
