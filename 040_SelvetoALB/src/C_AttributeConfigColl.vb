@@ -63,7 +63,7 @@ Friend Class C_AttributeConfigColl
     ''' </summary>
     Function AddReference(ByRef oAttributeConfig As C_AttributeConfig) As C_AttributeConfig
         '- adds an existing reference (take reference of oAttributeConfig)
-        mCol.Add(oAttributeConfig, CStr(oAttributeConfig.sIntern), Nothing, Nothing)
+        mCol.Add(oAttributeConfig, oAttributeConfig.sIntern, Nothing, Nothing)
         AddReference = oAttributeConfig
     End Function
 
