@@ -1745,7 +1745,7 @@ Friend Class CD_Process
         ' Returns True on any hard error.
         oCCallStack.Add("CD_Process::CheckError")
         If bReset Then
-            oError.Reset_Renamed()
+            oError.Reset()
         End If
 
         CheckError = False

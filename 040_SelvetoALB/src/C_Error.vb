@@ -55,7 +55,7 @@ Friend Class C_Error
 
     End Function
 
-    Public Sub Reset_Renamed()
+    Public Sub Reset()
 
         bTyp = False
         bWorkarea = False

@@ -195,7 +195,7 @@ Partial Friend Class C_LineBalance
                     lDAB_SetHeight(oActualStation, colProcSorted, bNewStationFlag, bHeightCheck)
                     ' Usability is rebuilt for the current station on every pass, because height
                     ' or station may have changed since the last one.
-                    oUsability.Reset_Renamed(oActualStation)
+                    oUsability.Reset(oActualStation)
                     For Each oProcess In colProcAvailablePVB
                         lCheckProcessInStation(oProcess, oActualStation, oUsability)
                     Next

@@ -433,7 +433,7 @@ Partial Friend Class C_LineBalance
 				For Each oProcess In cProcOrder
 					If oProcess.oProductVariant.bActive Then
 
-						oError.Reset_Renamed()
+						oError.Reset()
 
 						' True when the old workplace's station is a different object from the
 						' target station.

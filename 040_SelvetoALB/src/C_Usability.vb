@@ -194,7 +194,7 @@ Friend Class C_Usability
 
 	''' <summary>
 	''' Keeps only linked processes whose lStatTo is at or before the actual station.
-	''' m_oActualStation comes from Reset_Renamed.
+	''' m_oActualStation comes from Reset.
 	''' </summary>
 	Private Function lGetStationLinkeageAssignments() As CD_WorkPlaceAssignmentColl
 		Dim oWPA As CD_WorkPlaceAssignment
@@ -249,7 +249,7 @@ Friend Class C_Usability
     ''' Must run before a new search. It also sets the station that lGetStationLinkeageAssignments
     ''' compares against.
     ''' </summary>
-    Friend Sub Reset_Renamed(ByRef oActualStation As CD_Station)
+    Friend Sub Reset(ByRef oActualStation As CD_Station)
         Call oCCallStack.Add("C_Usability::Reset")
 
         m_collWorkPlaceAssignment.RemoveAll()
