@@ -84,7 +84,7 @@ namespace com.quavanex.catjwsinfra
 				// normalized URL, or when it ends with this context path and the part before that
 				// path is a host alias of this server. Neither match leaves serviceDirectory null,
 				// so the remote proxy branch below runs.
-				if (com.ms.vjsharp.lang.StringImpl.equals(serviceDirectoryUri, (System.Object) getServiceDirectoryUri(new java.lang.StringBuffer().append(serverName).append(contextPath).ToString())) || com.ms.vjsharp.lang.StringImpl.endsWith(serviceDirectoryUri, contextPath) && com.quavanex.catjsystem.CATServletManager.isHostAlias(com.ms.vjsharp.lang.StringImpl.substring(serviceDirectoryUri, 0, com.ms.vjsharp.lang.StringImpl.length(serviceDirectoryUri) - com.ms.vjsharp.lang.StringImpl.length(contextPath))))
+				if (com.ms.vjsharp.lang.StringImpl.equals(serviceDirectoryUri, getServiceDirectoryUri(new java.lang.StringBuffer().append(serverName).append(contextPath).ToString())) || com.ms.vjsharp.lang.StringImpl.endsWith(serviceDirectoryUri, contextPath) && com.quavanex.catjsystem.CATServletManager.isHostAlias(com.ms.vjsharp.lang.StringImpl.substring(serviceDirectoryUri, 0, com.ms.vjsharp.lang.StringImpl.length(serviceDirectoryUri) - com.ms.vjsharp.lang.StringImpl.length(contextPath))))
 				{
 					if (mon.isTracing(com.quavanex.catjsystem.catjsymonitor.CATIMonitor_Fields.M_kGeneralTrace))
 						mon.traceText(new java.lang.StringBuffer().append("CATJWSServiceDirectory").append(" is set,(").append(serviceDirectoryUri).append(") and is hosted here, using ServiceDirectory").ToString());
@@ -156,12 +156,12 @@ namespace com.quavanex.catjwsinfra
 				//
 				// skip the sso service for it will be published later in another method
 				//
-				if (com.ms.vjsharp.lang.StringImpl.equals(descriptor.getId(), (System.Object) SSO_SERVICE_DESCRIPTOR_ID))
+				if (com.ms.vjsharp.lang.StringImpl.equals(descriptor.getId(), SSO_SERVICE_DESCRIPTOR_ID))
 					continue;
 				//
 				// skip the admin sso service for it will be published later in another method
 				//
-				if (com.ms.vjsharp.lang.StringImpl.equals(descriptor.getId(), (System.Object) SSO_ADMIN_SERVICE_DESCRIPTOR_ID))
+				if (com.ms.vjsharp.lang.StringImpl.equals(descriptor.getId(), SSO_ADMIN_SERVICE_DESCRIPTOR_ID))
 					continue;
 				// A descriptor whose implementation class cannot be loaded is left out, without
 				// failing the whole batch.
@@ -200,7 +200,7 @@ namespace com.quavanex.catjwsinfra
 			{
 				System.Int32 length = list.size();
 				com.quavanex.catjwsinfra.directory.ServiceInfo[] services = new com.quavanex.catjwsinfra.directory.ServiceInfo[length];
-				list.toArray((System.Object[]) services);
+				list.toArray(services);
 				addServices(iSession, services);
 			}
 			else if (mon.isTracing(com.quavanex.catjsystem.catjsymonitor.CATIMonitor_Fields.M_kGeneralTrace))
@@ -307,12 +307,12 @@ namespace com.quavanex.catjwsinfra
 				//
 				// skip the sso service for it will be unpublished in another method
 				//
-				if (com.ms.vjsharp.lang.StringImpl.equals(descriptor.getId(), (System.Object) SSO_SERVICE_DESCRIPTOR_ID))
+				if (com.ms.vjsharp.lang.StringImpl.equals(descriptor.getId(), SSO_SERVICE_DESCRIPTOR_ID))
 					continue;
 				//
 				// skip the admin sso service for it will be unpublished in another method
 				//
-				if (com.ms.vjsharp.lang.StringImpl.equals(descriptor.getId(), (System.Object) SSO_ADMIN_SERVICE_DESCRIPTOR_ID))
+				if (com.ms.vjsharp.lang.StringImpl.equals(descriptor.getId(), SSO_ADMIN_SERVICE_DESCRIPTOR_ID))
 					continue;
 				// The same filter as in publishing is applied, so only services that
 				// publishServices would have added are removed.
@@ -324,7 +324,7 @@ namespace com.quavanex.catjwsinfra
 			{
 				System.String[] services;
 				services = new System.String[serviceIds.size()];
-				serviceIds.toArray((System.Object[]) services);
+				serviceIds.toArray(services);
 				removeServices(iSession, services);
 			}
 			else if (mon.isTracing(com.quavanex.catjsystem.catjsymonitor.CATIMonitor_Fields.M_kGeneralTrace))
@@ -426,7 +426,7 @@ namespace com.quavanex.catjwsinfra
 			bool okToPublish = true;
 			// Only Java-language descriptors are checked. Descriptors in any other language are
 			// always accepted.
-			if (descriptor.getLanguage().Equals((System.Object) com.quavanex.catjwsinfra.ServiceDescriptor.Language.JAVA_LANGUAGE))
+			if (descriptor.getLanguage().Equals(com.quavanex.catjwsinfra.ServiceDescriptor.Language.JAVA_LANGUAGE))
 			{
 				try
 				{
@@ -456,7 +456,7 @@ namespace com.quavanex.catjwsinfra
 			{
 				// "localhost" would reverse-resolve to a name that other hosts cannot reach, so it
 				// is replaced by this machine's host name first.
-				if (com.ms.vjsharp.lang.StringImpl.equals("localhost", (System.Object) hostName))
+				if (com.ms.vjsharp.lang.StringImpl.equals("localhost", hostName))
 					hostName = com.ms.vjsharp.lang.StringImpl.toLowerCase(java.net.InetAddress.getLocalHost().getHostName());
 				java.net.InetAddress inetAddress = java.net.InetAddress.getByName(hostName);
 				System.String ip = inetAddress.getHostAddress();
@@ -478,7 +478,7 @@ namespace com.quavanex.catjwsinfra
 					System.String path = parsedUrl.getPath();
 					java.lang.StringBuffer sb = new java.lang.StringBuffer();
 					sb.append(protocol).append("://").append(name);
-					if (com.ms.vjsharp.lang.StringImpl.equals(protocol, (System.Object) "http") && port != 80 || com.ms.vjsharp.lang.StringImpl.equals(protocol, (System.Object) "https") && port != 443)
+					if (com.ms.vjsharp.lang.StringImpl.equals(protocol, "http") && port != 80 || com.ms.vjsharp.lang.StringImpl.equals(protocol, "https") && port != 443)
 						sb.append(':').append(port);
 					sb.append(path);
 					return sb.ToString();
@@ -569,7 +569,7 @@ namespace com.quavanex.catjwsinfra
 				{
 					loginCalled = true;
 					com.quavanex.catjsystem.catjsyenv.CATEnvironment env = _session.getEnv();
-					if ((System.Object) env != null)
+					if (env != null)
 					{
 						try
 						{
@@ -607,7 +607,7 @@ namespace com.quavanex.catjwsinfra
 					}
 				}
 				if (com.quavanex.catjwsinfra.InternalServiceManager.mon.isTracing(com.quavanex.catjsystem.catjsymonitor.CATIMonitor_Fields.M_kGeneralTrace))
-					com.quavanex.catjwsinfra.InternalServiceManager.mon.traceExit("InternalServerManager.login", (System.Object) (result != null?"Authorization: Basic ****":null));
+					com.quavanex.catjwsinfra.InternalServiceManager.mon.traceExit("InternalServerManager.login", (result != null?"Authorization: Basic ****":null));
 				return result;
 			}
 			/// <summary>
@@ -634,7 +634,7 @@ namespace com.quavanex.catjwsinfra
 				{
 					proxyLoginCalled = true;
 					com.quavanex.catjsystem.catjsyenv.CATEnvironment env = _session.getEnv();
-					if ((System.Object) env != null)
+					if (env != null)
 					{
 						try
 						{
@@ -671,7 +671,7 @@ namespace com.quavanex.catjwsinfra
 					}
 				}
 				if (com.quavanex.catjwsinfra.InternalServiceManager.mon.isTracing(com.quavanex.catjsystem.catjsymonitor.CATIMonitor_Fields.M_kGeneralTrace))
-					com.quavanex.catjwsinfra.InternalServiceManager.mon.traceExit("InternalServerManager.proxyLogin", (System.Object) (result != null?"Proxy-Authorization: Basic ****":null));
+					com.quavanex.catjwsinfra.InternalServiceManager.mon.traceExit("InternalServerManager.proxyLogin", (result != null?"Proxy-Authorization: Basic ****":null));
 				return result;
 			}
 			[com.ms.vjsharp.cor.JavaFlags(4227077)]
