@@ -21,7 +21,7 @@ namespace com.quavanex.catjwsinfra.transport.bin
             java.util.List parameters = method.getParameters();
             if (!isResponse)
             {
-                output.writeObject(((IModelElement)method).getName().getLocalPart());
+                output.writeObject(method.getName().getLocalPart());
                 output.writeInt(parameters.size());
                 for (int i = 0; i < parameters.size(); i++)
                 {

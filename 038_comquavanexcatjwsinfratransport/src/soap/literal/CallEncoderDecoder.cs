@@ -95,14 +95,14 @@ namespace com.quavanex.catjwsinfra.transport.soap.literal {
             int initrefcount = registry.getReferencedNamespaceCount();
             try {
                 // The method element takes the interface's namespace, not the method's own.
-                string ns = ((IModelElement) _method.getInterface()).getName().getNamespaceURI();
+                string ns = _method.getInterface().getName().getNamespaceURI();
                 NamespaceRegistry.Reference methodNsRef = registry.referenceNamespace(ns);
 
                 // First : write tag to open Method
                 writer.write("<");
                 writer.write(methodNsRef.getPrefix());
                 writer.write(":");
-                string methodName = ((IModelElement) _method).getName().getLocalPart();
+                string methodName = _method.getName().getLocalPart();
                 writer.write(methodName);
                 if (methodNsRef.getRefCount() == 1) {
                     writer.write(" xmlns:");
@@ -132,7 +132,7 @@ namespace com.quavanex.catjwsinfra.transport.soap.literal {
                     IParameter param = (IParameter) paramsList.get(i);
 
                     //   Write name of argument
-                    string paramName = ((IModelElement) param).getName().getLocalPart();
+                    string paramName = param.getName().getLocalPart();
                     writer.write("<");
                     writer.write(paramName);
 
@@ -141,7 +141,7 @@ namespace com.quavanex.catjwsinfra.transport.soap.literal {
 
                     // Declaration of non-standard namespace for local tree
                     IType paramType = param.getType();
-                    string paramNs = ((IModelElement) paramType).getName().getNamespaceURI();
+                    string paramNs = paramType.getName().getNamespaceURI();
                     // XML Schema built-in types need no extra declaration; any other type
                     // namespace is referenced for the duration of this parameter only and released
                     // at the end of the loop body.

@@ -45,7 +45,7 @@ namespace com.quavanex.catjwsinfra.transport.soap.literal
         public static void writeValue(java.io.Writer writer, string name, IType type, object value, NamespaceRegistry registry, IEncodingContext context)
         {
             writer.write("<" + name);
-            string ns = ((IModelElement)type).getName().getNamespaceURI();
+            string ns = type.getName().getNamespaceURI();
             bool declared = ns != null && !ns.Equals(com.quavanex.catjwsinfra.transport.soap.Constants.NS_URI_2001_SCHEMA_XSD);
             if (declared)
             {
@@ -149,7 +149,7 @@ namespace com.quavanex.catjwsinfra.transport.soap.literal
             for (int i = 0; i < _parameters.size(); i++)
                 _paramNameToIndex.put(((IModelElement)_parameters.get(i)).getName().getLocalPart(), new java.lang.Integer(i));
             if (_method.getReturnParameter() != null)
-                _paramNameToIndex.put(((IModelElement)_method.getReturnParameter()).getName().getLocalPart(), new java.lang.Integer(-1));
+                _paramNameToIndex.put(_method.getReturnParameter().getName().getLocalPart(), new java.lang.Integer(-1));
         }
 
         public override void endSubElement(string uri, string localName, IDecodingContext context)
@@ -182,9 +182,9 @@ namespace com.quavanex.catjwsinfra.transport.soap.literal
         public override void serializeSecondPass(java.io.Writer writer, IType type, object value, NamespaceRegistry registry, IEncodingContext context)
         {
             IMethod method = _response.getMethod();
-            string ns = ((IModelElement)method.getInterface()).getName().getNamespaceURI();
+            string ns = method.getInterface().getName().getNamespaceURI();
             NamespaceRegistry.Reference methodRef = registry.referenceNamespace(ns);
-            string element = methodRef.getPrefix() + ":" + ((IModelElement)method).getName().getLocalPart() + "Response";
+            string element = methodRef.getPrefix() + ":" + method.getName().getLocalPart() + "Response";
             writer.write("<" + element);
             if (methodRef.getRefCount() == 1)
                 writer.write(" xmlns:" + methodRef.getPrefix() + "=\"" + ns + "\"");
@@ -197,11 +197,11 @@ namespace com.quavanex.catjwsinfra.transport.soap.literal
             {
                 IParameter parameter = (IParameter)parameters.get(i);
                 if (parameter.getDirections().contains(IParameter.Direction.OUT))
-                    MethodCodecSupport.writeValue(writer, ((IModelElement)parameter).getName().getLocalPart(), parameter.getType(), dereference(_response.getParams()[i], parameter.getDirections()), registry, context);
+                    MethodCodecSupport.writeValue(writer, parameter.getName().getLocalPart(), parameter.getType(), dereference(_response.getParams()[i], parameter.getDirections()), registry, context);
             }
             IParameter returned = method.getReturnParameter();
             if (returned != null)
-                MethodCodecSupport.writeValue(writer, ((IModelElement)returned).getName().getLocalPart(), returned.getType(), _response.getReturnParam(), registry, context);
+                MethodCodecSupport.writeValue(writer, returned.getName().getLocalPart(), returned.getType(), _response.getReturnParam(), registry, context);
             writer.write("</" + element + ">");
             registry.dereferenceNamespace(Constants.NS_URI_2001_SCHEMA_XSI);
             registry.dereferenceNamespace(ns);
@@ -269,7 +269,7 @@ namespace com.quavanex.catjwsinfra.transport.soap.literal
             for (int i = 0; i < fields.size(); i++)
             {
                 IField field = (IField)fields.get(i);
-                MethodCodecSupport.firstPass(field.getType(), read(value, ((IModelElement)field).getName().getLocalPart()), context);
+                MethodCodecSupport.firstPass(field.getType(), read(value, field.getName().getLocalPart()), context);
             }
         }
 
@@ -282,7 +282,7 @@ namespace com.quavanex.catjwsinfra.transport.soap.literal
             for (int i = 0; i < fields.size(); i++)
             {
                 IField field = (IField)fields.get(i);
-                string name = ((IModelElement)field).getName().getLocalPart();
+                string name = field.getName().getLocalPart();
                 MethodCodecSupport.writeValue(writer, name, field.getType(), read(value, name), registry, context);
             }
         }
