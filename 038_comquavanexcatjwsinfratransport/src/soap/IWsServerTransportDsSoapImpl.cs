@@ -129,8 +129,7 @@ public class IWsServerTransportDsSoapImpl : IWsServerTransport
 					throw serverException;
 				}
 			}
-			catch (CATServiceException e) {
-				CATServiceException cse = (CATServiceException)e;
+			catch (CATServiceException cse) {
 				bodyEntry = new Fault(cse, Constants.ELEM_FAULT_CODE_RECEIVER);
 			}
 			catch (System.Exception e) {
@@ -196,8 +195,7 @@ public class IWsServerTransportDsSoapImpl : IWsServerTransport
 				requestStream.getOutput().flush();
 			}
 		}
-		catch (com.quavanex.catjsystem.catjsyhttp.TransportException e) {
-			com.quavanex.catjsystem.catjsyhttp.TransportException te = (com.quavanex.catjsystem.catjsyhttp.TransportException)e;
+		catch (com.quavanex.catjsystem.catjsyhttp.TransportException te) {
 			// Callers see only IOException; an IOException underneath is passed on as is, anything
 			// else gets a generic message.
 			if (te.getCause() is java.io.IOException)

@@ -21,7 +21,7 @@ namespace com.quavanex.catjwsinfra.transport.soap.literal
             java.lang.Class arrayClass = context.peekCurrentClass();
             // Byte arrays are rejected because they travel as a single encoded value, not as
             // items.
-            if (!arrayClass.isArray() || (object) arrayClass == (object) java.lang.Class.FromType(typeof(sbyte[])))
+            if (!arrayClass.isArray() || arrayClass == java.lang.Class.FromType(typeof(sbyte[])))
                 throw new ParserException("ArrayEncoderDecoder cannot process " + arrayClass.getName());
             
             arrayClass = arrayClass.getComponentType();
