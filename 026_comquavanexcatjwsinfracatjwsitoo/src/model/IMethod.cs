@@ -62,9 +62,9 @@ public interface IMethod : IModelElement
         /// </summary>
         public static com.quavanex.catjwsinfra.catjwsitools.model.IMethod.Style valueOf(string value)
         {
-            if (com.ms.vjsharp.lang.StringImpl.equals(value, (object) com.quavanex.catjwsinfra.catjwsitools.model.IMethod.Style.DOCUMENT._value))
+            if (com.ms.vjsharp.lang.StringImpl.equals(value, com.quavanex.catjwsinfra.catjwsitools.model.IMethod.Style.DOCUMENT._value))
                 return com.quavanex.catjwsinfra.catjwsitools.model.IMethod.Style.DOCUMENT;
-            else if (com.ms.vjsharp.lang.StringImpl.equals(value, (object) com.quavanex.catjwsinfra.catjwsitools.model.IMethod.Style.RPC._value))
+            else if (com.ms.vjsharp.lang.StringImpl.equals(value, com.quavanex.catjwsinfra.catjwsitools.model.IMethod.Style.RPC._value))
                 return com.quavanex.catjwsinfra.catjwsitools.model.IMethod.Style.RPC;
             throw new java.lang.IllegalArgumentException(new java.lang.StringBuffer().append("Unknown style: ").append(value).ToString());
         }

@@ -92,7 +92,7 @@ public interface IParameter : IModelElement
         public override bool Equals(object @object)
         {
             if (@object is com.quavanex.catjwsinfra.catjwsitools.model.IParameter.Direction)
-                return com.ms.vjsharp.lang.StringImpl.equals(_name, (object)((com.quavanex.catjwsinfra.catjwsitools.model.IParameter.Direction) @object)._name);
+                return com.ms.vjsharp.lang.StringImpl.equals(_name, ((com.quavanex.catjwsinfra.catjwsitools.model.IParameter.Direction) @object)._name);
             return false;
         }
         public override int GetHashCode()

@@ -53,8 +53,7 @@ namespace com.quavanex.catjwsinfra.catjwsitools.frontend.modelimpl
 	    {
 		    if (o is ArrayType)
 		    {
-			    ArrayType that = (ArrayType) o;
-			    return _id == that._id;
+			    return _id == o._id;
 		    }
 		    return false;
 	    }

@@ -22,7 +22,7 @@ namespace com.quavanex.catjwsinfra.catjwsitools.frontend.modelimpl
 		
 		public override bool Equals(System.Object o)
 		{
-			if ((System.Object) o is TypeBase)
+			if (o is TypeBase)
 			{
 				TypeBase that = (TypeBase) o;
 				return getName().Equals(that.getName());
@@ -68,7 +68,7 @@ namespace com.quavanex.catjwsinfra.catjwsitools.frontend.modelimpl
 			while (todo.size() > 0)
 			{
 				com.quavanex.catjwsinfra.catjwsitools.model.IType type = (com.quavanex.catjwsinfra.catjwsitools.model.IType) todo.remove(todo.size() - 1);
-				if ((System.Object) type is StructureType)
+				if (type is StructureType)
 				{
 					StructureType stype = (StructureType) type;
 					for (global::java.util.Iterator it = stype._fields.iterator(); it.hasNext(); )
@@ -83,7 +83,7 @@ namespace com.quavanex.catjwsinfra.catjwsitools.frontend.modelimpl
 						}
 					}
 				}
-				else if ((System.Object) type is ArrayType)
+				else if (type is ArrayType)
 				{
 					ArrayType atype = (ArrayType) type;
 					if (!atype._elementType.Equals(this) && !result.contains(atype._elementType))

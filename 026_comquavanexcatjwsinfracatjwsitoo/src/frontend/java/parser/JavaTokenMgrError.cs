@@ -79,7 +79,7 @@ namespace com.quavanex.catjwsinfra.catjwsitools.frontend.java.parser
 						continue;
 					
 					default: 
-						if ((ch = (char) (SupportClass.StringSupport.CharAt(str, i))) < 0x20 || ch > (char) (0x7e))
+						if ((ch = SupportClass.StringSupport.CharAt(str, i)) < 0x20 || ch > (char) (0x7e))
 						{
 							// Prefixing "0000" guarantees at least four digits before the last
 							// four are taken, so 0x7 gives "00007" and then "0007".

@@ -603,7 +603,7 @@ namespace com.quavanex.catjwsinfra.catjwsitools.frontend.javadoc.parser
 				global::java.util.Enumeration e = jj_expentries.elements();
 				while (e.hasMoreElements())
 				{
-					int[] oldentry = (int[]) (System.Object) e.nextElement();
+					int[] oldentry = (int[]) e.nextElement();
 					if (oldentry.Length == jj_expentry.Length)
 					{
 						exists = true;
