@@ -196,7 +196,7 @@ namespace com.quavanex.catjwsinfra.clrbridge
 					
 				GenericClrBean proxy = new GenericClrBean( csType, iJavaBean );	
 					
-				oClrBean = (Object) Proxy.newProxyInstance( new Type[] { csType }, proxy );
+				oClrBean = Proxy.newProxyInstance( new Type[] { csType }, proxy );
 			}
 			
 				
