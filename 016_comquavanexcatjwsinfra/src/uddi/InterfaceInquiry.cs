@@ -77,10 +77,8 @@ namespace com.quavanex.catjwsinfra.uddi
             }
             catch (System.Exception l_e)
             {
-                // Assigning l_t only forces the wrap to a Throwable for tracing. The original
-                // cause is not chained into the new exception, so only the trace keeps it.
-                Throwable l_t;
-                TraceUtils.traceException(Utils.getTrace(), l_t = ThrowableWrapper.wrapThrowable(l_e));
+                // The original cause is not chained into the new exception, so only the trace keeps it.
+                TraceUtils.traceException(Utils.getTrace(), ThrowableWrapper.wrapThrowable(l_e));
                 throw new UDDIInquiryException("Unable to fetch portType tModel information for name: " + portTypeLocalName);
             }
             // No match returns null rather than throwing, so callers must treat null as "not
@@ -113,8 +111,7 @@ namespace com.quavanex.catjwsinfra.uddi
             }
             catch (System.Exception l_e)
             {
-                Throwable l_t;
-                TraceUtils.traceException(Utils.getTrace(), l_t = ThrowableWrapper.wrapThrowable(l_e));
+                TraceUtils.traceException(Utils.getTrace(), ThrowableWrapper.wrapThrowable(l_e));
                 throw new UDDIInquiryException("Unable to fetch binding tModel information for name: " + bindingLocalName);
             }
             ITModelInfo tModelInfo = null;
@@ -144,8 +141,7 @@ namespace com.quavanex.catjwsinfra.uddi
             }
             catch (System.Exception l_e)
             {
-                Throwable l_t;
-                TraceUtils.traceException(Utils.getTrace(), l_t = ThrowableWrapper.wrapThrowable(l_e));
+                TraceUtils.traceException(Utils.getTrace(), ThrowableWrapper.wrapThrowable(l_e));
                 throw new UDDIInquiryException("Unable to fetch portType tModels information");
             }
             // An empty registry gives an empty Vector, never null.
@@ -165,8 +161,7 @@ namespace com.quavanex.catjwsinfra.uddi
             }
             catch (System.Exception l_e)
             {
-                Throwable l_t;
-                TraceUtils.traceException(Utils.getTrace(), l_t = ThrowableWrapper.wrapThrowable(l_e));
+                TraceUtils.traceException(Utils.getTrace(), ThrowableWrapper.wrapThrowable(l_e));
                 throw new UDDIInquiryException("Unable to fetch binding tModels information");
             }
             return tModels;
@@ -188,8 +183,7 @@ namespace com.quavanex.catjwsinfra.uddi
             }
             catch (System.Exception l_e)
             {
-                Throwable l_t;
-                TraceUtils.traceException(Utils.getTrace(), l_t = ThrowableWrapper.wrapThrowable(l_e));
+                TraceUtils.traceException(Utils.getTrace(), ThrowableWrapper.wrapThrowable(l_e));
                 throw new UDDIInquiryException("Unable to fetch portType tModel information for tModelKey: " + portTypeTModelKey);
             }
             // An unknown key gives null. Two tModels for one key is reported as a duplicate.
@@ -222,8 +216,7 @@ namespace com.quavanex.catjwsinfra.uddi
             }
             catch (System.Exception l_e)
             {
-                Throwable l_t;
-                TraceUtils.traceException(Utils.getTrace(), l_t = ThrowableWrapper.wrapThrowable(l_e));
+                TraceUtils.traceException(Utils.getTrace(), ThrowableWrapper.wrapThrowable(l_e));
                 throw new UDDIInquiryException("Unable to fetch binding tModel information for portType tModelKey: " + portTypeTModelKey);
             }
             ITModel tModel = null;
@@ -252,8 +245,7 @@ namespace com.quavanex.catjwsinfra.uddi
                 }
                 catch (System.Exception l_e)
                 {
-                    Throwable l_t;
-                    TraceUtils.traceException(Utils.getTrace(), l_t = ThrowableWrapper.wrapThrowable(l_e));
+                    TraceUtils.traceException(Utils.getTrace(), ThrowableWrapper.wrapThrowable(l_e));
                     throw new UDDIInquiryException("Unable to fetch binding tModel information for binding tModelKey: " + bindingTModelKey);
                 }
             }
@@ -291,8 +283,7 @@ namespace com.quavanex.catjwsinfra.uddi
                 }
                 catch (System.Exception l_e)
                 {
-                    Throwable l_t;
-                    TraceUtils.traceException(Utils.getTrace(), l_t = ThrowableWrapper.wrapThrowable(l_e));
+                    TraceUtils.traceException(Utils.getTrace(), ThrowableWrapper.wrapThrowable(l_e));
                     throw new UDDIInquiryException("Unable to fetch portType tModels information");
                 }
             }
@@ -321,8 +312,7 @@ namespace com.quavanex.catjwsinfra.uddi
                 }
                 catch (UddiException l_e)
                 {
-                    Throwable l_t;
-                    TraceUtils.traceException(Utils.getTrace(), l_t = ThrowableWrapper.wrapThrowable(l_e));
+                    TraceUtils.traceException(Utils.getTrace(), ThrowableWrapper.wrapThrowable(l_e));
                     throw new UDDIInquiryException("Unable to fetch binding tModels information");
                 }
             }

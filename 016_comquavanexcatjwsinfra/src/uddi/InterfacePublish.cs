@@ -125,8 +125,7 @@ namespace com.quavanex.catjwsinfra.uddi
             }
             catch (System.Exception l_e)
             {
-                Throwable l_t;
-                TraceUtils.traceException(Utils.getTrace(), l_t = ThrowableWrapper.wrapThrowable(l_e));
+                TraceUtils.traceException(Utils.getTrace(), ThrowableWrapper.wrapThrowable(l_e));
                 // Authentication and save failures alike end up as UDDIPublishException. Only the
                 // trace keeps the cause.
                 throw new UDDIPublishException("Unable to publish portType tModel");
@@ -184,8 +183,7 @@ namespace com.quavanex.catjwsinfra.uddi
             }
             catch (System.Exception l_e)
             {
-                Throwable l_t;
-                TraceUtils.traceException(Utils.getTrace(), l_t = ThrowableWrapper.wrapThrowable(l_e));
+                TraceUtils.traceException(Utils.getTrace(), ThrowableWrapper.wrapThrowable(l_e));
                 throw new UDDIPublishException("Unable to publish binding tModel");
             }
         }
@@ -214,8 +212,7 @@ namespace com.quavanex.catjwsinfra.uddi
                 }
                 catch (System.Exception l_e)
                 {
-                    Throwable l_t;
-                    TraceUtils.traceException(Utils.getTrace(), l_t = ThrowableWrapper.wrapThrowable(l_e));
+                    TraceUtils.traceException(Utils.getTrace(), ThrowableWrapper.wrapThrowable(l_e));
                     throw new UDDIPublishException("Unable to unpublish portType tModels");
                 }
             }
@@ -247,8 +244,7 @@ namespace com.quavanex.catjwsinfra.uddi
                 }
                 catch (System.Exception l_e)
                 {
-                    Throwable l_t;
-                    TraceUtils.traceException(Utils.getTrace(), l_t = ThrowableWrapper.wrapThrowable(l_e));
+                    TraceUtils.traceException(Utils.getTrace(), ThrowableWrapper.wrapThrowable(l_e));
                     throw new UDDIPublishException("Unable to unpublish binding tModels");
                 }
             }
@@ -275,8 +271,7 @@ namespace com.quavanex.catjwsinfra.uddi
             }
             catch (System.Exception l_e)
             {
-                Throwable l_t;
-                TraceUtils.traceException(Utils.getTrace(), l_t = ThrowableWrapper.wrapThrowable(l_e));
+                TraceUtils.traceException(Utils.getTrace(), ThrowableWrapper.wrapThrowable(l_e));
                 throw new UDDIPublishException("Unable to unpublish portType tModel");
             }
         }
@@ -298,8 +293,7 @@ namespace com.quavanex.catjwsinfra.uddi
             }
             catch (System.Exception l_e)
             {
-                Throwable l_t;
-                TraceUtils.traceException(Utils.getTrace(), l_t = ThrowableWrapper.wrapThrowable(l_e));
+                TraceUtils.traceException(Utils.getTrace(), ThrowableWrapper.wrapThrowable(l_e));
                 throw new UDDIPublishException("Unable to unpublish binding tModel");
             }
         }
