@@ -17,10 +17,6 @@ namespace com.quavanex.catjwsinfra.uddi.model
 		/// </summary>
 		private System.String _tModelName;
 		private System.String _wsdlItfOverviewUrl;
-		/// <summary>
-		/// The setter below takes a parameter named namespace_Renamed because namespace is a
-		/// reserved word in C#.
-		/// </summary>
 		private System.String _wsdlItfTargetNamespace;
 		
 		/// <summary> Set the Binding tModel key</summary>
@@ -46,10 +42,10 @@ namespace com.quavanex.catjwsinfra.uddi.model
 		}
 		
 		/// <summary> Set the WSDL Interface TargetNamespace</summary>
-		public void  setWsdlItfTargetNamespace(System.String namespace_Renamed)
+		public void  setWsdlItfTargetNamespace(System.String targetNamespace)
 		{
 			// The value is stored as given, with null allowed.
-			_wsdlItfTargetNamespace = namespace_Renamed;
+			_wsdlItfTargetNamespace = targetNamespace;
 		}
 		/// <summary> Get the WSDL Interface TargetNamespace</summary>
 		public System.String getWsdlItfTargetNamespace()

@@ -60,10 +60,9 @@ namespace com.quavanex.catjwsinfra.uddi.model
 		}
 		
 		/// <summary> Set the WSDL Implementation TargetNamespace</summary>
-		public void  setWsdlImplTargetNamespace(System.String namespace_Renamed)
+		public void  setWsdlImplTargetNamespace(System.String targetNamespace)
 		{
-			// The parameter is named namespace_Renamed because namespace is a reserved word in C#.
-			_wsdlImplTargetNamespace = namespace_Renamed;
+			_wsdlImplTargetNamespace = targetNamespace;
 		}
 		/// <summary> Get the WSDL Implementation TargetNamespace</summary>
 		public System.String getWsdlImplTargetNamespace()

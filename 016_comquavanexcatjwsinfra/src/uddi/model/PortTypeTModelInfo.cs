@@ -43,10 +43,9 @@ namespace com.quavanex.catjwsinfra.uddi.model
 		}
 		
 		/// <summary> Set the WSDL Interface TargetNamespace</summary>
-		public void  setWsdlItfTargetNamespace(System.String namespace_Renamed)
+		public void  setWsdlItfTargetNamespace(System.String targetNamespace)
 		{
-			// The parameter is named namespace_Renamed because namespace is a reserved word in C#.
-			_wsdlItfTargetNamespace = namespace_Renamed;
+			_wsdlItfTargetNamespace = targetNamespace;
 		}
 		/// <summary> Get the WSDL Interface TargetNamespace</summary>
 		public System.String getWsdlItfTargetNamespace()
