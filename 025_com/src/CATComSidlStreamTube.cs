@@ -87,8 +87,7 @@ namespace com
                         {
                             // Any reflection or construction failure, including an exception
                             // thrown inside the transport constructor, ends up as CANTCREATETUBE.
-                            java.lang.Throwable t3 = ThrowableWrapper.wrapThrowable(ex2);
-                            t3.printStackTrace();
+                            ThrowableWrapper.wrapThrowable(ex2).printStackTrace();
                             throw new CATComSidlTubeException("CATComSidlTubeException", "CANTCREATETUBE");
                         }
                     }

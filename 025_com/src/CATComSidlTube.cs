@@ -69,8 +69,7 @@ namespace com
                         {
                             // Every construction failure, including a failed cast, is turned into
                             // one CANTCREATETUBE exception after its stack trace is printed.
-                            java.lang.Throwable t2 = ThrowableWrapper.wrapThrowable(t);
-                            t2.printStackTrace();
+                            ThrowableWrapper.wrapThrowable(t).printStackTrace();
                             throw new CATComSidlTubeException("CATComSidlTubeException", "CANTCREATETUBE");
                         }
                     }
