@@ -1110,8 +1110,7 @@ namespace com.quavanex.catjwsinfra
 		{
 			// getParent returns null for a path with no parent, and the File constructor will not
 			// take a null path.
-			File returnedFile = (file.getParent() != null) ? new File(file.getParent()) : null;
-			return returnedFile;
+			return (file.getParent() != null) ? new File(file.getParent()) : null;
 		}
 
 		public virtual object MemberwiseClone()
