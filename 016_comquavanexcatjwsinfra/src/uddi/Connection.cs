@@ -222,8 +222,7 @@ namespace com.quavanex.catjwsinfra.uddi
 		}
 
 		/// <summary>
-		/// This function was not defined. This section was generated
-		/// by the VJ++ .NET upgrade to bridge any usages.
+		/// Java's clone(): a shallow copy of this object.
 		/// </summary>
 		[JavaThrownExceptionsAttribute("1;java/lang/CloneNotSupportedException;")]
 		[JavaFlags(4227077)]
@@ -234,8 +233,7 @@ namespace com.quavanex.catjwsinfra.uddi
 		}
 
 		/// <summary>
-		/// This function was not defined. This section was generated
-		/// by the VJ++ .NET upgrade to bridge any usages.
+		/// Java's toString(): the class name and the hash code in hexadecimal.
 		/// </summary>
 		[JavaFlags(4227073)]
 		public override String ToString()

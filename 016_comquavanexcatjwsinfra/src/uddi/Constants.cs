@@ -81,8 +81,7 @@ namespace com.quavanex.catjwsinfra.uddi
 		public const String DEFAULT_BUSINESS_DESCRIPTION = "Provider of CAA web services";
 
 		/// <summary>
-		/// This function was not defined. This section was generated
-		/// by the VJ++ .NET upgrade to bridge any usages.
+		/// Java's clone(): a shallow copy of this object.
 		/// </summary>
 		[JavaFlags(4227077)]
 		[JavaThrownExceptionsAttribute("1;java/lang/CloneNotSupportedException;")]
@@ -93,8 +92,7 @@ namespace com.quavanex.catjwsinfra.uddi
 		}
 
 		/// <summary>
-		/// This function was not defined. This section was generated
-		/// by the VJ++ .NET upgrade to bridge any usages.
+		/// Java's toString(): the class name and the hash code in hexadecimal.
 		/// </summary>
 		[JavaFlags(4227073)]
 		public override String ToString()
