@@ -56,7 +56,7 @@ namespace com.quavanex.catjwsinfra.clrbridge
             _javaType = javaType;
             _comType = comType;
 
-		// Cache, not very safe, no name resolution now with overloaded methods, anyway, originaly written like that...
+		// Methods are cached by name only, so of overloaded methods the last one listed wins.
         _methodNameToJavaMethodInfo = new System.Collections.Hashtable();
         MethodInfo[] javaMethodInfos = _javaType.GetMethods();
         foreach(MethodInfo javaMethodInfo in javaMethodInfos)
