@@ -94,59 +94,59 @@ namespace com.quavanex.catjwsinfra.catjwsitools.frontend.wsdl
 		{
             _types = types;
             _namespacePackageMap = namespacePackageMap;
-			IType type = new TypeBase(IType_Fields.BOOLEAN_QNAME);
-			type.addExtension("java.type", new JavaType("boolean", "false", type));
-			_types.put(IType_Fields.BOOLEAN_QNAME, type);
+			IType booleanType = new TypeBase(IType_Fields.BOOLEAN_QNAME);
+			booleanType.addExtension("java.type", new JavaType("boolean", "false", booleanType));
+			_types.put(IType_Fields.BOOLEAN_QNAME, booleanType);
 
-			IType type1 = new TypeBase(IType_Fields.BYTE_QNAME);
-			type1.addExtension("java.type", new JavaType("byte", "(byte)0", type1));
-			_types.put(IType_Fields.BYTE_QNAME, type1);
-			_types.put(new javax.xml.@namespace.QName("http://www.w3.org/2001/XMLSchema", "unsignedByte"), type1); 
+			IType byteType = new TypeBase(IType_Fields.BYTE_QNAME);
+			byteType.addExtension("java.type", new JavaType("byte", "(byte)0", byteType));
+			_types.put(IType_Fields.BYTE_QNAME, byteType);
+			_types.put(new javax.xml.@namespace.QName("http://www.w3.org/2001/XMLSchema", "unsignedByte"), byteType); 
 
-			IType type2 = new TypeBase(IType_Fields.SHORT_QNAME);
-			type2.addExtension("java.type", new JavaType("short", "(short)0", type2));
-			_types.put(IType_Fields.SHORT_QNAME, type2);
-			_types.put(new javax.xml.@namespace.QName("http://www.w3.org/2001/XMLSchema", "unsignedShort"), type2); 
+			IType shortType = new TypeBase(IType_Fields.SHORT_QNAME);
+			shortType.addExtension("java.type", new JavaType("short", "(short)0", shortType));
+			_types.put(IType_Fields.SHORT_QNAME, shortType);
+			_types.put(new javax.xml.@namespace.QName("http://www.w3.org/2001/XMLSchema", "unsignedShort"), shortType); 
 
-			IType type3 = new TypeBase(IType_Fields.INT_QNAME);
-			type3.addExtension("java.type", new JavaType("int", new System.String('0',1), type3));
-			_types.put(IType_Fields.INT_QNAME, type3);
-			_types.put(new javax.xml.@namespace.QName("http://www.w3.org/2001/XMLSchema", "integer"), type3); 
-			_types.put(new javax.xml.@namespace.QName("http://www.w3.org/2001/XMLSchema", "positiveInteger"), type3); 
-			_types.put(new javax.xml.@namespace.QName("http://www.w3.org/2001/XMLSchema", "negativeInteger"), type3); 
-			_types.put(new javax.xml.@namespace.QName("http://www.w3.org/2001/XMLSchema", "nonPositiveInteger"), type3); 
-			_types.put(new javax.xml.@namespace.QName("http://www.w3.org/2001/XMLSchema", "nonNegativeInteger"), type3); 
-			_types.put(new javax.xml.@namespace.QName("http://www.w3.org/2001/XMLSchema", "unsignedInt"), type3); 
+			IType intType = new TypeBase(IType_Fields.INT_QNAME);
+			intType.addExtension("java.type", new JavaType("int", new System.String('0',1), intType));
+			_types.put(IType_Fields.INT_QNAME, intType);
+			_types.put(new javax.xml.@namespace.QName("http://www.w3.org/2001/XMLSchema", "integer"), intType); 
+			_types.put(new javax.xml.@namespace.QName("http://www.w3.org/2001/XMLSchema", "positiveInteger"), intType); 
+			_types.put(new javax.xml.@namespace.QName("http://www.w3.org/2001/XMLSchema", "negativeInteger"), intType); 
+			_types.put(new javax.xml.@namespace.QName("http://www.w3.org/2001/XMLSchema", "nonPositiveInteger"), intType); 
+			_types.put(new javax.xml.@namespace.QName("http://www.w3.org/2001/XMLSchema", "nonNegativeInteger"), intType); 
+			_types.put(new javax.xml.@namespace.QName("http://www.w3.org/2001/XMLSchema", "unsignedInt"), intType); 
 
-			IType type4 = new TypeBase(IType_Fields.LONG_QNAME);
-			type4.addExtension("java.type", new JavaType("long", new System.String('0',1), type4));
-			_types.put(IType_Fields.LONG_QNAME, type4);
-			_types.put(new javax.xml.@namespace.QName("http://www.w3.org/2001/XMLSchema", "unsignedLong"), type4); 
+			IType longType = new TypeBase(IType_Fields.LONG_QNAME);
+			longType.addExtension("java.type", new JavaType("long", new System.String('0',1), longType));
+			_types.put(IType_Fields.LONG_QNAME, longType);
+			_types.put(new javax.xml.@namespace.QName("http://www.w3.org/2001/XMLSchema", "unsignedLong"), longType); 
 
-			IType type5 = new TypeBase(IType_Fields.FLOAT_QNAME);
-			type5.addExtension("java.type", new JavaType("float", "0.0f", type5));
-			_types.put(IType_Fields.FLOAT_QNAME, type5);
+			IType floatType = new TypeBase(IType_Fields.FLOAT_QNAME);
+			floatType.addExtension("java.type", new JavaType("float", "0.0f", floatType));
+			_types.put(IType_Fields.FLOAT_QNAME, floatType);
 
-			IType type6 = new TypeBase(IType_Fields.DOUBLE_QNAME);
-			type6.addExtension("java.type", new JavaType("double", "0.0", type6));
-			_types.put(IType_Fields.DOUBLE_QNAME, type6);
-			_types.put(new javax.xml.@namespace.QName("http://www.w3.org/2001/XMLSchema", "decimal"), type6); 
+			IType doubleType = new TypeBase(IType_Fields.DOUBLE_QNAME);
+			doubleType.addExtension("java.type", new JavaType("double", "0.0", doubleType));
+			_types.put(IType_Fields.DOUBLE_QNAME, doubleType);
+			_types.put(new javax.xml.@namespace.QName("http://www.w3.org/2001/XMLSchema", "decimal"), doubleType); 
 
-			IType type7 = new TypeBase(IType_Fields.STRING_QNAME);
-			type7.addExtension("java.type", new JavaType("java.lang.String", "null", type7));
-			_types.put(IType_Fields.STRING_QNAME, type7);
-			_types.put(new javax.xml.@namespace.QName("http://www.w3.org/2001/XMLSchema", "normalizedString"), type7); 
-			_types.put(new javax.xml.@namespace.QName("http://www.w3.org/2001/XMLSchema", "NMTOKEN"), type7); 
-			_types.put(new javax.xml.@namespace.QName("http://www.w3.org/2001/XMLSchema", "NMTOKENS"), type7); 
-			_types.put(new javax.xml.@namespace.QName("http://www.w3.org/2001/XMLSchema", "ID"), type7); 
-			_types.put(new javax.xml.@namespace.QName("http://www.w3.org/2001/XMLSchema", "IDREF"), type7); 
-			_types.put(new javax.xml.@namespace.QName("http://www.w3.org/2001/XMLSchema", "IDREFS"), type7); 
-			_types.put(new javax.xml.@namespace.QName("http://www.w3.org/2001/XMLSchema", "ENTITY"), type7); 
-			_types.put(new javax.xml.@namespace.QName("http://www.w3.org/2001/XMLSchema", "ENTITIES"), type7); 
+			IType stringType = new TypeBase(IType_Fields.STRING_QNAME);
+			stringType.addExtension("java.type", new JavaType("java.lang.String", "null", stringType));
+			_types.put(IType_Fields.STRING_QNAME, stringType);
+			_types.put(new javax.xml.@namespace.QName("http://www.w3.org/2001/XMLSchema", "normalizedString"), stringType); 
+			_types.put(new javax.xml.@namespace.QName("http://www.w3.org/2001/XMLSchema", "NMTOKEN"), stringType); 
+			_types.put(new javax.xml.@namespace.QName("http://www.w3.org/2001/XMLSchema", "NMTOKENS"), stringType); 
+			_types.put(new javax.xml.@namespace.QName("http://www.w3.org/2001/XMLSchema", "ID"), stringType); 
+			_types.put(new javax.xml.@namespace.QName("http://www.w3.org/2001/XMLSchema", "IDREF"), stringType); 
+			_types.put(new javax.xml.@namespace.QName("http://www.w3.org/2001/XMLSchema", "IDREFS"), stringType); 
+			_types.put(new javax.xml.@namespace.QName("http://www.w3.org/2001/XMLSchema", "ENTITY"), stringType); 
+			_types.put(new javax.xml.@namespace.QName("http://www.w3.org/2001/XMLSchema", "ENTITIES"), stringType); 
 
-			IType type8 = new TypeBase(IType_Fields.DATETYPE_QNAME);
-			type8.addExtension("java.type", new JavaType("java.util.GregorianCalendar", "null", type8));
-			_types.put(IType_Fields.DATETYPE_QNAME, type8);
+			IType calendarType = new TypeBase(IType_Fields.DATETYPE_QNAME);
+			calendarType.addExtension("java.type", new JavaType("java.util.GregorianCalendar", "null", calendarType));
+			_types.put(IType_Fields.DATETYPE_QNAME, calendarType);
 
 			IReplicaType untypedType = new ReplicaType(IReplicaType_Fields.UNTYPED_QNAME, null, null);
 			untypedType.addExtension("java.type", new JavaType("com.quavanex.catjsystem.catjsyreplica.Replica", "null", untypedType));
@@ -156,10 +156,10 @@ namespace com.quavanex.catjwsinfra.catjwsitools.frontend.wsdl
 			// The byte array length is given as int.MaxValue, the same value createType uses for
 			// an unbounded maxOccurs.
 			length.add(new Integer(int.MaxValue));
-			ArrayType type9 = new ArrayType(IArrayType_Fields.BYTEARRAY_QNAME, length, "");
-			type9.setElementType(type1);
-			type9.addExtension("java.type", new JavaType("byte[]", "null", type9));
-			_types.put(IArrayType_Fields.BYTEARRAY_QNAME, type9);
+			ArrayType byteArrayType = new ArrayType(IArrayType_Fields.BYTEARRAY_QNAME, length, "");
+			byteArrayType.setElementType(byteType);
+			byteArrayType.addExtension("java.type", new JavaType("byte[]", "null", byteArrayType));
+			_types.put(IArrayType_Fields.BYTEARRAY_QNAME, byteArrayType);
 		}
 		
 	    [JavaThrownExceptions("1;com/quavanex/catjwsinfra/catjwsitools/frontend/FrontendException;")]
