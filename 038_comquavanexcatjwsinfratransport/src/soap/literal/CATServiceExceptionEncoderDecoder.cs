@@ -98,15 +98,15 @@ namespace com.quavanex.catjwsinfra.transport.soap.literal {
                     writer.write("\"");
                 }
                 writer.write(">");
-                CATServiceException wsi = (CATServiceException) value;
+                CATServiceException exception = (CATServiceException) value;
                 writer.write("<localizedMessage>");
-                writer.write(Util.encodeValue(wsi.getLocalizedMessage()));
+                writer.write(Util.encodeValue(exception.getLocalizedMessage()));
                 writer.write("</localizedMessage>");
                 writer.write("<message>");
-                writer.write(Util.encodeValue(wsi.getMessage()));
+                writer.write(Util.encodeValue(exception.getMessage()));
                 writer.write("</message>");
                 writer.write("<code>");
-                writer.write("" + wsi.getErrorCode());
+                writer.write("" + exception.getErrorCode());
                 writer.write("</code>");
                 writer.write("<errorArguments");
                 NamespaceRegistry.Reference xsiRef = registry.referenceNamespace("http://www.w3.org/2001/XMLSchema-instance");
@@ -117,7 +117,7 @@ namespace com.quavanex.catjwsinfra.transport.soap.literal {
                     writer.write("http://www.w3.org/2001/XMLSchema-instance");
                     writer.write("\"");
                 }
-                string[] argsArray = wsi.getErrorArguments();
+                string[] argsArray = exception.getErrorArguments();
                 // A null or empty argument array is written as a nil errorArguments element, so on
                 // decoding the list stays empty and a zero-length array results.
                 if (argsArray == null || argsArray.Length == 0) {
