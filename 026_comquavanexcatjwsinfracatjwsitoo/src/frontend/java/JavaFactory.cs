@@ -568,9 +568,9 @@ namespace com.quavanex.catjwsinfra.catjwsitools.frontend.java
 			path = File.separator;
 			// The second search depends on the MkmkOS_VAR environment value. When it is missing,
 			// only the result of the first pass is returned.
-			CATEnvironment cri = CATServiceUtilities.getInstance().getCurrentEnvironment();
+			CATEnvironment env = CATServiceUtilities.getInstance().getCurrentEnvironment();
 			String var = null;
-			if(cri != null) var = cri.getValue("MkmkOS_VAR", (String)null);
+			if(env != null) var = env.getValue("MkmkOS_VAR", (String)null);
 			if (var == null)
 			{
 				MainUtils.trace.println("WARNING: MkmkOS_var is not defined / Unable to validate input replica tags");
