@@ -305,14 +305,14 @@ public class RemoteConnectionManager
             while (pt.hasMoreTokens())
             {
                 string appPath = pt.nextToken();
-                java.io.File tmp = new java.io.File(appPath, new StringBuffer().append("resources").append(java.io.File.separator).append("server").append(java.io.File.separator).append("ServerPool.xml").ToString());
+                java.io.File serverPoolFile = new java.io.File(appPath, new StringBuffer().append("resources").append(java.io.File.separator).append("server").append(java.io.File.separator).append("ServerPool.xml").ToString());
                 if (_trace.isActivated())
                 {
-                    _trace.println(new StringBuffer().append("Reading: ").append(tmp.getAbsolutePath()).ToString());
+                    _trace.println(new StringBuffer().append("Reading: ").append(serverPoolFile.getAbsolutePath()).ToString());
                 }
-                if (tmp.exists() && tmp.canRead())
+                if (serverPoolFile.exists() && serverPoolFile.canRead())
                 {
-                    file = tmp;
+                    file = serverPoolFile;
                     break;
                 }
             }
