@@ -1,4 +1,3 @@
-using com;
 using System;
 using com.quavanex.catjsystem;
 using com.quavanex.catjsystem.catjsyxmlparser;

@@ -1,4 +1,3 @@
-using com;
 using System;
 
 namespace com.quavanex.catjwsinfra.transport.soap
