@@ -363,7 +363,7 @@ namespace com.quavanex.catjwsinfra
 		{
 			if (_interf == null)
 			{
-				IFrontend ndlFrontend = null;
+				IFrontend frontend = null;
 
 				string[] args = null;
 
@@ -373,7 +373,7 @@ namespace com.quavanex.catjwsinfra
 					// interface by name.
 					if (isCaa())
 					{
-						ndlFrontend = new WSDLFrontend(new WSDLFrontendSpec());
+						frontend = new WSDLFrontend(new WSDLFrontendSpec());
 						args = new string[]
 							   {
 									_wsdlPath.getAbsolutePath()
@@ -381,17 +381,17 @@ namespace com.quavanex.catjwsinfra
 					}
 					else
 					{
-						ndlFrontend = new JavaFrontend(new JavaFrontendSpec());
+						frontend = new JavaFrontend(new JavaFrontendSpec());
 						Map options = new HashMap();
 						options.put("-auto", "true");
-						ndlFrontend.setOptions(options);
+						frontend.setOptions(options);
 						args = new string[]
 							   {
 									_javaInterface
 							   };
 					}
 
-					IModel model = ndlFrontend.parse(args);
+					IModel model = frontend.parse(args);
 
 					// Retrieve the first interface registered in the model
 					Iterator interfaces = model.getInterfaces().iterator();
