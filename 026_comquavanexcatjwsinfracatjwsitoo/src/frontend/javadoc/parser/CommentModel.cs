@@ -34,8 +34,7 @@ namespace com.quavanex.catjwsinfra.catjwsitools.frontend.javadoc.parser
 			}
 			catch (System.Exception t)
 			{
-				global::java.lang.Throwable t2 = ThrowableWrapper.wrapThrowable(t);
-				t2.printStackTrace();
+				ThrowableWrapper.wrapThrowable(t).printStackTrace();
 				MainUtils.assert_(false);
 			}
 			return result;
