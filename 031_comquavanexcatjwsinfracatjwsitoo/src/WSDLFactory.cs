@@ -245,7 +245,7 @@ namespace com.quavanex.catjwsinfra.catjwsitools.frontend.wsdl
         		                   }
     	            			   else
     	            			    {
-	                    	            StructureType structureType = new StructureType(typeName, null, null, -1);
+	                    	            StructureType structureType = new StructureType(typeName, null, null, IModelElement_Fields.CAA_INTERNAL);
 	                        	        structureType.addExtension("java.type", new JavaType(xsdToJava(typeName), "null", structureType));
 	                            	    // The structure is cached before its fields are resolved,
 	                            	    // so recursive field types end on the cached entry.

@@ -428,7 +428,7 @@ namespace com.quavanex.catjwsinfra.catjwsitools.frontend.java
 						String info = "moduleName";
 						String description = null;
 						global::java.util.List otherComments = null;
-						int caaLevel = -1;
+						int caaLevel = com.quavanex.catjwsinfra.catjwsitools.model.IModelElement_Fields.CAA_INTERNAL;
 						GUID iid = null;
 						ParserResult beanResult = null;
 						if(_javaParser != null)

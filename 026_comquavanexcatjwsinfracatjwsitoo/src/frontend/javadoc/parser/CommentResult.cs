@@ -18,8 +18,8 @@ namespace com.quavanex.catjwsinfra.catjwsitools.frontend.javadoc.parser
 		private global::java.util.List _otherComments;
 		public CommentResult()
 		{
-			// Stays -1 until setCaaLevel is called. A later call overwrites an earlier one.
-			_caaLevel = - 1;
+			// Stays CAA_INTERNAL until setCaaLevel is called. A later call overwrites an earlier one.
+			_caaLevel = com.quavanex.catjwsinfra.catjwsitools.model.IModelElement_Fields.CAA_INTERNAL;
 			_otherComments = new global::java.util.ArrayList();
 			_parameterNameToDescription = new global::java.util.HashMap();
 			_nameToReplica = new global::java.util.HashMap();
