@@ -402,7 +402,7 @@ namespace com.quavanex.catjwsinfra.catjwsitools.frontend.java
             string description = null;
             global::java.util.List otherComments = null;
             // -1 and null remain when no class comment is found.
-            int level = -1;
+            int level = IModelElement_Fields.CAA_INTERNAL;
             GUID iid = null;
 
             //Retrieve data from comments if available (might not if class is in protected)

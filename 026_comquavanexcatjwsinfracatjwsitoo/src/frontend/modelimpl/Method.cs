@@ -172,7 +172,7 @@ namespace com.quavanex.catjwsinfra.catjwsitools.frontend.modelimpl
 		{
 			// The level starts at 1 and takes the minimum over all parameters and the return type.
 			// A method with no parameters and no return is level 1.
-			int level = 1;
+			int level = IModelElement_Fields.CAA_L1;
 			for (int i = 0, size = _parameters.size(); i < size; i++)
 			{
 				Parameter p = (Parameter)_parameters.get(i);

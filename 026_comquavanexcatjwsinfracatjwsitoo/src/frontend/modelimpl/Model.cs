@@ -108,7 +108,7 @@ namespace com.quavanex.catjwsinfra.catjwsitools.frontend.modelimpl
         public override int getCaaLevel()
 		{
 			// The result is capped at 1; a model with no interfaces reports 1.
-			int level = 1;
+			int level = IModelElement_Fields.CAA_L1;
 			Iterator i = _interfaces.iterator();
 			while (i.hasNext())
 			{
