@@ -1860,7 +1860,7 @@ namespace com.quavanex.catjwsinfra.catjwsitools.frontend.java.parser {
             // Valid states are 0 to 3, matching the four entries in lexStateNames. A bad value
             // throws, and curLexState keeps its old value.
             if (lexState >= 4 || lexState < 0)
-                throw new JavaTokenMgrError("Error: Ignoring invalid lexical state : " + lexState + ". State unchanged.", 2);
+                throw new JavaTokenMgrError("Error: Ignoring invalid lexical state : " + lexState + ". State unchanged.", JavaTokenMgrError.INVALID_LEXICAL_STATE);
             else
                 curLexState = lexState;
         }
