@@ -570,7 +570,7 @@ namespace com.quavanex.catjwsinfra.catjwsitools.frontend.java
 			// only the result of the first pass is returned.
 			CATEnvironment env = CATServiceUtilities.getInstance().getCurrentEnvironment();
 			String var = null;
-			if(env != null) var = env.getValue("MkmkOS_VAR", (String)null);
+			if(env != null) var = env.getValue("MkmkOS_VAR", null);
 			if (var == null)
 			{
 				MainUtils.trace.println("WARNING: MkmkOS_var is not defined / Unable to validate input replica tags");
