@@ -58,21 +58,19 @@ namespace com.quavanex.catjwsinfra.transport.soap.literal
         public override void endElement(System.String uri, System.String localName, IDecodingContext context)
         {
             // The list must hold a Response at index 0, or the cast or get fails.
-            Response _theResponse = (Response)_entries.get(0);
-            _theResponse.setReturnParam(_returnParam);
+            Response response = (Response)_entries.get(0);
+            response.setReturnParam(_returnParam);
         }
 
         /// <exception cref="com.quavanex.catjsystem.catjsyxmlparser.ParserException">
         /// </exception>
         public override ISaxParser startSubElement(System.String uri, System.String localName, ParserAttributes attributes, IDecodingContext context)
         {
-            System.String _localName = localName;
-
             // Only parameter names known in the map are accepted; others abort parsing.
-            if (!_paramNameToIndex.containsKey(_localName))
+            if (!_paramNameToIndex.containsKey(localName))
                 throw new com.quavanex.catjsystem.catjsyxmlparser.ParserException("Unknown parameter " + new javax.xml.@namespace.QName(uri, localName));
             // An index of -1 marks the return value rather than an argument.
-            _currentIndex = ((java.lang.Integer)_paramNameToIndex.get(_localName)).intValue();
+            _currentIndex = ((java.lang.Integer)_paramNameToIndex.get(localName)).intValue();
             java.lang.Class paramType = _currentIndex != -1 ? _serializedArgTypes[_currentIndex] : _javaMethod.getReturnType();
             // The class is pushed so that nested decoders can read it with peekCurrentClass.
             ISoapDeserializable parser = context.getDeserializer(paramType);

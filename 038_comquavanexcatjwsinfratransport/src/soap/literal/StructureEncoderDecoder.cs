@@ -35,9 +35,9 @@ namespace com.quavanex.catjwsinfra.transport.soap.literal
 		/// </exception>
 		public override void  endElement(System.String uri, System.String localName, IDecodingContext context)
 		{
-			StructureContext _structContext = (StructureContext) context.popArrayOrStructureContext();
+			StructureContext structContext = (StructureContext) context.popArrayOrStructureContext();
 			// A nil structure still gets instantiated, but null is reported.
-			context.setCurrentObject(_structContext._isNull?null:_structContext._structureObject);
+			context.setCurrentObject(structContext._isNull?null:structContext._structureObject);
 		}
 
 
