@@ -29,17 +29,17 @@ namespace com.quavanex.catjwsinfra
 			_directory = directory;
 			// The listing is taken once here, so files added or removed later are not seen by this
 			// iterator.
-			string[] _contentsString = directory.list();
+			string[] fileNames = directory.list();
 
 			// list() can return null on an I/O error; the directory is then treated as empty.
-			if (_contentsString == null)
+			if (fileNames == null)
 			{
-				_contentsString = new string[0];
+				fileNames = new string[0];
 			}
-			_directoryContents = new File[_contentsString.Length];
-			for (int i = 0; i < _contentsString.Length; ++i)
+			_directoryContents = new File[fileNames.Length];
+			for (int i = 0; i < fileNames.Length; ++i)
 			{
-				_directoryContents[i] = new File(_directory, _contentsString[i]);
+				_directoryContents[i] = new File(_directory, fileNames[i]);
 			}
 		}
 
