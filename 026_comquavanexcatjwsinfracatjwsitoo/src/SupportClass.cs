@@ -1,6 +1,6 @@
 /// <summary>
-/// Helpers of the Java-to-C# conversion that the converted files call: Java string operations
-/// on System.String and the wrapping of .NET exceptions as Java throwables.
+/// Java string operations on System.String and the wrapping of .NET exceptions as Java
+/// throwables, used by the Java source parser (ParserModel, ParserResult, JavaTokenMgrError).
 /// </summary>
 internal class SupportClass
 {
