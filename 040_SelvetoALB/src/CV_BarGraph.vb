@@ -2367,7 +2367,7 @@ ShowList:
                             ' WHOLEVIEW widens workplaces by 10 per workplace in their station on
                             ' top of scaling. Example: 300 * 1.5 + 3 * 10 = 480.
                             lScaleViewWidthCoordinate = _
-                                CInt(lCoordinate * dBalancing2DScaleFactor + (.oStation.collWorkPlace.Count * CInt(10)))
+                                CInt(lCoordinate * dBalancing2DScaleFactor + (.oStation.collWorkPlace.Count * 10))
                         End With
                     Else
                         lScaleViewWidthCoordinate = CInt(lCoordinate * dBalancing2DScaleFactor)

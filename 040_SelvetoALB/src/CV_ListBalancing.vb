@@ -112,7 +112,7 @@ Friend Class CV_ListBalancing : Inherits CV_AbstractView
 
         'Set up form position and size
         If strTop <> "" And strLeft <> "" And strHeight <> "" And strWidth <> "" Then
-            Me.oForm.WindowState = CType(FormWindowState.Normal, System.Windows.Forms.FormWindowState)
+            Me.oForm.WindowState = FormWindowState.Normal
             Me.oForm.Top = CInt(strTop)
             Me.oForm.Left = CInt(strLeft)
             Me.oForm.Height = CInt(strHeight)

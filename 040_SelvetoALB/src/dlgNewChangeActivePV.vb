@@ -556,7 +556,7 @@ Friend Class dlgNewChangeActivePV
             Me.txtTaktTime(0).Focus()
 
             If oCDAta.colProductVariant.Count() > 15 Then
-                iValue = CShort(100.0 * (CDbl("1" & CStr(CInt(k))) / 100.0))
+                iValue = CShort(100.0 * (CDbl("1" & CStr(k)) / 100.0))
             End If
 
             ' Any result other than RV_TRUE raises an ApplicationException.
