@@ -123,8 +123,7 @@ Public Class Worker : Inherits WorkingUnit
     End Property
 
     Protected Overrides Function CreateWU() As CD_WorkingUnit
-        Dim wu As CD_Worker = CD_Worker.Create()
-        Return wu
+        Return CD_Worker.Create()
     End Function
 
 End Class
@@ -144,8 +143,7 @@ Public Class Machine : Inherits WorkingUnit
     End Property
 
     Protected Overrides Function CreateWU() As CD_WorkingUnit
-        Dim wu As CD_Machine = CD_Machine.Create()
-        Return wu
+        Return CD_Machine.Create()
     End Function
 
 
