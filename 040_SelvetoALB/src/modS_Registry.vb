@@ -62,10 +62,10 @@ Module modS_Registry
         'Determine the size and type of data to be read
         lResult = RegQueryValueExNULL(lhKey, szValueName, 0, lValueType, 0, lData)
 
-        ' 2 is the Win32 not-found code (ERROR_BADKEY here). Writing the default and querying
+        ' ERROR_BADKEY (2) is the Win32 not-found code here. Writing the default and querying
         ' again means the first read of a missing value seeds the registry.
-        If lResult = 2 Then
-            lResult = lSetValueEx(lhKey, szValueName, 1, CStr(vDefault))
+        If lResult = ERROR_BADKEY Then
+            lResult = lSetValueEx(lhKey, szValueName, REG_SZ, CStr(vDefault))
             If lResult <> ERROR_NONE Then
                 vValue = vDefault
                 GoTo Reg_lQueryValueEx_Exit
@@ -148,7 +148,7 @@ Reg_lQueryValueEx:
                 End If
             Case True
                 lResult = RegOpenKeyEx(lPredefinedKey, sKeyName, 0, KEY_QUERY_VALUE, lhKey)
-                If lResult <> 0 Then
+                If lResult <> ERROR_NONE Then
                     gGetKeyValue = CStr(vDefault)
                 Else
                     vValue = lQueryValueEx(lhKey, sValueName, vDefault)
@@ -188,12 +188,12 @@ Reg_gGetKeyValue:
         lResult = RegOpenKeyEx(lPredefinedKey, sKeyName, 0, KEY_ALL_ACCESS, lhKey)
         'KEY_ALL_ACCESS
 
-        If lResult = 2 Then
+        If lResult = ERROR_BADKEY Then
             sKeyName = sTmpKeyName
             gCreateNewKey(sKeyName, lPredefinedKey)
             lResult = RegOpenKeyEx(lPredefinedKey, sKeyName, 0, KEY_ALL_ACCESS, lhKey)
-            If lResult <> 0 Then GoTo Reg_gQueryValue
-        ElseIf lResult <> 0 Then
+            If lResult <> ERROR_NONE Then GoTo Reg_gQueryValue
+        ElseIf lResult <> ERROR_NONE Then
             GoTo Reg_gQueryValue
         End If
 
