@@ -454,9 +454,9 @@ ErrorHandler:
         sCmd = "DPFFrame.exe"
 
         ' The OID goes to the viewer through a value under the application key in
-        ' HKEY_CURRENT_USER (&H80000001). It is written before the launch so the viewer finds it
+        ' HKEY_CURRENT_USER. It is written before the launch so the viewer finds it
         ' at start.
-        Call gSetKeyValue(oCApp.RegKey(), "OID_for_ShowGraphic", sOIDForDPE, 1, &H80000001)
+        Call gSetKeyValue(oCApp.RegKey(), "OID_for_ShowGraphic", sOIDForDPE, REG_SZ, HKEY_CURRENT_USER)
         sPath = My.Application.Info.DirectoryPath
 
         On Error Resume Next ' Next line succeeds even if the viewer is unavailable.

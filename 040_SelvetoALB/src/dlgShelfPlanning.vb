@@ -265,13 +265,12 @@ Partial Friend Class dlgShelfPlanning
         Dim heightkey As String = ""
         Dim widthkey As String = ""
         Dim regkeypath As String = oCApp.RegKey & "\" & "balancingwindows\" & Me.Name & "\defaultPosition"
-        ' &H80000001 is HKEY_CURRENT_USER.
-        lvContainerskey = gGetKeyValue(regkeypath, "state", &H80000001, "", False)
-        hasfocuskey = gGetKeyValue(regkeypath, "hasfocus", &H80000001, "", False)
-        topkey = gGetKeyValue(regkeypath, "top", &H80000001, "", False)
-        leftkey = gGetKeyValue(regkeypath, "left", &H80000001, "", False)
-        heightkey = gGetKeyValue(regkeypath, "height", &H80000001, "", False)
-        widthkey = gGetKeyValue(regkeypath, "width", &H80000001, "", False)
+        lvContainerskey = gGetKeyValue(regkeypath, "state", HKEY_CURRENT_USER, "", False)
+        hasfocuskey = gGetKeyValue(regkeypath, "hasfocus", HKEY_CURRENT_USER, "", False)
+        topkey = gGetKeyValue(regkeypath, "top", HKEY_CURRENT_USER, "", False)
+        leftkey = gGetKeyValue(regkeypath, "left", HKEY_CURRENT_USER, "", False)
+        heightkey = gGetKeyValue(regkeypath, "height", HKEY_CURRENT_USER, "", False)
+        widthkey = gGetKeyValue(regkeypath, "width", HKEY_CURRENT_USER, "", False)
         ' The stored bounds replace the centered position only when all four values exist.
         If topkey <> "" And leftkey <> "" And heightkey <> "" And widthkey <> "" Then
             Me.Top = CInt(topkey)
@@ -897,7 +896,7 @@ Partial Friend Class dlgShelfPlanning
         For Each listViewCol In lvContainers.Columns
             ' Writes every column width under the column's text on each mouse move.
             ' LoadColumnWidth reads them back by form, list and column text.
-            gSetKeyValue(windowKey, listViewCol.Text, listViewCol.Width, 1, &H80000001)
+            gSetKeyValue(windowKey, listViewCol.Text, listViewCol.Width, REG_SZ, HKEY_CURRENT_USER)
         Next listViewCol
 
     End Sub
@@ -907,7 +906,7 @@ Partial Friend Class dlgShelfPlanning
         'list view columns
         Dim listViewCol As ColumnHeader
         For Each listViewCol In lvContainers.Columns
-            gSetKeyValue(windowKey, listViewCol.Text, listViewCol.Width, 1, &H80000001)
+            gSetKeyValue(windowKey, listViewCol.Text, listViewCol.Width, REG_SZ, HKEY_CURRENT_USER)
         Next listViewCol
     End Sub
 

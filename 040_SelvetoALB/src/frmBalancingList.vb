@@ -656,11 +656,11 @@ ErrorHandler:
 
         'Obtain the display indexes of the column; ugly but necessary since windows forms does not persist those....
         For Each colm As System.Windows.Forms.ColumnHeader In lvWPList.Columns
-            gSetKeyValue(key, colm.Text, colm.DisplayIndex, REG_SZ, &H80000001)
+            gSetKeyValue(key, colm.Text, colm.DisplayIndex, REG_SZ, HKEY_CURRENT_USER)
         Next
 
         For Each col As System.Windows.Forms.ColumnHeader In lvWPList.Columns
-            gSetKeyValue(subkey, col.Text, col.Width, REG_SZ, &H80000001)
+            gSetKeyValue(subkey, col.Text, col.Width, REG_SZ, HKEY_CURRENT_USER)
         Next
 
     End Sub
@@ -675,11 +675,11 @@ ErrorHandler:
 
         'Obtain the display indexes of the column; ugly but necessary since windows forms does not persist those....
         For Each colm As System.Windows.Forms.ColumnHeader In lvWPList.Columns
-            gSetKeyValue(key, colm.Text, colm.DisplayIndex, REG_SZ, &H80000001)
+            gSetKeyValue(key, colm.Text, colm.DisplayIndex, REG_SZ, HKEY_CURRENT_USER)
         Next
 
         For Each col As System.Windows.Forms.ColumnHeader In lvWPList.Columns
-            gSetKeyValue(subkey, col.Text, col.Width, REG_SZ, &H80000001)
+            gSetKeyValue(subkey, col.Text, col.Width, REG_SZ, HKEY_CURRENT_USER)
         Next
     End Sub
 End Class

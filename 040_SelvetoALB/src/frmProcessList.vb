@@ -305,7 +305,7 @@ Friend Class frmProcessList
         ' one wins.
         strRegPath = oCApp.RegKey & "\" & "balancingwindows\" & Me.Name & "\columnindex"
         For Each col As ColumnHeader In Me.lvProcesses.Columns
-            gSetKeyValue(strRegPath, col.Text, col.DisplayIndex, 1, &H80000001)
+            gSetKeyValue(strRegPath, col.Text, col.DisplayIndex, REG_SZ, HKEY_CURRENT_USER)
         Next
     End Sub
 
@@ -571,11 +571,11 @@ ERROR_FUNCTION:
 
 
         For Each col As ColumnHeader In Me.lvProcesses.Columns
-            gSetKeyValue(strRegPathColIndex, col.Text, col.DisplayIndex, 1, &H80000001)
+            gSetKeyValue(strRegPathColIndex, col.Text, col.DisplayIndex, REG_SZ, HKEY_CURRENT_USER)
         Next
 
         For Each col As ColumnHeader In Me.lvProcesses.Columns
-            gSetKeyValue(strRegPath, col.Text, col.Width, 1, &H80000001)
+            gSetKeyValue(strRegPath, col.Text, col.Width, REG_SZ, HKEY_CURRENT_USER)
         Next
     End Sub
 

@@ -346,11 +346,11 @@ Partial Friend Class frmWorkplaceList
 
 		'Save Column Indexes and Widths 
 		For Each oCol As System.Windows.Forms.ColumnHeader In lvWPList.Columns
-			gSetKeyValue(listViewColumnsIndexSubKey, oCol.Text, oCol.DisplayIndex, 1, &H80000001)
+			gSetKeyValue(listViewColumnsIndexSubKey, oCol.Text, oCol.DisplayIndex, REG_SZ, HKEY_CURRENT_USER)
 		Next
 
 		For Each oCol As System.Windows.Forms.ColumnHeader In lvWPList.Columns
-			gSetKeyValue(listViewColumnsSubKey, oCol.Text, oCol.Width, 1, &H80000001)
+			gSetKeyValue(listViewColumnsSubKey, oCol.Text, oCol.Width, REG_SZ, HKEY_CURRENT_USER)
 		Next
 	End Sub
 
@@ -360,11 +360,11 @@ Partial Friend Class frmWorkplaceList
 
 		'Save Column Indexes and Widths 
 		For Each oCol As System.Windows.Forms.ColumnHeader In lvWPList.Columns
-			gSetKeyValue(listViewColumnsIndexSubKey, oCol.Text, oCol.DisplayIndex, 1, &H80000001)
+			gSetKeyValue(listViewColumnsIndexSubKey, oCol.Text, oCol.DisplayIndex, REG_SZ, HKEY_CURRENT_USER)
 		Next
 
 		For Each oCol As System.Windows.Forms.ColumnHeader In lvWPList.Columns
-			gSetKeyValue(listViewColumnsSubKey, oCol.Text, oCol.Width, 1, &H80000001)
+			gSetKeyValue(listViewColumnsSubKey, oCol.Text, oCol.Width, REG_SZ, HKEY_CURRENT_USER)
 		Next
 	End Sub
 

@@ -1325,7 +1325,7 @@ error_handler:
     Public Sub StartCATIAWithCATProduct(ByVal sE5Datei As String)
         Dim bBatchExists As Boolean, sBatchName As String, sBatchPath As String
 
-        sBatchPath = gGetKeyValue("Software\selveto\ergoplan", "ergomas_temp", &H80000002, "", True)
+        sBatchPath = gGetKeyValue("Software\selveto\ergoplan", "ergomas_temp", HKEY_LOCAL_MACHINE, "", True)
         ' A configured temp folder takes precedence over the system temp path. The separator is
         ' appended because the registry value is stored without one.
         If Len(sBatchPath) > 0 Then
@@ -1394,23 +1394,23 @@ error_handler:
         End If
 
         ' save window state
-        gSetKeyValue(sPath, "State", oFormCtrl.WindowState, 1, &H80000001)
+        gSetKeyValue(sPath, "State", oFormCtrl.WindowState, REG_SZ, HKEY_CURRENT_USER)
 
         ' window state has to be be normal to store position
         If oFormCtrl.WindowState = FormWindowState.Normal Then
-            gSetKeyValue(sPath, "left", oFormCtrl.Left, 1, &H80000001)
-            gSetKeyValue(sPath, "top", oFormCtrl.Top, 1, &H80000001)
-            gSetKeyValue(sPath, "width", oFormCtrl.Width, 1, &H80000001)
-            gSetKeyValue(sPath, "height", oFormCtrl.Height, 1, &H80000001)
-            gSetKeyValue(sPath, "hasFocus", CStr(CInt(bFocused)), 1, &H80000001)
+            gSetKeyValue(sPath, "left", oFormCtrl.Left, REG_SZ, HKEY_CURRENT_USER)
+            gSetKeyValue(sPath, "top", oFormCtrl.Top, REG_SZ, HKEY_CURRENT_USER)
+            gSetKeyValue(sPath, "width", oFormCtrl.Width, REG_SZ, HKEY_CURRENT_USER)
+            gSetKeyValue(sPath, "height", oFormCtrl.Height, REG_SZ, HKEY_CURRENT_USER)
+            gSetKeyValue(sPath, "hasFocus", CStr(CInt(bFocused)), REG_SZ, HKEY_CURRENT_USER)
         Else
             ' When the form is maximized or minimized, RestoreBounds holds its normal bounds, so a
             ' restore comes back at the last normal size.
-            gSetKeyValue(sPath, "left", oFormCtrl.RestoreBounds.Left, 1, &H80000001)
-            gSetKeyValue(sPath, "top", oFormCtrl.RestoreBounds.Top, 1, &H80000001)
-            gSetKeyValue(sPath, "width", oFormCtrl.RestoreBounds.Width, 1, &H80000001)
-            gSetKeyValue(sPath, "height", oFormCtrl.RestoreBounds.Height, 1, &H80000001)
-            gSetKeyValue(sPath, "hasFocus", CStr(CInt(bFocused)), 1, &H80000001)
+            gSetKeyValue(sPath, "left", oFormCtrl.RestoreBounds.Left, REG_SZ, HKEY_CURRENT_USER)
+            gSetKeyValue(sPath, "top", oFormCtrl.RestoreBounds.Top, REG_SZ, HKEY_CURRENT_USER)
+            gSetKeyValue(sPath, "width", oFormCtrl.RestoreBounds.Width, REG_SZ, HKEY_CURRENT_USER)
+            gSetKeyValue(sPath, "height", oFormCtrl.RestoreBounds.Height, REG_SZ, HKEY_CURRENT_USER)
+            gSetKeyValue(sPath, "hasFocus", CStr(CInt(bFocused)), REG_SZ, HKEY_CURRENT_USER)
         End If
     End Sub
 
@@ -1426,18 +1426,18 @@ error_handler:
 
 
         ' The values are blanked rather than deleted, so the keys remain with empty contents.
-        gSetKeyValue(sPath, "State", "", 1, &H80000001)
+        gSetKeyValue(sPath, "State", "", REG_SZ, HKEY_CURRENT_USER)
 
 
-        gSetKeyValue(sPath, "left", "", 1, &H80000001)
+        gSetKeyValue(sPath, "left", "", REG_SZ, HKEY_CURRENT_USER)
 
-        gSetKeyValue(sPath, "top", "", 1, &H80000001)
+        gSetKeyValue(sPath, "top", "", REG_SZ, HKEY_CURRENT_USER)
 
-        gSetKeyValue(sPath, "width", "", 1, &H80000001)
+        gSetKeyValue(sPath, "width", "", REG_SZ, HKEY_CURRENT_USER)
 
-        gSetKeyValue(sPath, "height", "", 1, &H80000001)
+        gSetKeyValue(sPath, "height", "", REG_SZ, HKEY_CURRENT_USER)
 
-        gSetKeyValue(sPath, "hasFocus", "0", 1, &H80000001)
+        gSetKeyValue(sPath, "hasFocus", "0", REG_SZ, HKEY_CURRENT_USER)
 
     End Sub
 
@@ -1455,7 +1455,7 @@ error_handler:
 
         For Each oCol In lView.Columns
             sColName = oCol.Text
-            gSetKeyValue(sPath, sColName, oCol.Width, 1, &H80000001)
+            gSetKeyValue(sPath, sColName, oCol.Width, REG_SZ, HKEY_CURRENT_USER)
             oCol.Text = sColName
         Next oCol
 
@@ -1465,7 +1465,7 @@ error_handler:
 
         For Each oCol In lView.Columns
             sColName = oCol.Text
-            gSetKeyValue(sPath, sColName, oCol.DisplayIndex, 1, &H80000001)
+            gSetKeyValue(sPath, sColName, oCol.DisplayIndex, REG_SZ, HKEY_CURRENT_USER)
             oCol.Text = sColName
         Next oCol
 
