@@ -113,7 +113,7 @@ ErrorHandler:
 
         eventArgs.KeyChar = Chr(KeyAscii)
         ' Enter confirms the dialog through the OK handler instead of reaching the text box.
-        If KeyAscii = 13 Then
+        If KeyAscii = System.Windows.Forms.Keys.Enter Then
             eventArgs.Handled = True
             cmdOk_Click(eventSender, eventArgs)
         End If
@@ -131,7 +131,7 @@ ErrorHandler:
         gKeyCheckOK(txtFixLength, "1234567890" & gsDec_Sep & Chr(System.Windows.Forms.Keys.Back), 5, KeyAscii)
 
         eventArgs.KeyChar = Chr(KeyAscii)
-        If KeyAscii = 13 Then
+        If KeyAscii = System.Windows.Forms.Keys.Enter Then
             eventArgs.Handled = True
             cmdOk_Click(eventSender, eventArgs)
         End If
