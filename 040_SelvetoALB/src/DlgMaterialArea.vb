@@ -283,7 +283,7 @@ Friend Class dlgMaterialArea
         If Me.Height < 400 Then Me.Height = 400
         dlgMaterialAreaResized(Me.WindowState)
     End Sub
-    Private Sub dlgMaterialAreaResized(ByVal WindowState_Renamed As FormWindowState)
+    Private Sub dlgMaterialAreaResized(ByVal eWindowState As FormWindowState)
         Dim WidthSum, WidthTemp As Double
         If Me.Width < 499 Then
             Exit Sub

@@ -862,7 +862,7 @@ Partial Friend Class dlgShelfPlanning
 
     End Sub
 
-    Private Sub dlgshelfplanning_Resized(ByVal WindowState_Renamed As FormWindowState)
+    Private Sub dlgshelfplanning_Resized(ByVal eWindowState As FormWindowState)
 
         If IsInitializing Then Exit Sub
 

@@ -461,7 +461,7 @@ Friend Class dlgShowConsistencyErrors
         End With
     End Sub
 
-    Private Sub dlgShowConsistResized(ByVal WindowState_Renamed As FormWindowState)
+    Private Sub dlgShowConsistResized(ByVal eWindowState As FormWindowState)
         ' Resize fires while InitializeComponent sets sizes, before all controls are placed.
         If IsInitializing Then Exit Sub
 

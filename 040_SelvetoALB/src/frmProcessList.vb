@@ -50,7 +50,7 @@ Friend Class frmProcessList
         Me.lInitUserDefinedAttrColums()
     End Sub
 
-    Private Sub frmProcessList_Resized(ByVal WindowState_Renamed As System.Windows.Forms.FormWindowState)
+    Private Sub frmProcessList_Resized(ByVal eWindowState As System.Windows.Forms.FormWindowState)
         ' m_closed is set in FormClosed, so layout requests after closing are ignored.
         If m_closed Then Exit Sub
 

@@ -108,7 +108,7 @@ Partial Friend Class frmWorkplaceToolList
 	''' Width uses the form's outer Width; Height fills the ClientSize below Top 33. For example, a form 800 wide
 	''' gives a list 790 wide starting at Left 1. A hidden form is skipped.
 	''' </summary>
-	Private Sub frmWorkplaceToolList_Resized(ByVal WindowState_Renamed As FormWindowState)
+	Private Sub frmWorkplaceToolList_Resized(ByVal eWindowState As FormWindowState)
 
 		'--- sichtbar oder nich
 		If Not Me.Visible Then Exit Sub
