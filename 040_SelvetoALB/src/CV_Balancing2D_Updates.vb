@@ -15,7 +15,7 @@ Partial Friend Class CV_Balancing2D
 		Dim oElement As CV_DataObjectDict.C_Element
 		Dim Zoom As Double
 		Dim scrollPosition As System.Drawing.Point
-		On Error GoTo Error_Renamed
+		On Error GoTo ErrorHandler
 
 		UpdateStatusbar()
 		' Scroll position and zoom are captured before any shape changes so the view can be
@@ -54,7 +54,7 @@ Partial Friend Class CV_Balancing2D
 		Exit Sub
 ' Any runtime error jumps here, so the remaining changes in the loop are not processed in this
 ' call.
-Error_Renamed: 
+ErrorHandler: 
 		If Err.Number <> 0 Then
 			Call gReportError(sFctName, Err.Number, Err.Description, False, 16, "")
 		End If
@@ -68,7 +68,7 @@ Error_Renamed:
 		Dim oMaxContNode_NET As Node = Nothing
 		Dim oNode As Node
 		Dim oNewSO As CV_ScreenObject
-		On Error GoTo Error_Renamed
+		On Error GoTo ErrorHandler
 
 		UpdateStatusbar()
 		' The left container area of station 1 gives the reference node for the huge container
@@ -155,7 +155,7 @@ Error_Renamed:
 			End If
 		Next oElement
 		Exit Sub
-Error_Renamed: 
+ErrorHandler: 
 		If Err.Number <> 0 Then
 			Call gReportError(sFctName, Err.Number, Err.Description, False, 16, "")
 		End If
@@ -168,7 +168,7 @@ Error_Renamed:
 		Const sFctName As String = "CV_Balancing2D::lUpdateCausedByProcess"
 		Dim oProcess As CD_Process
 		Dim oElement As CV_DataObjectDict.C_Element
-		On Error GoTo Error_Renamed
+		On Error GoTo ErrorHandler
 
 		UpdateStatusbar()
 		For Each oElement In m_dictChanges
@@ -187,7 +187,7 @@ Error_Renamed:
 			End If
 		Next oElement
 		Exit Sub
-Error_Renamed: 
+ErrorHandler: 
 		If Err.Number <> 0 Then
 			Call gReportError(sFctName, Err.Number, Err.Description, False, 16, "")
 		End If
@@ -201,7 +201,7 @@ Error_Renamed:
 		Dim oWorkPlace As CD_Workplace
 		Dim oStation As CD_Station
 		Dim oElement As CV_DataObjectDict.C_Element
-		On Error GoTo Error_Renamed
+		On Error GoTo ErrorHandler
 
 		UpdateStatusbar()
 		For Each oElement In m_dictChanges
@@ -220,7 +220,7 @@ Error_Renamed:
 				End Select
 			End If
 		Next oElement
-Error_Renamed: 
+ErrorHandler: 
 		If Err.Number <> 0 Then
 			Call gReportError(sFctName, Err.Number, Err.Description, False, 16, "")
 		End If
@@ -240,7 +240,7 @@ Error_Renamed:
 		Dim oElement As CV_DataObjectDict.C_Element
 		Dim Zoom As Double
 		Dim scrollPosition As System.Drawing.Point
-		On Error GoTo Error_Renamed
+		On Error GoTo ErrorHandler
 
 		UpdateStatusbar()
 		scrollPosition = oForm.AddFlowALB.ScrollPosition
@@ -330,7 +330,7 @@ Error_Renamed:
 
 		lUpdateAll()
 		Exit Sub
-Error_Renamed: 
+ErrorHandler: 
 		If Err.Number <> 0 Then
 			Call gReportError(sFctName, Err.Number, Err.Description, False, 16, "")
 		End If

@@ -712,7 +712,7 @@ Friend Class dlgProcess
     ''' </summary>
     Sub cmdOk_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdOk.Click
         Dim sSub As String = "dlgProcess.cmdOK_Click"
-        On Error GoTo Error_Renamed
+        On Error GoTo ErrorHandler
         Dim iCntPas2d As Short = 0
         Dim iCntMatRel As Short = 0
         Dim dTotalLength As Double = 0.0
@@ -766,7 +766,7 @@ Friend Class dlgProcess
 
         Exit Sub
 ' After a runtime error the dialog is not hidden and Tag is not set to "OK".
-Error_Renamed:
+ErrorHandler:
         If Err.Number <> 0 Then
             gReportError("dlgProcess::cmdOK_Click", Err.Number, Err.Description)
         End If
