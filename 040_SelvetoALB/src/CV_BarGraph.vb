@@ -1954,7 +1954,7 @@ ShowList:
 
     End Sub
 
-    Private Function lAddRulerNode(ByRef left_Renamed As Double, _
+    Private Function lAddRulerNode(ByRef dLeft As Double, _
                                    ByRef top As Double, _
                                    ByRef Width As Double, _
                                    ByRef Height As Double) As Lassalle.Flow.Node
@@ -1963,7 +1963,7 @@ ShowList:
         Dim sKey As String
         Dim oNode As Lassalle.Flow.Node
 
-        oNode = m_AddFlow.Nodes.Add(CSng(left_Renamed), CSng(top), CSng(Width), CSng(Height))
+        oNode = m_AddFlow.Nodes.Add(CSng(dLeft), CSng(top), CSng(Width), CSng(Height))
         ' Keys "TIC@n" stay unique only because ClearRuler always empties the whole collection;
         ' Collection.Add rejects a duplicate key.
         iIndex = m_colRulerNodes.Count + 1

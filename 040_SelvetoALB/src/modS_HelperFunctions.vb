@@ -149,7 +149,7 @@ Module modS_HelperFunctions
     ''' The warning is shown only once per "table.attribute" for the lifetime of the process,
     ''' because cr is module-level and is never cleared.
     ''' </summary>
-    Private Sub GetAttrib_Warn(ByRef oObject As ERGOPLANDOIMPLLib.DOProjectRoot, ByVal sAttrib As String, ByRef Err_Renamed As ErrObject)
+    Private Sub GetAttrib_Warn(ByRef oObject As ERGOPLANDOIMPLLib.DOProjectRoot, ByVal sAttrib As String, ByRef oErr As ErrObject)
         Dim iMsgStyle As Integer, bSilent As Boolean
         Dim sError As String, sText As String
         Dim vArgs(1) As Object, vAttrib As String
