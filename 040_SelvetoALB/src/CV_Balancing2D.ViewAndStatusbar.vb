@@ -8,7 +8,7 @@ Imports VB6 = Microsoft.VisualBasic.Compatibility.VB6
 Partial Friend Class CV_Balancing2D
     Inherits Selveto.ALB.CV_AbstractView
 
-    Private cd As Lassalle.Flow.Node
+    Private oHighlightedNode As Lassalle.Flow.Node
 
 
     '----------------------------------------------------------------------------
@@ -367,17 +367,17 @@ ErrHandler:
             Case enumAppearance.APP_HIGHLIGHTED
                 ' evtl. markierten Knoten zurüksetzen bzw. nicht löschen
                 If bDeletePreviousHighlightning Then
-                    If Not cd Is Nothing Then
+                    If Not oHighlightedNode Is Nothing Then
                         On Error Resume Next
 
-                        SetNodeAppearance(cd, enumAppearance.APP_NORMAL)
+                        SetNodeAppearance(oHighlightedNode, enumAppearance.APP_NORMAL)
                     End If
                 End If
                 With oNode
                     .FillColor = ColorTranslator.FromWin32(modColor.RED)
                     .TextColor = ColorTranslator.FromWin32(modColor.BRIGHT_WHITE)
                 End With
-                cd = oNode
+                oHighlightedNode = oNode
 
             Case enumAppearance.APP_NORMAL
                 On Error Resume Next
@@ -390,7 +390,7 @@ ErrHandler:
                 End If
                 On Error GoTo 0
                 msOID = CStr(oNode.Tag)
-                ' Nodes whose Tag has no screen object keep their current colours. cd is not
+                ' Nodes whose Tag has no screen object keep their current colours. oHighlightedNode is not
                 ' cleared here.
                 oScreenObject = m_dictScreenObjects.ItemByOID(msOID)
                 If Not IsNothing(oScreenObject) Then
