@@ -20,8 +20,8 @@ Partial Class CV_Balancing2D
         With oNode
             ' These are copies of the current size and location. Sides that assign nothing
             ' (SD_BOTTOM, SD_RIGHT) write the unchanged values back below.
-            Dim str As New SizeF(CType(.Size, SizeF).Width, CType(.Size, SizeF).Height)
-            Dim strPosition As New PointF(oNode.Location.X, CType(oNode.Location, PointF).Y)
+            Dim str As New SizeF(.Size.Width, .Size.Height)
+            Dim strPosition As New PointF(oNode.Location.X, oNode.Location.Y)
             Select Case oOutsideCorner.oContainerArea.eSide
                 '===========================================================================
                 Case enumSide.SD_BOTTOM
