@@ -20,49 +20,49 @@ Partial Class CV_Balancing2D
         With oNode
             ' These are copies of the current size and location. Sides that assign nothing
             ' (SD_BOTTOM, SD_RIGHT) write the unchanged values back below.
-            Dim str As New SizeF(.Size.Width, .Size.Height)
-            Dim strPosition As New PointF(oNode.Location.X, oNode.Location.Y)
+            Dim oNewSize As New SizeF(.Size.Width, .Size.Height)
+            Dim oNewPoint As New PointF(oNode.Location.X, oNode.Location.Y)
             Select Case oOutsideCorner.oContainerArea.eSide
                 '===========================================================================
                 Case enumSide.SD_BOTTOM
                 Case enumSide.SD_TOP
                     Select Case DirectionArrow
                         Case enumDirection.DT_RIGHT
-                            str.Width = lScaleViewLength(350, oOutsideCorner)
-                            str.Height = 20
+                            oNewSize.Width = lScaleViewLength(350, oOutsideCorner)
+                            oNewSize.Height = 20
                             ' The right arrow ends at the far end of the area. For example, a
                             ' corner at scaled X 100, an area scaling to 800 and an arrow 40 wide
                             ' give X = 100 + 800 - 40 = 860. The arrow width is scaled by the
                             ' corner, and the area length by its own container area.
-                            strPosition.X = lScaleViewXCoordinate(oOutsideCorner.pGeometry.X, oOutsideCorner) + lScaleViewLength(oOutsideCorner.oContainerArea.pGeometry.Length, oOutsideCorner.oContainerArea) - str.Width
-                            strPosition.Y = lScaleViewYCoordinate(oOutsideCorner.pGeometry.Y, oOutsideCorner)
+                            oNewPoint.X = lScaleViewXCoordinate(oOutsideCorner.pGeometry.X, oOutsideCorner) + lScaleViewLength(oOutsideCorner.oContainerArea.pGeometry.Length, oOutsideCorner.oContainerArea) - oNewSize.Width
+                            oNewPoint.Y = lScaleViewYCoordinate(oOutsideCorner.pGeometry.Y, oOutsideCorner)
                         Case enumDirection.DT_LEFT
-                            str.Width = lScaleViewLength(350, oOutsideCorner)
-                            str.Height = 20
-                            strPosition.X = lScaleViewXCoordinate(oOutsideCorner.pGeometry.X, oOutsideCorner)
-                            strPosition.Y = lScaleViewYCoordinate(oOutsideCorner.pGeometry.Y, oOutsideCorner)
+                            oNewSize.Width = lScaleViewLength(350, oOutsideCorner)
+                            oNewSize.Height = 20
+                            oNewPoint.X = lScaleViewXCoordinate(oOutsideCorner.pGeometry.X, oOutsideCorner)
+                            oNewPoint.Y = lScaleViewYCoordinate(oOutsideCorner.pGeometry.Y, oOutsideCorner)
                     End Select
                     '===========================================================================
                 Case enumSide.S_LEFT
                     Select Case DirectionArrow
                         Case enumDirection.DT_RIGHT
-                            str.Width = lScaleViewLength(350, oOutsideCorner)
-                            str.Height = 20
-                            strPosition.X = lScaleViewXCoordinate(oOutsideCorner.pGeometry.X, oOutsideCorner) + lScaleViewLength(oOutsideCorner.oContainerArea.pGeometry.Length, oOutsideCorner.oContainerArea) - str.Width
+                            oNewSize.Width = lScaleViewLength(350, oOutsideCorner)
+                            oNewSize.Height = 20
+                            oNewPoint.X = lScaleViewXCoordinate(oOutsideCorner.pGeometry.X, oOutsideCorner) + lScaleViewLength(oOutsideCorner.oContainerArea.pGeometry.Length, oOutsideCorner.oContainerArea) - oNewSize.Width
                             ' On the left side the arrows sit on the bottom edge of the area, at
                             ' scaled Y plus the area width minus the arrow height of 20.
-                            strPosition.Y = lScaleViewYCoordinate(oOutsideCorner.pGeometry.Y, oOutsideCorner) + lScaleViewWidth(oOutsideCorner.oContainerArea.pGeometry.Width, oOutsideCorner.oContainerArea) - str.Height
+                            oNewPoint.Y = lScaleViewYCoordinate(oOutsideCorner.pGeometry.Y, oOutsideCorner) + lScaleViewWidth(oOutsideCorner.oContainerArea.pGeometry.Width, oOutsideCorner.oContainerArea) - oNewSize.Height
                         Case enumDirection.DT_LEFT
-                            str.Width = lScaleViewLength(350, oOutsideCorner)
-                            str.Height = 20
-                            strPosition.X = lScaleViewXCoordinate(oOutsideCorner.pGeometry.X, oOutsideCorner)
-                            strPosition.Y = lScaleViewYCoordinate(oOutsideCorner.pGeometry.Y, oOutsideCorner) + lScaleViewWidth(oOutsideCorner.oContainerArea.pGeometry.Width, oOutsideCorner.oContainerArea) - str.Height
+                            oNewSize.Width = lScaleViewLength(350, oOutsideCorner)
+                            oNewSize.Height = 20
+                            oNewPoint.X = lScaleViewXCoordinate(oOutsideCorner.pGeometry.X, oOutsideCorner)
+                            oNewPoint.Y = lScaleViewYCoordinate(oOutsideCorner.pGeometry.Y, oOutsideCorner) + lScaleViewWidth(oOutsideCorner.oContainerArea.pGeometry.Width, oOutsideCorner.oContainerArea) - oNewSize.Height
                     End Select
                     '===========================================================================
                 Case enumSide.S_RIGHT
             End Select
-            .Size = str
-            .Location = strPosition
+            .Size = oNewSize
+            .Location = oNewPoint
         End With
     End Sub
 
