@@ -70,8 +70,8 @@ Public Class ListViewDragDrop
             ' In the container list the OID sits in the column at index 7. Other lists keep it
             ' in the item text.
             If m_oListView.Name = "lvcontainers" Then
-                Return CType(oCDAta.GetObjFromOID(CStr(item.SubItems(7).Text)), Object)
-            Else : Return CType(oCDAta.GetObjFromOID(CStr(item.Text)), Object)
+                Return oCDAta.GetObjFromOID(item.SubItems(7).Text)
+            Else : Return oCDAta.GetObjFromOID(item.Text)
             End If
 
         Else
@@ -108,7 +108,7 @@ Public Class ListViewDragDrop
         'Get workplace to drop.
         For Each oldListViewItem As ListViewItem In lvProcesses.SelectedItems
 
-            Dim oObject As Object = oCDAta.GetObjFromOID(CStr(oldListViewItem.Text))
+            Dim oObject As Object = oCDAta.GetObjFromOID(oldListViewItem.Text)
 
             If Not oObject Is Nothing Then
                 If TypeOf oObject Is CD_Process Then
@@ -137,7 +137,7 @@ Public Class ListViewDragDrop
 
             ' Standard processes come from the template library, not from oCDAta. They are
             ' offered with Copy, so the library entries stay in place.
-            Dim oStandardProcess As CD_ProcessData = oTemplateLibrary.GetStandardProcessesByOID(CStr(oldListViewItem.Text))
+            Dim oStandardProcess As CD_ProcessData = oTemplateLibrary.GetStandardProcessesByOID(oldListViewItem.Text)
             If Not oStandardProcess Is Nothing Then
                 If TypeOf (oStandardProcess) Is CD_StandardProcess Then
                     ProcessRefs.Add(CType(oStandardProcess, CD_StandardProcess))
@@ -172,9 +172,9 @@ Public Class ListViewDragDrop
 
 
                     Dim MatRelation As Object = _
-                                oCDAta.GetMatRelFromOID(CStr(oldListViewItem.SubItems(7).Text))
+                                oCDAta.GetMatRelFromOID(oldListViewItem.SubItems(7).Text)
                     Dim CDData As CD_MaterialRelation = _
-                                oCDAta.GetMatRelFromOID(CStr(oldListViewItem.SubItems(7).Text))
+                                oCDAta.GetMatRelFromOID(oldListViewItem.SubItems(7).Text)
 
                     If Not MatRelation Is Nothing And Not CDData Is Nothing Then 'Mat Rel sind immer oD, da sie nicht gelöscht werden können.
                         If TypeOf (MatRelation) Is CD_MaterialRelation Then
