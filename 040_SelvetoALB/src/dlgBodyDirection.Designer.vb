@@ -30,13 +30,13 @@
 	Public WithEvents Image3 As System.Windows.Forms.PictureBox
 	Public WithEvents Image4 As System.Windows.Forms.PictureBox
 	Public WithEvents fraFrame As System.Windows.Forms.GroupBox
-	Public WithEvents CancelButton_Renamed As System.Windows.Forms.Button
+	Public WithEvents Cancel_Button As System.Windows.Forms.Button
 	Public WithEvents OKButton As System.Windows.Forms.Button
 	'****************************************************************************
 	'Any object declared WithEvents must be public. Do not use a Dim statement.
 	'****************************************************************************
 	'UPGRADE_WARNING: Event OKButton.Click may fire when form is initialized. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="88B12AE1-6DE0-48A0-86F1-60C0686C026A"'
-	'UPGRADE_WARNING: Event CancelButton_Renamed.Click may fire when form is initialized. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="88B12AE1-6DE0-48A0-86F1-60C0686C026A"'
+	'UPGRADE_WARNING: Event Cancel_Button.Click may fire when form is initialized. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="88B12AE1-6DE0-48A0-86F1-60C0686C026A"'
 	Public WithEvents Label5 As System.Windows.Forms.Label
 	Public WithEvents Image5 As System.Windows.Forms.PictureBox
 	Public WithEvents OptBodyDirection As Microsoft.VisualBasic.Compatibility.VB6.RadioButtonArray
@@ -58,7 +58,7 @@
 		Me.Image2 = New System.Windows.Forms.PictureBox()
 		Me.Image3 = New System.Windows.Forms.PictureBox()
 		Me.Image4 = New System.Windows.Forms.PictureBox()
-		Me.CancelButton_Renamed = New System.Windows.Forms.Button()
+		Me.Cancel_Button = New System.Windows.Forms.Button()
 		Me.OKButton = New System.Windows.Forms.Button()
 		Me.Label5 = New System.Windows.Forms.Label()
 		Me.Image5 = New System.Windows.Forms.PictureBox()
@@ -241,19 +241,19 @@
 		Me.Image4.TabIndex = 14
 		Me.Image4.TabStop = False
 		'
-		'CancelButton_Renamed
+		'Cancel_Button
 		'
-		Me.CancelButton_Renamed.BackColor = System.Drawing.SystemColors.Control
-		Me.CancelButton_Renamed.Cursor = System.Windows.Forms.Cursors.Default
-		Me.CancelButton_Renamed.DialogResult = System.Windows.Forms.DialogResult.Cancel
-		Me.CancelButton_Renamed.ForeColor = System.Drawing.SystemColors.ControlText
-		Me.CancelButton_Renamed.Location = New System.Drawing.Point(256, 304)
-		Me.CancelButton_Renamed.Name = "CancelButton_Renamed"
-		Me.CancelButton_Renamed.RightToLeft = System.Windows.Forms.RightToLeft.No
-		Me.CancelButton_Renamed.Size = New System.Drawing.Size(67, 25)
-		Me.CancelButton_Renamed.TabIndex = 1
-		Me.CancelButton_Renamed.Text = "&Cancel"
-		Me.CancelButton_Renamed.UseVisualStyleBackColor = False
+		Me.Cancel_Button.BackColor = System.Drawing.SystemColors.Control
+		Me.Cancel_Button.Cursor = System.Windows.Forms.Cursors.Default
+		Me.Cancel_Button.DialogResult = System.Windows.Forms.DialogResult.Cancel
+		Me.Cancel_Button.ForeColor = System.Drawing.SystemColors.ControlText
+		Me.Cancel_Button.Location = New System.Drawing.Point(256, 304)
+		Me.Cancel_Button.Name = "Cancel_Button"
+		Me.Cancel_Button.RightToLeft = System.Windows.Forms.RightToLeft.No
+		Me.Cancel_Button.Size = New System.Drawing.Size(67, 25)
+		Me.Cancel_Button.TabIndex = 1
+		Me.Cancel_Button.Text = "&Cancel"
+		Me.Cancel_Button.UseVisualStyleBackColor = False
 		'
 		'OKButton
 		'
@@ -298,7 +298,7 @@
 		Me.BackColor = System.Drawing.SystemColors.Control
 		Me.ClientSize = New System.Drawing.Size(331, 335)
 		Me.Controls.Add(Me.fraFrame)
-		Me.Controls.Add(Me.CancelButton_Renamed)
+		Me.Controls.Add(Me.Cancel_Button)
 		Me.Controls.Add(Me.OKButton)
 		Me.Controls.Add(Me.Label5)
 		Me.Controls.Add(Me.Image5)

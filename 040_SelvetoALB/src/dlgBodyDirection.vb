@@ -24,7 +24,7 @@ Partial Friend Class dlgBodyDirection
 
 	'**********************************************
 
-	Private Sub CancelButton_Renamed_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles CancelButton_Renamed.Click
+	Private Sub Cancel_Button_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Cancel_Button.Click
 		
 		Me.Tag = "FALSE"
 		Me.Hide()

@@ -21,7 +21,7 @@
 	Public WithEvents _Option1_0 As System.Windows.Forms.RadioButton
 	Public WithEvents picStandardWorkArea As System.Windows.Forms.PictureBox
 	Public WithEvents cmbWrkNr As System.Windows.Forms.ComboBox
-	Public WithEvents CancelButton_Renamed As System.Windows.Forms.Button
+	Public WithEvents Cancel_Button As System.Windows.Forms.Button
 	Public WithEvents OKButton As System.Windows.Forms.Button
 	Public WithEvents Label3 As System.Windows.Forms.Label
 	Public WithEvents Label2 As System.Windows.Forms.Label
@@ -38,7 +38,7 @@
 		Me._Option1_0 = New System.Windows.Forms.RadioButton
 		Me.picStandardWorkArea = New System.Windows.Forms.PictureBox
 		Me.cmbWrkNr = New System.Windows.Forms.ComboBox
-		Me.CancelButton_Renamed = New System.Windows.Forms.Button
+		Me.Cancel_Button = New System.Windows.Forms.Button
 		Me.OKButton = New System.Windows.Forms.Button
 		Me.Label3 = New System.Windows.Forms.Label
 		Me.Label2 = New System.Windows.Forms.Label
@@ -107,19 +107,19 @@
 		Me.cmbWrkNr.Size = New System.Drawing.Size(45, 21)
 		Me.cmbWrkNr.TabIndex = 0
 		'
-		'CancelButton_Renamed
+		'Cancel_Button
 		'
-		Me.CancelButton_Renamed.BackColor = System.Drawing.SystemColors.Control
-		Me.CancelButton_Renamed.Cursor = System.Windows.Forms.Cursors.Default
-		Me.CancelButton_Renamed.DialogResult = System.Windows.Forms.DialogResult.Cancel
-		Me.CancelButton_Renamed.ForeColor = System.Drawing.SystemColors.ControlText
-		Me.CancelButton_Renamed.Location = New System.Drawing.Point(264, 384)
-		Me.CancelButton_Renamed.Name = "CancelButton_Renamed"
-		Me.CancelButton_Renamed.RightToLeft = System.Windows.Forms.RightToLeft.No
-		Me.CancelButton_Renamed.Size = New System.Drawing.Size(67, 25)
-		Me.CancelButton_Renamed.TabIndex = 4
-		Me.CancelButton_Renamed.Text = "Cancel"
-		Me.CancelButton_Renamed.UseVisualStyleBackColor = False
+		Me.Cancel_Button.BackColor = System.Drawing.SystemColors.Control
+		Me.Cancel_Button.Cursor = System.Windows.Forms.Cursors.Default
+		Me.Cancel_Button.DialogResult = System.Windows.Forms.DialogResult.Cancel
+		Me.Cancel_Button.ForeColor = System.Drawing.SystemColors.ControlText
+		Me.Cancel_Button.Location = New System.Drawing.Point(264, 384)
+		Me.Cancel_Button.Name = "Cancel_Button"
+		Me.Cancel_Button.RightToLeft = System.Windows.Forms.RightToLeft.No
+		Me.Cancel_Button.Size = New System.Drawing.Size(67, 25)
+		Me.Cancel_Button.TabIndex = 4
+		Me.Cancel_Button.Text = "Cancel"
+		Me.Cancel_Button.UseVisualStyleBackColor = False
 		'
 		'OKButton
 		'
@@ -189,13 +189,13 @@
 		Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
 		Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
 		Me.BackColor = System.Drawing.SystemColors.Control
-		Me.CancelButton = Me.CancelButton_Renamed
+		Me.CancelButton = Me.Cancel_Button
 		Me.ClientSize = New System.Drawing.Size(337, 415)
 		Me.Controls.Add(Me._Option1_1)
 		Me.Controls.Add(Me._Option1_0)
 		Me.Controls.Add(Me.picStandardWorkArea)
 		Me.Controls.Add(Me.cmbWrkNr)
-		Me.Controls.Add(Me.CancelButton_Renamed)
+		Me.Controls.Add(Me.Cancel_Button)
 		Me.Controls.Add(Me.OKButton)
 		Me.Controls.Add(Me.Label3)
 		Me.Controls.Add(Me.Label2)

@@ -10,7 +10,7 @@ Friend Class dlgNumberOfWorkers
 	''' Tag reports the outcome: "TRUE" after OK, "FALSE" when quitting is confirmed, "NoCANCEL"
 	''' otherwise.
 	''' </summary>
-	Private Sub CancelButton_Renamed_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles CancelButton_Renamed.Click
+	Private Sub Cancel_Button_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Cancel_Button.Click
 		Dim lAns As Short
 		lAns = MsgBox(modS_Language.TT("Do you really want to quit?"), MsgBoxStyle.YesNo + MsgBoxStyle.Critical)
 		Select Case lAns

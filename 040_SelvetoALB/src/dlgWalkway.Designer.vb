@@ -27,7 +27,7 @@
 	Public WithEvents lblLength As System.Windows.Forms.Label
 	Public WithEvents Frame1 As System.Windows.Forms.GroupBox
 	Public WithEvents cmdOk As System.Windows.Forms.Button
-	Public WithEvents CancelButton_Renamed As System.Windows.Forms.Button
+	Public WithEvents Cancel_Button As System.Windows.Forms.Button
 	'NOTE: The following procedure is required by the Windows Form Designer
 	'It can be modified using the Windows Form Designer.
 	'Do not modify it using the code editor.
@@ -45,7 +45,7 @@
         Me.lblWidth = New System.Windows.Forms.Label
         Me.lblLength = New System.Windows.Forms.Label
         Me.cmdOk = New System.Windows.Forms.Button
-        Me.CancelButton_Renamed = New System.Windows.Forms.Button
+        Me.Cancel_Button = New System.Windows.Forms.Button
         Me.Frame1.SuspendLayout()
         Me.SuspendLayout()
         '
@@ -276,25 +276,25 @@
         Me.cmdOk.TabStop = True
         Me.cmdOk.Name = "cmdOk"
         '
-        'CancelButton_Renamed
+        'Cancel_Button
         '
-        Me.CancelButton_Renamed.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
-        Me.CancelButton = Me.CancelButton_Renamed
-        Me.CancelButton_Renamed.Text = "&Cancel"
-        Me.CancelButton_Renamed.Size = New System.Drawing.Size(77, 25)
-        Me.CancelButton_Renamed.Location = New System.Drawing.Point(240, 184)
-        Me.CancelButton_Renamed.TabIndex = 8
-        Me.CancelButton_Renamed.BackColor = System.Drawing.SystemColors.Control
-        Me.CancelButton_Renamed.CausesValidation = True
-        Me.CancelButton_Renamed.Enabled = True
-        Me.CancelButton_Renamed.ForeColor = System.Drawing.SystemColors.ControlText
-        Me.CancelButton_Renamed.Cursor = System.Windows.Forms.Cursors.Default
-        Me.CancelButton_Renamed.RightToLeft = System.Windows.Forms.RightToLeft.No
-        Me.CancelButton_Renamed.TabStop = True
-        Me.CancelButton_Renamed.Name = "CancelButton_Renamed"
+        Me.Cancel_Button.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
+        Me.CancelButton = Me.Cancel_Button
+        Me.Cancel_Button.Text = "&Cancel"
+        Me.Cancel_Button.Size = New System.Drawing.Size(77, 25)
+        Me.Cancel_Button.Location = New System.Drawing.Point(240, 184)
+        Me.Cancel_Button.TabIndex = 8
+        Me.Cancel_Button.BackColor = System.Drawing.SystemColors.Control
+        Me.Cancel_Button.CausesValidation = True
+        Me.Cancel_Button.Enabled = True
+        Me.Cancel_Button.ForeColor = System.Drawing.SystemColors.ControlText
+        Me.Cancel_Button.Cursor = System.Windows.Forms.Cursors.Default
+        Me.Cancel_Button.RightToLeft = System.Windows.Forms.RightToLeft.No
+        Me.Cancel_Button.TabStop = True
+        Me.Cancel_Button.Name = "Cancel_Button"
         Me.Controls.Add(Frame1)
         Me.Controls.Add(cmdOk)
-        Me.Controls.Add(CancelButton_Renamed)
+        Me.Controls.Add(Cancel_Button)
         Me.Frame1.Controls.Add(txtStartPos)
         Me.Frame1.Controls.Add(txtWalkSpeed)
         Me.Frame1.Controls.Add(txtWidth)

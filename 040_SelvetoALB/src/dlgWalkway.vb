@@ -4,7 +4,7 @@ Friend Class dlgWalkway
 	Inherits System.Windows.Forms.Form
 	
 	
-	Private Sub CancelButton_Renamed_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles CancelButton_Renamed.Click
+	Private Sub Cancel_Button_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Cancel_Button.Click
 		' Cancel only hides the form and saves nothing.
 		Me.Tag = "CANCEL"
 		Me.Hide()
