@@ -375,7 +375,7 @@ Friend Class dlgChangeActivePV
         Picture2.Top = TwipsToPixelsY(-newScrollValue)
     End Sub
 
-    Private Sub VScroll1_Scroll_Renamed(ByVal newScrollValue As Integer)
+    Private Sub VScroll1_ThumbTrack(ByVal newScrollValue As Integer)
 
         Picture2.Top = TwipsToPixelsY(-newScrollValue)
     End Sub
@@ -386,7 +386,7 @@ Friend Class dlgChangeActivePV
         ' that follows them.
         Select Case eventArgs.Type
             Case System.Windows.Forms.ScrollEventType.ThumbTrack
-                VScroll1_Scroll_Renamed(newScrollValue)
+                VScroll1_ThumbTrack(newScrollValue)
             Case System.Windows.Forms.ScrollEventType.EndScroll
                 VScroll1_Change(newScrollValue)
         End Select

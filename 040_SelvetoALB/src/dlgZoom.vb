@@ -110,7 +110,7 @@ Friend Class dlgZoom
 
     End Sub
 
-    Private Sub hsbGroesse_Scroll_Renamed(ByVal newScrollValue As Integer)
+    Private Sub hsbGroesse_ThumbTrack(ByVal newScrollValue As Integer)
 
         Dim ProcName As String = "frmAnsicht.hsbGroesse_Scroll"
 
@@ -124,7 +124,7 @@ Friend Class dlgZoom
 
         If oItem = System.Windows.Forms.ScrollEventType.ThumbTrack Then
 
-            hsbGroesse_Scroll_Renamed(eventArgs.NewValue)
+            hsbGroesse_ThumbTrack(eventArgs.NewValue)
 
         ElseIf oItem = System.Windows.Forms.ScrollEventType.EndScroll Then
 
