@@ -1718,7 +1718,7 @@ ShowList:
                 If oFeature.IsPMS Then
                     With oNode
                         .Tag = oWorkplace.collWorkers.Item(1).sOID() & "@" & oWorkplace.sOID() & "@LABEL" & CStr(i)
-                        .Properties("UserData").Value = 4S
+                        .Properties("UserData").Value = CShort(enumClassType.CT_WORKINGUNIT)
                     End With
                 Else
                     With oNode

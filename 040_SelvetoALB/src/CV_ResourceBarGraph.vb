@@ -1147,7 +1147,7 @@ Err_Handler:
       .Selectable = True
       .Tag = oWU.sOID
       .Tooltip = gFPrint(modS_Language.TT(oWU.Name))
-      .Properties.Item("UserData").Value = CShort(4)
+      .Properties.Item("UserData").Value = CShort(modMain.enumClassType.CT_WORKINGUNIT)
       .Text = sWPName
       .Font = New Font("Arial Narrow", 8, Drawing.FontStyle.Regular)
       .Shape.Style = Lassalle.Flow.ShapeStyle.shapeRectangle3D

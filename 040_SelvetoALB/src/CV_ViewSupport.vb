@@ -248,7 +248,7 @@ Friend Class CV_ViewSupport
 
             .Tag = oProcV.sOID
             .Properties.Item("Key").Value = oProcV.sOID
-            .Properties.Item("UserData").Value = CShort(16)
+            .Properties.Item("UserData").Value = CShort(enumClassType.CT_PRODUCTVARIANT)
             .Alignment = Lassalle.Flow.Alignment.MiddleCenter
 
             .Font = New Font(New FontFamily("Arial"), 25, FontStyle.Regular, GraphicsUnit.Pixel)

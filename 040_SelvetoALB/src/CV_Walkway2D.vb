@@ -1848,7 +1848,7 @@ ERROR_HANDLER:
             ' contains an underscore would be cut short.
             .Tag = Left(sSBSKey, InStr(1, sSBSKey, "_", CompareMethod.Text) - 1)
             .Properties.Item("Key").Value = sSBSKey
-            .Properties.Item("UserData").Value = 1S
+            .Properties.Item("UserData").Value = CShort(enumClassType.CT_PROCESS)
             .Alignment = Alignment.CenterMIDDLE
             .Font = New Font(New FontFamily("Arial"), 10, FontStyle.Bold)
             .Text = oProc.sNR
