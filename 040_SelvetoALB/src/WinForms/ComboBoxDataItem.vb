@@ -4,7 +4,7 @@ Imports System
 
 #End Region ' Imports
 
-Namespace WinForms ' not "Windows": that name hid System.Windows for every Windows.Forms.X in the project
+Namespace WinForms
     ''' <summary>
     ''' A Generic Type Combobox-Dataitem
     ''' </summary>
