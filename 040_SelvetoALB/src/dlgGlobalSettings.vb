@@ -615,7 +615,6 @@ Partial Friend Class dlgGlobalSettings
     Private Function RotateAllPartBins() As Boolean
 
         ' The function always returns True.
-        Dim bReturn As Boolean = False
         Dim eSide As enumSide
         Dim oMatRel As CD_MaterialRelation
         Dim oStation As CD_Station
@@ -835,8 +834,7 @@ nextrel:
             oStation.CalcContainerPositions(True)
         Next oStation
 
-        bReturn = True
-        Return bReturn
+        Return True
     End Function
 
     ''' <summary>
@@ -847,7 +845,6 @@ nextrel:
                                                         ByRef bDoNotRepeatMessage As Boolean, _
                                                         ByRef bNoToAll As Boolean) As Boolean
 
-        Dim bReturn As Boolean = False
         Dim eQuestion1 As enumMsgBoxResult
         Dim sMsg As String
 
@@ -919,8 +916,7 @@ nextrel:
             End If
         End If
 
-        bReturn = True
-        Return bReturn
+        Return True
 
     End Function
 
