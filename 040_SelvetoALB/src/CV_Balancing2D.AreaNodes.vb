@@ -538,12 +538,10 @@ ErrorHandler:
 
 #Region "lDirectionCreate"
     Private Function lDirectionCreate(ByRef oOutsideCorner As CD_OutsideCorner) As Node
-        Dim oFlowNode As Node
 
         ' Placed at the origin; its placement comes from lDirectionPosition, called after
         ' formatting.
-        oFlowNode = oForm.AddFlowALB.Nodes.Add(0, 0, 1000, 100)
-        Return oFlowNode
+        Return oForm.AddFlowALB.Nodes.Add(0, 0, 1000, 100)
 
     End Function
 
