@@ -1125,7 +1125,7 @@ ShowList:
     ''' Returns True when the process fails either the variant check or the time-mode check.
     ''' </summary>
     Private Function bHideProcess(ByRef oProcess As CD_Process) As Boolean
-        Dim bAnzeigen As Boolean = False
+        Dim bHide As Boolean = False
 
         Dim bZeitArtSichtAnzeigen As Boolean
         Dim bMultiProductSichtAnzeigen As Boolean
@@ -1150,10 +1150,10 @@ ShowList:
         ' ggf. nicht Anzeigen
 
         If Not bMultiProductSichtAnzeigen Or Not bZeitArtSichtAnzeigen Then
-            bAnzeigen = True
+            bHide = True
         End If
 
-        Return bAnzeigen
+        Return bHide
 
 
     End Function
