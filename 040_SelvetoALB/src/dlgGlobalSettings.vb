@@ -605,7 +605,7 @@ Partial Friend Class dlgGlobalSettings
         End If
     End Sub
 
-    Private Sub chkRotateContainer_CheckStateChanged1(ByVal sender As Object, ByVal e As System.EventArgs) Handles chkRotateContainer.CheckStateChanged
+    Private Sub chkRotateContainer_CheckStateChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles chkRotateContainer.CheckStateChanged
         If IsInitializing Then
         Else
             m_bUserDataChanged = True

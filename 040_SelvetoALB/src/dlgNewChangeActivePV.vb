@@ -422,7 +422,7 @@ Friend Class dlgNewChangeActivePV
         Me.txtWeight(Index).Text = VB6.Format(Me.txtWeight(Index).Text, "0.00")
     End Sub
 
-    Private Sub btnOK_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOK.Click
+    Private Sub btnOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOK.Click
         Dim dWeightSum As Double
         Dim Res As MsgBoxResult
         Dim sMainPV As String
@@ -587,7 +587,7 @@ Friend Class dlgNewChangeActivePV
         Select Case e.KeyValue
             Case System.Windows.Forms.Keys.Enter
                 ' Enter in a takt box acts like the OK button.
-                Me.btnOK_Click_1(sender, e)
+                Me.btnOK_Click(sender, e)
             Case System.Windows.Forms.Keys.Up
                 If Index > 0 Then
                     Me.txtTaktTime(Index - 1).Focus()
