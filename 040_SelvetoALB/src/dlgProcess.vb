@@ -674,7 +674,7 @@ Friend Class dlgProcess
     End Sub
 
     Private Sub sAddInfo_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles sAddInfo.Click
-        MsgBox(sAddInfo.Text, 0, "OID")
+        MsgBox(sAddInfo.Text, MsgBoxStyle.OkOnly, "OID")
     End Sub
 
     Private Sub txtWS_TextChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtWS.TextChanged
