@@ -484,7 +484,7 @@ Friend Class CE5_LoadMaterial
         ' same value is the type name of the child that lGetProductFromPosV looks for.
         sUseNumberFromChild = gGetKeyValue("Software\selveto\ergoplan\common", _
                                            "DEL_USE_PARTNUM_FROM_CHILD", _
-                                           &H80000002, "", True)
+                                           HKEY_LOCAL_MACHINE, "", True)
 
         lIndex = 420
         '+++ VERSION 3 +++

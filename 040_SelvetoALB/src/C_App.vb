@@ -276,9 +276,9 @@ Friend Class C_App
 
             sKey = "SOFTWARE\SELVETO\ERGOPLAN\common"
             sValue = "loggingpath"
-            ' &H80000002 is HKEY_LOCAL_MACHINE. GetDirectoryName treats the stored value as a file
+            ' GetDirectoryName treats the stored value as a file
             ' path, so "C:\logs\x.log" yields "C:\logs". With no value the temp folder is used.
-            PathToLogDir = gGetKeyValue(sKey, sValue, &H80000002, sDefValue, True)
+            PathToLogDir = gGetKeyValue(sKey, sValue, HKEY_LOCAL_MACHINE, sDefValue, True)
             If Len(PathToLogDir) > 0 Then
                 PathToLogDir = Path.GetDirectoryName(PathToLogDir)
             Else

@@ -33,7 +33,7 @@ Friend Class C_Timer
         Dim sWert As String
 
         sWert = gGetKeyValue("Software\selveto\ergoplan\common", "balancingperformance", _
-                             &H80000002, 0, False)
+                             HKEY_LOCAL_MACHINE, 0, False)
 
         If sWert = "-1" Then
             ' The frequency is read only when timing is enabled; otherwise liudtFreq stays zero.
@@ -75,7 +75,7 @@ Friend Class C_Timer
 
         Dim sWert As String
         sWert = gGetKeyValue("Software\selveto\ergoplan\common", "balancingperformance", _
-                               &H80000002, 0, False)
+                               HKEY_LOCAL_MACHINE, 0, False)
 
         If sWert = "-1" Then
             m_sText = sText
@@ -94,7 +94,7 @@ Friend Class C_Timer
         Dim sWert As String
         Dim sText As String
         sWert = gGetKeyValue("Software\selveto\ergoplan\common", "balancingperformance", _
-                               &H80000002, 0, False)
+                               HKEY_LOCAL_MACHINE, 0, False)
 
         If sWert = "-1" Then
             ' Stops the clock first, so RunTime covers the span from Start to this call.
@@ -122,7 +122,7 @@ Friend Class C_Timer
         Dim sWert As String
 
         sWert = gGetKeyValue("Software\selveto\ergoplan\common", "balancingperformance", _
-                               &H80000002, 0, False)
+                               HKEY_LOCAL_MACHINE, 0, False)
 
         If sWert = "-1" Then
             Halt()
@@ -147,7 +147,7 @@ Friend Class C_Timer
         Dim dblProt As Double
         Dim udtProt As LARGE_INTEGER
         sWert = gGetKeyValue("Software\selveto\ergoplan\common", "balancingperformance", _
-                               &H80000002, 0, False)
+                               HKEY_LOCAL_MACHINE, 0, False)
 
         If sWert = "-1" Then
             ' The previous end reading becomes this lap's start, so each lap spans from the last

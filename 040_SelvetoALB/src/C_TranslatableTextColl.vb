@@ -100,7 +100,7 @@ Friend Class C_TranslatableTextColl
             strActPath = (My.Application.Info.DirectoryPath & "\..\RLG")
         Else
             strActPath = gGetKeyValue("Software\selveto\ergoplan\common", "RLG_Path", _
-                                 &H80000002, My.Application.Info.DirectoryPath, True)
+                                 HKEY_LOCAL_MACHINE, My.Application.Info.DirectoryPath, True)
         End If
         ' The language ID is inserted in hex. Example: 1033 is &H409, giving epbalancing0409.rlg;
         ' 1031 gives epbalancing0407.rlg.
