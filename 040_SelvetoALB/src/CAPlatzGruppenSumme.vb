@@ -23,7 +23,7 @@ Friend Class CAPlatzGruppenSumme
 	''' <summary>
 	''' rSA_WS and rSA_NWS are only ever cleared in this class; callers set them directly.
 	''' </summary>
-	Public Sub Reset_Renamed()
+	Public Sub Reset()
 		rWS = 0
 		rWSDelta = 0
 		rNWS = 0

@@ -494,7 +494,7 @@ CatchIt:    'Fehlerbehandlung
                             bSelectedPV = False
                             If oWorkplace.HasProcess(True) And (Not oFeature.IsPMS And oWorkplace.GetProcessType = enumStationType.ST_MANU Or oFeature.IsPMS And oWorkplace.sName = "Werker") Then
 
-                                AVOsOfOnePos.Reset_Renamed()
+                                AVOsOfOnePos.Reset()
                                 NumberOfNextCell = NumberOfNextCell + 1
                                 bSelectedPV = True
                                 For i = 1 To oCDAta.colProductVariant.Count
@@ -526,7 +526,7 @@ CatchIt:    'Fehlerbehandlung
                             If oWorkplace.colRelRWList(iSheetCount).colProcessWorkplace.Count > 0 And (Not oFeature.IsPMS And oWorkplace.GetProcessType = enumStationType.ST_MANU Or oFeature.IsPMS And oWorkplace.sName = "Werker") Then
 
                                 iRow = 0 'Anzahl belegte Zeilen in der Tabelle(?)
-                                AVOsOfOnePos.Reset_Renamed()
+                                AVOsOfOnePos.Reset()
                                 NumberOfNextCell = NumberOfNextCell + 1
                                 bSelectedPV = True
                                 For iArbeitsplatz = 1 To oWorkplace.colRelRWList(iSheetCount).colProcessWorkplace.Count
@@ -590,7 +590,7 @@ CatchIt:    'Fehlerbehandlung
                             If bAllPV Then
                                 If oWorkplace.HasProcess(True) And (Not oFeature.IsPMS And oWorkplace.GetProcessType = enumStationType.ST_MANU Or oFeature.IsPMS And oWorkplace.sName = "Werker") Then
                                     bSelectedPV = True
-                                    AVOsOfOnePos.Reset_Renamed()
+                                    AVOsOfOnePos.Reset()
                                     NumberOfNextCell = NumberOfNextCell + 1
                                     For i = 1 To oCDAta.colProductVariant.Count
                                         For iArbeitsplatz = 1 To oWorkplace.colRelRWList(i).colProcessWorkplace.Count
@@ -602,7 +602,7 @@ CatchIt:    'Fehlerbehandlung
                                 End If
                             Else
                                 If oWorkplace.colRelRWList(iSheetCount).colProcessWorkplace.Count > 0 And (Not oFeature.IsPMS And oWorkplace.GetProcessType = enumStationType.ST_MANU Or oFeature.IsPMS And oWorkplace.sName = "Werker") Then
-                                    AVOsOfOnePos.Reset_Renamed()
+                                    AVOsOfOnePos.Reset()
                                     bSelectedPV = True
                                     NumberOfNextCell = NumberOfNextCell + 1
                                     For iArbeitsplatz = 1 To oWorkplace.colRelRWList(iSheetCount).colProcessWorkplace.Count
