@@ -726,7 +726,7 @@ Friend Class CD_GraphicInfo
 		End Set
 	End Property
 	
-	Private Sub Class_Initialize_Renamed()
+	Private Sub Class_Initialize()
 		pGeometry = New C_GeometryEx
 		
 		' At construction m_oMatRelation is still Nothing, so oObject starts as Nothing. Setting
@@ -734,7 +734,7 @@ Friend Class CD_GraphicInfo
 		pGeometry.oObject = oMatRelation
 	End Sub
 	Public Sub New()
-		Class_Initialize_Renamed()
+		Class_Initialize()
 	End Sub
 	
 	'-----------------------------------------------------------------------------
@@ -920,28 +920,28 @@ Friend Class CD_GraphicInfoColl
 	End Sub
 	
 	'*******************************************************************
-	'*****sub: Class_Initialize_Renamed
+	'*****sub: Class_Initialize
 	'*******************************************************************
-	Private Sub Class_Initialize_Renamed()
+	Private Sub Class_Initialize()
 		'creates the collection when this class is created
 		mCol = New Collection
 	End Sub
 
 	Public Sub New()
 		MyBase.New()
-		Class_Initialize_Renamed()
+		Class_Initialize()
 	End Sub
 
 	'*******************************************************************
-	'*****sub: Class_Terminate_Renamed
+	'*****sub: Class_Terminate
 	'*******************************************************************
-	Private Sub Class_Terminate_Renamed()
+	Private Sub Class_Terminate()
 		'destroys collection when this class is terminated
 		mCol = Nothing
 	End Sub
 
 	Protected Overrides Sub Finalize()
-		Class_Terminate_Renamed()
+		Class_Terminate()
 		MyBase.Finalize()
 	End Sub
 End Class

@@ -124,20 +124,20 @@ Friend Class CD_LockedAreaColl
     End Sub
 
     'initialize collection on new
-    Private Sub Class_Initialize_Renamed()
+    Private Sub Class_Initialize()
         mCol = New Collection
     End Sub
     Public Sub New()
         MyBase.New()
-        Class_Initialize_Renamed()
+        Class_Initialize()
     End Sub
 
     'destroy collection when class is unloaded
-    Private Sub Class_Terminate_Renamed()
+    Private Sub Class_Terminate()
         mCol = Nothing
     End Sub
     Protected Overrides Sub Finalize()
-        Class_Terminate_Renamed()
+        Class_Terminate()
         MyBase.Finalize()
     End Sub
 End Class

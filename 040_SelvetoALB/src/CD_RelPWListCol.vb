@@ -54,15 +54,15 @@ Friend Class CD_RelPWListCol
 		mCol.Remove(vntIndexKey)
 	End Sub
 	
-	Private Sub Class_Initialize_Renamed()
+	Private Sub Class_Initialize()
 		mCol = New Collection
 	End Sub
 	
 	Public Sub New()
-		Class_Initialize_Renamed()
+		Class_Initialize()
 	End Sub
 	
-	Private Sub Class_Terminate_Renamed()
+	Private Sub Class_Terminate()
 		mCol = Nothing
 	End Sub
 	

@@ -153,7 +153,7 @@ Friend Class CD_ShelfLevel
         IsMatRelItem = Me.m_collMatRelation.IsItem(vntKey)
     End Function
 
-    Private Sub Class_Initialize_Renamed()
+    Private Sub Class_Initialize()
         Me.m_collMatRelation = New CD_MaterialRelationColl
     End Sub
     ''' <summary>
@@ -162,14 +162,13 @@ Friend Class CD_ShelfLevel
     ''' </summary>
     Public Sub New()
         MyBase.New()
-        Class_Initialize_Renamed()
+        Class_Initialize()
     End Sub
-    'UPGRADE_NOTE: Class_Terminate wurde aktualisiert auf Class_Terminate_Renamed. Klicken Sie hier für weitere Informationen: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="A9E4979A-37FA-4718-9994-97DD76ED70A7"'
-    Private Sub Class_Terminate_Renamed()
+    Private Sub Class_Terminate()
         Me.m_collMatRelation = Nothing
     End Sub
     Protected Overrides Sub Finalize()
-        Class_Terminate_Renamed()
+        Class_Terminate()
         MyBase.Finalize()
     End Sub
 	

@@ -83,12 +83,11 @@ Friend Class CD_ShelfLevelColl
 	End Sub
 	
 	
-	'UPGRADE_NOTE: Class_Terminate wurde aktualisiert auf Class_Terminate_Renamed. Klicken Sie hier für weitere Informationen: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="A9E4979A-37FA-4718-9994-97DD76ED70A7"'
-	Private Sub Class_Terminate_Renamed()
+	Private Sub Class_Terminate()
 		mCol = Nothing
 	End Sub
 	Protected Overrides Sub Finalize()
-		Class_Terminate_Renamed()
+		Class_Terminate()
 		MyBase.Finalize()
 	End Sub
 	

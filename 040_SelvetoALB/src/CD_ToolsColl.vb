@@ -80,15 +80,15 @@ Public Sub Remove(ByRef vntIndexKey As Object)
 	
 End Sub
 
-Private Sub Class_Initialize_Renamed()
+Private Sub Class_Initialize()
 	'creates the collection when this class is created
 	mCol = New Collection
 End Sub
 Public Sub New()
 	MyBase.New()
-	Class_Initialize_Renamed()
+	Class_Initialize()
 End Sub
-Private Sub Class_Terminate_Renamed()
+Private Sub Class_Terminate()
 	'destroys collection when this class is terminated
 	
 	

@@ -169,7 +169,7 @@ Friend Class CD_WorkArea
         m_sName = sName
     End Function
 
-    Private Sub Class_Terminate_Renamed()
+    Private Sub Class_Terminate()
         m_collBodyPoints = Nothing
     End Sub
 
@@ -326,13 +326,13 @@ Friend Class CD_WorkArea
 
         oCCallStack.RemoveLast()
     End Function
-    Private Sub Class_Initialize_Renamed()
+    Private Sub Class_Initialize()
         'set the variable to an instance of the object
         m_collBodyPoints = New CD_BodyPointColl
     End Sub
 
     Public Sub New()
-        Class_Initialize_Renamed()
+        Class_Initialize()
     End Sub
 
     Public Function TearDown() As Boolean

@@ -1223,7 +1223,7 @@ ErrorHandler:
         m_oRelWpTool = New CDR_ToolWorkplace
     End Sub
 
-    Private Sub Class_Terminate_Renamed()
+    Private Sub Class_Terminate()
         m_oStation = Nothing
         m_oWorkArea = Nothing
         pGeometry = Nothing

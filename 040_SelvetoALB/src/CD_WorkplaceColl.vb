@@ -285,7 +285,7 @@ Public Sub New()
     'creates the collection when this class is created
     mCol = New Collection
 End Sub
-Private Sub Class_Terminate_Renamed()
+Private Sub Class_Terminate()
     'destroys collection when this class is terminated
     
     mCol = Nothing

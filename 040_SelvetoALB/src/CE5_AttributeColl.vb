@@ -78,16 +78,16 @@ Friend Class CE5_AttributeColl
 		mCol.Remove(vntIndexKey)
 	End Sub
 	
-	Private Sub Class_Initialize_Renamed()
+	Private Sub Class_Initialize()
 		'creates the collection when this class is created
 		mCol = New Collection
 	End Sub
 	Public Sub New()
 		MyBase.New()
-		Class_Initialize_Renamed()
+		Class_Initialize()
 	End Sub
 	
-	Private Sub Class_Terminate_Renamed()
+	Private Sub Class_Terminate()
 		'destroys collection when this class is terminated
 		mCol = Nothing
 	End Sub

@@ -128,14 +128,14 @@ Friend Class C_SettingProject
         End Set
     End Property
 
-    Private Sub Class_Initialize_Renamed()
+    Private Sub Class_Initialize()
         ' The layout-fixed message is shown by default.
         m_bShowMessageLayoutFixed = True
     End Sub
 
     Sub New()
         MyBase.New()
-        Class_Initialize_Renamed()
+        Class_Initialize()
     End Sub
 
     Public Function Clone() As Object
@@ -307,7 +307,7 @@ Friend Class C_SettingsWalkways
         Return oSettingsWalkways
     End Function
 
-    Private Sub Class_Initialize_Renamed()
+    Private Sub Class_Initialize()
         lBodyInStationLength = 1000
         lBodyLength = 4000
         lBodyWidth = 2000
@@ -315,7 +315,7 @@ Friend Class C_SettingsWalkways
     End Sub
     Public Sub New()
         MyBase.New()
-        Class_Initialize_Renamed()
+        Class_Initialize()
     End Sub
 
 End Class

@@ -2405,7 +2405,7 @@ ShowList:
 
     End Function
 
-    Private Sub Class_Terminate_Renamed()
+    Private Sub Class_Terminate()
         m_colRulerNodes = Nothing
     End Sub
 

@@ -77,7 +77,7 @@ Friend Class C_ActStack
         End If
     End Function
 
-    Private Sub Class_Initialize_Renamed()
+    Private Sub Class_Initialize()
         iMaxSize = 10
         colUndoStack = New Collection
         colRedoStack = New Collection
@@ -85,7 +85,7 @@ Friend Class C_ActStack
 
     Public Sub New()
         MyBase.New()
-        Class_Initialize_Renamed()
+        Class_Initialize()
     End Sub
 
     Friend Function IsRedoEmpty() As Boolean

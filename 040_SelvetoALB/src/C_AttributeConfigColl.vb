@@ -100,16 +100,16 @@ Friend Class C_AttributeConfigColl
         mCol.Remove(vntIndexKey)
     End Sub
 
-    Private Sub Class_Initialize_Renamed()
+    Private Sub Class_Initialize()
         '- initialize empty collection
         mCol = New Collection()
     End Sub
     Public Sub New()
         MyBase.New()
-        Class_Initialize_Renamed()
+        Class_Initialize()
     End Sub
 
-    Private Sub Class_Terminate_Renamed()
+    Private Sub Class_Terminate()
         '- dispose collection and all objects in collection
         mCol = Nothing
     End Sub

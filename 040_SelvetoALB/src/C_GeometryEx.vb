@@ -980,7 +980,7 @@ Errorhandler:
 
     End Function
 
-    Private Sub Class_Initialize_Renamed()
+    Private Sub Class_Initialize()
         InitTransformationMatrix()
     End Sub
 
@@ -990,10 +990,10 @@ Errorhandler:
     ''' </summary>
     Public Sub New()
         MyBase.New()
-        Class_Initialize_Renamed()
+        Class_Initialize()
     End Sub
 
-    Private Sub Class_Terminate_Renamed()
+    Private Sub Class_Terminate()
         m_oObject = Nothing
     End Sub
 

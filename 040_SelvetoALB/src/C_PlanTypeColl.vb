@@ -60,15 +60,15 @@ Friend Class C_PlanTypeColl
 		mCol.Remove(vntIndexKey)
 	End Sub
 	
-	Private Sub Class_Initialize_Renamed()
+	Private Sub Class_Initialize()
 		mCol = New Collection
 	End Sub
 	Public Sub New()
         MyBase.New()
-		Class_Initialize_Renamed()
+		Class_Initialize()
 	End Sub
 	
-	Private Sub Class_Terminate_Renamed()
+	Private Sub Class_Terminate()
 		mCol = Nothing
 	End Sub
 	''' <summary>

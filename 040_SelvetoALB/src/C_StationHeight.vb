@@ -130,14 +130,14 @@ Friend Class C_StationHeight
     ''' <summary>
     ''' Starts undefined with 5 levels, so it matches everything until a height is set.
     ''' </summary>
-    Private Sub Class_Initialize_Renamed()
+    Private Sub Class_Initialize()
         Me.SetHeight(enumStationHeight.SH_UNDEFINED)
         Me.lNumLevel = 5
         m_bCanBeModifiedByAutoBalancing = True
     End Sub
     Public Sub New()
         MyBase.New()
-        Class_Initialize_Renamed()
+        Class_Initialize()
     End Sub
 
     ''' <summary>

@@ -28,7 +28,7 @@ Friend Class C_Timer
     ' Private Class Sub routines
     '----------------------------------------------------------------------
 
-    Private Sub Class_Initialize_Renamed()
+    Private Sub Class_Initialize()
 
         Dim sWert As String
 
@@ -43,7 +43,7 @@ Friend Class C_Timer
     End Sub
     Public Sub New()
         MyBase.New()
-        Class_Initialize_Renamed()
+        Class_Initialize()
     End Sub
 
     ' ---------------------------------------------------------------------

@@ -59,20 +59,20 @@ Friend Class C_TranslatableTextColl
         GetEnumerator = mCol.GetEnumerator()
     End Function
 
-    Private Sub Class_Initialize_Renamed()
+    Private Sub Class_Initialize()
 
         mCol = New Collection
     End Sub
     Public Sub New()
         MyBase.New()
-        Class_Initialize_Renamed()
+        Class_Initialize()
     End Sub
-    Private Sub Class_Terminate_Renamed()
+    Private Sub Class_Terminate()
 
         mCol = Nothing
     End Sub
     Protected Overrides Sub Finalize()
-        Class_Terminate_Renamed()
+        Class_Terminate()
         MyBase.Finalize()
     End Sub
 

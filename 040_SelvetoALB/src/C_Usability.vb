@@ -258,12 +258,12 @@ Friend Class C_Usability
         Call oCCallStack.RemoveLast()
     End Sub
 
-	Private Sub Class_Initialize_Renamed()
+	Private Sub Class_Initialize()
 		m_collWorkPlaceAssignment = New CD_WorkPlaceAssignmentColl
 	End Sub
 	Public Sub New()
 		MyBase.New()
-		Class_Initialize_Renamed()
+		Class_Initialize()
 	End Sub
 
 	''' <summary>

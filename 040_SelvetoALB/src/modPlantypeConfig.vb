@@ -385,7 +385,7 @@ Friend Class C_PlantypeConfigColl
 		mCol.Remove(vntIndexKey)
 	End Sub
 
-    Private Sub Class_Initialize_Renamed()
+    Private Sub Class_Initialize()
 
 
         'creates the collection when this class is created
@@ -393,10 +393,10 @@ Friend Class C_PlantypeConfigColl
     End Sub
     Public Sub New()
         MyBase.New()
-        Class_Initialize_Renamed()
+        Class_Initialize()
     End Sub
 
-    Private Sub Class_Terminate_Renamed()
+    Private Sub Class_Terminate()
 
         'destroys collection when this class is terminated
         mCol = Nothing
@@ -433,8 +433,7 @@ Friend Class C_SettingBalancing
     Public m_color As Color
 
 
-    'UPGRADE_NOTE: Class_Initialize wurde auf Class_Initialize_Renamed hochgestuft. Klicken Sie hier, um weitere Informationen zu erhalten.
-    Private Sub Class_Initialize_Renamed()
+    Private Sub Class_Initialize()
 
         ' Defaults are a multi-cycle maximum of 2, at most 500 stations, one row, and 0.1 for both
         ' walkway and snap distance.
@@ -453,7 +452,7 @@ Friend Class C_SettingBalancing
     End Sub
     Public Sub New()
         MyBase.New()
-        Class_Initialize_Renamed()
+        Class_Initialize()
     End Sub
     ''' <summary>
     ''' Copies the plain fields through the property setters, which do not refresh any workplaces.
