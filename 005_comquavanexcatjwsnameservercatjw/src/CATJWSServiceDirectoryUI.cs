@@ -348,9 +348,9 @@ namespace com.quavanex.catjwsnameserver.catjwsservicedirectoryui
 			
 			// Get the service directory
 			IServiceDirectory iService = (IServiceDirectory) session.getProperty(SERVICE_DIRECTORY_PROPERTY);
-			// The proxy is looked up again only when the session already holds one, so a first
-			// call never stores the proxy.
-			if (iService != null)
+			// The proxy is looked up only when the session holds none yet; a later call keeps the
+			// cached one.
+			if (iService == null)
 			{
 				try
 				{
@@ -362,8 +362,7 @@ namespace com.quavanex.catjwsnameserver.catjwsservicedirectoryui
 				catch (System.Exception catw)
 				{
 					java.lang.Throwable th = ThrowableWrapper.wrapThrowable(catw);
-					// On failure the previously cached proxy stays in the session property. Only
-					// the local variable is cleared.
+					// On failure nothing is cached. Only the local variable is cleared.
 					iService = null;
 					TraceUtils.traceException(ServiceDirectoryController.SERVICE_DIRECTORY_TRACE, th);
 					TraceUtils.traceError(ServiceDirectoryController.SERVICE_DIRECTORY_TRACE, "Unable to create the proxy used to query the service directory");

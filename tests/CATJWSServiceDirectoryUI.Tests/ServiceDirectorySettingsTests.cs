@@ -56,5 +56,20 @@ namespace CATJWSServiceDirectoryUI.Tests
             Assert.DoesNotContain("CATJWSServiceDirectory=", System.IO.File.ReadAllText(file));
             form.Close();
         }
+
+        [Fact]
+        public void FirstSaveKeepsTheDirectoryProxyInTheSession()
+        {
+            CATSession session = LayoutTests.NewSession();
+            ServiceDirectoryController top = new ServiceDirectoryController(null, "ServiceDirectory");
+            Form form = (Form)top.getControl();
+            form.Show();
+            TabControl tabs = (TabControl)top._tabPage.getControl();
+            tabs.SelectedTab = tabs.TabPages["UserDialogSettings"];
+            ((Button)LayoutTests.Find(top, "UserDialogSettings", "ButtonSave")).PerformClick();
+            Assert.Equal("Settings saved", LayoutTests.Find(top, "UserDialogSettings", "LabelFeedback").Text);
+            Assert.NotNull(session.getProperty(ServiceDirectoryController.SERVICE_DIRECTORY_PROPERTY));
+            form.Close();
+        }
     }
 }
