@@ -1,6 +1,8 @@
 using com.quavanex.catjsystem;
 using com.quavanex.catjsystem.catjsyenv;
 using com.quavanex.catjwsinfra;
+using com.quavanex.catjwsinfra.catjwsitools.frontend.modelimpl;
+using com.quavanex.catjwsinfra.catjwsitools.model;
 using com.quavanex.catjwsinfra.directory;
 using com.quavanex.catjwsinfra.transport.bin;
 using com.quavanex.catjwsinfra.transport.soap;
@@ -101,6 +103,14 @@ namespace CATJWSInfraTransport.Tests
         public void SoapArrayResultIsAStringArray()
         {
             Assert.Equal(new[] { "a", "b", "c" }, Proxy(new IWsClientTransportDsSoapImpl()).split("a,b,c"));
+        }
+
+        [Fact]
+        public void UntypedReplicaParameterTypeIsFoundInASetHoldingATypedOne()
+        {
+            java.util.HashSet types = new java.util.HashSet();
+            types.add(new ReplicaType(new javax.xml.@namespace.QName("urn:com:quavanex:plmdataset:Parts", "Parts"), null, null));
+            Assert.True(types.contains(new ReplicaType(IReplicaType_Fields.UNTYPED_QNAME, null, null)));
         }
 
         [Fact]

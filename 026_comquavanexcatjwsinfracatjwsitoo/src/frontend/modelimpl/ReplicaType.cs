@@ -32,6 +32,15 @@ namespace com.quavanex.catjwsinfra.catjwsitools.frontend.modelimpl
 			return false;
 		}
 
+		/// <summary>
+		/// Every ReplicaType has the untyped name's hash, since the untyped replica equals each of
+		/// them.
+		/// </summary>
+		public override int GetHashCode()
+		{
+			return IReplicaType_Fields.UNTYPED_QNAME.GetHashCode();
+		}
+
 		public ReplicaType(QName name, String documentation, global::java.util.List additionalDocumentation) :
 			base(name, documentation, additionalDocumentation)
 		{
