@@ -280,7 +280,9 @@ Partial Friend Class CE5_Load
 					oProcessData.collProcessAttributes.Add(oAttConfig, "", "")
 				Else
 					' bestimmung des attr. werts / zahlt
-					sTemp = colTemValue.Item(oAttConfig.sConfig)
+					' The value is keyed by the name CreateProcessGetAttributes read it under: the
+					' configured name, or the internal name where none is configured.
+					sTemp = colTemValue.Item(oConfig.GetAttName(enumConfiguration.PT_PROCESS, oAttConfig.sIntern, oAttConfig.sIntern))
 					If oAttConfig.eDataType = enumDataType.TYPE_FLOAT Then
 						' An empty float is treated as 0 so the conversion below does not fail.
 						If Len(sTemp) = 0 Then

@@ -102,6 +102,24 @@ Public Class E5ModeTests
         Run("Load")
     End Sub
 
+    ' The process attributes as a stored balancing configuration gives them that makes Time searchable without naming
+    ' an attribute (so the standard one, "time") and Work height searchable: a process loaded holds both, with their values
+    Private Shared Sub SearchableProcessAttributes()
+        StartBehindLicence()
+        Dim collConfig As C_AttributeConfigColl = oConfig.GetPTAttributes(enumConfiguration.PT_PROCESS)
+        collConfig.Item("time").SetData("time", "", "Time", False, False, 3, enumPageMode.PG_USERDEFINED, 0.016667, enumDataType.TYPE_FLOAT, True, enumAlignment.AL_LEFT, 0)
+        collConfig.Item("workheight").SetData("workheight", "workheight", "Work height", False, False, 3, enumPageMode.PG_USERDEFINED, 0, enumDataType.TYPE_FLOAT, True, enumAlignment.AL_LEFT, 0)
+        Dim oLoad As CE5_Load = CType(GetType(CE5_Client).GetField("m_oLoad", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(oCDataMan.oCE5_Client), CE5_Load)
+        Dim oProcess As New CD_Process
+        Assert.True(oLoad.CreateProcessGetAttributes(oProcess, oCDataMan.oCE5_Client.oQueryMachine.GetObjectById("$id$(0-70#0, 5)"), enumProcessType.PT_PROCESS_TYPE))
+        Assert.Equal({"Time 0.700", "Work height 0.000"}, oProcess.collProcessAttributes.Cast(Of CD_ProcessUserAttribute)().Select(Function(a) a.sUiName & " " & a.sValue))
+    End Sub
+
+    <Fact>
+    Public Sub LoadKeepsTheValuesOfSearchableProcessAttributes()
+        Run("SearchableProcessAttributes")
+    End Sub
+
     ' Another client links P3 by an active begin-begin link to P5 of the work plan PV2, which is not in the balancing;
     ' Project > Reload processes passes over that link and keeps the link from P2 to P3
     Private Shared Sub ReloadBeginBeginLinkToAnotherWorkPlan()
