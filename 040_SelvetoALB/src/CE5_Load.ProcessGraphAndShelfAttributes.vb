@@ -245,7 +245,7 @@ ErrExit:
 				For i = 1 To 6
 					asShelflevelHeights(i - 1) = .GetAttName(enumConfiguration.PT_SHELF, "shelflevelheight" & i, "shelflevelheight" & i)
 					asShelflevelAngle(i - 1) = .GetAttName(enumConfiguration.PT_SHELF, "shelflevelangle" & i, "shelflevelangle" & i)
-					asShelflevelProtrude(i - 1) = .GetAttName(enumConfiguration.PT_SHELF, "shelflevelprotrude" & i, "shelflevelprotude" & i)
+					asShelflevelProtrude(i - 1) = .GetAttName(enumConfiguration.PT_SHELF, "shelflevelprotrude" & i, "shelflevelprotrude" & i)
 				Next i
 			End If
 			sLevelCount = .GetAttName(enumConfiguration.PT_SHELF, "numberoflevels", "numberoflevels")
