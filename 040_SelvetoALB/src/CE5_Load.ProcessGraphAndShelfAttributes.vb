@@ -233,7 +233,7 @@ ErrExit:
 		With oConfig
 			sShelfNameCatalog = .GetAttName(enumConfiguration.PT_SHELF, "name", "name")
 			sShelfShortCatalog = .GetAttName(enumConfiguration.PT_SHELF, "nameshort", "nameshort")
-			sShelfLevelCatalog = .GetAttName(enumConfiguration.PT_SHELF, "lenght", "length")
+			sShelfLevelCatalog = .GetAttName(enumConfiguration.PT_SHELF, "length", "length")
 			sCatalogWidth = .GetAttName(enumConfiguration.PT_SHELF, "width", "width")
 			sCatalogHeight = .GetAttName(enumConfiguration.PT_SHELF, "height", "height")
 			sCatalogInnerLength = .GetAttName(enumConfiguration.PT_SHELF, "innerlength", "innerlength")

@@ -382,6 +382,22 @@ Partial Public Class E5ModeTests
         Assert.Equal("Shelf A", XElement.Load(sDb).Elements("object").Single(Function(o) o.@id = "$id$(180)").Elements("attribute").Single(Function(a) a.@name = "name").Value)
     End Sub
 
+    ' The shelf attributes as a stored balancing configuration gives them that names "shelflength" the length attribute of
+    ' shelves: the shelf of the left material area of station 1 is loaded with the length held under that name
+    Private Shared Sub ConfiguredShelfLength()
+        StartBehindLicence()
+        oConfig.GetPTAttributes(enumConfiguration.PT_SHELF).Item("length").SetData("length", "shelflength", "shelflength", False, False, -1, enumPageMode.PG_USERDEFINED, 0, enumDataType.TYPE_STRING, False, enumAlignment.AL_LEFT, 0)
+        Dim oLoad As Object = GetType(CE5_Client).GetField("m_oLoad", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(oCDataMan.oCE5_Client)
+        Dim oShelf As New CD_Shelf
+        Assert.True(CBool(GetType(CE5_Load).GetMethod("lLoadShelfAttributes", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(oLoad, {oCDataMan.oCE5_Client.oQueryMachine.GetObjectById("$id$(180)"), oShelf})))
+        Assert.Equal(2500, oShelf.pOuterGeometry.Length)
+    End Sub
+
+    <Fact>
+    Public Sub ShelfIsLoadedWithTheConfiguredLengthAttribute()
+        Run("ConfiguredShelfLength", Sub(oDb) oDb.Elements("object").Single(Function(o) o.@id = "$id$(180)").Add(<attribute name="shelflength" type="double">2500</attribute>))
+    End Sub
+
     ' With automatic shelf handling, the shelf's only bin BR-300 taken out of the left material area: the emptied shelf
     ' goes with it
     Private Shared Sub EmptiedShelfIsRemoved()
