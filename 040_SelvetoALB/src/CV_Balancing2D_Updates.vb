@@ -395,6 +395,7 @@ ErrorHandler:
 							' so that the insert is not handled a second time.
 							m_dictChanges.RemoveObject(oSO.oDataObject)
 						Else
+							oSO = Nothing
 							oNode = oExistingSO.oNode_NET
 						End If
 						If Not (oNode Is Nothing) Then
