@@ -455,6 +455,7 @@ ErrorHandler:
 					m_dictScreenObjects.Add(oSO)
 					m_dictChanges.RemoveObject(oSO.oDataObject)
 				Else
+					oSO = Nothing
 					oNode = oExistingSO.oNode_NET
 				End If
 				If Not (oNode Is Nothing) Then
