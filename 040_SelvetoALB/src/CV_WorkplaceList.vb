@@ -589,7 +589,9 @@ Err_Function:
         Dim lViewStartsIndex As Integer
         Dim lViewEndsIndex As Integer
 
-        lViewStartsIndex = olvWPList.SubItems.Count
+        ' lFillproductVarriant has already added a cell for every column, so the attribute cells
+        ' are written in place.
+        lViewStartsIndex = 1
         lViewEndsIndex = m_lvWPList.Columns.Count - 1
 
         For i As Integer = lViewStartsIndex To lViewEndsIndex
@@ -607,7 +609,11 @@ Err_Function:
                     ' do nothing just return no Entry
                 End Try
             End If
-            olvWPList.SubItems.Add(oSubItem)
+            If i >= olvWPList.SubItems.Count Then
+                olvWPList.SubItems.Add(oSubItem)
+            ElseIf TypeOf (oHeader.Tag) Is C_AttributeConfig Then
+                olvWPList.SubItems(i) = oSubItem
+            End If
         Next i
 
     End Sub

@@ -120,6 +120,24 @@ Public Class E5ModeTests
         Run("SearchableProcessAttributes")
     End Sub
 
+    ' A user-defined process attribute shown in the dialogs, P1's value "Spot welder": the Workplace view of workplace 1
+    ' of station 1 shows it in the attribute's column
+    Private Shared Sub WorkplaceViewAttribute()
+        StartBehindLicence()
+        Dim oAttr As C_AttributeConfig = oConfig.GetPTAttributes(enumConfiguration.PT_PROCESS).Add("attribute_udf1", "attribute_udf1", "", "Tool", True, True)
+        oCDAta.colProductVariant(1).GetProcessFromRealOID("$id$(0-70#0, 5)").collProcessAttributes.Add(oAttr, "Spot welder")
+        Assert.True(oCV_WPList.Show("", "", "", "", ""))
+        oCV_WPList.SetWorkplace(oCDAta.oLine.GetWorkplaceFromRealOID("$id$(46)"), -1, enumView.V_NOTHING)
+        Dim oList As ListView = oCV_WPList.oForm.lvWPList
+        Dim iColumn As Integer = oList.Columns.Cast(Of ColumnHeader)().Single(Function(c) c.Text = "Tool").Index
+        Assert.Equal("Spot welder", oList.Items.Cast(Of ListViewItem)().Single(Function(i) i.SubItems(3).Text = "Weld side frame").SubItems(iColumn).Text)
+    End Sub
+
+    <Fact>
+    Public Sub WorkplaceViewShowsAUserDefinedAttributeOfAProcess()
+        Run("WorkplaceViewAttribute")
+    End Sub
+
     ' Another client links P3 by an active begin-begin link to P5 of the work plan PV2, which is not in the balancing;
     ' Project > Reload processes passes over that link and keeps the link from P2 to P3
     Private Shared Sub ReloadBeginBeginLinkToAnotherWorkPlan()
