@@ -23,6 +23,8 @@ namespace CATJWSServiceDirectoryUI.Tests
             LayoutTests.Find(saving, "UserDialogSettings", "TextFieldProxyPassword").Text = "proxypass";
             ((Button)LayoutTests.Find(saving, "UserDialogSettings", "ButtonSave")).PerformClick();
             Assert.Equal("Settings saved", LayoutTests.Find(saving, "UserDialogSettings", "LabelFeedback").Text);
+            // the first save caches the directory proxy in the session
+            Assert.NotNull(session.getProperty(ServiceDirectoryController.SERVICE_DIRECTORY_PROPERTY));
             form.Close();
 
             ServiceDirectoryController reading = new ServiceDirectoryController(null, "ServiceDirectory");
@@ -54,21 +56,6 @@ namespace CATJWSServiceDirectoryUI.Tests
             save.PerformClick();
             Assert.Equal("Settings saved", LayoutTests.Find(top, "UserDialogSettings", "LabelFeedback").Text);
             Assert.DoesNotContain("CATJWSServiceDirectory=", System.IO.File.ReadAllText(file));
-            form.Close();
-        }
-
-        [Fact]
-        public void FirstSaveKeepsTheDirectoryProxyInTheSession()
-        {
-            CATSession session = LayoutTests.NewSession();
-            ServiceDirectoryController top = new ServiceDirectoryController(null, "ServiceDirectory");
-            Form form = (Form)top.getControl();
-            form.Show();
-            TabControl tabs = (TabControl)top._tabPage.getControl();
-            tabs.SelectedTab = tabs.TabPages["UserDialogSettings"];
-            ((Button)LayoutTests.Find(top, "UserDialogSettings", "ButtonSave")).PerformClick();
-            Assert.Equal("Settings saved", LayoutTests.Find(top, "UserDialogSettings", "LabelFeedback").Text);
-            Assert.NotNull(session.getProperty(ServiceDirectoryController.SERVICE_DIRECTORY_PROPERTY));
             form.Close();
         }
     }
