@@ -63,6 +63,11 @@ Public Class E5ModeTests
         Return GetType(C_App).GetMethod(sName, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(oCApp, Nothing)
     End Function
 
+    ' The E5 client's loader
+    Private Shared Function E5Loader() As CE5_Load
+        Return CType(GetType(CE5_Client).GetField("m_oLoad", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(oCDataMan.oCE5_Client), CE5_Load)
+    End Function
+
     ' C_App.InitApp: the steps before the licence checkout, then those after a successful one
     Private Shared Sub StartBehindLicence()
         CallAppMethod("InitLanguage")
@@ -109,9 +114,8 @@ Public Class E5ModeTests
         Dim collConfig As C_AttributeConfigColl = oConfig.GetPTAttributes(enumConfiguration.PT_PROCESS)
         collConfig.Item("time").SetData("time", "", "Time", False, False, 3, enumPageMode.PG_USERDEFINED, 0.016667, enumDataType.TYPE_FLOAT, True, enumAlignment.AL_LEFT, 0)
         collConfig.Item("workheight").SetData("workheight", "workheight", "Work height", False, False, 3, enumPageMode.PG_USERDEFINED, 0, enumDataType.TYPE_FLOAT, True, enumAlignment.AL_LEFT, 0)
-        Dim oLoad As CE5_Load = CType(GetType(CE5_Client).GetField("m_oLoad", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(oCDataMan.oCE5_Client), CE5_Load)
         Dim oProcess As New CD_Process
-        Assert.True(oLoad.CreateProcessGetAttributes(oProcess, oCDataMan.oCE5_Client.oQueryMachine.GetObjectById("$id$(0-70#0, 5)"), enumProcessType.PT_PROCESS_TYPE))
+        Assert.True(E5Loader().CreateProcessGetAttributes(oProcess, oCDataMan.oCE5_Client.oQueryMachine.GetObjectById("$id$(0-70#0, 5)"), enumProcessType.PT_PROCESS_TYPE))
         Assert.Equal({"Time 0.700", "Work height 0.000"}, oProcess.collProcessAttributes.Cast(Of CD_ProcessUserAttribute)().Select(Function(a) a.sUiName & " " & a.sValue))
     End Sub
 

@@ -387,9 +387,8 @@ Partial Public Class E5ModeTests
     Private Shared Sub ConfiguredShelfLength()
         StartBehindLicence()
         oConfig.GetPTAttributes(enumConfiguration.PT_SHELF).Item("length").SetData("length", "shelflength", "shelflength", False, False, -1, enumPageMode.PG_USERDEFINED, 0, enumDataType.TYPE_STRING, False, enumAlignment.AL_LEFT, 0)
-        Dim oLoad As Object = GetType(CE5_Client).GetField("m_oLoad", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(oCDataMan.oCE5_Client)
         Dim oShelf As New CD_Shelf
-        Assert.True(CBool(GetType(CE5_Load).GetMethod("lLoadShelfAttributes", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(oLoad, {oCDataMan.oCE5_Client.oQueryMachine.GetObjectById("$id$(180)"), oShelf})))
+        Assert.True(CBool(GetType(CE5_Load).GetMethod("lLoadShelfAttributes", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(E5Loader(), {oCDataMan.oCE5_Client.oQueryMachine.GetObjectById("$id$(180)"), oShelf})))
         Assert.Equal(2500, oShelf.pOuterGeometry.Length)
     End Sub
 
