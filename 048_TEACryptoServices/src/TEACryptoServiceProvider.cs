@@ -22,12 +22,12 @@ namespace TEACryptoServices
 
         public override ICryptoTransform CreateEncryptor()
         {
-            return this;
+            return new TEACryptoServiceProvider { m_encrypt = true };
         }
 
         public override ICryptoTransform CreateEncryptor(byte[] key, byte[] iv)
         {
-            return this;
+            return new TEACryptoServiceProvider { m_encrypt = true };
         }
 
         public override void GenerateKey()
@@ -88,8 +88,8 @@ namespace TEACryptoServices
         }
         public byte[] TransformFinalBlock(byte[] inputBuffer, int inputOffset, int inputCount)
         {
-            int nOutLen = (inputCount / 8) * 8;
-            byte[] outputBuffer = new Byte[inputCount];
+            int nOutLen = m_encrypt ? (inputCount + 7) / 8 * 8 : (inputCount / 8) * 8;
+            byte[] outputBuffer = new Byte[m_encrypt ? nOutLen : inputCount];
             if (inputCount == 0) return outputBuffer;
             Buffer.BlockCopy(inputBuffer, inputOffset, outputBuffer, 0, inputCount);
             decodeBuffer(outputBuffer, outputBuffer, (uint)nOutLen);
@@ -138,7 +138,7 @@ namespace TEACryptoServices
             {
                 get8Bytes(b8Bytes, fromRead, i * 8);
                 Convert8Bto2I(b8Bytes, lInts);
-                decodePacket(lInts);
+                if (m_encrypt) encodePacket(lInts); else decodePacket(lInts);
                 Convert2Ito8B(lInts, b8Bytes);
                 set8Bytes(b8Bytes, toFill, i * 8);
             }
@@ -192,6 +192,29 @@ namespace TEACryptoServices
             v[0] = x;
             v[1] = y;
         }
+        private void encodePacket(uint[] v)
+        {
+            uint n = 32;
+            uint x, y;
+            x = v[0];
+            y = v[1];
+
+            uint sum, delta;
+
+            delta = 0x9e3779b9;
+
+            sum = 0;
+
+            while (n-- > 0)
+            {
+                sum += delta;
+                x += ((y << 4) + TEAKEY[0]) ^ (y + sum) ^ ((y >> 5) + TEAKEY[1]);
+                y += ((x << 4) + TEAKEY[2]) ^ (x + sum) ^ ((x >> 5) + TEAKEY[3]);
+            }
+
+            v[0] = x;
+            v[1] = y;
+        }
         private void Convert8Bto2I(byte[] i8B, uint[] o2I)
         {
             o2I[0] = (uint)((i8B[0] << 24 & 0xFF000000) + (i8B[1] << 16 & 0x00FF0000) + (i8B[2] << 8 & 0x0000FF00) + (i8B[3] & 0x000000FF));
@@ -209,5 +232,6 @@ namespace TEACryptoServices
             o8Bytes[7] = (byte)((i2Ints[1]) & 0xFF);
         }
         private String m_description = "";
+        private bool m_encrypt = false;
     }
 }
