@@ -531,7 +531,7 @@ namespace com.quavanex.pprgenericws.pprreplica
 			/// </summary>
 			/// <param name="sdate">
 			/// The string of the value.</param>
-			public override object getObjectFromString(string sdate) 
+			[MethodImpl(MethodImplOptions.Synchronized)]			public override object getObjectFromString(string sdate) 
 			{
 				// Reads fixed positions of yyyy-MM-ddTHH:mm:ss.SSS, with 48 being the code of '0'.
 				// The separators are not checked. A string shorter than 23 characters throws. For

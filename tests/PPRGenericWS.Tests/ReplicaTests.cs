@@ -82,6 +82,29 @@ namespace PPRGenericWS.Tests
         }
 
         [Fact]
+        public void DatesParsedAndWrittenOnTwoThreadsComeOutRight()
+        {
+            com.quavanex.pprgenericws.pprreplica.AttributeType date = com.quavanex.pprgenericws.pprreplica.AttributeType.Date;
+            long parsed = ((java.util.Date)date.getObjectFromString("2004-03-07T09:05:01.042")).getTime();
+            java.util.Date due = new java.util.Date(1678786013000L);
+            string written = date.getStringFromObject(due);
+            System.Threading.Tasks.Task<int> parser = System.Threading.Tasks.Task.Run(() =>
+            {
+                int wrong = 0;
+                for (int i = 0; i < 200000; i++)
+                    if (((java.util.Date)date.getObjectFromString("2004-03-07T09:05:01.042")).getTime() != parsed)
+                        wrong++;
+                return wrong;
+            });
+            int wrongWritten = 0;
+            for (int i = 0; i < 200000; i++)
+                if (date.getStringFromObject(due) != written)
+                    wrongWritten++;
+            Assert.Equal(0, parser.Result);
+            Assert.Equal(0, wrongWritten);
+        }
+
+        [Fact]
         public void IndentedReplicaWithAComposedInstanceReadsBack()
         {
             Replica replica = new Replica("KIT");
