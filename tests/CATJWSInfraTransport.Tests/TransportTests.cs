@@ -124,6 +124,28 @@ namespace CATJWSInfraTransport.Tests
         }
 
         [Fact]
+        public void LocalServiceDirectoryQueryWithACriterionSkipsAServiceWithoutCategorizations()
+        {
+            com.quavanex.catjwsinfra.directory.impl.LocalServiceDirectory directory = new com.quavanex.catjwsinfra.directory.impl.LocalServiceDirectory();
+            ServiceInfo plain = new ServiceInfo();
+            plain.setServiceId("urn:com:quavanex:route:fw:PlainService");
+            CategorizationInfo criterion = new CategorizationInfo();
+            criterion.setName("site");
+            criterion.setValue("plant 7");
+            directory.unlock();
+            try
+            {
+                directory.addServices(new[] { plain });
+                Assert.Empty(directory.queryServices(new[] { criterion }));
+            }
+            finally
+            {
+                directory.removeServices(new[] { plain.getServiceId() });
+                directory.@lock();
+            }
+        }
+
+        [Fact]
         public void SoapServiceFaultReachesTheCallerWithItsCode()
         {
             CATServiceException e = Assert.Throws<CATServiceException>(() => Proxy(new IWsClientTransportDsSoapImpl()).greet("", -1));

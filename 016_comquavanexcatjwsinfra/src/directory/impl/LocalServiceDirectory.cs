@@ -92,7 +92,7 @@ namespace com.quavanex.catjwsinfra.directory.impl
 						// The value is reset for each criterion, so the service must match all of
 						// them, not just one.
 						serviceMatchsCriterias = false;
-						for (int j = 0; j < serviceCategorizations.Length; j++)
+						for (int j = 0; serviceCategorizations != null && j < serviceCategorizations.Length; j++)
 						{
 							if (serviceCategorizations[j].getName().Equals(categorizations[i].getName()) && serviceCategorizations[j].getValue().Equals(categorizations[i].getValue()))
 							{
