@@ -35,7 +35,8 @@ namespace com.quavanex.selveto.ipdutilities
 		public virtual System.String getBaseclassTypeName(com.quavanex.selveto.ipdif.IPDConnector connector, System.String typename)
 		{
 			com.quavanex.selveto.ipdif.IPDType type = getType(connector, typename);
-			return ((System.String)type.getProperty(17)).ToString();
+			// A type the server does not know has no base class, like a root type.
+			return type == null ? "" : ((System.String)type.getProperty(17)).ToString();
 		}
 
 		[JavaThrownExceptions("1;com/quavanex/selveto/pprwebbrowser/exception/PPRIPDException;")]
