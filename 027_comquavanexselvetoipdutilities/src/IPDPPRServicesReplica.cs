@@ -399,7 +399,7 @@ namespace com.quavanex.selveto.ipdutilities
 			ioContainer.createAttribute(typeName, "bitmap", com.quavanex.catjsystem.catjsyreplica.AttributeType.String);
 
 			java.util.Enumeration attrList = IPDPPRServicesUtil.getConfigManager().getAttributeList(ipdConnector, typeName);
-			while (attrList.hasMoreElements())
+			while (attrList != null && attrList.hasMoreElements())
 			{
 				com.quavanex.selveto.ipdif.IPDAttribute definition = (com.quavanex.selveto.ipdif.IPDAttribute) attrList.nextElement();
 				System.String attrName =(System.String) definition.getProperty(0);
