@@ -275,11 +275,8 @@ namespace com.quavanex.catjsystem.catjsyprofiler
 		{
 			CATXMLNode root = CATXMLNode.createNode(new java.io.InputStreamReader(iInput));
 			// A loaded tracker has no session, is inactive, and keeps only the class statistics;
-			// the call tree is not read back.
-			CATCallTracker newTracker = new CATCallTracker(null, 0);
-			// Overwritten after construction, so no call-tree table is allocated for the loaded
-			// mode.
-			newTracker._mode = java.lang.Integer.parseInt(root.getAttr("Mode", "0"));
+			// the call tree is not read back, so that of a calls-tracking mode starts empty.
+			CATCallTracker newTracker = new CATCallTracker(null, java.lang.Integer.parseInt(root.getAttr("Mode", "0")));
 			java.util.Enumeration children = root.getChildren();
 			for (; children.hasMoreElements(); )
 			{
