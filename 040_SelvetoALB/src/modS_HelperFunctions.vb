@@ -505,8 +505,7 @@ Module modS_HelperFunctions
 
         Dim res As String = ""
 
-        ' Without this guard, replacing a substring with itself would never terminate, because the
-        ' loop below searches again from the start and would keep finding the same text.
+        ' Replacing a substring with itself gives the string unchanged.
         If sSubString = sReplaceString Then
             res = sString
         Else
@@ -515,12 +514,14 @@ Module modS_HelperFunctions
                 res = sString
             ElseIf iPos > 0 Then
                 Dim new_sString As String = sString
+                Dim iStart As Integer = 1
 
-                ' Each pass searches from the first character of the already-rewritten string and
-                ' replaces the leftmost match. Example: "a-b-c" with "-" and "+" becomes "a+b-c"
-                ' and then "a+b+c".
-                While InStr(sString, sSubString) <> 0
-                    iPos = InStr(sString, sSubString)
+                ' Each pass searches the already-rewritten string from the first character behind the
+                ' last inserted replacement and replaces the leftmost match there, so a replacement
+                ' that holds the substring is not searched again. Example: "a-b-c" with "-" and "+"
+                ' becomes "a+b-c" and then "a+b+c".
+                While InStr(iStart, sString, sSubString) <> 0
+                    iPos = InStr(iStart, sString, sSubString)
                     Dim lStr As Integer = Len(sString)
                     Dim iSubStr As Integer = Len(sSubString)
 
@@ -528,6 +529,7 @@ Module modS_HelperFunctions
                     ' iSubStr 1, iPos 2, so Right(sString, 3 - 1 - 2 + 1) gives "b".
                     new_sString = Left(sString, (iPos - 1)) & sReplaceString & Right(sString, lStr - iSubStr - iPos + 1)
                     sString = new_sString
+                    iStart = iPos + Len(sReplaceString)
                 End While
                 res = sString
             End If
