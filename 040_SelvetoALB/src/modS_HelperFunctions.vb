@@ -341,7 +341,7 @@ Module modS_HelperFunctions
                 Case "System.Windows.Forms.TextBox"
 
                     bTypeIsRight = Len(sType) > 0 And sType <> TypeName(oCtrl)
-                    If bTypeIsRight Then Exit For
+                    If bTypeIsRight Then Continue For
 
                     If bLocked Then
                         CType(oCtrl, System.Windows.Forms.TextBox).ReadOnly = True
@@ -354,11 +354,11 @@ Module modS_HelperFunctions
 
                 Case "System.Windows.Forms.CheckBox"
                     bTypeIsRight = Len(sType) > 0 And sType <> sTypeName
-                    If bTypeIsRight Then Exit For
+                    If bTypeIsRight Then Continue For
                     oCtrl.Enabled = Not bLocked
                 Case "System.Windows.Forms.RadioButton"
                     bTypeIsRight = Len(sType) > 0 And sType <> sTypeName
-                    If bTypeIsRight Then Exit For
+                    If bTypeIsRight Then Continue For
                     oCtrl.Enabled = Not bLocked
                 Case Else
 
