@@ -18,7 +18,6 @@ Module modS_Language
         If frmControl.Controls.Count > 0 Then
             For Each ctrl In frmControl.Controls
                 GetControlsInFenster(ctrl, frmTooltip)
-                translateControlTexts(ctrl, frmTooltip)
             Next
         Else
             Exit Sub

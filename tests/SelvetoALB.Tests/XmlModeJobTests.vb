@@ -33,16 +33,28 @@ Partial Public Class XmlModeTests
         oTimer.Dispose()
     End Sub
 
-    ' Balancing > Base Data...: the dialog opens on the line's data, and a new takt time is taken over
+    ' Balancing > Base Data...: the dialog opens on the line's data, and a new takt time is taken over. User language
+    ' German, whose translation of "Layout", "Anordnung", is itself a text of the file: the frame reads "Anordnung"
     <Fact>
     Public Sub BaseDataDialogSetsTheTaktTime()
         Load()
         oCApp.frmmain.Show()
-        ClickWithDialog(Of dlgProjectSettings)(oCApp.frmmain.mnuBaseDataSet, Sub(d)
-                                                                                 d.nudCycleTime.Value = 45
-                                                                                 d.cmdStarten.PerformClick()
-                                                                             End Sub)
+        Dim colText As C_TranslatableTextColl = oCApp.colText
+        oCApp.colText = New C_TranslatableTextColl
+        oCApp.colText.Add("Layout", "Anordnung")
+        oCApp.colText.Add("Anordnung", "Reihenfolge")
+        Dim sFrame As String = ""
+        Try
+            ClickWithDialog(Of dlgProjectSettings)(oCApp.frmmain.mnuBaseDataSet, Sub(d)
+                                                                                     sFrame = d.Frame2.Text
+                                                                                     d.nudCycleTime.Value = 45
+                                                                                     d.cmdStarten.PerformClick()
+                                                                                 End Sub)
+        Finally
+            oCApp.colText = colText
+        End Try
         Assert.Equal(45.0, oCDAta.oCSettings.oBalancing.oTimePremises.dDefaultTaktTime)
+        Assert.Equal("Anordnung", sFrame)
     End Sub
 
     ' View > Bar Chart in a window too low for bars and table: Balancing > Base Data..., which redraws the whole chart,
