@@ -62,6 +62,8 @@ Friend Class dlgRenameWorkplace
                     Err.Raise(999, "CD_Workplace::IsOverclocked", TT("Preceding workplace was not found!"))
                 End If
             Loop
+            ' SaveData renames from this unlocked workplace on.
+            m_oDataObject = oWerkTeil
 
             ' wenn der Name einer Workarea geaendert wird, wird nur die Workarea des aktuellen Arbeitsteils
             ' umbenannt - kein Kaskadieren!!! *-*
@@ -133,9 +135,8 @@ Friend Class dlgRenameWorkplace
     End Function
 
     ''' <summary>
-    ''' Starts from the object passed to LoadData itself, not the unlocked predecessor whose name
-    ''' LoadData showed. Names are compared exactly, and only when identical work areas are
-    ''' required.
+    ''' Starts from the unlocked workplace whose name LoadData showed. Names are compared exactly,
+    ''' and only when identical work areas are required.
     ''' </summary>
     Private Function SaveData_Workplace() As enumReturnValue
 

@@ -215,6 +215,39 @@ Partial Public Class XmlModeTests
         Assert.Equal(enumReturnValue.RV_TRUE, eResult)
     End Sub
 
+    ' Station 1 Right runs P2 past the takt time and locks Station 2 Right for its multi-cycle: Rename Workplace on the
+    ' locked workplace shows the name of Station 1 Right, and OK with a new name renames both workplaces of the
+    ' multi-cycle
+    <Fact>
+    Public Sub RenameOnALockedWorkplaceRenamesItsMultiCycle()
+        Load()
+        Process("P1").dMaxTime = 35
+        Process("P2").dMaxTime = 28
+        MoveProcess("P1", Workplace(1, 1))
+        MoveProcess("P2", Workplace(1, 2))
+        oCApp.frmmain.Show()
+        ' the rename sorts the stations' workplaces by name
+        Dim oHead As CD_Workplace = Workplace(1, 2)
+        Dim oLocked As CD_Workplace = Workplace(2, 2)
+        Dim sHead As String = oHead.oWorkArea.GetName(False)
+        Dim sShown As String = Nothing
+        Dim oTimer As New Timer With {.Interval = 100}
+        AddHandler oTimer.Tick, Sub()
+                                    Dim oDlg As dlgRenameWorkplace = Application.OpenForms.OfType(Of dlgRenameWorkplace)().FirstOrDefault(Function(f) f.Visible)
+                                    If oDlg Is Nothing Then Return
+                                    sShown = oDlg.txtName.Text
+                                    oDlg.txtName.Text = "Assembly"
+                                    oDlg.cmdOk.PerformClick()
+                                End Sub
+        oTimer.Start()
+        Dim eResult As enumReturnValue = oLocked.ShowRenameWorkplaceDialog()
+        oTimer.Dispose()
+        Assert.Equal(enumReturnValue.RV_TRUE, eResult)
+        Assert.Equal(sHead, sShown)
+        Assert.Equal("Assembly", oHead.oWorkArea.GetName(False))
+        Assert.Equal("Assembly", oLocked.oWorkArea.GetName(False))
+    End Sub
+
 End Class
 
 Partial Public Class StartTests
