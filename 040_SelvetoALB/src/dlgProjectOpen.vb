@@ -144,10 +144,8 @@ Friend Class dlgProjectOpen
 		If Me.lvListView.SelectedItems.Count = 0 Then
 			Me.Tag = ""
 		Else
-			' Tag gets the item text minus its first two characters, as an Integer: "AB17" yields
-			' 17. The name must be at least two characters long and numeric after them, or CInt
-			' throws.
-			Me.Tag = CInt(VB.Right(Me.lvListView.SelectedItems(0).Text, Len(Me.lvListView.SelectedItems(0).Text) - 2))
+			' Tag gets the line's OID from the second column.
+			Me.Tag = Me.lvListView.SelectedItems(0).SubItems(1).Text
 			Me.Hide()
 		End If
 	End Sub

@@ -248,6 +248,20 @@ Partial Public Class XmlModeTests
         Assert.Equal("Assembly", oLocked.oWorkArea.GetName(False))
     End Sub
 
+    ' Open line: a click on the listed line and OK hand back the line's OID
+    <Fact>
+    Public Sub OpenLineDialogGivesTheOidOfTheClickedLine()
+        Load()
+        oCApp.frmmain.Show()
+        Dim oDlg As New dlgProjectOpen
+        oDlg.InitDialog(enumDlgProjectOpenAction.DLG_PO_OPEN)
+        oDlg.Show()
+        oDlg.lvListView.Items(0).Selected = True
+        oDlg.cmdClose.PerformClick()
+        Assert.Equal("LineID", oDlg.Tag)
+        oDlg.Dispose()
+    End Sub
+
 End Class
 
 Partial Public Class StartTests
