@@ -236,7 +236,7 @@ Friend Class dlgProjectOpen
 	
 	Private Sub lvListView_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lvListView.SelectedIndexChanged
 		Select Case m_eDlgType
-			Case enumDlgProjectOpenAction.DLG_PO_OPEN, enumDlgProjectOpenAction.DLG_PO_DELETE
+			Case enumDlgProjectOpenAction.DLG_PO_SELECT, enumDlgProjectOpenAction.DLG_PO_OPEN, enumDlgProjectOpenAction.DLG_PO_DELETE
 				cmdClose.Enabled = True
 			Case enumDlgProjectOpenAction.DLG_PO_SAVEAS
 				cmdClose.Enabled = True

@@ -262,6 +262,20 @@ Partial Public Class XmlModeTests
         oDlg.Dispose()
     End Sub
 
+    ' Select line, with no line preselected: a click on the listed line enables OK
+    <Fact>
+    Public Sub SelectLineDialogEnablesOkForTheClickedLine()
+        Load()
+        oCApp.frmmain.Show()
+        Dim oDlg As New dlgProjectOpen
+        oDlg.InitDialog(enumDlgProjectOpenAction.DLG_PO_SELECT)
+        oDlg.Show()
+        Assert.False(oDlg.cmdClose.Enabled)
+        oDlg.lvListView.Items(0).Selected = True
+        Assert.True(oDlg.cmdClose.Enabled)
+        oDlg.Dispose()
+    End Sub
+
 End Class
 
 Partial Public Class StartTests
