@@ -2189,8 +2189,12 @@ CreateContainer_LoadLogisticAttributes_Error:
                 End If
 
                 ' The container is consumed by its colour key. If no container has this key,
-                ' Remove raises an error, and the function ends through L_End with False.
-                collBDOContainers.Remove(oCDMaterial.oMaterialRelation.sColourCode)
+                ' the first container is consumed, the one GetContainer took.
+                If collBDOContainers.Contains(oCDMaterial.oMaterialRelation.sColourCode) Then
+                    collBDOContainers.Remove(oCDMaterial.oMaterialRelation.sColourCode)
+                Else
+                    collBDOContainers.Remove(1)
+                End If
 
                 oCDMaterial.oMaterialRelation.collAllMatRelsForMaterial = collAddMatRels
                 collAddMatRels.Add(oCDMaterial.oMaterialRelation)

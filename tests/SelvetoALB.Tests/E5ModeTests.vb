@@ -68,14 +68,16 @@ Public Class E5ModeTests
         Return CType(GetType(CE5_Client).GetField("m_oLoad", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(oCDataMan.oCE5_Client), CE5_Load)
     End Function
 
-    ' C_App.InitApp: the steps before the licence checkout, then those after a successful one
-    Private Shared Sub StartBehindLicence()
+    ' C_App.InitApp: the steps before the licence checkout, then those after a successful one; oBeforeLoad runs once
+    ' the client has its features, before the balancing is loaded
+    Private Shared Sub StartBehindLicence(Optional ByVal oBeforeLoad As Action = Nothing)
         CallAppMethod("InitLanguage")
         CallAppMethod("InitGlobalVars")
         CallAppMethod("AnalyseCmdParameter")
         oCApp.frmmain.Show()
         oCApp.frmmain.WindowState = FormWindowState.Maximized
         oCDataMan.Init(enumBDSSource.BDS_E5Client)
+        If oBeforeLoad IsNot Nothing Then oBeforeLoad()
         oCV_ProcGraph.Init(oGlobalSettings.lNodeHeightProcessGraph, oGlobalSettings.lNodeWidthProcessGraph, oGlobalSettings.bShowAVONummer, oGlobalSettings.bShowAVOName)
         Assert.True(oCDataMan.oCE5_Client.LoadProjectData(True))
         Assert.True(CBool(CallAppMethod("InitWorkplaceConfiguration")))

@@ -335,6 +335,23 @@ Partial Public Class E5ModeTests
                                End Sub)
     End Sub
 
+    ' Material planning without logistic data, P1's material relation of SF-100 saved with the colour code RED: the
+    ' start loads P1's bin SF-100 and its second part BR-300 in the shelf, with no error reported
+    Private Shared Sub ColourCodeWithoutLogistics()
+        StartBehindLicence(Sub() CType(GetType(C_Feature).GetField("m_FeatureList", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(oFeature), C_FeatureColl).m_Col.Remove(enumFeature.F_MATERIAL_PLANING_LOGISTIK.ToString()))
+        Assert.Equal({"SF-100", "BR-300"}, oCDAta.colProductVariant(1).GetProcessFromRealOID("$id$(0-70#0, 5)").oContainerBunch.collMaterialRelation.Cast(Of CD_MaterialRelation)().Select(Function(r) r.oMaterial.sNumber))
+        Assert.Equal({"SF-100", "Shelf S1"}, Bins())
+        Assert.DoesNotContain(colMessages, Function(s) s.Contains("LoadMaterial"))
+    End Sub
+
+    <Fact>
+    Public Sub SavedColourCodeWithoutLogisticDataLoadsAllPartsOfTheProcess()
+        Run("ColourCodeWithoutLogistics", Sub(oDb)
+                                              Dim oNote As XElement = oDb.Elements("object").Single(Function(o) o.@id = "$id$(154)").Elements("attribute").Single(Function(a) a.@name = "note")
+                                              oNote.Value = oNote.Value.Replace("|-|", "|RED|")
+                                          End Sub)
+    End Sub
+
     ' P2, not yet balanced, moved onto workplace 2 of station 1: its bin RF-200 comes to the station (outside corner of
     ' the material area, with free placement of part bins), and Re-Arrange Material Area > Left Side places it
     Private Shared Sub BinOfAMovedProcess()
