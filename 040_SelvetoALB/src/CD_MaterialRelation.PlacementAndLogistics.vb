@@ -348,13 +348,15 @@ Partial Friend Class CD_MaterialRelation
             End If
             bPutIntoShelf = enumShelfReturnValue.SRV_OK
         Else
-            ' On failure, the shelf flags and fixed position are reset even in calc-only mode, and
+            ' On failure outside calc-only mode, the shelf flags and fixed position are reset, and
             ' the area is resized except on the fixed-area tab.
             bPutIntoShelf = eResult
-            bIsInShelf = False
-            bFixPos = False
-            If eSelectedTab <> enumMaterialPlaningTab.MPTAB_FIXEDAREA Then
-                RecalcMaterialAreaSize()
+            If Not bCalcOnly Then
+                bIsInShelf = False
+                bFixPos = False
+                If eSelectedTab <> enumMaterialPlaningTab.MPTAB_FIXEDAREA Then
+                    RecalcMaterialAreaSize()
+                End If
             End If
         End If
     End Function

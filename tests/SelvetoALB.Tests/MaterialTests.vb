@@ -431,15 +431,15 @@ Partial Public Class E5ModeTests
         Run("EmptiedShelfIsRemoved")
     End Sub
 
-    ' The sample with a shelf library (the template of the project's master plan type set holds it): one rack of 3
-    ' levels; P1's bin BR-300 fits shelves of 2 and 3 levels
+    ' The sample with a shelf library (the template of the project's master plan type set holds it): a rack of 3
+    ' levels and one of 4; P1's bin BR-300 fits shelves of 2 and 3 levels
     Private Shared Sub AddShelfLibrary(ByVal oDb As XElement)
         oDb.Elements("object").Single(Function(o) o.@id = "$id$(4)").Add(<attribute name="ergoplantypeset_master" type="object">$id$(196)</attribute>, <list name="ergoplantype"><child id="$id$(197)"/></list>)
         oDb.Elements("object").Single(Function(o) o.@id = "$id$(193)").Add(<attribute name="alb_shelfplanningattributes" type="string">6</attribute>, <attribute name="numberoflevels" type="int">2</attribute>)
         oDb.Add(<object id="$id$(196)" table="ergoplantypeset"><list name="template"><child id="$id$(198)"/></list></object>,
                 <object id="$id$(197)" table="ergoplantype"><attribute name="name" type="string">Shelf Library</attribute></object>,
                 <object id="$id$(198)" table="ergocompplantdefault"><attribute name="name" type="string">Shelves</attribute><list name="Shelf Library"><child id="$id$(199)"/></list></object>,
-                <object id="$id$(199)" table="ergocompplantdefault"><list name="nodes"><child id="$id$(200)"/></list></object>,
+                <object id="$id$(199)" table="ergocompplantdefault"><list name="nodes"><child id="$id$(200)"/><child id="$id$(201)"/></list></object>,
                 <object id="$id$(200)" table="ergocompplantdefault">
                     <attribute name="name" type="string">Rack 3L</attribute>
                     <attribute name="numberoflevels" type="int">3</attribute>
@@ -448,16 +448,31 @@ Partial Public Class E5ModeTests
                     <attribute name="height" type="double">1800</attribute>
                     <attribute name="innerlength" type="double">1900</attribute>
                     <attribute name="floorheight" type="double">300</attribute>
+                </object>,
+                <object id="$id$(201)" table="ergocompplantdefault">
+                    <attribute name="name" type="string">Rack 4L</attribute>
+                    <attribute name="numberoflevels" type="int">4</attribute>
+                    <attribute name="length" type="double">2000</attribute>
+                    <attribute name="width" type="double">800</attribute>
+                    <attribute name="height" type="double">2400</attribute>
+                    <attribute name="innerlength" type="double">1900</attribute>
+                    <attribute name="floorheight" type="double">300</attribute>
                 </object>)
-        oDb.@nextid = "201"
+        oDb.@nextid = "202"
     End Sub
 
-    ' Shelf pop-up > Replace with other shelf, Cancel: dlgChangeShelf closes with no choice made and the shelf stays;
-    ' replaced once more, the rack chosen with OK takes its place
+    ' Shelf pop-up > Replace with other shelf: while dlgChangeShelf shows, BR-300 is still in the shelf (its trial fit
+    ' in the rack of 4 levels changes nothing); Cancel closes it with no choice made and the shelf stays; replaced once
+    ' more, the rack chosen with OK takes its place
     Private Shared Sub ReplaceShelfAfterCancel()
         StartBehindLicence()
-        OnDialog("dlgChangeShelf", Sub(oDlg) CType(oDlg.Controls.Find("btnCancel", True)(0), Button).PerformClick())
+        Dim bInShelf As Boolean
+        OnDialog("dlgChangeShelf", Sub(oDlg)
+                                       bInShelf = CType(oCDAta.GetObjFromOID("$id$(192)"), CD_MaterialRelation).bIsInShelf
+                                       CType(oDlg.Controls.Find("btnCancel", True)(0), Button).PerformClick()
+                                   End Sub)
         RightClick("fatherMatRelOf$id$(180)", "mnuPopupMatReplaceShelfDlg")
+        Assert.True(bInShelf)
         Assert.Equal({"SF-100", "Shelf S1"}, Bins())
         OnDialog("dlgChangeShelf", Sub(oDlg)
                                         CType(oDlg.Controls.Find("lvShelves", True)(0), ListView).Items(0).Selected = True
