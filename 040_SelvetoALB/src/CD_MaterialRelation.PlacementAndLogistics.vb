@@ -376,7 +376,7 @@ Partial Friend Class CD_MaterialRelation
         End If
 
         ' Objekt im Regal mit den entsprechenden Platzhaltern einfuegen
-        eResult = oNewShelf.AddAtLevel(Me, lShelfLevel)
+        eResult = oNewShelf.AddAtLevel(Me, lShelfLevel, bCalcOnly)
         If eResult = enumShelfReturnValue.SRV_OK Then
             If Not bCalcOnly Then
                 oShelf = oNewShelf
@@ -385,10 +385,12 @@ Partial Friend Class CD_MaterialRelation
             bPutIntoReplacedShelf = enumShelfReturnValue.SRV_OK
         Else
             bPutIntoReplacedShelf = eResult
-            bIsInShelf = False
-            bFixPos = False
-            If eSelectedTab <> enumMaterialPlaningTab.MPTAB_FIXEDAREA Then
-                RecalcMaterialAreaSize()
+            If Not bCalcOnly Then
+                bIsInShelf = False
+                bFixPos = False
+                If eSelectedTab <> enumMaterialPlaningTab.MPTAB_FIXEDAREA Then
+                    RecalcMaterialAreaSize()
+                End If
             End If
         End If
     End Function

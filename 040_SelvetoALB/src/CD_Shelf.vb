@@ -282,7 +282,7 @@ Friend Class CD_Shelf
 
     End Function
 
-    Public Function AddAtLevel(ByRef oMAtRel As CD_MaterialRelation, ByVal lShelfLevel As Integer) As enumShelfReturnValue
+    Public Function AddAtLevel(ByRef oMAtRel As CD_MaterialRelation, ByVal lShelfLevel As Integer, Optional ByRef bCalcOnly As Boolean = False) As enumShelfReturnValue
         Dim lLenght As Integer
         AddAtLevel = enumShelfReturnValue.SRV_ERROR
         If m_collShelfLevels.IsItem(lShelfLevel) Then
@@ -290,8 +290,8 @@ Friend Class CD_Shelf
             ' dFilledLenghtforlevels returns the free length as a String; it is truncated into an
             ' Integer here. SRV_ERROR remains the result when the level does not exist.
             If oMAtRel.GetTotalLength <= lLenght Then
-                ' AddNew stores the bin on oMAtRel.lShelfLevel.
-                AddAtLevel = AddNew(oMAtRel, False, False, False)
+                ' Outside calc-only mode, AddNew stores the bin on oMAtRel.lShelfLevel.
+                AddAtLevel = AddNew(oMAtRel, bCalcOnly, False, False)
 
             Else
                 Return enumShelfReturnValue.SRV_DOESNTFIT
