@@ -296,6 +296,12 @@ Partial Public Class E5ModeTests
         Assert.Equal({"SF-100", "Shelf S1"}, Bins())
     End Sub
 
+    ' Replaces sOld by sNew in the note attribute (the stored settings) of the database object sId
+    Private Shared Sub ReplaceInNote(ByVal oDb As XElement, ByVal sId As String, ByVal sOld As String, ByVal sNew As String)
+        Dim oNote As XElement = oDb.Elements("object").Single(Function(o) o.@id = sId).Elements("attribute").Single(Function(a) a.@name = "note")
+        oNote.Value = oNote.Value.Replace(sOld, sNew)
+    End Sub
+
     <Fact>
     Public Sub MergePartbinsMergesTheBinsOfOnePartInAStation()
         ' P4 (the part of P1) runs on workplace 2 of station 1 as well; duplicated bins allowed (note item 3)
@@ -308,8 +314,7 @@ Partial Public Class E5ModeTests
                                  Next
                                  oP4.Elements("attribute").Single(Function(a) a.@name = "nameshort").Value = "0|30"
                                  oDb.Add(oP4)
-                                 Dim oNote As XElement = oDb.Elements("object").Single(Function(o) o.@id = "$id$(20)").Elements("attribute").Single(Function(a) a.@name = "note")
-                                 oNote.Value = oNote.Value.Replace("0|286|3|", "0|286|0|")
+                                 ReplaceInNote(oDb, "$id$(20)", "0|286|3|", "0|286|0|")
                                  oDb.Elements("object").Single(Function(o) o.@id = "$id$(0-73#0, 5)").Add(<list name="proc_runningon_plant"><child id="$id$(176)"/></list>)
                                  oDb.Elements("object").Single(Function(o) o.@id = "$id$(47)").Add(<list name="proc_runningon_plant_reverse"><child id="$id$(176)"/></list>)
                              End Sub)
@@ -330,8 +335,7 @@ Partial Public Class E5ModeTests
     <Fact>
     Public Sub SamePartsModeLetsTheSecondRelationOfAPartFollowTheFirst()
         Run("SamePartsMaster", Sub(oDb)
-                                   Dim oNote As XElement = oDb.Elements("object").Single(Function(o) o.@id = "$id$(20)").Elements("attribute").Single(Function(a) a.@name = "note")
-                                   oNote.Value = oNote.Value.Replace("0|286|3|", "0|286|2|")
+                                   ReplaceInNote(oDb, "$id$(20)", "0|286|3|", "0|286|2|")
                                End Sub)
     End Sub
 
@@ -347,8 +351,7 @@ Partial Public Class E5ModeTests
     <Fact>
     Public Sub SavedColourCodeWithoutLogisticDataLoadsAllPartsOfTheProcess()
         Run("ColourCodeWithoutLogistics", Sub(oDb)
-                                              Dim oNote As XElement = oDb.Elements("object").Single(Function(o) o.@id = "$id$(154)").Elements("attribute").Single(Function(a) a.@name = "note")
-                                              oNote.Value = oNote.Value.Replace("|-|", "|RED|")
+                                              ReplaceInNote(oDb, "$id$(154)", "|-|", "|RED|")
                                           End Sub)
     End Sub
 
