@@ -135,12 +135,12 @@ Module modR_XlsStationAllocation
 		sFilename = Environ("temp") & "\" & modS_Language.TT("Station Assignment") & "_" & VB6.Format(Now, "DD.MM.YYYY") & ".xls"
 		
 		On Error Resume Next
-		' bFileExists ignores its argument and checks this same dated path. Delete and save run
-		' under Resume Next, so a failed save does not stop the routine.
+		' bFileExists ignores its argument and checks this same dated path. The delete runs under
+		' Resume Next; a failed save goes to the error handler, which reports it and quits Excel.
 		If bFileExists("") Then Kill(sFilename)
-		oExcelApp.ActiveWorkbook.SaveAs(sFilename)
 		Err.Clear()
 		On Error GoTo ErrHandler
+		oExcelApp.ActiveWorkbook.SaveAs(sFilename)
 		
 		' If Excel was already running, this instance stays open and visible. Otherwise the
 		' instance is quit after saving, the COM references are released, and StartExcel opens the

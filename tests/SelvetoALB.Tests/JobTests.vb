@@ -105,6 +105,26 @@ Partial Public Class XmlModeTests
         Assert.DoesNotContain("Process 1", colNames)
     End Sub
 
+    ' Tools > Excel Evaluation > Station Assignment where the file cannot be saved (the temp folder is missing): the
+    ' failed save is reported
+    <Fact>
+    Public Sub StationAssignmentExportReportsAFailedSave()
+        Load()
+        Environment.SetEnvironmentVariable("temp", Path.Combine(Path.GetTempPath(), "albxls_" & Guid.NewGuid().ToString("N")))
+        Dim colMessages As New List(Of String)
+        Dim oTimer As New Timer With {.Interval = 100}
+        AddHandler oTimer.Tick, Sub()
+                                    Dim oBox As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.GetType().Name = "MessageBoxForm")
+                                    If oBox Is Nothing Then Return
+                                    colMessages.Add(CStr(oBox.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(oBox)))
+                                    oBox.AcceptButton.PerformClick()
+                                End Sub
+        oTimer.Start()
+        pShowStationAllocation()
+        oTimer.Dispose()
+        Assert.Contains(colMessages, Function(s) s.Contains("pShowStationAllocation"))
+    End Sub
+
     ' 2D process popup / Delete key "Unbalance"
     <Fact>
     Public Sub UnbalancedProcessLeavesItsWorkplace()
