@@ -73,6 +73,25 @@ namespace PPRGenericWS.Tests
         }
 
         [Fact]
+        public void BindingTModelInfosKeepTheBindingKeyApartFromItsPortType()
+        {
+            string registry;
+            CATSession session = NewRegistry(out registry);
+            string itf = "urn:com:quavanex:PPRGenericWS:PPRGenericWSItf:IPPRGenericServices";
+            Connection publisher = new Connection(session);
+            publisher.getPublishProxy().publishAll(false);
+            InterfacePublish.publishPortTypeTModel(publisher, false, "IPPRGenericServices", itf, "http://localhost:8080/ws/IPPRGenericServices.wsdl");
+            InterfacePublish.publishBindingTModel(publisher, false, "IPPRGenericServices", itf, "http://localhost:8080/ws/IPPRGenericServices.wsdl");
+
+            Inquiry reader = new Connection(session).getInquiryProxy();
+            java.util.Vector infos = reader.getBindingTModelInfos();
+            Assert.Equal(1, infos.size());
+            com.quavanex.catjwsinfra.uddi.model.BindingTModelInfo info = (com.quavanex.catjwsinfra.uddi.model.BindingTModelInfo)infos.elementAt(0);
+            Assert.Equal(reader.getBindingTModelKey(Utils.getBindingLocalName("IPPRGenericServices")), info.getTModelKey());
+            Assert.Equal(reader.getPortTypeTModelKey("IPPRGenericServices"), info.getPortTypeTModelKey());
+        }
+
+        [Fact]
         public void ConnectionWithGivenCredentialsPublishes()
         {
             string registry;

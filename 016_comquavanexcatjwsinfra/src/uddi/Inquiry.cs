@@ -264,13 +264,12 @@ public sealed class Inquiry {
             java.util.Vector categories = tModel.getCategoryBag();
             for (int j=0; j<categories.size(); j++) {
                 com.quavanex.uddiitf.IKeyedReference keyedReference = (com.quavanex.uddiitf.IKeyedReference)categories.elementAt(j);
-                // "XML namespace" gives the target namespace. "WSDL portType reference" writes its
-                // value through setTModelKey, replacing the key set above whenever that entry is
-                // present.
+                // "XML namespace" gives the target namespace, "WSDL portType reference" the key of
+                // the portType the binding refers to.
                 if ( "XML namespace".Equals(keyedReference.getKeyName()) )
                     tModelInfo.setWsdlItfTargetNamespace(keyedReference.getKeyValue());
                 else if ( "WSDL portType reference".Equals(keyedReference.getKeyName()) )
-                    tModelInfo.setTModelKey(keyedReference.getKeyValue());
+                    tModelInfo.setPortTypeTModelKey(keyedReference.getKeyValue());
             }
             tModelInfos.addElement(tModelInfo);
         }

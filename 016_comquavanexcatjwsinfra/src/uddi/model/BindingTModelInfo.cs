@@ -18,6 +18,7 @@ namespace com.quavanex.catjwsinfra.uddi.model
 		private System.String _tModelName;
 		private System.String _wsdlItfOverviewUrl;
 		private System.String _wsdlItfTargetNamespace;
+		private System.String _portTypeTModelKey;
 		
 		/// <summary> Set the Binding tModel key</summary>
 		public void  setTModelKey(System.String tModelKey)
@@ -62,6 +63,17 @@ namespace com.quavanex.catjwsinfra.uddi.model
 		public System.String getWsdlItfOverviewUrl()
 		{
 			return _wsdlItfOverviewUrl;
+		}
+		
+		/// <summary> Set the key of the Port Type tModel the binding refers to</summary>
+		public void  setPortTypeTModelKey(System.String tModelKey)
+		{
+			_portTypeTModelKey = tModelKey;
+		}
+		/// <summary> Get the key of the Port Type tModel the binding refers to</summary>
+		public System.String getPortTypeTModelKey()
+		{
+			return _portTypeTModelKey;
 		}
 		
 	}
