@@ -92,6 +92,22 @@ namespace PPRGenericWS.Tests
         }
 
         [Fact]
+        public void BindingTModelInfoOfAPortTypeGivesTheBindingKey()
+        {
+            string registry;
+            CATSession session = NewRegistry(out registry);
+            string itf = "urn:com:quavanex:PPRGenericWS:PPRGenericWSItf:IPPRGenericServices";
+            Connection publisher = new Connection(session);
+            publisher.getPublishProxy().publishAll(false);
+            InterfacePublish.publishPortTypeTModel(publisher, false, "IPPRGenericServices", itf, "http://localhost:8080/ws/IPPRGenericServices.wsdl");
+            InterfacePublish.publishBindingTModel(publisher, false, "IPPRGenericServices", itf, "http://localhost:8080/ws/IPPRGenericServices.wsdl");
+
+            Inquiry reader = new Connection(session).getInquiryProxy();
+            com.quavanex.catjwsinfra.uddi.model.BindingTModelInfo info = reader.getBindingTModelInfo(reader.getPortTypeTModelKey("IPPRGenericServices"));
+            Assert.Equal(reader.getBindingTModelKey(Utils.getBindingLocalName("IPPRGenericServices")), info.getTModelKey());
+        }
+
+        [Fact]
         public void ConnectionWithGivenCredentialsPublishes()
         {
             string registry;

@@ -305,12 +305,11 @@ public sealed class Inquiry {
             java.util.Vector categories = tModel.getCategoryBag();
             for (int j=0; j<categories.size(); j++) {
                 com.quavanex.uddiitf.IKeyedReference keyedReference = (com.quavanex.uddiitf.IKeyedReference)categories.elementAt(j);
-                // Same category mapping as getBindingTModelInfos. A portType reference entry
-                // replaces the tModel key already set.
+                // Same category mapping as getBindingTModelInfos.
                 if ( "XML namespace".Equals(keyedReference.getKeyName()) )
                     tModelInfo.setWsdlItfTargetNamespace(keyedReference.getKeyValue());
                 else if ( "WSDL portType reference".Equals(keyedReference.getKeyName()) )
-                    tModelInfo.setTModelKey(keyedReference.getKeyValue());
+                    tModelInfo.setPortTypeTModelKey(keyedReference.getKeyValue());
             }
         }
 
