@@ -4,6 +4,7 @@ using Xunit;
 namespace CATJWSInfraTransport.Tests
 {
     /// <summary>The dispatcher between the services and a C++ host: the host's environment, its listener and the server manager simulator.</summary>
+    [Collection("Current environment")]
     public class CppDispatcherTests
     {
         [Fact]
@@ -48,6 +49,56 @@ namespace CATJWSInfraTransport.Tests
             {
                 java.lang.System.getProperties().remove("CATJWS_SIMULATION_SERVER");
             }
+        }
+
+        [Fact]
+        public void ConfiguredPoolSignsInAtTheHostOfTheKeysApplicationWithItsUser()
+        {
+            System.Net.Sockets.TcpListener[] managers = new System.Net.Sockets.TcpListener[2];
+            string[] requests = new string[2];
+            System.Text.StringBuilder pool = new System.Text.StringBuilder("<ServerPool poolSize=\"1\">");
+            for (int i = 0; i < 2; i++)
+            {
+                int n = i;
+                managers[n] = new System.Net.Sockets.TcpListener(System.Net.IPAddress.Loopback, 0);
+                managers[n].Start();
+                managers[n].AcceptTcpClientAsync().ContinueWith(t =>
+                {
+                    using (System.Net.Sockets.TcpClient client = t.Result)
+                    {
+                        System.IO.StreamReader request = new System.IO.StreamReader(client.GetStream());
+                        requests[n] = request.ReadLine();
+                        while (request.ReadLine().Length > 0) { }
+                        byte[] reply = System.Text.Encoding.ASCII.GetBytes("HTTP/1.1 200 OK\r\nContent-Length: 27\r\n\r\n<HTML>clientId=00042</HTML>");
+                        client.GetStream().Write(reply, 0, reply.Length);
+                    }
+                });
+                string app = n == 0 ? "AppA" : "AppB";
+                pool.Append("<host name=\"127.0.0.1\" port=\"" + ((System.Net.IPEndPoint)managers[n].LocalEndpoint).Port + "\" application=\"" + app
+                    + "\" instance=\"i1\" shell=\"" + app + "Server\" user=\"user" + app + "\" password=\"pwd" + app + "\"/>");
+            }
+            string dir = System.IO.Path.Combine(System.IO.Path.GetTempPath(), System.IO.Path.GetRandomFileName());
+            System.IO.Directory.CreateDirectory(System.IO.Path.Combine(dir, "resources", "server"));
+            System.IO.File.WriteAllText(System.IO.Path.Combine(dir, "resources", "server", "ServerPool.xml"), pool.Append("</ServerPool>").ToString());
+            com.quavanex.catjsystem.catjsyenv.CATEnvironment previous = com.quavanex.catjwsinfra.CATServiceUtilities.getInstance().getCurrentEnvironment();
+            com.quavanex.catjsystem.catjsyenv.CATEnvironment env = new com.quavanex.catjsystem.catjsyenv.CATEnvironment(null);
+            env.setValue("CATInstallPath", dir);
+            com.quavanex.catjwsinfra.CATServiceUtilities.getInstance().setCurrentEnvironment(env);
+            RemoteConnectionManager manager;
+            try
+            {
+                manager = RemoteConnectionManager.getInstance();
+            }
+            finally
+            {
+                com.quavanex.catjwsinfra.CATServiceUtilities.getInstance().setCurrentEnvironment(previous);
+            }
+
+            RemoteConnection connection = (RemoteConnection)new RemoteConnectionManager.Factory(manager).createRemoteConnection(new SSOKey("AppA", "", "userAppB", "pwdAppB", null, null));
+            Assert.Equal(((System.Net.IPEndPoint)managers[0].LocalEndpoint).Port, connection.getMappedHost().getHostPort());
+            Assert.StartsWith("GET /Authenticate?user=userAppA&pwd=pwdAppA", requests[0]);
+            foreach (System.Net.Sockets.TcpListener m in managers)
+                m.Stop();
         }
 
         [Fact]

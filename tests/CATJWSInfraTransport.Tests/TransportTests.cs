@@ -29,6 +29,7 @@ namespace CATJWSInfraTransport.Tests
         public string[] split(string text) { return text.Split(','); }
     }
 
+    [Collection("Current environment")]
     public class TransportTests
     {
         private static readonly string Url = Host();

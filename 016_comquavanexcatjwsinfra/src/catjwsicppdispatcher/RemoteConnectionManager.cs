@@ -39,9 +39,11 @@ public class RemoteConnectionManager
             while (hosts.hasMoreElements())
             {
                 RemoteHost host = (RemoteHost)hosts.nextElement();
-                // Hosts are filtered by application and instance only when _user is null; once
-                // _user is set, every host qualifies.
-                if (_outer._user == null && (!(host.getApplication().Equals(key.getApplication())) || !(host.getApplicationInstance().Equals(key.getInstance()))))
+                // A host that names an application serves only that application. The instance is
+                // compared only when _user is null: keys built from the fixed credentials carry
+                // none, and the simulation's host names no application.
+                if (_outer._user == null && (!(host.getApplication().Equals(key.getApplication())) || !(host.getApplicationInstance().Equals(key.getInstance())))
+                    || host.getApplication() != null && !(host.getApplication().Equals(key.getApplication())))
                 {
                     continue;
                 }
@@ -51,10 +53,14 @@ public class RemoteConnectionManager
             IRemoteConnection connection = null;
             if (remoteHost != null)
             {
-                // The key's credentials are written onto the shared host object, so every later
-                // connection to this host sees whichever key last passed through here.
-                remoteHost.setUser(key.getUser());
-                remoteHost.setPassword(key.getPassword());
+                // The key's SSO credentials are written onto the shared host object, so every later
+                // connection to this host sees whichever key last passed through here. With fixed
+                // credentials the host keeps its own configured user and password.
+                if (_outer._user == null)
+                {
+                    remoteHost.setUser(key.getUser());
+                    remoteHost.setPassword(key.getPassword());
+                }
                 connection = new RemoteConnection();
                 if (!(connection.mapHost(remoteHost)))
                 {
@@ -263,7 +269,8 @@ public class RemoteConnectionManager
                     _pool.init(new RemoteConnectionManager.Factory(this), _servers.getPoolSize());
                 }
                 // Each host registers its application's timeout and attempt count. _user and
-                // _password end up holding the values from the last host.
+                // _password end up holding the values from the last host; they make the keys'
+                // fixed credentials, while each host signs in with its own.
                 java.util.Enumeration hs = _servers.getChildren();
                 while (hs.hasMoreElements())
                 {
