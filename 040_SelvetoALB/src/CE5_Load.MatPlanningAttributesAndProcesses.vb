@@ -316,12 +316,12 @@ Partial Friend Class CE5_Load
         If oGlobalSettings.bLockProcesses Then
             lLockState = 105
             If Not m_oParent.LockObject(bdoProcess, EPIPDCLIENTLib.EPLockMode.EPLock, True) Then
-                GoTo ErrorHandler
+                Return False
             End If
         Else
             lLockState = 110
             If Not m_oParent.LockObject(bdoProcess, EPIPDCLIENTLib.EPLockMode.EPConsult, True) Then
-                GoTo ErrorHandler
+                Return False
             End If
         End If
 

@@ -204,6 +204,17 @@ Public Class E5ModeTests
         Run("LockedPlanLoad", Sub(oDb) oDb.Add(<lock object="$id$(31)" user="planner2" computer="PC2" date="2026-12-01 08:00:00" mode="2"/>), Nothing, "Abort")
     End Sub
 
+    ' Another client holds P2 locked: the load stops with the lock message, the last message shown
+    Private Shared Sub LockedProcessLoad()
+        Assert.ThrowsAny(Of Exception)(Sub() StartBehindLicence())
+        Assert.StartsWith("The object 'Fit roof' was already locked by another user." & vbCrLf & "User: planner2", colMessages.Last())
+    End Sub
+
+    <Fact>
+    Public Sub LoadOfALockedProcessIsRefused()
+        Run("LockedProcessLoad", Sub(oDb) oDb.Add(<lock object="$id$(0-71#0, 5)" user="planner2" computer="PC2" date="2026-12-01 08:00:00" mode="2"/>), Nothing, "Abort")
+    End Sub
+
     ' A work plan without identifier: InitApp reports the problem in dlgProblemReport; shown, its text and its buttons
     ' lie inside the form with the details collapsed, and Details shows them
     Private Shared Sub EmptyIdentifier()
