@@ -103,23 +103,23 @@ Partial Friend Class C_LineBalance
 
 				'Determine the position in which the process is inserted into the new workplace and
 				'the replaced process in the new workplace.
-				DetermineInsertPosition(oProcess, oReplacedProcess, oNewWorkplace, bInsertAsFirst, bInsertAsLast)
+				Dim oReplacedProcOfProc As CD_Process = oReplacedProcess
+				DetermineInsertPosition(oProcess, oReplacedProcOfProc, oNewWorkplace, bInsertAsFirst, bInsertAsLast)
 
 				'If process will be inserted at the beginning AND there is no replaced process
-				If (oReplacedProcess Is Nothing) And (Not oNewWorkplace Is Nothing) Then
-					' oReplacedProcess is ByRef and is not reset per iteration. The first process
-					' found here for the variant is reused by every later process in colProcess
-					' and is also seen by the caller.
+				If (oReplacedProcOfProc Is Nothing) And (Not oNewWorkplace Is Nothing) Then
+					' Each process starts from the caller's replaced process, so the first process
+					' of its own variant found here is used for this process only.
 					If bInsertAsFirst Then
 						If oNewWorkplace.colRelRWList.Item(oProcess.oProductVariant.sOID).colProcessWorkplace.Count > 0 Then
-							oReplacedProcess = oNewWorkplace.colRelRWList.Item(oProcess.oProductVariant.sOID).colProcessWorkplace.Item(1).oProcess
+							oReplacedProcOfProc = oNewWorkplace.colRelRWList.Item(oProcess.oProductVariant.sOID).colProcessWorkplace.Item(1).oProcess
 						End If
 					End If
 				End If
 
 				'UPGRADE_NOTE: Object oMoveProcess may not be destroyed until it is garbage collected. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6E35BFF6-CD74-4B09-9689-3E1A43DF8969"'
 				oMoveProcess = New C_MoveProcess
-				Call oMoveProcess.SetData(oProcess, oReplacedProcess, oNewWorkplace, bInsertAsFirst, bInsertAsLast)
+				Call oMoveProcess.SetData(oProcess, oReplacedProcOfProc, oNewWorkplace, bInsertAsFirst, bInsertAsLast)
 				Call oMoveProcessColl2.AddReference(oMoveProcess, Nothing, Nothing)
 			Next k
 
@@ -165,7 +165,7 @@ Partial Friend Class C_LineBalance
 							Dim oReplacedProcOfSameProc As CD_Process
 							Dim oConMoveProcess As C_MoveProcess
 
-							oReplacedProcOfSameProc = lMoveProcessesGetReplacedProcess(oConProcess, oReplacedProcess, oProcess, oNewWorkplace, bInsertAsFirst)
+							oReplacedProcOfSameProc = lMoveProcessesGetReplacedProcess(oConProcess, oMoveProcess2.oReplacedProcess, oProcess, oNewWorkplace, bInsertAsFirst)
 
 							' With no replaced process and no front insertion, the identical
 							' process is appended at the end. bInsertAsLast stays True for later

@@ -72,6 +72,33 @@ Partial Public Class XmlModeTests
         End Try
     End Sub
 
+    ' P2 (balanced in station 1) and an unbalanced process of PV2, selected in that order, dragged onto workplace 1 of
+    ' station 2 that holds P3 and P3 of PV2: P2 goes before P3, the process of PV2 after P3 of PV2
+    <Fact>
+    Public Sub ProcessesOfTwoVariantsDraggedOntoAWorkplaceEachTakeTheirOwnVariantsPlace()
+        Load()
+        AddVariantWithP3()
+        Dim oPV2P3 As CD_Process = Workplace(1, 1).colRelRWList.Item("PV2").colProcessWorkplace.Item(1).oProcess
+        Dim oPV2P1 As CD_Process = Process("P1").Clone(Nothing)
+        oPV2P1.oProductVariant = oPV2P3.oProductVariant
+        oPV2P1.sOID = "PV2P1"
+        oPV2P3.oProductVariant.collProcessGraph.AddReference(oPV2P1)
+        MoveProcess("P2", Workplace(1, 2))
+        MoveProcess("P3", Workplace(2, 1))
+        Dim oAction As New CD_Action
+        oAction.SetData(oCBalancing, enumAction.A_PROCESSMOVE, oPV2P3, Workplace(2, 1), -1)
+        oCViewController.Modify(oAction)
+        Dim colProcesses As New CD_ProcessColl
+        colProcesses.AddReference(Process("P2"), -1, False)
+        colProcesses.AddReference(oPV2P1, -1, False)
+        oAction = New CD_Action
+        oAction.SetData(oCBalancing, enumAction.A_PROCESSESMOVE, colProcesses, Workplace(2, 1), -1)
+        oCViewController.Modify(oAction)
+        Dim Sequence = Function(sVariant As String) Workplace(2, 1).colRelRWList.Item(sVariant).colProcessWorkplace.Cast(Of CDR_ProcessWorkplace)().Select(Function(r) r.oProcess.sOID)
+        Assert.Equal({Process("P2").sOID, Process("P3").sOID}, Sequence(oCDAta.colProductVariant(1).sOID))
+        Assert.Equal({"PV2P3", "PV2P1"}, Sequence("PV2"))
+    End Sub
+
     ' Tools > Excel Evaluation > Group overview, not summarized, two product variants on one workplace: the chart data of
     ' all variants together holds the time of both (P1 10 s + P3 of PV2 30 s)
     <Fact>
