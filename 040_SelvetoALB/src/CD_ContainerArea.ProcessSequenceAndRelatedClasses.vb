@@ -569,7 +569,7 @@ Friend Class CD_ContainerBunch
 			'might happen that a container could not be found. for this case => we check if all neccessary data are in the data bunch!
 			If oOldMatRel.bHasLogisticData Then
 				oNewMatRel = dictOldMatToNewMat(oOldMatRel)
-				oNewMatRel.collAllMatRelsForMaterial = oOldMatRel.collAllMatRelsForMaterial
+				oNewMatRel.collAllMatRelsForMaterial = New Collection
 				For	Each oNewMaterialRelation In collMaterialRelation
 					'if a materialrelation like shelf or pallet is shared by many materials we create new pallets - this should be changed - but how?
 					If dictOldMatToNewMat.ContainsKey(oNewMaterialRelation) Then

@@ -355,6 +355,29 @@ Partial Public Class E5ModeTests
                                           End Sub)
     End Sub
 
+    ' P1's bin SF-100 with logistic data (its part relation and its planning saved with the colour code RED): the copy of
+    ' the work plan (the product variants dialog's copy button) leaves the original's list of the material's relations
+    ' holding the original alone, and gives the copy a list of its own
+    Private Shared Sub CopiedVariantKeepsTheLogisticDataOfTheOriginal()
+        StartBehindLicence()
+        Dim oRel As CD_MaterialRelation = CType(oCDAta.GetObjFromOID("$id$(154)"), CD_MaterialRelation)
+        Assert.Same(oRel, oRel.collAllMatRelsForMaterial.Cast(Of CD_MaterialRelation)().Single())
+        Dim oPV As CD_ProductVariant = oCDAta.CopyProductVariant(oCDAta.colProductVariant(1))
+        oCDAta.colProductVariant.AddReference(oPV)
+        oCDAta.colProductVariant(1).CopyProcesses(oPV)
+        Assert.Same(oRel, oRel.collAllMatRelsForMaterial.Cast(Of CD_MaterialRelation)().Single())
+        Dim oCopy As CD_MaterialRelation = oPV.GetProcessFromRealOID("$id$(0-70#0, 5)").oContainerBunch.collMaterialRelation.Cast(Of CD_MaterialRelation)().Single(Function(r) r.oMaterial.sNumber = "SF-100")
+        Assert.DoesNotContain(oRel, oCopy.collAllMatRelsForMaterial.Cast(Of CD_MaterialRelation)())
+    End Sub
+
+    <Fact>
+    Public Sub CopiedWorkPlanLeavesTheLogisticDataOfTheOriginal()
+        Run("CopiedVariantKeepsTheLogisticDataOfTheOriginal", Sub(oDb)
+                                                                  ReplaceInNote(oDb, "$id$(154)", "|-|", "|RED|")
+                                                                  oDb.Elements("object").Single(Function(o) o.@id = "$id$(153)").Add(<attribute name="cust_colourcode" type="string">RED</attribute>)
+                                                              End Sub)
+    End Sub
+
     ' P2, not yet balanced, moved onto workplace 2 of station 1: its bin RF-200 comes to the station (outside corner of
     ' the material area, with free placement of part bins), and Re-Arrange Material Area > Left Side places it
     Private Shared Sub BinOfAMovedProcess()
