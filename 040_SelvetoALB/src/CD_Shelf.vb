@@ -284,14 +284,18 @@ Friend Class CD_Shelf
 
     Public Function AddAtLevel(ByRef oMAtRel As CD_MaterialRelation, ByVal lShelfLevel As Integer, Optional ByRef bCalcOnly As Boolean = False) As enumShelfReturnValue
         Dim lLenght As Integer
+        Dim lOldShelfLevel As Integer = oMAtRel.lShelfLevel
         AddAtLevel = enumShelfReturnValue.SRV_ERROR
         If m_collShelfLevels.IsItem(lShelfLevel) Then
             lLenght = dFilledLenghtforlevels(lShelfLevel)
             ' dFilledLenghtforlevels returns the free length as a String; it is truncated into an
             ' Integer here. SRV_ERROR remains the result when the level does not exist.
             If oMAtRel.GetTotalLength <= lLenght Then
-                ' Outside calc-only mode, AddNew stores the bin on oMAtRel.lShelfLevel.
+                ' Outside calc-only mode, AddNew stores the bin on oMAtRel.lShelfLevel, set to the
+                ' level asked for; calc-only gives the bin its own level back.
+                oMAtRel.lShelfLevel = lShelfLevel
                 AddAtLevel = AddNew(oMAtRel, bCalcOnly, False, False)
+                If bCalcOnly Then oMAtRel.lShelfLevel = lOldShelfLevel
 
             Else
                 Return enumShelfReturnValue.SRV_DOESNTFIT

@@ -440,6 +440,25 @@ Partial Public Class E5ModeTests
         Run("ConfiguredShelfLength", Sub(oDb) oDb.Elements("object").Single(Function(o) o.@id = "$id$(180)").Add(<attribute name="shelflength" type="double">2500</attribute>))
     End Sub
 
+    ' P1's bin SF-100 (its container fits shelves of 2 levels) put into the shelf of the left material area at level 1,
+    ' where BR-300 leaves room: tried first (calc-only), it keeps its own level; then it stands on level 1
+    Private Shared Sub BinAddedAtAShelfLevel()
+        StartBehindLicence()
+        Dim oShelf As CD_Shelf = oCDAta.collShelves.Item("$id$(180)")
+        Dim oBin As CD_MaterialRelation = CType(oCDAta.GetObjFromOID("$id$(154)"), CD_MaterialRelation)
+        Assert.Equal(enumShelfReturnValue.SRV_OK, oShelf.AddAtLevel(oBin, 1, True))
+        Assert.Equal(0, oBin.lShelfLevel)
+        Assert.Equal(enumShelfReturnValue.SRV_OK, oShelf.AddAtLevel(oBin, 1))
+        Assert.Equal(1, oBin.lShelfLevel)
+        Assert.True(oShelf.collMatRelation(1).IsItem(oBin.sOID))
+        Assert.Equal(0, oShelf.collMatRelation(2).Count)
+    End Sub
+
+    <Fact>
+    Public Sub BinAddedAtAShelfLevelStandsOnThatLevel()
+        Run("BinAddedAtAShelfLevel", Sub(oDb) oDb.Elements("object").Single(Function(o) o.@id = "$id$(152)").Add(<attribute name="alb_shelfplanningattributes" type="string">2</attribute>, <attribute name="numberoflevels" type="int">2</attribute>))
+    End Sub
+
     ' With automatic shelf handling, the shelf's only bin BR-300 taken out of the left material area: the emptied shelf
     ' goes with it
     Private Shared Sub EmptiedShelfIsRemoved()
