@@ -370,9 +370,9 @@ namespace PPRXMLFileCheckerNameSpace
                                 String xmlType = vReader.GetAttribute("Type");
                                 String pkgName = vReader.GetAttribute("Name");
 
-                                // Only Type is tested here, so the first CATSpecContainer package
-                                // of any name supplies the version.
-                                if (xmlType == "CATSpecContainer")
+                                // As in the constructor, the first CATSpecContainer package named
+                                // ENOVIALCA.DATA supplies the version.
+                                if (xmlType == "CATSpecContainer" && pkgName == "ENOVIALCA.DATA")
                                 {
                                     uuid = vReader.GetAttribute("Uuid");
                                     break;

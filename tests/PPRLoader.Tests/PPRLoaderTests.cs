@@ -28,6 +28,19 @@ namespace PPRLoader.Tests
         }
 
         [Fact]
+        public void VersionComesFromTheDataPackageNotAnEarlierContainer()
+        {
+            string file = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") + ".xml");
+            File.WriteAllText(file, "<?xml version=\"1.0\"?>\n<Root>\n <Package Type=\"CATSpecContainer\" Name=\"ENOVIALCA.SETTINGS\" Uuid=\"11111111111111111111111111111111\"/>\n"
+                + " <Package Type=\"CATSpecContainer\" Name=\"ENOVIALCA.DATA\" Uuid=\"0000000000000d5443e86d8a000003c7\"/>\n</Root>\n");
+
+            string text = Run("-lca " + file + " -project P1", null);
+
+            Assert.Contains("version UUID is '0000000000000d5443e86d8a000003c7'", text);
+            Assert.Contains("Invoking ENOVIA VPM V5 import (lcaloader -lca " + file + " -project P1)", text);
+        }
+
+        [Fact]
         public void ForcedLcaImportPassesTheLcaOption()
         {
             string file = V5Export();
