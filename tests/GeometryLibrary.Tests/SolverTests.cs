@@ -16,5 +16,15 @@ namespace GeometryLibrary.Tests
 
             Assert.Equal(new[] { "0,-10", "20,6", "8,6" }, hull.Select(p => p.X + "," + p.Y).OrderBy(s => s, System.StringComparer.Ordinal));
         }
+
+        [Fact]
+        public void SegmentThatTouchesOnlyACornerDoesNotIntersect()
+        {
+            // The segment passes the corner (2.3,2.5) of the rectangle 2.3..3.1 x 2.5..2.8 from outside.
+            var hull = Solver.calculateConvexHull(new[] { new Vector2D(2.3, 2.5), new Vector2D(3.1, 2.5), new Vector2D(3.1, 2.8), new Vector2D(2.3, 2.8) });
+
+            Assert.False(Solver.intersectsPolygon(new Line2D(new Vector2D(1.5, 3.1), new Vector2D(3.9, 1.3)), hull));
+            Assert.False(Solver.intersectsPolygon(new Line2D(new Vector2D(3.9, 1.3), new Vector2D(1.5, 3.1)), hull));
+        }
     }
 }

@@ -182,7 +182,7 @@ namespace GeometryLibrary
                 // The segment must pass through more than a single touching point to count as
                 // intersecting. Segments that only touch a vertex or run along an edge are not
                 // blocked.
-                intersects = (clippedSegment.Begin + 5e-20) < clippedSegment.End;
+                intersects = (clippedSegment.Begin + 5e-10) < clippedSegment.End;
             }
             return intersects;
         }
