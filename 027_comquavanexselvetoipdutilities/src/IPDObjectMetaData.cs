@@ -420,9 +420,10 @@ namespace com.quavanex.selveto.ipdutilities
                 return _isRelation;
             }
             string PType = getParentType();
-            // The relation names per parent type are cached in a static table shared by all
-            // entries and projects, so the first project's answer is reused for a type.
-            if (!_mapRelation.containsKey(PType))
+            // The relation names are cached in a static table shared by all entries, per project
+            // and parent type, since each project's plan type can name its own configuration type.
+            string key = (_project == null ? "" : _project.getId()) + "|" + PType;
+            if (!_mapRelation.containsKey(key))
             {
                 string relationConfigTypeName = PType;
                 IPDQuery subQuery = _connector.getNewQuery();
@@ -448,11 +449,11 @@ namespace com.quavanex.selveto.ipdutilities
                 }
                 java.util.Vector rels = getConfigMng().getRelationNamesOfType(_connector, relationConfigTypeName);
                 // A null result is cached too, and then the type is treated as not a relation.
-                _mapRelation.put(PType, rels);
+                _mapRelation.put(key, rels);
             }
-            if (_mapRelation.containsKey(PType))
+            if (_mapRelation.containsKey(key))
             {
-                java.util.Vector rels = (java.util.Vector)_mapRelation.get(PType);
+                java.util.Vector rels = (java.util.Vector)_mapRelation.get(key);
                 if (rels != null)
                     _isRelation = rels.contains(getType());
             }

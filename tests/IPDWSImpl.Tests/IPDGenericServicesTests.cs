@@ -1,6 +1,7 @@
 using System;
 using System.IO;
 using System.Linq;
+using System.Xml.Linq;
 using com.ms.vjsharp.lang;
 using com.quavanex.catjsystem;
 using com.quavanex.catjsystem.catjsyenv;
@@ -169,6 +170,45 @@ namespace IPDWSImpl.Tests
             ws.getAttributesDisplayDefinition(token, new ClassIdentifier("ergoproject", StringImpl.getBytes("ergoproject")), new ClassIdentifier[0], new ModeClause("MODIFY"), new ReplicaHolder(), display);
             PPRGroupDefinition[] groups = display.getValue().getPages()[0].getGroups();
             Assert.Equal(new[] { "General: name", "More: nameshort" }, Array.ConvertAll(groups, g => g.getName() + ": " + string.Join(",", Array.ConvertAll(g.getAttributes(), a => a.getName()))).OrderBy(x => x));
+        }
+
+        // Both projects have a plan type of the master plan type "cell": in P1 its configuration type makes parts
+        // below a cell relation objects, in P2 not.
+        [Fact]
+        public void UpdateWalksTheStructureByTheRelationsOfItsOwnProject()
+        {
+            File.WriteAllText(db, File.ReadAllText(db).Replace("</plmdatabase>",
+                "<type name=\"cell_p1\"><parentchild name=\"part\" ppr=\"1\"><pcinfo browser=\"ergoexplorer-projects\" /></parentchild></type><type name=\"cell_p2\" />"
+                + "<object id=\"$id$(20)\" table=\"ergoplantype\"><attribute name=\"name\" type=\"string\">cell</attribute></object>"
+                + "<object id=\"$id$(21)\" table=\"ergoplantype\"><attribute name=\"name\" type=\"string\">cell</attribute><attribute name=\"master\" type=\"object\">$id$(20)</attribute>"
+                + "<attribute name=\"ergoproject\" type=\"object\">$id$(4)</attribute><attribute name=\"configtypename\" type=\"string\">cell_p1</attribute></object>"
+                + "<object id=\"$id$(22)\" table=\"ergoplantype\"><attribute name=\"name\" type=\"string\">cell</attribute><attribute name=\"master\" type=\"object\">$id$(20)</attribute>"
+                + "<attribute name=\"ergoproject\" type=\"object\">$id$(7)</attribute><attribute name=\"configtypename\" type=\"string\">cell_p2</attribute></object>"
+                + "<object id=\"$id$(31)\" table=\"cell\"><attribute name=\"ergoproject\" type=\"object\">$id$(4)</attribute></object>"
+                + "<object id=\"$id$(32)\" table=\"cell\"><attribute name=\"ergoproject\" type=\"object\">$id$(7)</attribute></object>"
+                + "<object id=\"$id$(41)\" table=\"part\" /><object id=\"$id$(42)\" table=\"part\" /><object id=\"$id$(43)\" table=\"part\" /></plmdatabase>"));
+            Login();
+            // P1: cell 31 holding part 41; P2: cell 32 holding part 42, which holds part 43, renamed
+            foreach (string[] ids in new[] { new[] { "$id$(31)", "$id$(41)" }, new[] { "$id$(32)", "$id$(42)", "$id$(43)" } })
+            {
+                Replica data = new Replica("UPDATE");
+                IPDReplica container = new IPDReplica(data);
+                container.createClassDef("startobjects");
+                container.createClassDef("part");
+                container.createAttribute("startobjects", "parts", AttributeType.Relationship).setMultiValuation(true);
+                container.createAttribute("part", "parts", AttributeType.Relationship).setMultiValuation(true);
+                container.createAttribute("part", "name", AttributeType.String);
+                IPDInstance parent = container.createIPDInstance("startobjects", ids[0]);
+                for (int i = 1; i < ids.Length; i++)
+                {
+                    IPDInstance part = container.createIPDInstance("part", ids[i]);
+                    container.setValue(parent, "parts", new[] { part });
+                    parent = part;
+                }
+                container.setValue(parent, "name", "Renamed part");
+                Assert.Equal(0, ws.updateObjects(token, data).getCode());
+            }
+            Assert.Contains("Renamed part", XElement.Load(db).Elements("object").Single(o => (string)o.Attribute("id") == "$id$(43)").ToString());
         }
 
         [Fact]
