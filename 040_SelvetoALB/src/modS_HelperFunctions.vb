@@ -208,7 +208,7 @@ Module modS_HelperFunctions
                     Case enumConfiguration.PT_PROCESS
                         lProcessDoesNotMatch(oType, bdoObject)
                     Case enumConfiguration.PT_PART
-                        lMaterialDoesNotMatch(oType, bdoObject)
+                        lMaterialDoesNotMatch(bdoObject, oType)
                     Case enumConfiguration.PT_CONTAINER
                         lContainerDoesNotMatch(oType, bdoObject)
                     Case enumConfiguration.PT_TOOL

@@ -215,6 +215,37 @@ Public Class E5ModeTests
         Run("LockedProcessLoad", Sub(oDb) oDb.Add(<lock object="$id$(0-71#0, 5)" user="planner2" computer="PC2" date="2026-12-01 08:00:00" mode="2"/>), Nothing, "Abort")
     End Sub
 
+    ' The start, each dlgMsgBox on the way answered with its first button: the texts of those messages
+    Private Shared Function StartMessages() As List(Of String)
+        Dim colTexts As New List(Of String)
+        Dim oTimer As New Timer With {.Interval = 300}
+        AddHandler oTimer.Tick, Sub()
+                                    Dim oDlg As dlgMsgBox = Application.OpenForms.OfType(Of dlgMsgBox)().FirstOrDefault(Function(f) f.Visible)
+                                    If oDlg Is Nothing Then Return
+                                    colTexts.Add(oDlg.MsgLabel.Text)
+                                    oDlg._ButtonField_0.PerformClick()
+                                End Sub
+        oTimer.Start()
+        StartBehindLicence()
+        oTimer.Stop()
+        Return colTexts
+    End Function
+
+    ' Gives the database object sId the plan type sType
+    Private Shared Sub SetPlanType(ByVal oDb As XElement, ByVal sId As String, ByVal sType As String)
+        oDb.Elements("object").Single(Function(o) o.@id = sId).Elements("attribute").Single(Function(a) a.@name = "ergoplantype").Value = sType
+    End Sub
+
+    ' P2's part RF-200 with the plan type of a parts bin: the start passes over it with a message that names it
+    Private Shared Sub PartOfAnotherPlanType()
+        Assert.Contains(StartMessages(), Function(t) t.StartsWith("The part '<RF-200> - <Roof>' could not be loaded"))
+    End Sub
+
+    <Fact>
+    Public Sub PartOfAnotherPlanTypeIsNamedInItsMessage()
+        Run("PartOfAnotherPlanType", Sub(oDb) SetPlanType(oDb, "$id$(160)", "$id$(13)"))
+    End Sub
+
     ' A work plan without identifier: InitApp reports the problem in dlgProblemReport; shown, its text and its buttons
     ' lie inside the form with the details collapsed, and Details shows them
     Private Shared Sub EmptyIdentifier()
