@@ -210,7 +210,7 @@ Module modS_HelperFunctions
                     Case enumConfiguration.PT_PART
                         lMaterialDoesNotMatch(bdoObject, oType)
                     Case enumConfiguration.PT_CONTAINER
-                        lContainerDoesNotMatch(oType, bdoObject)
+                        lContainerDoesNotMatch(bdoObject, oType)
                     Case enumConfiguration.PT_TOOL
                         lToolDoesNotMatch(oType, bdoObject)
                     ' Other configuration types, stations included, return False without any

@@ -246,6 +246,17 @@ Public Class E5ModeTests
         Run("PartOfAnotherPlanType", Sub(oDb) SetPlanType(oDb, "$id$(160)", "$id$(13)"))
     End Sub
 
+    ' The bin BR-300 of P1's second part with the plan type of a part: the start passes over it with a message that
+    ' names it
+    Private Shared Sub PartsBinOfAnotherPlanType()
+        Assert.Contains(StartMessages(), Function(t) t.StartsWith("The parts bin '<BR-300> - <Bin BR-300>' could not be loaded"))
+    End Sub
+
+    <Fact>
+    Public Sub PartsBinOfAnotherPlanTypeIsNamedInItsMessage()
+        Run("PartsBinOfAnotherPlanType", Sub(oDb) SetPlanType(oDb, "$id$(193)", "$id$(16)"))
+    End Sub
+
     ' A work plan without identifier: InitApp reports the problem in dlgProblemReport; shown, its text and its buttons
     ' lie inside the form with the details collapsed, and Details shows them
     Private Shared Sub EmptyIdentifier()
