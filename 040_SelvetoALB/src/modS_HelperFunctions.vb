@@ -212,7 +212,7 @@ Module modS_HelperFunctions
                     Case enumConfiguration.PT_CONTAINER
                         lContainerDoesNotMatch(bdoObject, oType)
                     Case enumConfiguration.PT_TOOL
-                        lToolDoesNotMatch(oType, bdoObject)
+                        lToolDoesNotMatch(bdoObject, oType)
                     ' Other configuration types, stations included, return False without any
                     ' message.
                     Case Else
@@ -701,7 +701,7 @@ cleaner:
                         & TT("Plantype of tool <%3>, <%4>") _
                         & vbNewLine _
                         & TT("expected plantype <%5>, <%6>") _
-             , bdoTool.GetAttribute("nameshort"), bdoTool.GetAttribute("name"), bdoTool.GetAttribute("tablename"), bdoTool.GetAttribute(oConfig.GetPTAtt(enumConfiguration.PT_TOOL)), oConfig.GetPTType(enumConfiguration.PT_TOOL), oConfig.GetPTValue(enumConfiguration.PT_TOOL)) _
+             , bdoTool.GetAttribute("nameshort"), bdoTool.GetAttribute("name"), bdoTool.GetAttribute("tablename"), oBDOType.GetAttribute(oConfig.GetPTAtt(enumConfiguration.PT_TOOL)), oConfig.GetPTType(enumConfiguration.PT_TOOL), oConfig.GetPTValue(enumConfiguration.PT_TOOL)) _
              , TT("Balancing configuration - "))
     End Sub
 

@@ -257,6 +257,28 @@ Public Class E5ModeTests
         Run("PartsBinOfAnotherPlanType", Sub(oDb) SetPlanType(oDb, "$id$(193)", "$id$(16)"))
     End Sub
 
+    ' A tool SW-1 of P1 with the plan type of a machine: the start passes over it with a message that names it
+    Private Shared Sub ToolOfAnotherPlanType()
+        Assert.Contains(StartMessages(), Function(t) t.StartsWith("Tool '<SW-1> - <Spot welder>' could not be loaded"))
+    End Sub
+
+    <Fact>
+    Public Sub ToolOfAnotherPlanTypeIsNamedInItsMessage()
+        Run("ToolOfAnotherPlanType", Sub(oDb)
+                                         oDb.Elements("object").Single(Function(o) o.@id = "$id$(0-70#0, 5)").Add(<list name="proc_uses_plant"><child id="$id$(198)"/></list>)
+                                         oDb.Add(<object id="$id$(198)" table="relationship">
+                                                     <attribute name="relationname" type="string">proc_uses_plant</attribute>
+                                                     <attribute name="relationobject1" type="object">$id$(0-70#0, 5)</attribute>
+                                                     <attribute name="relationobject2" type="object">$id$(199)</attribute>
+                                                 </object>,
+                                                 <object id="$id$(199)" table="ergocompplantstation">
+                                                     <attribute name="name" type="string">Spot welder</attribute>
+                                                     <attribute name="nameshort" type="string">SW-1</attribute>
+                                                     <attribute name="ergoplantype" type="object">$id$(6)</attribute>
+                                                 </object>)
+                                     End Sub)
+    End Sub
+
     ' A work plan without identifier: InitApp reports the problem in dlgProblemReport; shown, its text and its buttons
     ' lie inside the form with the details collapsed, and Details shows them
     Private Shared Sub EmptyIdentifier()
