@@ -565,8 +565,9 @@ Module modS_HelperFunctions
                 vValue = Replace(vValue, ".", Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator)
             End If
         End If
-        ' GetAttribFromVar takes a String, so vValue is converted to text on the way in.
-        vRes = GetAttribFromVar(vValue, vDefault, eType)
+        ' GetAttribFromVar takes a String, so vValue is converted to text on the way in. An object
+        ' value is returned as it is.
+        If eType = enumDataType.TYPE_OBJECT Then vRes = vValue Else vRes = GetAttribFromVar(vValue, vDefault, eType)
 
 ' On success the flow falls through to this label with Err.Number 0, and vRes is kept.
 cleaner:

@@ -126,6 +126,18 @@ Public Class E5ModeTests
         Run("SearchableProcessAttributes")
     End Sub
 
+    ' An object attribute read as an object: P1's plan type, Operation
+    Private Shared Sub ObjectAttribute()
+        StartBehindLicence()
+        Dim oType As ERGOPLANDOIMPLLib.DOProjectRoot = GetAttrib(oCDataMan.oCE5_Client.oQueryMachine.GetObjectById("$id$(0-70#0, 5)"), "ergoplantype", Nothing, enumDataType.TYPE_OBJECT)
+        Assert.Equal("Operation", oType.GetAttribute("name"))
+    End Sub
+
+    <Fact>
+    Public Sub ObjectAttributeIsReadAsTheObject()
+        Run("ObjectAttribute")
+    End Sub
+
     ' A user-defined process attribute shown in the dialogs, P1's value "Spot welder": the Workplace view of workplace 1
     ' of station 1 shows it in the attribute's column
     Private Shared Sub WorkplaceViewAttribute()
