@@ -873,7 +873,9 @@ cleaner:
                             'shellExecute
                             hInstance = ShellExecute(hWndHandle, "open", sDatei, vbNullString, "", 5)
 
-                            If CBool(hInstance = 0) Then
+                            ' ShellExecute returns a value greater than 32 on success and an error
+                            ' code up to 32 on failure.
+                            If CBool(hInstance <= 32) Then
                                 sErrMsg = gFPrint(TT("The external file '%1' could not be opened."), sDatei)
                                 sErrMsg = sErrMsg & vbNewLine & TT("Please check the link to this file!")
 
