@@ -48,10 +48,11 @@ Module modS_Language
 
             Case "System.Windows.Forms.MenuStrip"
                 oMenuStrip = oCtrl
-                ' A menu strip whose own Text is "-" is left untranslated, its items included.
+                ' A menu strip whose own Text is "-" is left untranslated, its items included. Top-level
+                ' items other than menu items (separators, text and combo boxes) are skipped.
                 If oMenuStrip.Text <> "-" Then
                     For iLoop = 0 To oMenuStrip.Items.Count - 1
-                        GetMenuItemsToTranslate(oMenuStrip.Items(iLoop))
+                        If TypeOf oMenuStrip.Items(iLoop) Is ToolStripMenuItem Then GetMenuItemsToTranslate(oMenuStrip.Items(iLoop))
                     Next iLoop
                 End If
 

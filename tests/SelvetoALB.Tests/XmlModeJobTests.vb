@@ -57,6 +57,23 @@ Partial Public Class XmlModeTests
         Assert.Equal("Anordnung", sFrame)
     End Sub
 
+    ' A menu strip with a separator before a menu item: the menu item is translated
+    <Fact>
+    Public Sub MenuStripWithASeparatorIsTranslated()
+        Dim oStrip As New MenuStrip
+        oStrip.Items.Add(New ToolStripSeparator)
+        Dim oItem As ToolStripItem = oStrip.Items.Add("Layout")
+        Dim colText As C_TranslatableTextColl = oCApp.colText
+        oCApp.colText = New C_TranslatableTextColl
+        oCApp.colText.Add("Layout", "Anordnung")
+        Try
+            translateControlTexts(oStrip)
+        Finally
+            oCApp.colText = colText
+        End Try
+        Assert.Equal("Anordnung", oItem.Text)
+    End Sub
+
     ' View > Bar Chart in a window too low for bars and table: Balancing > Base Data..., which redraws the whole chart,
     ' leaves it empty; made tall enough again, the window draws it
     <Fact>
