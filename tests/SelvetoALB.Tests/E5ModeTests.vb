@@ -243,52 +243,33 @@ Public Class E5ModeTests
         Return colTexts
     End Function
 
-    ' Gives the database object sId the plan type sType
-    Private Shared Sub SetPlanType(ByVal oDb As XElement, ByVal sId As String, ByVal sType As String)
-        oDb.Elements("object").Single(Function(o) o.@id = sId).Elements("attribute").Single(Function(a) a.@name = "ergoplantype").Value = sType
-    End Sub
-
-    ' P2's part RF-200 with the plan type of a parts bin: the start passes over it with a message that names it
-    Private Shared Sub PartOfAnotherPlanType()
-        Assert.Contains(StartMessages(), Function(t) t.StartsWith("The part '<RF-200> - <Roof>' could not be loaded"))
-    End Sub
-
-    <Fact>
-    Public Sub PartOfAnotherPlanTypeIsNamedInItsMessage()
-        Run("PartOfAnotherPlanType", Sub(oDb) SetPlanType(oDb, "$id$(160)", "$id$(13)"))
-    End Sub
-
-    ' The bin BR-300 of P1's second part with the plan type of a part: the start passes over it with a message that
-    ' names it
-    Private Shared Sub PartsBinOfAnotherPlanType()
-        Assert.Contains(StartMessages(), Function(t) t.StartsWith("The parts bin '<BR-300> - <Bin BR-300>' could not be loaded"))
+    ' P2's part RF-200 with the plan type of a parts bin, the bin BR-300 of P1's second part with that of a part, and a
+    ' tool SW-1 of P1 with that of a machine: the start passes over each with a message that names it
+    Private Shared Sub ObjectsOfAnotherPlanType()
+        Dim colTexts As List(Of String) = StartMessages()
+        Assert.Contains(colTexts, Function(t) t.StartsWith("The part '<RF-200> - <Roof>' could not be loaded"))
+        Assert.Contains(colTexts, Function(t) t.StartsWith("The parts bin '<BR-300> - <Bin BR-300>' could not be loaded"))
+        Assert.Contains(colTexts, Function(t) t.StartsWith("Tool '<SW-1> - <Spot welder>' could not be loaded"))
     End Sub
 
     <Fact>
-    Public Sub PartsBinOfAnotherPlanTypeIsNamedInItsMessage()
-        Run("PartsBinOfAnotherPlanType", Sub(oDb) SetPlanType(oDb, "$id$(193)", "$id$(16)"))
-    End Sub
-
-    ' A tool SW-1 of P1 with the plan type of a machine: the start passes over it with a message that names it
-    Private Shared Sub ToolOfAnotherPlanType()
-        Assert.Contains(StartMessages(), Function(t) t.StartsWith("Tool '<SW-1> - <Spot welder>' could not be loaded"))
-    End Sub
-
-    <Fact>
-    Public Sub ToolOfAnotherPlanTypeIsNamedInItsMessage()
-        Run("ToolOfAnotherPlanType", Sub(oDb)
-                                         oDb.Elements("object").Single(Function(o) o.@id = "$id$(0-70#0, 5)").Add(<list name="proc_uses_plant"><child id="$id$(198)"/></list>)
-                                         oDb.Add(<object id="$id$(198)" table="relationship">
-                                                     <attribute name="relationname" type="string">proc_uses_plant</attribute>
-                                                     <attribute name="relationobject1" type="object">$id$(0-70#0, 5)</attribute>
-                                                     <attribute name="relationobject2" type="object">$id$(199)</attribute>
-                                                 </object>,
-                                                 <object id="$id$(199)" table="ergocompplantstation">
-                                                     <attribute name="name" type="string">Spot welder</attribute>
-                                                     <attribute name="nameshort" type="string">SW-1</attribute>
-                                                     <attribute name="ergoplantype" type="object">$id$(6)</attribute>
-                                                 </object>)
-                                     End Sub)
+    Public Sub ObjectsOfAnotherPlanTypeAreNamedInTheirMessages()
+        Run("ObjectsOfAnotherPlanType", Sub(oDb)
+                                            For Each oPair In {({"$id$(160)", "$id$(13)"}), ({"$id$(193)", "$id$(16)"})}
+                                                oDb.Elements("object").Single(Function(o) o.@id = oPair(0)).Elements("attribute").Single(Function(a) a.@name = "ergoplantype").Value = oPair(1)
+                                            Next
+                                            oDb.Elements("object").Single(Function(o) o.@id = "$id$(0-70#0, 5)").Add(<list name="proc_uses_plant"><child id="$id$(198)"/></list>)
+                                            oDb.Add(<object id="$id$(198)" table="relationship">
+                                                        <attribute name="relationname" type="string">proc_uses_plant</attribute>
+                                                        <attribute name="relationobject1" type="object">$id$(0-70#0, 5)</attribute>
+                                                        <attribute name="relationobject2" type="object">$id$(199)</attribute>
+                                                    </object>,
+                                                    <object id="$id$(199)" table="ergocompplantstation">
+                                                        <attribute name="name" type="string">Spot welder</attribute>
+                                                        <attribute name="nameshort" type="string">SW-1</attribute>
+                                                        <attribute name="ergoplantype" type="object">$id$(6)</attribute>
+                                                    </object>)
+                                        End Sub)
     End Sub
 
     ' A work plan without identifier: InitApp reports the problem in dlgProblemReport; shown, its text and its buttons
@@ -608,18 +589,7 @@ Public Class E5ModeTests
     ' The start on the original balancing after its Save As: it keeps the material relations of its unbalanced processes
     ' (no parts bin counts as new, a question of dlgMsgBox) and counts as unchanged
     Private Shared Sub LoadOriginal()
-        Dim colTexts As New List(Of String)
-        Dim oTimer As New Timer With {.Interval = 300}
-        AddHandler oTimer.Tick, Sub()
-                                    Dim oDlg As dlgMsgBox = Application.OpenForms.OfType(Of dlgMsgBox)().FirstOrDefault(Function(f) f.Visible)
-                                    If oDlg Is Nothing Then Return
-                                    colTexts.Add(oDlg.MsgLabel.Text)
-                                    oDlg._ButtonField_0.PerformClick()
-                                End Sub
-        oTimer.Start()
-        StartBehindLicence()
-        oTimer.Stop()
-        Assert.Empty(colTexts)
+        Assert.Empty(StartMessages())
         Assert.False(oCDAta.IsDirty)
     End Sub
 
