@@ -89,21 +89,7 @@ namespace PPRGenericWS.Tests
             com.quavanex.catjwsinfra.uddi.model.BindingTModelInfo info = (com.quavanex.catjwsinfra.uddi.model.BindingTModelInfo)infos.elementAt(0);
             Assert.Equal(reader.getBindingTModelKey(Utils.getBindingLocalName("IPPRGenericServices")), info.getTModelKey());
             Assert.Equal(reader.getPortTypeTModelKey("IPPRGenericServices"), info.getPortTypeTModelKey());
-        }
-
-        [Fact]
-        public void BindingTModelInfoOfAPortTypeGivesTheBindingKey()
-        {
-            string registry;
-            CATSession session = NewRegistry(out registry);
-            string itf = "urn:com:quavanex:PPRGenericWS:PPRGenericWSItf:IPPRGenericServices";
-            Connection publisher = new Connection(session);
-            publisher.getPublishProxy().publishAll(false);
-            InterfacePublish.publishPortTypeTModel(publisher, false, "IPPRGenericServices", itf, "http://localhost:8080/ws/IPPRGenericServices.wsdl");
-            InterfacePublish.publishBindingTModel(publisher, false, "IPPRGenericServices", itf, "http://localhost:8080/ws/IPPRGenericServices.wsdl");
-
-            Inquiry reader = new Connection(session).getInquiryProxy();
-            com.quavanex.catjwsinfra.uddi.model.BindingTModelInfo info = reader.getBindingTModelInfo(reader.getPortTypeTModelKey("IPPRGenericServices"));
+            info = reader.getBindingTModelInfo(reader.getPortTypeTModelKey("IPPRGenericServices"));
             Assert.Equal(reader.getBindingTModelKey(Utils.getBindingLocalName("IPPRGenericServices")), info.getTModelKey());
         }
 
